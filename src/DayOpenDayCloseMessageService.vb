@@ -1,0 +1,337 @@
+Imports Brinofen.Services.Interfaces
+Imports Brinofen.Services.Interfaces.ClientSpecific.QUAREBEX
+Imports Brinofen.MessageQueuing.Queues
+Imports Brinofen.Services.BaseSystem.Queues
+Imports Brinofen.MessageQueuing.Interfaces
+Imports RENVATEC.Utilities
+Imports System.Reflection
+
+
+''' <summary>
+''' For each store in the task's configured zones, this queues a generated DayClose message and then
+''' a DayOpen message on the standard sales queue.
+''' </summary>
+Public Class DayOpenDayCloseMessageService
+    Implements IDayOpenDayCloseMessageService
+
+    Dim random As New Random
+    Private ReadOnly _entityService As IEntityService
+    Private ReadOnly _entityZoneService As IEntityZoneService
+    Private ReadOnly _messageUtility As IMxMessageUtility
+    Private Const DatabaseNeutralDateFormatWithSecond As String = "yyyy-MM-dd HH:mm:ss"
+    Private _mySalesQueue As MxMessageQueue(Of mxPolledData_Message)
+    Const _posType As String = "Radiant"
+    ''' <summary>
+    ''' Set once from the first store processed and never reset, so every later message from this
+    ''' instance carries that same poll POS id.
+    ''' </summary>
+    Dim _pollPosId As Int32 = 0
+
+
+    Public Sub New(entityService As IEntityService, entityZoneService As IEntityZoneService, messageUtility As IMxMessageUtility)
+        _entityService = entityService
+        _entityZoneService = entityZoneService
+        _messageUtility = messageUtility
+    End Sub
+
+    Public Sub SendMessages(taskController As RENVATEC.Utilities.ITaskController) Implements IDayOpenDayCloseMessageService.SendMessages
+        If taskController IsNot Nothing Then
+            taskController.SetStatusMsg("Start sending DayClose/DayOpen messages.")
+        End If
+        ' The business day sent is the current server date with the time part at midnight.
+        Dim yesterday = DateTime.Now.Date
+        ' ZoneList is read by reflection from the controller's runtime type. The controller must
+        ' not be Nothing and must have a public ZoneList property, or this throws.
+        Dim zoneIds = GetPropertyValue(taskController, "ZoneList")
+        If zoneIds Is Nothing Then
+            MxLogger.LogMessage(MxLogger.LogCategory.System, MxLogger.EventId.DayOpenDayCloseTask, MxLogger.LogPriority.None, TraceEventType.Error, "DayOpenDayCloseGeneration", Nothing, "No Zones are assigned to the Service Task")
+            Exit Sub
+        End If
+        ' Empty entries are kept, and each entry goes through CInt, so a trailing or doubled comma
+        ' throws before any later zone is sent.
+        Dim zoneList() As String = zoneIds.ToString().Split(New String() {","}, StringSplitOptions.None)
+        AuditLog(String.Format("Sending DayOpen DayClose messages for list of Zone(s) ({0})", zoneIds.ToString()))
+
+        For Each sZoneId As String In zoneList
+            Dim iZoneId = CInt(sZoneId)
+            Dim entityList As List(Of Long) = _entityZoneService.GetEntityListByZoneID(iZoneId)
+            AuditLog(String.Format("Sending DayOpen DayClose messages for Zone ({0}) and entityIds in Zone ({1})", iZoneId, RENVATEC.Utilities.General.SplitIds(entityList, ",")))
+
+            For Each entityId In entityList
+
+                If _pollPosId = 0 Then
+                    Dim pos = PollPOSService.GetPollPOSByEntityID(entityId, Nothing)
+                    _pollPosId = pos.PollPOSID
+                End If
+
+                SendMessage(entityId, yesterday)
+                ' Cancellation is checked only after a store's DayClose/DayOpen pair has been
+                ' sent, so a pair is never split.
+                If taskController IsNot Nothing AndAlso taskController.IsCancelled Then Return
+            Next
+        Next
+    End Sub
+
+    Function GetPropertyValue(ByVal obj As Object, ByVal PropName As String) As Object
+        Dim objType = obj.GetType()
+        Dim pInfo = objType.GetProperty(PropName)
+        Dim Value = pInfo.GetValue(obj, BindingFlags.GetProperty, Nothing, Nothing, Nothing)
+        Return Value
+    End Function
+
+    Private Sub SendMessage(entityId As Long, businessDay As DateTime)
+        ' For a midnight business day, DayOpen is polled at 05:00:00 and DayClose at 04:59:58, so
+        ' the close always comes two seconds before the open.
+        Dim amountOfTimeToAdd = New TimeSpan(5, 0, 0)
+
+        Dim dayOpenPollDate = businessDay.Add(amountOfTimeToAdd)
+        Dim dayClosePollDate = businessDay.Add(amountOfTimeToAdd).AddSeconds(-2)
+
+        ' The queue is created on first use and reused for every later store handled by this
+        ' instance.
+        If _mySalesQueue Is Nothing Then
+            _mySalesQueue = New MxMessageQueue(Of mxPolledData_Message)(MxQueueType.Standard)
+        End If
+
+        ' DayClose is sent before DayOpen, so the queue holds the close first.
+        Dim dayclose = ToDataSet("DayClose", entityId, businessDay, dayClosePollDate)
+        _mySalesQueue.Send(New mxPolledData_Message(dayclose, _posType, _pollPosId, _mySalesQueue.Database), "AutoGenerated")
+
+        Dim dayopen = ToDataSet("DayOpen", entityId, businessDay, dayOpenPollDate)
+        _mySalesQueue.Send(New mxPolledData_Message(dayopen, _posType, _pollPosId, _mySalesQueue.Database), "AutoGenerated")
+
+    End Sub
+
+    Private Shared Sub AuditLog(ByVal message As String)
+        AuditService.Audit(New AuditableItem(AuditService.GetStandardAuditItem(BusinessObjects.AuditItem.AuditCategory.Log, BusinessObjects.AuditItem.AuditEvent.Auto_Send_Message, "DayOpen DayClose messages", message, Nothing), Nothing), False, Nothing)
+    End Sub
+
+    ''' <summary>
+    ''' Adds one row to the sales table. TransactionId and POSTransactionID both hold id + 1, and
+    ''' PLUCode repeats the record subtype.
+    ''' </summary>
+    Public Sub AddDataRowToDataTable(table As DataTable, id As Long, recordType As String, recordSubType As String, entityId As Long, businessDay As DateTime, pollDate As DateTime)
+        Dim newRow = table.NewRow()
+        newRow("SalesMainID") = id
+        newRow("RecordType") = recordType
+        newRow("RecordSubType") = recordSubType
+        newRow("SubTypeDescription") = "Generated EOD"
+        ' The EntityId column is Int32, so the Long entity id must fit in Int32 or the assignment
+        ' fails.
+        newRow("EntityId") = entityId
+        ' The PollDate column is typed String, so the DateTime is stored as text.
+        newRow("PollDate") = pollDate
+        newRow("PollAmount") = 0
+        newRow("PollCount") = 0
+        ' id comes from Random.Next, so it is at most Int32.MaxValue; as a Long, id + 1 (for
+        ' example 2147483648) cannot overflow.
+        newRow("TransactionId") = id + 1
+        newRow("ClerkId") = 0
+        newRow("CustomerID") = String.Empty
+        newRow("ClerkName") = String.Empty
+        newRow("RegisterId") = 0
+        newRow("PLUCodeId") = 0
+        newRow("PLUCode") = recordSubType
+        newRow("SequenceNo") = 0
+        newRow("Flag") = 0
+        newRow("ParentId") = 0
+        newRow("ApplyTax") = 0
+        newRow("ItemTax") = 0
+        newRow("DateAdded") = Date.Now.Date
+        newRow("TransactionVersion") = 0
+        newRow("POSTransactionID") = id + 1
+        newRow("BusinessDay") = businessDay
+        newRow("Synced") = 0
+        table.Rows.Add(newRow)
+
+    End Sub
+    Public Function ToDataSet(recordSubType As String, entityId As Long, businessDay As DateTime, pollDate As DateTime) As DataSet
+        Dim table As DataTable = CreateDataTable()
+        ' The head ("H") and "C" rows share one random id, and each call draws a new one, so
+        ' DayClose and DayOpen get separate ids.
+        Dim id As Long = random.Next()
+        'Create Head Row
+        AddDataRowToDataTable(table, id, "H", recordSubType, entityId, businessDay, pollDate)
+        AddDataRowToDataTable(table, id, "C", recordSubType, entityId, businessDay, pollDate)
+
+        Dim ds As DataSet = New DataSet()
+        ds.Tables.Add(table)
+
+        Return ds
+    End Function
+
+    ''' <summary>
+    ''' Builds the sales-row schema. ItemDiscount and PriceLevel are never set by
+    ''' AddDataRowToDataTable, so they stay null in generated rows.
+    ''' </summary>
+    Private Function CreateDataTable() As DataTable
+        Dim table As DataTable = New DataTable()
+
+        Dim SalesMainId As DataColumn = New DataColumn()
+        SalesMainId.DataType = Type.GetType("System.Int64")
+        SalesMainId.ColumnName = "SalesMainID"
+        SalesMainId.AllowDBNull = False
+        table.Columns.Add(SalesMainId)
+
+        Dim RecordType As DataColumn = New DataColumn()
+        RecordType.DataType = Type.GetType("System.String")
+        RecordType.ColumnName = "RecordType"
+        RecordType.AllowDBNull = False
+        table.Columns.Add(RecordType)
+
+        Dim RecordSubType As DataColumn = New DataColumn()
+        RecordSubType.DataType = Type.GetType("System.String")
+        RecordSubType.ColumnName = "RecordSubType"
+        RecordSubType.AllowDBNull = True
+        table.Columns.Add(RecordSubType)
+
+        Dim SubTypeDescription As DataColumn = New DataColumn()
+        SubTypeDescription.DataType = Type.GetType("System.String")
+        SubTypeDescription.ColumnName = "SubTypeDescription"
+        SubTypeDescription.AllowDBNull = True
+        table.Columns.Add(SubTypeDescription)
+
+        Dim EntityId As DataColumn = New DataColumn()
+        EntityId.DataType = Type.GetType("System.Int32")
+        EntityId.ColumnName = "EntityId"
+        EntityId.AllowDBNull = False
+        table.Columns.Add(EntityId)
+
+        Dim PollDate As DataColumn = New DataColumn()
+        PollDate.DataType = Type.GetType("System.String")
+        PollDate.ColumnName = "PollDate"
+        PollDate.AllowDBNull = False
+        table.Columns.Add(PollDate)
+
+        Dim PollAmount As DataColumn = New DataColumn()
+        PollAmount.DataType = Type.GetType("System.Double")
+        PollAmount.ColumnName = "PollAmount"
+        PollAmount.AllowDBNull = True
+        table.Columns.Add(PollAmount)
+
+        Dim PollCount As DataColumn = New DataColumn()
+        PollCount.DataType = Type.GetType("System.Double")
+        PollCount.ColumnName = "PollCount"
+        PollCount.AllowDBNull = True
+        table.Columns.Add(PollCount)
+
+        Dim TransactionId As DataColumn = New DataColumn()
+        TransactionId.DataType = Type.GetType("System.Int64")
+        TransactionId.ColumnName = "TransactionId"
+        TransactionId.AllowDBNull = False
+        table.Columns.Add(TransactionId)
+
+        Dim TransactionVersion As DataColumn = New DataColumn()
+        TransactionVersion.DataType = Type.GetType("System.Int32")
+        TransactionVersion.ColumnName = "TransactionVersion"
+        TransactionVersion.AllowDBNull = False
+        table.Columns.Add(TransactionVersion)
+
+        Dim ClerkId As DataColumn = New DataColumn()
+        ClerkId.DataType = Type.GetType("System.Int32")
+        ClerkId.ColumnName = "ClerkId"
+        ClerkId.AllowDBNull = True
+        table.Columns.Add(ClerkId)
+
+        Dim CustomerId As DataColumn = New DataColumn()
+        CustomerId.DataType = Type.GetType("System.String")
+        CustomerId.ColumnName = "CustomerID"
+        CustomerId.AllowDBNull = True
+        table.Columns.Add(CustomerId)
+
+        Dim ClerkName As DataColumn = New DataColumn()
+        ClerkName.DataType = Type.GetType("System.String")
+        ClerkName.ColumnName = "ClerkName"
+        ClerkName.AllowDBNull = True
+        table.Columns.Add(ClerkName)
+
+        Dim RegisterId As DataColumn = New DataColumn()
+        RegisterId.DataType = Type.GetType("System.Int32")
+        RegisterId.ColumnName = "RegisterId"
+        RegisterId.AllowDBNull = True
+        table.Columns.Add(RegisterId)
+
+        Dim Synced As DataColumn = New DataColumn()
+        Synced.DataType = Type.GetType("System.Int32")
+        Synced.ColumnName = "Synced"
+        Synced.AllowDBNull = False
+        table.Columns.Add(Synced)
+
+        Dim PLUCodeId As DataColumn = New DataColumn()
+        PLUCodeId.DataType = Type.GetType("System.Int64")
+        PLUCodeId.ColumnName = "PLUCodeId"
+        PLUCodeId.AllowDBNull = True
+        table.Columns.Add(PLUCodeId)
+
+        Dim PLUCode As DataColumn = New DataColumn()
+        PLUCode.DataType = Type.GetType("System.String")
+        PLUCode.ColumnName = "PLUCode"
+        PLUCode.AllowDBNull = True
+        table.Columns.Add(PLUCode)
+
+        Dim SequenceNo As DataColumn = New DataColumn()
+        SequenceNo.DataType = Type.GetType("System.Int32")
+        SequenceNo.ColumnName = "SequenceNo"
+        SequenceNo.AllowDBNull = True
+        table.Columns.Add(SequenceNo)
+
+        Dim Flag As DataColumn = New DataColumn()
+        Flag.DataType = Type.GetType("System.Int32")
+        Flag.ColumnName = "Flag"
+        Flag.AllowDBNull = False
+        table.Columns.Add(Flag)
+
+        Dim ParentId As DataColumn = New DataColumn()
+        ParentId.DataType = Type.GetType("System.Int64")
+        ParentId.ColumnName = "ParentId"
+        ParentId.AllowDBNull = True
+        table.Columns.Add(ParentId)
+
+        Dim ApplyTax As DataColumn = New DataColumn()
+        ApplyTax.DataType = Type.GetType("System.Int32")
+        ApplyTax.ColumnName = "ApplyTax"
+        ApplyTax.AllowDBNull = True
+        table.Columns.Add(ApplyTax)
+
+        Dim ItemTax As DataColumn = New DataColumn()
+        ItemTax.DataType = Type.GetType("System.Decimal")
+        ItemTax.ColumnName = "ItemTax"
+        ItemTax.AllowDBNull = True
+        table.Columns.Add(ItemTax)
+
+        Dim ItemDiscount As DataColumn = New DataColumn()
+        ItemDiscount.DataType = Type.GetType("System.Decimal")
+        ItemDiscount.ColumnName = "ItemDiscount"
+        ItemDiscount.AllowDBNull = True
+        table.Columns.Add(ItemDiscount)
+
+        Dim PriceLevel As DataColumn = New DataColumn()
+        PriceLevel.DataType = Type.GetType("System.String")
+        PriceLevel.ColumnName = "PriceLevel"
+        PriceLevel.AllowDBNull = True
+        table.Columns.Add(PriceLevel)
+
+        Dim DateAdded As DataColumn = New DataColumn()
+        DateAdded.DataType = Type.GetType("System.DateTime")
+        DateAdded.ColumnName = "DateAdded"
+        DateAdded.AllowDBNull = False
+        table.Columns.Add(DateAdded)
+
+        Dim POSTransactionID As DataColumn = New DataColumn()
+        POSTransactionID.DataType = Type.GetType("System.Int64")
+        POSTransactionID.ColumnName = "POSTransactionID"
+        POSTransactionID.AllowDBNull = False
+        table.Columns.Add(POSTransactionID)
+
+        Dim BusinessDay As DataColumn = New DataColumn()
+        BusinessDay.DataType = Type.GetType("System.DateTime")
+        BusinessDay.ColumnName = "BusinessDay"
+        BusinessDay.AllowDBNull = True
+        table.Columns.Add(BusinessDay)
+
+        Return table
+
+    End Function
+
+
+End Class
