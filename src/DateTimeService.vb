@@ -71,14 +71,14 @@ Public Class DateTimeService
             Case "This Week"
                 ' Weekday with Monday first runs from 1 to 7, so the week is Monday to Sunday.
                 ' For a Wednesday (3), the start is 2 days back and the end 4 days ahead.
-                startTime = DateAdd(DateInterval.Day, -1 * Weekday(myDate, FirstDayOfWeek.Monday) + 1, myDate)
-                endTime = DateAdd(DateInterval.Day, 7 - Weekday(myDate, FirstDayOfWeek.Monday), myDate)
+                startTime = DateAdd(DateInterval.Day, -1 * Weekday(myDate, Microsoft.VisualBasic.FirstDayOfWeek.Monday) + 1, myDate)
+                endTime = DateAdd(DateInterval.Day, 7 - Weekday(myDate, Microsoft.VisualBasic.FirstDayOfWeek.Monday), myDate)
 
             Case "Previous Week"
                 ' This is the same week shifted 7 days back: for a Wednesday, from 9 days back
                 ' to 3 days back.
-                startTime = DateAdd(DateInterval.Day, -1 * Weekday(myDate, FirstDayOfWeek.Monday) - 7 + 1, myDate)
-                endTime = DateAdd(DateInterval.Day, 7 - Weekday(myDate, FirstDayOfWeek.Monday) - 7, myDate)
+                startTime = DateAdd(DateInterval.Day, -1 * Weekday(myDate, Microsoft.VisualBasic.FirstDayOfWeek.Monday) - 7 + 1, myDate)
+                endTime = DateAdd(DateInterval.Day, 7 - Weekday(myDate, Microsoft.VisualBasic.FirstDayOfWeek.Monday) - 7, myDate)
 
         End Select
     End Sub
