@@ -4,7 +4,6 @@
 Namespace Global.Xceed.Compression
 
     Public Enum CompressionMethod
-        Stored = 0
         Deflated = 8
         Deflated64 = 9
     End Enum
