@@ -22,6 +22,42 @@ Namespace Global.Brinofen.Data
             Return command
         End Function
 
+        ''' <summary>Opens a connection of its own and begins a transaction on it; Commit/RollbackTransaction close it.</summary>
+        Public Shared Function BeginTransaction(Optional ByVal transactionName As String = "", Optional ByVal isolationLevel As IsolationLevel = IsolationLevel.ReadCommitted) As SqlTransaction
+            Dim connection As SqlConnection = CreateSqlConnection()
+            Try
+                connection.Open()
+                Return connection.BeginTransaction(isolationLevel, transactionName)
+            Catch
+                connection.Dispose()
+                Throw
+            End Try
+        End Function
+
+        Public Shared Sub CommitTransaction(ByVal transaction As SqlTransaction)
+            Dim connection As SqlConnection = transaction.Connection
+            Try
+                transaction.Commit()
+            Finally
+                CloseConnection(connection)
+            End Try
+        End Sub
+
+        ''' <summary>Rolls back and closes; does nothing for a transaction that never began or has already ended.</summary>
+        Public Shared Sub RollbackTransaction(ByVal transaction As SqlTransaction)
+            If transaction Is Nothing OrElse transaction.Connection Is Nothing Then Return
+            Dim connection As SqlConnection = transaction.Connection
+            Try
+                transaction.Rollback()
+            Finally
+                CloseConnection(connection)
+            End Try
+        End Sub
+
+        Public Shared Sub CloseConnection(ByVal connection As SqlConnection)
+            If connection IsNot Nothing Then connection.Close()
+        End Sub
+
         ''' <summary>Runs a procedure and returns its result sets, the first named tableName.</summary>
         Public Shared Function ExecuteDataSet(ByVal procedureName As String, ByVal parameters As SqlParameter(), Optional ByVal tableName As String = "table0", Optional ByVal connection As SqlConnection = Nothing, Optional ByVal transaction As SqlTransaction = Nothing, Optional ByVal timeout As Integer = 0) As DataSet
             Dim result As New DataSet()
