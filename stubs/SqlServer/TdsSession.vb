@@ -241,7 +241,7 @@ Friend Class TdsSession
                         Next
                         rows += 1
                     End While
-                    reply.Done(doneToken, &H11, rows)
+                    reply.Done(doneToken, &H11, rows, &HC1)
                 End If
             Loop While reader.NextResult()
             changed = reader.RecordsAffected

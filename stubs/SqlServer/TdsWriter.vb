@@ -13,10 +13,11 @@ Friend Class TdsWriter
         Write(Encoding.Unicode.GetBytes(text))
     End Sub
 
-    Public Sub Done(ByVal token As Byte, ByVal status As Integer, ByVal count As Long)
+    ''' <summary>DONE, DONEPROC or DONEINPROC; the client adds a count to the rows changed unless command is &amp;HC1 (SELECT).</summary>
+    Public Sub Done(ByVal token As Byte, ByVal status As Integer, ByVal count As Long, Optional ByVal command As Integer = 0)
         Write(token)
         Write(CUShort(status))
-        Write(CUShort(&HC1))
+        Write(CUShort(command))
         Write(count)
     End Sub
 
