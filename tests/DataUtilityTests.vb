@@ -1,5 +1,6 @@
 Imports System.Data.SqlClient
 Imports Brinofen.Data
+Imports RENVATEC.Utilities
 
 Public Class DataUtilityTests
 
@@ -45,8 +46,10 @@ END", connection, Nothing, 0, CommandType.Text).ExecuteNonQuery()
             Assert.True(reader.GetBoolean(3))
             Assert.Equal(New DateTime(2026, 12, 15, 10, 30, 0), reader.GetDateTime(4))
             Assert.Equal("first", reader.GetString(5))
+            Assert.Equal(7L, MxDataUtility.TryGetValueFromReader(Of Long)(reader, "intvalue"))
             Assert.True(reader.Read())
             Assert.True(Enumerable.Range(1, 5).All(Function(i) reader.IsDBNull(i)))
+            Assert.Equal(-1D, MxDataUtility.TryGetValueFromReader(reader, "Amount", -1D))
             Assert.False(reader.Read())
         End Using
     End Sub
