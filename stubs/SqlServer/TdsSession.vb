@@ -294,10 +294,11 @@ Friend Class TdsSession
         End Using
     End Sub
 
-    ''' <summary>A failed request: ERROR with MariaDB's number and message (class 16 keeps the session), then DONE.</summary>
+    ''' <summary>A failed request: ERROR with MariaDB's number and message (class 16 keeps the session), then DONE; a deadlock ends the transaction.</summary>
     Private Sub Failed(ByVal ex As Exception, ByVal doneToken As Byte)
         Dim number As Integer = If(TypeOf ex Is MySqlException, DirectCast(ex, MySqlException).Number, 50000)
         reply.ErrorToken(number, 16, ex.Message)
+        If number = 1213 AndAlso transactionId <> 0 Then reply.TransactionChange(10, transactionId) : transactionId = 0
         reply.Done(doneToken, 2, 0)
     End Sub
 
