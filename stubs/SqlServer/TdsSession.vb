@@ -132,18 +132,18 @@ Friend Class TdsSession
 
     ''' <summary>RPC: a procedure by name becomes a CALL; sp_executesql (id 10) runs its text with its parameters.</summary>
     Private Sub Rpc(ByVal payload As Byte())
-        Dim reader As BinaryReader = AfterHeaders(payload)
-        Dim nameLength As Integer = reader.ReadUInt16()
-        Dim name As String = If(nameLength = &HFFFF, "#" & reader.ReadUInt16(), Encoding.Unicode.GetString(reader.ReadBytes(2 * nameLength)))
-        reader.ReadUInt16()
-        Dim parameters As New List(Of Parameter)
-        While reader.BaseStream.Position < payload.Length
-            Dim parameter As New Parameter With {.Name = Encoding.Unicode.GetString(reader.ReadBytes(2 * reader.ReadByte())), .Output = (reader.ReadByte() And 1) <> 0}
-            parameter.Type = TdsType.Read(reader)
-            parameter.Value = parameter.Type.ReadValue(reader)
-            parameters.Add(parameter)
-        End While
         Try
+            Dim reader As BinaryReader = AfterHeaders(payload)
+            Dim nameLength As Integer = reader.ReadUInt16()
+            Dim name As String = If(nameLength = &HFFFF, "#" & reader.ReadUInt16(), Encoding.Unicode.GetString(reader.ReadBytes(2 * nameLength)))
+            reader.ReadUInt16()
+            Dim parameters As New List(Of Parameter)
+            While reader.BaseStream.Position < payload.Length
+                Dim parameter As New Parameter With {.Name = Encoding.Unicode.GetString(reader.ReadBytes(2 * reader.ReadByte())), .Output = (reader.ReadByte() And 1) <> 0}
+                parameter.Type = TdsType.Read(reader)
+                parameter.Value = parameter.Type.ReadValue(reader)
+                parameters.Add(parameter)
+            End While
             Dim outputs As New Dictionary(Of Parameter, Object)
             If name = "#10" Then
                 Using command As New MySqlCommand(CStr(parameters(0).Value), db)
