@@ -10,7 +10,7 @@ Imports System.Xml
 ''' <remarks>Implements the IImportSourceProvider interface to provide
 ''' import capabilities for Delimited import sources</remarks>
 Public Class DelimitedImportSourceProvider
-    Implements Services.Interfaces.IImportSourceProvider, IDisposable
+    Implements IImportSourceProvider, IDisposable
 
 
     'Private Variables
@@ -44,7 +44,7 @@ Public Class DelimitedImportSourceProvider
     ''' </summary>
     Private _moveSourceFile As Boolean = True
 
-    Public Property NewPath() As String Implements Interfaces.IImportSourceProvider.NewPath
+    Public Property NewPath() As String Implements IImportSourceProvider.NewPath
         Get
             Return _newPath
         End Get
@@ -53,7 +53,7 @@ Public Class DelimitedImportSourceProvider
         End Set
     End Property
 
-    Public Property Path() As String Implements Interfaces.IImportSourceProvider.Path
+    Public Property Path() As String Implements IImportSourceProvider.Path
         Get
             Return _path
         End Get
@@ -132,7 +132,7 @@ Public Class DelimitedImportSourceProvider
         End Get
     End Property
 
-    Public Sub Close() Implements Interfaces.IImportSourceProvider.Close
+    Public Sub Close() Implements IImportSourceProvider.Close
         If _streamReader IsNot Nothing Then
             _streamReader.Close()
             _streamReader.Dispose()
@@ -140,13 +140,13 @@ Public Class DelimitedImportSourceProvider
     End Sub
 
 
-    Public ReadOnly Property IsValid() As Boolean Implements Interfaces.IImportSourceProvider.IsValid
+    Public ReadOnly Property IsValid() As Boolean Implements IImportSourceProvider.IsValid
         Get
             Return _valid
         End Get
     End Property
 
-    Private Sub Open() Implements Interfaces.IImportSourceProvider.Open
+    Private Sub Open() Implements IImportSourceProvider.Open
         Try
             ImportService.LogEvent(String.Format("Preparing Delimited Import Source"), String.Format("Data Import on {0}", DateTime.UtcNow.ToString), ImportService.ImportEvent.StatusChanged, _processLog, _logLevel, _taskController, New AuditDataImport(0, _masterAudit.AuditID, 0, AuditDataImport.eImportCategory.Unknown, AuditDataImport.eImportAuditStatus.StatusChanged, AuditDataImport.eImportStage.Unknown, String.Format("Preparing Delimited Import Source")), _auditLog, ImportService.ImportLoggingLevel.Basic, "")
             _streamReader = New StreamReader(Me._path)
@@ -204,7 +204,7 @@ Public Class DelimitedImportSourceProvider
         End Try
     End Sub
 
-    Public Property ProcessLog() As List(Of String) Implements Interfaces.IImportSourceProvider.ProcessLog
+    Public Property ProcessLog() As List(Of String) Implements IImportSourceProvider.ProcessLog
         Get
             Return _processLog
         End Get
@@ -217,13 +217,13 @@ Public Class DelimitedImportSourceProvider
     End Property
 
 
-    Public ReadOnly Property SourceType() As Services.ImportService.ImportSourceType Implements Interfaces.IImportSourceProvider.SourceType
+    Public ReadOnly Property SourceType() As Services.ImportService.ImportSourceType Implements IImportSourceProvider.SourceType
         Get
             Return Services.ImportService.ImportSourceType.Delimited
         End Get
     End Property
 
-    Public Property LogLevel() As Services.ImportService.ImportLoggingLevel Implements Interfaces.IImportSourceProvider.LogLevel
+    Public Property LogLevel() As Services.ImportService.ImportLoggingLevel Implements IImportSourceProvider.LogLevel
         Get
             Return _logLevel
         End Get
@@ -250,13 +250,13 @@ Public Class DelimitedImportSourceProvider
         End Set
     End Property
 
-    Public ReadOnly Property SourceSummary() As String Implements Interfaces.IImportSourceProvider.SourceSummary
+    Public ReadOnly Property SourceSummary() As String Implements IImportSourceProvider.SourceSummary
         Get
             Return String.Format("Delimited | Source: {0}", _path)
         End Get
     End Property
 
-    Public Property AuditLog() As Brinofen.BusinessObjects.AuditDataImportList Implements Interfaces.IImportSourceProvider.AuditLog
+    Public Property AuditLog() As Brinofen.BusinessObjects.AuditDataImportList Implements IImportSourceProvider.AuditLog
         Get
             Return _auditLog
         End Get
@@ -265,7 +265,7 @@ Public Class DelimitedImportSourceProvider
         End Set
     End Property
 
-    Public Property MasterAudit() As Brinofen.BusinessObjects.AuditItem Implements Interfaces.IImportSourceProvider.MasterAudit
+    Public Property MasterAudit() As Brinofen.BusinessObjects.AuditItem Implements IImportSourceProvider.MasterAudit
         Get
             Return _masterAudit
         End Get

@@ -41,10 +41,10 @@ Public MustInherit Class GapDaCheck
             Return _transactionBudgetDetailService
         End Get
     End Property
-    Private ReadOnly Property UsageCostService As Inventory.Services.Interfaces.IUsageCostService
+    Private ReadOnly Property UsageCostService As Brinofen.Inventory.Services.Interfaces.IUsageCostService
         Get
             If _usageCostService Is Nothing Then
-                _usageCostService = IoC.Resolve(Of Inventory.Services.Interfaces.IUsageCostService)
+                _usageCostService = IoC.Resolve(Of Brinofen.Inventory.Services.Interfaces.IUsageCostService)
             End If
             Return _usageCostService
         End Get
@@ -89,7 +89,7 @@ Public MustInherit Class GapDaCheck
     Private _configurationService As Brinofen.Services.Interfaces.IConfigurationService
     Private _transactionItemRepository As ITransactionItemRepository
     Private _transactionBudgetDetailService As ITransactionBudgetDetailService
-    Private _usageCostService As Inventory.Services.Interfaces.IUsageCostService
+    Private _usageCostService As Brinofen.Inventory.Services.Interfaces.IUsageCostService
     Private _mxDayService As IMxDayService
     Private _netSalesKpi As INetSalesKpi
 

@@ -16,9 +16,9 @@ Public Class InventoryItemMasterImportProvider
 
   Public Property ConfigurationService As Interfaces.IConfigurationService
 
-  Public Property InventoryItemService As Inventory.Services.Interfaces.IInventoryItemService
+  Public Property InventoryItemService As Brinofen.Inventory.Services.Interfaces.IInventoryItemService
 
-  Public Property ProductCostClassificationService As Inventory.Services.Interfaces.IProductCostClassificationService
+  Public Property ProductCostClassificationService As Brinofen.Inventory.Services.Interfaces.IProductCostClassificationService
 
 
   ''' <summary>

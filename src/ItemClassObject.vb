@@ -29,20 +29,20 @@ Public Class ItemClassObject
 	''' Resolved from the container on first use, so constructing this object never touches the
 	''' container.
 	''' </summary>
-	Private _transactionItemClassService As Inventory.Services.Interfaces.ITransactionItemClassService = Nothing
-	Private ReadOnly Property TransactionItemClassService() As Inventory.Services.Interfaces.ITransactionItemClassService
+	Private _transactionItemClassService As Brinofen.Inventory.Services.Interfaces.ITransactionItemClassService = Nothing
+	Private ReadOnly Property TransactionItemClassService() As Brinofen.Inventory.Services.Interfaces.ITransactionItemClassService
 		Get
 			If _transactionItemClassService Is Nothing Then
-				_transactionItemClassService = Brinofen.Common.IoC.Resolve(Of Inventory.Services.Interfaces.ITransactionItemClassService)()
+				_transactionItemClassService = Brinofen.Common.IoC.Resolve(Of Brinofen.Inventory.Services.Interfaces.ITransactionItemClassService)()
 			End If
 			Return _transactionItemClassService
 		End Get
 	End Property
-	Private _transactionItemClassAdjustService As Inventory.Services.Interfaces.ITransactionItemClassAdjustService = Nothing
-	Private ReadOnly Property TransactionItemClassAdjustService() As Inventory.Services.Interfaces.ITransactionItemClassAdjustService
+	Private _transactionItemClassAdjustService As Brinofen.Inventory.Services.Interfaces.ITransactionItemClassAdjustService = Nothing
+	Private ReadOnly Property TransactionItemClassAdjustService() As Brinofen.Inventory.Services.Interfaces.ITransactionItemClassAdjustService
 		Get
 			If _transactionItemClassAdjustService Is Nothing Then
-				_transactionItemClassAdjustService = Brinofen.Common.IoC.Resolve(Of Inventory.Services.Interfaces.ITransactionItemClassAdjustService)()
+				_transactionItemClassAdjustService = Brinofen.Common.IoC.Resolve(Of Brinofen.Inventory.Services.Interfaces.ITransactionItemClassAdjustService)()
 			End If
 			Return _transactionItemClassAdjustService
 		End Get

@@ -6,7 +6,7 @@ Public Class PeriodCloseConfig
     ''' <summary>
     ''' Returns 0 when the entity uses the standard period-close object, otherwise 1.
     ''' </summary>
-    Public Function GetLockModuleType(ByVal entityID As Long) As Integer Implements Interfaces.IPeriodCloseConfig.GetLockModuleType
+    Public Function GetLockModuleType(ByVal entityID As Long) As Integer Implements IPeriodCloseConfig.GetLockModuleType
         If UseStandardPeriodClose(entityID) Then Return 0
 
         Return 1

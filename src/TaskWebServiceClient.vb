@@ -109,7 +109,7 @@ Public Class TaskWebServiceClient
             forecastImport = PopulateForecastImport(storeNumber, forecast)
 
             ' The following Import properties will be populated in PrepareImportParameters:
-            Dim provider As ImportService.IImportProvider = Nothing
+            Dim provider As IImportProvider = Nothing
             Dim record As BusinessObjects.IImportable = Nothing
             Dim args As New BusinessObjects.DataImports.ImportRecordArgs
             Dim forecastImportTask As New BusinessObjects.DataImportTask
@@ -140,7 +140,7 @@ Public Class TaskWebServiceClient
 
     End Sub
 
-    Private Sub Import(ByVal entityId As Integer, ByVal provider As ImportService.IImportProvider, ByVal record As BusinessObjects.IImportable, ByVal args As BusinessObjects.DataImports.ImportRecordArgs,
+    Private Sub Import(ByVal entityId As Integer, ByVal provider As IImportProvider, ByVal record As BusinessObjects.IImportable, ByVal args As BusinessObjects.DataImports.ImportRecordArgs,
                        ByVal forecastImportTask As BusinessObjects.DataImportTask, ByVal auditlogFilePath As String, ByVal forecast As BusinessObjects.ForecastWithVersion)
         Dim entity = EntityService.GetEntityByEntityID(entityId, True)
         Dim auditMessage = $"{EnumUtils(Of ImportService.ImportType).GetDescription(ImportService.ImportType.ForecastImport)} : {DateTime.UtcNow.ToString()}"
@@ -169,7 +169,7 @@ Public Class TaskWebServiceClient
     ''' Only called when provider.AuditLog is empty, so the loop adds no lines and the body
     ''' carries just the subject.
     ''' </summary>
-    Private Shared Sub SendSuccessfulNotification(provider As ImportService.IImportProvider, forecastImportTask As BusinessObjects.DataImportTask, forecast As BusinessObjects.ForecastWithVersion, entity As BusinessObjects.Entity)
+    Private Shared Sub SendSuccessfulNotification(provider As IImportProvider, forecastImportTask As BusinessObjects.DataImportTask, forecast As BusinessObjects.ForecastWithVersion, entity As BusinessObjects.Entity)
         Dim messageSubject = $"Forecast Import Successful for store {entity.Entity} and BusinessDay {forecast.Forecast.BusinessDay.ToString("MM-dd-yyyy")}"
         Dim messageBody As New Text.StringBuilder
         messageBody.AppendFormat("{0}{1}--------------------------{2}", messageSubject, vbCrLf, vbCrLf)
@@ -180,7 +180,7 @@ Public Class TaskWebServiceClient
         AutoNotificationService.SendAutoNotificationByNoticeTypeAndTask(AutoNotification.AutoNotificationType.ForecastImportSuccessful, forecastImportTask.TaskNameId, messageSubject, messageBody.ToString, 0, entity.EntityID, Nothing, Nothing)
     End Sub
 
-    Private Shared Sub SendFailedNotification(provider As ImportService.IImportProvider, forecastImportTask As BusinessObjects.DataImportTask, forecast As BusinessObjects.ForecastWithVersion, entity As BusinessObjects.Entity)
+    Private Shared Sub SendFailedNotification(provider As IImportProvider, forecastImportTask As BusinessObjects.DataImportTask, forecast As BusinessObjects.ForecastWithVersion, entity As BusinessObjects.Entity)
         Dim messageSubject = $"Forecast Import Failed for store {entity.Entity} and BusinessDay {forecast.Forecast.BusinessDay.ToString("MM-dd-yyyy")}"
         Dim messageBody As New Text.StringBuilder
         messageBody.AppendFormat("{0}{1}--------------------------{2}", messageSubject, vbCrLf, vbCrLf)
@@ -204,7 +204,7 @@ Public Class TaskWebServiceClient
 
     End Sub
 
-    Private Sub PrepareImportParameters(ByVal entityId As Integer, ByVal forecastImport As BusinessObjects.ForecastImport, ByRef provider As ImportService.IImportProvider, ByRef record As BusinessObjects.IImportable, ByRef args As BusinessObjects.DataImports.ImportRecordArgs, ByRef forecastImportTask As BusinessObjects.DataImportTask, ByRef auditlogFilePath As String, ByRef mapProvideer As ForecastImportMapProvider)
+    Private Sub PrepareImportParameters(ByVal entityId As Integer, ByVal forecastImport As BusinessObjects.ForecastImport, ByRef provider As IImportProvider, ByRef record As BusinessObjects.IImportable, ByRef args As BusinessObjects.DataImports.ImportRecordArgs, ByRef forecastImportTask As BusinessObjects.DataImportTask, ByRef auditlogFilePath As String, ByRef mapProvideer As ForecastImportMapProvider)
         Dim taskController As RENVATEC.Utilities.ITaskController = Nothing
 
 

@@ -45,7 +45,7 @@ Namespace BaseSystem.Queues
             Dim retVal As MessageQueuing.Interfaces.ActionResult = MessageQueuing.Interfaces.ActionResult.Unknown
 
             Try
-                Dim DLPSService As Inventory.Services.Interfaces.Rules.IDLPSService = Common.IoC.Resolve(Of Inventory.Services.Interfaces.Rules.IDLPSService)()
+                Dim DLPSService As Brinofen.Inventory.Services.Interfaces.Rules.IDLPSService = Common.IoC.Resolve(Of Brinofen.Inventory.Services.Interfaces.Rules.IDLPSService)()
                 ' Invalidating clears the cached ruleset and runs cleanup before the calculation.
                 ' The same flag is also passed into the calculation.
                 If (Me.InvalidateCache) Then

@@ -34,9 +34,9 @@ Namespace BaseSystem.Queues.MxMessages
         ''' Resolved from the container on every access rather than kept in a field, so the
         ''' serialized message holds no service reference.
         ''' </summary>
-        Private ReadOnly Property DashboardReportCommandService As Reporting.Services.Contracts.CommandServices.IDashboardReportCommandService
+        Private ReadOnly Property DashboardReportCommandService As Brinofen.Reporting.Services.Contracts.CommandServices.IDashboardReportCommandService
             Get
-                Return IoC.Resolve(Of Reporting.Services.Contracts.CommandServices.IDashboardReportCommandService)()
+                Return IoC.Resolve(Of Brinofen.Reporting.Services.Contracts.CommandServices.IDashboardReportCommandService)()
             End Get
         End Property
 

@@ -1,0 +1,4 @@
+Namespace Global.Brinofen.BusinessObjects.BusinessIntelligence.Filter
+    Public Interface IOrderedFilterObject
+    End Interface
+End Namespace

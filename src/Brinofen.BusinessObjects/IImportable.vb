@@ -1,0 +1,4 @@
+Namespace Global.Brinofen.BusinessObjects
+    Public Interface IImportable
+    End Interface
+End Namespace

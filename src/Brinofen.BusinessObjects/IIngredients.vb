@@ -1,0 +1,4 @@
+Namespace Global.Brinofen.BusinessObjects
+    Public Interface IIngredients
+    End Interface
+End Namespace

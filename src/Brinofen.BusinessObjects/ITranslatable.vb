@@ -1,0 +1,4 @@
+Namespace Global.Brinofen.BusinessObjects
+    Public Interface ITranslatable
+    End Interface
+End Namespace

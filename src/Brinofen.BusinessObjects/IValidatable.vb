@@ -1,0 +1,4 @@
+Namespace Global.Brinofen.BusinessObjects
+    Public Interface IValidatable
+    End Interface
+End Namespace

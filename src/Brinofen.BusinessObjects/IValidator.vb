@@ -1,0 +1,4 @@
+Namespace Global.Brinofen.BusinessObjects
+    Public Interface IValidator
+    End Interface
+End Namespace

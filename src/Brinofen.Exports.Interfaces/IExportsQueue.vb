@@ -1,0 +1,4 @@
+Namespace Global.Brinofen.Exports.Interfaces
+    Public Interface IExportsQueue
+    End Interface
+End Namespace

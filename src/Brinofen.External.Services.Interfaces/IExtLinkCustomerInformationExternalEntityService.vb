@@ -1,0 +1,4 @@
+Namespace Global.Brinofen.External.Services.Interfaces
+    Public Interface IExtLinkCustomerInformationExternalEntityService
+    End Interface
+End Namespace

@@ -1,0 +1,4 @@
+Namespace Global.Brinofen.Inventory.Services.Interfaces
+    Public Interface IInvTransactionStockCountService
+    End Interface
+End Namespace

@@ -1,0 +1,15 @@
+Imports Brinofen.Inventory.BusinessObjects
+Imports Brinofen.MessageQueuing.Interfaces
+Imports Brinofen.MessageQueuing
+Imports Brinofen.MessageQueuing.Queues
+Imports Brinofen.MessageQueuing.Model
+Imports RENVATEC.Utilities
+
+Namespace Global.Brinofen.Inventory.Services.Interfaces
+    Public Interface IInventoryMessage
+        Property ItemID As Long
+        Property AdjustDate As Date
+        Function Send() As Boolean
+        Function Send(priority As System.Messaging.MessagePriority) As Boolean
+    End Interface
+End Namespace

@@ -1,0 +1,4 @@
+Namespace Global.Brinofen.Inventory.Services.Interfaces
+    Public Interface IMxConnectOrderService
+    End Interface
+End Namespace

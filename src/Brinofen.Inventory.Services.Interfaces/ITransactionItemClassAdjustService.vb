@@ -1,0 +1,4 @@
+Namespace Global.Brinofen.Inventory.Services.Interfaces
+    Public Interface ITransactionItemClassAdjustService
+    End Interface
+End Namespace

@@ -1,0 +1,4 @@
+Namespace Global.Brinofen.StoredValue.Service.Interfaces
+    Public Interface IStoredValueService
+    End Interface
+End Namespace

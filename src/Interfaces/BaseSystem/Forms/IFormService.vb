@@ -1,0 +1,11 @@
+Imports System.Data.SqlClient
+Imports Brinofen.BusinessObjects
+Imports Brinofen.BusinessObjects.BaseSystem.Forms
+Imports MMS.Utilities
+
+Namespace Interfaces.BaseSystem.Forms
+    Public Interface IFormService
+        Function DeleteEntityDateFormStructuredData(entityId As Long, dateKey As Date, extraKey As String) As Integer
+        Function SaveEntityDateFormStructuredData(data As Brinofen.BusinessObjects.BaseSystem.Forms.EntityDateFormStructuredData) As Integer
+    End Interface
+End Namespace

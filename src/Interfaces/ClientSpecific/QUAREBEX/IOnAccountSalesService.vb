@@ -1,0 +1,4 @@
+Namespace Interfaces.ClientSpecific.QUAREBEX
+    Public Interface IOnAccountSalesService
+    End Interface
+End Namespace

@@ -1,0 +1,8 @@
+Imports Brinofen.BusinessObjects
+
+Namespace Interfaces
+    Public Interface IActionItemService
+        Function GetAllLabourInstances(args As ActionItemFilterArguments) As Dictionary(Of Date, ActionItemInstanceList)
+        Function SaveOrderActionItem(actionItem As ActionItem) As Integer
+    End Interface
+End Namespace

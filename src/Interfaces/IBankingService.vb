@@ -1,0 +1,12 @@
+Imports System.Data.SqlClient
+Imports MMS.Utilities
+Imports Brinofen.BusinessObjects.CashManagement
+Imports Brinofen.Services.Interfaces.CashManagement
+
+Namespace Interfaces
+    Public Interface IBankingService
+        Function IsBankingAuthorized(bankingCloseId As Long, bankingTypeId As Integer) As Boolean
+        Function GetCashierDepositSummary(businessDay As DateTime, entityId As Long) As DataSet
+        Function GetBankingSettings(entityId As Long) As Brinofen.BusinessObjects.BankingSettings
+    End Interface
+End Namespace

@@ -1,0 +1,4 @@
+Namespace Interfaces
+    Public Interface IInventoryProcessingService
+    End Interface
+End Namespace

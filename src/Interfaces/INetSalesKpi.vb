@@ -1,0 +1,4 @@
+Namespace Interfaces
+    Public Interface INetSalesKpi
+    End Interface
+End Namespace

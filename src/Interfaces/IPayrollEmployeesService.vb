@@ -1,0 +1,7 @@
+Imports Brinofen.Data.PayrollEmployeesData
+
+Namespace Interfaces
+    Public Interface IPayrollEmployeesService
+        Function GetPayrollEmployeeBySystemEmployeeID(systemEmployeeID As Long) As BusinessObjects.PayrollEmployee
+    End Interface
+End Namespace

@@ -1,0 +1,13 @@
+Imports MMS.Utilities
+Imports Brinofen.Data.PeriodCloseData
+Imports Brinofen.BusinessObjects
+Imports Brinofen.Data.Core.PeriodClose
+Imports Brinofen.Data.Generic
+
+Namespace Interfaces
+    Public Interface IPeriodCloseService
+        Function IsTimeInPeriodClosed(entityId As Long, transactionDate As DateTime) As Boolean
+        Function IsPeriodClosed(entityId As Long, transactionDate As Date) As Boolean
+        Function IsCalendarDayInPeriodClosed(entityId As Long, calendarDay As Date) As Boolean
+    End Interface
+End Namespace

@@ -1,0 +1,9 @@
+Imports Brinofen.BusinessObjects
+Imports Brinofen.Data.Core.POS
+Imports Brinofen.Common
+
+Namespace Interfaces
+    Public Interface IPollConfigurationService
+        Function GetPollConfigurationByEntity(entityID As Long) As Brinofen.BusinessObjects.PollConfiguration
+    End Interface
+End Namespace

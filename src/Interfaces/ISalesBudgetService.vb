@@ -1,0 +1,4 @@
+Namespace Interfaces
+    Public Interface ISalesBudgetService
+    End Interface
+End Namespace

@@ -1,0 +1,4 @@
+Namespace Interfaces
+    Public Interface ITransactionSummaryService
+    End Interface
+End Namespace

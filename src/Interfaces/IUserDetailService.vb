@@ -1,0 +1,4 @@
+Namespace Interfaces
+    Public Interface IUserDetailService
+    End Interface
+End Namespace

@@ -1,0 +1,10 @@
+Imports Brinofen.Common.Data
+Imports Brinofen.Data.Core.BaseSystem.AuditLogs
+Imports Brinofen.Common
+Imports Brinofen.BusinessObjects
+
+Namespace Interfaces
+    Public Interface IWebServiceAuditService
+        Function Save(webServiceCall As WebServiceCall) As Integer
+    End Interface
+End Namespace

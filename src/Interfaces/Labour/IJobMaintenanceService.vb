@@ -1,0 +1,4 @@
+Namespace Interfaces.Labour
+    Public Interface IJobMaintenanceService
+    End Interface
+End Namespace

@@ -1,0 +1,4 @@
+Namespace Interfaces.Labour
+    Public Interface IProcessLabourPayArgs
+    End Interface
+End Namespace

@@ -1,0 +1,4 @@
+Namespace Interfaces.Labour
+    Public Interface IRoleMaintenanceService
+    End Interface
+End Namespace

@@ -1,0 +1,4 @@
+Namespace Interfaces.Labour
+    Public Interface ITimePunchService
+    End Interface
+End Namespace

@@ -1,0 +1,4 @@
+Namespace Labour.Interfaces
+    Public Interface IAttendShiftService
+    End Interface
+End Namespace

@@ -1,0 +1,4 @@
+Namespace Loyalty.Interfaces
+    Public Interface IBenefitAllocationService
+    End Interface
+End Namespace

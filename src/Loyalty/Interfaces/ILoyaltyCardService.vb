@@ -1,0 +1,4 @@
+Namespace Loyalty.Interfaces
+    Public Interface ILoyaltyCardService
+    End Interface
+End Namespace

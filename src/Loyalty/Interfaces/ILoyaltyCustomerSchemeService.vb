@@ -1,0 +1,4 @@
+Namespace Loyalty.Interfaces
+    Public Interface ILoyaltyCustomerSchemeService
+    End Interface
+End Namespace

@@ -1,0 +1,4 @@
+Namespace Loyalty.Interfaces
+    Public Interface ILoyaltyService
+    End Interface
+End Namespace

@@ -1,0 +1,4 @@
+Namespace Loyalty.Interfaces
+    Public Interface ILoyaltyTransactionService
+    End Interface
+End Namespace

@@ -1,0 +1,4 @@
+Namespace Loyalty.Interfaces
+    Public Interface ISchemeService
+    End Interface
+End Namespace
