@@ -7,11 +7,11 @@ Imports Brinofen.Ordering.Services.Interfaces
 Public Class OrderReceiveDaCheck
     Inherits DaCheckBase
 
-    Private _transactionSupplyOrderService As ITransactionSupplyOrderService
-    Private ReadOnly Property TransactionSupplyOrderService As ITransactionSupplyOrderService
+    Private _transactionSupplyOrderService As Ordering.Services.Interfaces.ITransactionSupplyOrderService
+    Private ReadOnly Property TransactionSupplyOrderService As Ordering.Services.Interfaces.ITransactionSupplyOrderService
         Get
             If _transactionSupplyOrderService Is Nothing Then
-                _transactionSupplyOrderService = IoC.Resolve(Of ITransactionSupplyOrderService)()
+                _transactionSupplyOrderService = IoC.Resolve(Of Ordering.Services.Interfaces.ITransactionSupplyOrderService)()
             End If
 
             Return _transactionSupplyOrderService

@@ -1,4 +1,13 @@
 Namespace Global.Brinofen.BusinessObjects
     Public Interface IImportable
+        Inherits IValidatable
+
+        Property RecordNumber As Integer
+        Property RecordImported As Boolean
+        Property ExternalValidator As IValidator
+        ReadOnly Property IsValid As Boolean
+        ReadOnly Property RecordIdentifier As String
+        ReadOnly Property Translations As Dictionary(Of String, String)
+        Function GetEntityID() As Long?
     End Interface
 End Namespace

@@ -13,6 +13,7 @@ Namespace Interfaces
         Function IsAdjustedForecastOverLimit(scaleAdjustement As ForecastingAdjustmentScale) As Boolean
         Function IsAdjustedForecastOverLimit(introItem As ForecastingIntroduceItem) As Boolean
         Function IsAdjustedForecastOverLimit(fixedOverride As ForecastingAdjustmentFixedOverride) As Boolean
+        Function GetProjectionsPerDayForDateRange(entityId As Long, startDate As Date, endDate As Date, salesItemId As Long, itemId As Long, Optional measures() As ForecastMeasures = Nothing, Optional setPlanned As Boolean = False) As SalesProjectionList
         Function GetSalesSummaryProjectionPerDateRange(entityID As Long, startDate As Date, endDate As Date, filterFunction As Brinofen.Forecasting.BusinessObjects.ForecastFilterFunction, Optional measures() As ForecastMeasures = Nothing) As SalesProjection
         Function GetItemProjectionsPerDateRange(entityID As Long, startDate As Date, endDate As Date, simpleItems As SimpleOrderItemList, measures() As ForecastMeasures) As SalesProjectionList
         Function GetItemProjectionsPerDateRange(entityID As Long, startDate As Date, endDate As Date, simpleItems As SimpleOrderItemList, filterFunction As Brinofen.Forecasting.BusinessObjects.ForecastFilterFunction, measures() As ForecastMeasures) As SalesProjectionList

@@ -80,7 +80,7 @@ Namespace Projections
         ''' <summary>
         ''' setPlanned defaults to False; the per-day summary above always passes False.
         ''' </summary>
-        Public Function GetProjectionsPerDayForDateRange(ByVal entityId As Long, ByVal startDate As Date, ByVal endDate As Date, ByVal salesItemId As Long, ByVal itemId As Long, Optional ByVal measures() As ForecastMeasures = Nothing, Optional ByVal setPlanned As Boolean = False) As SalesProjectionList
+        Public Function GetProjectionsPerDayForDateRange(ByVal entityId As Long, ByVal startDate As Date, ByVal endDate As Date, ByVal salesItemId As Long, ByVal itemId As Long, Optional ByVal measures() As ForecastMeasures = Nothing, Optional ByVal setPlanned As Boolean = False) As SalesProjectionList Implements IForecastingService.GetProjectionsPerDayForDateRange
             Return Brinofen.Services.ForecastingService.GetProjectionsPerDayForDateRange(entityId, startDate, endDate, salesItemId, itemId, measures, setPlanned)
         End Function
 

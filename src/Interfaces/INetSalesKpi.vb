@@ -1,4 +1,0 @@
-Namespace Interfaces
-    Public Interface INetSalesKpi
-    End Interface
-End Namespace
