@@ -4,6 +4,7 @@ Namespace Global.Brinofen.BusinessObjects
 
         Property RecordNumber As Integer
         Property RecordImported As Boolean
+        Property FieldCountCorrect As Boolean
         Property ExternalValidator As IValidator
         ReadOnly Property IsValid As Boolean
         ReadOnly Property RecordIdentifier As String
