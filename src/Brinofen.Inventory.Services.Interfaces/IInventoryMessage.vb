@@ -1,10 +1,3 @@
-Imports Brinofen.Inventory.BusinessObjects
-Imports Brinofen.MessageQueuing.Interfaces
-Imports Brinofen.MessageQueuing
-Imports Brinofen.MessageQueuing.Queues
-Imports Brinofen.MessageQueuing.Model
-Imports RENVATEC.Utilities
-
 Namespace Global.Brinofen.Inventory.Services.Interfaces
     Public Interface IInventoryMessage
         Property ItemID As Long

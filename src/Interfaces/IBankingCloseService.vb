@@ -1,7 +1,3 @@
-Imports Brinofen.BusinessObjects
-Imports Brinofen.BusinessObjects.AuditItem
-Imports System.Data.SqlClient
-
 Namespace Interfaces
     Public Interface IBankingCloseService
         Function ListBankingCloseByBusinessDateRange(entityId As Long, startDate As Date, endDate As Date) As Brinofen.BusinessObjects.BankingCloseList

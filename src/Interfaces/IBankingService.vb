@@ -1,8 +1,3 @@
-Imports System.Data.SqlClient
-Imports MMS.Utilities
-Imports Brinofen.BusinessObjects.CashManagement
-Imports Brinofen.Services.Interfaces.CashManagement
-
 Namespace Interfaces
     Public Interface IBankingService
         Function IsBankingAuthorized(bankingCloseId As Long, bankingTypeId As Integer) As Boolean

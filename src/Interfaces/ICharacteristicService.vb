@@ -1,5 +1,3 @@
-Imports Brinofen.BusinessObjects.BaseSystem.Characteristics
-
 Namespace Interfaces
     Public Interface ICharacteristicService
         Function SalesItemHasCharacteristicValue(salesItemID As System.Int64, characteristicValueID As System.Int32) As System.Boolean

@@ -1,5 +1,4 @@
 Imports Brinofen.BusinessObjects
-Imports System.Data.SqlClient
 Imports Brinofen.Common
 
 Namespace Interfaces

@@ -1,6 +1,3 @@
-Imports System.Data.SqlClient
-Imports MMS.Utilities
-
 Namespace Interfaces
     Public Interface IDayShiftMarkerService
         Function ListOpenCashierShifts(entityID As Long, businessDay As Date, openDate As Date, closeDate As Date, Optional useBusinessDayLogic As Boolean = False) As BusinessObjects.MxShiftList

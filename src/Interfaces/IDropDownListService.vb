@@ -1,6 +1,3 @@
-Imports System.Data.SqlClient
-Imports Brinofen.Common
-
 Namespace Interfaces
     Public Interface IDropDownListService
         Function LocalisedListByListId(listID As Long) As DataSet

@@ -1,10 +1,3 @@
-Imports System.Data.SqlClient
-Imports Brinofen.Common
-Imports Brinofen.Common.Interfaces
-Imports Brinofen.Inventory.BusinessObjects
-Imports Brinofen.Inventory.Data.Interfaces
-Imports Brinofen.BusinessObjects
-
 Namespace Interfaces
     Public Interface IEntityDailyStockBalanceService
         Sub RemoveEntityDailyStockBalanceCache(entityID As Long)

@@ -1,4 +1,3 @@
-Imports Brinofen.Data.Core.Inventory
 Imports Brinofen.BusinessObjects
 
 Namespace Interfaces

@@ -1,5 +1,3 @@
-Imports Brinofen.BusinessObjects.Projections
-
 Namespace Interfaces
     Public Interface IForecastingRuleService
         Function GetRuleByEntityId(entityId As Long) As Brinofen.BusinessObjects.Projections.ForecastingRule

@@ -1,5 +1,3 @@
-Imports Brinofen.BusinessObjects
-
 Namespace Interfaces
     Public Interface ILocalisationService
         Sub SetupLocalisation(cultureName As String)

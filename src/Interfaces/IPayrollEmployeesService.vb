@@ -1,5 +1,3 @@
-Imports Brinofen.Data.PayrollEmployeesData
-
 Namespace Interfaces
     Public Interface IPayrollEmployeesService
         Function GetPayrollEmployeeBySystemEmployeeID(systemEmployeeID As Long) As BusinessObjects.PayrollEmployee

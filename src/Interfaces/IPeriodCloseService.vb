@@ -1,9 +1,3 @@
-Imports MMS.Utilities
-Imports Brinofen.Data.PeriodCloseData
-Imports Brinofen.BusinessObjects
-Imports Brinofen.Data.Core.PeriodClose
-Imports Brinofen.Data.Generic
-
 Namespace Interfaces
     Public Interface IPeriodCloseService
         Function IsTimeInPeriodClosed(entityId As Long, transactionDate As DateTime) As Boolean

@@ -1,7 +1,3 @@
-Imports Brinofen.BusinessObjects
-Imports Brinofen.Data.Core.POS
-Imports Brinofen.Common
-
 Namespace Interfaces
     Public Interface IPollConfigurationService
         Function GetPollConfigurationByEntity(entityID As Long) As Brinofen.BusinessObjects.PollConfiguration

@@ -1,6 +1,5 @@
 Imports Brinofen.BusinessObjects
 Imports Brinofen.BusinessObjects.Cash
-Imports Brinofen.Data.Cash.Interfaces
 Imports Brinofen.Common
 
 Namespace Interfaces

@@ -1,5 +1,3 @@
-Imports Brinofen.Common.Interfaces
-
 Namespace Interfaces
     Public Interface IServiceCache
         Function GetHelpArticles(Optional extra As String = "") As System.Collections.Generic.IDictionary(Of String, Boolean)

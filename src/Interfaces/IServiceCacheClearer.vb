@@ -1,5 +1,3 @@
-Imports Brinofen.Common.Interfaces
-
 Namespace Interfaces
     Public Interface IServiceCacheClearer
         Sub ClearAll(addToQueue As Boolean)

@@ -1,5 +1,3 @@
-Imports Brinofen.BusinessObjects
-
 Namespace Interfaces
     Public Interface ISessionService
         Function SetCurrentPriority(machineId As String, serviceType As String, priority As System.Messaging.MessagePriority) As Boolean

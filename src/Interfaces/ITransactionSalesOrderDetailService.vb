@@ -1,5 +1,3 @@
-Imports Brinofen.BusinessObjects
-
 Namespace Interfaces
     Public Interface ITransactionSalesOrderDetailService
         Function List(supplyOrderId As Long) As System.Collections.Generic.IEnumerable(Of Brinofen.BusinessObjects.TransactionSalesOrderDetail)

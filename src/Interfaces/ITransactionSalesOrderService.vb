@@ -2,12 +2,8 @@ Imports MMS.Utilities
 Imports Brinofen.BusinessObjects
 Imports Brinofen.BusinessObjects.MxCustomisation
 Imports Brinofen.Common
-Imports Brinofen.Data.Interfaces
 Imports Brinofen.Ordering.BusinessObjects
-Imports Brinofen.Ordering.Data.Interfaces
 Imports Brinofen.Services.Models
-Imports System.Data.SqlClient
-Imports Brinofen.Reporting.Data.Interfaces
 
 Namespace Interfaces
     Public Interface ITransactionSalesOrderService

@@ -1,7 +1,3 @@
-Imports Brinofen.BusinessObjects
-Imports System.Data.SqlClient
-Imports Brinofen.Inventory.BusinessObjects
-
 Namespace Interfaces
     Public Interface IUnitService
         Function GetInventoryUnitForItem(itemID As Long) As String

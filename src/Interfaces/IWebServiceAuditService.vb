@@ -1,5 +1,3 @@
-Imports Brinofen.Common.Data
-Imports Brinofen.Data.Core.BaseSystem.AuditLogs
 Imports Brinofen.Common
 Imports Brinofen.BusinessObjects
 

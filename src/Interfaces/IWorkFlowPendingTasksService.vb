@@ -1,6 +1,5 @@
 Imports RENVATEC.Utilities
 Imports Brinofen.BusinessObjects
-Imports Brinofen.Data.Core.Interfaces
 Imports Brinofen.Core.BusinessObjects
 
 Namespace Interfaces

@@ -1,7 +1,4 @@
 Imports Brinofen.BusinessObjects
-Imports Brinofen.Data.Core
-Imports Brinofen.Data.Core.Interfaces
-Imports Brinofen.Data.Core.Extensions
 Imports System.Data.SqlClient
 
 Namespace Interfaces

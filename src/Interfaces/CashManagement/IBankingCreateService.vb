@@ -1,6 +1,5 @@
 Imports Brinofen.Common
 Imports Brinofen.BusinessObjects
-Imports Brinofen.Data.Core.Financial
 Imports RENVATEC.Utilities
 
 Namespace Interfaces.CashManagement

@@ -1,4 +1,3 @@
-Imports System.Data.SqlClient
 Imports Brinofen.BusinessObjects.Labour
 
 Namespace Interfaces.Labour

@@ -1,10 +1,3 @@
-Imports System.Data.SqlClient
-Imports Brinofen.BusinessObjects
-Imports Brinofen.BusinessObjects.Labour
-Imports Brinofen.Services.Interfaces.Labour
-Imports Brinofen.Contracts
-Imports RENVATEC.Utilities
-
 Namespace Labour.Interfaces
     Public Interface IAnalysisService
         Function GetLastPayCycles(entityID As Long, numberToGet As Short) As System.Collections.Generic.List(Of RENVATEC.Utilities.DateRange)

@@ -1,8 +1,3 @@
-Imports System.Data.SqlClient
-Imports Brinofen.BusinessObjects
-Imports Brinofen.BusinessObjects.BaseSystem.Forms
-Imports MMS.Utilities
-
 Namespace Interfaces.BaseSystem.Forms
     Public Interface IFormService
         Function DeleteEntityDateFormStructuredData(entityId As Long, dateKey As Date, extraKey As String) As Integer

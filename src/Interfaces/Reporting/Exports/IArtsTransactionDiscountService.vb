@@ -1,5 +1,3 @@
-Imports System.Data.SqlClient
-
 Namespace Interfaces.Reporting.Exports
     Public Interface IArtsTransactionDiscountService
         Function GetArtsTransactionDiscountByTransactionSummaryId(transactionSummaryId As Int64) As BusinessObjects.Sales.TransactionDiscountList

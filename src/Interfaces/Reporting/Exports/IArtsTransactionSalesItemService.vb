@@ -1,5 +1,4 @@
 Imports Brinofen.Common
-Imports Brinofen.Data.Core.Interfaces.Reporting.Exports
 Imports Brinofen.BusinessObjects.Reporting.Exports
 
 Namespace Interfaces.Reporting.Exports
