@@ -6,7 +6,7 @@ Namespace Global.Brinofen.BusinessObjects
         Property RecordImported As Boolean
         Property FieldCountCorrect As Boolean
         Property ExternalValidator As IValidator
-        ReadOnly Property IsValid As Boolean
+        Function IsValid() As Boolean
         ReadOnly Property RecordIdentifier As String
         ReadOnly Property Translations As Dictionary(Of String, String)
         Function GetEntityID() As Long?

@@ -1,5 +1,5 @@
 Namespace Global.Brinofen.BusinessObjects
     Public Interface IValidatable
-        ReadOnly Property ValidationErrors As IList(Of MxEvent)
+        ReadOnly Property ValidationErrors As MxEventList
     End Interface
 End Namespace

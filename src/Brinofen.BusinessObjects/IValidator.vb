@@ -1,8 +1,6 @@
-Imports System.Collections.ObjectModel
-
 Namespace Global.Brinofen.BusinessObjects
     Public Interface IValidator
-        ReadOnly Property ValidationDirective As KeyedCollection(Of String, ValidationDirective)
+        ReadOnly Property ValidationDirective As ValidationDirectiveCollection
         Function Validate(target As IValidatable) As Boolean
     End Interface
 End Namespace
