@@ -1,0 +1,5 @@
+Namespace Interfaces
+    Public Interface IPayrollEmployeesService
+        Function GetPayrollEmployeeBySystemEmployeeID(systemEmployeeID As Long) As BusinessObjects.PayrollEmployee
+    End Interface
+End Namespace

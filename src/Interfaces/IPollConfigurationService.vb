@@ -1,0 +1,5 @@
+Namespace Interfaces
+    Public Interface IPollConfigurationService
+        Function GetPollConfigurationByEntity(entityID As Long) As Brinofen.BusinessObjects.PollConfiguration
+    End Interface
+End Namespace
