@@ -1,0 +1,49 @@
+Imports System.IO
+Imports RENVATEC.Utilities
+
+Public Class UtilitiesTests
+
+    <Fact>
+    Public Sub EnumDescriptionGivesTheDisplayTextAndFindsTheMemberBack()
+        Assert.Equal("Transfer (System)", EnumUtils(Of VendorType).GetDescription(VendorType.Transfer))
+        Assert.Equal(VendorType.Transfer, EnumUtils(Of VendorType).GetEnumFromString("transfer (system)"))
+        Assert.Equal("7", EnumUtils(Of VendorType).GetDescription(CType(7, VendorType)))
+    End Sub
+
+    <Theory>
+    <InlineData(CompressionFormat.Default)>
+    <InlineData(CompressionFormat.Original)>
+    <InlineData(CompressionFormat.Standard)>
+    <InlineData(CompressionFormat.Xceed)>
+    <InlineData(CompressionFormat.Zip)>
+    <InlineData(CompressionFormat.Binary)>
+    <InlineData(CompressionFormat.BinaryFormatter)>
+    <InlineData(CompressionFormat.SOAP)>
+    Public Sub ObjectsComeBackFromEachCompressionFormat(ByVal format As CompressionFormat)
+        Dim value As New List(Of String)(Enumerable.Repeat("polled sales", 200))
+        Dim compressed As Byte() = mod_RENVATEC_Compression.CompressObject(value, format)
+        Assert.True(compressed.Length < 500)
+        Assert.Equal(value, compressed.DecompressObject(Of List(Of String))(format))
+    End Sub
+
+    <Fact>
+    Public Sub TldTextRoundTripsThroughBase64()
+        Dim xml As String = "<tld><data>é</data></tld>"
+        Assert.Equal(xml, MMS.Utilities.mod_MMS_Compression.DecompressBase64String(MMS.Utilities.mod_MMS_Compression.CompressStringToBase64(xml)))
+    End Sub
+
+    <Fact>
+    Public Sub CompressFilesInDirectoryZipsTheFilesAndDeletesThem()
+        Dim dir As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString())
+        Directory.CreateDirectory(dir)
+        File.WriteAllText(Path.Combine(dir, "a.xml"), "<a/>")
+        File.WriteAllText(Path.Combine(dir, "b.xml"), "<b/>")
+        mod_RENVATEC_Compression.CompressFilesInDirectory(dir, dir, "report.zip", False, True)
+        Assert.Equal({Path.Combine(dir, "report.zip")}, Directory.GetFiles(dir))
+        Using archive As New System.IO.Compression.ZipArchive(File.OpenRead(Path.Combine(dir, "report.zip")))
+            Assert.Equal({"a.xml", "b.xml"}, archive.Entries.Select(Function(e) e.FullName).OrderBy(Function(n) n))
+        End Using
+        Directory.Delete(dir, True)
+    End Sub
+
+End Class
