@@ -46,4 +46,33 @@ Public Class UtilitiesTests
         Directory.Delete(dir, True)
     End Sub
 
+    <Fact>
+    Public Sub ArchivedFilesMoveIntoDatedFoldersAndMissingOnesGiveAnEmptyPath()
+        Dim dir As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString())
+        Directory.CreateDirectory(dir)
+        Dim file As String = Path.Combine(dir, "import.csv")
+        IO.File.WriteAllText(file, "1,2")
+        Dim archived As String = RENVATECUtils.ManageFiles.ArchiveFile(file, RENVATECUtils.ManageFiles.ArchiveFolderStyle.DailyFolder, RENVATECUtils.ManageFiles.ArchiveFileNameStyle.DateStampFileName, "Archive")
+        Assert.Equal(Path.Combine(dir, "Archive", Date.Now.ToString("yyyyMMdd"), Date.Now.ToString("yyyyMMdd") & "_import.csv"), archived)
+        Assert.Equal("1,2", IO.File.ReadAllText(archived))
+        Assert.Equal("", RENVATECUtils.ManageFiles.ArchiveFile(file, RENVATECUtils.ManageFiles.ArchiveFolderStyle.Year))
+        Assert.Equal("Sales_3.xml", RENVATECUtils.ManageFiles.ConvertFileNameWithSuffix(Path.Combine(dir, "report-fileSuffix-_3.xml"), "Sales.xml", "-fileSuffix-"))
+        Directory.Delete(dir, True)
+    End Sub
+
+    Public Class Order
+        Public Property State As State
+    End Class
+
+    <Fact>
+    Public Sub StateEngineMovesOnlyAlongItsTransitions()
+        Dim engine As New StateEngine()
+        engine.AddStateTransition(New State("Ordered"), "Approve", New State("Approved"))
+        Dim order As New Order With {.State = New State("Ordered")}
+        Assert.Equal("Approve", engine.GetAction(order.State, New State("Approved")))
+        engine.PerformStateTransition(order, "Approve")
+        Assert.Equal(New State("Approved"), order.State)
+        Assert.Throws(Of InvalidOperationException)(Sub() engine.PerformStateTransition(order, "Approve"))
+    End Sub
+
 End Class
