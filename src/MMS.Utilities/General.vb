@@ -1,12 +1,8 @@
 Namespace Global.MMS.Utilities
 
-    ''' <summary>The older names of RENVATEC.Utilities' General and MxConstants.</summary>
+    ''' <summary>The older name of RENVATEC.Utilities.General.</summary>
     Public Class General
         Inherits RENVATEC.Utilities.General
-    End Class
-
-    Public Class MxConstants
-        Inherits RENVATEC.Utilities.MxConstants
     End Class
 
 End Namespace

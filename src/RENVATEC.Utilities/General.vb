@@ -30,12 +30,12 @@ Namespace Global.RENVATEC.Utilities
 
     End Class
 
-    Public Class MxConstants
-        ''' <summary>An unset date (DateTime.MinValue); the SQL bounds are those of the datetime type.</summary>
+    ''' <summary>An unset date (DateTime.MinValue); the SQL bounds are those of the datetime type. A module: callers also use the names alone.</summary>
+    Public Module MxConstants
         Public Const DATETIME_NULL As DateTime = #1/1/0001#
         Public Const DATE_NULL As Date = #1/1/0001#
         Public Const SQL_MINDATETIME As DateTime = #1/1/1753#
         Public Const SQL_MAXDATETIME As DateTime = #12/31/9999 11:59:59 PM#
-    End Class
+    End Module
 
 End Namespace
