@@ -60,6 +60,23 @@ Public Class UtilitiesTests
         Directory.Delete(dir, True)
     End Sub
 
+    <Fact>
+    Public Sub OutputFilesGoThroughXmlSerialization()
+        Dim files As New SerializableDictionary(Of String, String) From {{"/tmp/a-fileSuffix-_0.xml", "Sales_0.xml"}, {"/tmp/b.csv", "Stock.csv"}}
+        Dim serializer As New Xml.Serialization.XmlSerializer(GetType(SerializableDictionary(Of String, String)))
+        Dim text As New StringWriter()
+        serializer.Serialize(text, files)
+        Dim back = CType(serializer.Deserialize(New StringReader(text.ToString())), SerializableDictionary(Of String, String))
+        Assert.Equal(files, back)
+    End Sub
+
+    <Fact>
+    Public Sub FileNameTimeTokensAreFilled()
+        Dim name As String = Brinofen.Common.FileUtility.ResolveFileNameTimeStamp("Report_<yyyy><mm><dd>_<hh><min><ss>.csv")
+        Assert.Matches("^Report_\d{8}_\d{6}\.csv$", name)
+        Assert.StartsWith("Report_" & Date.Now.ToString("yyyyMMdd"), name)
+    End Sub
+
     Public Class Order
         Public Property State As State
     End Class
