@@ -1,0 +1,28 @@
+Namespace Global.Brinofen.BusinessObjects
+
+    <Serializable()>
+    Public Class AccountExportWeeklyStocktake
+
+        Public Property TotalAdjustedStockValue As Decimal
+        Public Property eBrandID As Long
+        Public Property eCompanyNumber As String
+        Public Property eCostCenter As String
+        Public Property eCountryCode As String
+        Public Property glInventoryAccountNumber As String
+        Public Property glStockMovementAccountNumber As String
+
+        Public Sub New()
+        End Sub
+
+        Public Sub New(ByVal record As IDataRecord)
+            TotalAdjustedStockValue = ReadField(record, "TotalAdjustedStockValue")
+            eBrandID = ReadField(record, "eBrandID")
+            eCompanyNumber = ReadField(record, "eCompanyNumber")
+            eCostCenter = ReadField(record, "eCostCenter")
+            eCountryCode = ReadField(record, "eCountryCode")
+            glInventoryAccountNumber = ReadField(record, "glInventoryAccountNumber")
+            glStockMovementAccountNumber = ReadField(record, "glStockMovementAccountNumber")
+        End Sub
+    End Class
+
+End Namespace

@@ -1,0 +1,7 @@
+Namespace Global.Brinofen.BusinessObjects
+
+    Public Enum ActionItemType
+        DataImport = 1
+    End Enum
+
+End Namespace

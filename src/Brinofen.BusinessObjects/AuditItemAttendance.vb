@@ -1,0 +1,29 @@
+Namespace Global.Brinofen.BusinessObjects
+
+    ''' <summary>One changed field of an audited item: its old and new value.</summary>
+    <Serializable()>
+    Public Class AuditItemAttendance
+
+        Public Property AuditAttendanceID As Long
+        Public Property AuditID As Long
+        Public Property AuditDetails As String
+        Public Property AuditField As String
+        Public Property OldValue As String
+        Public Property NewValue As String
+
+        Public Sub New()
+        End Sub
+
+        Public Sub New(ByVal auditAttendanceID As Long, ByVal auditID As Long, ByVal auditDetails As String, ByVal auditField As String,
+                       ByVal oldValue As String, ByVal newValue As String)
+            Me.AuditAttendanceID = auditAttendanceID
+            Me.AuditID = auditID
+            Me.AuditDetails = auditDetails
+            Me.AuditField = auditField
+            Me.OldValue = oldValue
+            Me.NewValue = newValue
+        End Sub
+
+    End Class
+
+End Namespace

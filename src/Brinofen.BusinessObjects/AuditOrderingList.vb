@@ -1,0 +1,8 @@
+Namespace Global.Brinofen.BusinessObjects
+
+    <Serializable()>
+    Public Class AuditOrderingList
+        Inherits List(Of AuditOrdering)
+    End Class
+
+End Namespace

@@ -1,0 +1,7 @@
+Namespace Global.Brinofen.BusinessObjects
+
+    <Serializable()>
+    Public Class BankingAuthorisation
+    End Class
+
+End Namespace

@@ -1,0 +1,16 @@
+Namespace Global.Brinofen.BusinessObjects
+
+    <Serializable()>
+    Public Class BankingFloatCount
+
+        Public Property Total As Double
+
+        Public Sub New()
+        End Sub
+
+        Public Sub New(ByVal record As IDataRecord, Optional ByVal fullLoad As Boolean = True)
+            Total = ReadField(record, "Total")
+        End Sub
+    End Class
+
+End Namespace

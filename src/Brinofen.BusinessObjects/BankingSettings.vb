@@ -1,0 +1,13 @@
+Namespace Global.Brinofen.BusinessObjects
+
+    <Serializable()>
+    Public Class BankingSettings
+
+        Public Sub New()
+        End Sub
+
+        Public Sub New(ByVal record As IDataRecord)
+        End Sub
+    End Class
+
+End Namespace

@@ -1,0 +1,7 @@
+Namespace Global.Brinofen.BusinessObjects.BaseSystem.Customer
+
+    <Serializable()>
+    Public Class CustomerCommunication
+    End Class
+
+End Namespace

@@ -1,0 +1,7 @@
+Namespace Global.Brinofen.BusinessObjects
+
+    <Serializable()>
+    Public Class ClientVersion
+    End Class
+
+End Namespace

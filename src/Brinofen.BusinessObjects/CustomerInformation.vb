@@ -1,0 +1,13 @@
+Namespace Global.Brinofen.BusinessObjects
+
+    <Serializable()>
+    Public Class CustomerInformation
+
+        Public Sub New()
+        End Sub
+
+        Public Sub New(ByVal record As IDataRecord, Optional ByVal fullLoad As Boolean = True)
+        End Sub
+    End Class
+
+End Namespace

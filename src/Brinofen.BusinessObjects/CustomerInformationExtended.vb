@@ -1,0 +1,7 @@
+Namespace Global.Brinofen.BusinessObjects
+
+    <Serializable()>
+    Public Class CustomerInformationExtended
+    End Class
+
+End Namespace

@@ -1,0 +1,8 @@
+Namespace Global.Brinofen.BusinessObjects
+
+    <Serializable()>
+    Public Class CustomerSalesReportList
+        Inherits List(Of CustomerSalesReport)
+    End Class
+
+End Namespace

@@ -1,0 +1,8 @@
+Namespace Global.Brinofen.BusinessObjects.Labour
+
+    <Serializable()>
+    Public Class AbsenceReasonCollection
+        Inherits List(Of AbsenceReason)
+    End Class
+
+End Namespace

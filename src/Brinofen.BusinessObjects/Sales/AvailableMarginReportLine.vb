@@ -1,0 +1,13 @@
+Namespace Global.Brinofen.BusinessObjects.Sales
+
+    <Serializable()>
+    Public Class AvailableMarginReportLine
+
+        Public Sub New()
+        End Sub
+
+        Public Sub New(ByVal row As DataRow)
+        End Sub
+    End Class
+
+End Namespace
