@@ -3,21 +3,21 @@ Namespace Global.Brinofen.BusinessObjects
     <Serializable()>
     Public Class CashCount
 
-        Public Property AmountToCompare As Decimal
+        Public Property AmountToCompare As Double
         Public Property BusinessDay As DateTime
         Public Property ClerkName As String
-        Public Property CompareAmountDetail1 As Decimal
-        Public Property CompareAmountDetail2 As Decimal
-        Public Property CompareAmountDetail3 As Decimal
+        Public Property CompareAmountDetail1 As Double
+        Public Property CompareAmountDetail2 As Double
+        Public Property CompareAmountDetail3 As Double
         Public Property Custom1 As Double
-        Public Property Custom2 As Decimal
-        Public Property Custom3 As Decimal
-        Public Property Custom4 As Decimal
-        Public Property Custom5 As Decimal
-        Public Property Custom6 As Decimal
-        Public Property Custom7 As Decimal
-        Public Property Custom8 As Decimal
-        Public Property Details As String
+        Public Property Custom2 As Double
+        Public Property Custom3 As Double
+        Public Property Custom4 As Double
+        Public Property Custom5 As Double
+        Public Property Custom6 As Double
+        Public Property Custom7 As Double
+        Public Property Custom8 As Double
+        Public Property Details As New CashCountDetailList
         Public Property DisplayName As String
         Public Property EntityID As Long
         Public Property ExcludeTotalCustom1 As Boolean
@@ -29,7 +29,7 @@ Namespace Global.Brinofen.BusinessObjects
         Public Property TransactionCashCountID As Long
         Public Property Used As Boolean
         Public Property UserID As Long
-        Public Property Variance As Decimal
+        Public Property Variance As Double
         Public Property VarianceReason As String
 
         Public Sub New()
@@ -50,7 +50,6 @@ Namespace Global.Brinofen.BusinessObjects
             Custom6 = ReadField(record, "Custom6")
             Custom7 = ReadField(record, "Custom7")
             Custom8 = ReadField(record, "Custom8")
-            Details = ReadField(record, "Details")
             DisplayName = ReadField(record, "DisplayName")
             EntityID = ReadField(record, "EntityID")
             ExcludeTotalCustom1 = ReadField(record, "ExcludeTotalCustom1")

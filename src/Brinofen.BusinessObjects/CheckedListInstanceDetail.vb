@@ -22,7 +22,7 @@ Namespace Global.Brinofen.BusinessObjects
         Public Property MaxScore As Decimal
         Public Property MinAcceptable As Decimal
         Public Property MinScore As Decimal
-        Public Property NumericAnswer As String
+        Public Property NumericAnswer As Decimal
         Public Property Question As String
         Public Property SortOrder As Integer
         Public Property Standard As String

@@ -1,0 +1,14 @@
+Namespace Global.Brinofen.BusinessObjects.BaseSystem.Characteristics
+
+    <Serializable()>
+    Public Class Characteristic
+
+        Public Enum CharacteristicType
+            SalesItem = 1
+            ItemPartNumber = 2
+            EDW_Base_Entity_Attribute = 3
+        End Enum
+
+    End Class
+
+End Namespace

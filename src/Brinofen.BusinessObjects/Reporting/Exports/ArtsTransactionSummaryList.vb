@@ -1,0 +1,16 @@
+Namespace Global.Brinofen.BusinessObjects.Reporting.Exports
+
+    <Serializable()>
+    Public Class ArtsTransactionSummaryList
+        Inherits DataTable
+
+        Public Sub New()
+        End Sub
+
+        Public Sub New(ByVal reader As IDataReader)
+            Load(reader)
+        End Sub
+
+    End Class
+
+End Namespace
