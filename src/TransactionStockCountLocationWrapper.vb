@@ -78,7 +78,7 @@ Public Class TransactionStockCountLocationWrapper
         Return TransactionStockCountLocationService.TransactionStockCountLocation_ListVariance(lID)
     End Function
 
-    Public Function TransactionStockCountLocation_Update(lID As Long, applyDateTime As Inventory.BusinessObjects.ApplyDateHolder, sStockCountName As String) As Integer Implements Interfaces.ITransactionStockCountLocationService.TransactionStockCountLocation_Update
+    Public Function TransactionStockCountLocation_Update(lID As Long, applyDateTime As Brinofen.Inventory.BusinessObjects.ApplyDateHolder, sStockCountName As String) As Integer Implements Interfaces.ITransactionStockCountLocationService.TransactionStockCountLocation_Update
         Return TransactionStockCountLocationService.TransactionStockCountLocation_Update(lID, applyDateTime, sStockCountName)
     End Function
 

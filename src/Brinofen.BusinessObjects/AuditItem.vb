@@ -43,6 +43,22 @@ Namespace Global.Brinofen.BusinessObjects
             HasChildren = ReadField(record, "HasChildren")
         End Sub
 
+        Public Enum AuditType
+            Insert = 1
+        End Enum
+
+        Public Enum AuditStatus
+            Information = 1
+        End Enum
+
+        Public Enum AuditLevel
+            Information = 1
+        End Enum
+
+        Public Enum AuditItemState
+            Processed = 1
+        End Enum
+
         Public Enum AuditCategory
             CalendarEvents = 1
             SystemTask = 2

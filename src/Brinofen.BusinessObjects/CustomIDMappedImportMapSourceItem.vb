@@ -6,7 +6,7 @@ Namespace Global.Brinofen.BusinessObjects
         Public Property ImportEntityID As Long
         Public Property ImportMapSourceID As Long
         Public Property ItemID As Long
-        Public Property SourceItemID As Long
+        Public Property SourceItemID As String
 
         Public Sub New()
         End Sub

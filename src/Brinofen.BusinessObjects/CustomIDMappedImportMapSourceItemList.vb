@@ -12,6 +12,13 @@ Namespace Global.Brinofen.BusinessObjects
                 Add(New CustomIDMappedImportMapSourceItem(reader))
             End While
         End Sub
+
+        ''' <summary>The mapped ID of the source system's ID, or Nothing when it is not mapped.</summary>
+        Public Function GetItemIdBySourceItemId(ByVal sourceItemID As String) As Long?
+            Dim mapping = Find(Function(m) String.Equals(m.SourceItemID, sourceItemID, StringComparison.OrdinalIgnoreCase))
+            Return If(mapping Is Nothing, CType(Nothing, Long?), mapping.ItemID)
+        End Function
+
     End Class
 
 End Namespace

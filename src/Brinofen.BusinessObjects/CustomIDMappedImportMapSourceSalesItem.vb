@@ -6,7 +6,7 @@ Namespace Global.Brinofen.BusinessObjects
         Public Property ImportEntityID As Long
         Public Property ImportMapSourceID As Long
         Public Property SalesItemID As Long
-        Public Property SourceSalesItemID As Long
+        Public Property SourceSalesItemID As String
 
         Public Sub New()
         End Sub

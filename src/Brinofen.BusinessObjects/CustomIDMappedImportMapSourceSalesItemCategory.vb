@@ -6,7 +6,7 @@ Namespace Global.Brinofen.BusinessObjects
         Public Property ImportEntityID As Long
         Public Property ImportMapSourceID As Long
         Public Property ItemSalesCategoryID As Long
-        Public Property SourceCategoryID As Long
+        Public Property SourceCategoryID As String
 
         Public Sub New()
         End Sub

@@ -6,7 +6,7 @@ Namespace Global.Brinofen.BusinessObjects
         Public Property ImportEntityID As Long
         Public Property ImportMapSourceID As Long
         Public Property SalesItemDeptID As Long
-        Public Property SourceDepartmentID As Long
+        Public Property SourceDepartmentID As String
 
         Public Sub New()
         End Sub

@@ -12,6 +12,13 @@ Namespace Global.Brinofen.BusinessObjects
                 Add(New CustomIDMappedImportMapSourceSalesItemDepartment(reader))
             End While
         End Sub
+
+        ''' <summary>The mapped ID of the source system's ID, or Nothing when it is not mapped.</summary>
+        Public Function GetDepartmentIDByExternalID(ByVal externalID As String) As Long?
+            Dim mapping = Find(Function(m) String.Equals(m.SourceDepartmentID, externalID, StringComparison.OrdinalIgnoreCase))
+            Return If(mapping Is Nothing, CType(Nothing, Long?), mapping.SalesItemDeptID)
+        End Function
+
     End Class
 
 End Namespace

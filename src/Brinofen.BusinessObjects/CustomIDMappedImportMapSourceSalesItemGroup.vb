@@ -6,7 +6,7 @@ Namespace Global.Brinofen.BusinessObjects
         Public Property ImportEntityID As Long
         Public Property ImportMapSourceID As Long
         Public Property SalesItemGroupID As Long
-        Public Property SourceGroupID As Long
+        Public Property SourceGroupID As String
 
         Public Sub New()
         End Sub

@@ -1,4 +1,4 @@
-Namespace Global.Brinofen.BusinessObjects
+Namespace Global.Brinofen.BusinessObjects.ExportAndImports
 
     <Serializable()>
     Public Class AccountExportTaxMappingList
