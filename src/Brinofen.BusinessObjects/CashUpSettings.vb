@@ -32,7 +32,7 @@ Namespace Global.Brinofen.BusinessObjects
         Public Property ShowCashierClose As Boolean
         Public Property ShowCashierForCloseWithoutSales As Boolean
         Public Property ShowCatering As Boolean
-        Public Property ShowCheckCount As Boolean
+        Public Property ShowCheckCount As CashManagement.CashupSettingsItemShowType
         Public Property ShowChequeDetailButton As Boolean
         Public Property ShowCheques As Boolean
         Public Property ShowContinue As Boolean
@@ -48,7 +48,7 @@ Namespace Global.Brinofen.BusinessObjects
         Public Property ShowNonSales As Boolean
         Public Property ShowPaidIn As Boolean
         Public Property ShowPaidOut As Boolean
-        Public Property ShowSkims As Boolean
+        Public Property ShowSkims As CashManagement.CashupSettingsItemShowType
         Public Property ShowStartingFloatVarianceReason As Boolean
         Public Property ShowTeamMember As Boolean
         Public Property ShowTeamMemberAuthorisation As Boolean
