@@ -15,6 +15,10 @@ Namespace Global.Brinofen.BusinessObjects
         Public Property from_eCountryCode As String
         Public Property from_glCompanyTransferAccountNumber As String
         Public Property receiveDate As DateTime
+        Public Property from_eStateCode As String
+        Public Property from_glFranchiseeTransferDrAccountNumber As String
+        Public Property To_glFranchiseeTransferCrAccountNumber As String
+        Public Property To_glFranchiseeTransferTaxAccountNumber As String
 
         Public Sub New()
         End Sub
@@ -32,6 +36,10 @@ Namespace Global.Brinofen.BusinessObjects
             from_eCountryCode = ReadField(record, "from_eCountryCode")
             from_glCompanyTransferAccountNumber = ReadField(record, "from_glCompanyTransferAccountNumber")
             receiveDate = ReadField(record, "receiveDate")
+            from_eStateCode = ReadField(record, "from_eStateCode")
+            from_glFranchiseeTransferDrAccountNumber = ReadField(record, "from_glFranchiseeTransferDrAccountNumber")
+            To_glFranchiseeTransferCrAccountNumber = ReadField(record, "To_glFranchiseeTransferCrAccountNumber")
+            To_glFranchiseeTransferTaxAccountNumber = ReadField(record, "To_glFranchiseeTransferTaxAccountNumber")
         End Sub
     End Class
 

@@ -16,6 +16,9 @@ Namespace Global.Brinofen.BusinessObjects
         Public Property from_eStateCode As String
         Public Property from_glFranchiseeTransferDrAccountNumber As String
         Public Property receiveDate As DateTime
+        Public Property To_glCompanyTransferAccountNumber As String
+        Public Property from_eCostCenter As String
+        Public Property from_glCompanyTransferAccountNumber As String
 
         Public Sub New()
         End Sub
@@ -34,6 +37,9 @@ Namespace Global.Brinofen.BusinessObjects
             from_eStateCode = ReadField(record, "from_eStateCode")
             from_glFranchiseeTransferDrAccountNumber = ReadField(record, "from_glFranchiseeTransferDrAccountNumber")
             receiveDate = ReadField(record, "receiveDate")
+            To_glCompanyTransferAccountNumber = ReadField(record, "To_glCompanyTransferAccountNumber")
+            from_eCostCenter = ReadField(record, "from_eCostCenter")
+            from_glCompanyTransferAccountNumber = ReadField(record, "from_glCompanyTransferAccountNumber")
         End Sub
     End Class
 

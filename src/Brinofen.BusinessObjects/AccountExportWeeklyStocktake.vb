@@ -10,6 +10,11 @@ Namespace Global.Brinofen.BusinessObjects
         Public Property eCountryCode As String
         Public Property glInventoryAccountNumber As String
         Public Property glStockMovementAccountNumber As String
+        Public Property TransactionDate As Date
+        Public Property CashVariance As Decimal
+        Public Property glRegisterErrorsAccountNumber As String
+        Public Property eStateCode As String
+        Public Property glCashClearingAccountNumber As String
 
         Public Sub New()
         End Sub
@@ -22,6 +27,11 @@ Namespace Global.Brinofen.BusinessObjects
             eCountryCode = ReadField(record, "eCountryCode")
             glInventoryAccountNumber = ReadField(record, "glInventoryAccountNumber")
             glStockMovementAccountNumber = ReadField(record, "glStockMovementAccountNumber")
+            TransactionDate = ReadField(record, "TransactionDate")
+            CashVariance = ReadField(record, "CashVariance")
+            glRegisterErrorsAccountNumber = ReadField(record, "glRegisterErrorsAccountNumber")
+            eStateCode = ReadField(record, "eStateCode")
+            glCashClearingAccountNumber = ReadField(record, "glCashClearingAccountNumber")
         End Sub
     End Class
 

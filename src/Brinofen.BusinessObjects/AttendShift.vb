@@ -19,6 +19,15 @@ Namespace Global.Brinofen.BusinessObjects
         Public Property CalculatePayroll As Boolean
         Public Property EditedPunchReasonID As Long
         Public Property Breaks As New AttendShiftBreakList
+        Public Property Active As Boolean
+        Public Property Source As String
+        Public Property SourceID As Long
+        Public Property IsSalesRelated As Boolean
+        Public Property Salary As Boolean
+        Public Property LastConfirmed As Date
+        Public Property Updated As Date
+        Public Property Logged As Date
+        Public Property Info As String
 
         Public Sub New()
         End Sub
@@ -44,6 +53,15 @@ Namespace Global.Brinofen.BusinessObjects
             Authorised = ReadField(record, "Authorised")
             CalculatePayroll = ReadField(record, "CalculatePayroll")
             EditedPunchReasonID = ReadField(record, "EditedPunchReasonID")
+            Active = ReadField(record, "Active")
+            Source = ReadField(record, "Source")
+            SourceID = ReadField(record, "SourceID")
+            IsSalesRelated = ReadField(record, "IsSalesRelated")
+            Salary = ReadField(record, "Salary")
+            LastConfirmed = ReadField(record, "LastConfirmed")
+            Updated = ReadField(record, "Updated")
+            Logged = ReadField(record, "Logged")
+            Info = ReadField(record, "Info")
         End Sub
 
         ''' <summary>Orders shifts by entity, then employee, then pay start time.</summary>

@@ -15,6 +15,7 @@ Namespace Global.Brinofen.BusinessObjects
         Public Property Deduct As Boolean
         Public Property EmployeeID As Long
         Public Property Source As String
+        Public Property IsScheduled As Boolean
 
         Public Sub New()
         End Sub
@@ -32,6 +33,7 @@ Namespace Global.Brinofen.BusinessObjects
             Deduct = ReadField(record, "Deduct")
             EmployeeID = ReadField(record, "EmployeeID")
             Source = ReadField(record, "Source")
+            IsScheduled = ReadField(record, "IsScheduled")
         End Sub
     End Class
 

@@ -16,6 +16,13 @@ Namespace Global.Brinofen.BusinessObjects
         Public Property ReceiptNo As String
         Public Property TransactionDate As DateTime
         Public Property Variance As Decimal
+        Public Property AutoBillAmount As Decimal
+        Public Property ManualCashAmount As Decimal
+        Public Property ManualCheckAmount As Decimal
+        Public Property ExcludeFromBanking As Boolean
+        Public Property DepositManagerID As Long
+        Public Property DepositWitnessID As Long
+        Public Property DepositWitnessName As String
 
         Public Sub New()
         End Sub
@@ -34,6 +41,13 @@ Namespace Global.Brinofen.BusinessObjects
             ReceiptNo = ReadField(record, "ReceiptNo")
             TransactionDate = ReadField(record, "TransactionDate")
             Variance = ReadField(record, "Variance")
+            AutoBillAmount = ReadField(record, "AutoBillAmount")
+            ManualCashAmount = ReadField(record, "ManualCashAmount")
+            ManualCheckAmount = ReadField(record, "ManualCheckAmount")
+            ExcludeFromBanking = ReadField(record, "ExcludeFromBanking")
+            DepositManagerID = ReadField(record, "DepositManagerID")
+            DepositWitnessID = ReadField(record, "DepositWitnessID")
+            DepositWitnessName = ReadField(record, "DepositWitnessName")
         End Sub
     End Class
 

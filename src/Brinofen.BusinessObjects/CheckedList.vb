@@ -8,6 +8,7 @@ Namespace Global.Brinofen.BusinessObjects
         Public Property Description As String
         Public Property ReportLinkName As String
         Public Property Title As String
+        Public Property ActionDate As Date
 
         Public Sub New()
         End Sub
@@ -18,6 +19,7 @@ Namespace Global.Brinofen.BusinessObjects
             Description = ReadField(record, "Description")
             ReportLinkName = ReadField(record, "ReportLinkName")
             Title = ReadField(record, "Title")
+            ActionDate = ReadField(record, "ActionDate")
         End Sub
     End Class
 
