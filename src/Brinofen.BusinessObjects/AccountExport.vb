@@ -3,10 +3,10 @@ Namespace Global.Brinofen.BusinessObjects
     <Serializable()>
     Public Class AccountExport
 
-        Public Property AccountTransaction As String
+        Public Property AccountTransaction As Integer
         Public Property Discount As Decimal
         Public Property GSTAmount As Decimal
-        Public Property InOutDel As String
+        Public Property InOutDel As Integer
         Public Property Sales_Incl_GST_EXCL As Decimal
         Public Property TransactionDate As DateTime
         Public Property Voucher As Decimal

@@ -9,7 +9,7 @@ Namespace Global.Brinofen.BusinessObjects
         End Sub
 
         Public Sub New(ByVal record As IDataRecord, Optional ByVal fullLoad As Boolean = True)
-            Total = ReadField(record, "Total")
+            Total = ReadField(record, "Total", Double.MinValue)
         End Sub
     End Class
 

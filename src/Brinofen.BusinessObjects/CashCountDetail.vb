@@ -4,8 +4,8 @@ Namespace Global.Brinofen.BusinessObjects
     Public Class CashCountDetail
 
         Public Property DenominationCode As String
-        Public Property Loose As String
-        Public Property Rolls As String
+        Public Property Loose As Integer
+        Public Property Rolls As Integer
         Public Property Total As Decimal
 
         Public Sub New()

@@ -6,7 +6,7 @@ Namespace Global.Brinofen.BusinessObjects
         Public Property ImportEntityID As Long
         Public Property ImportMapSourceID As Long
         Public Property ItemSubGroupID As Long
-        Public Property SourceItemSubGroupID As Long
+        Public Property SourceItemSubGroupID As String
 
         Public Sub New()
         End Sub
