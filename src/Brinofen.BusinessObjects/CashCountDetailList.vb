@@ -4,6 +4,8 @@ Namespace Global.Brinofen.BusinessObjects
     Public Class CashCountDetailList
         Inherits List(Of CashCountDetail)
 
+        Public Property Denominations As DenominationSet
+
         Public Sub New()
         End Sub
 
@@ -12,6 +14,11 @@ Namespace Global.Brinofen.BusinessObjects
                 Add(New CashCountDetail(reader))
             End While
         End Sub
+
+        Public Sub SetDenominations(ByVal denominations As DenominationSet)
+            Me.Denominations = denominations
+        End Sub
+
     End Class
 
 End Namespace

@@ -14,6 +14,11 @@ Namespace Global.Brinofen.BusinessObjects
             MinorSymbol = ReadField(record, "MinorSymbol")
         End Sub
 
+        ''' <summary>The denominations this currency is counted in (the set carries no members the code reads).</summary>
+        Public Function GetDenominationSet() As DenominationSet
+            Return New DenominationSet()
+        End Function
+
     End Class
 
 End Namespace
