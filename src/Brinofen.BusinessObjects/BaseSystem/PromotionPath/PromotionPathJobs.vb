@@ -1,0 +1,14 @@
+Namespace Global.Brinofen.BusinessObjects.BaseSystem.PromotionPath
+
+    Public Class PromotionPathJobs
+
+        Public Property PromotionPathID As Long
+        Public Property JobID As Long
+        Public Property PromotionPathJobID As Long
+
+        Public Sub New()
+        End Sub
+
+    End Class
+
+End Namespace

@@ -1,0 +1,6 @@
+Namespace Global.Brinofen.BusinessObjects.MxEnums
+
+    Public Enum PosServiceType
+    End Enum
+
+End Namespace

@@ -1,0 +1,182 @@
+Imports MMS.Utilities
+
+Namespace Global.Brinofen.BusinessObjects
+
+    Public Class PayrollEmployeesDetail
+
+        Public Property CompanyID As Long
+        Public Property DivisionID As Long
+        Public Property DepartmentID As Long
+        Public Property EmployeeID As Long
+        Public Property PayYN As String
+        Public Property FICAYN As String
+        Public Property PayType As Integer
+        Public Property PayFrequency As String
+        Public Property Salary As String
+        Public Property HourlyRate As Decimal
+        Public Property CommissionCalc As String
+        Public Property ComissionPerc As Decimal
+        Public Property OvertimeRate As Decimal
+        Public Property StateAllowance As String
+        Public Property FITYN As String
+        Public Property FICAMedYN As String
+        Public Property FUTAYN As String
+        Public Property SUTAYN As String
+        Public Property SITYN As String
+        Public Property SDIYN As String
+        Public Property LocalYN As String
+        Public Property LUIYN As String
+        Public Property FederalAllowance As String
+        Public Property CountyAllowance As String
+        Public Property CityAllowance As String
+        Public Property FederalWithholdingAmount As Decimal
+        Public Property StateWithholdingAmount As Decimal
+        Public Property CountyWithhoddingAmount As Decimal
+        Public Property CityWithhoddingAmount As Decimal
+        Public Property OtherStatus As Integer
+        Public Property Dependents As String
+        Public Property OtherAmount As Decimal
+        Public Property FederalFilingStatus As Integer
+        Public Property StateFilingStatus As Integer
+        Public Property CountyFilingStatus As Integer
+        Public Property CityFilingStatus As Integer
+        Public Property MaleFemale As String
+        Public Property Amount As Decimal
+        Public Property NetAmount As Decimal
+        Public Property Additions As String
+        Public Property Deductions As String
+        Public Property PreTaxedAmount As Decimal
+        Public Property BlankCheckHourlyRate As Decimal
+        Public Property BlankCheckOvertimeRate As Decimal
+        Public Property YearToDateGross As DateTime
+        Public Property YearToDateAGI As DateTime
+        Public Property YearToDateFICA As DateTime
+        Public Property YearToDateFIT As DateTime
+        Public Property YearToDateFICAMed As DateTime
+        Public Property YearToDateFUTA As DateTime
+        Public Property YearToDateSUTA As DateTime
+        Public Property YearToDateSIT As DateTime
+        Public Property YearToDateSDI As DateTime
+        Public Property YearToDateLocal As DateTime
+        Public Property YearToDateLUI As DateTime
+        Public Property LastGross As Decimal
+        Public Property LastAGI As String
+        Public Property LastFICA As String
+        Public Property LastFIT As String
+        Public Property LastFICAMed As String
+        Public Property LastFUTA As String
+        Public Property LastSUTA As String
+        Public Property LastSIT As String
+        Public Property LastSDI As String
+        Public Property LastLocal As String
+        Public Property LastLUI As String
+        Public Property LastCommissionAmount As Decimal
+        Public Property YearToDateRegularHours As DateTime
+        Public Property YearToDateOvertimeHours As DateTime
+        Public Property LastHours As Integer
+        Public Property LastPayDate As DateTime
+        Public Property LockedBy As String
+        Public Property LockTS As String
+        Public Property SystemEmployeeID As Long
+        Public Property HealthCertExpiry As DateTime
+        Public Property WorkPermitExpiry As DateTime
+        Public Property BaseHours As Integer
+        Public Property WorkVisaStart As DateTime
+        Public Property WorkVisaEnd As DateTime
+        Public Property ContractStart As DateTime
+        Public Property ContractEnd As DateTime
+        Public Property ContractMinHrs As String
+        Public Property ContractMaxHrs As String
+
+        Public Sub New()
+        End Sub
+
+        Public Sub New(ByVal reader As IDataReader, Optional ByVal includeLinkedObjectData As Boolean = False)
+            CompanyID = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "CompanyID", Nothing)
+            DivisionID = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "DivisionID", Nothing)
+            DepartmentID = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "DepartmentID", Nothing)
+            EmployeeID = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "EmployeeID", Nothing)
+            PayYN = MxDataUtility.TryGetValueFromReader(Of String)(reader, "PayYN", Nothing)
+            FICAYN = MxDataUtility.TryGetValueFromReader(Of String)(reader, "FICAYN", Nothing)
+            PayType = MxDataUtility.TryGetValueFromReader(Of Integer)(reader, "PayType", Nothing)
+            PayFrequency = MxDataUtility.TryGetValueFromReader(Of String)(reader, "PayFrequency", Nothing)
+            Salary = MxDataUtility.TryGetValueFromReader(Of String)(reader, "Salary", Nothing)
+            HourlyRate = MxDataUtility.TryGetValueFromReader(Of Decimal)(reader, "HourlyRate", Nothing)
+            CommissionCalc = MxDataUtility.TryGetValueFromReader(Of String)(reader, "CommissionCalc", Nothing)
+            ComissionPerc = MxDataUtility.TryGetValueFromReader(Of Decimal)(reader, "ComissionPerc", Nothing)
+            OvertimeRate = MxDataUtility.TryGetValueFromReader(Of Decimal)(reader, "OvertimeRate", Nothing)
+            StateAllowance = MxDataUtility.TryGetValueFromReader(Of String)(reader, "StateAllowance", Nothing)
+            FITYN = MxDataUtility.TryGetValueFromReader(Of String)(reader, "FITYN", Nothing)
+            FICAMedYN = MxDataUtility.TryGetValueFromReader(Of String)(reader, "FICAMedYN", Nothing)
+            FUTAYN = MxDataUtility.TryGetValueFromReader(Of String)(reader, "FUTAYN", Nothing)
+            SUTAYN = MxDataUtility.TryGetValueFromReader(Of String)(reader, "SUTAYN", Nothing)
+            SITYN = MxDataUtility.TryGetValueFromReader(Of String)(reader, "SITYN", Nothing)
+            SDIYN = MxDataUtility.TryGetValueFromReader(Of String)(reader, "SDIYN", Nothing)
+            LocalYN = MxDataUtility.TryGetValueFromReader(Of String)(reader, "LocalYN", Nothing)
+            LUIYN = MxDataUtility.TryGetValueFromReader(Of String)(reader, "LUIYN", Nothing)
+            FederalAllowance = MxDataUtility.TryGetValueFromReader(Of String)(reader, "FederalAllowance", Nothing)
+            CountyAllowance = MxDataUtility.TryGetValueFromReader(Of String)(reader, "CountyAllowance", Nothing)
+            CityAllowance = MxDataUtility.TryGetValueFromReader(Of String)(reader, "CityAllowance", Nothing)
+            FederalWithholdingAmount = MxDataUtility.TryGetValueFromReader(Of Decimal)(reader, "FederalWithholdingAmount", Nothing)
+            StateWithholdingAmount = MxDataUtility.TryGetValueFromReader(Of Decimal)(reader, "StateWithholdingAmount", Nothing)
+            CountyWithhoddingAmount = MxDataUtility.TryGetValueFromReader(Of Decimal)(reader, "CountyWithhoddingAmount", Nothing)
+            CityWithhoddingAmount = MxDataUtility.TryGetValueFromReader(Of Decimal)(reader, "CityWithhoddingAmount", Nothing)
+            OtherStatus = MxDataUtility.TryGetValueFromReader(Of Integer)(reader, "OtherStatus", Nothing)
+            Dependents = MxDataUtility.TryGetValueFromReader(Of String)(reader, "Dependents", Nothing)
+            OtherAmount = MxDataUtility.TryGetValueFromReader(Of Decimal)(reader, "OtherAmount", Nothing)
+            FederalFilingStatus = MxDataUtility.TryGetValueFromReader(Of Integer)(reader, "FederalFilingStatus", Nothing)
+            StateFilingStatus = MxDataUtility.TryGetValueFromReader(Of Integer)(reader, "StateFilingStatus", Nothing)
+            CountyFilingStatus = MxDataUtility.TryGetValueFromReader(Of Integer)(reader, "CountyFilingStatus", Nothing)
+            CityFilingStatus = MxDataUtility.TryGetValueFromReader(Of Integer)(reader, "CityFilingStatus", Nothing)
+            MaleFemale = MxDataUtility.TryGetValueFromReader(Of String)(reader, "MaleFemale", Nothing)
+            Amount = MxDataUtility.TryGetValueFromReader(Of Decimal)(reader, "Amount", Nothing)
+            NetAmount = MxDataUtility.TryGetValueFromReader(Of Decimal)(reader, "NetAmount", Nothing)
+            Additions = MxDataUtility.TryGetValueFromReader(Of String)(reader, "Additions", Nothing)
+            Deductions = MxDataUtility.TryGetValueFromReader(Of String)(reader, "Deductions", Nothing)
+            PreTaxedAmount = MxDataUtility.TryGetValueFromReader(Of Decimal)(reader, "PreTaxedAmount", Nothing)
+            BlankCheckHourlyRate = MxDataUtility.TryGetValueFromReader(Of Decimal)(reader, "BlankCheckHourlyRate", Nothing)
+            BlankCheckOvertimeRate = MxDataUtility.TryGetValueFromReader(Of Decimal)(reader, "BlankCheckOvertimeRate", Nothing)
+            YearToDateGross = MxDataUtility.TryGetValueFromReader(Of DateTime)(reader, "YearToDateGross", Nothing)
+            YearToDateAGI = MxDataUtility.TryGetValueFromReader(Of DateTime)(reader, "YearToDateAGI", Nothing)
+            YearToDateFICA = MxDataUtility.TryGetValueFromReader(Of DateTime)(reader, "YearToDateFICA", Nothing)
+            YearToDateFIT = MxDataUtility.TryGetValueFromReader(Of DateTime)(reader, "YearToDateFIT", Nothing)
+            YearToDateFICAMed = MxDataUtility.TryGetValueFromReader(Of DateTime)(reader, "YearToDateFICAMed", Nothing)
+            YearToDateFUTA = MxDataUtility.TryGetValueFromReader(Of DateTime)(reader, "YearToDateFUTA", Nothing)
+            YearToDateSUTA = MxDataUtility.TryGetValueFromReader(Of DateTime)(reader, "YearToDateSUTA", Nothing)
+            YearToDateSIT = MxDataUtility.TryGetValueFromReader(Of DateTime)(reader, "YearToDateSIT", Nothing)
+            YearToDateSDI = MxDataUtility.TryGetValueFromReader(Of DateTime)(reader, "YearToDateSDI", Nothing)
+            YearToDateLocal = MxDataUtility.TryGetValueFromReader(Of DateTime)(reader, "YearToDateLocal", Nothing)
+            YearToDateLUI = MxDataUtility.TryGetValueFromReader(Of DateTime)(reader, "YearToDateLUI", Nothing)
+            LastGross = MxDataUtility.TryGetValueFromReader(Of Decimal)(reader, "LastGross", Nothing)
+            LastAGI = MxDataUtility.TryGetValueFromReader(Of String)(reader, "LastAGI", Nothing)
+            LastFICA = MxDataUtility.TryGetValueFromReader(Of String)(reader, "LastFICA", Nothing)
+            LastFIT = MxDataUtility.TryGetValueFromReader(Of String)(reader, "LastFIT", Nothing)
+            LastFICAMed = MxDataUtility.TryGetValueFromReader(Of String)(reader, "LastFICAMed", Nothing)
+            LastFUTA = MxDataUtility.TryGetValueFromReader(Of String)(reader, "LastFUTA", Nothing)
+            LastSUTA = MxDataUtility.TryGetValueFromReader(Of String)(reader, "LastSUTA", Nothing)
+            LastSIT = MxDataUtility.TryGetValueFromReader(Of String)(reader, "LastSIT", Nothing)
+            LastSDI = MxDataUtility.TryGetValueFromReader(Of String)(reader, "LastSDI", Nothing)
+            LastLocal = MxDataUtility.TryGetValueFromReader(Of String)(reader, "LastLocal", Nothing)
+            LastLUI = MxDataUtility.TryGetValueFromReader(Of String)(reader, "LastLUI", Nothing)
+            LastCommissionAmount = MxDataUtility.TryGetValueFromReader(Of Decimal)(reader, "LastCommissionAmount", Nothing)
+            YearToDateRegularHours = MxDataUtility.TryGetValueFromReader(Of DateTime)(reader, "YearToDateRegularHours", Nothing)
+            YearToDateOvertimeHours = MxDataUtility.TryGetValueFromReader(Of DateTime)(reader, "YearToDateOvertimeHours", Nothing)
+            LastHours = MxDataUtility.TryGetValueFromReader(Of Integer)(reader, "LastHours", Nothing)
+            LastPayDate = MxDataUtility.TryGetValueFromReader(Of DateTime)(reader, "LastPayDate", Nothing)
+            LockedBy = MxDataUtility.TryGetValueFromReader(Of String)(reader, "LockedBy", Nothing)
+            LockTS = MxDataUtility.TryGetValueFromReader(Of String)(reader, "LockTS", Nothing)
+            SystemEmployeeID = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "SystemEmployeeID", Nothing)
+            HealthCertExpiry = MxDataUtility.TryGetValueFromReader(Of DateTime)(reader, "HealthCertExpiry", Nothing)
+            WorkPermitExpiry = MxDataUtility.TryGetValueFromReader(Of DateTime)(reader, "WorkPermitExpiry", Nothing)
+            BaseHours = MxDataUtility.TryGetValueFromReader(Of Integer)(reader, "BaseHours", Nothing)
+            WorkVisaStart = MxDataUtility.TryGetValueFromReader(Of DateTime)(reader, "WorkVisaStart", Nothing)
+            WorkVisaEnd = MxDataUtility.TryGetValueFromReader(Of DateTime)(reader, "WorkVisaEnd", Nothing)
+            ContractStart = MxDataUtility.TryGetValueFromReader(Of DateTime)(reader, "ContractStart", Nothing)
+            ContractEnd = MxDataUtility.TryGetValueFromReader(Of DateTime)(reader, "ContractEnd", Nothing)
+            ContractMinHrs = MxDataUtility.TryGetValueFromReader(Of String)(reader, "ContractMinHrs", Nothing)
+            ContractMaxHrs = MxDataUtility.TryGetValueFromReader(Of String)(reader, "ContractMaxHrs", Nothing)
+        End Sub
+
+    End Class
+
+End Namespace

@@ -1,0 +1,22 @@
+Imports MMS.Utilities
+
+Namespace Global.Brinofen.BusinessObjects
+
+    Public Class PollPos
+
+        Public Property DayShiftProcessing As String
+        Public Property PollPOSID As Long
+        Public Property FilePathName As Boolean
+
+        Public Sub New()
+        End Sub
+
+        Public Sub New(ByVal reader As IDataReader, Optional ByVal includeLinkedObjectData As Boolean = False)
+            DayShiftProcessing = MxDataUtility.TryGetValueFromReader(Of String)(reader, "DayShiftProcessing", Nothing)
+            PollPOSID = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "PollPOSID", Nothing)
+            FilePathName = MxDataUtility.TryGetValueFromReader(Of Boolean)(reader, "FilePathName", Nothing)
+        End Sub
+
+    End Class
+
+End Namespace

@@ -1,0 +1,14 @@
+Namespace Global.Brinofen.BusinessObjects.Projections
+
+    Public Class SalesProjection
+
+        Public Property AdjustedForecastAmount As Decimal
+        Public Property ItemID As ProjectionItem
+        Public Property AdjustedForecastQuantity As Decimal
+
+        Public Sub New()
+        End Sub
+
+    End Class
+
+End Namespace

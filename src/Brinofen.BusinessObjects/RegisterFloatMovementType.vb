@@ -1,0 +1,6 @@
+Namespace Global.Brinofen.BusinessObjects
+
+    Public Enum RegisterFloatMovementType
+    End Enum
+
+End Namespace

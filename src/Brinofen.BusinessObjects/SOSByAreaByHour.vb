@@ -1,0 +1,14 @@
+Namespace Global.Brinofen.BusinessObjects
+
+    Public Class SOSByAreaByHour
+
+
+        Public Sub New()
+        End Sub
+
+        Public Sub New(ByVal row As DataRow, Optional ByVal includeLinkedObjectData As Boolean = False)
+        End Sub
+
+    End Class
+
+End Namespace

@@ -1,0 +1,6 @@
+Namespace Global.Brinofen.BusinessObjects
+
+    Public Enum SafeCountType
+    End Enum
+
+End Namespace

@@ -1,0 +1,12 @@
+Namespace Global.Brinofen.BusinessObjects
+
+    Public Class SimpleOrder
+
+        Public Property NOT_SAVED As String
+
+        Public Sub New()
+        End Sub
+
+    End Class
+
+End Namespace

@@ -1,0 +1,6 @@
+Namespace Global.Brinofen.BusinessObjects
+
+    Public Enum SimpleTimePunchType
+    End Enum
+
+End Namespace

@@ -1,0 +1,6 @@
+Namespace Global.Brinofen.BusinessObjects
+
+    Public Enum SortDirection
+    End Enum
+
+End Namespace

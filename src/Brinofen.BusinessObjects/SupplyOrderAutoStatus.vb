@@ -1,0 +1,6 @@
+Namespace Global.Brinofen.BusinessObjects
+
+    Public Enum SupplyOrderAutoStatus
+    End Enum
+
+End Namespace

@@ -1,0 +1,22 @@
+Namespace Global.Brinofen.BusinessObjects
+
+    Public Class TrafficDataImport
+        Inherits ImportRecordBase
+
+        Public Property StoreNumber As String
+        Public Property EntityID As Long
+        Public Property BusinessDay As DateTime
+        Public Property ReadingMinutes As Integer
+        Public Property TrafficCount As Integer
+
+        Public Sub New(ByVal values As IDictionary)
+            MyBase.New(values)
+            StoreNumber = Field(Of String)("StoreNumber")
+            BusinessDay = Field(Of DateTime)("BusinessDay")
+            ReadingMinutes = Field(Of Integer)("ReadingMinutes")
+            TrafficCount = Field(Of Integer)("TrafficCount")
+        End Sub
+
+    End Class
+
+End Namespace

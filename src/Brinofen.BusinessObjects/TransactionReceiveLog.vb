@@ -1,0 +1,13 @@
+Namespace Global.Brinofen.BusinessObjects
+
+    Public Class TransactionReceiveLog
+
+        Public Property PurchaseAmt As String
+        Public Property ApplyDate As DateTime
+
+        Public Sub New()
+        End Sub
+
+    End Class
+
+End Namespace

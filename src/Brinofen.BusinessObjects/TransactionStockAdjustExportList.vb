@@ -1,0 +1,28 @@
+Namespace Global.Brinofen.BusinessObjects
+
+    Public Class TransactionStockAdjustExport
+
+
+        Public Sub New()
+        End Sub
+
+        Public Sub New(ByVal reader As IDataReader, Optional ByVal includeLinkedObjectData As Boolean = False)
+        End Sub
+
+    End Class
+
+    Public Class TransactionStockAdjustExportList
+        Inherits List(Of TransactionStockAdjustExport)
+
+        Public Sub New()
+        End Sub
+
+        Public Sub New(ByVal reader As IDataReader, Optional ByVal includeLinkedObjectData As Boolean = False)
+            While reader.Read()
+                Add(New TransactionStockAdjustExport(reader, includeLinkedObjectData))
+            End While
+        End Sub
+
+    End Class
+
+End Namespace

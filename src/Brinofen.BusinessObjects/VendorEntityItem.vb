@@ -1,0 +1,36 @@
+Namespace Global.Brinofen.BusinessObjects
+
+    Public Class VendorEntityItem
+
+        Public Property ItemID As Long?
+        Public Property PurchaseUnit As String
+        Public Property PurchasePrice As Decimal
+        Public Property VendorID As Long?
+        Public Property VendorEntityItemID As String
+        Public Property VendorCode As String
+        Public Property VendorDescription As String
+        Public Property EntityIds As String
+        Public Property UpdateEntityItemPurchaseUnit As DateTime
+        Public Property UpdateEntityItemStockTakeInner As DateTime
+        Public Property UpdateEntityItemPerformStockCount As DateTime
+        Public Property EntityID As Long
+        Public Property StandardOrderQty As Decimal
+        Public Property OrderRatio As Decimal
+        Public Property PerformStockCount As Integer
+        Public Property StockCountUnit2ID As Long
+        Public Property StockCountUnit2Name As String
+        Public Property UpdateWithLastPurchasePrice As DateTime
+        Public Property MaxOrderQty As Decimal
+        Public Property MinOrderQty As Decimal
+        Public Property IntroductionDate As DateTime
+        Public Property DiscontinueDate As DateTime
+        Public Property DiscontinueDateOverrideEnabled As Boolean
+        Public Property RestrictedOrder As Integer
+        Public Property DiscontinueDateOverridden As Boolean
+
+        Public Sub New()
+        End Sub
+
+    End Class
+
+End Namespace

@@ -1,0 +1,20 @@
+Imports MMS.Utilities
+
+Namespace Global.Brinofen.BusinessObjects
+
+    Public Class WTDDashboard
+
+        Public Property FormatDate As DateTime
+        Public Property ShowDetails As String
+
+        Public Sub New()
+        End Sub
+
+        Public Sub New(ByVal row As DataRow, Optional ByVal includeLinkedObjectData As Boolean = False)
+            FormatDate = MxDataUtility.TryGetValueFromRow(Of DateTime)(row, "FormatDate", Nothing)
+            ShowDetails = MxDataUtility.TryGetValueFromRow(Of String)(row, "ShowDetails", Nothing)
+        End Sub
+
+    End Class
+
+End Namespace

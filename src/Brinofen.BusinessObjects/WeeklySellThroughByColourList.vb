@@ -1,0 +1,28 @@
+Namespace Global.Brinofen.BusinessObjects
+
+    Public Class WeeklySellThroughByColour
+
+
+        Public Sub New()
+        End Sub
+
+        Public Sub New(ByVal row As DataRow, Optional ByVal includeLinkedObjectData As Boolean = False)
+        End Sub
+
+    End Class
+
+    Public Class WeeklySellThroughByColourList
+        Inherits List(Of WeeklySellThroughByColour)
+
+        Public Sub New()
+        End Sub
+
+        Public Sub New(ByVal table As DataTable)
+            For Each row As DataRow In table.Rows
+                Add(New WeeklySellThroughByColour(row))
+            Next
+        End Sub
+
+    End Class
+
+End Namespace

@@ -1,0 +1,14 @@
+Namespace Global.Brinofen.BusinessObjects
+
+    Public Class XSLTQueueExport
+
+        Public Property EntityID As Long
+        Public Property TimeToExport As String
+        Public Property XSLTQueueExportID As Long?
+
+        Public Sub New()
+        End Sub
+
+    End Class
+
+End Namespace

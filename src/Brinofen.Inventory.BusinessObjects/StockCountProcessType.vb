@@ -1,0 +1,6 @@
+Namespace Global.Brinofen.Inventory.BusinessObjects
+
+    Public Enum StockCountProcessType
+    End Enum
+
+End Namespace
