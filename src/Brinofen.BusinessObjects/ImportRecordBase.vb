@@ -61,6 +61,12 @@ Namespace Global.Brinofen.BusinessObjects
             End Try
         End Function
 
+        ''' <summary>The nested records of a field (a complex element or item list), each as its own field values.</summary>
+        Protected Function Records(ByVal name As String) As List(Of Dictionary(Of String, Object))
+            If _values Is Nothing OrElse Not _values.Contains(name) Then Return New List(Of Dictionary(Of String, Object))
+            Return If(TryCast(_values(name), List(Of Dictionary(Of String, Object))), New List(Of Dictionary(Of String, Object)))
+        End Function
+
     End Class
 
 End Namespace

@@ -22,7 +22,7 @@ Namespace Global.Brinofen.BusinessObjects
         Public Property EmployeeZip As String
         Public Property EmployeeCountry As String
         Public Property Birthday As Integer
-        Public Property Commissionable As String
+        Public Property Commissionable As Boolean
         Public Property CommissionPerc As Decimal
         Public Property EmployeePhone As String
         Public Property CommissionCalcMethod As String
@@ -52,7 +52,7 @@ Namespace Global.Brinofen.BusinessObjects
         Public Property QuarterToDateState As DateTime
         Public Property QuarterToDateLocal As DateTime
         Public Property QuarterToDateOther As DateTime
-        Public Property Approved As String
+        Public Property Approved As Boolean
         Public Property ApprovedBy As String
         Public Property ApprovedDate As DateTime
         Public Property YearToDateFederal As DateTime
@@ -63,8 +63,8 @@ Namespace Global.Brinofen.BusinessObjects
         Public Property PayrollAgeGroup As String
         Public Property NormalPayRate As Decimal
         Public Property EnteredBy As String
-        Public Property NormalAllowances As String
-        Public Property ForceClockOn As String
+        Public Property NormalAllowances As Decimal
+        Public Property ForceClockOn As Boolean
         Public Property Bank As String
         Public Property Branch As String
         Public Property BSB As String
@@ -73,11 +73,11 @@ Namespace Global.Brinofen.BusinessObjects
         Public Property EmployementType As Integer
         Public Property SchedulePayrollID As Long
         Public Property LockedBy As String
-        Public Property LockTS As String
+        Public Property LockTS As DateTime
         Public Property SystemEmployeeID As Long
-        Public Property Salary As String
+        Public Property Salary As Decimal
         Public Property Gender As String
-        Public Property IsSalary As String
+        Public Property IsSalary As Boolean
         Public Property ShortName As String
 
         Public Sub New()

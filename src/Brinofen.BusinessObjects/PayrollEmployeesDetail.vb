@@ -12,12 +12,12 @@ Namespace Global.Brinofen.BusinessObjects
         Public Property FICAYN As String
         Public Property PayType As Integer
         Public Property PayFrequency As String
-        Public Property Salary As String
+        Public Property Salary As Decimal
         Public Property HourlyRate As Decimal
         Public Property CommissionCalc As String
         Public Property ComissionPerc As Decimal
         Public Property OvertimeRate As Decimal
-        Public Property StateAllowance As String
+        Public Property StateAllowance As Decimal
         Public Property FITYN As String
         Public Property FICAMedYN As String
         Public Property FUTAYN As String
@@ -26,15 +26,15 @@ Namespace Global.Brinofen.BusinessObjects
         Public Property SDIYN As String
         Public Property LocalYN As String
         Public Property LUIYN As String
-        Public Property FederalAllowance As String
-        Public Property CountyAllowance As String
-        Public Property CityAllowance As String
+        Public Property FederalAllowance As Decimal
+        Public Property CountyAllowance As Decimal
+        Public Property CityAllowance As Decimal
         Public Property FederalWithholdingAmount As Decimal
         Public Property StateWithholdingAmount As Decimal
         Public Property CountyWithhoddingAmount As Decimal
         Public Property CityWithhoddingAmount As Decimal
         Public Property OtherStatus As Integer
-        Public Property Dependents As String
+        Public Property Dependents As Integer
         Public Property OtherAmount As Decimal
         Public Property FederalFilingStatus As Integer
         Public Property StateFilingStatus As Integer
@@ -43,8 +43,8 @@ Namespace Global.Brinofen.BusinessObjects
         Public Property MaleFemale As String
         Public Property Amount As Decimal
         Public Property NetAmount As Decimal
-        Public Property Additions As String
-        Public Property Deductions As String
+        Public Property Additions As Decimal
+        Public Property Deductions As Decimal
         Public Property PreTaxedAmount As Decimal
         Public Property BlankCheckHourlyRate As Decimal
         Public Property BlankCheckOvertimeRate As Decimal
@@ -60,23 +60,23 @@ Namespace Global.Brinofen.BusinessObjects
         Public Property YearToDateLocal As DateTime
         Public Property YearToDateLUI As DateTime
         Public Property LastGross As Decimal
-        Public Property LastAGI As String
-        Public Property LastFICA As String
-        Public Property LastFIT As String
-        Public Property LastFICAMed As String
-        Public Property LastFUTA As String
-        Public Property LastSUTA As String
-        Public Property LastSIT As String
-        Public Property LastSDI As String
-        Public Property LastLocal As String
-        Public Property LastLUI As String
+        Public Property LastAGI As Decimal
+        Public Property LastFICA As Decimal
+        Public Property LastFIT As Decimal
+        Public Property LastFICAMed As Decimal
+        Public Property LastFUTA As Decimal
+        Public Property LastSUTA As Decimal
+        Public Property LastSIT As Decimal
+        Public Property LastSDI As Decimal
+        Public Property LastLocal As Decimal
+        Public Property LastLUI As Decimal
         Public Property LastCommissionAmount As Decimal
         Public Property YearToDateRegularHours As DateTime
         Public Property YearToDateOvertimeHours As DateTime
         Public Property LastHours As Integer
         Public Property LastPayDate As DateTime
         Public Property LockedBy As String
-        Public Property LockTS As String
+        Public Property LockTS As DateTime
         Public Property SystemEmployeeID As Long
         Public Property HealthCertExpiry As DateTime
         Public Property WorkPermitExpiry As DateTime
@@ -85,8 +85,8 @@ Namespace Global.Brinofen.BusinessObjects
         Public Property WorkVisaEnd As DateTime
         Public Property ContractStart As DateTime
         Public Property ContractEnd As DateTime
-        Public Property ContractMinHrs As String
-        Public Property ContractMaxHrs As String
+        Public Property ContractMinHrs As Decimal
+        Public Property ContractMaxHrs As Decimal
 
         Public Sub New()
         End Sub
@@ -100,12 +100,12 @@ Namespace Global.Brinofen.BusinessObjects
             FICAYN = MxDataUtility.TryGetValueFromReader(Of String)(reader, "FICAYN", Nothing)
             PayType = MxDataUtility.TryGetValueFromReader(Of Integer)(reader, "PayType", Nothing)
             PayFrequency = MxDataUtility.TryGetValueFromReader(Of String)(reader, "PayFrequency", Nothing)
-            Salary = MxDataUtility.TryGetValueFromReader(Of String)(reader, "Salary", Nothing)
+            Salary = MxDataUtility.TryGetValueFromReader(Of Decimal)(reader, "Salary", Nothing)
             HourlyRate = MxDataUtility.TryGetValueFromReader(Of Decimal)(reader, "HourlyRate", Nothing)
             CommissionCalc = MxDataUtility.TryGetValueFromReader(Of String)(reader, "CommissionCalc", Nothing)
             ComissionPerc = MxDataUtility.TryGetValueFromReader(Of Decimal)(reader, "ComissionPerc", Nothing)
             OvertimeRate = MxDataUtility.TryGetValueFromReader(Of Decimal)(reader, "OvertimeRate", Nothing)
-            StateAllowance = MxDataUtility.TryGetValueFromReader(Of String)(reader, "StateAllowance", Nothing)
+            StateAllowance = MxDataUtility.TryGetValueFromReader(Of Decimal)(reader, "StateAllowance", Nothing)
             FITYN = MxDataUtility.TryGetValueFromReader(Of String)(reader, "FITYN", Nothing)
             FICAMedYN = MxDataUtility.TryGetValueFromReader(Of String)(reader, "FICAMedYN", Nothing)
             FUTAYN = MxDataUtility.TryGetValueFromReader(Of String)(reader, "FUTAYN", Nothing)
@@ -114,15 +114,15 @@ Namespace Global.Brinofen.BusinessObjects
             SDIYN = MxDataUtility.TryGetValueFromReader(Of String)(reader, "SDIYN", Nothing)
             LocalYN = MxDataUtility.TryGetValueFromReader(Of String)(reader, "LocalYN", Nothing)
             LUIYN = MxDataUtility.TryGetValueFromReader(Of String)(reader, "LUIYN", Nothing)
-            FederalAllowance = MxDataUtility.TryGetValueFromReader(Of String)(reader, "FederalAllowance", Nothing)
-            CountyAllowance = MxDataUtility.TryGetValueFromReader(Of String)(reader, "CountyAllowance", Nothing)
-            CityAllowance = MxDataUtility.TryGetValueFromReader(Of String)(reader, "CityAllowance", Nothing)
+            FederalAllowance = MxDataUtility.TryGetValueFromReader(Of Decimal)(reader, "FederalAllowance", Nothing)
+            CountyAllowance = MxDataUtility.TryGetValueFromReader(Of Decimal)(reader, "CountyAllowance", Nothing)
+            CityAllowance = MxDataUtility.TryGetValueFromReader(Of Decimal)(reader, "CityAllowance", Nothing)
             FederalWithholdingAmount = MxDataUtility.TryGetValueFromReader(Of Decimal)(reader, "FederalWithholdingAmount", Nothing)
             StateWithholdingAmount = MxDataUtility.TryGetValueFromReader(Of Decimal)(reader, "StateWithholdingAmount", Nothing)
             CountyWithhoddingAmount = MxDataUtility.TryGetValueFromReader(Of Decimal)(reader, "CountyWithhoddingAmount", Nothing)
             CityWithhoddingAmount = MxDataUtility.TryGetValueFromReader(Of Decimal)(reader, "CityWithhoddingAmount", Nothing)
             OtherStatus = MxDataUtility.TryGetValueFromReader(Of Integer)(reader, "OtherStatus", Nothing)
-            Dependents = MxDataUtility.TryGetValueFromReader(Of String)(reader, "Dependents", Nothing)
+            Dependents = MxDataUtility.TryGetValueFromReader(Of Integer)(reader, "Dependents", Nothing)
             OtherAmount = MxDataUtility.TryGetValueFromReader(Of Decimal)(reader, "OtherAmount", Nothing)
             FederalFilingStatus = MxDataUtility.TryGetValueFromReader(Of Integer)(reader, "FederalFilingStatus", Nothing)
             StateFilingStatus = MxDataUtility.TryGetValueFromReader(Of Integer)(reader, "StateFilingStatus", Nothing)
@@ -131,8 +131,8 @@ Namespace Global.Brinofen.BusinessObjects
             MaleFemale = MxDataUtility.TryGetValueFromReader(Of String)(reader, "MaleFemale", Nothing)
             Amount = MxDataUtility.TryGetValueFromReader(Of Decimal)(reader, "Amount", Nothing)
             NetAmount = MxDataUtility.TryGetValueFromReader(Of Decimal)(reader, "NetAmount", Nothing)
-            Additions = MxDataUtility.TryGetValueFromReader(Of String)(reader, "Additions", Nothing)
-            Deductions = MxDataUtility.TryGetValueFromReader(Of String)(reader, "Deductions", Nothing)
+            Additions = MxDataUtility.TryGetValueFromReader(Of Decimal)(reader, "Additions", Nothing)
+            Deductions = MxDataUtility.TryGetValueFromReader(Of Decimal)(reader, "Deductions", Nothing)
             PreTaxedAmount = MxDataUtility.TryGetValueFromReader(Of Decimal)(reader, "PreTaxedAmount", Nothing)
             BlankCheckHourlyRate = MxDataUtility.TryGetValueFromReader(Of Decimal)(reader, "BlankCheckHourlyRate", Nothing)
             BlankCheckOvertimeRate = MxDataUtility.TryGetValueFromReader(Of Decimal)(reader, "BlankCheckOvertimeRate", Nothing)
@@ -148,23 +148,23 @@ Namespace Global.Brinofen.BusinessObjects
             YearToDateLocal = MxDataUtility.TryGetValueFromReader(Of DateTime)(reader, "YearToDateLocal", Nothing)
             YearToDateLUI = MxDataUtility.TryGetValueFromReader(Of DateTime)(reader, "YearToDateLUI", Nothing)
             LastGross = MxDataUtility.TryGetValueFromReader(Of Decimal)(reader, "LastGross", Nothing)
-            LastAGI = MxDataUtility.TryGetValueFromReader(Of String)(reader, "LastAGI", Nothing)
-            LastFICA = MxDataUtility.TryGetValueFromReader(Of String)(reader, "LastFICA", Nothing)
-            LastFIT = MxDataUtility.TryGetValueFromReader(Of String)(reader, "LastFIT", Nothing)
-            LastFICAMed = MxDataUtility.TryGetValueFromReader(Of String)(reader, "LastFICAMed", Nothing)
-            LastFUTA = MxDataUtility.TryGetValueFromReader(Of String)(reader, "LastFUTA", Nothing)
-            LastSUTA = MxDataUtility.TryGetValueFromReader(Of String)(reader, "LastSUTA", Nothing)
-            LastSIT = MxDataUtility.TryGetValueFromReader(Of String)(reader, "LastSIT", Nothing)
-            LastSDI = MxDataUtility.TryGetValueFromReader(Of String)(reader, "LastSDI", Nothing)
-            LastLocal = MxDataUtility.TryGetValueFromReader(Of String)(reader, "LastLocal", Nothing)
-            LastLUI = MxDataUtility.TryGetValueFromReader(Of String)(reader, "LastLUI", Nothing)
+            LastAGI = MxDataUtility.TryGetValueFromReader(Of Decimal)(reader, "LastAGI", Nothing)
+            LastFICA = MxDataUtility.TryGetValueFromReader(Of Decimal)(reader, "LastFICA", Nothing)
+            LastFIT = MxDataUtility.TryGetValueFromReader(Of Decimal)(reader, "LastFIT", Nothing)
+            LastFICAMed = MxDataUtility.TryGetValueFromReader(Of Decimal)(reader, "LastFICAMed", Nothing)
+            LastFUTA = MxDataUtility.TryGetValueFromReader(Of Decimal)(reader, "LastFUTA", Nothing)
+            LastSUTA = MxDataUtility.TryGetValueFromReader(Of Decimal)(reader, "LastSUTA", Nothing)
+            LastSIT = MxDataUtility.TryGetValueFromReader(Of Decimal)(reader, "LastSIT", Nothing)
+            LastSDI = MxDataUtility.TryGetValueFromReader(Of Decimal)(reader, "LastSDI", Nothing)
+            LastLocal = MxDataUtility.TryGetValueFromReader(Of Decimal)(reader, "LastLocal", Nothing)
+            LastLUI = MxDataUtility.TryGetValueFromReader(Of Decimal)(reader, "LastLUI", Nothing)
             LastCommissionAmount = MxDataUtility.TryGetValueFromReader(Of Decimal)(reader, "LastCommissionAmount", Nothing)
             YearToDateRegularHours = MxDataUtility.TryGetValueFromReader(Of DateTime)(reader, "YearToDateRegularHours", Nothing)
             YearToDateOvertimeHours = MxDataUtility.TryGetValueFromReader(Of DateTime)(reader, "YearToDateOvertimeHours", Nothing)
             LastHours = MxDataUtility.TryGetValueFromReader(Of Integer)(reader, "LastHours", Nothing)
             LastPayDate = MxDataUtility.TryGetValueFromReader(Of DateTime)(reader, "LastPayDate", Nothing)
             LockedBy = MxDataUtility.TryGetValueFromReader(Of String)(reader, "LockedBy", Nothing)
-            LockTS = MxDataUtility.TryGetValueFromReader(Of String)(reader, "LockTS", Nothing)
+            LockTS = MxDataUtility.TryGetValueFromReader(Of DateTime)(reader, "LockTS", Nothing)
             SystemEmployeeID = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "SystemEmployeeID", Nothing)
             HealthCertExpiry = MxDataUtility.TryGetValueFromReader(Of DateTime)(reader, "HealthCertExpiry", Nothing)
             WorkPermitExpiry = MxDataUtility.TryGetValueFromReader(Of DateTime)(reader, "WorkPermitExpiry", Nothing)
@@ -173,8 +173,8 @@ Namespace Global.Brinofen.BusinessObjects
             WorkVisaEnd = MxDataUtility.TryGetValueFromReader(Of DateTime)(reader, "WorkVisaEnd", Nothing)
             ContractStart = MxDataUtility.TryGetValueFromReader(Of DateTime)(reader, "ContractStart", Nothing)
             ContractEnd = MxDataUtility.TryGetValueFromReader(Of DateTime)(reader, "ContractEnd", Nothing)
-            ContractMinHrs = MxDataUtility.TryGetValueFromReader(Of String)(reader, "ContractMinHrs", Nothing)
-            ContractMaxHrs = MxDataUtility.TryGetValueFromReader(Of String)(reader, "ContractMaxHrs", Nothing)
+            ContractMinHrs = MxDataUtility.TryGetValueFromReader(Of Decimal)(reader, "ContractMinHrs", Nothing)
+            ContractMaxHrs = MxDataUtility.TryGetValueFromReader(Of Decimal)(reader, "ContractMaxHrs", Nothing)
         End Sub
 
     End Class

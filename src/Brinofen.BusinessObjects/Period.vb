@@ -6,7 +6,7 @@ Namespace Global.Brinofen.BusinessObjects
 
         Public Property iPeriodBegin_dt As DateTime
         Public Property iPeriodEnd_dt As DateTime
-        Public Property sFiscalYear As Boolean
+        Public Property sFiscalYear As String
         Public Property MonthNo As Integer
         Public Property SequenceCode As Integer
         Public Property PeriodNo As Integer
@@ -19,7 +19,7 @@ Namespace Global.Brinofen.BusinessObjects
         Public Sub New(ByVal reader As IDataReader, Optional ByVal includeLinkedObjectData As Boolean = False)
             iPeriodBegin_dt = MxDataUtility.TryGetValueFromReader(Of DateTime)(reader, "iPeriodBegin_dt", Nothing)
             iPeriodEnd_dt = MxDataUtility.TryGetValueFromReader(Of DateTime)(reader, "iPeriodEnd_dt", Nothing)
-            sFiscalYear = MxDataUtility.TryGetValueFromReader(Of Boolean)(reader, "sFiscalYear", Nothing)
+            sFiscalYear = MxDataUtility.TryGetValueFromReader(Of String)(reader, "sFiscalYear", Nothing)
             MonthNo = MxDataUtility.TryGetValueFromReader(Of Integer)(reader, "MonthNo", Nothing)
             SequenceCode = MxDataUtility.TryGetValueFromReader(Of Integer)(reader, "SequenceCode", Nothing)
             PeriodNo = MxDataUtility.TryGetValueFromReader(Of Integer)(reader, "PeriodNo", Nothing)

@@ -4,7 +4,7 @@ Namespace Global.Brinofen.BusinessObjects
 
     Public Class PollPos
 
-        Public Property DayShiftProcessing As String
+        Public Property DayShiftProcessing As Boolean
         Public Property PollPOSID As Long
         Public Property FilePathName As Boolean
 
@@ -12,7 +12,7 @@ Namespace Global.Brinofen.BusinessObjects
         End Sub
 
         Public Sub New(ByVal reader As IDataReader, Optional ByVal includeLinkedObjectData As Boolean = False)
-            DayShiftProcessing = MxDataUtility.TryGetValueFromReader(Of String)(reader, "DayShiftProcessing", Nothing)
+            DayShiftProcessing = MxDataUtility.TryGetValueFromReader(Of Boolean)(reader, "DayShiftProcessing", Nothing)
             PollPOSID = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "PollPOSID", Nothing)
             FilePathName = MxDataUtility.TryGetValueFromReader(Of Boolean)(reader, "FilePathName", Nothing)
         End Sub

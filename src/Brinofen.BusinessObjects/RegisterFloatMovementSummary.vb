@@ -5,13 +5,13 @@ Namespace Global.Brinofen.BusinessObjects
         Public Property SyncId As Long
         Public Property EntityID As Long
         Public Property FloatNumber As Integer
-        Public Property TradingDay As Integer
-        Public Property LastClosingCount As Integer
-        Public Property LastUsed As String
-        Public Property OpeningCount As Integer
-        Public Property Topup As String
-        Public Property Skim As String
-        Public Property ClosingCount As Integer
+        Public Property TradingDay As DateTime
+        Public Property LastClosingCount As Decimal
+        Public Property LastUsed As DateTime
+        Public Property OpeningCount As Decimal
+        Public Property Topup As Decimal
+        Public Property Skim As Decimal
+        Public Property ClosingCount As Decimal
         Public Property RegisterFloatMovementSummaryID As Long
 
         Public Sub New()

@@ -6,7 +6,7 @@ Namespace Global.Brinofen.BusinessObjects
 
         Public Property ItemCode As String
         Public Property TradingDate As DateTime
-        Public Property TimeOut As String
+        Public Property TimeOut As Integer
 
         Public Sub New()
         End Sub
@@ -14,7 +14,7 @@ Namespace Global.Brinofen.BusinessObjects
         Public Sub New(ByVal row As DataRow, Optional ByVal includeLinkedObjectData As Boolean = False)
             ItemCode = MxDataUtility.TryGetValueFromRow(Of String)(row, "ItemCode", Nothing)
             TradingDate = MxDataUtility.TryGetValueFromRow(Of DateTime)(row, "TradingDate", Nothing)
-            TimeOut = MxDataUtility.TryGetValueFromRow(Of String)(row, "TimeOut", Nothing)
+            TimeOut = MxDataUtility.TryGetValueFromRow(Of Integer)(row, "TimeOut", Nothing)
         End Sub
 
     End Class

@@ -1,12 +1,12 @@
 Namespace Global.Brinofen.BusinessObjects
 
+    ''' <summary>A safety stock setting that applies when an item's units per thousand meet the condition.</summary>
     Public Class SafetyStockRule
 
+        Public Property UPTConditionValue As Conditions
+        Public Property UPTQuantity As Double
         Public Property SafetyStockUnitValue As EntityItem.EntityItemSafetyStock
-        Public Property SafetyStockNumber As Integer
-
-        Public Sub New()
-        End Sub
+        Public Property SafetyStockNumber As Double
 
     End Class
 

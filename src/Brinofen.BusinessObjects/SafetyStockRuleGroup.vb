@@ -1,11 +1,11 @@
+Imports Brinofen.BusinessObjects.BaseSystem.Rules
+
 Namespace Global.Brinofen.BusinessObjects
 
     Public Class SafetyStockRuleGroup
+        Inherits RuleGroupBase
 
-        Public Property SafetyStockRules As String
-
-        Public Sub New()
-        End Sub
+        Public Property SafetyStockRules As New SafetyStockRuleList
 
     End Class
 

@@ -8,12 +8,12 @@ Namespace Global.Brinofen.BusinessObjects
         Public Property CategoryDescription As String
         Public Property CategoryStatus As Integer
         Public Property CategorySortCode As String
-        Public Property CategoryApplyGST As String
+        Public Property CategoryApplyGST As Boolean
         Public Property SalesItemDeptId As Long
         Public Property ItemSalesCategory As String
         Public Property Description As String
         Public Property Status As Integer
-        Public Property ApplyGST As String
+        Public Property ApplyGST As Boolean
         Public Property SortCode As String
 
         Public Sub New()

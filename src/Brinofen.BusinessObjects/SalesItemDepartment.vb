@@ -3,7 +3,7 @@ Namespace Global.Brinofen.BusinessObjects
     Public Class SalesItemDepartment
 
         Public Property Description As String
-        Public Property ApplyGST As String
+        Public Property ApplyGST As Boolean
         Public Property SortCode As String
         Public Property Status As Integer
         Public Property SalesItemDeptID As Long

@@ -12,7 +12,7 @@ Namespace Global.Brinofen.BusinessObjects
         Public Property ItemDepartmentID As ItemDepartment
         Public Property CategoryName As String
         Public Property ItemCategoryID As ItemCategory
-        Public Property UomExist As String
+        Public Property UomExist As Boolean
         Public Property SellingUOM As String
         Public Property SellingAmount As Decimal
         Public Property Brand As String

@@ -2,14 +2,14 @@ Namespace Global.Brinofen.BusinessObjects
 
     Public Class SalesStatistics
 
-        Public Property TotalCheck As String
-        Public Property ActivateReload As String
-        Public Property ZeroSaleChecks As String
-        Public Property VoidClosedChecks As String
-        Public Property UncountedChecks As String
-        Public Property ReturnedChecks As String
-        Public Property WithdrawalChecks As String
-        Public Property CountedChecks As String
+        Public Property TotalCheck As Decimal
+        Public Property ActivateReload As Boolean
+        Public Property ZeroSaleChecks As Integer
+        Public Property VoidClosedChecks As Integer
+        Public Property UncountedChecks As Integer
+        Public Property ReturnedChecks As Integer
+        Public Property WithdrawalChecks As Integer
+        Public Property CountedChecks As Integer
         Public Property NetQuantitySales As Decimal
         Public Property ATNet As Decimal
 

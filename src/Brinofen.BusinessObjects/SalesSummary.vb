@@ -7,7 +7,7 @@ Namespace Global.Brinofen.BusinessObjects
         Public Property NetSales As Decimal
         Public Property GrossSales As Decimal
         Public Property Tax As Decimal
-        Public Property Discounts As String
+        Public Property Discounts As Decimal
         Public Property CustomerCount As Integer
 
         Public Sub New()
@@ -17,7 +17,7 @@ Namespace Global.Brinofen.BusinessObjects
             NetSales = MxDataUtility.TryGetValueFromReader(Of Decimal)(reader, "NetSales", Nothing)
             GrossSales = MxDataUtility.TryGetValueFromReader(Of Decimal)(reader, "GrossSales", Nothing)
             Tax = MxDataUtility.TryGetValueFromReader(Of Decimal)(reader, "Tax", Nothing)
-            Discounts = MxDataUtility.TryGetValueFromReader(Of String)(reader, "Discounts", Nothing)
+            Discounts = MxDataUtility.TryGetValueFromReader(Of Decimal)(reader, "Discounts", Nothing)
             CustomerCount = MxDataUtility.TryGetValueFromReader(Of Integer)(reader, "CustomerCount", Nothing)
         End Sub
 

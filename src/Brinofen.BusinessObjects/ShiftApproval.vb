@@ -9,7 +9,7 @@ Namespace Global.Brinofen.BusinessObjects
         Public Property EndTime As DateTime
         Public Property JobID As Long
         Public Property Status As Integer
-        Public Property Authorised As String
+        Public Property Authorised As Boolean
         Public Property AuthorisedByUserID As Long
         Public Property EntityID As Long
         Public Property UserID As Long
@@ -24,7 +24,7 @@ Namespace Global.Brinofen.BusinessObjects
             EndTime = MxDataUtility.TryGetValueFromReader(Of DateTime)(reader, "EndTime", Nothing)
             JobID = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "JobID", Nothing)
             Status = MxDataUtility.TryGetValueFromReader(Of Integer)(reader, "Status", Nothing)
-            Authorised = MxDataUtility.TryGetValueFromReader(Of String)(reader, "Authorised", Nothing)
+            Authorised = MxDataUtility.TryGetValueFromReader(Of Boolean)(reader, "Authorised", Nothing)
             AuthorisedByUserID = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "AuthorisedByUserID", Nothing)
             EntityID = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "EntityID", Nothing)
             UserID = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "UserID", Nothing)

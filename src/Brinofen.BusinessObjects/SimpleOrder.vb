@@ -2,7 +2,7 @@ Namespace Global.Brinofen.BusinessObjects
 
     Public Class SimpleOrder
 
-        Public Property NOT_SAVED As String
+        Public Property NOT_SAVED As Boolean
 
         Public Sub New()
         End Sub

@@ -1,13 +1,23 @@
 Namespace Global.Brinofen.BusinessObjects
 
+    ''' <summary>A sales item whose recipe is one item class, sold in one unit and stocked in another.</summary>
     Public Class StandardLinkedClassImport
-        Inherits ImportRecordBase
 
+        Private ReadOnly _record As RecipeImport
+
+        Public Property ClassCode As String
         Public Property ClassID As Long
+        Public Property SalesUnit As String
+        Public Property InventoryUnit As String
 
-        Public Sub New(ByVal values As IDictionary)
-            MyBase.New(values)
-            ClassID = Field(Of Long)("ClassID")
+        Public ReadOnly Property RecordNumber As Integer
+            Get
+                Return _record.RecordNumber
+            End Get
+        End Property
+
+        Public Sub New(ByVal record As RecipeImport)
+            _record = record
         End Sub
 
     End Class

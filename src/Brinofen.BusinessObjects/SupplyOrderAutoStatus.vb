@@ -1,6 +1,8 @@
 Namespace Global.Brinofen.BusinessObjects
 
     Public Enum SupplyOrderAutoStatus
+        MANUAL = 0
+        AUTOMATIC = 1
     End Enum
 
 End Namespace

@@ -8,9 +8,9 @@ Namespace Global.Brinofen.BusinessObjects
         Public Property Name As String
         Public Property Code As String
         Public Property Description As String
-        Public Property IsExternal As String
-        Public Property LearningDuration As String
-        Public Property ValidDuration As String
+        Public Property IsExternal As Boolean
+        Public Property LearningDuration As Integer
+        Public Property ValidDuration As Integer
         Public Property EquivalentQualificationID As Long
 
         Public Sub New()
@@ -21,9 +21,9 @@ Namespace Global.Brinofen.BusinessObjects
             Name = MxDataUtility.TryGetValueFromReader(Of String)(reader, "Name", Nothing)
             Code = MxDataUtility.TryGetValueFromReader(Of String)(reader, "Code", Nothing)
             Description = MxDataUtility.TryGetValueFromReader(Of String)(reader, "Description", Nothing)
-            IsExternal = MxDataUtility.TryGetValueFromReader(Of String)(reader, "IsExternal", Nothing)
-            LearningDuration = MxDataUtility.TryGetValueFromReader(Of String)(reader, "LearningDuration", Nothing)
-            ValidDuration = MxDataUtility.TryGetValueFromReader(Of String)(reader, "ValidDuration", Nothing)
+            IsExternal = MxDataUtility.TryGetValueFromReader(Of Boolean)(reader, "IsExternal", Nothing)
+            LearningDuration = MxDataUtility.TryGetValueFromReader(Of Integer)(reader, "LearningDuration", Nothing)
+            ValidDuration = MxDataUtility.TryGetValueFromReader(Of Integer)(reader, "ValidDuration", Nothing)
             EquivalentQualificationID = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "EquivalentQualificationID", Nothing)
         End Sub
 

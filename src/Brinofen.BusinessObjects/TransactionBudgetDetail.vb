@@ -14,20 +14,20 @@ Namespace Global.Brinofen.BusinessObjects
         Public Property BudgetDate As DateTime
         Public Property BudgetStatus As Integer
         Public Property BudgetType As Integer
-        Public Property Adjust As String
+        Public Property Adjust As Decimal
         Public Property Budget As Decimal
         Public Property Comment As String
-        Public Property Forecast As String
+        Public Property Forecast As Decimal
         Public Property Plan As String
         Public Property Quantity As Decimal
         Public Property ForecastQty As Decimal
         Public Property TransactionBudgetDetailID As Long
-        Public Property Sales_Current As String
-        Public Property Sales_Prev1 As String
-        Public Property Sales_Prev2 As String
+        Public Property Sales_Current As Decimal
+        Public Property Sales_Prev1 As Decimal
+        Public Property Sales_Prev2 As Decimal
         Public Property VarianceBudget As Decimal
-        Public Property VarianceCurrent As String
-        Public Property VariancePrev1 As String
+        Public Property VarianceCurrent As Decimal
+        Public Property VariancePrev1 As Decimal
 
         Public Sub New()
         End Sub
@@ -43,20 +43,20 @@ Namespace Global.Brinofen.BusinessObjects
             BudgetDate = MxDataUtility.TryGetValueFromReader(Of DateTime)(reader, "BudgetDate", Nothing)
             BudgetStatus = MxDataUtility.TryGetValueFromReader(Of Integer)(reader, "BudgetStatus", Nothing)
             BudgetType = MxDataUtility.TryGetValueFromReader(Of Integer)(reader, "BudgetType", Nothing)
-            Adjust = MxDataUtility.TryGetValueFromReader(Of String)(reader, "Adjust", Nothing)
+            Adjust = MxDataUtility.TryGetValueFromReader(Of Decimal)(reader, "Adjust", Nothing)
             Budget = MxDataUtility.TryGetValueFromReader(Of Decimal)(reader, "Budget", Nothing)
             Comment = MxDataUtility.TryGetValueFromReader(Of String)(reader, "Comment", Nothing)
-            Forecast = MxDataUtility.TryGetValueFromReader(Of String)(reader, "Forecast", Nothing)
+            Forecast = MxDataUtility.TryGetValueFromReader(Of Decimal)(reader, "Forecast", Nothing)
             Plan = MxDataUtility.TryGetValueFromReader(Of String)(reader, "Plan", Nothing)
             Quantity = MxDataUtility.TryGetValueFromReader(Of Decimal)(reader, "Quantity", Nothing)
             ForecastQty = MxDataUtility.TryGetValueFromReader(Of Decimal)(reader, "ForecastQty", Nothing)
             TransactionBudgetDetailID = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "TransactionBudgetDetailID", Nothing)
-            Sales_Current = MxDataUtility.TryGetValueFromReader(Of String)(reader, "Sales_Current", Nothing)
-            Sales_Prev1 = MxDataUtility.TryGetValueFromReader(Of String)(reader, "Sales_Prev1", Nothing)
-            Sales_Prev2 = MxDataUtility.TryGetValueFromReader(Of String)(reader, "Sales_Prev2", Nothing)
+            Sales_Current = MxDataUtility.TryGetValueFromReader(Of Decimal)(reader, "Sales_Current", Nothing)
+            Sales_Prev1 = MxDataUtility.TryGetValueFromReader(Of Decimal)(reader, "Sales_Prev1", Nothing)
+            Sales_Prev2 = MxDataUtility.TryGetValueFromReader(Of Decimal)(reader, "Sales_Prev2", Nothing)
             VarianceBudget = MxDataUtility.TryGetValueFromReader(Of Decimal)(reader, "VarianceBudget", Nothing)
-            VarianceCurrent = MxDataUtility.TryGetValueFromReader(Of String)(reader, "VarianceCurrent", Nothing)
-            VariancePrev1 = MxDataUtility.TryGetValueFromReader(Of String)(reader, "VariancePrev1", Nothing)
+            VarianceCurrent = MxDataUtility.TryGetValueFromReader(Of Decimal)(reader, "VarianceCurrent", Nothing)
+            VariancePrev1 = MxDataUtility.TryGetValueFromReader(Of Decimal)(reader, "VariancePrev1", Nothing)
         End Sub
 
     End Class

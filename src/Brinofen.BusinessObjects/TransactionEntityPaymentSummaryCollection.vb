@@ -1,10 +1,14 @@
+Imports System.Collections.ObjectModel
+
 Namespace Global.Brinofen.BusinessObjects
 
+    ''' <summary>Remittance items, one per bank account, found by AccountsLinkID.</summary>
     Public Class TransactionEntityPaymentSummaryCollection
-        Inherits List(Of TransactionEntityPaymentSummary)
+        Inherits KeyedCollection(Of Long, TransactionEntityPaymentSummary)
 
-        Public Sub New()
-        End Sub
+        Protected Overrides Function GetKeyForItem(ByVal item As TransactionEntityPaymentSummary) As Long
+            Return item.AccountsLinkID
+        End Function
 
     End Class
 

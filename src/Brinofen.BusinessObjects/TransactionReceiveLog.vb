@@ -2,7 +2,7 @@ Namespace Global.Brinofen.BusinessObjects
 
     Public Class TransactionReceiveLog
 
-        Public Property PurchaseAmt As String
+        Public Property PurchaseAmt As Decimal
         Public Property ApplyDate As DateTime
 
         Public Sub New()

@@ -9,7 +9,7 @@ Namespace Global.Brinofen.BusinessObjects
         Public Property TransactionTime As DateTime
         Public Property Quantity As Decimal
         Public Property BusinessDay As Integer?
-        Public Property Sales_Excl_GST As String
+        Public Property Sales_Excl_GST As Decimal
         Public Property TotalToppingCount As Integer
         Public Property ZoneID As Long
         Public Property ServiceTypeID As Long
@@ -40,7 +40,7 @@ Namespace Global.Brinofen.BusinessObjects
         Public Property CustomerInformationId As Long
         Public Property RefundQuantity As Decimal
         Public Property TransactionSalesItemID As Long
-        Public Property Sales_Incl_GST As String
+        Public Property Sales_Incl_GST As Decimal
         Public Property Status As Integer
         Public Property InventoryUpdate As DateTime
         Public Property InventoryUpdateDate As DateTime
@@ -55,7 +55,7 @@ Namespace Global.Brinofen.BusinessObjects
         Public Property EndDate As DateTime
         Public Property PeriodNo As Integer
         Public Property GSTRate As Decimal
-        Public Property ApplyGST As String
+        Public Property ApplyGST As Boolean
 
         Public Sub New()
         End Sub
@@ -66,7 +66,7 @@ Namespace Global.Brinofen.BusinessObjects
             TransactionTime = MxDataUtility.TryGetValueFromReader(Of DateTime)(reader, "TransactionTime", Nothing)
             Quantity = MxDataUtility.TryGetValueFromReader(Of Decimal)(reader, "Quantity", Nothing)
             BusinessDay = MxDataUtility.TryGetValueFromReader(Of Integer?)(reader, "BusinessDay", Nothing)
-            Sales_Excl_GST = MxDataUtility.TryGetValueFromReader(Of String)(reader, "Sales_Excl_GST", Nothing)
+            Sales_Excl_GST = MxDataUtility.TryGetValueFromReader(Of Decimal)(reader, "Sales_Excl_GST", Nothing)
             TotalToppingCount = MxDataUtility.TryGetValueFromReader(Of Integer)(reader, "TotalToppingCount", Nothing)
             ZoneID = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "ZoneID", Nothing)
             ServiceTypeID = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "ServiceTypeID", Nothing)
@@ -97,7 +97,7 @@ Namespace Global.Brinofen.BusinessObjects
             CustomerInformationId = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "CustomerInformationId", Nothing)
             RefundQuantity = MxDataUtility.TryGetValueFromReader(Of Decimal)(reader, "RefundQuantity", Nothing)
             TransactionSalesItemID = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "TransactionSalesItemID", Nothing)
-            Sales_Incl_GST = MxDataUtility.TryGetValueFromReader(Of String)(reader, "Sales_Incl_GST", Nothing)
+            Sales_Incl_GST = MxDataUtility.TryGetValueFromReader(Of Decimal)(reader, "Sales_Incl_GST", Nothing)
             Status = MxDataUtility.TryGetValueFromReader(Of Integer)(reader, "Status", Nothing)
             InventoryUpdate = MxDataUtility.TryGetValueFromReader(Of DateTime)(reader, "InventoryUpdate", Nothing)
             InventoryUpdateDate = MxDataUtility.TryGetValueFromReader(Of DateTime)(reader, "InventoryUpdateDate", Nothing)
@@ -112,7 +112,7 @@ Namespace Global.Brinofen.BusinessObjects
             EndDate = MxDataUtility.TryGetValueFromReader(Of DateTime)(reader, "EndDate", Nothing)
             PeriodNo = MxDataUtility.TryGetValueFromReader(Of Integer)(reader, "PeriodNo", Nothing)
             GSTRate = MxDataUtility.TryGetValueFromReader(Of Decimal)(reader, "GSTRate", Nothing)
-            ApplyGST = MxDataUtility.TryGetValueFromReader(Of String)(reader, "ApplyGST", Nothing)
+            ApplyGST = MxDataUtility.TryGetValueFromReader(Of Boolean)(reader, "ApplyGST", Nothing)
         End Sub
 
     End Class

@@ -2,9 +2,7 @@ Namespace Global.Brinofen.BusinessObjects
 
     Public Class TransactionSummary
 
-
-        Public Sub New()
-        End Sub
+        Public Property CustomerName As String
 
     End Class
 

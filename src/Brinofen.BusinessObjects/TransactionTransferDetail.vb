@@ -11,9 +11,9 @@ Namespace Global.Brinofen.BusinessObjects
         Public Property TransferUnit1 As String
         Public Property TransferUnit2 As String
         Public Property TransferUnit3 As String
-        Public Property TransferQty1 As String
-        Public Property TransferQty2 As String
-        Public Property TransferQty3 As String
+        Public Property TransferQty1 As Decimal
+        Public Property TransferQty2 As Decimal
+        Public Property TransferQty3 As Decimal
         Public Property TransferUnitCost As Decimal
 
         Public Sub New()
@@ -27,9 +27,9 @@ Namespace Global.Brinofen.BusinessObjects
             TransferUnit1 = MxDataUtility.TryGetValueFromReader(Of String)(reader, "TransferUnit1", Nothing)
             TransferUnit2 = MxDataUtility.TryGetValueFromReader(Of String)(reader, "TransferUnit2", Nothing)
             TransferUnit3 = MxDataUtility.TryGetValueFromReader(Of String)(reader, "TransferUnit3", Nothing)
-            TransferQty1 = MxDataUtility.TryGetValueFromReader(Of String)(reader, "TransferQty1", Nothing)
-            TransferQty2 = MxDataUtility.TryGetValueFromReader(Of String)(reader, "TransferQty2", Nothing)
-            TransferQty3 = MxDataUtility.TryGetValueFromReader(Of String)(reader, "TransferQty3", Nothing)
+            TransferQty1 = MxDataUtility.TryGetValueFromReader(Of Decimal)(reader, "TransferQty1", Nothing)
+            TransferQty2 = MxDataUtility.TryGetValueFromReader(Of Decimal)(reader, "TransferQty2", Nothing)
+            TransferQty3 = MxDataUtility.TryGetValueFromReader(Of Decimal)(reader, "TransferQty3", Nothing)
             TransferUnitCost = MxDataUtility.TryGetValueFromReader(Of Decimal)(reader, "TransferUnitCost", Nothing)
         End Sub
 

@@ -1,7 +1,9 @@
 Namespace Global.Brinofen.BusinessObjects
 
     Public Enum UserSecurityType
-        ForVendorLocal = 0
+        HeadOffice = 0
+        ForVendorLocal = 1
+        Multiple = 2
     End Enum
 
 End Namespace

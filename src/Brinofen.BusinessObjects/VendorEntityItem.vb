@@ -6,10 +6,10 @@ Namespace Global.Brinofen.BusinessObjects
         Public Property PurchaseUnit As String
         Public Property PurchasePrice As Decimal
         Public Property VendorID As Long?
-        Public Property VendorEntityItemID As String
+        Public Property VendorEntityItemID As Long
         Public Property VendorCode As String
         Public Property VendorDescription As String
-        Public Property EntityIds As String
+        Public Property EntityIds As List(Of Long)
         Public Property UpdateEntityItemPurchaseUnit As DateTime
         Public Property UpdateEntityItemStockTakeInner As DateTime
         Public Property UpdateEntityItemPerformStockCount As DateTime

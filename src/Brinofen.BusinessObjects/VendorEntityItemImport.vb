@@ -24,7 +24,7 @@ Namespace Global.Brinofen.BusinessObjects
         Public Property ItemID As Long?
         Public Property VendorDescription As String
         Public Property VendorPrice As Decimal
-        Public Property PerformStockCount As String
+        Public Property PerformStockCount As Boolean
         Public Property StockTakeInnerID As Long?
         Public Property SetCostToLastPurchasePrice As Decimal
         Public Property MaxOrderQty As Decimal
@@ -59,7 +59,7 @@ Namespace Global.Brinofen.BusinessObjects
             ItemID = Field(Of Long?)("ItemID")
             VendorDescription = Field(Of String)("VendorDescription")
             VendorPrice = Field(Of Decimal)("VendorPrice")
-            PerformStockCount = Field(Of String)("PerformStockCount")
+            PerformStockCount = Field(Of Boolean)("PerformStockCount")
             StockTakeInnerID = Field(Of Long?)("StockTakeInnerID")
             SetCostToLastPurchasePrice = Field(Of Decimal)("SetCostToLastPurchasePrice")
             MaxOrderQty = Field(Of Decimal)("MaxOrderQty")

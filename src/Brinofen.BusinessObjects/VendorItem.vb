@@ -25,17 +25,17 @@ Namespace Global.Brinofen.BusinessObjects
         Public Property EntityDiscontinueDateOverridden As Boolean
         Public Property SetCostToLastPurchasePrice As Boolean
         Public Property PerformStockCount As Integer
-        Public Property InsertVendorEntityItem_VendorItemCode As String
+        Public Property InsertVendorEntityItem_VendorItemCode As Boolean
         Public Property UpdateEntityItem_PurchaseUnit As DateTime
         Public Property UpdateEntityItem_StockTakeInner As DateTime
-        Public Property DefaultToReportingUnit_PurchaseUnit As String
-        Public Property CurrentUser As String
-        Public Property EntityIds As String
+        Public Property DefaultToReportingUnit_PurchaseUnit As Boolean
+        Public Property CurrentUser As BusinessUser
+        Public Property EntityIds As List(Of Long)
         Public Property UpdateVendorEntityItem_PurchaseUnit As Boolean
         Public Property UpdateVendorEntityItem_StockTakeInner As Boolean
         Public Property UpdateVendorEntityItem_PerformStockCount As Boolean
         Public Property VendorName As String
-        Public Property LocalVendor As String
+        Public Property LocalVendor As Boolean
         Public Property UpdateStores As DateTime
         Public Property UpdateEntityPrice As DateTime
         Public Property UpdateEntityUnit As DateTime
@@ -43,7 +43,7 @@ Namespace Global.Brinofen.BusinessObjects
         Public Property UpdateVendorEntityItem_DiscontinueDate As DateTime
         Public Property UpdateVendorEntityItem_SetCostToLastPurchasePrice As DateTime
         Public Property UpdateVendorEntityItem_ReplacedVendorItemCode As DateTime
-        Public Property AddUOMMapping_PurchaseUnit As String
+        Public Property AddUOMMapping_PurchaseUnit As Boolean
         Public Property UpdateFromItem_PurchaseUnit As DateTime
         Public Property PurchaseUnit As String
 
@@ -71,17 +71,15 @@ Namespace Global.Brinofen.BusinessObjects
             EntityDiscontinueDateOverridden = MxDataUtility.TryGetValueFromReader(Of Boolean)(reader, "EntityDiscontinueDateOverridden", Nothing)
             SetCostToLastPurchasePrice = MxDataUtility.TryGetValueFromReader(Of Boolean)(reader, "SetCostToLastPurchasePrice", Nothing)
             PerformStockCount = MxDataUtility.TryGetValueFromReader(Of Integer)(reader, "PerformStockCount", Nothing)
-            InsertVendorEntityItem_VendorItemCode = MxDataUtility.TryGetValueFromReader(Of String)(reader, "InsertVendorEntityItem_VendorItemCode", Nothing)
+            InsertVendorEntityItem_VendorItemCode = MxDataUtility.TryGetValueFromReader(Of Boolean)(reader, "InsertVendorEntityItem_VendorItemCode", Nothing)
             UpdateEntityItem_PurchaseUnit = MxDataUtility.TryGetValueFromReader(Of DateTime)(reader, "UpdateEntityItem_PurchaseUnit", Nothing)
             UpdateEntityItem_StockTakeInner = MxDataUtility.TryGetValueFromReader(Of DateTime)(reader, "UpdateEntityItem_StockTakeInner", Nothing)
-            DefaultToReportingUnit_PurchaseUnit = MxDataUtility.TryGetValueFromReader(Of String)(reader, "DefaultToReportingUnit_PurchaseUnit", Nothing)
-            CurrentUser = MxDataUtility.TryGetValueFromReader(Of String)(reader, "CurrentUser", Nothing)
-            EntityIds = MxDataUtility.TryGetValueFromReader(Of String)(reader, "EntityIds", Nothing)
+            DefaultToReportingUnit_PurchaseUnit = MxDataUtility.TryGetValueFromReader(Of Boolean)(reader, "DefaultToReportingUnit_PurchaseUnit", Nothing)
             UpdateVendorEntityItem_PurchaseUnit = MxDataUtility.TryGetValueFromReader(Of Boolean)(reader, "UpdateVendorEntityItem_PurchaseUnit", Nothing)
             UpdateVendorEntityItem_StockTakeInner = MxDataUtility.TryGetValueFromReader(Of Boolean)(reader, "UpdateVendorEntityItem_StockTakeInner", Nothing)
             UpdateVendorEntityItem_PerformStockCount = MxDataUtility.TryGetValueFromReader(Of Boolean)(reader, "UpdateVendorEntityItem_PerformStockCount", Nothing)
             VendorName = MxDataUtility.TryGetValueFromReader(Of String)(reader, "VendorName", Nothing)
-            LocalVendor = MxDataUtility.TryGetValueFromReader(Of String)(reader, "LocalVendor", Nothing)
+            LocalVendor = MxDataUtility.TryGetValueFromReader(Of Boolean)(reader, "LocalVendor", Nothing)
             UpdateStores = MxDataUtility.TryGetValueFromReader(Of DateTime)(reader, "UpdateStores", Nothing)
             UpdateEntityPrice = MxDataUtility.TryGetValueFromReader(Of DateTime)(reader, "UpdateEntityPrice", Nothing)
             UpdateEntityUnit = MxDataUtility.TryGetValueFromReader(Of DateTime)(reader, "UpdateEntityUnit", Nothing)
@@ -89,7 +87,7 @@ Namespace Global.Brinofen.BusinessObjects
             UpdateVendorEntityItem_DiscontinueDate = MxDataUtility.TryGetValueFromReader(Of DateTime)(reader, "UpdateVendorEntityItem_DiscontinueDate", Nothing)
             UpdateVendorEntityItem_SetCostToLastPurchasePrice = MxDataUtility.TryGetValueFromReader(Of DateTime)(reader, "UpdateVendorEntityItem_SetCostToLastPurchasePrice", Nothing)
             UpdateVendorEntityItem_ReplacedVendorItemCode = MxDataUtility.TryGetValueFromReader(Of DateTime)(reader, "UpdateVendorEntityItem_ReplacedVendorItemCode", Nothing)
-            AddUOMMapping_PurchaseUnit = MxDataUtility.TryGetValueFromReader(Of String)(reader, "AddUOMMapping_PurchaseUnit", Nothing)
+            AddUOMMapping_PurchaseUnit = MxDataUtility.TryGetValueFromReader(Of Boolean)(reader, "AddUOMMapping_PurchaseUnit", Nothing)
             UpdateFromItem_PurchaseUnit = MxDataUtility.TryGetValueFromReader(Of DateTime)(reader, "UpdateFromItem_PurchaseUnit", Nothing)
             PurchaseUnit = MxDataUtility.TryGetValueFromReader(Of String)(reader, "PurchaseUnit", Nothing)
         End Sub

@@ -23,7 +23,7 @@ Namespace Global.Brinofen.BusinessObjects
         Public Property ActionDate As DateTime
         Public Property StartTime As DateTime
         Public Property EndTime As DateTime
-        Public Property ConfirmComplete As String
+        Public Property ConfirmComplete As Boolean
 
         Public Sub New()
         End Sub
@@ -48,7 +48,7 @@ Namespace Global.Brinofen.BusinessObjects
             ActionDate = MxDataUtility.TryGetValueFromReader(Of DateTime)(reader, "ActionDate", Nothing)
             StartTime = MxDataUtility.TryGetValueFromReader(Of DateTime)(reader, "StartTime", Nothing)
             EndTime = MxDataUtility.TryGetValueFromReader(Of DateTime)(reader, "EndTime", Nothing)
-            ConfirmComplete = MxDataUtility.TryGetValueFromReader(Of String)(reader, "ConfirmComplete", Nothing)
+            ConfirmComplete = MxDataUtility.TryGetValueFromReader(Of Boolean)(reader, "ConfirmComplete", Nothing)
         End Sub
 
     End Class

@@ -3,7 +3,7 @@ Namespace Global.Brinofen.BusinessObjects
     Public Class XSLTQueueExport
 
         Public Property EntityID As Long
-        Public Property TimeToExport As String
+        Public Property TimeToExport As DateTime
         Public Property XSLTQueueExportID As Long?
 
         Public Sub New()

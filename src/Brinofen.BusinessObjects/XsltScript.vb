@@ -1,14 +1,17 @@
 Namespace Global.Brinofen.BusinessObjects
 
-    Public Class XsltScript
+    ''' <summary>An XSLT script to compile; cached transforms are keyed by the script's kind and id.</summary>
+    Public MustInherit Class XsltScript
 
-        Public Property Id As Long
-        Public Property GetKey As String
-        Public Property XmlReader As String
-        Public Property ShouldCache As Boolean
+        Public Property Id As Integer
+        Public Property XmlReader As Xml.XmlReader
+        Public Property ShouldCache As Boolean = True
 
-        Public Sub New()
-        End Sub
+        Public ReadOnly Property GetKey As String
+            Get
+                Return String.Format("{0}:{1}", [GetType]().Name, Id)
+            End Get
+        End Property
 
     End Class
 

@@ -15,7 +15,7 @@ Namespace Global.Brinofen.BusinessObjects.CashManagement
         Public Property ClerkID As Long
         Public Property PettyCashTypeID As PettyCashType
         Public Property TotalAmount As Decimal
-        Public Property Taxable As String
+        Public Property Taxable As Boolean
         Public Property TransactioncashDepositId As Long
         Public Property ShiftNumber As Integer
         Public Property BusinessDay As Integer
@@ -45,7 +45,7 @@ Namespace Global.Brinofen.BusinessObjects.CashManagement
             ClerkIDName = MxDataUtility.TryGetValueFromReader(Of String)(reader, "ClerkIDName", Nothing)
             ClerkID = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "ClerkID", Nothing)
             TotalAmount = MxDataUtility.TryGetValueFromReader(Of Decimal)(reader, "TotalAmount", Nothing)
-            Taxable = MxDataUtility.TryGetValueFromReader(Of String)(reader, "Taxable", Nothing)
+            Taxable = MxDataUtility.TryGetValueFromReader(Of Boolean)(reader, "Taxable", Nothing)
             TransactioncashDepositId = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "TransactioncashDepositId", Nothing)
             ShiftNumber = MxDataUtility.TryGetValueFromReader(Of Integer)(reader, "ShiftNumber", Nothing)
             BusinessDay = MxDataUtility.TryGetValueFromReader(Of Integer)(reader, "BusinessDay", Nothing)

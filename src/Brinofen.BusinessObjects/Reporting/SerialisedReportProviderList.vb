@@ -1,10 +1,8 @@
 Namespace Global.Brinofen.BusinessObjects.Reporting
 
+    <Serializable()>
     Public Class SerialisedReportProviderList
         Inherits List(Of SerialisedReportProvider)
-
-        Public Sub New()
-        End Sub
 
     End Class
 

@@ -1,10 +1,9 @@
 Namespace Global.Brinofen.BusinessObjects.BaseSystem.Rules
 
-    Public Class RuleGroupBase
+    ''' <summary>A named group of rules of one rule module.</summary>
+    Public MustInherit Class RuleGroupBase
 
-
-        Public Sub New()
-        End Sub
+        Public Property Name As String
 
     End Class
 

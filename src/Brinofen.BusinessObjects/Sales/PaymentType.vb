@@ -1,4 +1,4 @@
-Namespace Global.Brinofen.BusinessObjects
+Namespace Global.Brinofen.BusinessObjects.Sales
 
     Public Class PaymentType
 
