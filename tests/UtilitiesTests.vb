@@ -23,7 +23,7 @@ Public Class UtilitiesTests
         Dim value As New List(Of String)(Enumerable.Repeat("polled sales", 200))
         Dim compressed As Byte() = mod_RENVATEC_Compression.CompressObject(value, format)
         Assert.True(compressed.Length < 500)
-        Assert.Equal(value, compressed.DecompressObject(Of List(Of String))(format))
+        Assert.Equal(value, mod_RENVATEC_Compression.DecompressObject(Of List(Of String))(compressed, format))
     End Sub
 
     <Fact>

@@ -1,6 +1,5 @@
 Imports System.IO
 Imports System.IO.Compression
-Imports System.Runtime.CompilerServices
 Imports System.Runtime.Serialization.Formatters.Binary
 
 Namespace Global.RENVATEC.Utilities
@@ -57,7 +56,6 @@ Namespace Global.RENVATEC.Utilities
             End Using
         End Function
 
-        <Extension()>
         Public Function CompressObject(Of T)(ByVal value As T, Optional ByVal format As CompressionFormat = CompressionFormat.Default, Optional ByVal method As [Enum] = Nothing) As Byte()
             Using buffer As New MemoryStream()
                 Call New BinaryFormatter().Serialize(buffer, value)
@@ -65,7 +63,6 @@ Namespace Global.RENVATEC.Utilities
             End Using
         End Function
 
-        <Extension()>
         Public Function DecompressObject(Of T)(ByVal data() As Byte, Optional ByVal format As CompressionFormat = CompressionFormat.Default) As T
             Using buffer As New MemoryStream(DecompressByteArray(data, format))
                 Return CType(New BinaryFormatter().Deserialize(buffer), T)

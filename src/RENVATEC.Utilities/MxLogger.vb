@@ -91,8 +91,10 @@ Namespace Global.RENVATEC.Utilities
             Write(TraceEventType.Error, category.ToString(), eventId.ToString(), additionalMessage, message, objs)
         End Sub
 
-        Public Shared Sub LogError(ByVal category As LogCategory, ByVal eventId As EventId, Optional ByVal additionalMessage As String = Nothing, Optional ByVal message As String = Nothing, Optional ByVal objs() As Object = Nothing)
-            Write(TraceEventType.Error, category.ToString(), eventId.ToString(), additionalMessage, message, objs)
+        ''' <summary>The named-argument form; callers name the title, format and values in either of two ways.</summary>
+        Public Shared Sub LogError(ByVal category As LogCategory, ByVal eventId As EventId, Optional ByVal additionalMessage As String = Nothing, Optional ByVal message As String = Nothing, Optional ByVal objs() As Object = Nothing,
+                                   Optional ByVal description As String = Nothing, Optional ByVal appendFormat As String = Nothing, Optional ByVal formatParameters() As Object = Nothing)
+            Write(TraceEventType.Error, category.ToString(), eventId.ToString(), If(additionalMessage, description), If(message, appendFormat), If(objs, formatParameters))
         End Sub
 
         Public Shared Sub LogError(ByVal category As LogCategory, ByVal message As String, ByVal ParamArray objs() As Object)
