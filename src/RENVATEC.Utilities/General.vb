@@ -36,6 +36,8 @@ Namespace Global.RENVATEC.Utilities
         Public Const DATE_NULL As Date = #1/1/0001#
         Public Const SQL_MINDATETIME As DateTime = #1/1/1753#
         Public Const SQL_MAXDATETIME As DateTime = #12/31/9999 11:59:59 PM#
+        ''' <summary>The exception policy of the service layer (the host's config file defines it).</summary>
+        Public Const ServicePolicy As String = "Service Policy"
     End Module
 
 End Namespace
