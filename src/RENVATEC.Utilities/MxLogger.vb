@@ -121,8 +121,10 @@ Namespace Global.RENVATEC.Utilities
             Trace.TraceInformation(Format(message, objs))
         End Sub
 
+        ''' <summary>The values fill the message's placeholders; a message without any ("exception:") is followed by them.</summary>
         Private Shared Function Format(ByVal message As String, ByVal objs() As Object) As String
             If objs Is Nothing OrElse objs.Length = 0 Then Return message
+            If Not message.Contains("{") Then Return message & " " & String.Join(" ", objs)
             Return String.Format(message, objs)
         End Function
 
