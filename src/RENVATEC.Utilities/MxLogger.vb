@@ -91,8 +91,10 @@ Namespace Global.RENVATEC.Utilities
             Write(TraceEventType.Error, category.ToString(), eventId.ToString(), additionalMessage, message, objs)
         End Sub
 
-        Public Shared Sub LogError(ByVal category As LogCategory, ByVal eventId As EventId, Optional ByVal additionalMessage As String = Nothing, Optional ByVal message As String = Nothing, Optional ByVal objs() As Object = Nothing)
-            Write(TraceEventType.Error, category.ToString(), eventId.ToString(), additionalMessage, message, objs)
+        ''' <summary>The named-argument form; callers name the title, format and values in either of two ways.</summary>
+        Public Shared Sub LogError(ByVal category As LogCategory, ByVal eventId As EventId, Optional ByVal additionalMessage As String = Nothing, Optional ByVal message As String = Nothing, Optional ByVal objs() As Object = Nothing,
+                                   Optional ByVal description As String = Nothing, Optional ByVal appendFormat As String = Nothing, Optional ByVal formatParameters() As Object = Nothing)
+            Write(TraceEventType.Error, category.ToString(), eventId.ToString(), If(additionalMessage, description), If(message, appendFormat), If(objs, formatParameters))
         End Sub
 
         Public Shared Sub LogError(ByVal category As LogCategory, ByVal message As String, ByVal ParamArray objs() As Object)
@@ -119,8 +121,10 @@ Namespace Global.RENVATEC.Utilities
             Trace.TraceInformation(Format(message, objs))
         End Sub
 
+        ''' <summary>The values fill the message's placeholders; a message without any ("exception:") is followed by them.</summary>
         Private Shared Function Format(ByVal message As String, ByVal objs() As Object) As String
             If objs Is Nothing OrElse objs.Length = 0 Then Return message
+            If Not message.Contains("{") Then Return message & " " & String.Join(" ", objs)
             Return String.Format(message, objs)
         End Function
 
