@@ -22,7 +22,7 @@ Namespace Global.Brinofen.BusinessObjects
             AllocationEnd = Field(Of Date)("AllocationEnd")
         End Sub
 
-        Public Overrides Function GetEntityID() As Long
+        Public Overrides Function GetEntityID() As Long?
             Return EntityId
         End Function
 

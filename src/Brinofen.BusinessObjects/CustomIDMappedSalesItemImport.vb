@@ -28,7 +28,7 @@ Namespace Global.Brinofen.BusinessObjects
             CategoryExternalLinkID = Field(Of String)("CategoryExternalLinkID")
         End Sub
 
-        Public Overrides Function GetEntityID() As Long
+        Public Overrides Function GetEntityID() As Long?
             Return EntityID
         End Function
 

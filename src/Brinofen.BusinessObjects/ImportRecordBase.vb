@@ -28,8 +28,8 @@ Namespace Global.Brinofen.BusinessObjects
             _values = values
         End Sub
 
-        Public Overridable Function GetEntityID() As Long Implements IImportable.GetEntityID
-            Return 0
+        Public Overridable Function GetEntityID() As Long? Implements IImportable.GetEntityID
+            Return Nothing
         End Function
 
         ''' <summary>A record read with the wrong number of fields, or one that fails its validator, is not valid.</summary>
