@@ -1,0 +1,36 @@
+Imports System.Data.SqlClient
+
+Namespace Global.Brinofen.Data
+
+    Public Class BankingVoucherReconData
+
+        Public Shared Function qryMMSBankingVoucherRecon_AuthoriseByBankingCloseId(ByVal bankingCloseID As Object, ByVal hoConfirmedByUserID As Object, ByVal collected As Object, ByVal amountCollected As Object, Optional ByVal tableName As String = "table0", Optional ByVal connection As SqlConnection = Nothing, Optional ByVal transaction As SqlTransaction = Nothing) As DataSet
+            Return DataUtility.ExecuteDataSet("qryMMSBankingVoucherRecon_AuthoriseByBankingCloseId", {New SqlParameter("@bankingCloseID", bankingCloseID), New SqlParameter("@hoConfirmedByUserID", hoConfirmedByUserID), New SqlParameter("@collected", collected), New SqlParameter("@amountCollected", amountCollected)}, tableName, connection, transaction)
+        End Function
+
+        Public Shared Function qryMMSBankingVoucherRecon_InsertOrUpdateAmountCollected(ByVal storeNumber As String, ByVal transactionDate As Date, ByVal voucherType As String, ByVal amountCollected As Decimal, Optional ByVal tableName As String = "table0", Optional ByVal connection As SqlConnection = Nothing, Optional ByVal transaction As SqlTransaction = Nothing) As DataSet
+            Return DataUtility.ExecuteDataSet("qryMMSBankingVoucherRecon_InsertOrUpdateAmountCollected", {New SqlParameter("@storeNumber", storeNumber), New SqlParameter("@transactionDate", transactionDate), New SqlParameter("@voucherType", voucherType), New SqlParameter("@amountCollected", amountCollected)}, tableName, connection, transaction)
+        End Function
+
+        Public Shared Function qryMMSBankingVoucherRecon_InsertOrUpdateAmountDeposit(ByVal entityID As Long, ByVal transactionDate As Date, ByVal bankingCloseID As Long, Optional ByVal tableName As String = "table0", Optional ByVal connection As SqlConnection = Nothing, Optional ByVal transaction As SqlTransaction = Nothing) As DataSet
+            Return DataUtility.ExecuteDataSet("qryMMSBankingVoucherRecon_InsertOrUpdateAmountDeposit", {New SqlParameter("@entityID", entityID), New SqlParameter("@transactionDate", transactionDate), New SqlParameter("@bankingCloseID", bankingCloseID)}, tableName, connection, transaction)
+        End Function
+
+        Public Shared Function qryMMSBankingVoucherRecon_ListByEntityIdAndDate_Reader(ByVal entityID As Long, ByVal transactionDate As Date, ByVal bankingCloseId As Integer, Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader
+            Return DataUtility.ExecuteReader("qryMMSBankingVoucherRecon_ListByEntityIdAndDate", {New SqlParameter("@entityID", entityID), New SqlParameter("@transactionDate", transactionDate), New SqlParameter("@bankingCloseId", bankingCloseId)}, Nothing, transaction)
+        End Function
+
+        Public Shared Function qryMMSBankingVoucherRecon_ListTotalByEntityIdAndDateRange_Reader(ByVal entityID As Long, ByVal fromDate As Date, ByVal toDate As Date, Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader
+            Return DataUtility.ExecuteReader("qryMMSBankingVoucherRecon_ListTotalByEntityIdAndDateRange", {New SqlParameter("@entityID", entityID), New SqlParameter("@fromDate", fromDate), New SqlParameter("@toDate", toDate)}, Nothing, transaction)
+        End Function
+
+        Public Shared Function qryMMSBankingVoucherRecon_Update(Optional ByVal tableName As String = "table0", Optional ByVal connection As SqlConnection = Nothing, Optional ByVal transaction As SqlTransaction = Nothing) As DataSet
+            Return DataUtility.ExecuteDataSet("qryMMSBankingVoucherRecon_Update", New SqlParameter() {}, tableName, connection, transaction)
+        End Function
+
+        Public Shared Function qryMMSBankingVoucherRecon_Update_Authorise(Optional ByVal tableName As String = "table0", Optional ByVal connection As SqlConnection = Nothing, Optional ByVal transaction As SqlTransaction = Nothing) As DataSet
+            Return DataUtility.ExecuteDataSet("qryMMSBankingVoucherRecon_Update_Authorise", New SqlParameter() {}, tableName, connection, transaction)
+        End Function
+    End Class
+
+End Namespace
