@@ -24,12 +24,12 @@ Namespace Global.Brinofen.Data
             Return DataUtility.ExecuteReader("qryMMSBankingVoucherRecon_ListTotalByEntityIdAndDateRange", {New SqlParameter("@entityID", entityID), New SqlParameter("@fromDate", fromDate), New SqlParameter("@toDate", toDate)}, Nothing, transaction)
         End Function
 
-        Public Shared Function qryMMSBankingVoucherRecon_Update(Optional ByVal tableName As String = "table0", Optional ByVal connection As SqlConnection = Nothing, Optional ByVal transaction As SqlTransaction = Nothing) As DataSet
-            Return DataUtility.ExecuteDataSet("qryMMSBankingVoucherRecon_Update", New SqlParameter() {}, tableName, connection, transaction)
+        Public Shared Function qryMMSBankingVoucherRecon_Update(ByVal bankingVoucherReconID As Object, ByVal amount As Object, ByVal amountCollected As Object, ByVal variance As Object, Optional ByVal tableName As String = "table0", Optional ByVal connection As SqlConnection = Nothing, Optional ByVal transaction As SqlTransaction = Nothing) As DataSet
+            Return DataUtility.ExecuteDataSet("qryMMSBankingVoucherRecon_Update", {New SqlParameter("@bankingVoucherReconID", bankingVoucherReconID), New SqlParameter("@amount", amount), New SqlParameter("@amountCollected", amountCollected), New SqlParameter("@variance", variance)}, tableName, connection, transaction)
         End Function
 
-        Public Shared Function qryMMSBankingVoucherRecon_Update_Authorise(Optional ByVal tableName As String = "table0", Optional ByVal connection As SqlConnection = Nothing, Optional ByVal transaction As SqlTransaction = Nothing) As DataSet
-            Return DataUtility.ExecuteDataSet("qryMMSBankingVoucherRecon_Update_Authorise", New SqlParameter() {}, tableName, connection, transaction)
+        Public Shared Function qryMMSBankingVoucherRecon_Update_Authorise(ByVal bankingVoucherReconID As Object, ByVal amount As Object, ByVal amountCollected As Object, ByVal variance As Object, ByVal hoConfirmedByUserID As Object, ByVal collected As Object, Optional ByVal tableName As String = "table0", Optional ByVal connection As SqlConnection = Nothing, Optional ByVal transaction As SqlTransaction = Nothing) As DataSet
+            Return DataUtility.ExecuteDataSet("qryMMSBankingVoucherRecon_Update_Authorise", {New SqlParameter("@bankingVoucherReconID", bankingVoucherReconID), New SqlParameter("@amount", amount), New SqlParameter("@amountCollected", amountCollected), New SqlParameter("@variance", variance), New SqlParameter("@hoConfirmedByUserID", hoConfirmedByUserID), New SqlParameter("@collected", collected)}, tableName, connection, transaction)
         End Function
     End Class
 

@@ -20,8 +20,8 @@ Namespace Global.Brinofen.Data
             Return DataUtility.ExecuteReader("qryMMSReportData_Inventory_InvoiceTransferOut", {New SqlParameter("@entityID", entityID), New SqlParameter("@startDate", startDate), New SqlParameter("@endDate", endDate)}, Nothing, transaction)
         End Function
 
-        Public Shared Function qryMMSReportData_InventoryAggregatedItemClass(Optional ByVal tableName As String = "table0", Optional ByVal connection As SqlConnection = Nothing, Optional ByVal transaction As SqlTransaction = Nothing) As DataSet
-            Return DataUtility.ExecuteDataSet("qryMMSReportData_InventoryAggregatedItemClass", New SqlParameter() {}, tableName, connection, transaction)
+        Public Shared Function qryMMSReportData_InventoryAggregatedItemClass(ByVal entityID As Long, ByVal startDate As DateTime, ByVal endDate As DateTime, Optional ByVal tableName As String = "table0", Optional ByVal connection As SqlConnection = Nothing, Optional ByVal transaction As SqlTransaction = Nothing) As DataSet
+            Return DataUtility.ExecuteDataSet("qryMMSReportData_InventoryAggregatedItemClass", {New SqlParameter("@entityID", entityID), New SqlParameter("@startDate", startDate), New SqlParameter("@endDate", endDate)}, tableName, connection, transaction)
         End Function
 
         Public Shared Function qryMMSReportData_InventoryExport_Arts_Reader(ByVal entityID As Long, ByVal businessDay As Date, Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader
