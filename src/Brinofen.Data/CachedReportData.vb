@@ -16,8 +16,8 @@ Namespace Global.Brinofen.Data
             Return DataUtility.ExecuteReader("qryRENVATECCachedReport_GetByDateUserIdEntityIdStatus", {New SqlParameter("@fromDate", fromDate), New SqlParameter("@toDate", toDate), New SqlParameter("@userId", userId), New SqlParameter("@entityId", entityId), New SqlParameter("@reportStatus", reportStatus)}, Nothing, transaction)
         End Function
 
-        Public Shared Function qryRENVATECCachedReport_GetByProcessIdOrReady_Reader(Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader
-            Return DataUtility.ExecuteReader("qryRENVATECCachedReport_GetByProcessIdOrReady", New SqlParameter() {}, Nothing, transaction)
+        Public Shared Function qryRENVATECCachedReport_GetByProcessIdOrReady_Reader(ByVal processId As Guid, ByVal reportFile As String, ByVal parameterHash As Integer, ByVal reportType As Short, ByVal userId As Long, Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader
+            Return DataUtility.ExecuteReader("qryRENVATECCachedReport_GetByProcessIdOrReady", {New SqlParameter("@processId", processId), New SqlParameter("@reportFile", reportFile), New SqlParameter("@parameterHash", parameterHash), New SqlParameter("@reportType", reportType), New SqlParameter("@userId", userId)}, Nothing, transaction)
         End Function
 
         Public Shared Function qryRENVATECCachedReport_GetByQueueExportIdAndXsltManagerId_Reader(ByVal queueExportId As Object, ByVal xsltManagerId As Object, ByVal providerType As Object, Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader

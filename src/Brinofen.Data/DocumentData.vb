@@ -51,6 +51,14 @@ Namespace Global.Brinofen.Data
         Public Shared Function qryRENVATECKeyWord_InsertDocumentKeywords(ByVal id As Long, ByVal k1 As String, ByVal k2 As String, ByVal k3 As String, ByVal k4 As String, ByVal k5 As String, ByVal k6 As String, ByVal k7 As String, Optional ByVal transaction As SqlTransaction = Nothing) As Integer
             Return DataUtility.ExecuteNonQuery("qryRENVATECKeyWord_InsertDocumentKeywords", {New SqlParameter("@id", id), New SqlParameter("@k1", k1), New SqlParameter("@k2", k2), New SqlParameter("@k3", k3), New SqlParameter("@k4", k4), New SqlParameter("@k5", k5), New SqlParameter("@k6", k6), New SqlParameter("@k7", k7)}, Nothing, transaction)
         End Function
+
+        Public Shared Function Update_qryRENVATECDocument_GetByID(ByVal documentID As Long, ByVal dataSet As DataSet, Optional ByVal tableName As String = "table0", Optional ByVal transaction As SqlTransaction = Nothing) As Integer
+            Return DataSetUpdate.SaveChanges("Update_qryRENVATECDocument_GetByID", {New SqlParameter("@documentID", documentID)}, dataSet, tableName, transaction)
+        End Function
+
+        Public Shared Function Update_qryRENVATECDocumentFormat_GetByID(ByVal documentFormatID As Long, ByVal dataSet As DataSet, Optional ByVal tableName As String = "table0", Optional ByVal transaction As SqlTransaction = Nothing) As Integer
+            Return DataSetUpdate.SaveChanges("Update_qryRENVATECDocumentFormat_GetByID", {New SqlParameter("@documentFormatID", documentFormatID)}, dataSet, tableName, transaction)
+        End Function
     End Class
 
 End Namespace

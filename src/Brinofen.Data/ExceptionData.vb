@@ -47,6 +47,10 @@ Namespace Global.Brinofen.Data
         Public Shared Function qryMMSExceptionUndefinedSalesItem_Insert(ByVal entityID As Long, ByVal fiscalYear As String, ByVal startDate As DateTime, ByVal endDate As DateTime, ByVal periodNo As Integer, ByVal polledDate As DateTime, ByVal polledAmount As Double, ByVal pollCount As Double, ByVal pollItem As String, ByVal pollItemID As Long, ByVal registerNumber As Long, ByVal pOSTransactionID As Long, ByVal transactionSalesItemID As Long, ByVal priceLevel As String, Optional ByVal transaction As SqlTransaction = Nothing) As Integer
             Return DataUtility.ExecuteNonQuery("qryMMSExceptionUndefinedSalesItem_Insert", {New SqlParameter("@entityID", entityID), New SqlParameter("@fiscalYear", fiscalYear), New SqlParameter("@startDate", startDate), New SqlParameter("@endDate", endDate), New SqlParameter("@periodNo", periodNo), New SqlParameter("@polledDate", polledDate), New SqlParameter("@polledAmount", polledAmount), New SqlParameter("@pollCount", pollCount), New SqlParameter("@pollItem", pollItem), New SqlParameter("@pollItemID", pollItemID), New SqlParameter("@registerNumber", registerNumber), New SqlParameter("@pOSTransactionID", pOSTransactionID), New SqlParameter("@transactionSalesItemID", transactionSalesItemID), New SqlParameter("@priceLevel", priceLevel)}, Nothing, transaction)
         End Function
+
+        Public Shared Function Update_qryMMSException_GetByExceptionID(ByVal exceptionID As Long, ByVal dataSet As DataSet, Optional ByVal tableName As String = "table0", Optional ByVal transaction As SqlTransaction = Nothing) As Integer
+            Return DataSetUpdate.SaveChanges("Update_qryMMSException_GetByExceptionID", {New SqlParameter("@exceptionID", exceptionID)}, dataSet, tableName, transaction)
+        End Function
     End Class
 
 End Namespace

@@ -360,8 +360,8 @@ Namespace Global.Brinofen.Data
             Return DataUtility.ExecuteReader("qryMMSItemBOM_ListChildrenBOM", {New SqlParameter("@itemID", itemID)}, Nothing, transaction)
         End Function
 
-        Public Function qryMMSItemBOM_ListIngredients_Reader(Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader
-            Return DataUtility.ExecuteReader("qryMMSItemBOM_ListIngredients", New SqlParameter() {}, Nothing, transaction)
+        Public Function qryMMSItemBOM_ListIngredients_Reader(ByVal id As Long, Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader
+            Return DataUtility.ExecuteReader("qryMMSItemBOM_ListIngredients", {New SqlParameter("@id", id)}, Nothing, transaction)
         End Function
 
         Public Function qryMMSItemBOM_ListParentsBOM_Reader(ByVal itemID As Long, Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader
@@ -466,6 +466,10 @@ Namespace Global.Brinofen.Data
 
         Public Function qryRENVATECItemSalesCategory_ListAll_Reader(Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader
             Return DataUtility.ExecuteReader("qryRENVATECItemSalesCategory_ListAll", New SqlParameter() {}, Nothing, transaction)
+        End Function
+
+        Public Function Update_qryMMSItem_GetByItemID(ByVal itemId As Long, ByVal dataSet As DataSet, Optional ByVal tableName As String = "table0", Optional ByVal transaction As SqlTransaction = Nothing) As Integer
+            Return DataSetUpdate.SaveChanges("Update_qryMMSItem_GetByItemID", {New SqlParameter("@itemId", itemId)}, dataSet, tableName, transaction)
         End Function
     End Module
 

@@ -74,6 +74,18 @@ Namespace Global.Brinofen.Data
         Public Shared Function qryRENVATECPayrollEmployees_UpdateShortName(ByVal systemEmployeeID As Long, ByVal shortName As String, Optional ByVal transaction As SqlTransaction = Nothing) As Integer
             Return DataUtility.ExecuteNonQuery("qryRENVATECPayrollEmployees_UpdateShortName", {New SqlParameter("@systemEmployeeID", systemEmployeeID), New SqlParameter("@shortName", shortName)}, Nothing, transaction)
         End Function
+
+        Public Shared Function Update_qryMMSPayrollEmployeesDetail_ListBySystemID(ByVal employeeID As Long, ByVal dataSet As DataSet, Optional ByVal tableName As String = "table0", Optional ByVal transaction As SqlTransaction = Nothing) As Integer
+            Return DataSetUpdate.SaveChanges("Update_qryMMSPayrollEmployeesDetail_ListBySystemID", {New SqlParameter("@employeeID", employeeID)}, dataSet, tableName, transaction)
+        End Function
+
+        Public Shared Function Update_qryPayrollEmployeesDetail_GetBySystemEmployeeID(ByVal id As Long, ByVal dataSet As DataSet, Optional ByVal tableName As String = "table0", Optional ByVal transaction As SqlTransaction = Nothing) As Integer
+            Return DataSetUpdate.SaveChanges("Update_qryPayrollEmployeesDetail_GetBySystemEmployeeID", {New SqlParameter("@id", id)}, dataSet, tableName, transaction)
+        End Function
+
+        Public Shared Function Update_qryRENVATECPayrollEmployees_ListBySystemID(ByVal employeeID As Long, ByVal dataSet As DataSet, Optional ByVal tableName As String = "table0", Optional ByVal transaction As SqlTransaction = Nothing) As Integer
+            Return DataSetUpdate.SaveChanges("Update_qryRENVATECPayrollEmployees_ListBySystemID", {New SqlParameter("@employeeID", employeeID)}, dataSet, tableName, transaction)
+        End Function
     End Class
 
 End Namespace

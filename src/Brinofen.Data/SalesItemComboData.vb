@@ -40,8 +40,8 @@ Namespace Global.Brinofen.Data
             Return DataUtility.ExecuteDataSet("qryMMSSalesItemCombo_ListBySalesItemIDZoneIDServiceTypeID", {New SqlParameter("@comboItemID", comboItemID), New SqlParameter("@zoneID", zoneID), New SqlParameter("@serviceTypeID", serviceTypeID)}, tableName, connection, transaction)
         End Function
 
-        Public Shared Function qryMMSSalesItemCombo_ListIngredients_Reader(Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader
-            Return DataUtility.ExecuteReader("qryMMSSalesItemCombo_ListIngredients", New SqlParameter() {}, Nothing, transaction)
+        Public Shared Function qryMMSSalesItemCombo_ListIngredients_Reader(ByVal id As Long, Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader
+            Return DataUtility.ExecuteReader("qryMMSSalesItemCombo_ListIngredients", {New SqlParameter("@id", id)}, Nothing, transaction)
         End Function
 
         Public Shared Function qryMMSSalesItemCombo_ListZonesServiceTypes(ByVal comboItemID As Long, ByVal entityID As Long, ByVal serviceTypeID As Integer, Optional ByVal tableName As String = "table0", Optional ByVal connection As SqlConnection = Nothing, Optional ByVal transaction As SqlTransaction = Nothing) As DataSet

@@ -96,8 +96,8 @@ Namespace Global.Brinofen.Data
             Return DataUtility.ExecuteDataSet("qryRENVATECSalesItemRecipe_ListBySalesItemIDZoneIDServiceTypeID", {New SqlParameter("@id", id), New SqlParameter("@zoneID", zoneID), New SqlParameter("@serviceTypeID", serviceTypeID)}, tableName, connection, transaction)
         End Function
 
-        Public Shared Function qryRENVATECSalesItemRecipe_ListIngredients_Reader(Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader
-            Return DataUtility.ExecuteReader("qryRENVATECSalesItemRecipe_ListIngredients", New SqlParameter() {}, Nothing, transaction)
+        Public Shared Function qryRENVATECSalesItemRecipe_ListIngredients_Reader(ByVal id As Long, Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader
+            Return DataUtility.ExecuteReader("qryRENVATECSalesItemRecipe_ListIngredients", {New SqlParameter("@id", id)}, Nothing, transaction)
         End Function
 
         Public Shared Function qryRENVATECSalesItemRecipe_ListZonesServiceTypes_Reader(ByVal id As Long, ByVal entityID As Long, ByVal serviceTypeID As Integer, Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader

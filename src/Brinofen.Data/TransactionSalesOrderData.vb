@@ -74,6 +74,10 @@ Namespace Global.Brinofen.Data
         Public Shared Function qryMMSTransactionSalesOrderDetail_Totals_Reader(ByVal tX_num As Long, Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader
             Return DataUtility.ExecuteReader("qryMMSTransactionSalesOrderDetail_Totals", {New SqlParameter("@tX_num", tX_num)}, Nothing, transaction)
         End Function
+
+        Public Shared Function Update_qryMMSTransactionSalesOrder_GetByTransAction_Num(ByVal transaction_Num As Long, ByVal dataSet As DataSet, Optional ByVal tableName As String = "table0", Optional ByVal transaction As SqlTransaction = Nothing) As Integer
+            Return DataSetUpdate.SaveChanges("Update_qryMMSTransactionSalesOrder_GetByTransAction_Num", {New SqlParameter("@transaction_Num", transaction_Num)}, dataSet, tableName, transaction)
+        End Function
     End Class
 
 End Namespace

@@ -23,6 +23,10 @@ Namespace Global.Brinofen.Data
         Public Function qryRENVATECTransactionStatus_UpdateSalesSummaryStatus(ByVal entityID As Long, ByVal fiscalYear As String, ByVal periodNo As Integer, ByVal salesSummaryStatus As Integer, Optional ByVal transaction As SqlTransaction = Nothing, Optional ByVal timeout As Integer = 0, Optional ByVal flag As Boolean = False) As Integer
             Return DataUtility.ExecuteNonQuery("qryRENVATECTransactionStatus_UpdateSalesSummaryStatus", {New SqlParameter("@entityID", entityID), New SqlParameter("@fiscalYear", fiscalYear), New SqlParameter("@periodNo", periodNo), New SqlParameter("@salesSummaryStatus", salesSummaryStatus)}, Nothing, transaction, timeout)
         End Function
+
+        Public Function Update_qryRENVATECTransactionStatus_GetTransactionByWeek(ByVal entityID As Long, ByVal fiscalYear As String, ByVal startDate As Date, ByVal endDate As Date, ByVal dataSet As DataSet, Optional ByVal tableName As String = "table0", Optional ByVal transaction As SqlTransaction = Nothing) As Integer
+            Return DataSetUpdate.SaveChanges("Update_qryRENVATECTransactionStatus_GetTransactionByWeek", {New SqlParameter("@entityID", entityID), New SqlParameter("@fiscalYear", fiscalYear), New SqlParameter("@startDate", startDate), New SqlParameter("@endDate", endDate)}, dataSet, tableName, transaction)
+        End Function
     End Module
 
 End Namespace

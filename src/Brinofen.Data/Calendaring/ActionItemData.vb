@@ -4,6 +4,14 @@ Namespace Global.Brinofen.Data.Calendaring
 
     Public Class ActionItemData
 
+        Public Shared Function GetByActionTypeDateRange_Reader(ByVal actionTypeID As Integer, ByVal startDate As DateTime, ByVal endDate As DateTime, Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader
+            Return DataUtility.ExecuteReader("GetByActionTypeDateRange", {New SqlParameter("@actionTypeID", actionTypeID), New SqlParameter("@startDate", startDate), New SqlParameter("@endDate", endDate)}, Nothing, transaction)
+        End Function
+
+        Public Shared Function InsertActionItemInstance(ByVal actionItemInstanceID As Object, ByVal actionItemID As Object, ByVal entityID As Object, ByVal actionItemDate As Object, ByVal status As Short, ByVal connectedStatus As Short, ByVal title As Object, ByVal description As Object, ByVal notes As Object, ByVal originalDate As Object, ByVal isDerived As Object, ByVal derivedItemOffset As Object, ByVal transactionSupplyOrderID As Object, ByVal transactionSalesOrderID As Object, ByVal flags As Object, Optional ByVal transaction As SqlTransaction = Nothing) As Integer
+            Return DataUtility.ExecuteNonQuery("InsertActionItemInstance", {New SqlParameter("@actionItemInstanceID", actionItemInstanceID), New SqlParameter("@actionItemID", actionItemID), New SqlParameter("@entityID", entityID), New SqlParameter("@actionItemDate", actionItemDate), New SqlParameter("@status", status), New SqlParameter("@connectedStatus", connectedStatus), New SqlParameter("@title", title), New SqlParameter("@description", description), New SqlParameter("@notes", notes), New SqlParameter("@originalDate", originalDate), New SqlParameter("@isDerived", isDerived), New SqlParameter("@derivedItemOffset", derivedItemOffset), New SqlParameter("@transactionSupplyOrderID", transactionSupplyOrderID), New SqlParameter("@transactionSalesOrderID", transactionSalesOrderID), New SqlParameter("@flags", flags)}, Nothing, transaction)
+        End Function
+
         Public Shared Function qryMMSActionItem_GetById_Reader(ByVal actionItemID As Integer, Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader
             Return DataUtility.ExecuteReader("qryMMSActionItem_GetById", {New SqlParameter("@actionItemID", actionItemID)}, Nothing, transaction)
         End Function
@@ -54,6 +62,10 @@ Namespace Global.Brinofen.Data.Calendaring
 
         Public Shared Function qryMMSActionItemInstance_GetModifiedByEntityAndDates_Reader(ByVal actionItemID As Object, ByVal entityID As Object, ByVal zoneID As Object, ByVal actionTypeID As Object, ByVal vendorID As Object, ByVal orderClassID As Object, ByVal earliestDate As Object, ByVal endDate As Object, Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader
             Return DataUtility.ExecuteReader("qryMMSActionItemInstance_GetModifiedByEntityAndDates", {New SqlParameter("@actionItemID", actionItemID), New SqlParameter("@entityID", entityID), New SqlParameter("@zoneID", zoneID), New SqlParameter("@actionTypeID", actionTypeID), New SqlParameter("@vendorID", vendorID), New SqlParameter("@orderClassID", orderClassID), New SqlParameter("@earliestDate", earliestDate), New SqlParameter("@endDate", endDate)}, Nothing, transaction)
+        End Function
+
+        Public Shared Function UpdateActionItemInstance(ByVal actionItemInstanceID As Object, ByVal actionItemID As Object, ByVal entityID As Object, ByVal actionItemDate As Object, ByVal status As Short, ByVal connectedStatus As Short, ByVal title As Object, ByVal description As Object, ByVal notes As Object, ByVal originalDate As Object, ByVal isDerived As Object, ByVal derivedItemOffset As Object, ByVal transactionSupplyOrderID As Object, ByVal transactionSalesOrderID As Object, ByVal flags As Object, Optional ByVal transaction As SqlTransaction = Nothing) As Integer
+            Return DataUtility.ExecuteNonQuery("UpdateActionItemInstance", {New SqlParameter("@actionItemInstanceID", actionItemInstanceID), New SqlParameter("@actionItemID", actionItemID), New SqlParameter("@entityID", entityID), New SqlParameter("@actionItemDate", actionItemDate), New SqlParameter("@status", status), New SqlParameter("@connectedStatus", connectedStatus), New SqlParameter("@title", title), New SqlParameter("@description", description), New SqlParameter("@notes", notes), New SqlParameter("@originalDate", originalDate), New SqlParameter("@isDerived", isDerived), New SqlParameter("@derivedItemOffset", derivedItemOffset), New SqlParameter("@transactionSupplyOrderID", transactionSupplyOrderID), New SqlParameter("@transactionSalesOrderID", transactionSalesOrderID), New SqlParameter("@flags", flags)}, Nothing, transaction)
         End Function
     End Class
 
