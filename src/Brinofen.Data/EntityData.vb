@@ -4,8 +4,8 @@ Namespace Global.Brinofen.Data
 
     Public Class EntityData
 
-        Public Shared Function qryMMSEntityStatus_GetByEntityID(ByVal entityID As Long, Optional ByVal value2 As Object = Nothing, Optional ByVal value3 As Object = Nothing, Optional ByVal tableName As String = "table0", Optional ByVal connection As SqlConnection = Nothing, Optional ByVal transaction As SqlTransaction = Nothing, Optional ByVal timeout As Integer = 0, Optional ByVal flag As Boolean = False) As DataSet
-            Return DataUtility.ExecuteDataSet("qryMMSEntityStatus_GetByEntityID", {New SqlParameter("@entityID", entityID), New SqlParameter("@value2", value2), New SqlParameter("@value3", value3)}, tableName, connection, transaction, timeout)
+        Public Shared Function qryMMSEntityStatus_GetByEntityID(ByVal entityID As Long, Optional ByVal tableName As String = "table0", Optional ByVal connection As SqlConnection = Nothing, Optional ByVal transaction As SqlTransaction = Nothing) As DataSet
+            Return DataUtility.ExecuteDataSet("qryMMSEntityStatus_GetByEntityID", {New SqlParameter("@entityID", entityID)}, tableName, connection, transaction)
         End Function
 
         Public Shared Function qryMMSEntityStatus_GetByEntityID_mxPeriod_Reader(ByVal entityID As Long, Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader

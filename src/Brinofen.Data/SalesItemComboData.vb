@@ -32,8 +32,8 @@ Namespace Global.Brinofen.Data
             Return DataUtility.ExecuteReader("qryMMSSalesItemCombo_ListByComboItemID", {New SqlParameter("@id", id)}, Nothing, transaction)
         End Function
 
-        Public Shared Function qryMMSSalesItemCombo_ListBySalesItemID(ByVal salesItemID As Long, ByVal value2 As Object, ByVal value3 As Object, Optional ByVal tableName As String = "table0", Optional ByVal connection As SqlConnection = Nothing, Optional ByVal transaction As SqlTransaction = Nothing, Optional ByVal timeout As Integer = 0, Optional ByVal flag As Boolean = False) As DataSet
-            Return DataUtility.ExecuteDataSet("qryMMSSalesItemCombo_ListBySalesItemID", {New SqlParameter("@salesItemID", salesItemID), New SqlParameter("@value2", value2), New SqlParameter("@value3", value3)}, tableName, connection, transaction, timeout)
+        Public Shared Function qryMMSSalesItemCombo_ListBySalesItemID(ByVal salesItemID As Long, Optional ByVal tableName As String = "table0", Optional ByVal connection As SqlConnection = Nothing, Optional ByVal transaction As SqlTransaction = Nothing) As DataSet
+            Return DataUtility.ExecuteDataSet("qryMMSSalesItemCombo_ListBySalesItemID", {New SqlParameter("@salesItemID", salesItemID)}, tableName, connection, transaction)
         End Function
 
         Public Shared Function qryMMSSalesItemCombo_ListBySalesItemIDZoneIDServiceTypeID(ByVal comboItemID As Long, ByVal zoneID As Integer, ByVal serviceTypeID As Integer, Optional ByVal tableName As String = "table0", Optional ByVal connection As SqlConnection = Nothing, Optional ByVal transaction As SqlTransaction = Nothing) As DataSet

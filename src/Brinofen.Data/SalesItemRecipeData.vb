@@ -84,8 +84,8 @@ Namespace Global.Brinofen.Data
             Return DataUtility.ExecuteDataSet("qryRENVATECSalesItemRecipe_ListBySalesItemIDAndItemID", {New SqlParameter("@salesItemID", salesItemID), New SqlParameter("@type", type), New SqlParameter("@itemID", itemID), New SqlParameter("@serviceTypeId", serviceTypeId), New SqlParameter("@zoneid", zoneid)}, tableName, connection, transaction)
         End Function
 
-        Public Shared Function qryRENVATECSalesItemRecipe_ListBySalesItemIDComplex(ByVal salesItemID As Long, ByVal value2 As Object, ByVal value3 As Object, Optional ByVal tableName As String = "table0", Optional ByVal connection As SqlConnection = Nothing, Optional ByVal transaction As SqlTransaction = Nothing, Optional ByVal timeout As Integer = 0, Optional ByVal flag As Boolean = False) As DataSet
-            Return DataUtility.ExecuteDataSet("qryRENVATECSalesItemRecipe_ListBySalesItemIDComplex", {New SqlParameter("@salesItemID", salesItemID), New SqlParameter("@value2", value2), New SqlParameter("@value3", value3)}, tableName, connection, transaction, timeout)
+        Public Shared Function qryRENVATECSalesItemRecipe_ListBySalesItemIDComplex(ByVal salesItemID As Long, Optional ByVal tableName As String = "table0", Optional ByVal connection As SqlConnection = Nothing, Optional ByVal transaction As SqlTransaction = Nothing) As DataSet
+            Return DataUtility.ExecuteDataSet("qryRENVATECSalesItemRecipe_ListBySalesItemIDComplex", {New SqlParameter("@salesItemID", salesItemID)}, tableName, connection, transaction)
         End Function
 
         Public Shared Function qryRENVATECSalesItemRecipe_ListBySalesItemIDComplex_Reader(ByVal salesItemID As Long, Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader

@@ -8,8 +8,8 @@ Namespace Global.Brinofen.Data
             Return DataUtility.ExecuteNonQuery("qryRENVATECUnit_Delete", {New SqlParameter("@unitID", unitID)}, Nothing, transaction)
         End Function
 
-        Public Shared Function qryRENVATECUnit_GetByFromTo(ByVal unitFrom As String, ByVal unitTo As String, Optional ByVal value3 As Object = Nothing, Optional ByVal value4 As Object = Nothing, Optional ByVal tableName As String = "table0", Optional ByVal connection As SqlConnection = Nothing, Optional ByVal transaction As SqlTransaction = Nothing, Optional ByVal timeout As Integer = 0, Optional ByVal flag As Boolean = False) As DataSet
-            Return DataUtility.ExecuteDataSet("qryRENVATECUnit_GetByFromTo", {New SqlParameter("@unitFrom", unitFrom), New SqlParameter("@unitTo", unitTo), New SqlParameter("@value3", value3), New SqlParameter("@value4", value4)}, tableName, connection, transaction, timeout)
+        Public Shared Function qryRENVATECUnit_GetByFromTo(ByVal unitFrom As String, ByVal unitTo As String, Optional ByVal tableName As String = "table0", Optional ByVal connection As SqlConnection = Nothing, Optional ByVal transaction As SqlTransaction = Nothing) As DataSet
+            Return DataUtility.ExecuteDataSet("qryRENVATECUnit_GetByFromTo", {New SqlParameter("@unitFrom", unitFrom), New SqlParameter("@unitTo", unitTo)}, tableName, connection, transaction)
         End Function
 
         Public Shared Function qryRENVATECUnit_GetConversion_Scalar(ByVal fromUnit As String, ByVal toUnit As String, Optional ByVal transaction As SqlTransaction = Nothing) As Object
@@ -32,8 +32,8 @@ Namespace Global.Brinofen.Data
             Return DataUtility.ExecuteDataSet("qryRENVATECUnit_ListByUnit", {New SqlParameter("@unit", unit)}, tableName, connection, transaction)
         End Function
 
-        Public Shared Function qryRENVATECUnit_Update(ByVal sUnitID As Long, ByVal fConversionRate As Double, ByVal fRoundTo_qty As Double, ByVal mRoundTo_amt As Double, ByVal sRemark As String, ByVal value6 As Object, ByVal value7 As Object, ByVal value8 As Boolean, Optional ByVal transaction As SqlTransaction = Nothing) As Integer
-            Return DataUtility.ExecuteNonQuery("qryRENVATECUnit_Update", {New SqlParameter("@sUnitID", sUnitID), New SqlParameter("@fConversionRate", fConversionRate), New SqlParameter("@fRoundTo_qty", fRoundTo_qty), New SqlParameter("@mRoundTo_amt", mRoundTo_amt), New SqlParameter("@sRemark", sRemark), New SqlParameter("@value6", value6), New SqlParameter("@value7", value7), New SqlParameter("@value8", value8)}, Nothing, transaction)
+        Public Shared Function qryRENVATECUnit_Update(ByVal sUnitID As Long, ByVal fConversionRate As Double, ByVal fRoundTo_qty As Double, ByVal mRoundTo_amt As Double, ByVal sRemark As String, Optional ByVal transaction As SqlTransaction = Nothing, Optional ByVal timeout As Integer = 0, Optional ByVal flag As Boolean = False) As Integer
+            Return DataUtility.ExecuteNonQuery("qryRENVATECUnit_Update", {New SqlParameter("@sUnitID", sUnitID), New SqlParameter("@fConversionRate", fConversionRate), New SqlParameter("@fRoundTo_qty", fRoundTo_qty), New SqlParameter("@mRoundTo_amt", mRoundTo_amt), New SqlParameter("@sRemark", sRemark)}, Nothing, transaction, timeout)
         End Function
 
         Public Shared Function qryRENVATECUnit_ValidUnitsForItem(ByVal itemID As Long, ByVal itemType As String, Optional ByVal tableName As String = "table0", Optional ByVal connection As SqlConnection = Nothing, Optional ByVal transaction As SqlTransaction = Nothing) As DataSet
