@@ -1,0 +1,17 @@
+Imports System.Data.SqlClient
+Imports Brinofen.BusinessObjects
+Imports Brinofen.BusinessObjects.Cash
+
+Namespace Global.Brinofen.Data.Cash
+
+    Partial Public Class PettyCashReimburseSubjectRepository
+        Implements Brinofen.Data.Cash.Interfaces.IPettyCashReimburseSubjectRepository
+
+        Public Function GetAllPettyCashReimburseSubjects() As IList(Of PettyCashReimburseSubject) Implements Brinofen.Data.Cash.Interfaces.IPettyCashReimburseSubjectRepository.GetAllPettyCashReimburseSubjects
+            Using reader As IDataReader = DataUtility.ExecuteReader("PettyCashReimburseSubject_GetAllPettyCashReimburseSubjects", New SqlParameter() {})
+                Return RepositoryMapper.ReadList(Of List(Of PettyCashReimburseSubject))(reader)
+            End Using
+        End Function
+    End Class
+
+End Namespace

@@ -1,0 +1,11 @@
+Imports System.Data.SqlClient
+Imports Brinofen.BusinessObjects
+Imports Brinofen.BusinessObjects.DataValidation
+
+Namespace Global.Brinofen.Data.Core.DataValidation.Validate.Interfaces
+
+    Public Interface IValidateRepository
+        Sub UpdateStatus(ByVal validationID As Object, ByVal calculatedStatus As Validation.StatusEnum)
+    End Interface
+
+End Namespace

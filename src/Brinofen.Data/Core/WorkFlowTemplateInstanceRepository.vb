@@ -1,0 +1,21 @@
+Imports System.Data.SqlClient
+Imports Brinofen.BusinessObjects
+Imports Brinofen.BusinessObjects.Common.Attributes
+Imports Brinofen.BusinessObjects.Loyalty
+Imports Brinofen.Core.BusinessObjects
+
+Namespace Global.Brinofen.Data.Core
+
+    Partial Public Class WorkFlowTemplateInstanceRepository
+        Implements Brinofen.Data.Core.Interfaces.IWorkFlowTemplateInstanceRepository
+
+        Public Function GetMostRecentCompleteWorkFlowInstanceBusinessDay(ByVal entityId As Long) As Date Implements Brinofen.Data.Core.Interfaces.IWorkFlowTemplateInstanceRepository.GetMostRecentCompleteWorkFlowInstanceBusinessDay
+            Return CDate(DataUtility.ExecuteScalar("WorkFlowTemplateInstance_GetMostRecentCompleteWorkFlowInstanceBusinessDay", RepositoryMapper.Parameters("entityId", entityId)))
+        End Function
+
+        Public Function GetOldestIncompleteWorkFlowInstanceBusinessDay(ByVal entityId As Long) As Date Implements Brinofen.Data.Core.Interfaces.IWorkFlowTemplateInstanceRepository.GetOldestIncompleteWorkFlowInstanceBusinessDay
+            Return CDate(DataUtility.ExecuteScalar("WorkFlowTemplateInstance_GetOldestIncompleteWorkFlowInstanceBusinessDay", RepositoryMapper.Parameters("entityId", entityId)))
+        End Function
+    End Class
+
+End Namespace

@@ -1,0 +1,15 @@
+Imports System.Data.SqlClient
+
+Namespace Global.Brinofen.Data
+
+    Partial Public Class TablePurgeInfoRepository
+        Implements Brinofen.Common.Contracts.ITablePurgeInfoRepository
+
+        Public Function GetAnnualItems() As IList(Of TablePurgeInfo) Implements Brinofen.Common.Contracts.ITablePurgeInfoRepository.GetAnnualItems
+            Using reader As IDataReader = DataUtility.ExecuteReader("TablePurgeInfo_GetAnnualItems", New SqlParameter() {})
+                Return RepositoryMapper.ReadList(Of List(Of TablePurgeInfo))(reader)
+            End Using
+        End Function
+    End Class
+
+End Namespace

@@ -1,0 +1,29 @@
+Imports System.Data.SqlClient
+Imports Brinofen.BusinessObjects
+Imports Brinofen.BusinessObjects.Mobile
+
+Namespace Global.Brinofen.Data
+
+    Partial Public Class VendorItemEntityRuleRepository
+        Implements Brinofen.MessageQueuing.Interfaces.IVendorItemEntityRuleRepository
+
+        Public Function GetExpiredExludedRulesVendorCodes() As IList(Of String) Implements Brinofen.MessageQueuing.Interfaces.IVendorItemEntityRuleRepository.GetExpiredExludedRulesVendorCodes
+            Using reader As IDataReader = DataUtility.ExecuteReader("VendorItemEntityRule_GetExpiredExludedRulesVendorCodes", New SqlParameter() {})
+                Return RepositoryMapper.ReadList(Of List(Of String))(reader)
+            End Using
+        End Function
+
+        Public Function GetUnAppliedRulesVendorCodes() As IList(Of String) Implements Brinofen.MessageQueuing.Interfaces.IVendorItemEntityRuleRepository.GetUnAppliedRulesVendorCodes
+            Using reader As IDataReader = DataUtility.ExecuteReader("VendorItemEntityRule_GetUnAppliedRulesVendorCodes", New SqlParameter() {})
+                Return RepositoryMapper.ReadList(Of List(Of String))(reader)
+            End Using
+        End Function
+
+        Public Function GetVendorCodesByEntityIds(ByVal entityIdList As Object) As IList(Of String) Implements Brinofen.MessageQueuing.Interfaces.IVendorItemEntityRuleRepository.GetVendorCodesByEntityIds
+            Using reader As IDataReader = DataUtility.ExecuteReader("VendorItemEntityRule_GetVendorCodesByEntityIds", RepositoryMapper.Parameters("entityIdList", entityIdList))
+                Return RepositoryMapper.ReadList(Of List(Of String))(reader)
+            End Using
+        End Function
+    End Class
+
+End Namespace

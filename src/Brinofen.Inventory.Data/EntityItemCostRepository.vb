@@ -1,0 +1,14 @@
+Imports System.Data.SqlClient
+Imports Brinofen.BusinessObjects
+
+Namespace Global.Brinofen.Inventory.Data
+
+    Partial Public Class EntityItemCostRepository
+        Implements Brinofen.Inventory.Data.Interfaces.IEntityItemCostRepository
+
+        Public Function GetCostByDate(ByVal fromEntityID As Object, ByVal itemID As Object, ByVal transferDate As Object) As Decimal Implements Brinofen.Inventory.Data.Interfaces.IEntityItemCostRepository.GetCostByDate
+            Return CDec(DataUtility.ExecuteScalar("EntityItemCost_GetCostByDate", RepositoryMapper.Parameters("fromEntityID,itemID,transferDate", fromEntityID, itemID, transferDate)))
+        End Function
+    End Class
+
+End Namespace

@@ -1,0 +1,11 @@
+Imports System.Data.SqlClient
+Imports Brinofen.BusinessObjects
+
+Namespace Global.Brinofen.Inventory.Data.Interfaces
+
+    Public Interface IEntityItemRepository
+        Sub SyncAutoOrderTypeForSuggestedOrderEntityItems(ByVal entityId As Long)
+        Sub SyncAutoOrderTypeForUsageOrderEntityItems(ByVal entityId As Long)
+    End Interface
+
+End Namespace

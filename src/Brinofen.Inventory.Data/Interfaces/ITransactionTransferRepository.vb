@@ -1,0 +1,9 @@
+Imports System.Data.SqlClient
+
+Namespace Global.Brinofen.Inventory.Data.Interfaces
+
+    Public Interface ITransactionTransferRepository
+        Function CheckTransferExists(ByVal target As BusinessObjects.IValidatable) As Boolean
+    End Interface
+
+End Namespace

@@ -1,0 +1,9 @@
+Imports System.Data.SqlClient
+
+Namespace Global.Brinofen.Inventory.Data
+
+    Partial Public Class TransfersRepository
+        Implements Brinofen.Inventory.Data.Interfaces.ITransfersRepository
+    End Class
+
+End Namespace

@@ -1,0 +1,13 @@
+Imports System.Data.SqlClient
+Imports Brinofen.BusinessObjects
+Imports Brinofen.BusinessObjects.Mobile
+
+Namespace Global.Brinofen.MessageQueuing.Interfaces
+
+    Public Interface IVendorItemEntityRuleRepository
+        Function GetExpiredExludedRulesVendorCodes() As IList(Of String)
+        Function GetUnAppliedRulesVendorCodes() As IList(Of String)
+        Function GetVendorCodesByEntityIds(ByVal entityIdList As Object) As IList(Of String)
+    End Interface
+
+End Namespace
