@@ -7,6 +7,7 @@ Imports Brinofen.BusinessObjects.DataImports.Forecasting
 Imports Brinofen.BusinessObjects.Forecasting
 Imports Brinofen.Forecasting.BusinessObjects
 Imports Brinofen.Forecasting.BusinessObjects.Forecasting
+Imports Brinofen.Data
 
 Namespace Global.Brinofen.Forecasting.Data
 

@@ -1,5 +1,6 @@
 Imports System.Data.SqlClient
 Imports Brinofen.BusinessObjects
+Imports Brinofen.Data
 
 Namespace Global.Brinofen.Inventory.Data
 

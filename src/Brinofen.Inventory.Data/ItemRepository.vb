@@ -1,6 +1,7 @@
 Imports System.Data.SqlClient
 Imports Brinofen.BusinessObjects
 Imports Brinofen.Inventory.BusinessObjects
+Imports Brinofen.Data
 
 Namespace Global.Brinofen.Inventory.Data
 

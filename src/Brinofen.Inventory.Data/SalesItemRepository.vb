@@ -2,6 +2,7 @@ Imports System.Data.SqlClient
 Imports Brinofen.BusinessObjects
 Imports Brinofen.BusinessObjects.Inventory
 Imports Brinofen.BusinessObjects.Sales
+Imports Brinofen.Data
 
 Namespace Global.Brinofen.Inventory.Data
 

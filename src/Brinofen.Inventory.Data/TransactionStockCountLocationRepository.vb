@@ -2,6 +2,7 @@ Imports System.Data.SqlClient
 Imports Brinofen.BusinessObjects
 Imports Brinofen.Common.Utils
 Imports Brinofen.Inventory.BusinessObjects
+Imports Brinofen.Data
 
 Namespace Global.Brinofen.Inventory.Data
 

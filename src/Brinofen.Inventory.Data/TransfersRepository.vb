@@ -1,4 +1,5 @@
 Imports System.Data.SqlClient
+Imports Brinofen.Data
 
 Namespace Global.Brinofen.Inventory.Data
 

@@ -2,6 +2,7 @@ Imports System.Data.SqlClient
 Imports Brinofen.BusinessObjects
 Imports Brinofen.BusinessObjects.MxCustomisation
 Imports Brinofen.Ordering.BusinessObjects
+Imports Brinofen.Data
 
 Namespace Global.Brinofen.Ordering.Data
 

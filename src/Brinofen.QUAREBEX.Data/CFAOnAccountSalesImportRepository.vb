@@ -1,6 +1,7 @@
 Imports System.Data.SqlClient
 Imports Brinofen.BusinessObjects
 Imports Brinofen.QUAREBEX.BusinessObjects
+Imports Brinofen.Data
 
 Namespace Global.Brinofen.QUAREBEX.Data
 
