@@ -39,6 +39,14 @@ Namespace Global.Brinofen.Data
         Public Function qryMMSControlInfo_Update(ByVal controlInfoID As Long, ByVal sortOrder As Integer, ByVal inCashUp As Integer, Optional ByVal transaction As SqlTransaction = Nothing, Optional ByVal timeout As Integer = 0, Optional ByVal flag As Boolean = False) As Integer
             Return DataUtility.ExecuteNonQuery("qryMMSControlInfo_Update", {New SqlParameter("@controlInfoID", controlInfoID), New SqlParameter("@sortOrder", sortOrder), New SqlParameter("@inCashUp", inCashUp)}, Nothing, transaction, timeout)
         End Function
+
+        Public Function qryMMSControlInfoSystemCode_ListAll(Optional ByVal tableName As String = "table0", Optional ByVal connection As SqlConnection = Nothing, Optional ByVal transaction As SqlTransaction = Nothing, Optional ByVal timeout As Integer = 0, Optional ByVal flag As Boolean = False) As DataSet
+            Return DataUtility.ExecuteDataSet("qryMMSControlInfoSystemCode_ListAll", New SqlParameter() {}, tableName, connection, transaction, timeout)
+        End Function
+
+        Public Function qryMMSControlInfoSystemCode_ListAll_Reader(Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader
+            Return DataUtility.ExecuteReader("qryMMSControlInfoSystemCode_ListAll", New SqlParameter() {}, Nothing, transaction)
+        End Function
     End Module
 
 End Namespace

@@ -79,6 +79,10 @@ Namespace Global.Brinofen.Data
         Public Function qryMMSEntityLocationItem_UpdateTravelPathSort(ByVal entityD As Long, ByVal locationID As Long, ByVal sortBy As Byte, Optional ByVal transaction As SqlTransaction = Nothing, Optional ByVal timeout As Integer = 0, Optional ByVal flag As Boolean = False) As Integer
             Return DataUtility.ExecuteNonQuery("qryMMSEntityLocationItem_UpdateTravelPathSort", {New SqlParameter("@entityD", entityD), New SqlParameter("@locationID", locationID), New SqlParameter("@sortBy", sortBy)}, Nothing, transaction, timeout)
         End Function
+
+        Public Function qryMMSEntityLocationItemByEntityIDs_Insert(ByVal itemIDs As String, ByVal entityIDs As String, Optional ByVal transaction As SqlTransaction = Nothing, Optional ByVal timeout As Integer = 0, Optional ByVal flag As Boolean = False) As Integer
+            Return DataUtility.ExecuteNonQuery("qryMMSEntityLocationItemByEntityIDs_Insert", {New SqlParameter("@itemIDs", itemIDs), New SqlParameter("@entityIDs", entityIDs)}, Nothing, transaction, timeout)
+        End Function
     End Module
 
 End Namespace
