@@ -4,16 +4,16 @@ Namespace Global.Brinofen.Data
 
     Public Class BankingVoucherReconData
 
-        Public Shared Function qryMMSBankingVoucherRecon_AuthoriseByBankingCloseId(ByVal bankingCloseID As Object, ByVal hoConfirmedByUserID As Object, ByVal collected As Object, ByVal amountCollected As Object, Optional ByVal tableName As String = "table0", Optional ByVal connection As SqlConnection = Nothing, Optional ByVal transaction As SqlTransaction = Nothing) As DataSet
-            Return DataUtility.ExecuteDataSet("qryMMSBankingVoucherRecon_AuthoriseByBankingCloseId", {New SqlParameter("@bankingCloseID", bankingCloseID), New SqlParameter("@hoConfirmedByUserID", hoConfirmedByUserID), New SqlParameter("@collected", collected), New SqlParameter("@amountCollected", amountCollected)}, tableName, connection, transaction)
+        Public Shared Function qryMMSBankingVoucherRecon_AuthoriseByBankingCloseId(ByVal bankingCloseID As Object, ByVal hoConfirmedByUserID As Object, ByVal collected As Object, ByVal amountCollected As Object, Optional ByVal transaction As SqlTransaction = Nothing) As Integer
+            Return DataUtility.ExecuteNonQuery("qryMMSBankingVoucherRecon_AuthoriseByBankingCloseId", {New SqlParameter("@bankingCloseID", bankingCloseID), New SqlParameter("@hoConfirmedByUserID", hoConfirmedByUserID), New SqlParameter("@collected", collected), New SqlParameter("@amountCollected", amountCollected)}, Nothing, transaction)
         End Function
 
-        Public Shared Function qryMMSBankingVoucherRecon_InsertOrUpdateAmountCollected(ByVal storeNumber As String, ByVal transactionDate As Date, ByVal voucherType As String, ByVal amountCollected As Decimal, Optional ByVal tableName As String = "table0", Optional ByVal connection As SqlConnection = Nothing, Optional ByVal transaction As SqlTransaction = Nothing) As DataSet
-            Return DataUtility.ExecuteDataSet("qryMMSBankingVoucherRecon_InsertOrUpdateAmountCollected", {New SqlParameter("@storeNumber", storeNumber), New SqlParameter("@transactionDate", transactionDate), New SqlParameter("@voucherType", voucherType), New SqlParameter("@amountCollected", amountCollected)}, tableName, connection, transaction)
+        Public Shared Function qryMMSBankingVoucherRecon_InsertOrUpdateAmountCollected(ByVal storeNumber As String, ByVal transactionDate As Date, ByVal voucherType As String, ByVal amountCollected As Decimal, Optional ByVal transaction As SqlTransaction = Nothing) As Integer
+            Return DataUtility.ExecuteNonQuery("qryMMSBankingVoucherRecon_InsertOrUpdateAmountCollected", {New SqlParameter("@storeNumber", storeNumber), New SqlParameter("@transactionDate", transactionDate), New SqlParameter("@voucherType", voucherType), New SqlParameter("@amountCollected", amountCollected)}, Nothing, transaction)
         End Function
 
-        Public Shared Function qryMMSBankingVoucherRecon_InsertOrUpdateAmountDeposit(ByVal entityID As Long, ByVal transactionDate As Date, ByVal bankingCloseID As Long, Optional ByVal tableName As String = "table0", Optional ByVal connection As SqlConnection = Nothing, Optional ByVal transaction As SqlTransaction = Nothing) As DataSet
-            Return DataUtility.ExecuteDataSet("qryMMSBankingVoucherRecon_InsertOrUpdateAmountDeposit", {New SqlParameter("@entityID", entityID), New SqlParameter("@transactionDate", transactionDate), New SqlParameter("@bankingCloseID", bankingCloseID)}, tableName, connection, transaction)
+        Public Shared Function qryMMSBankingVoucherRecon_InsertOrUpdateAmountDeposit(ByVal entityID As Long, ByVal transactionDate As Date, ByVal bankingCloseID As Long, Optional ByVal transaction As SqlTransaction = Nothing) As Integer
+            Return DataUtility.ExecuteNonQuery("qryMMSBankingVoucherRecon_InsertOrUpdateAmountDeposit", {New SqlParameter("@entityID", entityID), New SqlParameter("@transactionDate", transactionDate), New SqlParameter("@bankingCloseID", bankingCloseID)}, Nothing, transaction)
         End Function
 
         Public Shared Function qryMMSBankingVoucherRecon_ListByEntityIdAndDate_Reader(ByVal entityID As Long, ByVal transactionDate As Date, ByVal bankingCloseId As Integer, Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader
@@ -24,12 +24,12 @@ Namespace Global.Brinofen.Data
             Return DataUtility.ExecuteReader("qryMMSBankingVoucherRecon_ListTotalByEntityIdAndDateRange", {New SqlParameter("@entityID", entityID), New SqlParameter("@fromDate", fromDate), New SqlParameter("@toDate", toDate)}, Nothing, transaction)
         End Function
 
-        Public Shared Function qryMMSBankingVoucherRecon_Update(ByVal bankingVoucherReconID As Object, ByVal amount As Object, ByVal amountCollected As Object, ByVal variance As Object, Optional ByVal tableName As String = "table0", Optional ByVal connection As SqlConnection = Nothing, Optional ByVal transaction As SqlTransaction = Nothing) As DataSet
-            Return DataUtility.ExecuteDataSet("qryMMSBankingVoucherRecon_Update", {New SqlParameter("@bankingVoucherReconID", bankingVoucherReconID), New SqlParameter("@amount", amount), New SqlParameter("@amountCollected", amountCollected), New SqlParameter("@variance", variance)}, tableName, connection, transaction)
+        Public Shared Function qryMMSBankingVoucherRecon_Update(ByVal bankingVoucherReconID As Object, ByVal amount As Object, ByVal amountCollected As Object, ByVal variance As Object, Optional ByVal transaction As SqlTransaction = Nothing) As Integer
+            Return DataUtility.ExecuteNonQuery("qryMMSBankingVoucherRecon_Update", {New SqlParameter("@bankingVoucherReconID", bankingVoucherReconID), New SqlParameter("@amount", amount), New SqlParameter("@amountCollected", amountCollected), New SqlParameter("@variance", variance)}, Nothing, transaction)
         End Function
 
-        Public Shared Function qryMMSBankingVoucherRecon_Update_Authorise(ByVal bankingVoucherReconID As Object, ByVal amount As Object, ByVal amountCollected As Object, ByVal variance As Object, ByVal hoConfirmedByUserID As Object, ByVal collected As Object, Optional ByVal tableName As String = "table0", Optional ByVal connection As SqlConnection = Nothing, Optional ByVal transaction As SqlTransaction = Nothing) As DataSet
-            Return DataUtility.ExecuteDataSet("qryMMSBankingVoucherRecon_Update_Authorise", {New SqlParameter("@bankingVoucherReconID", bankingVoucherReconID), New SqlParameter("@amount", amount), New SqlParameter("@amountCollected", amountCollected), New SqlParameter("@variance", variance), New SqlParameter("@hoConfirmedByUserID", hoConfirmedByUserID), New SqlParameter("@collected", collected)}, tableName, connection, transaction)
+        Public Shared Function qryMMSBankingVoucherRecon_Update_Authorise(ByVal bankingVoucherReconID As Object, ByVal amount As Object, ByVal amountCollected As Object, ByVal variance As Object, ByVal hoConfirmedByUserID As Object, ByVal collected As Object, Optional ByVal transaction As SqlTransaction = Nothing) As Integer
+            Return DataUtility.ExecuteNonQuery("qryMMSBankingVoucherRecon_Update_Authorise", {New SqlParameter("@bankingVoucherReconID", bankingVoucherReconID), New SqlParameter("@amount", amount), New SqlParameter("@amountCollected", amountCollected), New SqlParameter("@variance", variance), New SqlParameter("@hoConfirmedByUserID", hoConfirmedByUserID), New SqlParameter("@collected", collected)}, Nothing, transaction)
         End Function
     End Class
 

@@ -4,8 +4,8 @@ Namespace Global.Brinofen.Data
 
     Public Class ZoneData
 
-        Public Shared Function qryMMSEntityZone_CheckEntityInZone_Scalar(ByVal entityID As Long, ByVal zoneID As Integer, Optional ByVal transaction As SqlTransaction = Nothing) As Object
-            Return DataUtility.ExecuteScalar("qryMMSEntityZone_CheckEntityInZone", {New SqlParameter("@entityID", entityID), New SqlParameter("@zoneID", zoneID)}, Nothing, transaction)
+        Public Shared Function qryMMSEntityZone_CheckEntityInZone_Scalar(ByVal entityID As Long, ByVal zoneID As Integer, Optional ByVal transaction As SqlTransaction = Nothing) As Boolean
+            Return CBool(DataUtility.ExecuteScalar("qryMMSEntityZone_CheckEntityInZone", {New SqlParameter("@entityID", entityID), New SqlParameter("@zoneID", zoneID)}, Nothing, transaction))
         End Function
 
         Public Shared Function qryMMSEntityZone_Delete(ByVal entityID As Long, ByVal zoneID As Long, Optional ByVal transaction As SqlTransaction = Nothing, Optional ByVal timeout As Integer = 0, Optional ByVal flag As Boolean = False) As Integer
