@@ -4,8 +4,8 @@ Namespace Global.Brinofen.Data
 
     Public Class AppSettingsData
 
-        Public Shared Function GetAppSettingsByName(ByVal settingName As String, Optional ByVal tableName As String = "table0", Optional ByVal connection As SqlConnection = Nothing, Optional ByVal transaction As SqlTransaction = Nothing) As DataSet
-            Return DataUtility.ExecuteDataSet("GetAppSettingsByName", {New SqlParameter("@settingName", settingName)}, tableName, connection, transaction)
+        Public Shared Function GetAppSettingsByName(ByVal settingName As String, Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader
+            Return DataUtility.ExecuteReader("GetAppSettingsByName", {New SqlParameter("@settingName", settingName)}, Nothing, transaction)
         End Function
     End Class
 

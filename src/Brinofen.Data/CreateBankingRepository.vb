@@ -68,12 +68,12 @@ Namespace Global.Brinofen.Data
             Return DataUtility.ExecuteReader("ListBankingTransactionsByBusinessDay", {New SqlParameter("@entityID", entityID), New SqlParameter("@bankingID", bankingID), New SqlParameter("@businessDay", businessDay)}, Nothing, transaction)
         End Function
 
-        Public Shared Function SelectBankingTransactionsByBusinessDay(ByVal entityId As Long, ByVal bankingId As Long, ByVal businessDayStart As Date, ByVal businessDayEnd As Date, Optional ByVal tableName As String = "table0", Optional ByVal connection As SqlConnection = Nothing, Optional ByVal transaction As SqlTransaction = Nothing, Optional ByVal timeout As Integer = 0, Optional ByVal flag As Boolean = False) As DataSet
-            Return DataUtility.ExecuteDataSet("SelectBankingTransactionsByBusinessDay", {New SqlParameter("@entityId", entityId), New SqlParameter("@bankingId", bankingId), New SqlParameter("@businessDayStart", businessDayStart), New SqlParameter("@businessDayEnd", businessDayEnd)}, tableName, connection, transaction, timeout)
+        Public Shared Function SelectBankingTransactionsByBusinessDay(ByVal entityId As Long, ByVal bankingId As Long, ByVal businessDayStart As Date, ByVal businessDayEnd As Date, Optional ByVal transaction As SqlTransaction = Nothing) As DataSet
+            Return DataUtility.ExecuteDataSet("SelectBankingTransactionsByBusinessDay", {New SqlParameter("@entityId", entityId), New SqlParameter("@bankingId", bankingId), New SqlParameter("@businessDayStart", businessDayStart), New SqlParameter("@businessDayEnd", businessDayEnd)}, "table0", Nothing, transaction)
         End Function
 
-        Public Shared Function SeletBankingTransactions(ByVal entityId As Long, ByVal bankingId As Long, ByVal tradingDayOpen As Date, ByVal tradingDayClose As Date, Optional ByVal tableName As String = "table0", Optional ByVal connection As SqlConnection = Nothing, Optional ByVal transaction As SqlTransaction = Nothing, Optional ByVal timeout As Integer = 0, Optional ByVal flag As Boolean = False) As DataSet
-            Return DataUtility.ExecuteDataSet("SeletBankingTransactions", {New SqlParameter("@entityId", entityId), New SqlParameter("@bankingId", bankingId), New SqlParameter("@tradingDayOpen", tradingDayOpen), New SqlParameter("@tradingDayClose", tradingDayClose)}, tableName, connection, transaction, timeout)
+        Public Shared Function SeletBankingTransactions(ByVal entityId As Long, ByVal bankingId As Long, ByVal tradingDayOpen As Date, ByVal tradingDayClose As Date, Optional ByVal transaction As SqlTransaction = Nothing) As DataSet
+            Return DataUtility.ExecuteDataSet("SeletBankingTransactions", {New SqlParameter("@entityId", entityId), New SqlParameter("@bankingId", bankingId), New SqlParameter("@tradingDayOpen", tradingDayOpen), New SqlParameter("@tradingDayClose", tradingDayClose)}, "table0", Nothing, transaction)
         End Function
 
         Public Shared Function UpdateBankingExpectedDepositTotal(ByVal bankingId As Long, ByVal expectedDepositTotal As Double, Optional ByVal transaction As SqlTransaction = Nothing) As Integer

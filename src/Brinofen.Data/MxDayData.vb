@@ -164,8 +164,8 @@ Namespace Global.Brinofen.Data
             Return DataUtility.ExecuteReader("qryMMSMXDayShiftMarker_ListMarkerTypeByEntityDates", {New SqlParameter("@entityID", entityID), New SqlParameter("@startDate", startDate), New SqlParameter("@endDate", endDate), New SqlParameter("@markerType", markerType)}, Nothing, transaction)
         End Function
 
-        Public Function qryMMSMXDayShiftMarker_SelectDayMarkersByEntityTime(ByVal entityID As Object, ByVal markerDate As Object, ByVal markerType As Object, Optional ByVal tableName As String = "table0", Optional ByVal connection As SqlConnection = Nothing, Optional ByVal transaction As SqlTransaction = Nothing, Optional ByVal timeout As Integer = 0, Optional ByVal flag As Boolean = False) As DataSet
-            Return DataUtility.ExecuteDataSet("qryMMSMXDayShiftMarker_SelectDayMarkersByEntityTime", {New SqlParameter("@entityID", entityID), New SqlParameter("@markerDate", markerDate), New SqlParameter("@markerType", markerType)}, tableName, connection, transaction, timeout)
+        Public Function qryMMSMXDayShiftMarker_SelectDayMarkersByEntityTime(ByVal entityID As Object, ByVal markerDate As Object, ByVal markerType As Object, Optional ByVal transaction As SqlTransaction = Nothing) As DataSet
+            Return DataUtility.ExecuteDataSet("qryMMSMXDayShiftMarker_SelectDayMarkersByEntityTime", {New SqlParameter("@entityID", entityID), New SqlParameter("@markerDate", markerDate), New SqlParameter("@markerType", markerType)}, "table0", Nothing, transaction)
         End Function
 
         Public Function qryMMSMXDayShiftMarker_Update(ByVal mxDayShiftMarkerID As Object, ByVal markerDateTime As Object, ByVal posCalendarDay As Object, ByVal description As Object, ByVal value5 As Object, Optional ByVal transaction As SqlTransaction = Nothing) As Integer
