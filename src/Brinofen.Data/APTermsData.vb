@@ -4,7 +4,10 @@ Namespace Global.Brinofen.Data
 
     Public Class APTermsData
 
-        Public Shared Function qryMMSAPTerms_ListAll(Optional ByVal tableName As String = "table0", Optional ByVal connection As SqlConnection = Nothing, Optional ByVal transaction As SqlTransaction = Nothing) As DataSet
+        Public Shared Function qryMMSAPTerms_ListAll(
+            Optional ByVal tableName As String = "table0",
+            Optional ByVal connection As SqlConnection = Nothing,
+            Optional ByVal transaction As SqlTransaction = Nothing) As DataSet
             Return DataUtility.ExecuteDataSet("qryMMSAPTerms_ListAll", New SqlParameter() {}, tableName, connection, transaction)
         End Function
     End Class

@@ -8,20 +8,52 @@ Namespace Global.Brinofen.Data
             Return DataUtility.ExecuteReader("qryRENVATECApplicationEntities_List", New SqlParameter() {}, Nothing, transaction)
         End Function
 
-        Public Shared Function qryRENVATECApplicationEntities_ListByApplicationId_Reader(ByVal applicationId As String, Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader
+        Public Shared Function qryRENVATECApplicationEntities_ListByApplicationId_Reader(
+            ByVal applicationId As String,
+            Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader
             Return DataUtility.ExecuteReader("qryRENVATECApplicationEntities_ListByApplicationId", {New SqlParameter("@applicationId", applicationId)}, Nothing, transaction)
         End Function
 
-        Public Shared Function qryRENVATECApplicationEntities_ListByEntityId_Reader(ByVal entityId As Long, Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader
+        Public Shared Function qryRENVATECApplicationEntities_ListByEntityId_Reader(
+            ByVal entityId As Long,
+            Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader
             Return DataUtility.ExecuteReader("qryRENVATECApplicationEntities_ListByEntityId", {New SqlParameter("@entityId", entityId)}, Nothing, transaction)
         End Function
 
-        Public Shared Function qryRENVATECApplicationEntity_Insert(ByVal applicationId As Object, ByVal entityId As Object, ByVal status As Object, ByVal isPreferredInstallVersion As Object, ByVal created As Object, ByVal updated As Object, ByVal applicationEntityId As Object, Optional ByVal transaction As SqlTransaction = Nothing) As Integer
-            Return DataUtility.ExecuteNonQuery("qryRENVATECApplicationEntity_Insert", {New SqlParameter("@applicationId", applicationId), New SqlParameter("@entityId", entityId), New SqlParameter("@status", status), New SqlParameter("@isPreferredInstallVersion", isPreferredInstallVersion), New SqlParameter("@created", created), New SqlParameter("@updated", updated), New SqlParameter("@applicationEntityId", applicationEntityId)}, Nothing, transaction)
+        Public Shared Function qryRENVATECApplicationEntity_Insert(
+            ByVal applicationId As Object,
+            ByVal entityId As Object,
+            ByVal status As Object,
+            ByVal isPreferredInstallVersion As Object,
+            ByVal created As Object,
+            ByVal updated As Object,
+            ByVal applicationEntityId As Object,
+            Optional ByVal transaction As SqlTransaction = Nothing) As Integer
+            Return DataUtility.ExecuteNonQuery("qryRENVATECApplicationEntity_Insert", {
+                New SqlParameter("@applicationId", applicationId),
+                New SqlParameter("@entityId", entityId),
+                New SqlParameter("@status", status),
+                New SqlParameter("@isPreferredInstallVersion", isPreferredInstallVersion),
+                New SqlParameter("@created", created),
+                New SqlParameter("@updated", updated),
+                New SqlParameter("@applicationEntityId", applicationEntityId)}, Nothing, transaction)
         End Function
 
-        Public Shared Function qryRENVATECApplicationEntity_Update(ByVal applicationId As Object, ByVal entityId As Object, ByVal status As Object, ByVal isPreferredInstallVersion As Object, ByVal created As Object, ByVal updated As Object, Optional ByVal transaction As SqlTransaction = Nothing) As Integer
-            Return DataUtility.ExecuteNonQuery("qryRENVATECApplicationEntity_Update", {New SqlParameter("@applicationId", applicationId), New SqlParameter("@entityId", entityId), New SqlParameter("@status", status), New SqlParameter("@isPreferredInstallVersion", isPreferredInstallVersion), New SqlParameter("@created", created), New SqlParameter("@updated", updated)}, Nothing, transaction)
+        Public Shared Function qryRENVATECApplicationEntity_Update(
+            ByVal applicationId As Object,
+            ByVal entityId As Object,
+            ByVal status As Object,
+            ByVal isPreferredInstallVersion As Object,
+            ByVal created As Object,
+            ByVal updated As Object,
+            Optional ByVal transaction As SqlTransaction = Nothing) As Integer
+            Return DataUtility.ExecuteNonQuery("qryRENVATECApplicationEntity_Update", {
+                New SqlParameter("@applicationId", applicationId),
+                New SqlParameter("@entityId", entityId),
+                New SqlParameter("@status", status),
+                New SqlParameter("@isPreferredInstallVersion", isPreferredInstallVersion),
+                New SqlParameter("@created", created),
+                New SqlParameter("@updated", updated)}, Nothing, transaction)
         End Function
     End Class
 

@@ -4,7 +4,10 @@ Namespace Global.Brinofen.Data
 
     Public Class BulkTransactionSalesItemData
 
-        Public Shared Function BulkInsertTransactionSalesItem(ByVal Reader As Object, ByVal nextID As Object, Optional ByVal transaction As SqlTransaction = Nothing) As Integer
+        Public Shared Function BulkInsertTransactionSalesItem(
+            ByVal Reader As Object,
+            ByVal nextID As Object,
+            Optional ByVal transaction As SqlTransaction = Nothing) As Integer
             Return DataUtility.ExecuteNonQuery("BulkInsertTransactionSalesItem", {New SqlParameter("@Reader", Reader), New SqlParameter("@nextID", nextID)}, Nothing, transaction)
         End Function
     End Class

@@ -4,11 +4,17 @@ Namespace Global.Brinofen.Data
 
     Public Module ContactData
 
-        Public Function qryMMSContact_CheckUniqueUserName_Scalar(ByVal userName As String, Optional ByVal transaction As SqlTransaction = Nothing) As Long
+        Public Function qryMMSContact_CheckUniqueUserName_Scalar(
+            ByVal userName As String,
+            Optional ByVal transaction As SqlTransaction = Nothing) As Long
             Return CLng(DataUtility.ExecuteScalar("qryMMSContact_CheckUniqueUserName", {New SqlParameter("@userName", userName)}, Nothing, transaction))
         End Function
 
-        Public Function qryMMSContact_Delete(ByVal contactID As Object, Optional ByVal transaction As SqlTransaction = Nothing, Optional ByVal timeout As Integer = 0, Optional ByVal flag As Boolean = False) As Integer
+        Public Function qryMMSContact_Delete(
+            ByVal contactID As Object,
+            Optional ByVal transaction As SqlTransaction = Nothing,
+            Optional ByVal timeout As Integer = 0,
+            Optional ByVal flag As Boolean = False) As Integer
             Return DataUtility.ExecuteNonQuery("qryMMSContact_Delete", {New SqlParameter("@contactID", contactID)}, Nothing, transaction, timeout)
         End Function
 
@@ -16,55 +22,244 @@ Namespace Global.Brinofen.Data
             Return DataUtility.ExecuteReader("qryMMSContact_GetByID", {New SqlParameter("@contactID", contactID)}, Nothing, transaction)
         End Function
 
-        Public Function qryMMSContact_GetByKeywordZoneAndType_Reader(ByVal keyword As String, ByVal zoneID As Integer, ByVal contactTypeID As Integer, ByVal isFirstLetterFilter As Integer, Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader
-            Return DataUtility.ExecuteReader("qryMMSContact_GetByKeywordZoneAndType", {New SqlParameter("@keyword", keyword), New SqlParameter("@zoneID", zoneID), New SqlParameter("@contactTypeID", contactTypeID), New SqlParameter("@isFirstLetterFilter", isFirstLetterFilter)}, Nothing, transaction)
+        Public Function qryMMSContact_GetByKeywordZoneAndType_Reader(
+            ByVal keyword As String,
+            ByVal zoneID As Integer,
+            ByVal contactTypeID As Integer,
+            ByVal isFirstLetterFilter As Integer,
+            Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader
+            Return DataUtility.ExecuteReader("qryMMSContact_GetByKeywordZoneAndType", {
+                New SqlParameter("@keyword", keyword),
+                New SqlParameter("@zoneID", zoneID),
+                New SqlParameter("@contactTypeID", contactTypeID),
+                New SqlParameter("@isFirstLetterFilter", isFirstLetterFilter)}, Nothing, transaction)
         End Function
 
-        Public Function qryMMSContact_GetByUserName_Reader(ByVal userName As String, Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader
+        Public Function qryMMSContact_GetByUserName_Reader(
+            ByVal userName As String,
+            Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader
             Return DataUtility.ExecuteReader("qryMMSContact_GetByUserName", {New SqlParameter("@userName", userName)}, Nothing, transaction)
         End Function
 
-        Public Function qryMMSContact_GetByZoneAndType_Reader(ByVal zoneID As Integer, ByVal contactTypeID As Integer, Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader
+        Public Function qryMMSContact_GetByZoneAndType_Reader(
+            ByVal zoneID As Integer,
+            ByVal contactTypeID As Integer,
+            Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader
             Return DataUtility.ExecuteReader("qryMMSContact_GetByZoneAndType", {New SqlParameter("@zoneID", zoneID), New SqlParameter("@contactTypeID", contactTypeID)}, Nothing, transaction)
         End Function
 
-        Public Function qryMMSContact_InsertDetails(ByVal contactName As Object, ByVal title As Object, ByVal firstName As Object, ByVal middleName As Object, ByVal lastName As Object, ByVal address1 As Object, ByVal address2 As Object, ByVal city As Object, ByVal state As Object, ByVal postCode As Object, ByVal country As Object, ByVal telephone As Object, ByVal fax As Object, ByVal mailAddress1 As Object, ByVal mailAddress2 As Object, ByVal mailCity As Object, ByVal mailState As Object, ByVal mailPostCode As Object, ByVal mailCountry As Object, ByVal jobTitle As Object, ByVal rank As Object, ByVal status As Object, ByVal user_Email As Object, ByVal mobile As Object, ByVal dateOfBirth As Object, ByVal idNumber As Object, ByVal moduleCode As Object, ByVal roleCode As Object, ByVal cultureID As Object, ByVal userName As Object, ByVal userPassword As Object, ByVal idForModule As Object, ByVal contactID As Object, Optional ByVal transaction As SqlTransaction = Nothing) As Integer
-            Return DataUtility.ExecuteNonQuery("qryMMSContact_InsertDetails", {New SqlParameter("@contactName", contactName), New SqlParameter("@title", title), New SqlParameter("@firstName", firstName), New SqlParameter("@middleName", middleName), New SqlParameter("@lastName", lastName), New SqlParameter("@address1", address1), New SqlParameter("@address2", address2), New SqlParameter("@city", city), New SqlParameter("@state", state), New SqlParameter("@postCode", postCode), New SqlParameter("@country", country), New SqlParameter("@telephone", telephone), New SqlParameter("@fax", fax), New SqlParameter("@mailAddress1", mailAddress1), New SqlParameter("@mailAddress2", mailAddress2), New SqlParameter("@mailCity", mailCity), New SqlParameter("@mailState", mailState), New SqlParameter("@mailPostCode", mailPostCode), New SqlParameter("@mailCountry", mailCountry), New SqlParameter("@jobTitle", jobTitle), New SqlParameter("@rank", rank), New SqlParameter("@status", status), New SqlParameter("@user_Email", user_Email), New SqlParameter("@mobile", mobile), New SqlParameter("@dateOfBirth", dateOfBirth), New SqlParameter("@idNumber", idNumber), New SqlParameter("@moduleCode", moduleCode), New SqlParameter("@roleCode", roleCode), New SqlParameter("@cultureID", cultureID), New SqlParameter("@userName", userName), New SqlParameter("@userPassword", userPassword), New SqlParameter("@idForModule", idForModule), New SqlParameter("@contactID", contactID)}, Nothing, transaction)
+        Public Function qryMMSContact_InsertDetails(
+            ByVal contactName As Object,
+            ByVal title As Object,
+            ByVal firstName As Object,
+            ByVal middleName As Object,
+            ByVal lastName As Object,
+            ByVal address1 As Object,
+            ByVal address2 As Object,
+            ByVal city As Object,
+            ByVal state As Object,
+            ByVal postCode As Object,
+            ByVal country As Object,
+            ByVal telephone As Object,
+            ByVal fax As Object,
+            ByVal mailAddress1 As Object,
+            ByVal mailAddress2 As Object,
+            ByVal mailCity As Object,
+            ByVal mailState As Object,
+            ByVal mailPostCode As Object,
+            ByVal mailCountry As Object,
+            ByVal jobTitle As Object,
+            ByVal rank As Object,
+            ByVal status As Object,
+            ByVal user_Email As Object,
+            ByVal mobile As Object,
+            ByVal dateOfBirth As Object,
+            ByVal idNumber As Object,
+            ByVal moduleCode As Object,
+            ByVal roleCode As Object,
+            ByVal cultureID As Object,
+            ByVal userName As Object,
+            ByVal userPassword As Object,
+            ByVal idForModule As Object,
+            ByVal contactID As Object,
+            Optional ByVal transaction As SqlTransaction = Nothing) As Integer
+            Return DataUtility.ExecuteNonQuery("qryMMSContact_InsertDetails", {
+                New SqlParameter("@contactName", contactName),
+                New SqlParameter("@title", title),
+                New SqlParameter("@firstName", firstName),
+                New SqlParameter("@middleName", middleName),
+                New SqlParameter("@lastName", lastName),
+                New SqlParameter("@address1", address1),
+                New SqlParameter("@address2", address2),
+                New SqlParameter("@city", city),
+                New SqlParameter("@state", state),
+                New SqlParameter("@postCode", postCode),
+                New SqlParameter("@country", country),
+                New SqlParameter("@telephone", telephone),
+                New SqlParameter("@fax", fax),
+                New SqlParameter("@mailAddress1", mailAddress1),
+                New SqlParameter("@mailAddress2", mailAddress2),
+                New SqlParameter("@mailCity", mailCity),
+                New SqlParameter("@mailState", mailState),
+                New SqlParameter("@mailPostCode", mailPostCode),
+                New SqlParameter("@mailCountry", mailCountry),
+                New SqlParameter("@jobTitle", jobTitle),
+                New SqlParameter("@rank", rank),
+                New SqlParameter("@status", status),
+                New SqlParameter("@user_Email", user_Email),
+                New SqlParameter("@mobile", mobile),
+                New SqlParameter("@dateOfBirth", dateOfBirth),
+                New SqlParameter("@idNumber", idNumber),
+                New SqlParameter("@moduleCode", moduleCode),
+                New SqlParameter("@roleCode", roleCode),
+                New SqlParameter("@cultureID", cultureID),
+                New SqlParameter("@userName", userName),
+                New SqlParameter("@userPassword", userPassword),
+                New SqlParameter("@idForModule", idForModule),
+                New SqlParameter("@contactID", contactID)}, Nothing, transaction)
         End Function
 
-        Public Function qryMMSContact_ListByModuleCodeModuleID_Reader(ByVal moduleCode As String, ByVal moduleId As Long, Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader
+        Public Function qryMMSContact_ListByModuleCodeModuleID_Reader(
+            ByVal moduleCode As String,
+            ByVal moduleId As Long,
+            Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader
             Return DataUtility.ExecuteReader("qryMMSContact_ListByModuleCodeModuleID", {New SqlParameter("@moduleCode", moduleCode), New SqlParameter("@moduleId", moduleId)}, Nothing, transaction)
         End Function
 
-        Public Function qryMMSContact_Logon_Reader(ByVal userName As String, ByVal hashedPassword As String, Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader
+        Public Function qryMMSContact_Logon_Reader(
+            ByVal userName As String,
+            ByVal hashedPassword As String,
+            Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader
             Return DataUtility.ExecuteReader("qryMMSContact_Logon", {New SqlParameter("@userName", userName), New SqlParameter("@hashedPassword", hashedPassword)}, Nothing, transaction)
         End Function
 
-        Public Function qryMMSContact_Update(ByVal contactID As Object, ByVal contactName As Object, ByVal title As Object, ByVal firstName As Object, ByVal middleName As Object, ByVal lastName As Object, ByVal address1 As Object, ByVal address2 As Object, ByVal city As Object, ByVal state As Object, ByVal postCode As Object, ByVal country As Object, ByVal telephone As Object, ByVal fax As Object, ByVal mailAddress1 As Object, ByVal mailAddress2 As Object, ByVal mailCity As Object, ByVal mailState As Object, ByVal mailPostCode As Object, ByVal mailCountry As Object, ByVal jobTitle As Object, ByVal rank As Object, ByVal status As Object, ByVal user_Email As Object, ByVal mobile As Object, ByVal dateOfBirth As Object, ByVal idNumber As Object, ByVal moduleCode As Object, ByVal roleCode As Object, ByVal cultureID As Object, ByVal userName As Object, ByVal userPassword As Object, ByVal idForModule As Object, Optional ByVal transaction As SqlTransaction = Nothing, Optional ByVal timeout As Integer = 0, Optional ByVal flag As Boolean = False) As Integer
-            Return DataUtility.ExecuteNonQuery("qryMMSContact_Update", {New SqlParameter("@contactID", contactID), New SqlParameter("@contactName", contactName), New SqlParameter("@title", title), New SqlParameter("@firstName", firstName), New SqlParameter("@middleName", middleName), New SqlParameter("@lastName", lastName), New SqlParameter("@address1", address1), New SqlParameter("@address2", address2), New SqlParameter("@city", city), New SqlParameter("@state", state), New SqlParameter("@postCode", postCode), New SqlParameter("@country", country), New SqlParameter("@telephone", telephone), New SqlParameter("@fax", fax), New SqlParameter("@mailAddress1", mailAddress1), New SqlParameter("@mailAddress2", mailAddress2), New SqlParameter("@mailCity", mailCity), New SqlParameter("@mailState", mailState), New SqlParameter("@mailPostCode", mailPostCode), New SqlParameter("@mailCountry", mailCountry), New SqlParameter("@jobTitle", jobTitle), New SqlParameter("@rank", rank), New SqlParameter("@status", status), New SqlParameter("@user_Email", user_Email), New SqlParameter("@mobile", mobile), New SqlParameter("@dateOfBirth", dateOfBirth), New SqlParameter("@idNumber", idNumber), New SqlParameter("@moduleCode", moduleCode), New SqlParameter("@roleCode", roleCode), New SqlParameter("@cultureID", cultureID), New SqlParameter("@userName", userName), New SqlParameter("@userPassword", userPassword), New SqlParameter("@idForModule", idForModule)}, Nothing, transaction, timeout)
+        Public Function qryMMSContact_Update(
+            ByVal contactID As Object,
+            ByVal contactName As Object,
+            ByVal title As Object,
+            ByVal firstName As Object,
+            ByVal middleName As Object,
+            ByVal lastName As Object,
+            ByVal address1 As Object,
+            ByVal address2 As Object,
+            ByVal city As Object,
+            ByVal state As Object,
+            ByVal postCode As Object,
+            ByVal country As Object,
+            ByVal telephone As Object,
+            ByVal fax As Object,
+            ByVal mailAddress1 As Object,
+            ByVal mailAddress2 As Object,
+            ByVal mailCity As Object,
+            ByVal mailState As Object,
+            ByVal mailPostCode As Object,
+            ByVal mailCountry As Object,
+            ByVal jobTitle As Object,
+            ByVal rank As Object,
+            ByVal status As Object,
+            ByVal user_Email As Object,
+            ByVal mobile As Object,
+            ByVal dateOfBirth As Object,
+            ByVal idNumber As Object,
+            ByVal moduleCode As Object,
+            ByVal roleCode As Object,
+            ByVal cultureID As Object,
+            ByVal userName As Object,
+            ByVal userPassword As Object,
+            ByVal idForModule As Object,
+            Optional ByVal transaction As SqlTransaction = Nothing,
+            Optional ByVal timeout As Integer = 0,
+            Optional ByVal flag As Boolean = False) As Integer
+            Return DataUtility.ExecuteNonQuery("qryMMSContact_Update", {
+                New SqlParameter("@contactID", contactID),
+                New SqlParameter("@contactName", contactName),
+                New SqlParameter("@title", title),
+                New SqlParameter("@firstName", firstName),
+                New SqlParameter("@middleName", middleName),
+                New SqlParameter("@lastName", lastName),
+                New SqlParameter("@address1", address1),
+                New SqlParameter("@address2", address2),
+                New SqlParameter("@city", city),
+                New SqlParameter("@state", state),
+                New SqlParameter("@postCode", postCode),
+                New SqlParameter("@country", country),
+                New SqlParameter("@telephone", telephone),
+                New SqlParameter("@fax", fax),
+                New SqlParameter("@mailAddress1", mailAddress1),
+                New SqlParameter("@mailAddress2", mailAddress2),
+                New SqlParameter("@mailCity", mailCity),
+                New SqlParameter("@mailState", mailState),
+                New SqlParameter("@mailPostCode", mailPostCode),
+                New SqlParameter("@mailCountry", mailCountry),
+                New SqlParameter("@jobTitle", jobTitle),
+                New SqlParameter("@rank", rank),
+                New SqlParameter("@status", status),
+                New SqlParameter("@user_Email", user_Email),
+                New SqlParameter("@mobile", mobile),
+                New SqlParameter("@dateOfBirth", dateOfBirth),
+                New SqlParameter("@idNumber", idNumber),
+                New SqlParameter("@moduleCode", moduleCode),
+                New SqlParameter("@roleCode", roleCode),
+                New SqlParameter("@cultureID", cultureID),
+                New SqlParameter("@userName", userName),
+                New SqlParameter("@userPassword", userPassword),
+                New SqlParameter("@idForModule", idForModule)}, Nothing, transaction, timeout)
         End Function
 
-        Public Function qryMMSZoneContact_ByEntityContactTypeId_Reader(ByVal contactTypeId As Integer, ByVal entityId As Long, Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader
+        Public Function qryMMSZoneContact_ByEntityContactTypeId_Reader(
+            ByVal contactTypeId As Integer,
+            ByVal entityId As Long,
+            Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader
             Return DataUtility.ExecuteReader("qryMMSZoneContact_ByEntityContactTypeId", {New SqlParameter("@contactTypeId", contactTypeId), New SqlParameter("@entityId", entityId)}, Nothing, transaction)
         End Function
 
-        Public Function qryMMSZoneContact_ByEntityListContactTypeId_Reader(ByVal contactTypeId As Integer, ByVal splitIds As Object, Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader
+        Public Function qryMMSZoneContact_ByEntityListContactTypeId_Reader(
+            ByVal contactTypeId As Integer,
+            ByVal splitIds As Object,
+            Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader
             Return DataUtility.ExecuteReader("qryMMSZoneContact_ByEntityListContactTypeId", {New SqlParameter("@contactTypeId", contactTypeId), New SqlParameter("@splitIds", splitIds)}, Nothing, transaction)
         End Function
 
-        Public Function qryMMSZoneContact_CheckExists_Scalar(ByVal contactId As Long, ByVal zoneId As Integer, ByVal contactTypeID As Integer, Optional ByVal transaction As SqlTransaction = Nothing) As Integer
-            Return CInt(DataUtility.ExecuteScalar("qryMMSZoneContact_CheckExists", {New SqlParameter("@contactId", contactId), New SqlParameter("@zoneId", zoneId), New SqlParameter("@contactTypeID", contactTypeID)}, Nothing, transaction))
+        Public Function qryMMSZoneContact_CheckExists_Scalar(
+            ByVal contactId As Long,
+            ByVal zoneId As Integer,
+            ByVal contactTypeID As Integer,
+            Optional ByVal transaction As SqlTransaction = Nothing) As Integer
+            Return CInt(DataUtility.ExecuteScalar("qryMMSZoneContact_CheckExists", {
+                New SqlParameter("@contactId", contactId),
+                New SqlParameter("@zoneId", zoneId),
+                New SqlParameter("@contactTypeID", contactTypeID)}, Nothing, transaction))
         End Function
 
-        Public Function qryMMSZoneContact_Delete(ByVal zoneId As Object, ByVal contactID As Object, ByVal contactTypeID As Object, Optional ByVal transaction As SqlTransaction = Nothing, Optional ByVal timeout As Integer = 0, Optional ByVal flag As Boolean = False) As Integer
-            Return DataUtility.ExecuteNonQuery("qryMMSZoneContact_Delete", {New SqlParameter("@zoneId", zoneId), New SqlParameter("@contactID", contactID), New SqlParameter("@contactTypeID", contactTypeID)}, Nothing, transaction, timeout)
+        Public Function qryMMSZoneContact_Delete(
+            ByVal zoneId As Object,
+            ByVal contactID As Object,
+            ByVal contactTypeID As Object,
+            Optional ByVal transaction As SqlTransaction = Nothing,
+            Optional ByVal timeout As Integer = 0,
+            Optional ByVal flag As Boolean = False) As Integer
+            Return DataUtility.ExecuteNonQuery("qryMMSZoneContact_Delete", {
+                New SqlParameter("@zoneId", zoneId),
+                New SqlParameter("@contactID", contactID),
+                New SqlParameter("@contactTypeID", contactTypeID)}, Nothing, transaction, timeout)
         End Function
 
-        Public Function qryMMSZoneContact_Insert(ByVal zoneId As Object, ByVal contactID As Object, ByVal contactTypeID As Object, Optional ByVal transaction As SqlTransaction = Nothing, Optional ByVal timeout As Integer = 0, Optional ByVal flag As Boolean = False) As Integer
-            Return DataUtility.ExecuteNonQuery("qryMMSZoneContact_Insert", {New SqlParameter("@zoneId", zoneId), New SqlParameter("@contactID", contactID), New SqlParameter("@contactTypeID", contactTypeID)}, Nothing, transaction, timeout)
+        Public Function qryMMSZoneContact_Insert(
+            ByVal zoneId As Object,
+            ByVal contactID As Object,
+            ByVal contactTypeID As Object,
+            Optional ByVal transaction As SqlTransaction = Nothing,
+            Optional ByVal timeout As Integer = 0,
+            Optional ByVal flag As Boolean = False) As Integer
+            Return DataUtility.ExecuteNonQuery("qryMMSZoneContact_Insert", {
+                New SqlParameter("@zoneId", zoneId),
+                New SqlParameter("@contactID", contactID),
+                New SqlParameter("@contactTypeID", contactTypeID)}, Nothing, transaction, timeout)
         End Function
 
-        Public Function qryMMSZoneContact_SelectByContactId_Reader(ByVal contactId As Long, Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader
+        Public Function qryMMSZoneContact_SelectByContactId_Reader(
+            ByVal contactId As Long,
+            Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader
             Return DataUtility.ExecuteReader("qryMMSZoneContact_SelectByContactId", {New SqlParameter("@contactId", contactId)}, Nothing, transaction)
         End Function
     End Module

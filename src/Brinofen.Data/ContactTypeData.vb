@@ -4,11 +4,16 @@ Namespace Global.Brinofen.Data
 
     Public Class ContactTypeData
 
-        Public Shared Function qryRENVATEC_ContactType_GetById_Reader(ByVal contactTypeID As Integer, Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader
+        Public Shared Function qryRENVATEC_ContactType_GetById_Reader(
+            ByVal contactTypeID As Integer,
+            Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader
             Return DataUtility.ExecuteReader("qryRENVATEC_ContactType_GetById", {New SqlParameter("@contactTypeID", contactTypeID)}, Nothing, transaction)
         End Function
 
-        Public Shared Function qryRENVATEC_ContactType_Insert(ByVal description As Object, ByVal contactTypeID As Object, Optional ByVal transaction As SqlTransaction = Nothing) As Integer
+        Public Shared Function qryRENVATEC_ContactType_Insert(
+            ByVal description As Object,
+            ByVal contactTypeID As Object,
+            Optional ByVal transaction As SqlTransaction = Nothing) As Integer
             Return DataUtility.ExecuteNonQuery("qryRENVATEC_ContactType_Insert", {New SqlParameter("@description", description), New SqlParameter("@contactTypeID", contactTypeID)}, Nothing, transaction)
         End Function
     End Class

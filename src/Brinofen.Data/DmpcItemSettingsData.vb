@@ -4,7 +4,9 @@ Namespace Global.Brinofen.Data
 
     Public Class DmpcItemSettingsData
 
-        Public Shared Function qryRENVATECDmpcItemSettings_List_Reader(ByVal entityId As Long, Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader
+        Public Shared Function qryRENVATECDmpcItemSettings_List_Reader(
+            ByVal entityId As Long,
+            Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader
             Return DataUtility.ExecuteReader("qryRENVATECDmpcItemSettings_List", {New SqlParameter("@entityId", entityId)}, Nothing, transaction)
         End Function
     End Class

@@ -4,31 +4,108 @@ Namespace Global.Brinofen.Data
 
     Public Module EmployeeData
 
-        Public Function qryMMSEmployee_GetEmployeeIdFromPOSIdName(ByVal pOSIdName As String, ByVal entityId As Long, Optional ByVal tableName As String = "table0", Optional ByVal connection As SqlConnection = Nothing, Optional ByVal transaction As SqlTransaction = Nothing) As DataSet
+        Public Function qryMMSEmployee_GetEmployeeIdFromPOSIdName(
+            ByVal pOSIdName As String,
+            ByVal entityId As Long,
+            Optional ByVal tableName As String = "table0",
+            Optional ByVal connection As SqlConnection = Nothing,
+            Optional ByVal transaction As SqlTransaction = Nothing) As DataSet
             Return DataUtility.ExecuteDataSet("qryMMSEmployee_GetEmployeeIdFromPOSIdName", {New SqlParameter("@pOSIdName", pOSIdName), New SqlParameter("@entityId", entityId)}, tableName, connection, transaction)
         End Function
 
-        Public Function qryMMSEmployee_InsertSecurityGroups(ByVal securityGroups As String, ByVal userID As Long, Optional ByVal transaction As SqlTransaction = Nothing) As Integer
+        Public Function qryMMSEmployee_InsertSecurityGroups(
+            ByVal securityGroups As String,
+            ByVal userID As Long,
+            Optional ByVal transaction As SqlTransaction = Nothing) As Integer
             Return DataUtility.ExecuteNonQuery("qryMMSEmployee_InsertSecurityGroups", {New SqlParameter("@securityGroups", securityGroups), New SqlParameter("@userID", userID)}, Nothing, transaction)
         End Function
 
-        Public Function qryMMSEmployee_LabourJob_Insert(ByVal systemEmployeeId As Long, ByVal jobId As Long, ByVal payRate As Decimal, ByVal isPrimary As Boolean, ByVal newJobId As Integer, Optional ByVal transaction As SqlTransaction = Nothing) As Integer
-            Return DataUtility.ExecuteNonQuery("qryMMSEmployee_LabourJob_Insert", {New SqlParameter("@systemEmployeeId", systemEmployeeId), New SqlParameter("@jobId", jobId), New SqlParameter("@payRate", payRate), New SqlParameter("@isPrimary", isPrimary), New SqlParameter("@newJobId", newJobId)}, Nothing, transaction)
+        Public Function qryMMSEmployee_LabourJob_Insert(
+            ByVal systemEmployeeId As Long,
+            ByVal jobId As Long,
+            ByVal payRate As Decimal,
+            ByVal isPrimary As Boolean,
+            ByVal newJobId As Integer,
+            Optional ByVal transaction As SqlTransaction = Nothing) As Integer
+            Return DataUtility.ExecuteNonQuery("qryMMSEmployee_LabourJob_Insert", {
+                New SqlParameter("@systemEmployeeId", systemEmployeeId),
+                New SqlParameter("@jobId", jobId),
+                New SqlParameter("@payRate", payRate),
+                New SqlParameter("@isPrimary", isPrimary),
+                New SqlParameter("@newJobId", newJobId)}, Nothing, transaction)
         End Function
 
-        Public Function qryMMSEmployee_RemoveSecurityGroups(ByVal securityGroupsList As String, ByVal userID As Long, Optional ByVal transaction As SqlTransaction = Nothing) As Integer
+        Public Function qryMMSEmployee_RemoveSecurityGroups(
+            ByVal securityGroupsList As String,
+            ByVal userID As Long,
+            Optional ByVal transaction As SqlTransaction = Nothing) As Integer
             Return DataUtility.ExecuteNonQuery("qryMMSEmployee_RemoveSecurityGroups", {New SqlParameter("@securityGroupsList", securityGroupsList), New SqlParameter("@userID", userID)}, Nothing, transaction)
         End Function
 
-        Public Function qryMMSEmployeeImport_UpdateEmployeeNumberWithUserID(ByVal userID As Long, Optional ByVal transaction As SqlTransaction = Nothing) As Integer
+        Public Function qryMMSEmployeeImport_UpdateEmployeeNumberWithUserID(
+            ByVal userID As Long,
+            Optional ByVal transaction As SqlTransaction = Nothing) As Integer
             Return DataUtility.ExecuteNonQuery("qryMMSEmployeeImport_UpdateEmployeeNumberWithUserID", {New SqlParameter("@userID", userID)}, Nothing, transaction)
         End Function
 
-        Public Function qryRENVATEC_Base_AttendShift_Insert(ByVal employeeID As Object, ByVal startTime As Object, ByVal endTime As Object, ByVal active As Object, ByVal source As Object, ByVal sourceID As Object, ByVal rostStartTime As Object, ByVal rostEndTime As Object, ByVal payStartTime As Object, ByVal payEndTime As Object, ByVal authorised As Object, ByVal jobID As Object, ByVal payRate As Object, ByVal entityID As Object, ByVal isSalesRelated As Object, ByVal salary As Object, ByVal lastConfirmed As Object, ByVal updated As Object, ByVal logged As Object, ByVal info As Object, ByVal calculatePayroll As Object, ByVal userID As Object, ByVal utcNow As DateTime, ByVal attendShiftID As Object, Optional ByVal transaction As SqlTransaction = Nothing, Optional ByVal timeout As Integer = 0, Optional ByVal flag As Boolean = False) As Integer
-            Return DataUtility.ExecuteNonQuery("qryRENVATEC_Base_AttendShift_Insert", {New SqlParameter("@employeeID", employeeID), New SqlParameter("@startTime", startTime), New SqlParameter("@endTime", endTime), New SqlParameter("@active", active), New SqlParameter("@source", source), New SqlParameter("@sourceID", sourceID), New SqlParameter("@rostStartTime", rostStartTime), New SqlParameter("@rostEndTime", rostEndTime), New SqlParameter("@payStartTime", payStartTime), New SqlParameter("@payEndTime", payEndTime), New SqlParameter("@authorised", authorised), New SqlParameter("@jobID", jobID), New SqlParameter("@payRate", payRate), New SqlParameter("@entityID", entityID), New SqlParameter("@isSalesRelated", isSalesRelated), New SqlParameter("@salary", salary), New SqlParameter("@lastConfirmed", lastConfirmed), New SqlParameter("@updated", updated), New SqlParameter("@logged", logged), New SqlParameter("@info", info), New SqlParameter("@calculatePayroll", calculatePayroll), New SqlParameter("@userID", userID), New SqlParameter("@utcNow", utcNow), New SqlParameter("@attendShiftID", attendShiftID)}, Nothing, transaction, timeout)
+        Public Function qryRENVATEC_Base_AttendShift_Insert(
+            ByVal employeeID As Object,
+            ByVal startTime As Object,
+            ByVal endTime As Object,
+            ByVal active As Object,
+            ByVal source As Object,
+            ByVal sourceID As Object,
+            ByVal rostStartTime As Object,
+            ByVal rostEndTime As Object,
+            ByVal payStartTime As Object,
+            ByVal payEndTime As Object,
+            ByVal authorised As Object,
+            ByVal jobID As Object,
+            ByVal payRate As Object,
+            ByVal entityID As Object,
+            ByVal isSalesRelated As Object,
+            ByVal salary As Object,
+            ByVal lastConfirmed As Object,
+            ByVal updated As Object,
+            ByVal logged As Object,
+            ByVal info As Object,
+            ByVal calculatePayroll As Object,
+            ByVal userID As Object,
+            ByVal utcNow As DateTime,
+            ByVal attendShiftID As Object,
+            Optional ByVal transaction As SqlTransaction = Nothing,
+            Optional ByVal timeout As Integer = 0,
+            Optional ByVal flag As Boolean = False) As Integer
+            Return DataUtility.ExecuteNonQuery("qryRENVATEC_Base_AttendShift_Insert", {
+                New SqlParameter("@employeeID", employeeID),
+                New SqlParameter("@startTime", startTime),
+                New SqlParameter("@endTime", endTime),
+                New SqlParameter("@active", active),
+                New SqlParameter("@source", source),
+                New SqlParameter("@sourceID", sourceID),
+                New SqlParameter("@rostStartTime", rostStartTime),
+                New SqlParameter("@rostEndTime", rostEndTime),
+                New SqlParameter("@payStartTime", payStartTime),
+                New SqlParameter("@payEndTime", payEndTime),
+                New SqlParameter("@authorised", authorised),
+                New SqlParameter("@jobID", jobID),
+                New SqlParameter("@payRate", payRate),
+                New SqlParameter("@entityID", entityID),
+                New SqlParameter("@isSalesRelated", isSalesRelated),
+                New SqlParameter("@salary", salary),
+                New SqlParameter("@lastConfirmed", lastConfirmed),
+                New SqlParameter("@updated", updated),
+                New SqlParameter("@logged", logged),
+                New SqlParameter("@info", info),
+                New SqlParameter("@calculatePayroll", calculatePayroll),
+                New SqlParameter("@userID", userID),
+                New SqlParameter("@utcNow", utcNow),
+                New SqlParameter("@attendShiftID", attendShiftID)}, Nothing, transaction, timeout)
         End Function
 
-        Public Function qryRENVATEC_Base_EmployeeAvailabilityReport_List_Reader(ByVal entityID As Long, Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader
+        Public Function qryRENVATEC_Base_EmployeeAvailabilityReport_List_Reader(
+            ByVal entityID As Long,
+            Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader
             Return DataUtility.ExecuteReader("qryRENVATEC_Base_EmployeeAvailabilityReport_List", {New SqlParameter("@entityID", entityID)}, Nothing, transaction)
         End Function
     End Module

@@ -4,120 +4,593 @@ Namespace Global.Brinofen.Data
 
     Public Module InventoryData
 
-        Public Function qryMMSInventory_AddProduction(ByVal entityID As Long, ByVal itemID As Long, ByVal transactionTime As Date, ByVal startDate As Date, ByVal endDate As Date, ByVal quantity As Double, ByVal cost As Decimal, Optional ByVal transaction As SqlTransaction = Nothing) As Integer
-            Return DataUtility.ExecuteNonQuery("qryMMSInventory_AddProduction", {New SqlParameter("@entityID", entityID), New SqlParameter("@itemID", itemID), New SqlParameter("@transactionTime", transactionTime), New SqlParameter("@startDate", startDate), New SqlParameter("@endDate", endDate), New SqlParameter("@quantity", quantity), New SqlParameter("@cost", cost)}, Nothing, transaction)
+        Public Function qryMMSInventory_AddProduction(
+            ByVal entityID As Long,
+            ByVal itemID As Long,
+            ByVal transactionTime As Date,
+            ByVal startDate As Date,
+            ByVal endDate As Date,
+            ByVal quantity As Double,
+            ByVal cost As Decimal,
+            Optional ByVal transaction As SqlTransaction = Nothing) As Integer
+            Return DataUtility.ExecuteNonQuery("qryMMSInventory_AddProduction", {
+                New SqlParameter("@entityID", entityID),
+                New SqlParameter("@itemID", itemID),
+                New SqlParameter("@transactionTime", transactionTime),
+                New SqlParameter("@startDate", startDate),
+                New SqlParameter("@endDate", endDate),
+                New SqlParameter("@quantity", quantity),
+                New SqlParameter("@cost", cost)}, Nothing, transaction)
         End Function
 
-        Public Function qryMMSInventory_AddPurchase(ByVal entityID As Long, ByVal itemID As Long, ByVal transactionTime As Date, ByVal startDate As Date, ByVal endDate As Date, ByVal quantity As Double, ByVal purchaseAmount As Decimal, ByVal authorisedBy As String, ByVal vendorID As Long, ByVal newInventoryUnitCost As Decimal, ByVal newPurchasePrice As Decimal, ByVal vendorCode As String, Optional ByVal transaction As SqlTransaction = Nothing) As Integer
-            Return DataUtility.ExecuteNonQuery("qryMMSInventory_AddPurchase", {New SqlParameter("@entityID", entityID), New SqlParameter("@itemID", itemID), New SqlParameter("@transactionTime", transactionTime), New SqlParameter("@startDate", startDate), New SqlParameter("@endDate", endDate), New SqlParameter("@quantity", quantity), New SqlParameter("@purchaseAmount", purchaseAmount), New SqlParameter("@authorisedBy", authorisedBy), New SqlParameter("@vendorID", vendorID), New SqlParameter("@newInventoryUnitCost", newInventoryUnitCost), New SqlParameter("@newPurchasePrice", newPurchasePrice), New SqlParameter("@vendorCode", vendorCode)}, Nothing, transaction)
+        Public Function qryMMSInventory_AddPurchase(
+            ByVal entityID As Long,
+            ByVal itemID As Long,
+            ByVal transactionTime As Date,
+            ByVal startDate As Date,
+            ByVal endDate As Date,
+            ByVal quantity As Double,
+            ByVal purchaseAmount As Decimal,
+            ByVal authorisedBy As String,
+            ByVal vendorID As Long,
+            ByVal newInventoryUnitCost As Decimal,
+            ByVal newPurchasePrice As Decimal,
+            ByVal vendorCode As String,
+            Optional ByVal transaction As SqlTransaction = Nothing) As Integer
+            Return DataUtility.ExecuteNonQuery("qryMMSInventory_AddPurchase", {
+                New SqlParameter("@entityID", entityID),
+                New SqlParameter("@itemID", itemID),
+                New SqlParameter("@transactionTime", transactionTime),
+                New SqlParameter("@startDate", startDate),
+                New SqlParameter("@endDate", endDate),
+                New SqlParameter("@quantity", quantity),
+                New SqlParameter("@purchaseAmount", purchaseAmount),
+                New SqlParameter("@authorisedBy", authorisedBy),
+                New SqlParameter("@vendorID", vendorID),
+                New SqlParameter("@newInventoryUnitCost", newInventoryUnitCost),
+                New SqlParameter("@newPurchasePrice", newPurchasePrice),
+                New SqlParameter("@vendorCode", vendorCode)}, Nothing, transaction)
         End Function
 
-        Public Function qryMMSInventory_AdjustForFulfillmentDispatch(ByVal entityID As Long, ByVal itemID As Long, ByVal transactionTime As Date, ByVal startDate As Date, ByVal endDate As Date, ByVal dispatchQty As Double, ByVal dispatchAmt As Decimal, ByVal dispatchCost As Decimal, ByVal lastStockCountDate As Date, ByVal stockCountProcessingWriteToVarianceTable As Boolean, Optional ByVal transaction As SqlTransaction = Nothing) As Integer
-            Return DataUtility.ExecuteNonQuery("qryMMSInventory_AdjustForFulfillmentDispatch", {New SqlParameter("@entityID", entityID), New SqlParameter("@itemID", itemID), New SqlParameter("@transactionTime", transactionTime), New SqlParameter("@startDate", startDate), New SqlParameter("@endDate", endDate), New SqlParameter("@dispatchQty", dispatchQty), New SqlParameter("@dispatchAmt", dispatchAmt), New SqlParameter("@dispatchCost", dispatchCost), New SqlParameter("@lastStockCountDate", lastStockCountDate), New SqlParameter("@stockCountProcessingWriteToVarianceTable", stockCountProcessingWriteToVarianceTable)}, Nothing, transaction)
+        Public Function qryMMSInventory_AdjustForFulfillmentDispatch(
+            ByVal entityID As Long,
+            ByVal itemID As Long,
+            ByVal transactionTime As Date,
+            ByVal startDate As Date,
+            ByVal endDate As Date,
+            ByVal dispatchQty As Double,
+            ByVal dispatchAmt As Decimal,
+            ByVal dispatchCost As Decimal,
+            ByVal lastStockCountDate As Date,
+            ByVal stockCountProcessingWriteToVarianceTable As Boolean,
+            Optional ByVal transaction As SqlTransaction = Nothing) As Integer
+            Return DataUtility.ExecuteNonQuery("qryMMSInventory_AdjustForFulfillmentDispatch", {
+                New SqlParameter("@entityID", entityID),
+                New SqlParameter("@itemID", itemID),
+                New SqlParameter("@transactionTime", transactionTime),
+                New SqlParameter("@startDate", startDate),
+                New SqlParameter("@endDate", endDate),
+                New SqlParameter("@dispatchQty", dispatchQty),
+                New SqlParameter("@dispatchAmt", dispatchAmt),
+                New SqlParameter("@dispatchCost", dispatchCost),
+                New SqlParameter("@lastStockCountDate", lastStockCountDate),
+                New SqlParameter("@stockCountProcessingWriteToVarianceTable", stockCountProcessingWriteToVarianceTable)}, Nothing, transaction)
         End Function
 
-        Public Function qryMMSInventory_AdjustForInternalUse(ByVal entityID As Long, ByVal itemID As Long, ByVal transactionTime As Date, ByVal startDate As Date, ByVal endDate As Date, ByVal quantity As Double, ByVal cost As Decimal, ByVal lastStockCountDate As Date, ByVal stockCountProcessingWriteToVarianceTable As Boolean, Optional ByVal transaction As SqlTransaction = Nothing) As Integer
-            Return DataUtility.ExecuteNonQuery("qryMMSInventory_AdjustForInternalUse", {New SqlParameter("@entityID", entityID), New SqlParameter("@itemID", itemID), New SqlParameter("@transactionTime", transactionTime), New SqlParameter("@startDate", startDate), New SqlParameter("@endDate", endDate), New SqlParameter("@quantity", quantity), New SqlParameter("@cost", cost), New SqlParameter("@lastStockCountDate", lastStockCountDate), New SqlParameter("@stockCountProcessingWriteToVarianceTable", stockCountProcessingWriteToVarianceTable)}, Nothing, transaction)
+        Public Function qryMMSInventory_AdjustForInternalUse(
+            ByVal entityID As Long,
+            ByVal itemID As Long,
+            ByVal transactionTime As Date,
+            ByVal startDate As Date,
+            ByVal endDate As Date,
+            ByVal quantity As Double,
+            ByVal cost As Decimal,
+            ByVal lastStockCountDate As Date,
+            ByVal stockCountProcessingWriteToVarianceTable As Boolean,
+            Optional ByVal transaction As SqlTransaction = Nothing) As Integer
+            Return DataUtility.ExecuteNonQuery("qryMMSInventory_AdjustForInternalUse", {
+                New SqlParameter("@entityID", entityID),
+                New SqlParameter("@itemID", itemID),
+                New SqlParameter("@transactionTime", transactionTime),
+                New SqlParameter("@startDate", startDate),
+                New SqlParameter("@endDate", endDate),
+                New SqlParameter("@quantity", quantity),
+                New SqlParameter("@cost", cost),
+                New SqlParameter("@lastStockCountDate", lastStockCountDate),
+                New SqlParameter("@stockCountProcessingWriteToVarianceTable", stockCountProcessingWriteToVarianceTable)}, Nothing, transaction)
         End Function
 
-        Public Function qryMMSInventory_AdjustForProduction(ByVal entityID As Long, ByVal itemID As Long, ByVal transactionTime As Date, ByVal startDate As Date, ByVal endDate As Date, ByVal quantity As Double, ByVal cost As Decimal, ByVal lastStockCountDate As Date, ByVal stockCountProcessingWriteToVarianceTable As Boolean, Optional ByVal transaction As SqlTransaction = Nothing) As Integer
-            Return DataUtility.ExecuteNonQuery("qryMMSInventory_AdjustForProduction", {New SqlParameter("@entityID", entityID), New SqlParameter("@itemID", itemID), New SqlParameter("@transactionTime", transactionTime), New SqlParameter("@startDate", startDate), New SqlParameter("@endDate", endDate), New SqlParameter("@quantity", quantity), New SqlParameter("@cost", cost), New SqlParameter("@lastStockCountDate", lastStockCountDate), New SqlParameter("@stockCountProcessingWriteToVarianceTable", stockCountProcessingWriteToVarianceTable)}, Nothing, transaction)
+        Public Function qryMMSInventory_AdjustForProduction(
+            ByVal entityID As Long,
+            ByVal itemID As Long,
+            ByVal transactionTime As Date,
+            ByVal startDate As Date,
+            ByVal endDate As Date,
+            ByVal quantity As Double,
+            ByVal cost As Decimal,
+            ByVal lastStockCountDate As Date,
+            ByVal stockCountProcessingWriteToVarianceTable As Boolean,
+            Optional ByVal transaction As SqlTransaction = Nothing) As Integer
+            Return DataUtility.ExecuteNonQuery("qryMMSInventory_AdjustForProduction", {
+                New SqlParameter("@entityID", entityID),
+                New SqlParameter("@itemID", itemID),
+                New SqlParameter("@transactionTime", transactionTime),
+                New SqlParameter("@startDate", startDate),
+                New SqlParameter("@endDate", endDate),
+                New SqlParameter("@quantity", quantity),
+                New SqlParameter("@cost", cost),
+                New SqlParameter("@lastStockCountDate", lastStockCountDate),
+                New SqlParameter("@stockCountProcessingWriteToVarianceTable", stockCountProcessingWriteToVarianceTable)}, Nothing, transaction)
         End Function
 
-        Public Function qryMMSInventory_AdjustForProductionUse(ByVal entityID As Long, ByVal itemID As Long, ByVal transactionTime As Date, ByVal startDate As Date, ByVal endDate As Date, ByVal quantity As Double, ByVal cost As Decimal, ByVal lastStockCountDate As Date, ByVal stockCountProcessingWriteToVarianceTable As Boolean, Optional ByVal transaction As SqlTransaction = Nothing) As Integer
-            Return DataUtility.ExecuteNonQuery("qryMMSInventory_AdjustForProductionUse", {New SqlParameter("@entityID", entityID), New SqlParameter("@itemID", itemID), New SqlParameter("@transactionTime", transactionTime), New SqlParameter("@startDate", startDate), New SqlParameter("@endDate", endDate), New SqlParameter("@quantity", quantity), New SqlParameter("@cost", cost), New SqlParameter("@lastStockCountDate", lastStockCountDate), New SqlParameter("@stockCountProcessingWriteToVarianceTable", stockCountProcessingWriteToVarianceTable)}, Nothing, transaction)
+        Public Function qryMMSInventory_AdjustForProductionUse(
+            ByVal entityID As Long,
+            ByVal itemID As Long,
+            ByVal transactionTime As Date,
+            ByVal startDate As Date,
+            ByVal endDate As Date,
+            ByVal quantity As Double,
+            ByVal cost As Decimal,
+            ByVal lastStockCountDate As Date,
+            ByVal stockCountProcessingWriteToVarianceTable As Boolean,
+            Optional ByVal transaction As SqlTransaction = Nothing) As Integer
+            Return DataUtility.ExecuteNonQuery("qryMMSInventory_AdjustForProductionUse", {
+                New SqlParameter("@entityID", entityID),
+                New SqlParameter("@itemID", itemID),
+                New SqlParameter("@transactionTime", transactionTime),
+                New SqlParameter("@startDate", startDate),
+                New SqlParameter("@endDate", endDate),
+                New SqlParameter("@quantity", quantity),
+                New SqlParameter("@cost", cost),
+                New SqlParameter("@lastStockCountDate", lastStockCountDate),
+                New SqlParameter("@stockCountProcessingWriteToVarianceTable", stockCountProcessingWriteToVarianceTable)}, Nothing, transaction)
         End Function
 
-        Public Function qryMMSInventory_AdjustForPurchase(ByVal entityID As Long, ByVal itemID As Long, ByVal transactionTime As Date, ByVal startDate As Date, ByVal endDate As Date, ByVal quantity As Double, ByVal purchaseAmount As Decimal, ByVal lastStockTakeDate As Date, ByVal authorisedBy As String, ByVal vendorID As Long, ByVal newInventoryUnitCost As Decimal, ByVal newPurchasePrice As Decimal, ByVal vendorCode As String, ByVal stockCountProcessingWriteToVarianceTable As Boolean, Optional ByVal transaction As SqlTransaction = Nothing) As Integer
-            Return DataUtility.ExecuteNonQuery("qryMMSInventory_AdjustForPurchase", {New SqlParameter("@entityID", entityID), New SqlParameter("@itemID", itemID), New SqlParameter("@transactionTime", transactionTime), New SqlParameter("@startDate", startDate), New SqlParameter("@endDate", endDate), New SqlParameter("@quantity", quantity), New SqlParameter("@purchaseAmount", purchaseAmount), New SqlParameter("@lastStockTakeDate", lastStockTakeDate), New SqlParameter("@authorisedBy", authorisedBy), New SqlParameter("@vendorID", vendorID), New SqlParameter("@newInventoryUnitCost", newInventoryUnitCost), New SqlParameter("@newPurchasePrice", newPurchasePrice), New SqlParameter("@vendorCode", vendorCode), New SqlParameter("@stockCountProcessingWriteToVarianceTable", stockCountProcessingWriteToVarianceTable)}, Nothing, transaction)
+        Public Function qryMMSInventory_AdjustForPurchase(
+            ByVal entityID As Long,
+            ByVal itemID As Long,
+            ByVal transactionTime As Date,
+            ByVal startDate As Date,
+            ByVal endDate As Date,
+            ByVal quantity As Double,
+            ByVal purchaseAmount As Decimal,
+            ByVal lastStockTakeDate As Date,
+            ByVal authorisedBy As String,
+            ByVal vendorID As Long,
+            ByVal newInventoryUnitCost As Decimal,
+            ByVal newPurchasePrice As Decimal,
+            ByVal vendorCode As String,
+            ByVal stockCountProcessingWriteToVarianceTable As Boolean,
+            Optional ByVal transaction As SqlTransaction = Nothing) As Integer
+            Return DataUtility.ExecuteNonQuery("qryMMSInventory_AdjustForPurchase", {
+                New SqlParameter("@entityID", entityID),
+                New SqlParameter("@itemID", itemID),
+                New SqlParameter("@transactionTime", transactionTime),
+                New SqlParameter("@startDate", startDate),
+                New SqlParameter("@endDate", endDate),
+                New SqlParameter("@quantity", quantity),
+                New SqlParameter("@purchaseAmount", purchaseAmount),
+                New SqlParameter("@lastStockTakeDate", lastStockTakeDate),
+                New SqlParameter("@authorisedBy", authorisedBy),
+                New SqlParameter("@vendorID", vendorID),
+                New SqlParameter("@newInventoryUnitCost", newInventoryUnitCost),
+                New SqlParameter("@newPurchasePrice", newPurchasePrice),
+                New SqlParameter("@vendorCode", vendorCode),
+                New SqlParameter("@stockCountProcessingWriteToVarianceTable", stockCountProcessingWriteToVarianceTable)}, Nothing, transaction)
         End Function
 
-        Public Function qryMMSInventory_AdjustForPurchaseReturn(ByVal entityID As Long, ByVal itemID As Long, ByVal transactionTime As Date, ByVal startDate As Date, ByVal endDate As Date, ByVal quantity As Double, ByVal amount As Decimal, ByVal lastStockCountDate As Date, ByVal stockCountProcessingWriteToVarianceTable As Boolean, Optional ByVal transaction As SqlTransaction = Nothing) As Integer
-            Return DataUtility.ExecuteNonQuery("qryMMSInventory_AdjustForPurchaseReturn", {New SqlParameter("@entityID", entityID), New SqlParameter("@itemID", itemID), New SqlParameter("@transactionTime", transactionTime), New SqlParameter("@startDate", startDate), New SqlParameter("@endDate", endDate), New SqlParameter("@quantity", quantity), New SqlParameter("@amount", amount), New SqlParameter("@lastStockCountDate", lastStockCountDate), New SqlParameter("@stockCountProcessingWriteToVarianceTable", stockCountProcessingWriteToVarianceTable)}, Nothing, transaction)
+        Public Function qryMMSInventory_AdjustForPurchaseReturn(
+            ByVal entityID As Long,
+            ByVal itemID As Long,
+            ByVal transactionTime As Date,
+            ByVal startDate As Date,
+            ByVal endDate As Date,
+            ByVal quantity As Double,
+            ByVal amount As Decimal,
+            ByVal lastStockCountDate As Date,
+            ByVal stockCountProcessingWriteToVarianceTable As Boolean,
+            Optional ByVal transaction As SqlTransaction = Nothing) As Integer
+            Return DataUtility.ExecuteNonQuery("qryMMSInventory_AdjustForPurchaseReturn", {
+                New SqlParameter("@entityID", entityID),
+                New SqlParameter("@itemID", itemID),
+                New SqlParameter("@transactionTime", transactionTime),
+                New SqlParameter("@startDate", startDate),
+                New SqlParameter("@endDate", endDate),
+                New SqlParameter("@quantity", quantity),
+                New SqlParameter("@amount", amount),
+                New SqlParameter("@lastStockCountDate", lastStockCountDate),
+                New SqlParameter("@stockCountProcessingWriteToVarianceTable", stockCountProcessingWriteToVarianceTable)}, Nothing, transaction)
         End Function
 
-        Public Function qryMMSInventory_AdjustForSale(ByVal entityID As Long, ByVal itemID As Long, ByVal transactionTime As Date, ByVal startDate As Date, ByVal endDate As Date, ByVal quantity As Double, ByVal salesAmt As Decimal, ByVal cost As Decimal, ByVal lastStockCountDate As Date, ByVal stockCountProcessingWriteToVarianceTable As Boolean, Optional ByVal transaction As SqlTransaction = Nothing) As Integer
-            Return DataUtility.ExecuteNonQuery("qryMMSInventory_AdjustForSale", {New SqlParameter("@entityID", entityID), New SqlParameter("@itemID", itemID), New SqlParameter("@transactionTime", transactionTime), New SqlParameter("@startDate", startDate), New SqlParameter("@endDate", endDate), New SqlParameter("@quantity", quantity), New SqlParameter("@salesAmt", salesAmt), New SqlParameter("@cost", cost), New SqlParameter("@lastStockCountDate", lastStockCountDate), New SqlParameter("@stockCountProcessingWriteToVarianceTable", stockCountProcessingWriteToVarianceTable)}, Nothing, transaction)
+        Public Function qryMMSInventory_AdjustForSale(
+            ByVal entityID As Long,
+            ByVal itemID As Long,
+            ByVal transactionTime As Date,
+            ByVal startDate As Date,
+            ByVal endDate As Date,
+            ByVal quantity As Double,
+            ByVal salesAmt As Decimal,
+            ByVal cost As Decimal,
+            ByVal lastStockCountDate As Date,
+            ByVal stockCountProcessingWriteToVarianceTable As Boolean,
+            Optional ByVal transaction As SqlTransaction = Nothing) As Integer
+            Return DataUtility.ExecuteNonQuery("qryMMSInventory_AdjustForSale", {
+                New SqlParameter("@entityID", entityID),
+                New SqlParameter("@itemID", itemID),
+                New SqlParameter("@transactionTime", transactionTime),
+                New SqlParameter("@startDate", startDate),
+                New SqlParameter("@endDate", endDate),
+                New SqlParameter("@quantity", quantity),
+                New SqlParameter("@salesAmt", salesAmt),
+                New SqlParameter("@cost", cost),
+                New SqlParameter("@lastStockCountDate", lastStockCountDate),
+                New SqlParameter("@stockCountProcessingWriteToVarianceTable", stockCountProcessingWriteToVarianceTable)}, Nothing, transaction)
         End Function
 
-        Public Function qryMMSInventory_AdjustForStockCount(ByVal entityID As Long, ByVal itemID As Long, ByVal transactionTime As Date, ByVal startDate As Date, ByVal endDate As Date, ByVal varianceQty As Double, ByVal unitCost As Decimal, Optional ByVal transaction As SqlTransaction = Nothing) As Integer
-            Return DataUtility.ExecuteNonQuery("qryMMSInventory_AdjustForStockCount", {New SqlParameter("@entityID", entityID), New SqlParameter("@itemID", itemID), New SqlParameter("@transactionTime", transactionTime), New SqlParameter("@startDate", startDate), New SqlParameter("@endDate", endDate), New SqlParameter("@varianceQty", varianceQty), New SqlParameter("@unitCost", unitCost)}, Nothing, transaction)
+        Public Function qryMMSInventory_AdjustForStockCount(
+            ByVal entityID As Long,
+            ByVal itemID As Long,
+            ByVal transactionTime As Date,
+            ByVal startDate As Date,
+            ByVal endDate As Date,
+            ByVal varianceQty As Double,
+            ByVal unitCost As Decimal,
+            Optional ByVal transaction As SqlTransaction = Nothing) As Integer
+            Return DataUtility.ExecuteNonQuery("qryMMSInventory_AdjustForStockCount", {
+                New SqlParameter("@entityID", entityID),
+                New SqlParameter("@itemID", itemID),
+                New SqlParameter("@transactionTime", transactionTime),
+                New SqlParameter("@startDate", startDate),
+                New SqlParameter("@endDate", endDate),
+                New SqlParameter("@varianceQty", varianceQty),
+                New SqlParameter("@unitCost", unitCost)}, Nothing, transaction)
         End Function
 
-        Public Function qryMMSInventory_AdjustForTransferIn(ByVal entityID As Long, ByVal itemID As Long, ByVal transactionTime As Date, ByVal startDate As Date, ByVal endDate As Date, ByVal quantity As Double, ByVal cost As Decimal, ByVal lastStockCountDate As Date, ByVal lastCost As Decimal, ByVal newInventoryUnitCost As Decimal, ByVal stockCountProcessingWriteToVarianceTable As Boolean, Optional ByVal transaction As SqlTransaction = Nothing) As Integer
-            Return DataUtility.ExecuteNonQuery("qryMMSInventory_AdjustForTransferIn", {New SqlParameter("@entityID", entityID), New SqlParameter("@itemID", itemID), New SqlParameter("@transactionTime", transactionTime), New SqlParameter("@startDate", startDate), New SqlParameter("@endDate", endDate), New SqlParameter("@quantity", quantity), New SqlParameter("@cost", cost), New SqlParameter("@lastStockCountDate", lastStockCountDate), New SqlParameter("@lastCost", lastCost), New SqlParameter("@newInventoryUnitCost", newInventoryUnitCost), New SqlParameter("@stockCountProcessingWriteToVarianceTable", stockCountProcessingWriteToVarianceTable)}, Nothing, transaction)
+        Public Function qryMMSInventory_AdjustForTransferIn(
+            ByVal entityID As Long,
+            ByVal itemID As Long,
+            ByVal transactionTime As Date,
+            ByVal startDate As Date,
+            ByVal endDate As Date,
+            ByVal quantity As Double,
+            ByVal cost As Decimal,
+            ByVal lastStockCountDate As Date,
+            ByVal lastCost As Decimal,
+            ByVal newInventoryUnitCost As Decimal,
+            ByVal stockCountProcessingWriteToVarianceTable As Boolean,
+            Optional ByVal transaction As SqlTransaction = Nothing) As Integer
+            Return DataUtility.ExecuteNonQuery("qryMMSInventory_AdjustForTransferIn", {
+                New SqlParameter("@entityID", entityID),
+                New SqlParameter("@itemID", itemID),
+                New SqlParameter("@transactionTime", transactionTime),
+                New SqlParameter("@startDate", startDate),
+                New SqlParameter("@endDate", endDate),
+                New SqlParameter("@quantity", quantity),
+                New SqlParameter("@cost", cost),
+                New SqlParameter("@lastStockCountDate", lastStockCountDate),
+                New SqlParameter("@lastCost", lastCost),
+                New SqlParameter("@newInventoryUnitCost", newInventoryUnitCost),
+                New SqlParameter("@stockCountProcessingWriteToVarianceTable", stockCountProcessingWriteToVarianceTable)}, Nothing, transaction)
         End Function
 
-        Public Function qryMMSInventory_AdjustForTransferOut(ByVal entityID As Long, ByVal itemID As Long, ByVal transactionTime As Date, ByVal startDate As Date, ByVal endDate As Date, ByVal quantity As Double, ByVal cost As Decimal, ByVal lastStockCountDate As Date, ByVal stockCountProcessingWriteToVarianceTable As Boolean, Optional ByVal transaction As SqlTransaction = Nothing) As Integer
-            Return DataUtility.ExecuteNonQuery("qryMMSInventory_AdjustForTransferOut", {New SqlParameter("@entityID", entityID), New SqlParameter("@itemID", itemID), New SqlParameter("@transactionTime", transactionTime), New SqlParameter("@startDate", startDate), New SqlParameter("@endDate", endDate), New SqlParameter("@quantity", quantity), New SqlParameter("@cost", cost), New SqlParameter("@lastStockCountDate", lastStockCountDate), New SqlParameter("@stockCountProcessingWriteToVarianceTable", stockCountProcessingWriteToVarianceTable)}, Nothing, transaction)
+        Public Function qryMMSInventory_AdjustForTransferOut(
+            ByVal entityID As Long,
+            ByVal itemID As Long,
+            ByVal transactionTime As Date,
+            ByVal startDate As Date,
+            ByVal endDate As Date,
+            ByVal quantity As Double,
+            ByVal cost As Decimal,
+            ByVal lastStockCountDate As Date,
+            ByVal stockCountProcessingWriteToVarianceTable As Boolean,
+            Optional ByVal transaction As SqlTransaction = Nothing) As Integer
+            Return DataUtility.ExecuteNonQuery("qryMMSInventory_AdjustForTransferOut", {
+                New SqlParameter("@entityID", entityID),
+                New SqlParameter("@itemID", itemID),
+                New SqlParameter("@transactionTime", transactionTime),
+                New SqlParameter("@startDate", startDate),
+                New SqlParameter("@endDate", endDate),
+                New SqlParameter("@quantity", quantity),
+                New SqlParameter("@cost", cost),
+                New SqlParameter("@lastStockCountDate", lastStockCountDate),
+                New SqlParameter("@stockCountProcessingWriteToVarianceTable", stockCountProcessingWriteToVarianceTable)}, Nothing, transaction)
         End Function
 
-        Public Function qryMMSInventory_AdjustForWaste(ByVal entityID As Long, ByVal itemID As Long, ByVal transactionTime As Date, ByVal startDate As Date, ByVal endDate As Date, ByVal quantity As Double, ByVal cost As Decimal, ByVal lastStockCountDate As Date, ByVal stockCountProcessingWriteToVarianceTable As Boolean, Optional ByVal transaction As SqlTransaction = Nothing) As Integer
-            Return DataUtility.ExecuteNonQuery("qryMMSInventory_AdjustForWaste", {New SqlParameter("@entityID", entityID), New SqlParameter("@itemID", itemID), New SqlParameter("@transactionTime", transactionTime), New SqlParameter("@startDate", startDate), New SqlParameter("@endDate", endDate), New SqlParameter("@quantity", quantity), New SqlParameter("@cost", cost), New SqlParameter("@lastStockCountDate", lastStockCountDate), New SqlParameter("@stockCountProcessingWriteToVarianceTable", stockCountProcessingWriteToVarianceTable)}, Nothing, transaction)
+        Public Function qryMMSInventory_AdjustForWaste(
+            ByVal entityID As Long,
+            ByVal itemID As Long,
+            ByVal transactionTime As Date,
+            ByVal startDate As Date,
+            ByVal endDate As Date,
+            ByVal quantity As Double,
+            ByVal cost As Decimal,
+            ByVal lastStockCountDate As Date,
+            ByVal stockCountProcessingWriteToVarianceTable As Boolean,
+            Optional ByVal transaction As SqlTransaction = Nothing) As Integer
+            Return DataUtility.ExecuteNonQuery("qryMMSInventory_AdjustForWaste", {
+                New SqlParameter("@entityID", entityID),
+                New SqlParameter("@itemID", itemID),
+                New SqlParameter("@transactionTime", transactionTime),
+                New SqlParameter("@startDate", startDate),
+                New SqlParameter("@endDate", endDate),
+                New SqlParameter("@quantity", quantity),
+                New SqlParameter("@cost", cost),
+                New SqlParameter("@lastStockCountDate", lastStockCountDate),
+                New SqlParameter("@stockCountProcessingWriteToVarianceTable", stockCountProcessingWriteToVarianceTable)}, Nothing, transaction)
         End Function
 
-        Public Function qryMMSInventory_DeductEOD(ByVal entityID As Long, ByVal itemID As Long, ByVal transactionTime As Date, ByVal startDate As Date, ByVal endDate As Date, ByVal quantity As Double, ByVal cost As Decimal, Optional ByVal transaction As SqlTransaction = Nothing) As Integer
-            Return DataUtility.ExecuteNonQuery("qryMMSInventory_DeductEOD", {New SqlParameter("@entityID", entityID), New SqlParameter("@itemID", itemID), New SqlParameter("@transactionTime", transactionTime), New SqlParameter("@startDate", startDate), New SqlParameter("@endDate", endDate), New SqlParameter("@quantity", quantity), New SqlParameter("@cost", cost)}, Nothing, transaction)
+        Public Function qryMMSInventory_DeductEOD(
+            ByVal entityID As Long,
+            ByVal itemID As Long,
+            ByVal transactionTime As Date,
+            ByVal startDate As Date,
+            ByVal endDate As Date,
+            ByVal quantity As Double,
+            ByVal cost As Decimal,
+            Optional ByVal transaction As SqlTransaction = Nothing) As Integer
+            Return DataUtility.ExecuteNonQuery("qryMMSInventory_DeductEOD", {
+                New SqlParameter("@entityID", entityID),
+                New SqlParameter("@itemID", itemID),
+                New SqlParameter("@transactionTime", transactionTime),
+                New SqlParameter("@startDate", startDate),
+                New SqlParameter("@endDate", endDate),
+                New SqlParameter("@quantity", quantity),
+                New SqlParameter("@cost", cost)}, Nothing, transaction)
         End Function
 
-        Public Function qryMMSInventory_DeductInternalUse(ByVal entityID As Long, ByVal itemID As Long, ByVal transactionTime As Date, ByVal startDate As Date, ByVal endDate As Date, ByVal quantity As Double, ByVal cost As Decimal, Optional ByVal transaction As SqlTransaction = Nothing) As Integer
-            Return DataUtility.ExecuteNonQuery("qryMMSInventory_DeductInternalUse", {New SqlParameter("@entityID", entityID), New SqlParameter("@itemID", itemID), New SqlParameter("@transactionTime", transactionTime), New SqlParameter("@startDate", startDate), New SqlParameter("@endDate", endDate), New SqlParameter("@quantity", quantity), New SqlParameter("@cost", cost)}, Nothing, transaction)
+        Public Function qryMMSInventory_DeductInternalUse(
+            ByVal entityID As Long,
+            ByVal itemID As Long,
+            ByVal transactionTime As Date,
+            ByVal startDate As Date,
+            ByVal endDate As Date,
+            ByVal quantity As Double,
+            ByVal cost As Decimal,
+            Optional ByVal transaction As SqlTransaction = Nothing) As Integer
+            Return DataUtility.ExecuteNonQuery("qryMMSInventory_DeductInternalUse", {
+                New SqlParameter("@entityID", entityID),
+                New SqlParameter("@itemID", itemID),
+                New SqlParameter("@transactionTime", transactionTime),
+                New SqlParameter("@startDate", startDate),
+                New SqlParameter("@endDate", endDate),
+                New SqlParameter("@quantity", quantity),
+                New SqlParameter("@cost", cost)}, Nothing, transaction)
         End Function
 
-        Public Function qryMMSInventory_DeductProductionUse(ByVal entityID As Long, ByVal itemID As Long, ByVal transactionTime As Date, ByVal startDate As Date, ByVal endDate As Date, ByVal quantity As Double, ByVal cost As Decimal, Optional ByVal transaction As SqlTransaction = Nothing) As Integer
-            Return DataUtility.ExecuteNonQuery("qryMMSInventory_DeductProductionUse", {New SqlParameter("@entityID", entityID), New SqlParameter("@itemID", itemID), New SqlParameter("@transactionTime", transactionTime), New SqlParameter("@startDate", startDate), New SqlParameter("@endDate", endDate), New SqlParameter("@quantity", quantity), New SqlParameter("@cost", cost)}, Nothing, transaction)
+        Public Function qryMMSInventory_DeductProductionUse(
+            ByVal entityID As Long,
+            ByVal itemID As Long,
+            ByVal transactionTime As Date,
+            ByVal startDate As Date,
+            ByVal endDate As Date,
+            ByVal quantity As Double,
+            ByVal cost As Decimal,
+            Optional ByVal transaction As SqlTransaction = Nothing) As Integer
+            Return DataUtility.ExecuteNonQuery("qryMMSInventory_DeductProductionUse", {
+                New SqlParameter("@entityID", entityID),
+                New SqlParameter("@itemID", itemID),
+                New SqlParameter("@transactionTime", transactionTime),
+                New SqlParameter("@startDate", startDate),
+                New SqlParameter("@endDate", endDate),
+                New SqlParameter("@quantity", quantity),
+                New SqlParameter("@cost", cost)}, Nothing, transaction)
         End Function
 
-        Public Function qryMMSInventory_DeductSale(ByVal entityID As Long, ByVal itemID As Long, ByVal transactionTime As Date, ByVal startDate As Date, ByVal endDate As Date, ByVal quantity As Double, ByVal salesAmt As Decimal, ByVal cost As Decimal, Optional ByVal transaction As SqlTransaction = Nothing) As Integer
-            Return DataUtility.ExecuteNonQuery("qryMMSInventory_DeductSale", {New SqlParameter("@entityID", entityID), New SqlParameter("@itemID", itemID), New SqlParameter("@transactionTime", transactionTime), New SqlParameter("@startDate", startDate), New SqlParameter("@endDate", endDate), New SqlParameter("@quantity", quantity), New SqlParameter("@salesAmt", salesAmt), New SqlParameter("@cost", cost)}, Nothing, transaction)
+        Public Function qryMMSInventory_DeductSale(
+            ByVal entityID As Long,
+            ByVal itemID As Long,
+            ByVal transactionTime As Date,
+            ByVal startDate As Date,
+            ByVal endDate As Date,
+            ByVal quantity As Double,
+            ByVal salesAmt As Decimal,
+            ByVal cost As Decimal,
+            Optional ByVal transaction As SqlTransaction = Nothing) As Integer
+            Return DataUtility.ExecuteNonQuery("qryMMSInventory_DeductSale", {
+                New SqlParameter("@entityID", entityID),
+                New SqlParameter("@itemID", itemID),
+                New SqlParameter("@transactionTime", transactionTime),
+                New SqlParameter("@startDate", startDate),
+                New SqlParameter("@endDate", endDate),
+                New SqlParameter("@quantity", quantity),
+                New SqlParameter("@salesAmt", salesAmt),
+                New SqlParameter("@cost", cost)}, Nothing, transaction)
         End Function
 
-        Public Function qryMMSInventory_DeductWaste(ByVal entityID As Long, ByVal itemID As Long, ByVal transactionTime As Date, ByVal startDate As Date, ByVal endDate As Date, ByVal quantity As Double, ByVal cost As Decimal, Optional ByVal transaction As SqlTransaction = Nothing) As Integer
-            Return DataUtility.ExecuteNonQuery("qryMMSInventory_DeductWaste", {New SqlParameter("@entityID", entityID), New SqlParameter("@itemID", itemID), New SqlParameter("@transactionTime", transactionTime), New SqlParameter("@startDate", startDate), New SqlParameter("@endDate", endDate), New SqlParameter("@quantity", quantity), New SqlParameter("@cost", cost)}, Nothing, transaction)
+        Public Function qryMMSInventory_DeductWaste(
+            ByVal entityID As Long,
+            ByVal itemID As Long,
+            ByVal transactionTime As Date,
+            ByVal startDate As Date,
+            ByVal endDate As Date,
+            ByVal quantity As Double,
+            ByVal cost As Decimal,
+            Optional ByVal transaction As SqlTransaction = Nothing) As Integer
+            Return DataUtility.ExecuteNonQuery("qryMMSInventory_DeductWaste", {
+                New SqlParameter("@entityID", entityID),
+                New SqlParameter("@itemID", itemID),
+                New SqlParameter("@transactionTime", transactionTime),
+                New SqlParameter("@startDate", startDate),
+                New SqlParameter("@endDate", endDate),
+                New SqlParameter("@quantity", quantity),
+                New SqlParameter("@cost", cost)}, Nothing, transaction)
         End Function
 
-        Public Function qryMMSInventory_FulfillmentDispatch(ByVal entityID As Long, ByVal itemID As Long, ByVal transactionTime As Date, ByVal startDate As Date, ByVal endDate As Date, ByVal dispatchQty As Double, ByVal dispatchAmt As Decimal, ByVal dispatchCost As Decimal, Optional ByVal transaction As SqlTransaction = Nothing) As Integer
-            Return DataUtility.ExecuteNonQuery("qryMMSInventory_FulfillmentDispatch", {New SqlParameter("@entityID", entityID), New SqlParameter("@itemID", itemID), New SqlParameter("@transactionTime", transactionTime), New SqlParameter("@startDate", startDate), New SqlParameter("@endDate", endDate), New SqlParameter("@dispatchQty", dispatchQty), New SqlParameter("@dispatchAmt", dispatchAmt), New SqlParameter("@dispatchCost", dispatchCost)}, Nothing, transaction)
+        Public Function qryMMSInventory_FulfillmentDispatch(
+            ByVal entityID As Long,
+            ByVal itemID As Long,
+            ByVal transactionTime As Date,
+            ByVal startDate As Date,
+            ByVal endDate As Date,
+            ByVal dispatchQty As Double,
+            ByVal dispatchAmt As Decimal,
+            ByVal dispatchCost As Decimal,
+            Optional ByVal transaction As SqlTransaction = Nothing) As Integer
+            Return DataUtility.ExecuteNonQuery("qryMMSInventory_FulfillmentDispatch", {
+                New SqlParameter("@entityID", entityID),
+                New SqlParameter("@itemID", itemID),
+                New SqlParameter("@transactionTime", transactionTime),
+                New SqlParameter("@startDate", startDate),
+                New SqlParameter("@endDate", endDate),
+                New SqlParameter("@dispatchQty", dispatchQty),
+                New SqlParameter("@dispatchAmt", dispatchAmt),
+                New SqlParameter("@dispatchCost", dispatchCost)}, Nothing, transaction)
         End Function
 
-        Public Function qryMMSInventory_GetItemCountByGroup_Reader(ByVal entityID As Long, ByVal periodDate As DateTime, Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader
+        Public Function qryMMSInventory_GetItemCountByGroup_Reader(
+            ByVal entityID As Long,
+            ByVal periodDate As DateTime,
+            Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader
             Return DataUtility.ExecuteReader("qryMMSInventory_GetItemCountByGroup", {New SqlParameter("@entityID", entityID), New SqlParameter("@periodDate", periodDate)}, Nothing, transaction)
         End Function
 
-        Public Function qryMMSInventory_GetItemCountSummary_Reader(ByVal entityID As Long, ByVal monthEndDate As DateTime, Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader
+        Public Function qryMMSInventory_GetItemCountSummary_Reader(
+            ByVal entityID As Long,
+            ByVal monthEndDate As DateTime,
+            Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader
             Return DataUtility.ExecuteReader("qryMMSInventory_GetItemCountSummary", {New SqlParameter("@entityID", entityID), New SqlParameter("@monthEndDate", monthEndDate)}, Nothing, transaction)
         End Function
 
-        Public Function qryMMSInventory_ListStockValuesByTransactionStockCountLocationID_Reader(ByVal entityID As Long, ByVal startDate As Date, ByVal endDate As Date, ByVal transactionStockCountLocationID As Long, Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader
-            Return DataUtility.ExecuteReader("qryMMSInventory_ListStockValuesByTransactionStockCountLocationID", {New SqlParameter("@entityID", entityID), New SqlParameter("@startDate", startDate), New SqlParameter("@endDate", endDate), New SqlParameter("@transactionStockCountLocationID", transactionStockCountLocationID)}, Nothing, transaction)
+        Public Function qryMMSInventory_ListStockValuesByTransactionStockCountLocationID_Reader(
+            ByVal entityID As Long,
+            ByVal startDate As Date,
+            ByVal endDate As Date,
+            ByVal transactionStockCountLocationID As Long,
+            Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader
+            Return DataUtility.ExecuteReader("qryMMSInventory_ListStockValuesByTransactionStockCountLocationID", {
+                New SqlParameter("@entityID", entityID),
+                New SqlParameter("@startDate", startDate),
+                New SqlParameter("@endDate", endDate),
+                New SqlParameter("@transactionStockCountLocationID", transactionStockCountLocationID)}, Nothing, transaction)
         End Function
 
-        Public Function qryMMSInventory_ListValuesByItemID_Reader(ByVal entityID As Long, ByVal itemID As Long, ByVal startDate As Date, ByVal endDate As Date, Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader
-            Return DataUtility.ExecuteReader("qryMMSInventory_ListValuesByItemID", {New SqlParameter("@entityID", entityID), New SqlParameter("@itemID", itemID), New SqlParameter("@startDate", startDate), New SqlParameter("@endDate", endDate)}, Nothing, transaction)
+        Public Function qryMMSInventory_ListValuesByItemID_Reader(
+            ByVal entityID As Long,
+            ByVal itemID As Long,
+            ByVal startDate As Date,
+            ByVal endDate As Date,
+            Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader
+            Return DataUtility.ExecuteReader("qryMMSInventory_ListValuesByItemID", {
+                New SqlParameter("@entityID", entityID),
+                New SqlParameter("@itemID", itemID),
+                New SqlParameter("@startDate", startDate),
+                New SqlParameter("@endDate", endDate)}, Nothing, transaction)
         End Function
 
-        Public Function qryMMSInventory_PurchaseReturn(ByVal entityID As Long, ByVal itemID As Long, ByVal transactionTime As Date, ByVal startDate As Date, ByVal endDate As Date, ByVal quantity As Double, ByVal amount As Decimal, ByVal authorisedBy As String, Optional ByVal transaction As SqlTransaction = Nothing) As Integer
-            Return DataUtility.ExecuteNonQuery("qryMMSInventory_PurchaseReturn", {New SqlParameter("@entityID", entityID), New SqlParameter("@itemID", itemID), New SqlParameter("@transactionTime", transactionTime), New SqlParameter("@startDate", startDate), New SqlParameter("@endDate", endDate), New SqlParameter("@quantity", quantity), New SqlParameter("@amount", amount), New SqlParameter("@authorisedBy", authorisedBy)}, Nothing, transaction)
+        Public Function qryMMSInventory_PurchaseReturn(
+            ByVal entityID As Long,
+            ByVal itemID As Long,
+            ByVal transactionTime As Date,
+            ByVal startDate As Date,
+            ByVal endDate As Date,
+            ByVal quantity As Double,
+            ByVal amount As Decimal,
+            ByVal authorisedBy As String,
+            Optional ByVal transaction As SqlTransaction = Nothing) As Integer
+            Return DataUtility.ExecuteNonQuery("qryMMSInventory_PurchaseReturn", {
+                New SqlParameter("@entityID", entityID),
+                New SqlParameter("@itemID", itemID),
+                New SqlParameter("@transactionTime", transactionTime),
+                New SqlParameter("@startDate", startDate),
+                New SqlParameter("@endDate", endDate),
+                New SqlParameter("@quantity", quantity),
+                New SqlParameter("@amount", amount),
+                New SqlParameter("@authorisedBy", authorisedBy)}, Nothing, transaction)
         End Function
 
-        Public Function qryMMSInventory_StockCount(ByVal entityID As Long, ByVal itemID As Long, ByVal transactionTime As Date, ByVal startDate As Date, ByVal endDate As Date, ByVal varianceQty As Double, ByVal inventoryQty As Double, ByVal unitCost As Decimal, Optional ByVal transaction As SqlTransaction = Nothing) As Integer
-            Return DataUtility.ExecuteNonQuery("qryMMSInventory_StockCount", {New SqlParameter("@entityID", entityID), New SqlParameter("@itemID", itemID), New SqlParameter("@transactionTime", transactionTime), New SqlParameter("@startDate", startDate), New SqlParameter("@endDate", endDate), New SqlParameter("@varianceQty", varianceQty), New SqlParameter("@inventoryQty", inventoryQty), New SqlParameter("@unitCost", unitCost)}, Nothing, transaction)
+        Public Function qryMMSInventory_StockCount(
+            ByVal entityID As Long,
+            ByVal itemID As Long,
+            ByVal transactionTime As Date,
+            ByVal startDate As Date,
+            ByVal endDate As Date,
+            ByVal varianceQty As Double,
+            ByVal inventoryQty As Double,
+            ByVal unitCost As Decimal,
+            Optional ByVal transaction As SqlTransaction = Nothing) As Integer
+            Return DataUtility.ExecuteNonQuery("qryMMSInventory_StockCount", {
+                New SqlParameter("@entityID", entityID),
+                New SqlParameter("@itemID", itemID),
+                New SqlParameter("@transactionTime", transactionTime),
+                New SqlParameter("@startDate", startDate),
+                New SqlParameter("@endDate", endDate),
+                New SqlParameter("@varianceQty", varianceQty),
+                New SqlParameter("@inventoryQty", inventoryQty),
+                New SqlParameter("@unitCost", unitCost)}, Nothing, transaction)
         End Function
 
-        Public Function qryMMSInventory_StockCountChange(ByVal entityID As Long, ByVal itemID As Long, ByVal transactionTime As Date, ByVal startDate As Date, ByVal endDate As Date, ByVal varianceQty As Double, ByVal inventoryQty As Double, ByVal unitCost As Decimal, Optional ByVal transaction As SqlTransaction = Nothing) As Integer
-            Return DataUtility.ExecuteNonQuery("qryMMSInventory_StockCountChange", {New SqlParameter("@entityID", entityID), New SqlParameter("@itemID", itemID), New SqlParameter("@transactionTime", transactionTime), New SqlParameter("@startDate", startDate), New SqlParameter("@endDate", endDate), New SqlParameter("@varianceQty", varianceQty), New SqlParameter("@inventoryQty", inventoryQty), New SqlParameter("@unitCost", unitCost)}, Nothing, transaction)
+        Public Function qryMMSInventory_StockCountChange(
+            ByVal entityID As Long,
+            ByVal itemID As Long,
+            ByVal transactionTime As Date,
+            ByVal startDate As Date,
+            ByVal endDate As Date,
+            ByVal varianceQty As Double,
+            ByVal inventoryQty As Double,
+            ByVal unitCost As Decimal,
+            Optional ByVal transaction As SqlTransaction = Nothing) As Integer
+            Return DataUtility.ExecuteNonQuery("qryMMSInventory_StockCountChange", {
+                New SqlParameter("@entityID", entityID),
+                New SqlParameter("@itemID", itemID),
+                New SqlParameter("@transactionTime", transactionTime),
+                New SqlParameter("@startDate", startDate),
+                New SqlParameter("@endDate", endDate),
+                New SqlParameter("@varianceQty", varianceQty),
+                New SqlParameter("@inventoryQty", inventoryQty),
+                New SqlParameter("@unitCost", unitCost)}, Nothing, transaction)
         End Function
 
-        Public Function qryMMSInventory_TransferIn(ByVal entityID As Long, ByVal itemID As Long, ByVal transactionTime As Date, ByVal startDate As Date, ByVal endDate As Date, ByVal quantity As Double, ByVal cost As Decimal, ByVal lastCost As Decimal, ByVal newInventoryUnitCost As Decimal, Optional ByVal transaction As SqlTransaction = Nothing) As Integer
-            Return DataUtility.ExecuteNonQuery("qryMMSInventory_TransferIn", {New SqlParameter("@entityID", entityID), New SqlParameter("@itemID", itemID), New SqlParameter("@transactionTime", transactionTime), New SqlParameter("@startDate", startDate), New SqlParameter("@endDate", endDate), New SqlParameter("@quantity", quantity), New SqlParameter("@cost", cost), New SqlParameter("@lastCost", lastCost), New SqlParameter("@newInventoryUnitCost", newInventoryUnitCost)}, Nothing, transaction)
+        Public Function qryMMSInventory_TransferIn(
+            ByVal entityID As Long,
+            ByVal itemID As Long,
+            ByVal transactionTime As Date,
+            ByVal startDate As Date,
+            ByVal endDate As Date,
+            ByVal quantity As Double,
+            ByVal cost As Decimal,
+            ByVal lastCost As Decimal,
+            ByVal newInventoryUnitCost As Decimal,
+            Optional ByVal transaction As SqlTransaction = Nothing) As Integer
+            Return DataUtility.ExecuteNonQuery("qryMMSInventory_TransferIn", {
+                New SqlParameter("@entityID", entityID),
+                New SqlParameter("@itemID", itemID),
+                New SqlParameter("@transactionTime", transactionTime),
+                New SqlParameter("@startDate", startDate),
+                New SqlParameter("@endDate", endDate),
+                New SqlParameter("@quantity", quantity),
+                New SqlParameter("@cost", cost),
+                New SqlParameter("@lastCost", lastCost),
+                New SqlParameter("@newInventoryUnitCost", newInventoryUnitCost)}, Nothing, transaction)
         End Function
 
-        Public Function qryMMSInventory_TransferOut(ByVal entityID As Long, ByVal itemID As Long, ByVal transactionTime As Date, ByVal startDate As Date, ByVal endDate As Date, ByVal quantity As Double, ByVal cost As Decimal, Optional ByVal transaction As SqlTransaction = Nothing) As Integer
-            Return DataUtility.ExecuteNonQuery("qryMMSInventory_TransferOut", {New SqlParameter("@entityID", entityID), New SqlParameter("@itemID", itemID), New SqlParameter("@transactionTime", transactionTime), New SqlParameter("@startDate", startDate), New SqlParameter("@endDate", endDate), New SqlParameter("@quantity", quantity), New SqlParameter("@cost", cost)}, Nothing, transaction)
+        Public Function qryMMSInventory_TransferOut(
+            ByVal entityID As Long,
+            ByVal itemID As Long,
+            ByVal transactionTime As Date,
+            ByVal startDate As Date,
+            ByVal endDate As Date,
+            ByVal quantity As Double,
+            ByVal cost As Decimal,
+            Optional ByVal transaction As SqlTransaction = Nothing) As Integer
+            Return DataUtility.ExecuteNonQuery("qryMMSInventory_TransferOut", {
+                New SqlParameter("@entityID", entityID),
+                New SqlParameter("@itemID", itemID),
+                New SqlParameter("@transactionTime", transactionTime),
+                New SqlParameter("@startDate", startDate),
+                New SqlParameter("@endDate", endDate),
+                New SqlParameter("@quantity", quantity),
+                New SqlParameter("@cost", cost)}, Nothing, transaction)
         End Function
 
-        Public Function qryRENVATECInventory_FulfillmentCommit(ByVal entityID As Long, ByVal itemID As Long, ByVal commitQty As Double, Optional ByVal transaction As SqlTransaction = Nothing) As Integer
-            Return DataUtility.ExecuteNonQuery("qryRENVATECInventory_FulfillmentCommit", {New SqlParameter("@entityID", entityID), New SqlParameter("@itemID", itemID), New SqlParameter("@commitQty", commitQty)}, Nothing, transaction)
+        Public Function qryRENVATECInventory_FulfillmentCommit(
+            ByVal entityID As Long,
+            ByVal itemID As Long,
+            ByVal commitQty As Double,
+            Optional ByVal transaction As SqlTransaction = Nothing) As Integer
+            Return DataUtility.ExecuteNonQuery("qryRENVATECInventory_FulfillmentCommit", {
+                New SqlParameter("@entityID", entityID),
+                New SqlParameter("@itemID", itemID),
+                New SqlParameter("@commitQty", commitQty)}, Nothing, transaction)
         End Function
     End Module
 

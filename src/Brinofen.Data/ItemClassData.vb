@@ -4,31 +4,72 @@ Namespace Global.Brinofen.Data
 
     Public Module ItemClassData
 
-        Public Function qryMMSItemClass_FindItem(ByVal itemClassID As Long, ByVal itemClass As String, Optional ByVal tableName As String = "table0", Optional ByVal connection As SqlConnection = Nothing, Optional ByVal transaction As SqlTransaction = Nothing, Optional ByVal timeout As Integer = 0, Optional ByVal flag As Boolean = False) As DataSet
+        Public Function qryMMSItemClass_FindItem(
+            ByVal itemClassID As Long,
+            ByVal itemClass As String,
+            Optional ByVal tableName As String = "table0",
+            Optional ByVal connection As SqlConnection = Nothing,
+            Optional ByVal transaction As SqlTransaction = Nothing,
+            Optional ByVal timeout As Integer = 0,
+            Optional ByVal flag As Boolean = False) As DataSet
             Return DataUtility.ExecuteDataSet("qryMMSItemClass_FindItem", {New SqlParameter("@itemClassID", itemClassID), New SqlParameter("@itemClass", itemClass)}, tableName, connection, transaction, timeout)
         End Function
 
-        Public Function qryMMSItemClass_FindItemAny(ByVal itemClass As String, Optional ByVal tableName As String = "table0", Optional ByVal connection As SqlConnection = Nothing, Optional ByVal transaction As SqlTransaction = Nothing, Optional ByVal timeout As Integer = 0, Optional ByVal flag As Boolean = False) As DataSet
+        Public Function qryMMSItemClass_FindItemAny(
+            ByVal itemClass As String,
+            Optional ByVal tableName As String = "table0",
+            Optional ByVal connection As SqlConnection = Nothing,
+            Optional ByVal transaction As SqlTransaction = Nothing,
+            Optional ByVal timeout As Integer = 0,
+            Optional ByVal flag As Boolean = False) As DataSet
             Return DataUtility.ExecuteDataSet("qryMMSItemClass_FindItemAny", {New SqlParameter("@itemClass", itemClass)}, tableName, connection, transaction, timeout)
         End Function
 
-        Public Function qryMMSItemClass_FindItemAny_Reader(ByVal itemClass As String, Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader
+        Public Function qryMMSItemClass_FindItemAny_Reader(
+            ByVal itemClass As String,
+            Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader
             Return DataUtility.ExecuteReader("qryMMSItemClass_FindItemAny", {New SqlParameter("@itemClass", itemClass)}, Nothing, transaction)
         End Function
 
-        Public Function qryMMSItemClass_GetByItemClass_Reader(ByVal itemClass As String, Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader
+        Public Function qryMMSItemClass_GetByItemClass_Reader(
+            ByVal itemClass As String,
+            Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader
             Return DataUtility.ExecuteReader("qryMMSItemClass_GetByItemClass", {New SqlParameter("@itemClass", itemClass)}, Nothing, transaction)
         End Function
 
-        Public Function qryMMSItemClass_GetByItemClassID_Reader(ByVal itemClassID As Long, Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader
+        Public Function qryMMSItemClass_GetByItemClassID_Reader(
+            ByVal itemClassID As Long,
+            Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader
             Return DataUtility.ExecuteReader("qryMMSItemClass_GetByItemClassID", {New SqlParameter("@itemClassID", itemClassID)}, Nothing, transaction)
         End Function
 
-        Public Function qryMMSItemClass_Insert(ByVal itemClass As String, ByVal description As String, ByVal itemSalesUnit As String, ByVal salesUnit As String, ByVal inventoryUnit As String, ByVal conversionRate As Double, ByVal inventoryUnitCost As Double, ByVal stocktakeGroupID As Long, Optional ByVal transaction As SqlTransaction = Nothing) As Integer
-            Return DataUtility.ExecuteNonQuery("qryMMSItemClass_Insert", {New SqlParameter("@itemClass", itemClass), New SqlParameter("@description", description), New SqlParameter("@itemSalesUnit", itemSalesUnit), New SqlParameter("@salesUnit", salesUnit), New SqlParameter("@inventoryUnit", inventoryUnit), New SqlParameter("@conversionRate", conversionRate), New SqlParameter("@inventoryUnitCost", inventoryUnitCost), New SqlParameter("@stocktakeGroupID", stocktakeGroupID)}, Nothing, transaction)
+        Public Function qryMMSItemClass_Insert(
+            ByVal itemClass As String,
+            ByVal description As String,
+            ByVal itemSalesUnit As String,
+            ByVal salesUnit As String,
+            ByVal inventoryUnit As String,
+            ByVal conversionRate As Double,
+            ByVal inventoryUnitCost As Double,
+            ByVal stocktakeGroupID As Long,
+            Optional ByVal transaction As SqlTransaction = Nothing) As Integer
+            Return DataUtility.ExecuteNonQuery("qryMMSItemClass_Insert", {
+                New SqlParameter("@itemClass", itemClass),
+                New SqlParameter("@description", description),
+                New SqlParameter("@itemSalesUnit", itemSalesUnit),
+                New SqlParameter("@salesUnit", salesUnit),
+                New SqlParameter("@inventoryUnit", inventoryUnit),
+                New SqlParameter("@conversionRate", conversionRate),
+                New SqlParameter("@inventoryUnitCost", inventoryUnitCost),
+                New SqlParameter("@stocktakeGroupID", stocktakeGroupID)}, Nothing, transaction)
         End Function
 
-        Public Function qryMMSItemClass_ListAll(Optional ByVal tableName As String = "table0", Optional ByVal connection As SqlConnection = Nothing, Optional ByVal transaction As SqlTransaction = Nothing, Optional ByVal timeout As Integer = 0, Optional ByVal flag As Boolean = False) As DataSet
+        Public Function qryMMSItemClass_ListAll(
+            Optional ByVal tableName As String = "table0",
+            Optional ByVal connection As SqlConnection = Nothing,
+            Optional ByVal transaction As SqlTransaction = Nothing,
+            Optional ByVal timeout As Integer = 0,
+            Optional ByVal flag As Boolean = False) As DataSet
             Return DataUtility.ExecuteDataSet("qryMMSItemClass_ListAll", New SqlParameter() {}, tableName, connection, transaction, timeout)
         End Function
 
@@ -44,8 +85,31 @@ Namespace Global.Brinofen.Data
             Return DataUtility.ExecuteReader("qryMMSItemClass_ListLinkedStandardItems", New SqlParameter() {}, Nothing, transaction)
         End Function
 
-        Public Function qryMMSItemClass_UpdateAll(ByVal itemClassID As Long, ByVal itemClass As String, ByVal description As String, ByVal itemSalesUnit As String, ByVal salesUnit As String, ByVal inventoryUnit As String, ByVal conversionRate As Double, ByVal inventoryUnitCost As Double, ByVal kPIItemClassID As Long, ByVal itemID As Long, ByVal stocktakeGroupID As Long, Optional ByVal transaction As SqlTransaction = Nothing) As Integer
-            Return DataUtility.ExecuteNonQuery("qryMMSItemClass_UpdateAll", {New SqlParameter("@itemClassID", itemClassID), New SqlParameter("@itemClass", itemClass), New SqlParameter("@description", description), New SqlParameter("@itemSalesUnit", itemSalesUnit), New SqlParameter("@salesUnit", salesUnit), New SqlParameter("@inventoryUnit", inventoryUnit), New SqlParameter("@conversionRate", conversionRate), New SqlParameter("@inventoryUnitCost", inventoryUnitCost), New SqlParameter("@kPIItemClassID", kPIItemClassID), New SqlParameter("@itemID", itemID), New SqlParameter("@stocktakeGroupID", stocktakeGroupID)}, Nothing, transaction)
+        Public Function qryMMSItemClass_UpdateAll(
+            ByVal itemClassID As Long,
+            ByVal itemClass As String,
+            ByVal description As String,
+            ByVal itemSalesUnit As String,
+            ByVal salesUnit As String,
+            ByVal inventoryUnit As String,
+            ByVal conversionRate As Double,
+            ByVal inventoryUnitCost As Double,
+            ByVal kPIItemClassID As Long,
+            ByVal itemID As Long,
+            ByVal stocktakeGroupID As Long,
+            Optional ByVal transaction As SqlTransaction = Nothing) As Integer
+            Return DataUtility.ExecuteNonQuery("qryMMSItemClass_UpdateAll", {
+                New SqlParameter("@itemClassID", itemClassID),
+                New SqlParameter("@itemClass", itemClass),
+                New SqlParameter("@description", description),
+                New SqlParameter("@itemSalesUnit", itemSalesUnit),
+                New SqlParameter("@salesUnit", salesUnit),
+                New SqlParameter("@inventoryUnit", inventoryUnit),
+                New SqlParameter("@conversionRate", conversionRate),
+                New SqlParameter("@inventoryUnitCost", inventoryUnitCost),
+                New SqlParameter("@kPIItemClassID", kPIItemClassID),
+                New SqlParameter("@itemID", itemID),
+                New SqlParameter("@stocktakeGroupID", stocktakeGroupID)}, Nothing, transaction)
         End Function
     End Module
 

@@ -4,31 +4,85 @@ Namespace Global.Brinofen.Data
 
     Public Class LabourData
 
-        Public Shared Function qryRENVATEC_LabourDay_MinMax_EntityID_FiscalYear_PeriodNo(ByVal entityID As Long, ByVal fiscalYear As String, ByVal periodNo As Integer, Optional ByVal tableName As String = "table0", Optional ByVal connection As SqlConnection = Nothing, Optional ByVal transaction As SqlTransaction = Nothing) As DataSet
-            Return DataUtility.ExecuteDataSet("qryRENVATEC_LabourDay_MinMax_EntityID_FiscalYear_PeriodNo", {New SqlParameter("@entityID", entityID), New SqlParameter("@fiscalYear", fiscalYear), New SqlParameter("@periodNo", periodNo)}, tableName, connection, transaction)
+        Public Shared Function qryRENVATEC_LabourDay_MinMax_EntityID_FiscalYear_PeriodNo(
+            ByVal entityID As Long,
+            ByVal fiscalYear As String,
+            ByVal periodNo As Integer,
+            Optional ByVal tableName As String = "table0",
+            Optional ByVal connection As SqlConnection = Nothing,
+            Optional ByVal transaction As SqlTransaction = Nothing) As DataSet
+            Return DataUtility.ExecuteDataSet("qryRENVATEC_LabourDay_MinMax_EntityID_FiscalYear_PeriodNo", {
+                New SqlParameter("@entityID", entityID),
+                New SqlParameter("@fiscalYear", fiscalYear),
+                New SqlParameter("@periodNo", periodNo)}, tableName, connection, transaction)
         End Function
 
-        Public Shared Function qryRENVATECLabourDay_Delete_ByDateRange(ByVal entityID As Long, ByVal startTime As Date, ByVal endTime As Date, Optional ByVal transaction As SqlTransaction = Nothing) As Integer
-            Return DataUtility.ExecuteNonQuery("qryRENVATECLabourDay_Delete_ByDateRange", {New SqlParameter("@entityID", entityID), New SqlParameter("@startTime", startTime), New SqlParameter("@endTime", endTime)}, Nothing, transaction)
+        Public Shared Function qryRENVATECLabourDay_Delete_ByDateRange(
+            ByVal entityID As Long,
+            ByVal startTime As Date,
+            ByVal endTime As Date,
+            Optional ByVal transaction As SqlTransaction = Nothing) As Integer
+            Return DataUtility.ExecuteNonQuery("qryRENVATECLabourDay_Delete_ByDateRange", {
+                New SqlParameter("@entityID", entityID),
+                New SqlParameter("@startTime", startTime),
+                New SqlParameter("@endTime", endTime)}, Nothing, transaction)
         End Function
 
-        Public Shared Function qryRENVATECLabourDay_Insert_Scalar(ByVal entityID As Long, ByVal startTime As Date, ByVal endTime As Date, ByVal literalTime As Date, Optional ByVal transaction As SqlTransaction = Nothing) As Long
-            Return CLng(DataUtility.ExecuteScalar("qryRENVATECLabourDay_Insert", {New SqlParameter("@entityID", entityID), New SqlParameter("@startTime", startTime), New SqlParameter("@endTime", endTime), New SqlParameter("@literalTime", literalTime)}, Nothing, transaction))
+        Public Shared Function qryRENVATECLabourDay_Insert_Scalar(
+            ByVal entityID As Long,
+            ByVal startTime As Date,
+            ByVal endTime As Date,
+            ByVal literalTime As Date,
+            Optional ByVal transaction As SqlTransaction = Nothing) As Long
+            Return CLng(DataUtility.ExecuteScalar("qryRENVATECLabourDay_Insert", {
+                New SqlParameter("@entityID", entityID),
+                New SqlParameter("@startTime", startTime),
+                New SqlParameter("@endTime", endTime),
+                New SqlParameter("@literalTime", literalTime)}, Nothing, transaction))
         End Function
 
-        Public Shared Function qryRENVATECLabourDetail_AutoUpdate(ByVal attendShiftID As Long, Optional ByVal transaction As SqlTransaction = Nothing) As Integer
+        Public Shared Function qryRENVATECLabourDetail_AutoUpdate(
+            ByVal attendShiftID As Long,
+            Optional ByVal transaction As SqlTransaction = Nothing) As Integer
             Return DataUtility.ExecuteNonQuery("qryRENVATECLabourDetail_AutoUpdate", {New SqlParameter("@attendShiftID", attendShiftID)}, Nothing, transaction)
         End Function
 
-        Public Shared Function qryRENVATECLabourShift_Insert_Scalar(ByVal labourDayID As Long, ByVal startTime As Date, ByVal endTime As Date, ByVal description As String, Optional ByVal transaction As SqlTransaction = Nothing) As Long
-            Return CLng(DataUtility.ExecuteScalar("qryRENVATECLabourShift_Insert", {New SqlParameter("@labourDayID", labourDayID), New SqlParameter("@startTime", startTime), New SqlParameter("@endTime", endTime), New SqlParameter("@description", description)}, Nothing, transaction))
+        Public Shared Function qryRENVATECLabourShift_Insert_Scalar(
+            ByVal labourDayID As Long,
+            ByVal startTime As Date,
+            ByVal endTime As Date,
+            ByVal description As String,
+            Optional ByVal transaction As SqlTransaction = Nothing) As Long
+            Return CLng(DataUtility.ExecuteScalar("qryRENVATECLabourShift_Insert", {
+                New SqlParameter("@labourDayID", labourDayID),
+                New SqlParameter("@startTime", startTime),
+                New SqlParameter("@endTime", endTime),
+                New SqlParameter("@description", description)}, Nothing, transaction))
         End Function
 
-        Public Shared Function qryRENVATECLabourShift_ListBy_EntityID_FiscalYear_PeriodNo_LabourDayID_LabourShiftID(ByVal entityID As Long, ByVal fiscalYear As String, ByVal periodNo As Integer, ByVal value4 As Object, ByVal value5 As Object, Optional ByVal tableName As String = "table0", Optional ByVal connection As SqlConnection = Nothing, Optional ByVal transaction As SqlTransaction = Nothing) As DataSet
-            Return DataUtility.ExecuteDataSet("qryRENVATECLabourShift_ListBy_EntityID_FiscalYear_PeriodNo_LabourDayID_LabourShiftID", {New SqlParameter("@entityID", entityID), New SqlParameter("@fiscalYear", fiscalYear), New SqlParameter("@periodNo", periodNo), New SqlParameter("@value4", value4), New SqlParameter("@value5", value5)}, tableName, connection, transaction)
+        Public Shared Function qryRENVATECLabourShift_ListBy_EntityID_FiscalYear_PeriodNo_LabourDayID_LabourShiftID(
+            ByVal entityID As Long,
+            ByVal fiscalYear As String,
+            ByVal periodNo As Integer,
+            ByVal value4 As Object,
+            ByVal value5 As Object,
+            Optional ByVal tableName As String = "table0",
+            Optional ByVal connection As SqlConnection = Nothing,
+            Optional ByVal transaction As SqlTransaction = Nothing) As DataSet
+            Return DataUtility.ExecuteDataSet("qryRENVATECLabourShift_ListBy_EntityID_FiscalYear_PeriodNo_LabourDayID_LabourShiftID", {
+                New SqlParameter("@entityID", entityID),
+                New SqlParameter("@fiscalYear", fiscalYear),
+                New SqlParameter("@periodNo", periodNo),
+                New SqlParameter("@value4", value4),
+                New SqlParameter("@value5", value5)}, tableName, connection, transaction)
         End Function
 
-        Public Shared Function qryRENVATECLabourShift_SelectBy_EntityID_Time_New(ByVal entityID As Long, ByVal startDate As Date, Optional ByVal tableName As String = "table0", Optional ByVal connection As SqlConnection = Nothing, Optional ByVal transaction As SqlTransaction = Nothing) As DataSet
+        Public Shared Function qryRENVATECLabourShift_SelectBy_EntityID_Time_New(
+            ByVal entityID As Long,
+            ByVal startDate As Date,
+            Optional ByVal tableName As String = "table0",
+            Optional ByVal connection As SqlConnection = Nothing,
+            Optional ByVal transaction As SqlTransaction = Nothing) As DataSet
             Return DataUtility.ExecuteDataSet("qryRENVATECLabourShift_SelectBy_EntityID_Time_New", {New SqlParameter("@entityID", entityID), New SqlParameter("@startDate", startDate)}, tableName, connection, transaction)
         End Function
     End Class

@@ -4,187 +4,515 @@ Namespace Global.Brinofen.Data
 
     Public Module MxDayData
 
-        Public Function fn_GetCalendarDayListForTradingDayRange_Reader(ByVal entityID As Long, ByVal startDate As DateTime, ByVal endDate As DateTime, Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader
-            Return DataUtility.ExecuteReader("fn_GetCalendarDayListForTradingDayRange", {New SqlParameter("@entityID", entityID), New SqlParameter("@startDate", startDate), New SqlParameter("@endDate", endDate)}, Nothing, transaction)
+        Public Function fn_GetCalendarDayListForTradingDayRange_Reader(
+            ByVal entityID As Long,
+            ByVal startDate As DateTime,
+            ByVal endDate As DateTime,
+            Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader
+            Return DataUtility.ExecuteReader("fn_GetCalendarDayListForTradingDayRange", {
+                New SqlParameter("@entityID", entityID),
+                New SqlParameter("@startDate", startDate),
+                New SqlParameter("@endDate", endDate)}, Nothing, transaction)
         End Function
 
-        Public Function qryMMSMXDay_DeleteDaysByRange(ByVal entityId As Long, ByVal startTime As DateTime, ByVal endTime As DateTime, Optional ByVal transaction As SqlTransaction = Nothing) As Integer
-            Return DataUtility.ExecuteNonQuery("qryMMSMXDay_DeleteDaysByRange", {New SqlParameter("@entityId", entityId), New SqlParameter("@startTime", startTime), New SqlParameter("@endTime", endTime)}, Nothing, transaction)
+        Public Function qryMMSMXDay_DeleteDaysByRange(
+            ByVal entityId As Long,
+            ByVal startTime As DateTime,
+            ByVal endTime As DateTime,
+            Optional ByVal transaction As SqlTransaction = Nothing) As Integer
+            Return DataUtility.ExecuteNonQuery("qryMMSMXDay_DeleteDaysByRange", {
+                New SqlParameter("@entityId", entityId),
+                New SqlParameter("@startTime", startTime),
+                New SqlParameter("@endTime", endTime)}, Nothing, transaction)
         End Function
 
-        Public Function qryMMSMXDay_GetByIdList(ByVal mxDayIDs As String, Optional ByVal tableName As String = "table0", Optional ByVal connection As SqlConnection = Nothing, Optional ByVal transaction As SqlTransaction = Nothing) As DataSet
+        Public Function qryMMSMXDay_GetByIdList(
+            ByVal mxDayIDs As String,
+            Optional ByVal tableName As String = "table0",
+            Optional ByVal connection As SqlConnection = Nothing,
+            Optional ByVal transaction As SqlTransaction = Nothing) As DataSet
             Return DataUtility.ExecuteDataSet("qryMMSMXDay_GetByIdList", {New SqlParameter("@mxDayIDs", mxDayIDs)}, tableName, connection, transaction)
         End Function
 
-        Public Function qryMMSMXDay_GetForCalendarDay(ByVal entityID As Long, ByVal startCalendarDay As DateTime, ByVal startTime As DateTime, ByVal endTime As DateTime, Optional ByVal transaction As SqlTransaction = Nothing) As Integer
-            Return DataUtility.ExecuteNonQuery("qryMMSMXDay_GetForCalendarDay", {New SqlParameter("@entityID", entityID), New SqlParameter("@startCalendarDay", startCalendarDay), New SqlParameter("@startTime", startTime), New SqlParameter("@endTime", endTime)}, Nothing, transaction)
+        Public Function qryMMSMXDay_GetForCalendarDay(
+            ByVal entityID As Long,
+            ByVal startCalendarDay As DateTime,
+            ByVal startTime As DateTime,
+            ByVal endTime As DateTime,
+            Optional ByVal transaction As SqlTransaction = Nothing) As Integer
+            Return DataUtility.ExecuteNonQuery("qryMMSMXDay_GetForCalendarDay", {
+                New SqlParameter("@entityID", entityID),
+                New SqlParameter("@startCalendarDay", startCalendarDay),
+                New SqlParameter("@startTime", startTime),
+                New SqlParameter("@endTime", endTime)}, Nothing, transaction)
         End Function
 
-        Public Function qryMMSMXDay_GetForCalendarDay_ReturnDay_Reader(ByVal entityID As Long, ByVal startCalendarDay As DateTime, Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader
+        Public Function qryMMSMXDay_GetForCalendarDay_ReturnDay_Reader(
+            ByVal entityID As Long,
+            ByVal startCalendarDay As DateTime,
+            Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader
             Return DataUtility.ExecuteReader("qryMMSMXDay_GetForCalendarDay_ReturnDay", {New SqlParameter("@entityID", entityID), New SqlParameter("@startCalendarDay", startCalendarDay)}, Nothing, transaction)
         End Function
 
-        Public Function qryMMSMXDay_GetForCalendarDayRange(ByVal entityID As Long, ByVal startCalendarDay As DateTime, ByVal endCalendarDay As DateTime, ByVal startTime As DateTime, ByVal endTime As DateTime, Optional ByVal transaction As SqlTransaction = Nothing) As Integer
-            Return DataUtility.ExecuteNonQuery("qryMMSMXDay_GetForCalendarDayRange", {New SqlParameter("@entityID", entityID), New SqlParameter("@startCalendarDay", startCalendarDay), New SqlParameter("@endCalendarDay", endCalendarDay), New SqlParameter("@startTime", startTime), New SqlParameter("@endTime", endTime)}, Nothing, transaction)
+        Public Function qryMMSMXDay_GetForCalendarDayRange(
+            ByVal entityID As Long,
+            ByVal startCalendarDay As DateTime,
+            ByVal endCalendarDay As DateTime,
+            ByVal startTime As DateTime,
+            ByVal endTime As DateTime,
+            Optional ByVal transaction As SqlTransaction = Nothing) As Integer
+            Return DataUtility.ExecuteNonQuery("qryMMSMXDay_GetForCalendarDayRange", {
+                New SqlParameter("@entityID", entityID),
+                New SqlParameter("@startCalendarDay", startCalendarDay),
+                New SqlParameter("@endCalendarDay", endCalendarDay),
+                New SqlParameter("@startTime", startTime),
+                New SqlParameter("@endTime", endTime)}, Nothing, transaction)
         End Function
 
-        Public Function qryMMSMXDay_GetForTradingDate_Reader(ByVal entityID As Long, ByVal tradingDate As DateTime, ByVal includeNonTradingDays As Boolean, Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader
-            Return DataUtility.ExecuteReader("qryMMSMXDay_GetForTradingDate", {New SqlParameter("@entityID", entityID), New SqlParameter("@tradingDate", tradingDate), New SqlParameter("@includeNonTradingDays", includeNonTradingDays)}, Nothing, transaction)
+        Public Function qryMMSMXDay_GetForTradingDate_Reader(
+            ByVal entityID As Long,
+            ByVal tradingDate As DateTime,
+            ByVal includeNonTradingDays As Boolean,
+            Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader
+            Return DataUtility.ExecuteReader("qryMMSMXDay_GetForTradingDate", {
+                New SqlParameter("@entityID", entityID),
+                New SqlParameter("@tradingDate", tradingDate),
+                New SqlParameter("@includeNonTradingDays", includeNonTradingDays)}, Nothing, transaction)
         End Function
 
-        Public Function qryMMSMXDay_GetIDForCalendarDay(ByVal entityID As Long, ByVal calendarDay As DateTime, ByVal mxDayID As Long, Optional ByVal transaction As SqlTransaction = Nothing) As Integer
-            Return DataUtility.ExecuteNonQuery("qryMMSMXDay_GetIDForCalendarDay", {New SqlParameter("@entityID", entityID), New SqlParameter("@calendarDay", calendarDay), New SqlParameter("@mxDayID", mxDayID)}, Nothing, transaction)
+        Public Function qryMMSMXDay_GetIDForCalendarDay(
+            ByVal entityID As Long,
+            ByVal calendarDay As DateTime,
+            ByVal mxDayID As Long,
+            Optional ByVal transaction As SqlTransaction = Nothing) As Integer
+            Return DataUtility.ExecuteNonQuery("qryMMSMXDay_GetIDForCalendarDay", {
+                New SqlParameter("@entityID", entityID),
+                New SqlParameter("@calendarDay", calendarDay),
+                New SqlParameter("@mxDayID", mxDayID)}, Nothing, transaction)
         End Function
 
-        Public Function qryMMSMXDay_GetLastMxDayByEntity_Reader(ByVal entityID As Long, Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader
+        Public Function qryMMSMXDay_GetLastMxDayByEntity_Reader(
+            ByVal entityID As Long,
+            Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader
             Return DataUtility.ExecuteReader("qryMMSMXDay_GetLastMxDayByEntity", {New SqlParameter("@entityID", entityID)}, Nothing, transaction)
         End Function
 
-        Public Function qryMMSMXDay_GetNextMxDayByCalendarDay_Reader(ByVal entityID As Long, ByVal calendarDay As DateTime, ByVal includeNonTradingDays As Boolean, Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader
-            Return DataUtility.ExecuteReader("qryMMSMXDay_GetNextMxDayByCalendarDay", {New SqlParameter("@entityID", entityID), New SqlParameter("@calendarDay", calendarDay), New SqlParameter("@includeNonTradingDays", includeNonTradingDays)}, Nothing, transaction)
+        Public Function qryMMSMXDay_GetNextMxDayByCalendarDay_Reader(
+            ByVal entityID As Long,
+            ByVal calendarDay As DateTime,
+            ByVal includeNonTradingDays As Boolean,
+            Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader
+            Return DataUtility.ExecuteReader("qryMMSMXDay_GetNextMxDayByCalendarDay", {
+                New SqlParameter("@entityID", entityID),
+                New SqlParameter("@calendarDay", calendarDay),
+                New SqlParameter("@includeNonTradingDays", includeNonTradingDays)}, Nothing, transaction)
         End Function
 
-        Public Function qryMMSMXDay_GetPendingDays_ForAccountsExport(Optional ByVal tableName As String = "table0", Optional ByVal connection As SqlConnection = Nothing, Optional ByVal transaction As SqlTransaction = Nothing) As DataSet
+        Public Function qryMMSMXDay_GetPendingDays_ForAccountsExport(
+            Optional ByVal tableName As String = "table0",
+            Optional ByVal connection As SqlConnection = Nothing,
+            Optional ByVal transaction As SqlTransaction = Nothing) As DataSet
             Return DataUtility.ExecuteDataSet("qryMMSMXDay_GetPendingDays_ForAccountsExport", New SqlParameter() {}, tableName, connection, transaction)
         End Function
 
-        Public Function qryMMSMXDay_GetPendingWeeks_ForAccountsExport(ByVal exportType As Integer, Optional ByVal tableName As String = "table0", Optional ByVal connection As SqlConnection = Nothing, Optional ByVal transaction As SqlTransaction = Nothing) As DataSet
+        Public Function qryMMSMXDay_GetPendingWeeks_ForAccountsExport(
+            ByVal exportType As Integer,
+            Optional ByVal tableName As String = "table0",
+            Optional ByVal connection As SqlConnection = Nothing,
+            Optional ByVal transaction As SqlTransaction = Nothing) As DataSet
             Return DataUtility.ExecuteDataSet("qryMMSMXDay_GetPendingWeeks_ForAccountsExport", {New SqlParameter("@exportType", exportType)}, tableName, connection, transaction)
         End Function
 
-        Public Function qryMMSMXDay_GetPeriodByTradingDayFrequency(ByVal mXDayID As Long, ByVal periodType As String, Optional ByVal tableName As String = "table0", Optional ByVal connection As SqlConnection = Nothing, Optional ByVal transaction As SqlTransaction = Nothing) As DataSet
+        Public Function qryMMSMXDay_GetPeriodByTradingDayFrequency(
+            ByVal mXDayID As Long,
+            ByVal periodType As String,
+            Optional ByVal tableName As String = "table0",
+            Optional ByVal connection As SqlConnection = Nothing,
+            Optional ByVal transaction As SqlTransaction = Nothing) As DataSet
             Return DataUtility.ExecuteDataSet("qryMMSMXDay_GetPeriodByTradingDayFrequency", {New SqlParameter("@mXDayID", mXDayID), New SqlParameter("@periodType", periodType)}, tableName, connection, transaction)
         End Function
 
-        Public Function qryMMSMXDay_GetPreviousMxDayByCalendarDay_Reader(ByVal entityID As Long, ByVal calendarDay As DateTime, ByVal includeNonTradingDays As Boolean, Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader
-            Return DataUtility.ExecuteReader("qryMMSMXDay_GetPreviousMxDayByCalendarDay", {New SqlParameter("@entityID", entityID), New SqlParameter("@calendarDay", calendarDay), New SqlParameter("@includeNonTradingDays", includeNonTradingDays)}, Nothing, transaction)
+        Public Function qryMMSMXDay_GetPreviousMxDayByCalendarDay_Reader(
+            ByVal entityID As Long,
+            ByVal calendarDay As DateTime,
+            ByVal includeNonTradingDays As Boolean,
+            Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader
+            Return DataUtility.ExecuteReader("qryMMSMXDay_GetPreviousMxDayByCalendarDay", {
+                New SqlParameter("@entityID", entityID),
+                New SqlParameter("@calendarDay", calendarDay),
+                New SqlParameter("@includeNonTradingDays", includeNonTradingDays)}, Nothing, transaction)
         End Function
 
-        Public Function qryMMSMXDay_GetPreviousMxDayForTradingTime_Reader(ByVal entityID As Long, ByVal tradingDate As DateTime, ByVal includeNonTradingDays As Boolean, Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader
-            Return DataUtility.ExecuteReader("qryMMSMXDay_GetPreviousMxDayForTradingTime", {New SqlParameter("@entityID", entityID), New SqlParameter("@tradingDate", tradingDate), New SqlParameter("@includeNonTradingDays", includeNonTradingDays)}, Nothing, transaction)
+        Public Function qryMMSMXDay_GetPreviousMxDayForTradingTime_Reader(
+            ByVal entityID As Long,
+            ByVal tradingDate As DateTime,
+            ByVal includeNonTradingDays As Boolean,
+            Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader
+            Return DataUtility.ExecuteReader("qryMMSMXDay_GetPreviousMxDayForTradingTime", {
+                New SqlParameter("@entityID", entityID),
+                New SqlParameter("@tradingDate", tradingDate),
+                New SqlParameter("@includeNonTradingDays", includeNonTradingDays)}, Nothing, transaction)
         End Function
 
         Public Function qryMMSMXDay_GetShiftDay_Reader(ByVal mxShiftID As Long, Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader
             Return DataUtility.ExecuteReader("qryMMSMXDay_GetShiftDay", {New SqlParameter("@mxShiftID", mxShiftID)}, Nothing, transaction)
         End Function
 
-        Public Function qryMMSMXDay_Insert(ByVal EntityID As Object, ByVal DayOpen As Object, ByVal DayClose As Object, ByVal CalendarDay As DateTime, ByVal Title As Object, ByVal DayType As Object, ByVal MXDayID As Object, Optional ByVal transaction As SqlTransaction = Nothing) As Integer
-            Return DataUtility.ExecuteNonQuery("qryMMSMXDay_Insert", {New SqlParameter("@EntityID", EntityID), New SqlParameter("@DayOpen", DayOpen), New SqlParameter("@DayClose", DayClose), New SqlParameter("@CalendarDay", CalendarDay), New SqlParameter("@Title", Title), New SqlParameter("@DayType", DayType), New SqlParameter("@MXDayID", MXDayID)}, Nothing, transaction)
+        Public Function qryMMSMXDay_Insert(
+            ByVal EntityID As Object,
+            ByVal DayOpen As Object,
+            ByVal DayClose As Object,
+            ByVal CalendarDay As DateTime,
+            ByVal Title As Object,
+            ByVal DayType As Object,
+            ByVal MXDayID As Object,
+            Optional ByVal transaction As SqlTransaction = Nothing) As Integer
+            Return DataUtility.ExecuteNonQuery("qryMMSMXDay_Insert", {
+                New SqlParameter("@EntityID", EntityID),
+                New SqlParameter("@DayOpen", DayOpen),
+                New SqlParameter("@DayClose", DayClose),
+                New SqlParameter("@CalendarDay", CalendarDay),
+                New SqlParameter("@Title", Title),
+                New SqlParameter("@DayType", DayType),
+                New SqlParameter("@MXDayID", MXDayID)}, Nothing, transaction)
         End Function
 
-        Public Function qryMMSMXDay_ListAllByCalendarDay(ByVal entityID As Long, ByVal calendarDay As DateTime, Optional ByVal tableName As String = "table0", Optional ByVal connection As SqlConnection = Nothing, Optional ByVal transaction As SqlTransaction = Nothing) As DataSet
+        Public Function qryMMSMXDay_ListAllByCalendarDay(
+            ByVal entityID As Long,
+            ByVal calendarDay As DateTime,
+            Optional ByVal tableName As String = "table0",
+            Optional ByVal connection As SqlConnection = Nothing,
+            Optional ByVal transaction As SqlTransaction = Nothing) As DataSet
             Return DataUtility.ExecuteDataSet("qryMMSMXDay_ListAllByCalendarDay", {New SqlParameter("@entityID", entityID), New SqlParameter("@calendarDay", calendarDay)}, tableName, connection, transaction)
         End Function
 
-        Public Function qryMMSMXDay_ListAllByCalendarDay_Reader(ByVal entityID As Long, ByVal calendarDay As DateTime, Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader
+        Public Function qryMMSMXDay_ListAllByCalendarDay_Reader(
+            ByVal entityID As Long,
+            ByVal calendarDay As DateTime,
+            Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader
             Return DataUtility.ExecuteReader("qryMMSMXDay_ListAllByCalendarDay", {New SqlParameter("@entityID", entityID), New SqlParameter("@calendarDay", calendarDay)}, Nothing, transaction)
         End Function
 
-        Public Function qryMMSMXDay_ListByCalendarDay(ByVal entityID As Long, ByVal calendarDay As DateTime, ByVal periodOpen As DateTime, ByVal periodClose As DateTime, Optional ByVal tableName As String = "table0", Optional ByVal connection As SqlConnection = Nothing, Optional ByVal transaction As SqlTransaction = Nothing) As DataSet
-            Return DataUtility.ExecuteDataSet("qryMMSMXDay_ListByCalendarDay", {New SqlParameter("@entityID", entityID), New SqlParameter("@calendarDay", calendarDay), New SqlParameter("@periodOpen", periodOpen), New SqlParameter("@periodClose", periodClose)}, tableName, connection, transaction)
+        Public Function qryMMSMXDay_ListByCalendarDay(
+            ByVal entityID As Long,
+            ByVal calendarDay As DateTime,
+            ByVal periodOpen As DateTime,
+            ByVal periodClose As DateTime,
+            Optional ByVal tableName As String = "table0",
+            Optional ByVal connection As SqlConnection = Nothing,
+            Optional ByVal transaction As SqlTransaction = Nothing) As DataSet
+            Return DataUtility.ExecuteDataSet("qryMMSMXDay_ListByCalendarDay", {
+                New SqlParameter("@entityID", entityID),
+                New SqlParameter("@calendarDay", calendarDay),
+                New SqlParameter("@periodOpen", periodOpen),
+                New SqlParameter("@periodClose", periodClose)}, tableName, connection, transaction)
         End Function
 
-        Public Function qryMMSMXDay_ListByEntityAndTime(ByVal entityID As Long, ByVal time As DateTime, Optional ByVal tableName As String = "table0", Optional ByVal connection As SqlConnection = Nothing, Optional ByVal transaction As SqlTransaction = Nothing) As DataSet
+        Public Function qryMMSMXDay_ListByEntityAndTime(
+            ByVal entityID As Long,
+            ByVal time As DateTime,
+            Optional ByVal tableName As String = "table0",
+            Optional ByVal connection As SqlConnection = Nothing,
+            Optional ByVal transaction As SqlTransaction = Nothing) As DataSet
             Return DataUtility.ExecuteDataSet("qryMMSMXDay_ListByEntityAndTime", {New SqlParameter("@entityID", entityID), New SqlParameter("@time", time)}, tableName, connection, transaction)
         End Function
 
-        Public Function qryMMSMXDay_ListByEntityDates(ByVal entityID As Long, ByVal startDate As DateTime, ByVal endDate As DateTime, Optional ByVal tableName As String = "table0", Optional ByVal connection As SqlConnection = Nothing, Optional ByVal transaction As SqlTransaction = Nothing) As DataSet
-            Return DataUtility.ExecuteDataSet("qryMMSMXDay_ListByEntityDates", {New SqlParameter("@entityID", entityID), New SqlParameter("@startDate", startDate), New SqlParameter("@endDate", endDate)}, tableName, connection, transaction)
+        Public Function qryMMSMXDay_ListByEntityDates(
+            ByVal entityID As Long,
+            ByVal startDate As DateTime,
+            ByVal endDate As DateTime,
+            Optional ByVal tableName As String = "table0",
+            Optional ByVal connection As SqlConnection = Nothing,
+            Optional ByVal transaction As SqlTransaction = Nothing) As DataSet
+            Return DataUtility.ExecuteDataSet("qryMMSMXDay_ListByEntityDates", {
+                New SqlParameter("@entityID", entityID),
+                New SqlParameter("@startDate", startDate),
+                New SqlParameter("@endDate", endDate)}, tableName, connection, transaction)
         End Function
 
-        Public Function qryMMSMXDay_ListByEntityDates_Reader(ByVal entityID As Long, ByVal startDate As DateTime, ByVal endDate As DateTime, Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader
-            Return DataUtility.ExecuteReader("qryMMSMXDay_ListByEntityDates", {New SqlParameter("@entityID", entityID), New SqlParameter("@startDate", startDate), New SqlParameter("@endDate", endDate)}, Nothing, transaction)
+        Public Function qryMMSMXDay_ListByEntityDates_Reader(
+            ByVal entityID As Long,
+            ByVal startDate As DateTime,
+            ByVal endDate As DateTime,
+            Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader
+            Return DataUtility.ExecuteReader("qryMMSMXDay_ListByEntityDates", {
+                New SqlParameter("@entityID", entityID),
+                New SqlParameter("@startDate", startDate),
+                New SqlParameter("@endDate", endDate)}, Nothing, transaction)
         End Function
 
-        Public Function qryMMSMXDay_ListDatesWithoutTradingDayForEntityDateRange_Reader(ByVal entityID As Long, ByVal startDate As DateTime, ByVal endDate As DateTime, Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader
-            Return DataUtility.ExecuteReader("qryMMSMXDay_ListDatesWithoutTradingDayForEntityDateRange", {New SqlParameter("@entityID", entityID), New SqlParameter("@startDate", startDate), New SqlParameter("@endDate", endDate)}, Nothing, transaction)
+        Public Function qryMMSMXDay_ListDatesWithoutTradingDayForEntityDateRange_Reader(
+            ByVal entityID As Long,
+            ByVal startDate As DateTime,
+            ByVal endDate As DateTime,
+            Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader
+            Return DataUtility.ExecuteReader("qryMMSMXDay_ListDatesWithoutTradingDayForEntityDateRange", {
+                New SqlParameter("@entityID", entityID),
+                New SqlParameter("@startDate", startDate),
+                New SqlParameter("@endDate", endDate)}, Nothing, transaction)
         End Function
 
-        Public Function qryMMSMXDay_UpdateAccountsExport(ByVal mXDayID As Long, ByVal exportType As Integer, Optional ByVal transaction As SqlTransaction = Nothing) As Integer
+        Public Function qryMMSMXDay_UpdateAccountsExport(
+            ByVal mXDayID As Long,
+            ByVal exportType As Integer,
+            Optional ByVal transaction As SqlTransaction = Nothing) As Integer
             Return DataUtility.ExecuteNonQuery("qryMMSMXDay_UpdateAccountsExport", {New SqlParameter("@mXDayID", mXDayID), New SqlParameter("@exportType", exportType)}, Nothing, transaction)
         End Function
 
-        Public Function qryMMSMXDay_UpdateByEntityBusinessDay(ByVal entityID As Long, ByVal businessDay As DateTime, Optional ByVal transaction As SqlTransaction = Nothing) As Integer
+        Public Function qryMMSMXDay_UpdateByEntityBusinessDay(
+            ByVal entityID As Long,
+            ByVal businessDay As DateTime,
+            Optional ByVal transaction As SqlTransaction = Nothing) As Integer
             Return DataUtility.ExecuteNonQuery("qryMMSMXDay_UpdateByEntityBusinessDay", {New SqlParameter("@entityID", entityID), New SqlParameter("@businessDay", businessDay)}, Nothing, transaction)
         End Function
 
-        Public Function qryMMSMXDay_UpdateDayType_ByMxDayId(ByVal mXDayIDs As String, ByVal markerType As Integer, Optional ByVal transaction As SqlTransaction = Nothing) As Integer
+        Public Function qryMMSMXDay_UpdateDayType_ByMxDayId(
+            ByVal mXDayIDs As String,
+            ByVal markerType As Integer,
+            Optional ByVal transaction As SqlTransaction = Nothing) As Integer
             Return DataUtility.ExecuteNonQuery("qryMMSMXDay_UpdateDayType_ByMxDayId", {New SqlParameter("@mXDayIDs", mXDayIDs), New SqlParameter("@markerType", markerType)}, Nothing, transaction)
         End Function
 
-        Public Function qryMMSMXDay_UpdateStatus(ByVal mXDayID As Long, ByVal status As Integer, Optional ByVal transaction As SqlTransaction = Nothing) As Integer
+        Public Function qryMMSMXDay_UpdateStatus(
+            ByVal mXDayID As Long,
+            ByVal status As Integer,
+            Optional ByVal transaction As SqlTransaction = Nothing) As Integer
             Return DataUtility.ExecuteNonQuery("qryMMSMXDay_UpdateStatus", {New SqlParameter("@mXDayID", mXDayID), New SqlParameter("@status", status)}, Nothing, transaction)
         End Function
 
-        Public Function qryMMSMXDayRules_GetRuleByEntityID(ByVal entityID As Long, Optional ByVal tableName As String = "table0", Optional ByVal connection As SqlConnection = Nothing, Optional ByVal transaction As SqlTransaction = Nothing) As DataSet
+        Public Function qryMMSMXDayRules_GetRuleByEntityID(
+            ByVal entityID As Long,
+            Optional ByVal tableName As String = "table0",
+            Optional ByVal connection As SqlConnection = Nothing,
+            Optional ByVal transaction As SqlTransaction = Nothing) As DataSet
             Return DataUtility.ExecuteDataSet("qryMMSMXDayRules_GetRuleByEntityID", {New SqlParameter("@entityID", entityID)}, tableName, connection, transaction)
         End Function
 
-        Public Function qryMMSMXDayRules_ListByRuleType_Reader(ByVal ruleType As Short, Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader
+        Public Function qryMMSMXDayRules_ListByRuleType_Reader(
+            ByVal ruleType As Short,
+            Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader
             Return DataUtility.ExecuteReader("qryMMSMXDayRules_ListByRuleType", {New SqlParameter("@ruleType", ruleType)}, Nothing, transaction)
         End Function
 
-        Public Function qryMMSMXDayRules_SetRuleByEntityID(ByVal entityID As Object, ByVal type As Object, ByVal startTime As Object, ByVal endTime As Object, ByVal continuous As Object, ByVal daysInAdvance As Object, ByVal maxShiftsPerDay As Object, ByVal calendarDayRule As Object, ByVal shiftNames As Object, ByVal calendarDayOffset As Object, ByVal populateMissingMarkers As Object, ByVal priorDaysToFix As Object, Optional ByVal transaction As SqlTransaction = Nothing) As Integer
-            Return DataUtility.ExecuteNonQuery("qryMMSMXDayRules_SetRuleByEntityID", {New SqlParameter("@entityID", entityID), New SqlParameter("@type", type), New SqlParameter("@startTime", startTime), New SqlParameter("@endTime", endTime), New SqlParameter("@continuous", continuous), New SqlParameter("@daysInAdvance", daysInAdvance), New SqlParameter("@maxShiftsPerDay", maxShiftsPerDay), New SqlParameter("@calendarDayRule", calendarDayRule), New SqlParameter("@shiftNames", shiftNames), New SqlParameter("@calendarDayOffset", calendarDayOffset), New SqlParameter("@populateMissingMarkers", populateMissingMarkers), New SqlParameter("@priorDaysToFix", priorDaysToFix)}, Nothing, transaction)
+        Public Function qryMMSMXDayRules_SetRuleByEntityID(
+            ByVal entityID As Object,
+            ByVal type As Object,
+            ByVal startTime As Object,
+            ByVal endTime As Object,
+            ByVal continuous As Object,
+            ByVal daysInAdvance As Object,
+            ByVal maxShiftsPerDay As Object,
+            ByVal calendarDayRule As Object,
+            ByVal shiftNames As Object,
+            ByVal calendarDayOffset As Object,
+            ByVal populateMissingMarkers As Object,
+            ByVal priorDaysToFix As Object,
+            Optional ByVal transaction As SqlTransaction = Nothing) As Integer
+            Return DataUtility.ExecuteNonQuery("qryMMSMXDayRules_SetRuleByEntityID", {
+                New SqlParameter("@entityID", entityID),
+                New SqlParameter("@type", type),
+                New SqlParameter("@startTime", startTime),
+                New SqlParameter("@endTime", endTime),
+                New SqlParameter("@continuous", continuous),
+                New SqlParameter("@daysInAdvance", daysInAdvance),
+                New SqlParameter("@maxShiftsPerDay", maxShiftsPerDay),
+                New SqlParameter("@calendarDayRule", calendarDayRule),
+                New SqlParameter("@shiftNames", shiftNames),
+                New SqlParameter("@calendarDayOffset", calendarDayOffset),
+                New SqlParameter("@populateMissingMarkers", populateMissingMarkers),
+                New SqlParameter("@priorDaysToFix", priorDaysToFix)}, Nothing, transaction)
         End Function
 
-        Public Function qryMMSMXDayShift_Insert(ByVal MXDayID As Object, ByVal ShiftType As Object, ByVal ShiftNumber As Object, ByVal ShiftOpen As Object, ByVal ShiftClose As Object, ByVal Title As Object, ByVal Description As Object, ByVal ExportComplete As Object, ByVal AccountsExportComplete As Object, ByVal Source As Object, ByVal AuthorisedBy As Object, ByVal RegisterID As Object, ByVal ClerkID As Object, ByVal ClerkName As Object, ByVal MXDayShiftID As Object, Optional ByVal transaction As SqlTransaction = Nothing) As Integer
-            Return DataUtility.ExecuteNonQuery("qryMMSMXDayShift_Insert", {New SqlParameter("@MXDayID", MXDayID), New SqlParameter("@ShiftType", ShiftType), New SqlParameter("@ShiftNumber", ShiftNumber), New SqlParameter("@ShiftOpen", ShiftOpen), New SqlParameter("@ShiftClose", ShiftClose), New SqlParameter("@Title", Title), New SqlParameter("@Description", Description), New SqlParameter("@ExportComplete", ExportComplete), New SqlParameter("@AccountsExportComplete", AccountsExportComplete), New SqlParameter("@Source", Source), New SqlParameter("@AuthorisedBy", AuthorisedBy), New SqlParameter("@RegisterID", RegisterID), New SqlParameter("@ClerkID", ClerkID), New SqlParameter("@ClerkName", ClerkName), New SqlParameter("@MXDayShiftID", MXDayShiftID)}, Nothing, transaction)
+        Public Function qryMMSMXDayShift_Insert(
+            ByVal MXDayID As Object,
+            ByVal ShiftType As Object,
+            ByVal ShiftNumber As Object,
+            ByVal ShiftOpen As Object,
+            ByVal ShiftClose As Object,
+            ByVal Title As Object,
+            ByVal Description As Object,
+            ByVal ExportComplete As Object,
+            ByVal AccountsExportComplete As Object,
+            ByVal Source As Object,
+            ByVal AuthorisedBy As Object,
+            ByVal RegisterID As Object,
+            ByVal ClerkID As Object,
+            ByVal ClerkName As Object,
+            ByVal MXDayShiftID As Object,
+            Optional ByVal transaction As SqlTransaction = Nothing) As Integer
+            Return DataUtility.ExecuteNonQuery("qryMMSMXDayShift_Insert", {
+                New SqlParameter("@MXDayID", MXDayID),
+                New SqlParameter("@ShiftType", ShiftType),
+                New SqlParameter("@ShiftNumber", ShiftNumber),
+                New SqlParameter("@ShiftOpen", ShiftOpen),
+                New SqlParameter("@ShiftClose", ShiftClose),
+                New SqlParameter("@Title", Title),
+                New SqlParameter("@Description", Description),
+                New SqlParameter("@ExportComplete", ExportComplete),
+                New SqlParameter("@AccountsExportComplete", AccountsExportComplete),
+                New SqlParameter("@Source", Source),
+                New SqlParameter("@AuthorisedBy", AuthorisedBy),
+                New SqlParameter("@RegisterID", RegisterID),
+                New SqlParameter("@ClerkID", ClerkID),
+                New SqlParameter("@ClerkName", ClerkName),
+                New SqlParameter("@MXDayShiftID", MXDayShiftID)}, Nothing, transaction)
         End Function
 
-        Public Function qryMMSMXDayShift_ListByEntityDates_Reader(ByVal entityID As Long, ByVal startTime As DateTime, ByVal endTime As DateTime, Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader
-            Return DataUtility.ExecuteReader("qryMMSMXDayShift_ListByEntityDates", {New SqlParameter("@entityID", entityID), New SqlParameter("@startTime", startTime), New SqlParameter("@endTime", endTime)}, Nothing, transaction)
+        Public Function qryMMSMXDayShift_ListByEntityDates_Reader(
+            ByVal entityID As Long,
+            ByVal startTime As DateTime,
+            ByVal endTime As DateTime,
+            Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader
+            Return DataUtility.ExecuteReader("qryMMSMXDayShift_ListByEntityDates", {
+                New SqlParameter("@entityID", entityID),
+                New SqlParameter("@startTime", startTime),
+                New SqlParameter("@endTime", endTime)}, Nothing, transaction)
         End Function
 
-        Public Function qryMMSMXDayShiftMarker_Delete(ByVal mxDayShiftMarkerID As Object, ByVal value2 As Object, Optional ByVal transaction As SqlTransaction = Nothing) As Integer
+        Public Function qryMMSMXDayShiftMarker_Delete(
+            ByVal mxDayShiftMarkerID As Object,
+            ByVal value2 As Object,
+            Optional ByVal transaction As SqlTransaction = Nothing) As Integer
             Return DataUtility.ExecuteNonQuery("qryMMSMXDayShiftMarker_Delete", {New SqlParameter("@mxDayShiftMarkerID", mxDayShiftMarkerID), New SqlParameter("@value2", value2)}, Nothing, transaction)
         End Function
 
-        Public Function qryMMSMXDayShiftMarker_DeleteDaysAndShiftsByDateRange(ByVal entityId As Long, ByVal startDate As DateTime, ByVal endDate As DateTime, Optional ByVal transaction As SqlTransaction = Nothing) As Integer
-            Return DataUtility.ExecuteNonQuery("qryMMSMXDayShiftMarker_DeleteDaysAndShiftsByDateRange", {New SqlParameter("@entityId", entityId), New SqlParameter("@startDate", startDate), New SqlParameter("@endDate", endDate)}, Nothing, transaction)
+        Public Function qryMMSMXDayShiftMarker_DeleteDaysAndShiftsByDateRange(
+            ByVal entityId As Long,
+            ByVal startDate As DateTime,
+            ByVal endDate As DateTime,
+            Optional ByVal transaction As SqlTransaction = Nothing) As Integer
+            Return DataUtility.ExecuteNonQuery("qryMMSMXDayShiftMarker_DeleteDaysAndShiftsByDateRange", {
+                New SqlParameter("@entityId", entityId),
+                New SqlParameter("@startDate", startDate),
+                New SqlParameter("@endDate", endDate)}, Nothing, transaction)
         End Function
 
-        Public Function qryMMSMXDayShiftMarker_GetLastDayMarkerDate(ByVal entityID As Long, ByVal lastDayMarkerDate As DateTime, Optional ByVal transaction As SqlTransaction = Nothing) As Integer
+        Public Function qryMMSMXDayShiftMarker_GetLastDayMarkerDate(
+            ByVal entityID As Long,
+            ByVal lastDayMarkerDate As DateTime,
+            Optional ByVal transaction As SqlTransaction = Nothing) As Integer
             Return DataUtility.ExecuteNonQuery("qryMMSMXDayShiftMarker_GetLastDayMarkerDate", {New SqlParameter("@entityID", entityID), New SqlParameter("@lastDayMarkerDate", lastDayMarkerDate)}, Nothing, transaction)
         End Function
 
-        Public Function qryMMSMXDayShiftMarker_InjectEndOfDay(ByVal entityID As Long, ByVal markerDate As DateTime, Optional ByVal transaction As SqlTransaction = Nothing) As Integer
+        Public Function qryMMSMXDayShiftMarker_InjectEndOfDay(
+            ByVal entityID As Long,
+            ByVal markerDate As DateTime,
+            Optional ByVal transaction As SqlTransaction = Nothing) As Integer
             Return DataUtility.ExecuteNonQuery("qryMMSMXDayShiftMarker_InjectEndOfDay", {New SqlParameter("@entityID", entityID), New SqlParameter("@markerDate", markerDate)}, Nothing, transaction)
         End Function
 
-        Public Function qryMMSMXDayShiftMarker_Insert(ByVal MarkerType As Object, ByVal EntityID As Object, ByVal Description As Object, ByVal MarkerDateTime As Object, ByVal PosCalendarDay As Object, ByVal Source As Object, ByVal RegisterID As Object, ByVal MinutesExclusionRange As Object, ByVal DayType As Object, ByVal mxDayShiftMarkerId As Object, Optional ByVal transaction As SqlTransaction = Nothing) As Integer
-            Return DataUtility.ExecuteNonQuery("qryMMSMXDayShiftMarker_Insert", {New SqlParameter("@MarkerType", MarkerType), New SqlParameter("@EntityID", EntityID), New SqlParameter("@Description", Description), New SqlParameter("@MarkerDateTime", MarkerDateTime), New SqlParameter("@PosCalendarDay", PosCalendarDay), New SqlParameter("@Source", Source), New SqlParameter("@RegisterID", RegisterID), New SqlParameter("@MinutesExclusionRange", MinutesExclusionRange), New SqlParameter("@DayType", DayType), New SqlParameter("@mxDayShiftMarkerId", mxDayShiftMarkerId)}, Nothing, transaction)
+        Public Function qryMMSMXDayShiftMarker_Insert(
+            ByVal MarkerType As Object,
+            ByVal EntityID As Object,
+            ByVal Description As Object,
+            ByVal MarkerDateTime As Object,
+            ByVal PosCalendarDay As Object,
+            ByVal Source As Object,
+            ByVal RegisterID As Object,
+            ByVal MinutesExclusionRange As Object,
+            ByVal DayType As Object,
+            ByVal mxDayShiftMarkerId As Object,
+            Optional ByVal transaction As SqlTransaction = Nothing) As Integer
+            Return DataUtility.ExecuteNonQuery("qryMMSMXDayShiftMarker_Insert", {
+                New SqlParameter("@MarkerType", MarkerType),
+                New SqlParameter("@EntityID", EntityID),
+                New SqlParameter("@Description", Description),
+                New SqlParameter("@MarkerDateTime", MarkerDateTime),
+                New SqlParameter("@PosCalendarDay", PosCalendarDay),
+                New SqlParameter("@Source", Source),
+                New SqlParameter("@RegisterID", RegisterID),
+                New SqlParameter("@MinutesExclusionRange", MinutesExclusionRange),
+                New SqlParameter("@DayType", DayType),
+                New SqlParameter("@mxDayShiftMarkerId", mxDayShiftMarkerId)}, Nothing, transaction)
         End Function
 
-        Public Function qryMMSMXDayShiftMarker_ListByEntityDates_Reader(ByVal entityID As Long, ByVal startTime As DateTime, ByVal endTime As DateTime, Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader
-            Return DataUtility.ExecuteReader("qryMMSMXDayShiftMarker_ListByEntityDates", {New SqlParameter("@entityID", entityID), New SqlParameter("@startTime", startTime), New SqlParameter("@endTime", endTime)}, Nothing, transaction)
+        Public Function qryMMSMXDayShiftMarker_ListByEntityDates_Reader(
+            ByVal entityID As Long,
+            ByVal startTime As DateTime,
+            ByVal endTime As DateTime,
+            Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader
+            Return DataUtility.ExecuteReader("qryMMSMXDayShiftMarker_ListByEntityDates", {
+                New SqlParameter("@entityID", entityID),
+                New SqlParameter("@startTime", startTime),
+                New SqlParameter("@endTime", endTime)}, Nothing, transaction)
         End Function
 
-        Public Function qryMMSMXDayShiftMarker_ListMarkerTypeByEntityDates_Reader(ByVal entityID As Long, ByVal startDate As DateTime, ByVal endDate As DateTime, ByVal markerType As Object, Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader
-            Return DataUtility.ExecuteReader("qryMMSMXDayShiftMarker_ListMarkerTypeByEntityDates", {New SqlParameter("@entityID", entityID), New SqlParameter("@startDate", startDate), New SqlParameter("@endDate", endDate), New SqlParameter("@markerType", markerType)}, Nothing, transaction)
+        Public Function qryMMSMXDayShiftMarker_ListMarkerTypeByEntityDates_Reader(
+            ByVal entityID As Long,
+            ByVal startDate As DateTime,
+            ByVal endDate As DateTime,
+            ByVal markerType As Object,
+            Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader
+            Return DataUtility.ExecuteReader("qryMMSMXDayShiftMarker_ListMarkerTypeByEntityDates", {
+                New SqlParameter("@entityID", entityID),
+                New SqlParameter("@startDate", startDate),
+                New SqlParameter("@endDate", endDate),
+                New SqlParameter("@markerType", markerType)}, Nothing, transaction)
         End Function
 
-        Public Function qryMMSMXDayShiftMarker_SelectDayMarkersByEntityTime(ByVal entityID As Object, ByVal markerDate As Object, ByVal markerType As Object, Optional ByVal transaction As SqlTransaction = Nothing) As DataSet
-            Return DataUtility.ExecuteDataSet("qryMMSMXDayShiftMarker_SelectDayMarkersByEntityTime", {New SqlParameter("@entityID", entityID), New SqlParameter("@markerDate", markerDate), New SqlParameter("@markerType", markerType)}, "table0", Nothing, transaction)
+        Public Function qryMMSMXDayShiftMarker_SelectDayMarkersByEntityTime(
+            ByVal entityID As Object,
+            ByVal markerDate As Object,
+            ByVal markerType As Object,
+            Optional ByVal transaction As SqlTransaction = Nothing) As DataSet
+            Return DataUtility.ExecuteDataSet("qryMMSMXDayShiftMarker_SelectDayMarkersByEntityTime", {
+                New SqlParameter("@entityID", entityID),
+                New SqlParameter("@markerDate", markerDate),
+                New SqlParameter("@markerType", markerType)}, "table0", Nothing, transaction)
         End Function
 
-        Public Function qryMMSMXDayShiftMarker_Update(ByVal mxDayShiftMarkerID As Object, ByVal markerDateTime As Object, ByVal posCalendarDay As Object, ByVal description As Object, ByVal value5 As Object, Optional ByVal transaction As SqlTransaction = Nothing) As Integer
-            Return DataUtility.ExecuteNonQuery("qryMMSMXDayShiftMarker_Update", {New SqlParameter("@mxDayShiftMarkerID", mxDayShiftMarkerID), New SqlParameter("@markerDateTime", markerDateTime), New SqlParameter("@posCalendarDay", posCalendarDay), New SqlParameter("@description", description), New SqlParameter("@value5", value5)}, Nothing, transaction)
+        Public Function qryMMSMXDayShiftMarker_Update(
+            ByVal mxDayShiftMarkerID As Object,
+            ByVal markerDateTime As Object,
+            ByVal posCalendarDay As Object,
+            ByVal description As Object,
+            ByVal value5 As Object,
+            Optional ByVal transaction As SqlTransaction = Nothing) As Integer
+            Return DataUtility.ExecuteNonQuery("qryMMSMXDayShiftMarker_Update", {
+                New SqlParameter("@mxDayShiftMarkerID", mxDayShiftMarkerID),
+                New SqlParameter("@markerDateTime", markerDateTime),
+                New SqlParameter("@posCalendarDay", posCalendarDay),
+                New SqlParameter("@description", description),
+                New SqlParameter("@value5", value5)}, Nothing, transaction)
         End Function
 
-        Public Function qryRENVATECMxDayShift_GetList_Reader(ByVal entityId As Long, ByVal fiscalYear As String, ByVal periodNo As Integer, Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader
-            Return DataUtility.ExecuteReader("qryRENVATECMxDayShift_GetList", {New SqlParameter("@entityId", entityId), New SqlParameter("@fiscalYear", fiscalYear), New SqlParameter("@periodNo", periodNo)}, Nothing, transaction)
+        Public Function qryRENVATECMxDayShift_GetList_Reader(
+            ByVal entityId As Long,
+            ByVal fiscalYear As String,
+            ByVal periodNo As Integer,
+            Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader
+            Return DataUtility.ExecuteReader("qryRENVATECMxDayShift_GetList", {
+                New SqlParameter("@entityId", entityId),
+                New SqlParameter("@fiscalYear", fiscalYear),
+                New SqlParameter("@periodNo", periodNo)}, Nothing, transaction)
         End Function
 
-        Public Function qryRENVATECMxDayShiftMarkers_GetList_Reader(ByVal entityId As Long, ByVal periodNo As Integer, ByVal fiscalYr As String, Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader
-            Return DataUtility.ExecuteReader("qryRENVATECMxDayShiftMarkers_GetList", {New SqlParameter("@entityId", entityId), New SqlParameter("@periodNo", periodNo), New SqlParameter("@fiscalYr", fiscalYr)}, Nothing, transaction)
+        Public Function qryRENVATECMxDayShiftMarkers_GetList_Reader(
+            ByVal entityId As Long,
+            ByVal periodNo As Integer,
+            ByVal fiscalYr As String,
+            Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader
+            Return DataUtility.ExecuteReader("qryRENVATECMxDayShiftMarkers_GetList", {
+                New SqlParameter("@entityId", entityId),
+                New SqlParameter("@periodNo", periodNo),
+                New SqlParameter("@fiscalYr", fiscalYr)}, Nothing, transaction)
         End Function
 
-        Public Function RebuildDaysAndDayShifts(ByVal entityid As Long, ByVal lastDayMarkerDate As DateTime, ByVal rebuildStartDate As DateTime, Optional ByVal transaction As SqlTransaction = Nothing) As Integer
-            Return DataUtility.ExecuteNonQuery("RebuildDaysAndDayShifts", {New SqlParameter("@entityid", entityid), New SqlParameter("@lastDayMarkerDate", lastDayMarkerDate), New SqlParameter("@rebuildStartDate", rebuildStartDate)}, Nothing, transaction)
+        Public Function RebuildDaysAndDayShifts(
+            ByVal entityid As Long,
+            ByVal lastDayMarkerDate As DateTime,
+            ByVal rebuildStartDate As DateTime,
+            Optional ByVal transaction As SqlTransaction = Nothing) As Integer
+            Return DataUtility.ExecuteNonQuery("RebuildDaysAndDayShifts", {
+                New SqlParameter("@entityid", entityid),
+                New SqlParameter("@lastDayMarkerDate", lastDayMarkerDate),
+                New SqlParameter("@rebuildStartDate", rebuildStartDate)}, Nothing, transaction)
         End Function
 
-        Public Function RebuildDayShiftsForOneDay(ByVal mxDay As Object, ByVal dayRule As Integer, Optional ByVal transaction As SqlTransaction = Nothing) As Integer
+        Public Function RebuildDayShiftsForOneDay(
+            ByVal mxDay As Object,
+            ByVal dayRule As Integer,
+            Optional ByVal transaction As SqlTransaction = Nothing) As Integer
             Return DataUtility.ExecuteNonQuery("RebuildDayShiftsForOneDay", {New SqlParameter("@mxDay", mxDay), New SqlParameter("@dayRule", dayRule)}, Nothing, transaction)
         End Function
     End Module

@@ -4,23 +4,39 @@ Namespace Global.Brinofen.Data
 
     Public Class OrderCategoryData
 
-        Public Shared Function qryMMSOrderCategory_Delete(ByVal orderCategory As String, Optional ByVal transaction As SqlTransaction = Nothing) As Integer
+        Public Shared Function qryMMSOrderCategory_Delete(
+            ByVal orderCategory As String,
+            Optional ByVal transaction As SqlTransaction = Nothing) As Integer
             Return DataUtility.ExecuteNonQuery("qryMMSOrderCategory_Delete", {New SqlParameter("@orderCategory", orderCategory)}, Nothing, transaction)
         End Function
 
-        Public Shared Function qryMMSOrderCategory_GetByOrderCategory_Reader(ByVal orderCat As String, Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader
+        Public Shared Function qryMMSOrderCategory_GetByOrderCategory_Reader(
+            ByVal orderCat As String,
+            Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader
             Return DataUtility.ExecuteReader("qryMMSOrderCategory_GetByOrderCategory", {New SqlParameter("@orderCat", orderCat)}, Nothing, transaction)
         End Function
 
-        Public Shared Function qryMMSOrderCategory_GetOrderCategoryBefore_Reader(ByVal orderCat As String, Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader
+        Public Shared Function qryMMSOrderCategory_GetOrderCategoryBefore_Reader(
+            ByVal orderCat As String,
+            Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader
             Return DataUtility.ExecuteReader("qryMMSOrderCategory_GetOrderCategoryBefore", {New SqlParameter("@orderCat", orderCat)}, Nothing, transaction)
         End Function
 
-        Public Shared Function qryMMSOrderCategory_InsertUpdate(ByVal orderCategory As String, ByVal positionAfterOrderCategoryID As Integer, ByVal orderCategoryID As Integer, Optional ByVal transaction As SqlTransaction = Nothing) As Integer
-            Return DataUtility.ExecuteNonQuery("qryMMSOrderCategory_InsertUpdate", {New SqlParameter("@orderCategory", orderCategory), New SqlParameter("@positionAfterOrderCategoryID", positionAfterOrderCategoryID), New SqlParameter("@orderCategoryID", orderCategoryID)}, Nothing, transaction)
+        Public Shared Function qryMMSOrderCategory_InsertUpdate(
+            ByVal orderCategory As String,
+            ByVal positionAfterOrderCategoryID As Integer,
+            ByVal orderCategoryID As Integer,
+            Optional ByVal transaction As SqlTransaction = Nothing) As Integer
+            Return DataUtility.ExecuteNonQuery("qryMMSOrderCategory_InsertUpdate", {
+                New SqlParameter("@orderCategory", orderCategory),
+                New SqlParameter("@positionAfterOrderCategoryID", positionAfterOrderCategoryID),
+                New SqlParameter("@orderCategoryID", orderCategoryID)}, Nothing, transaction)
         End Function
 
-        Public Shared Function qryMMSOrderCategory_ListAll(Optional ByVal tableName As String = "table0", Optional ByVal connection As SqlConnection = Nothing, Optional ByVal transaction As SqlTransaction = Nothing) As DataSet
+        Public Shared Function qryMMSOrderCategory_ListAll(
+            Optional ByVal tableName As String = "table0",
+            Optional ByVal connection As SqlConnection = Nothing,
+            Optional ByVal transaction As SqlTransaction = Nothing) As DataSet
             Return DataUtility.ExecuteDataSet("qryMMSOrderCategory_ListAll", New SqlParameter() {}, tableName, connection, transaction)
         End Function
 
@@ -28,7 +44,11 @@ Namespace Global.Brinofen.Data
             Return DataUtility.ExecuteReader("qryMMSOrderCategory_ListAll", New SqlParameter() {}, Nothing, transaction)
         End Function
 
-        Public Shared Function qryMMSOrderCategory_ListOrderTab(ByVal itransaction_num As Long, Optional ByVal tableName As String = "table0", Optional ByVal connection As SqlConnection = Nothing, Optional ByVal transaction As SqlTransaction = Nothing) As DataSet
+        Public Shared Function qryMMSOrderCategory_ListOrderTab(
+            ByVal itransaction_num As Long,
+            Optional ByVal tableName As String = "table0",
+            Optional ByVal connection As SqlConnection = Nothing,
+            Optional ByVal transaction As SqlTransaction = Nothing) As DataSet
             Return DataUtility.ExecuteDataSet("qryMMSOrderCategory_ListOrderTab", {New SqlParameter("@itransaction_num", itransaction_num)}, tableName, connection, transaction)
         End Function
     End Class

@@ -4,31 +4,57 @@ Namespace Global.Brinofen.Data
 
     Public Class PollPOSData
 
-        Public Shared Function qryRENVATECPollPOS_GetByEntityID(ByVal entityID As Long, Optional ByVal tableName As String = "table0", Optional ByVal connection As SqlConnection = Nothing, Optional ByVal transaction As SqlTransaction = Nothing, Optional ByVal timeout As Integer = 0, Optional ByVal flag As Boolean = False) As DataSet
+        Public Shared Function qryRENVATECPollPOS_GetByEntityID(
+            ByVal entityID As Long,
+            Optional ByVal tableName As String = "table0",
+            Optional ByVal connection As SqlConnection = Nothing,
+            Optional ByVal transaction As SqlTransaction = Nothing,
+            Optional ByVal timeout As Integer = 0,
+            Optional ByVal flag As Boolean = False) As DataSet
             Return DataUtility.ExecuteDataSet("qryRENVATECPollPOS_GetByEntityID", {New SqlParameter("@entityID", entityID)}, tableName, connection, transaction, timeout)
         End Function
 
-        Public Shared Function qryRENVATECPollPOS_GetByPollPOSID_Reader(ByVal id As Long, Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader
+        Public Shared Function qryRENVATECPollPOS_GetByPollPOSID_Reader(
+            ByVal id As Long,
+            Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader
             Return DataUtility.ExecuteReader("qryRENVATECPollPOS_GetByPollPOSID", {New SqlParameter("@id", id)}, Nothing, transaction)
         End Function
 
-        Public Shared Function qryRENVATECPollPOS_GetByRegisterType(ByVal registerType As String, Optional ByVal tableName As String = "table0", Optional ByVal connection As SqlConnection = Nothing, Optional ByVal transaction As SqlTransaction = Nothing, Optional ByVal timeout As Integer = 0, Optional ByVal flag As Boolean = False) As DataSet
+        Public Shared Function qryRENVATECPollPOS_GetByRegisterType(
+            ByVal registerType As String,
+            Optional ByVal tableName As String = "table0",
+            Optional ByVal connection As SqlConnection = Nothing,
+            Optional ByVal transaction As SqlTransaction = Nothing,
+            Optional ByVal timeout As Integer = 0,
+            Optional ByVal flag As Boolean = False) As DataSet
             Return DataUtility.ExecuteDataSet("qryRENVATECPollPOS_GetByRegisterType", {New SqlParameter("@registerType", registerType)}, tableName, connection, transaction, timeout)
         End Function
 
-        Public Shared Function qryRENVATECPollPOS_GetByRegisterType_Reader(ByVal registerType As String, Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader
+        Public Shared Function qryRENVATECPollPOS_GetByRegisterType_Reader(
+            ByVal registerType As String,
+            Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader
             Return DataUtility.ExecuteReader("qryRENVATECPollPOS_GetByRegisterType", {New SqlParameter("@registerType", registerType)}, Nothing, transaction)
         End Function
 
-        Public Shared Function qryRENVATECPollPOS_GetByTitle_Reader(ByVal registerType As String, Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader
+        Public Shared Function qryRENVATECPollPOS_GetByTitle_Reader(
+            ByVal registerType As String,
+            Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader
             Return DataUtility.ExecuteReader("qryRENVATECPollPOS_GetByTitle", {New SqlParameter("@registerType", registerType)}, Nothing, transaction)
         End Function
 
-        Public Shared Function qryRENVATECPollPOS_GetEntityByPollPOSID_Reader(ByVal pollPOSID As Long, ByVal entityID As Long, Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader
+        Public Shared Function qryRENVATECPollPOS_GetEntityByPollPOSID_Reader(
+            ByVal pollPOSID As Long,
+            ByVal entityID As Long,
+            Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader
             Return DataUtility.ExecuteReader("qryRENVATECPollPOS_GetEntityByPollPOSID", {New SqlParameter("@pollPOSID", pollPOSID), New SqlParameter("@entityID", entityID)}, Nothing, transaction)
         End Function
 
-        Public Shared Function qryRENVATECPollPOS_ListAll(Optional ByVal tableName As String = "table0", Optional ByVal connection As SqlConnection = Nothing, Optional ByVal transaction As SqlTransaction = Nothing, Optional ByVal timeout As Integer = 0, Optional ByVal flag As Boolean = False) As DataSet
+        Public Shared Function qryRENVATECPollPOS_ListAll(
+            Optional ByVal tableName As String = "table0",
+            Optional ByVal connection As SqlConnection = Nothing,
+            Optional ByVal transaction As SqlTransaction = Nothing,
+            Optional ByVal timeout As Integer = 0,
+            Optional ByVal flag As Boolean = False) As DataSet
             Return DataUtility.ExecuteDataSet("qryRENVATECPollPOS_ListAll", New SqlParameter() {}, tableName, connection, transaction, timeout)
         End Function
 

@@ -4,12 +4,22 @@ Namespace Global.Brinofen.Data
 
     Public Class PromoTypeData
 
-        Public Shared Function qryRENVATECPromoType_GetByCodePollPOSID_Reader(ByVal pollPosID As Long, ByVal code As String, Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader
+        Public Shared Function qryRENVATECPromoType_GetByCodePollPOSID_Reader(
+            ByVal pollPosID As Long,
+            ByVal code As String,
+            Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader
             Return DataUtility.ExecuteReader("qryRENVATECPromoType_GetByCodePollPOSID", {New SqlParameter("@pollPosID", pollPosID), New SqlParameter("@code", code)}, Nothing, transaction)
         End Function
 
-        Public Shared Function qryRENVATECPromoType_InsertAndReturn_Reader(ByVal pollPosID As Long, ByVal code As String, ByVal description As String, Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader
-            Return DataUtility.ExecuteReader("qryRENVATECPromoType_InsertAndReturn", {New SqlParameter("@pollPosID", pollPosID), New SqlParameter("@code", code), New SqlParameter("@description", description)}, Nothing, transaction)
+        Public Shared Function qryRENVATECPromoType_InsertAndReturn_Reader(
+            ByVal pollPosID As Long,
+            ByVal code As String,
+            ByVal description As String,
+            Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader
+            Return DataUtility.ExecuteReader("qryRENVATECPromoType_InsertAndReturn", {
+                New SqlParameter("@pollPosID", pollPosID),
+                New SqlParameter("@code", code),
+                New SqlParameter("@description", description)}, Nothing, transaction)
         End Function
     End Class
 

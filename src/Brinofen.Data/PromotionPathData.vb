@@ -4,15 +4,32 @@ Namespace Global.Brinofen.Data
 
     Public Class PromotionPathData
 
-        Public Shared Function qryMMSPromotionHistory_GetForUser_Reader(ByVal userID As Long, Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader
+        Public Shared Function qryMMSPromotionHistory_GetForUser_Reader(
+            ByVal userID As Long,
+            Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader
             Return DataUtility.ExecuteReader("qryMMSPromotionHistory_GetForUser", {New SqlParameter("@userID", userID)}, Nothing, transaction)
         End Function
 
-        Public Shared Function qryMMSPromotionHistory_Insert(ByVal systemEmployeeID As Object, ByVal effectiveDate As Object, ByVal action As Object, ByVal toJobID As Object, ByVal notes As Object, ByVal authorisedBy As Object, Optional ByVal transaction As SqlTransaction = Nothing) As Integer
-            Return DataUtility.ExecuteNonQuery("qryMMSPromotionHistory_Insert", {New SqlParameter("@systemEmployeeID", systemEmployeeID), New SqlParameter("@effectiveDate", effectiveDate), New SqlParameter("@action", action), New SqlParameter("@toJobID", toJobID), New SqlParameter("@notes", notes), New SqlParameter("@authorisedBy", authorisedBy)}, Nothing, transaction)
+        Public Shared Function qryMMSPromotionHistory_Insert(
+            ByVal systemEmployeeID As Object,
+            ByVal effectiveDate As Object,
+            ByVal action As Object,
+            ByVal toJobID As Object,
+            ByVal notes As Object,
+            ByVal authorisedBy As Object,
+            Optional ByVal transaction As SqlTransaction = Nothing) As Integer
+            Return DataUtility.ExecuteNonQuery("qryMMSPromotionHistory_Insert", {
+                New SqlParameter("@systemEmployeeID", systemEmployeeID),
+                New SqlParameter("@effectiveDate", effectiveDate),
+                New SqlParameter("@action", action),
+                New SqlParameter("@toJobID", toJobID),
+                New SqlParameter("@notes", notes),
+                New SqlParameter("@authorisedBy", authorisedBy)}, Nothing, transaction)
         End Function
 
-        Public Shared Function qryMMSPromotionPath_Delete(ByVal promoPathId As Long, Optional ByVal transaction As SqlTransaction = Nothing) As Integer
+        Public Shared Function qryMMSPromotionPath_Delete(
+            ByVal promoPathId As Long,
+            Optional ByVal transaction As SqlTransaction = Nothing) As Integer
             Return DataUtility.ExecuteNonQuery("qryMMSPromotionPath_Delete", {New SqlParameter("@promoPathId", promoPathId)}, Nothing, transaction)
         End Function
 
@@ -20,7 +37,9 @@ Namespace Global.Brinofen.Data
             Return DataUtility.ExecuteReader("qryMMSPromotionPath_GetAll", New SqlParameter() {}, Nothing, transaction)
         End Function
 
-        Public Shared Function qryMMSPromotionPath_GetTreeNode_Xml(ByVal promotionPathJobID As Long, Optional ByVal transaction As SqlTransaction = Nothing) As String
+        Public Shared Function qryMMSPromotionPath_GetTreeNode_Xml(
+            ByVal promotionPathJobID As Long,
+            Optional ByVal transaction As SqlTransaction = Nothing) As String
             Return CStr(DataUtility.ExecuteScalar("qryMMSPromotionPath_GetTreeNode_Xml", {New SqlParameter("@promotionPathJobID", promotionPathJobID)}, Nothing, transaction))
         End Function
 
@@ -28,43 +47,97 @@ Namespace Global.Brinofen.Data
             Return CStr(DataUtility.ExecuteScalar("qryMMSPromotionPath_GetTreeRoot_Xml", New SqlParameter() {}, Nothing, transaction))
         End Function
 
-        Public Shared Function qryMMSPromotionPath_Insert(ByVal promotionPathName As Object, ByVal promotionPathID As Object, Optional ByVal transaction As SqlTransaction = Nothing) As Integer
-            Return DataUtility.ExecuteNonQuery("qryMMSPromotionPath_Insert", {New SqlParameter("@promotionPathName", promotionPathName), New SqlParameter("@promotionPathID", promotionPathID)}, Nothing, transaction)
+        Public Shared Function qryMMSPromotionPath_Insert(
+            ByVal promotionPathName As Object,
+            ByVal promotionPathID As Object,
+            Optional ByVal transaction As SqlTransaction = Nothing) As Integer
+            Return DataUtility.ExecuteNonQuery("qryMMSPromotionPath_Insert", {
+                New SqlParameter("@promotionPathName", promotionPathName),
+                New SqlParameter("@promotionPathID", promotionPathID)}, Nothing, transaction)
         End Function
 
-        Public Shared Function qryMMSPromotionPath_Update(ByVal promotionPathID As Object, ByVal promotionPathName As Object, Optional ByVal transaction As SqlTransaction = Nothing) As Integer
-            Return DataUtility.ExecuteNonQuery("qryMMSPromotionPath_Update", {New SqlParameter("@promotionPathID", promotionPathID), New SqlParameter("@promotionPathName", promotionPathName)}, Nothing, transaction)
+        Public Shared Function qryMMSPromotionPath_Update(
+            ByVal promotionPathID As Object,
+            ByVal promotionPathName As Object,
+            Optional ByVal transaction As SqlTransaction = Nothing) As Integer
+            Return DataUtility.ExecuteNonQuery("qryMMSPromotionPath_Update", {
+                New SqlParameter("@promotionPathID", promotionPathID),
+                New SqlParameter("@promotionPathName", promotionPathName)}, Nothing, transaction)
         End Function
 
-        Public Shared Function qryMMSPromotionPathJobActions_CheckExist_Scalar(ByVal promotionPathJobActionId As Object, ByVal promotionPathJobID As Object, ByVal toJobID As Object, Optional ByVal transaction As SqlTransaction = Nothing) As Boolean
-            Return CBool(DataUtility.ExecuteScalar("qryMMSPromotionPathJobActions_CheckExist", {New SqlParameter("@promotionPathJobActionId", promotionPathJobActionId), New SqlParameter("@promotionPathJobID", promotionPathJobID), New SqlParameter("@toJobID", toJobID)}, Nothing, transaction))
+        Public Shared Function qryMMSPromotionPathJobActions_CheckExist_Scalar(
+            ByVal promotionPathJobActionId As Object,
+            ByVal promotionPathJobID As Object,
+            ByVal toJobID As Object,
+            Optional ByVal transaction As SqlTransaction = Nothing) As Boolean
+            Return CBool(DataUtility.ExecuteScalar("qryMMSPromotionPathJobActions_CheckExist", {
+                New SqlParameter("@promotionPathJobActionId", promotionPathJobActionId),
+                New SqlParameter("@promotionPathJobID", promotionPathJobID),
+                New SqlParameter("@toJobID", toJobID)}, Nothing, transaction))
         End Function
 
-        Public Shared Function qryMMSPromotionPathJobActions_Delete(ByVal promotionPathJobActionId As Long, Optional ByVal transaction As SqlTransaction = Nothing) As Integer
+        Public Shared Function qryMMSPromotionPathJobActions_Delete(
+            ByVal promotionPathJobActionId As Long,
+            Optional ByVal transaction As SqlTransaction = Nothing) As Integer
             Return DataUtility.ExecuteNonQuery("qryMMSPromotionPathJobActions_Delete", {New SqlParameter("@promotionPathJobActionId", promotionPathJobActionId)}, Nothing, transaction)
         End Function
 
-        Public Shared Function qryMMSPromotionPathJobActions_Insert(ByVal promotionPathJobID As Object, ByVal toJobID As Object, ByVal jobAction As Object, ByVal promotionPathJobActionId As Object, Optional ByVal transaction As SqlTransaction = Nothing) As Integer
-            Return DataUtility.ExecuteNonQuery("qryMMSPromotionPathJobActions_Insert", {New SqlParameter("@promotionPathJobID", promotionPathJobID), New SqlParameter("@toJobID", toJobID), New SqlParameter("@jobAction", jobAction), New SqlParameter("@promotionPathJobActionId", promotionPathJobActionId)}, Nothing, transaction)
+        Public Shared Function qryMMSPromotionPathJobActions_Insert(
+            ByVal promotionPathJobID As Object,
+            ByVal toJobID As Object,
+            ByVal jobAction As Object,
+            ByVal promotionPathJobActionId As Object,
+            Optional ByVal transaction As SqlTransaction = Nothing) As Integer
+            Return DataUtility.ExecuteNonQuery("qryMMSPromotionPathJobActions_Insert", {
+                New SqlParameter("@promotionPathJobID", promotionPathJobID),
+                New SqlParameter("@toJobID", toJobID),
+                New SqlParameter("@jobAction", jobAction),
+                New SqlParameter("@promotionPathJobActionId", promotionPathJobActionId)}, Nothing, transaction)
         End Function
 
-        Public Shared Function qryMMSPromotionPathJobActions_Update(ByVal promotionPathJobActionId As Object, ByVal toJobID As Object, ByVal jobAction As Object, Optional ByVal transaction As SqlTransaction = Nothing) As Integer
-            Return DataUtility.ExecuteNonQuery("qryMMSPromotionPathJobActions_Update", {New SqlParameter("@promotionPathJobActionId", promotionPathJobActionId), New SqlParameter("@toJobID", toJobID), New SqlParameter("@jobAction", jobAction)}, Nothing, transaction)
+        Public Shared Function qryMMSPromotionPathJobActions_Update(
+            ByVal promotionPathJobActionId As Object,
+            ByVal toJobID As Object,
+            ByVal jobAction As Object,
+            Optional ByVal transaction As SqlTransaction = Nothing) As Integer
+            Return DataUtility.ExecuteNonQuery("qryMMSPromotionPathJobActions_Update", {
+                New SqlParameter("@promotionPathJobActionId", promotionPathJobActionId),
+                New SqlParameter("@toJobID", toJobID),
+                New SqlParameter("@jobAction", jobAction)}, Nothing, transaction)
         End Function
 
-        Public Shared Function qryMMSPromotionPathJobs_CheckExist_Scalar(ByVal promotionPathJobID As Object, ByVal promotionPathID As Object, ByVal jobID As Object, Optional ByVal transaction As SqlTransaction = Nothing) As Boolean
-            Return CBool(DataUtility.ExecuteScalar("qryMMSPromotionPathJobs_CheckExist", {New SqlParameter("@promotionPathJobID", promotionPathJobID), New SqlParameter("@promotionPathID", promotionPathID), New SqlParameter("@jobID", jobID)}, Nothing, transaction))
+        Public Shared Function qryMMSPromotionPathJobs_CheckExist_Scalar(
+            ByVal promotionPathJobID As Object,
+            ByVal promotionPathID As Object,
+            ByVal jobID As Object,
+            Optional ByVal transaction As SqlTransaction = Nothing) As Boolean
+            Return CBool(DataUtility.ExecuteScalar("qryMMSPromotionPathJobs_CheckExist", {
+                New SqlParameter("@promotionPathJobID", promotionPathJobID),
+                New SqlParameter("@promotionPathID", promotionPathID),
+                New SqlParameter("@jobID", jobID)}, Nothing, transaction))
         End Function
 
-        Public Shared Function qryMMSPromotionPathJobs_Delete(ByVal promoPathJobsId As Long, Optional ByVal transaction As SqlTransaction = Nothing) As Integer
+        Public Shared Function qryMMSPromotionPathJobs_Delete(
+            ByVal promoPathJobsId As Long,
+            Optional ByVal transaction As SqlTransaction = Nothing) As Integer
             Return DataUtility.ExecuteNonQuery("qryMMSPromotionPathJobs_Delete", {New SqlParameter("@promoPathJobsId", promoPathJobsId)}, Nothing, transaction)
         End Function
 
-        Public Shared Function qryMMSPromotionPathJobs_Insert(ByVal promotionPathID As Object, ByVal jobID As Object, ByVal promotionPathJobID As Object, Optional ByVal transaction As SqlTransaction = Nothing) As Integer
-            Return DataUtility.ExecuteNonQuery("qryMMSPromotionPathJobs_Insert", {New SqlParameter("@promotionPathID", promotionPathID), New SqlParameter("@jobID", jobID), New SqlParameter("@promotionPathJobID", promotionPathJobID)}, Nothing, transaction)
+        Public Shared Function qryMMSPromotionPathJobs_Insert(
+            ByVal promotionPathID As Object,
+            ByVal jobID As Object,
+            ByVal promotionPathJobID As Object,
+            Optional ByVal transaction As SqlTransaction = Nothing) As Integer
+            Return DataUtility.ExecuteNonQuery("qryMMSPromotionPathJobs_Insert", {
+                New SqlParameter("@promotionPathID", promotionPathID),
+                New SqlParameter("@jobID", jobID),
+                New SqlParameter("@promotionPathJobID", promotionPathJobID)}, Nothing, transaction)
         End Function
 
-        Public Shared Function qryMMSPromotionPathJobs_Update(ByVal promotionPathJobID As Object, ByVal jobID As Object, Optional ByVal transaction As SqlTransaction = Nothing) As Integer
+        Public Shared Function qryMMSPromotionPathJobs_Update(
+            ByVal promotionPathJobID As Object,
+            ByVal jobID As Object,
+            Optional ByVal transaction As SqlTransaction = Nothing) As Integer
             Return DataUtility.ExecuteNonQuery("qryMMSPromotionPathJobs_Update", {New SqlParameter("@promotionPathJobID", promotionPathJobID), New SqlParameter("@jobID", jobID)}, Nothing, transaction)
         End Function
     End Class

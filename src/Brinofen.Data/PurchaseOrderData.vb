@@ -4,7 +4,13 @@ Namespace Global.Brinofen.Data
 
     Public Class PurchaseOrderData
 
-        Public Shared Function qryRENVATECPurchaseOrder_SelectPurchaseOrderDetailsBrief(ByVal transactionSupplyOrderID As Long, Optional ByVal tableName As String = "table0", Optional ByVal connection As SqlConnection = Nothing, Optional ByVal transaction As SqlTransaction = Nothing, Optional ByVal timeout As Integer = 0, Optional ByVal flag As Boolean = False) As DataSet
+        Public Shared Function qryRENVATECPurchaseOrder_SelectPurchaseOrderDetailsBrief(
+            ByVal transactionSupplyOrderID As Long,
+            Optional ByVal tableName As String = "table0",
+            Optional ByVal connection As SqlConnection = Nothing,
+            Optional ByVal transaction As SqlTransaction = Nothing,
+            Optional ByVal timeout As Integer = 0,
+            Optional ByVal flag As Boolean = False) As DataSet
             Return DataUtility.ExecuteDataSet("qryRENVATECPurchaseOrder_SelectPurchaseOrderDetailsBrief", {New SqlParameter("@transactionSupplyOrderID", transactionSupplyOrderID)}, tableName, connection, transaction, timeout)
         End Function
     End Class

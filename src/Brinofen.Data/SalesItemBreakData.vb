@@ -4,23 +4,91 @@ Namespace Global.Brinofen.Data
 
     Public Class SalesItemBreakData
 
-        Public Shared Function qryMMSSalesItemBreak_Delete(ByVal salesItemBreakTypeID As Object, ByVal salesItemID As Object, Optional ByVal transaction As SqlTransaction = Nothing, Optional ByVal timeout As Integer = 0, Optional ByVal flag As Boolean = False) As Integer
-            Return DataUtility.ExecuteNonQuery("qryMMSSalesItemBreak_Delete", {New SqlParameter("@salesItemBreakTypeID", salesItemBreakTypeID), New SqlParameter("@salesItemID", salesItemID)}, Nothing, transaction, timeout)
+        Public Shared Function qryMMSSalesItemBreak_Delete(
+            ByVal salesItemBreakTypeID As Object,
+            ByVal salesItemID As Object,
+            Optional ByVal transaction As SqlTransaction = Nothing,
+            Optional ByVal timeout As Integer = 0,
+            Optional ByVal flag As Boolean = False) As Integer
+            Return DataUtility.ExecuteNonQuery("qryMMSSalesItemBreak_Delete", {
+                New SqlParameter("@salesItemBreakTypeID", salesItemBreakTypeID),
+                New SqlParameter("@salesItemID", salesItemID)}, Nothing, transaction, timeout)
         End Function
 
-        Public Shared Function qryMMSSalesItemBreak_GetByID_Reader(ByVal salesItemBreakTypeID As Integer, ByVal salesItemID As Long, Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader
-            Return DataUtility.ExecuteReader("qryMMSSalesItemBreak_GetByID", {New SqlParameter("@salesItemBreakTypeID", salesItemBreakTypeID), New SqlParameter("@salesItemID", salesItemID)}, Nothing, transaction)
+        Public Shared Function qryMMSSalesItemBreak_GetByID_Reader(
+            ByVal salesItemBreakTypeID As Integer,
+            ByVal salesItemID As Long,
+            Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader
+            Return DataUtility.ExecuteReader("qryMMSSalesItemBreak_GetByID", {
+                New SqlParameter("@salesItemBreakTypeID", salesItemBreakTypeID),
+                New SqlParameter("@salesItemID", salesItemID)}, Nothing, transaction)
         End Function
 
-        Public Shared Function qryMMSSalesItemBreak_Insert(ByVal salesItemBreakTypeID As Object, ByVal salesItemID As Object, ByVal quantity1 As Object, ByVal quantity2 As Object, ByVal quantity3 As Object, ByVal quantity4 As Object, ByVal quantity5 As Object, ByVal quantity6 As Object, ByVal quantity7 As Object, ByVal quantity8 As Object, ByVal quantity9 As Object, ByVal quantity10 As Object, Optional ByVal transaction As SqlTransaction = Nothing, Optional ByVal timeout As Integer = 0, Optional ByVal flag As Boolean = False) As Integer
-            Return DataUtility.ExecuteNonQuery("qryMMSSalesItemBreak_Insert", {New SqlParameter("@salesItemBreakTypeID", salesItemBreakTypeID), New SqlParameter("@salesItemID", salesItemID), New SqlParameter("@quantity1", quantity1), New SqlParameter("@quantity2", quantity2), New SqlParameter("@quantity3", quantity3), New SqlParameter("@quantity4", quantity4), New SqlParameter("@quantity5", quantity5), New SqlParameter("@quantity6", quantity6), New SqlParameter("@quantity7", quantity7), New SqlParameter("@quantity8", quantity8), New SqlParameter("@quantity9", quantity9), New SqlParameter("@quantity10", quantity10)}, Nothing, transaction, timeout)
+        Public Shared Function qryMMSSalesItemBreak_Insert(
+            ByVal salesItemBreakTypeID As Object,
+            ByVal salesItemID As Object,
+            ByVal quantity1 As Object,
+            ByVal quantity2 As Object,
+            ByVal quantity3 As Object,
+            ByVal quantity4 As Object,
+            ByVal quantity5 As Object,
+            ByVal quantity6 As Object,
+            ByVal quantity7 As Object,
+            ByVal quantity8 As Object,
+            ByVal quantity9 As Object,
+            ByVal quantity10 As Object,
+            Optional ByVal transaction As SqlTransaction = Nothing,
+            Optional ByVal timeout As Integer = 0,
+            Optional ByVal flag As Boolean = False) As Integer
+            Return DataUtility.ExecuteNonQuery("qryMMSSalesItemBreak_Insert", {
+                New SqlParameter("@salesItemBreakTypeID", salesItemBreakTypeID),
+                New SqlParameter("@salesItemID", salesItemID),
+                New SqlParameter("@quantity1", quantity1),
+                New SqlParameter("@quantity2", quantity2),
+                New SqlParameter("@quantity3", quantity3),
+                New SqlParameter("@quantity4", quantity4),
+                New SqlParameter("@quantity5", quantity5),
+                New SqlParameter("@quantity6", quantity6),
+                New SqlParameter("@quantity7", quantity7),
+                New SqlParameter("@quantity8", quantity8),
+                New SqlParameter("@quantity9", quantity9),
+                New SqlParameter("@quantity10", quantity10)}, Nothing, transaction, timeout)
         End Function
 
-        Public Shared Function qryMMSSalesItemBreak_Update(ByVal salesItemBreakTypeID As Object, ByVal salesItemID As Object, ByVal quantity1 As Object, ByVal quantity2 As Object, ByVal quantity3 As Object, ByVal quantity4 As Object, ByVal quantity5 As Object, ByVal quantity6 As Object, ByVal quantity7 As Object, ByVal quantity8 As Object, ByVal quantity9 As Object, ByVal quantity10 As Object, Optional ByVal transaction As SqlTransaction = Nothing, Optional ByVal timeout As Integer = 0, Optional ByVal flag As Boolean = False) As Integer
-            Return DataUtility.ExecuteNonQuery("qryMMSSalesItemBreak_Update", {New SqlParameter("@salesItemBreakTypeID", salesItemBreakTypeID), New SqlParameter("@salesItemID", salesItemID), New SqlParameter("@quantity1", quantity1), New SqlParameter("@quantity2", quantity2), New SqlParameter("@quantity3", quantity3), New SqlParameter("@quantity4", quantity4), New SqlParameter("@quantity5", quantity5), New SqlParameter("@quantity6", quantity6), New SqlParameter("@quantity7", quantity7), New SqlParameter("@quantity8", quantity8), New SqlParameter("@quantity9", quantity9), New SqlParameter("@quantity10", quantity10)}, Nothing, transaction, timeout)
+        Public Shared Function qryMMSSalesItemBreak_Update(
+            ByVal salesItemBreakTypeID As Object,
+            ByVal salesItemID As Object,
+            ByVal quantity1 As Object,
+            ByVal quantity2 As Object,
+            ByVal quantity3 As Object,
+            ByVal quantity4 As Object,
+            ByVal quantity5 As Object,
+            ByVal quantity6 As Object,
+            ByVal quantity7 As Object,
+            ByVal quantity8 As Object,
+            ByVal quantity9 As Object,
+            ByVal quantity10 As Object,
+            Optional ByVal transaction As SqlTransaction = Nothing,
+            Optional ByVal timeout As Integer = 0,
+            Optional ByVal flag As Boolean = False) As Integer
+            Return DataUtility.ExecuteNonQuery("qryMMSSalesItemBreak_Update", {
+                New SqlParameter("@salesItemBreakTypeID", salesItemBreakTypeID),
+                New SqlParameter("@salesItemID", salesItemID),
+                New SqlParameter("@quantity1", quantity1),
+                New SqlParameter("@quantity2", quantity2),
+                New SqlParameter("@quantity3", quantity3),
+                New SqlParameter("@quantity4", quantity4),
+                New SqlParameter("@quantity5", quantity5),
+                New SqlParameter("@quantity6", quantity6),
+                New SqlParameter("@quantity7", quantity7),
+                New SqlParameter("@quantity8", quantity8),
+                New SqlParameter("@quantity9", quantity9),
+                New SqlParameter("@quantity10", quantity10)}, Nothing, transaction, timeout)
         End Function
 
-        Public Shared Function qryMMSSalesItemBreaks_ListBySalesItemBreakTypeID_Reader(ByVal salesItemBreakTypeID As Integer, Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader
+        Public Shared Function qryMMSSalesItemBreaks_ListBySalesItemBreakTypeID_Reader(
+            ByVal salesItemBreakTypeID As Integer,
+            Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader
             Return DataUtility.ExecuteReader("qryMMSSalesItemBreaks_ListBySalesItemBreakTypeID", {New SqlParameter("@salesItemBreakTypeID", salesItemBreakTypeID)}, Nothing, transaction)
         End Function
     End Class

@@ -4,28 +4,99 @@ Namespace Global.Brinofen.Data
 
     Public Class SalesItemData
 
-        Public Shared Function qryMMSSalesItemDept_InsertAndGetID(ByVal salesItemDept As String, ByVal description As String, ByVal applyGST As Integer, ByVal sortCode As Integer, ByVal status As Integer, Optional ByVal tableName As String = "table0", Optional ByVal connection As SqlConnection = Nothing, Optional ByVal transaction As SqlTransaction = Nothing, Optional ByVal timeout As Integer = 0, Optional ByVal flag As Boolean = False) As DataSet
-            Return DataUtility.ExecuteDataSet("qryMMSSalesItemDept_InsertAndGetID", {New SqlParameter("@salesItemDept", salesItemDept), New SqlParameter("@description", description), New SqlParameter("@applyGST", applyGST), New SqlParameter("@sortCode", sortCode), New SqlParameter("@status", status)}, tableName, connection, transaction, timeout)
+        Public Shared Function qryMMSSalesItemDept_InsertAndGetID(
+            ByVal salesItemDept As String,
+            ByVal description As String,
+            ByVal applyGST As Integer,
+            ByVal sortCode As Integer,
+            ByVal status As Integer,
+            Optional ByVal tableName As String = "table0",
+            Optional ByVal connection As SqlConnection = Nothing,
+            Optional ByVal transaction As SqlTransaction = Nothing,
+            Optional ByVal timeout As Integer = 0,
+            Optional ByVal flag As Boolean = False) As DataSet
+            Return DataUtility.ExecuteDataSet("qryMMSSalesItemDept_InsertAndGetID", {
+                New SqlParameter("@salesItemDept", salesItemDept),
+                New SqlParameter("@description", description),
+                New SqlParameter("@applyGST", applyGST),
+                New SqlParameter("@sortCode", sortCode),
+                New SqlParameter("@status", status)}, tableName, connection, transaction, timeout)
         End Function
 
-        Public Shared Function qryMMSSalesItemDept_ListAll(Optional ByVal tableName As String = "table0", Optional ByVal connection As SqlConnection = Nothing, Optional ByVal transaction As SqlTransaction = Nothing, Optional ByVal timeout As Integer = 0, Optional ByVal flag As Boolean = False) As DataSet
+        Public Shared Function qryMMSSalesItemDept_ListAll(
+            Optional ByVal tableName As String = "table0",
+            Optional ByVal connection As SqlConnection = Nothing,
+            Optional ByVal transaction As SqlTransaction = Nothing,
+            Optional ByVal timeout As Integer = 0,
+            Optional ByVal flag As Boolean = False) As DataSet
             Return DataUtility.ExecuteDataSet("qryMMSSalesItemDept_ListAll", New SqlParameter() {}, tableName, connection, transaction, timeout)
         End Function
 
-        Public Shared Function qryMMSSalesItemDept_UpdateAll(ByVal salesItemDeptID As Object, ByVal salesItemDept As Object, ByVal description As Object, ByVal applyGST As Object, ByVal sortCode As Object, ByVal status As Object, Optional ByVal transaction As SqlTransaction = Nothing, Optional ByVal timeout As Integer = 0, Optional ByVal flag As Boolean = False) As Integer
-            Return DataUtility.ExecuteNonQuery("qryMMSSalesItemDept_UpdateAll", {New SqlParameter("@salesItemDeptID", salesItemDeptID), New SqlParameter("@salesItemDept", salesItemDept), New SqlParameter("@description", description), New SqlParameter("@applyGST", applyGST), New SqlParameter("@sortCode", sortCode), New SqlParameter("@status", status)}, Nothing, transaction, timeout)
+        Public Shared Function qryMMSSalesItemDept_UpdateAll(
+            ByVal salesItemDeptID As Object,
+            ByVal salesItemDept As Object,
+            ByVal description As Object,
+            ByVal applyGST As Object,
+            ByVal sortCode As Object,
+            ByVal status As Object,
+            Optional ByVal transaction As SqlTransaction = Nothing,
+            Optional ByVal timeout As Integer = 0,
+            Optional ByVal flag As Boolean = False) As Integer
+            Return DataUtility.ExecuteNonQuery("qryMMSSalesItemDept_UpdateAll", {
+                New SqlParameter("@salesItemDeptID", salesItemDeptID),
+                New SqlParameter("@salesItemDept", salesItemDept),
+                New SqlParameter("@description", description),
+                New SqlParameter("@applyGST", applyGST),
+                New SqlParameter("@sortCode", sortCode),
+                New SqlParameter("@status", status)}, Nothing, transaction, timeout)
         End Function
 
-        Public Shared Function qryRENVATECItemSalesCategory_InsertAndGetID(ByVal posDepartmentCode As String, ByVal itemSalesCategory As String, ByVal description As String, ByVal status As Integer, ByVal applyGST As Integer, ByVal sortCode As Integer, ByVal salesItemDeptID As Long, Optional ByVal tableName As String = "table0", Optional ByVal connection As SqlConnection = Nothing, Optional ByVal transaction As SqlTransaction = Nothing) As DataSet
-            Return DataUtility.ExecuteDataSet("qryRENVATECItemSalesCategory_InsertAndGetID", {New SqlParameter("@posDepartmentCode", posDepartmentCode), New SqlParameter("@itemSalesCategory", itemSalesCategory), New SqlParameter("@description", description), New SqlParameter("@status", status), New SqlParameter("@applyGST", applyGST), New SqlParameter("@sortCode", sortCode), New SqlParameter("@salesItemDeptID", salesItemDeptID)}, tableName, connection, transaction)
+        Public Shared Function qryRENVATECItemSalesCategory_InsertAndGetID(
+            ByVal posDepartmentCode As String,
+            ByVal itemSalesCategory As String,
+            ByVal description As String,
+            ByVal status As Integer,
+            ByVal applyGST As Integer,
+            ByVal sortCode As Integer,
+            ByVal salesItemDeptID As Long,
+            Optional ByVal tableName As String = "table0",
+            Optional ByVal connection As SqlConnection = Nothing,
+            Optional ByVal transaction As SqlTransaction = Nothing) As DataSet
+            Return DataUtility.ExecuteDataSet("qryRENVATECItemSalesCategory_InsertAndGetID", {
+                New SqlParameter("@posDepartmentCode", posDepartmentCode),
+                New SqlParameter("@itemSalesCategory", itemSalesCategory),
+                New SqlParameter("@description", description),
+                New SqlParameter("@status", status),
+                New SqlParameter("@applyGST", applyGST),
+                New SqlParameter("@sortCode", sortCode),
+                New SqlParameter("@salesItemDeptID", salesItemDeptID)}, tableName, connection, transaction)
         End Function
 
-        Public Shared Function qryRENVATECItemSalesCategory_ListByDepartmentID_Reader(ByVal deptId As Integer, Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader
+        Public Shared Function qryRENVATECItemSalesCategory_ListByDepartmentID_Reader(
+            ByVal deptId As Integer,
+            Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader
             Return DataUtility.ExecuteReader("qryRENVATECItemSalesCategory_ListByDepartmentID", {New SqlParameter("@deptId", deptId)}, Nothing, transaction)
         End Function
 
-        Public Shared Function qryRENVATECItemSalesCategory_Update(ByVal itemSalesCategoryID As Object, ByVal posDepartmentCode As Object, ByVal itemSalesCategory As Object, ByVal description As Object, ByVal status As Object, ByVal sortCode As Object, ByVal applyGST As Object, ByVal salesItemDeptID As Object, Optional ByVal transaction As SqlTransaction = Nothing) As Integer
-            Return DataUtility.ExecuteNonQuery("qryRENVATECItemSalesCategory_Update", {New SqlParameter("@itemSalesCategoryID", itemSalesCategoryID), New SqlParameter("@posDepartmentCode", posDepartmentCode), New SqlParameter("@itemSalesCategory", itemSalesCategory), New SqlParameter("@description", description), New SqlParameter("@status", status), New SqlParameter("@sortCode", sortCode), New SqlParameter("@applyGST", applyGST), New SqlParameter("@salesItemDeptID", salesItemDeptID)}, Nothing, transaction)
+        Public Shared Function qryRENVATECItemSalesCategory_Update(
+            ByVal itemSalesCategoryID As Object,
+            ByVal posDepartmentCode As Object,
+            ByVal itemSalesCategory As Object,
+            ByVal description As Object,
+            ByVal status As Object,
+            ByVal sortCode As Object,
+            ByVal applyGST As Object,
+            ByVal salesItemDeptID As Object,
+            Optional ByVal transaction As SqlTransaction = Nothing) As Integer
+            Return DataUtility.ExecuteNonQuery("qryRENVATECItemSalesCategory_Update", {
+                New SqlParameter("@itemSalesCategoryID", itemSalesCategoryID),
+                New SqlParameter("@posDepartmentCode", posDepartmentCode),
+                New SqlParameter("@itemSalesCategory", itemSalesCategory),
+                New SqlParameter("@description", description),
+                New SqlParameter("@status", status),
+                New SqlParameter("@sortCode", sortCode),
+                New SqlParameter("@applyGST", applyGST),
+                New SqlParameter("@salesItemDeptID", salesItemDeptID)}, Nothing, transaction)
         End Function
     End Class
 

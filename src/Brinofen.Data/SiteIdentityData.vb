@@ -4,7 +4,9 @@ Namespace Global.Brinofen.Data
 
     Public Class SiteIdentityData
 
-        Public Shared Function qryRENVATECEntity_GetSkin_Scalar(ByVal entityId As Long, Optional ByVal transaction As SqlTransaction = Nothing) As Short
+        Public Shared Function qryRENVATECEntity_GetSkin_Scalar(
+            ByVal entityId As Long,
+            Optional ByVal transaction As SqlTransaction = Nothing) As Short
             Return CShort(DataUtility.ExecuteScalar("qryRENVATECEntity_GetSkin", {New SqlParameter("@entityId", entityId)}, Nothing, transaction))
         End Function
 

@@ -4,7 +4,9 @@ Namespace Global.Brinofen.Data
 
     Public Class TaxZoneData
 
-        Public Shared Function qryMMSExportData_CheckTaxZoneExists_Scalar(ByVal taxZoneDesc As String, Optional ByVal transaction As SqlTransaction = Nothing) As Integer
+        Public Shared Function qryMMSExportData_CheckTaxZoneExists_Scalar(
+            ByVal taxZoneDesc As String,
+            Optional ByVal transaction As SqlTransaction = Nothing) As Integer
             Return CInt(DataUtility.ExecuteScalar("qryMMSExportData_CheckTaxZoneExists", {New SqlParameter("@taxZoneDesc", taxZoneDesc)}, Nothing, transaction))
         End Function
 
@@ -16,24 +18,79 @@ Namespace Global.Brinofen.Data
             Return DataUtility.ExecuteReader("qryMMSExportData_ListTaxZones", New SqlParameter() {}, Nothing, transaction)
         End Function
 
-        Public Shared Function qryMMSExportData_ListTaxZonesByExportEntityAccSystemItemMapping_Reader(ByVal exportEntityID As Long, ByVal accSystemID As Long, ByVal itemMappingLevel As String, ByVal taxMappingTypeID As Integer, Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader
-            Return DataUtility.ExecuteReader("qryMMSExportData_ListTaxZonesByExportEntityAccSystemItemMapping", {New SqlParameter("@exportEntityID", exportEntityID), New SqlParameter("@accSystemID", accSystemID), New SqlParameter("@itemMappingLevel", itemMappingLevel), New SqlParameter("@taxMappingTypeID", taxMappingTypeID)}, Nothing, transaction)
+        Public Shared Function qryMMSExportData_ListTaxZonesByExportEntityAccSystemItemMapping_Reader(
+            ByVal exportEntityID As Long,
+            ByVal accSystemID As Long,
+            ByVal itemMappingLevel As String,
+            ByVal taxMappingTypeID As Integer,
+            Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader
+            Return DataUtility.ExecuteReader("qryMMSExportData_ListTaxZonesByExportEntityAccSystemItemMapping", {
+                New SqlParameter("@exportEntityID", exportEntityID),
+                New SqlParameter("@accSystemID", accSystemID),
+                New SqlParameter("@itemMappingLevel", itemMappingLevel),
+                New SqlParameter("@taxMappingTypeID", taxMappingTypeID)}, Nothing, transaction)
         End Function
 
-        Public Shared Function qryMMSExportData_ListTaxZonesByTaxMappingType_Reader(ByVal taxMappingType As Integer, Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader
+        Public Shared Function qryMMSExportData_ListTaxZonesByTaxMappingType_Reader(
+            ByVal taxMappingType As Integer,
+            Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader
             Return DataUtility.ExecuteReader("qryMMSExportData_ListTaxZonesByTaxMappingType", {New SqlParameter("@taxMappingType", taxMappingType)}, Nothing, transaction)
         End Function
 
-        Public Shared Function qryMMSExportData_ListTaxZonesByTaxType_Reader(ByVal commaSeperatedAttributeDefinitonIDs As String, Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader
+        Public Shared Function qryMMSExportData_ListTaxZonesByTaxType_Reader(
+            ByVal commaSeperatedAttributeDefinitonIDs As String,
+            Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader
             Return DataUtility.ExecuteReader("qryMMSExportData_ListTaxZonesByTaxType", {New SqlParameter("@commaSeperatedAttributeDefinitonIDs", commaSeperatedAttributeDefinitonIDs)}, Nothing, transaction)
         End Function
 
-        Public Shared Function qryMMSExportData_TaxZone_Insert(ByVal exportEntityID As Object, ByVal accSystemID As Object, ByVal itemMappingLevel As Object, ByVal itemMappingID As Object, ByVal taxZoneDesc As Object, ByVal accountName As Object, ByVal accountNumber As Object, ByVal taxTypeID As Object, ByVal taxRate As Object, ByVal taxMappingTypeID As Object, Optional ByVal transaction As SqlTransaction = Nothing) As Integer
-            Return DataUtility.ExecuteNonQuery("qryMMSExportData_TaxZone_Insert", {New SqlParameter("@exportEntityID", exportEntityID), New SqlParameter("@accSystemID", accSystemID), New SqlParameter("@itemMappingLevel", itemMappingLevel), New SqlParameter("@itemMappingID", itemMappingID), New SqlParameter("@taxZoneDesc", taxZoneDesc), New SqlParameter("@accountName", accountName), New SqlParameter("@accountNumber", accountNumber), New SqlParameter("@taxTypeID", taxTypeID), New SqlParameter("@taxRate", taxRate), New SqlParameter("@taxMappingTypeID", taxMappingTypeID)}, Nothing, transaction)
+        Public Shared Function qryMMSExportData_TaxZone_Insert(
+            ByVal exportEntityID As Object,
+            ByVal accSystemID As Object,
+            ByVal itemMappingLevel As Object,
+            ByVal itemMappingID As Object,
+            ByVal taxZoneDesc As Object,
+            ByVal accountName As Object,
+            ByVal accountNumber As Object,
+            ByVal taxTypeID As Object,
+            ByVal taxRate As Object,
+            ByVal taxMappingTypeID As Object,
+            Optional ByVal transaction As SqlTransaction = Nothing) As Integer
+            Return DataUtility.ExecuteNonQuery("qryMMSExportData_TaxZone_Insert", {
+                New SqlParameter("@exportEntityID", exportEntityID),
+                New SqlParameter("@accSystemID", accSystemID),
+                New SqlParameter("@itemMappingLevel", itemMappingLevel),
+                New SqlParameter("@itemMappingID", itemMappingID),
+                New SqlParameter("@taxZoneDesc", taxZoneDesc),
+                New SqlParameter("@accountName", accountName),
+                New SqlParameter("@accountNumber", accountNumber),
+                New SqlParameter("@taxTypeID", taxTypeID),
+                New SqlParameter("@taxRate", taxRate),
+                New SqlParameter("@taxMappingTypeID", taxMappingTypeID)}, Nothing, transaction)
         End Function
 
-        Public Shared Function qryMMSExportData_TaxZone_Update(ByVal exportEntityID As Object, ByVal accSystemID As Object, ByVal itemMappingLevel As Object, ByVal itemMappingID As Object, ByVal taxZoneDesc As Object, ByVal accountName As Object, ByVal accountNumber As Object, ByVal taxTypeID As Object, ByVal taxRate As Object, ByVal taxMappingTypeID As Object, Optional ByVal transaction As SqlTransaction = Nothing) As Integer
-            Return DataUtility.ExecuteNonQuery("qryMMSExportData_TaxZone_Update", {New SqlParameter("@exportEntityID", exportEntityID), New SqlParameter("@accSystemID", accSystemID), New SqlParameter("@itemMappingLevel", itemMappingLevel), New SqlParameter("@itemMappingID", itemMappingID), New SqlParameter("@taxZoneDesc", taxZoneDesc), New SqlParameter("@accountName", accountName), New SqlParameter("@accountNumber", accountNumber), New SqlParameter("@taxTypeID", taxTypeID), New SqlParameter("@taxRate", taxRate), New SqlParameter("@taxMappingTypeID", taxMappingTypeID)}, Nothing, transaction)
+        Public Shared Function qryMMSExportData_TaxZone_Update(
+            ByVal exportEntityID As Object,
+            ByVal accSystemID As Object,
+            ByVal itemMappingLevel As Object,
+            ByVal itemMappingID As Object,
+            ByVal taxZoneDesc As Object,
+            ByVal accountName As Object,
+            ByVal accountNumber As Object,
+            ByVal taxTypeID As Object,
+            ByVal taxRate As Object,
+            ByVal taxMappingTypeID As Object,
+            Optional ByVal transaction As SqlTransaction = Nothing) As Integer
+            Return DataUtility.ExecuteNonQuery("qryMMSExportData_TaxZone_Update", {
+                New SqlParameter("@exportEntityID", exportEntityID),
+                New SqlParameter("@accSystemID", accSystemID),
+                New SqlParameter("@itemMappingLevel", itemMappingLevel),
+                New SqlParameter("@itemMappingID", itemMappingID),
+                New SqlParameter("@taxZoneDesc", taxZoneDesc),
+                New SqlParameter("@accountName", accountName),
+                New SqlParameter("@accountNumber", accountNumber),
+                New SqlParameter("@taxTypeID", taxTypeID),
+                New SqlParameter("@taxRate", taxRate),
+                New SqlParameter("@taxMappingTypeID", taxMappingTypeID)}, Nothing, transaction)
         End Function
     End Class
 

@@ -4,139 +4,468 @@ Namespace Global.Brinofen.Data
 
     Public Class TransactionStockCountData
 
-        Public Shared Function qryMMSTransactionStockCountLocation_CheckBatchCountExists_Reader(ByVal entityID As Long, ByVal startTime As DateTime, ByVal batchID As Integer, Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader
-            Return DataUtility.ExecuteReader("qryMMSTransactionStockCountLocation_CheckBatchCountExists", {New SqlParameter("@entityID", entityID), New SqlParameter("@startTime", startTime), New SqlParameter("@batchID", batchID)}, Nothing, transaction)
+        Public Shared Function qryMMSTransactionStockCountLocation_CheckBatchCountExists_Reader(
+            ByVal entityID As Long,
+            ByVal startTime As DateTime,
+            ByVal batchID As Integer,
+            Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader
+            Return DataUtility.ExecuteReader("qryMMSTransactionStockCountLocation_CheckBatchCountExists", {
+                New SqlParameter("@entityID", entityID),
+                New SqlParameter("@startTime", startTime),
+                New SqlParameter("@batchID", batchID)}, Nothing, transaction)
         End Function
 
-        Public Shared Function qryMMSTransactionStockCountLocation_CheckCountExists_Reader(ByVal entityID As Long, ByVal clerkID As Long, ByVal clerkName As String, ByVal createDate As DateTime, ByVal stockCountTypeID As Integer, ByVal applyDate As DateTime, Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader
-            Return DataUtility.ExecuteReader("qryMMSTransactionStockCountLocation_CheckCountExists", {New SqlParameter("@entityID", entityID), New SqlParameter("@clerkID", clerkID), New SqlParameter("@clerkName", clerkName), New SqlParameter("@createDate", createDate), New SqlParameter("@stockCountTypeID", stockCountTypeID), New SqlParameter("@applyDate", applyDate)}, Nothing, transaction)
+        Public Shared Function qryMMSTransactionStockCountLocation_CheckCountExists_Reader(
+            ByVal entityID As Long,
+            ByVal clerkID As Long,
+            ByVal clerkName As String,
+            ByVal createDate As DateTime,
+            ByVal stockCountTypeID As Integer,
+            ByVal applyDate As DateTime,
+            Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader
+            Return DataUtility.ExecuteReader("qryMMSTransactionStockCountLocation_CheckCountExists", {
+                New SqlParameter("@entityID", entityID),
+                New SqlParameter("@clerkID", clerkID),
+                New SqlParameter("@clerkName", clerkName),
+                New SqlParameter("@createDate", createDate),
+                New SqlParameter("@stockCountTypeID", stockCountTypeID),
+                New SqlParameter("@applyDate", applyDate)}, Nothing, transaction)
         End Function
 
-        Public Shared Function qryMMSTransactionStockCountLocation_CheckCountItemExists_Reader(ByVal transactionStockCountLocationID As Long, ByVal locationID As Long, ByVal itemID As Long, Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader
-            Return DataUtility.ExecuteReader("qryMMSTransactionStockCountLocation_CheckCountItemExists", {New SqlParameter("@transactionStockCountLocationID", transactionStockCountLocationID), New SqlParameter("@locationID", locationID), New SqlParameter("@itemID", itemID)}, Nothing, transaction)
+        Public Shared Function qryMMSTransactionStockCountLocation_CheckCountItemExists_Reader(
+            ByVal transactionStockCountLocationID As Long,
+            ByVal locationID As Long,
+            ByVal itemID As Long,
+            Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader
+            Return DataUtility.ExecuteReader("qryMMSTransactionStockCountLocation_CheckCountItemExists", {
+                New SqlParameter("@transactionStockCountLocationID", transactionStockCountLocationID),
+                New SqlParameter("@locationID", locationID),
+                New SqlParameter("@itemID", itemID)}, Nothing, transaction)
         End Function
 
-        Public Shared Function qryMMSTransactionStockCountLocation_CheckExists(ByVal lEntityID As Long, ByVal applyDate As Date, ByVal lID As Long, ByVal sExistingCountType As String, Optional ByVal transaction As SqlTransaction = Nothing) As Integer
-            Return DataUtility.ExecuteNonQuery("qryMMSTransactionStockCountLocation_CheckExists", {New SqlParameter("@lEntityID", lEntityID), New SqlParameter("@applyDate", applyDate), New SqlParameter("@lID", lID), New SqlParameter("@sExistingCountType", sExistingCountType)}, Nothing, transaction)
+        Public Shared Function qryMMSTransactionStockCountLocation_CheckExists(
+            ByVal lEntityID As Long,
+            ByVal applyDate As Date,
+            ByVal lID As Long,
+            ByVal sExistingCountType As String,
+            Optional ByVal transaction As SqlTransaction = Nothing) As Integer
+            Return DataUtility.ExecuteNonQuery("qryMMSTransactionStockCountLocation_CheckExists", {
+                New SqlParameter("@lEntityID", lEntityID),
+                New SqlParameter("@applyDate", applyDate),
+                New SqlParameter("@lID", lID),
+                New SqlParameter("@sExistingCountType", sExistingCountType)}, Nothing, transaction)
         End Function
 
-        Public Shared Function qryMMSTransactionStockCountLocation_CheckExists_MonthlyCountExistForApplicablePeriod_Scalar(ByVal entityID As Long, ByVal applicablePeriod As DateTime, Optional ByVal transaction As SqlTransaction = Nothing) As Long
+        Public Shared Function qryMMSTransactionStockCountLocation_CheckExists_MonthlyCountExistForApplicablePeriod_Scalar(
+            ByVal entityID As Long,
+            ByVal applicablePeriod As DateTime,
+            Optional ByVal transaction As SqlTransaction = Nothing) As Long
             Return CLng(DataUtility.ExecuteScalar("qryMMSTransactionStockCountLocation_CheckExists_MonthlyCountExistForApplicablePeriod", {New SqlParameter("@entityID", entityID), New SqlParameter("@applicablePeriod", applicablePeriod)}, Nothing, transaction))
         End Function
 
-        Public Shared Function qryMMSTransactionStockCountLocation_CheckExists_MonthlyCountExistForPeriod_Scalar(ByVal entityID As Long, ByVal applyDate As DateTime, Optional ByVal transaction As SqlTransaction = Nothing) As Long
+        Public Shared Function qryMMSTransactionStockCountLocation_CheckExists_MonthlyCountExistForPeriod_Scalar(
+            ByVal entityID As Long,
+            ByVal applyDate As DateTime,
+            Optional ByVal transaction As SqlTransaction = Nothing) As Long
             Return CLng(DataUtility.ExecuteScalar("qryMMSTransactionStockCountLocation_CheckExists_MonthlyCountExistForPeriod", {New SqlParameter("@entityID", entityID), New SqlParameter("@applyDate", applyDate)}, Nothing, transaction))
         End Function
 
-        Public Shared Function qryMMSTransactionStockCountLocation_CheckExistsByDate(ByVal entityID As Long, ByVal applyDate As Date, ByVal transactionStockCountLocationID As Long, ByVal transactionValue As Object, ByVal value5 As Object, ByVal value6 As Boolean, Optional ByVal transaction As SqlTransaction = Nothing) As Object
-            Return DataUtility.ExecuteScalar("qryMMSTransactionStockCountLocation_CheckExistsByDate", {New SqlParameter("@entityID", entityID), New SqlParameter("@applyDate", applyDate), New SqlParameter("@transactionStockCountLocationID", transactionStockCountLocationID), New SqlParameter("@transactionValue", transactionValue), New SqlParameter("@value5", value5), New SqlParameter("@value6", value6)}, Nothing, transaction)
+        Public Shared Function qryMMSTransactionStockCountLocation_CheckExistsByDate(
+            ByVal entityID As Long,
+            ByVal applyDate As Date,
+            ByVal transactionStockCountLocationID As Long,
+            ByVal transactionValue As Object,
+            ByVal value5 As Object,
+            ByVal value6 As Boolean,
+            Optional ByVal transaction As SqlTransaction = Nothing) As Object
+            Return DataUtility.ExecuteScalar("qryMMSTransactionStockCountLocation_CheckExistsByDate", {
+                New SqlParameter("@entityID", entityID),
+                New SqlParameter("@applyDate", applyDate),
+                New SqlParameter("@transactionStockCountLocationID", transactionStockCountLocationID),
+                New SqlParameter("@transactionValue", transactionValue),
+                New SqlParameter("@value5", value5),
+                New SqlParameter("@value6", value6)}, Nothing, transaction)
         End Function
 
-        Public Shared Function qryMMSTransactionStockCountLocation_CheckReadyToApply(ByVal lID As Long, ByRef iCountNotApply As Integer, Optional ByVal transaction As SqlTransaction = Nothing) As Integer
+        Public Shared Function qryMMSTransactionStockCountLocation_CheckReadyToApply(
+            ByVal lID As Long,
+            ByRef iCountNotApply As Integer,
+            Optional ByVal transaction As SqlTransaction = Nothing) As Integer
             Dim iCountNotApplyParameter As New SqlParameter("@iCountNotApply", iCountNotApply) With {.Direction = ParameterDirection.Output}
             Dim result As Integer = DataUtility.ExecuteNonQuery("qryMMSTransactionStockCountLocation_CheckReadyToApply", {New SqlParameter("@lID", lID), iCountNotApplyParameter}, Nothing, transaction)
             iCountNotApply = If(IsDBNull(iCountNotApplyParameter.Value), Nothing, iCountNotApplyParameter.Value)
             Return result
         End Function
 
-        Public Shared Function qryMMSTransactionStockCountLocation_GetAppliedMonthlyCountFromPeriodEnd_Reader(ByVal entityID As Long, ByVal periodEnd As Date, ByVal daysFromEndOfPeriod As Integer, Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader
-            Return DataUtility.ExecuteReader("qryMMSTransactionStockCountLocation_GetAppliedMonthlyCountFromPeriodEnd", {New SqlParameter("@entityID", entityID), New SqlParameter("@periodEnd", periodEnd), New SqlParameter("@daysFromEndOfPeriod", daysFromEndOfPeriod)}, Nothing, transaction)
+        Public Shared Function qryMMSTransactionStockCountLocation_GetAppliedMonthlyCountFromPeriodEnd_Reader(
+            ByVal entityID As Long,
+            ByVal periodEnd As Date,
+            ByVal daysFromEndOfPeriod As Integer,
+            Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader
+            Return DataUtility.ExecuteReader("qryMMSTransactionStockCountLocation_GetAppliedMonthlyCountFromPeriodEnd", {
+                New SqlParameter("@entityID", entityID),
+                New SqlParameter("@periodEnd", periodEnd),
+                New SqlParameter("@daysFromEndOfPeriod", daysFromEndOfPeriod)}, Nothing, transaction)
         End Function
 
-        Public Shared Function qryMMSTransactionStockCountLocation_GetByTransactionStockCountLocationID_Reader(ByVal id As Long, Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader
+        Public Shared Function qryMMSTransactionStockCountLocation_GetByTransactionStockCountLocationID_Reader(
+            ByVal id As Long,
+            Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader
             Return DataUtility.ExecuteReader("qryMMSTransactionStockCountLocation_GetByTransactionStockCountLocationID", {New SqlParameter("@id", id)}, Nothing, transaction)
         End Function
 
-        Public Shared Function qryMMSTransactionStockCountLocation_GetPreviousAppliedMonthlyDate_Scalar(ByVal entityId As Long, Optional ByVal transaction As SqlTransaction = Nothing) As Date
+        Public Shared Function qryMMSTransactionStockCountLocation_GetPreviousAppliedMonthlyDate_Scalar(
+            ByVal entityId As Long,
+            Optional ByVal transaction As SqlTransaction = Nothing) As Date
             Return CDate(DataUtility.ExecuteScalar("qryMMSTransactionStockCountLocation_GetPreviousAppliedMonthlyDate", {New SqlParameter("@entityId", entityId)}, Nothing, transaction))
         End Function
 
-        Public Shared Function qryMMSTransactionStockCountLocation_GetPreviousAutoGeneratedCountApplyDate_Scalar(ByVal entityId As Long, Optional ByVal transaction As SqlTransaction = Nothing) As DateTime
+        Public Shared Function qryMMSTransactionStockCountLocation_GetPreviousAutoGeneratedCountApplyDate_Scalar(
+            ByVal entityId As Long,
+            Optional ByVal transaction As SqlTransaction = Nothing) As DateTime
             Return CDate(DataUtility.ExecuteScalar("qryMMSTransactionStockCountLocation_GetPreviousAutoGeneratedCountApplyDate", {New SqlParameter("@entityId", entityId)}, Nothing, transaction))
         End Function
 
-        Public Shared Function qryMMSTransactionStockCountLocation_InsertRecord_Reader(ByVal entityID As Long, ByVal clerkID As Long, ByVal clerkName As String, ByVal createDate As DateTime, ByVal stockCountType As String, ByVal stockCountTypeID As Integer, ByVal stockCountName As String, ByVal status As String, ByVal applyDate As DateTime, ByVal batchID As Nullable(Of Integer), ByVal startTime As Nullable(Of DateTime), ByVal endTime As Nullable(Of DateTime), ByVal autoGenerated As Boolean, ByVal applicablePeriod As Object, Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader
-            Return DataUtility.ExecuteReader("qryMMSTransactionStockCountLocation_InsertRecord", {New SqlParameter("@entityID", entityID), New SqlParameter("@clerkID", clerkID), New SqlParameter("@clerkName", clerkName), New SqlParameter("@createDate", createDate), New SqlParameter("@stockCountType", stockCountType), New SqlParameter("@stockCountTypeID", stockCountTypeID), New SqlParameter("@stockCountName", stockCountName), New SqlParameter("@status", status), New SqlParameter("@applyDate", applyDate), New SqlParameter("@batchID", batchID), New SqlParameter("@startTime", startTime), New SqlParameter("@endTime", endTime), New SqlParameter("@autoGenerated", autoGenerated), New SqlParameter("@applicablePeriod", applicablePeriod)}, Nothing, transaction)
+        Public Shared Function qryMMSTransactionStockCountLocation_InsertRecord_Reader(
+            ByVal entityID As Long,
+            ByVal clerkID As Long,
+            ByVal clerkName As String,
+            ByVal createDate As DateTime,
+            ByVal stockCountType As String,
+            ByVal stockCountTypeID As Integer,
+            ByVal stockCountName As String,
+            ByVal status As String,
+            ByVal applyDate As DateTime,
+            ByVal batchID As Nullable(Of Integer),
+            ByVal startTime As Nullable(Of DateTime),
+            ByVal endTime As Nullable(Of DateTime),
+            ByVal autoGenerated As Boolean,
+            ByVal applicablePeriod As Object,
+            Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader
+            Return DataUtility.ExecuteReader("qryMMSTransactionStockCountLocation_InsertRecord", {
+                New SqlParameter("@entityID", entityID),
+                New SqlParameter("@clerkID", clerkID),
+                New SqlParameter("@clerkName", clerkName),
+                New SqlParameter("@createDate", createDate),
+                New SqlParameter("@stockCountType", stockCountType),
+                New SqlParameter("@stockCountTypeID", stockCountTypeID),
+                New SqlParameter("@stockCountName", stockCountName),
+                New SqlParameter("@status", status),
+                New SqlParameter("@applyDate", applyDate),
+                New SqlParameter("@batchID", batchID),
+                New SqlParameter("@startTime", startTime),
+                New SqlParameter("@endTime", endTime),
+                New SqlParameter("@autoGenerated", autoGenerated),
+                New SqlParameter("@applicablePeriod", applicablePeriod)}, Nothing, transaction)
         End Function
 
-        Public Shared Function qryMMSTransactionStockCountLocation_ListBatch(ByVal entityID As Long, ByVal status As String, ByVal countTypeID As Long, ByVal startDate As DateTime, ByVal endDate As DateTime, ByVal includeOpenMonthlyCount As Boolean, ByVal includeAutoGeneratedCounts As Boolean, ByVal value8 As String, Optional ByVal tableName As String = "table0", Optional ByVal connection As SqlConnection = Nothing, Optional ByVal transaction As SqlTransaction = Nothing) As DataSet
-            Return DataUtility.ExecuteDataSet("qryMMSTransactionStockCountLocation_ListBatch", {New SqlParameter("@entityID", entityID), New SqlParameter("@status", status), New SqlParameter("@countTypeID", countTypeID), New SqlParameter("@startDate", startDate), New SqlParameter("@endDate", endDate), New SqlParameter("@includeOpenMonthlyCount", includeOpenMonthlyCount), New SqlParameter("@includeAutoGeneratedCounts", includeAutoGeneratedCounts), New SqlParameter("@value8", value8)}, tableName, connection, transaction)
+        Public Shared Function qryMMSTransactionStockCountLocation_ListBatch(
+            ByVal entityID As Long,
+            ByVal status As String,
+            ByVal countTypeID As Long,
+            ByVal startDate As DateTime,
+            ByVal endDate As DateTime,
+            ByVal includeOpenMonthlyCount As Boolean,
+            ByVal includeAutoGeneratedCounts As Boolean,
+            ByVal value8 As String,
+            Optional ByVal tableName As String = "table0",
+            Optional ByVal connection As SqlConnection = Nothing,
+            Optional ByVal transaction As SqlTransaction = Nothing) As DataSet
+            Return DataUtility.ExecuteDataSet("qryMMSTransactionStockCountLocation_ListBatch", {
+                New SqlParameter("@entityID", entityID),
+                New SqlParameter("@status", status),
+                New SqlParameter("@countTypeID", countTypeID),
+                New SqlParameter("@startDate", startDate),
+                New SqlParameter("@endDate", endDate),
+                New SqlParameter("@includeOpenMonthlyCount", includeOpenMonthlyCount),
+                New SqlParameter("@includeAutoGeneratedCounts", includeAutoGeneratedCounts),
+                New SqlParameter("@value8", value8)}, tableName, connection, transaction)
         End Function
 
-        Public Shared Function qryMMSTransactionStockCountLocation_ListBatch_Reader(ByVal entityID As Long, ByVal status As String, ByVal countTypeID As Long, ByVal startDate As DateTime, ByVal endDate As DateTime, ByVal includeOpenMonthlyCount As Boolean, ByVal includeAutoGeneratedCounts As Boolean, Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader
-            Return DataUtility.ExecuteReader("qryMMSTransactionStockCountLocation_ListBatch", {New SqlParameter("@entityID", entityID), New SqlParameter("@status", status), New SqlParameter("@countTypeID", countTypeID), New SqlParameter("@startDate", startDate), New SqlParameter("@endDate", endDate), New SqlParameter("@includeOpenMonthlyCount", includeOpenMonthlyCount), New SqlParameter("@includeAutoGeneratedCounts", includeAutoGeneratedCounts)}, Nothing, transaction)
+        Public Shared Function qryMMSTransactionStockCountLocation_ListBatch_Reader(
+            ByVal entityID As Long,
+            ByVal status As String,
+            ByVal countTypeID As Long,
+            ByVal startDate As DateTime,
+            ByVal endDate As DateTime,
+            ByVal includeOpenMonthlyCount As Boolean,
+            ByVal includeAutoGeneratedCounts As Boolean,
+            Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader
+            Return DataUtility.ExecuteReader("qryMMSTransactionStockCountLocation_ListBatch", {
+                New SqlParameter("@entityID", entityID),
+                New SqlParameter("@status", status),
+                New SqlParameter("@countTypeID", countTypeID),
+                New SqlParameter("@startDate", startDate),
+                New SqlParameter("@endDate", endDate),
+                New SqlParameter("@includeOpenMonthlyCount", includeOpenMonthlyCount),
+                New SqlParameter("@includeAutoGeneratedCounts", includeAutoGeneratedCounts)}, Nothing, transaction)
         End Function
 
-        Public Shared Function qryMMSTransactionStockCountLocation_ListVariance_Multi_Reader(ByVal lID As Long, Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader
+        Public Shared Function qryMMSTransactionStockCountLocation_ListVariance_Multi_Reader(
+            ByVal lID As Long,
+            Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader
             Return DataUtility.ExecuteReader("qryMMSTransactionStockCountLocation_ListVariance_Multi", {New SqlParameter("@lID", lID)}, Nothing, transaction)
         End Function
 
-        Public Shared Function qryMMSTransactionStockCountLocation_Merge(ByVal lEntityID As Long, ByVal iCountType As Integer, ByVal applyDate As Date, ByVal lExistingID As Long, Optional ByVal transaction As SqlTransaction = Nothing) As Integer
-            Return DataUtility.ExecuteNonQuery("qryMMSTransactionStockCountLocation_Merge", {New SqlParameter("@lEntityID", lEntityID), New SqlParameter("@iCountType", iCountType), New SqlParameter("@applyDate", applyDate), New SqlParameter("@lExistingID", lExistingID)}, Nothing, transaction)
+        Public Shared Function qryMMSTransactionStockCountLocation_Merge(
+            ByVal lEntityID As Long,
+            ByVal iCountType As Integer,
+            ByVal applyDate As Date,
+            ByVal lExistingID As Long,
+            Optional ByVal transaction As SqlTransaction = Nothing) As Integer
+            Return DataUtility.ExecuteNonQuery("qryMMSTransactionStockCountLocation_Merge", {
+                New SqlParameter("@lEntityID", lEntityID),
+                New SqlParameter("@iCountType", iCountType),
+                New SqlParameter("@applyDate", applyDate),
+                New SqlParameter("@lExistingID", lExistingID)}, Nothing, transaction)
         End Function
 
-        Public Shared Function qryMMSTransactionStockCountLocation_PeriodStockCount_Reader(ByVal entityID As Long, ByVal businessDate As DateTime, Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader
+        Public Shared Function qryMMSTransactionStockCountLocation_PeriodStockCount_Reader(
+            ByVal entityID As Long,
+            ByVal businessDate As DateTime,
+            Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader
             Return DataUtility.ExecuteReader("qryMMSTransactionStockCountLocation_PeriodStockCount", {New SqlParameter("@entityID", entityID), New SqlParameter("@businessDate", businessDate)}, Nothing, transaction)
         End Function
 
-        Public Shared Function qryMMSTransactionStockCountLocation_Select_AllGroups_AllSubGroups_OrderBySubGroup_Multi(ByVal id As Long, ByVal locationID As Long, ByVal stillToAppliedOnly As Boolean, ByVal changeMode As Boolean, Optional ByVal tableName As String = "table0", Optional ByVal connection As SqlConnection = Nothing, Optional ByVal transaction As SqlTransaction = Nothing) As DataSet
-            Return DataUtility.ExecuteDataSet("qryMMSTransactionStockCountLocation_Select_AllGroups_AllSubGroups_OrderBySubGroup_Multi", {New SqlParameter("@id", id), New SqlParameter("@locationID", locationID), New SqlParameter("@stillToAppliedOnly", stillToAppliedOnly), New SqlParameter("@changeMode", changeMode)}, tableName, connection, transaction)
+        Public Shared Function qryMMSTransactionStockCountLocation_Select_AllGroups_AllSubGroups_OrderBySubGroup_Multi(
+            ByVal id As Long,
+            ByVal locationID As Long,
+            ByVal stillToAppliedOnly As Boolean,
+            ByVal changeMode As Boolean,
+            Optional ByVal tableName As String = "table0",
+            Optional ByVal connection As SqlConnection = Nothing,
+            Optional ByVal transaction As SqlTransaction = Nothing) As DataSet
+            Return DataUtility.ExecuteDataSet("qryMMSTransactionStockCountLocation_Select_AllGroups_AllSubGroups_OrderBySubGroup_Multi", {
+                New SqlParameter("@id", id),
+                New SqlParameter("@locationID", locationID),
+                New SqlParameter("@stillToAppliedOnly", stillToAppliedOnly),
+                New SqlParameter("@changeMode", changeMode)}, tableName, connection, transaction)
         End Function
 
-        Public Shared Function qryMMSTransactionStockCountLocation_Select_AllGroups_AllSubGroups_OrderByTravelPath_Multi(ByVal id As Long, ByVal locationID As Long, ByVal stillToAppliedOnly As Boolean, ByVal changeMode As Boolean, Optional ByVal tableName As String = "table0", Optional ByVal connection As SqlConnection = Nothing, Optional ByVal transaction As SqlTransaction = Nothing) As DataSet
-            Return DataUtility.ExecuteDataSet("qryMMSTransactionStockCountLocation_Select_AllGroups_AllSubGroups_OrderByTravelPath_Multi", {New SqlParameter("@id", id), New SqlParameter("@locationID", locationID), New SqlParameter("@stillToAppliedOnly", stillToAppliedOnly), New SqlParameter("@changeMode", changeMode)}, tableName, connection, transaction)
+        Public Shared Function qryMMSTransactionStockCountLocation_Select_AllGroups_AllSubGroups_OrderByTravelPath_Multi(
+            ByVal id As Long,
+            ByVal locationID As Long,
+            ByVal stillToAppliedOnly As Boolean,
+            ByVal changeMode As Boolean,
+            Optional ByVal tableName As String = "table0",
+            Optional ByVal connection As SqlConnection = Nothing,
+            Optional ByVal transaction As SqlTransaction = Nothing) As DataSet
+            Return DataUtility.ExecuteDataSet("qryMMSTransactionStockCountLocation_Select_AllGroups_AllSubGroups_OrderByTravelPath_Multi", {
+                New SqlParameter("@id", id),
+                New SqlParameter("@locationID", locationID),
+                New SqlParameter("@stillToAppliedOnly", stillToAppliedOnly),
+                New SqlParameter("@changeMode", changeMode)}, tableName, connection, transaction)
         End Function
 
-        Public Shared Function qryMMSTransactionStockCountLocation_Select_AllGroups_BySubGroup_OrderBySubGroup_Multi(ByVal id As Long, ByVal locationID As Long, ByVal stillToAppliedOnly As Boolean, ByVal changeMode As Boolean, ByVal subGroupID As Long, Optional ByVal tableName As String = "table0", Optional ByVal connection As SqlConnection = Nothing, Optional ByVal transaction As SqlTransaction = Nothing) As DataSet
-            Return DataUtility.ExecuteDataSet("qryMMSTransactionStockCountLocation_Select_AllGroups_BySubGroup_OrderBySubGroup_Multi", {New SqlParameter("@id", id), New SqlParameter("@locationID", locationID), New SqlParameter("@stillToAppliedOnly", stillToAppliedOnly), New SqlParameter("@changeMode", changeMode), New SqlParameter("@subGroupID", subGroupID)}, tableName, connection, transaction)
+        Public Shared Function qryMMSTransactionStockCountLocation_Select_AllGroups_BySubGroup_OrderBySubGroup_Multi(
+            ByVal id As Long,
+            ByVal locationID As Long,
+            ByVal stillToAppliedOnly As Boolean,
+            ByVal changeMode As Boolean,
+            ByVal subGroupID As Long,
+            Optional ByVal tableName As String = "table0",
+            Optional ByVal connection As SqlConnection = Nothing,
+            Optional ByVal transaction As SqlTransaction = Nothing) As DataSet
+            Return DataUtility.ExecuteDataSet("qryMMSTransactionStockCountLocation_Select_AllGroups_BySubGroup_OrderBySubGroup_Multi", {
+                New SqlParameter("@id", id),
+                New SqlParameter("@locationID", locationID),
+                New SqlParameter("@stillToAppliedOnly", stillToAppliedOnly),
+                New SqlParameter("@changeMode", changeMode),
+                New SqlParameter("@subGroupID", subGroupID)}, tableName, connection, transaction)
         End Function
 
-        Public Shared Function qryMMSTransactionStockCountLocation_Select_AllGroups_BySubGroup_OrderByTravelPath_Multi(ByVal id As Long, ByVal locationID As Long, ByVal stillToAppliedOnly As Boolean, ByVal changeMode As Boolean, ByVal subGroupID As Long, Optional ByVal tableName As String = "table0", Optional ByVal connection As SqlConnection = Nothing, Optional ByVal transaction As SqlTransaction = Nothing) As DataSet
-            Return DataUtility.ExecuteDataSet("qryMMSTransactionStockCountLocation_Select_AllGroups_BySubGroup_OrderByTravelPath_Multi", {New SqlParameter("@id", id), New SqlParameter("@locationID", locationID), New SqlParameter("@stillToAppliedOnly", stillToAppliedOnly), New SqlParameter("@changeMode", changeMode), New SqlParameter("@subGroupID", subGroupID)}, tableName, connection, transaction)
+        Public Shared Function qryMMSTransactionStockCountLocation_Select_AllGroups_BySubGroup_OrderByTravelPath_Multi(
+            ByVal id As Long,
+            ByVal locationID As Long,
+            ByVal stillToAppliedOnly As Boolean,
+            ByVal changeMode As Boolean,
+            ByVal subGroupID As Long,
+            Optional ByVal tableName As String = "table0",
+            Optional ByVal connection As SqlConnection = Nothing,
+            Optional ByVal transaction As SqlTransaction = Nothing) As DataSet
+            Return DataUtility.ExecuteDataSet("qryMMSTransactionStockCountLocation_Select_AllGroups_BySubGroup_OrderByTravelPath_Multi", {
+                New SqlParameter("@id", id),
+                New SqlParameter("@locationID", locationID),
+                New SqlParameter("@stillToAppliedOnly", stillToAppliedOnly),
+                New SqlParameter("@changeMode", changeMode),
+                New SqlParameter("@subGroupID", subGroupID)}, tableName, connection, transaction)
         End Function
 
-        Public Shared Function qryMMSTransactionStockCountLocation_Select_ByGroup_AllSubGroups_OrderBySubGroup_Multi(ByVal id As Long, ByVal locationID As Long, ByVal stillToAppliedOnly As Boolean, ByVal changeMode As Boolean, ByVal groupID As Long, Optional ByVal tableName As String = "table0", Optional ByVal connection As SqlConnection = Nothing, Optional ByVal transaction As SqlTransaction = Nothing) As DataSet
-            Return DataUtility.ExecuteDataSet("qryMMSTransactionStockCountLocation_Select_ByGroup_AllSubGroups_OrderBySubGroup_Multi", {New SqlParameter("@id", id), New SqlParameter("@locationID", locationID), New SqlParameter("@stillToAppliedOnly", stillToAppliedOnly), New SqlParameter("@changeMode", changeMode), New SqlParameter("@groupID", groupID)}, tableName, connection, transaction)
+        Public Shared Function qryMMSTransactionStockCountLocation_Select_ByGroup_AllSubGroups_OrderBySubGroup_Multi(
+            ByVal id As Long,
+            ByVal locationID As Long,
+            ByVal stillToAppliedOnly As Boolean,
+            ByVal changeMode As Boolean,
+            ByVal groupID As Long,
+            Optional ByVal tableName As String = "table0",
+            Optional ByVal connection As SqlConnection = Nothing,
+            Optional ByVal transaction As SqlTransaction = Nothing) As DataSet
+            Return DataUtility.ExecuteDataSet("qryMMSTransactionStockCountLocation_Select_ByGroup_AllSubGroups_OrderBySubGroup_Multi", {
+                New SqlParameter("@id", id),
+                New SqlParameter("@locationID", locationID),
+                New SqlParameter("@stillToAppliedOnly", stillToAppliedOnly),
+                New SqlParameter("@changeMode", changeMode),
+                New SqlParameter("@groupID", groupID)}, tableName, connection, transaction)
         End Function
 
-        Public Shared Function qryMMSTransactionStockCountLocation_Select_ByGroup_AllSubGroups_OrderByTravelPath_Multi(ByVal id As Long, ByVal locationID As Long, ByVal stillToAppliedOnly As Boolean, ByVal changeMode As Boolean, ByVal groupID As Long, Optional ByVal tableName As String = "table0", Optional ByVal connection As SqlConnection = Nothing, Optional ByVal transaction As SqlTransaction = Nothing) As DataSet
-            Return DataUtility.ExecuteDataSet("qryMMSTransactionStockCountLocation_Select_ByGroup_AllSubGroups_OrderByTravelPath_Multi", {New SqlParameter("@id", id), New SqlParameter("@locationID", locationID), New SqlParameter("@stillToAppliedOnly", stillToAppliedOnly), New SqlParameter("@changeMode", changeMode), New SqlParameter("@groupID", groupID)}, tableName, connection, transaction)
+        Public Shared Function qryMMSTransactionStockCountLocation_Select_ByGroup_AllSubGroups_OrderByTravelPath_Multi(
+            ByVal id As Long,
+            ByVal locationID As Long,
+            ByVal stillToAppliedOnly As Boolean,
+            ByVal changeMode As Boolean,
+            ByVal groupID As Long,
+            Optional ByVal tableName As String = "table0",
+            Optional ByVal connection As SqlConnection = Nothing,
+            Optional ByVal transaction As SqlTransaction = Nothing) As DataSet
+            Return DataUtility.ExecuteDataSet("qryMMSTransactionStockCountLocation_Select_ByGroup_AllSubGroups_OrderByTravelPath_Multi", {
+                New SqlParameter("@id", id),
+                New SqlParameter("@locationID", locationID),
+                New SqlParameter("@stillToAppliedOnly", stillToAppliedOnly),
+                New SqlParameter("@changeMode", changeMode),
+                New SqlParameter("@groupID", groupID)}, tableName, connection, transaction)
         End Function
 
-        Public Shared Function qryMMSTransactionStockCountLocation_Select_ByGroup_BySubGroup_OrderBySubGroup_Multi(ByVal id As Long, ByVal locationID As Long, ByVal stillToAppliedOnly As Boolean, ByVal changeMode As Boolean, ByVal groupID As Long, ByVal subGroupID As Long, Optional ByVal tableName As String = "table0", Optional ByVal connection As SqlConnection = Nothing, Optional ByVal transaction As SqlTransaction = Nothing) As DataSet
-            Return DataUtility.ExecuteDataSet("qryMMSTransactionStockCountLocation_Select_ByGroup_BySubGroup_OrderBySubGroup_Multi", {New SqlParameter("@id", id), New SqlParameter("@locationID", locationID), New SqlParameter("@stillToAppliedOnly", stillToAppliedOnly), New SqlParameter("@changeMode", changeMode), New SqlParameter("@groupID", groupID), New SqlParameter("@subGroupID", subGroupID)}, tableName, connection, transaction)
+        Public Shared Function qryMMSTransactionStockCountLocation_Select_ByGroup_BySubGroup_OrderBySubGroup_Multi(
+            ByVal id As Long,
+            ByVal locationID As Long,
+            ByVal stillToAppliedOnly As Boolean,
+            ByVal changeMode As Boolean,
+            ByVal groupID As Long,
+            ByVal subGroupID As Long,
+            Optional ByVal tableName As String = "table0",
+            Optional ByVal connection As SqlConnection = Nothing,
+            Optional ByVal transaction As SqlTransaction = Nothing) As DataSet
+            Return DataUtility.ExecuteDataSet("qryMMSTransactionStockCountLocation_Select_ByGroup_BySubGroup_OrderBySubGroup_Multi", {
+                New SqlParameter("@id", id),
+                New SqlParameter("@locationID", locationID),
+                New SqlParameter("@stillToAppliedOnly", stillToAppliedOnly),
+                New SqlParameter("@changeMode", changeMode),
+                New SqlParameter("@groupID", groupID),
+                New SqlParameter("@subGroupID", subGroupID)}, tableName, connection, transaction)
         End Function
 
-        Public Shared Function qryMMSTransactionStockCountLocation_Select_ByGroup_BySubGroup_OrderByTravelPath_Multi(ByVal id As Long, ByVal locationID As Long, ByVal stillToAppliedOnly As Boolean, ByVal changeMode As Boolean, ByVal groupID As Long, ByVal subGroupID As Long, Optional ByVal tableName As String = "table0", Optional ByVal connection As SqlConnection = Nothing, Optional ByVal transaction As SqlTransaction = Nothing) As DataSet
-            Return DataUtility.ExecuteDataSet("qryMMSTransactionStockCountLocation_Select_ByGroup_BySubGroup_OrderByTravelPath_Multi", {New SqlParameter("@id", id), New SqlParameter("@locationID", locationID), New SqlParameter("@stillToAppliedOnly", stillToAppliedOnly), New SqlParameter("@changeMode", changeMode), New SqlParameter("@groupID", groupID), New SqlParameter("@subGroupID", subGroupID)}, tableName, connection, transaction)
+        Public Shared Function qryMMSTransactionStockCountLocation_Select_ByGroup_BySubGroup_OrderByTravelPath_Multi(
+            ByVal id As Long,
+            ByVal locationID As Long,
+            ByVal stillToAppliedOnly As Boolean,
+            ByVal changeMode As Boolean,
+            ByVal groupID As Long,
+            ByVal subGroupID As Long,
+            Optional ByVal tableName As String = "table0",
+            Optional ByVal connection As SqlConnection = Nothing,
+            Optional ByVal transaction As SqlTransaction = Nothing) As DataSet
+            Return DataUtility.ExecuteDataSet("qryMMSTransactionStockCountLocation_Select_ByGroup_BySubGroup_OrderByTravelPath_Multi", {
+                New SqlParameter("@id", id),
+                New SqlParameter("@locationID", locationID),
+                New SqlParameter("@stillToAppliedOnly", stillToAppliedOnly),
+                New SqlParameter("@changeMode", changeMode),
+                New SqlParameter("@groupID", groupID),
+                New SqlParameter("@subGroupID", subGroupID)}, tableName, connection, transaction)
         End Function
 
-        Public Shared Function qryMMSTransactionStockCountLocation_Select_ListForDisplay_Reader(ByVal id As Long, ByVal locationID As Long, ByVal stillToAppliedOnly As Boolean, ByVal changeMode As Boolean, ByVal groupID As Long, ByVal subGroupID As Long, Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader
-            Return DataUtility.ExecuteReader("qryMMSTransactionStockCountLocation_Select_ListForDisplay", {New SqlParameter("@id", id), New SqlParameter("@locationID", locationID), New SqlParameter("@stillToAppliedOnly", stillToAppliedOnly), New SqlParameter("@changeMode", changeMode), New SqlParameter("@groupID", groupID), New SqlParameter("@subGroupID", subGroupID)}, Nothing, transaction)
+        Public Shared Function qryMMSTransactionStockCountLocation_Select_ListForDisplay_Reader(
+            ByVal id As Long,
+            ByVal locationID As Long,
+            ByVal stillToAppliedOnly As Boolean,
+            ByVal changeMode As Boolean,
+            ByVal groupID As Long,
+            ByVal subGroupID As Long,
+            Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader
+            Return DataUtility.ExecuteReader("qryMMSTransactionStockCountLocation_Select_ListForDisplay", {
+                New SqlParameter("@id", id),
+                New SqlParameter("@locationID", locationID),
+                New SqlParameter("@stillToAppliedOnly", stillToAppliedOnly),
+                New SqlParameter("@changeMode", changeMode),
+                New SqlParameter("@groupID", groupID),
+                New SqlParameter("@subGroupID", subGroupID)}, Nothing, transaction)
         End Function
 
-        Public Shared Function qryMMSTransactionStockCountLocation_SelectAutoCount_Reader(ByVal entityID As Long, ByVal countTypeID As Integer, Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader
+        Public Shared Function qryMMSTransactionStockCountLocation_SelectAutoCount_Reader(
+            ByVal entityID As Long,
+            ByVal countTypeID As Integer,
+            Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader
             Return DataUtility.ExecuteReader("qryMMSTransactionStockCountLocation_SelectAutoCount", {New SqlParameter("@entityID", entityID), New SqlParameter("@countTypeID", countTypeID)}, Nothing, transaction)
         End Function
 
-        Public Shared Function qryMMSTransactionStockCountLocation_Update(ByVal lID As Long, ByVal applyDate As Object, ByVal value3 As Object, ByVal sStockCountName As String, ByVal value5 As Integer, Optional ByVal transaction As SqlTransaction = Nothing) As Integer
-            Return DataUtility.ExecuteNonQuery("qryMMSTransactionStockCountLocation_Update", {New SqlParameter("@lID", lID), New SqlParameter("@applyDate", applyDate), New SqlParameter("@value3", value3), New SqlParameter("@sStockCountName", sStockCountName), New SqlParameter("@value5", value5)}, Nothing, transaction)
+        Public Shared Function qryMMSTransactionStockCountLocation_Update(
+            ByVal lID As Long,
+            ByVal applyDate As Object,
+            ByVal value3 As Object,
+            ByVal sStockCountName As String,
+            ByVal value5 As Integer,
+            Optional ByVal transaction As SqlTransaction = Nothing) As Integer
+            Return DataUtility.ExecuteNonQuery("qryMMSTransactionStockCountLocation_Update", {
+                New SqlParameter("@lID", lID),
+                New SqlParameter("@applyDate", applyDate),
+                New SqlParameter("@value3", value3),
+                New SqlParameter("@sStockCountName", sStockCountName),
+                New SqlParameter("@value5", value5)}, Nothing, transaction)
         End Function
 
-        Public Shared Function qryMMSTransactionStockCountLocation_UpdateApplyDate(ByVal id As Long, ByVal applyDate As Date, Optional ByVal transaction As SqlTransaction = Nothing) As Integer
+        Public Shared Function qryMMSTransactionStockCountLocation_UpdateApplyDate(
+            ByVal id As Long,
+            ByVal applyDate As Date,
+            Optional ByVal transaction As SqlTransaction = Nothing) As Integer
             Return DataUtility.ExecuteNonQuery("qryMMSTransactionStockCountLocation_UpdateApplyDate", {New SqlParameter("@id", id), New SqlParameter("@applyDate", applyDate)}, Nothing, transaction)
         End Function
 
-        Public Shared Function qryMMSTransactionStockCountLocation_UpdateApplyStatus(ByVal id As Long, ByVal applyStatus As Integer, Optional ByVal transaction As SqlTransaction = Nothing) As Integer
+        Public Shared Function qryMMSTransactionStockCountLocation_UpdateApplyStatus(
+            ByVal id As Long,
+            ByVal applyStatus As Integer,
+            Optional ByVal transaction As SqlTransaction = Nothing) As Integer
             Return DataUtility.ExecuteNonQuery("qryMMSTransactionStockCountLocation_UpdateApplyStatus", {New SqlParameter("@id", id), New SqlParameter("@applyStatus", applyStatus)}, Nothing, transaction)
         End Function
 
-        Public Shared Function qryMMSTransactionStockCountLocation_UpdateEndTime(ByVal id As Long, ByVal endTime As Nullable(Of DateTime), Optional ByVal transaction As SqlTransaction = Nothing) As Integer
+        Public Shared Function qryMMSTransactionStockCountLocation_UpdateEndTime(
+            ByVal id As Long,
+            ByVal endTime As Nullable(Of DateTime),
+            Optional ByVal transaction As SqlTransaction = Nothing) As Integer
             Return DataUtility.ExecuteNonQuery("qryMMSTransactionStockCountLocation_UpdateEndTime", {New SqlParameter("@id", id), New SqlParameter("@endTime", endTime)}, Nothing, transaction)
         End Function
 
-        Public Shared Function qryMMSTransactionStockCountLocationDetail_Insert(ByVal transactionStockCountLocationID As Object, ByVal locationID As Object, ByVal itemID As Object, ByVal stockCount As Object, ByVal stockOnHand1 As Object, ByVal stockOnHand2 As Object, ByVal stockOnHand3 As Object, ByVal stockOnHand4 As Object, ByVal stockUnit1 As Object, ByVal stockUnit2 As Object, ByVal stockUnit3 As Object, ByVal stockUnit4 As Object, ByVal apply As Object, ByVal readyToApply As Object, ByVal createDate As Object, ByVal countTime As Object, ByVal vendorEntityItemID As Object, ByVal transactionValue As Object, ByVal value19 As Object, ByVal value20 As Boolean, Optional ByVal transaction As SqlTransaction = Nothing) As Integer
-            Return DataUtility.ExecuteNonQuery("qryMMSTransactionStockCountLocationDetail_Insert", {New SqlParameter("@transactionStockCountLocationID", transactionStockCountLocationID), New SqlParameter("@locationID", locationID), New SqlParameter("@itemID", itemID), New SqlParameter("@stockCount", stockCount), New SqlParameter("@stockOnHand1", stockOnHand1), New SqlParameter("@stockOnHand2", stockOnHand2), New SqlParameter("@stockOnHand3", stockOnHand3), New SqlParameter("@stockOnHand4", stockOnHand4), New SqlParameter("@stockUnit1", stockUnit1), New SqlParameter("@stockUnit2", stockUnit2), New SqlParameter("@stockUnit3", stockUnit3), New SqlParameter("@stockUnit4", stockUnit4), New SqlParameter("@apply", apply), New SqlParameter("@readyToApply", readyToApply), New SqlParameter("@createDate", createDate), New SqlParameter("@countTime", countTime), New SqlParameter("@vendorEntityItemID", vendorEntityItemID), New SqlParameter("@transactionValue", transactionValue), New SqlParameter("@value19", value19), New SqlParameter("@value20", value20)}, Nothing, transaction)
+        Public Shared Function qryMMSTransactionStockCountLocationDetail_Insert(
+            ByVal transactionStockCountLocationID As Object,
+            ByVal locationID As Object,
+            ByVal itemID As Object,
+            ByVal stockCount As Object,
+            ByVal stockOnHand1 As Object,
+            ByVal stockOnHand2 As Object,
+            ByVal stockOnHand3 As Object,
+            ByVal stockOnHand4 As Object,
+            ByVal stockUnit1 As Object,
+            ByVal stockUnit2 As Object,
+            ByVal stockUnit3 As Object,
+            ByVal stockUnit4 As Object,
+            ByVal apply As Object,
+            ByVal readyToApply As Object,
+            ByVal createDate As Object,
+            ByVal countTime As Object,
+            ByVal vendorEntityItemID As Object,
+            ByVal transactionValue As Object,
+            ByVal value19 As Object,
+            ByVal value20 As Boolean,
+            Optional ByVal transaction As SqlTransaction = Nothing) As Integer
+            Return DataUtility.ExecuteNonQuery("qryMMSTransactionStockCountLocationDetail_Insert", {
+                New SqlParameter("@transactionStockCountLocationID", transactionStockCountLocationID),
+                New SqlParameter("@locationID", locationID),
+                New SqlParameter("@itemID", itemID),
+                New SqlParameter("@stockCount", stockCount),
+                New SqlParameter("@stockOnHand1", stockOnHand1),
+                New SqlParameter("@stockOnHand2", stockOnHand2),
+                New SqlParameter("@stockOnHand3", stockOnHand3),
+                New SqlParameter("@stockOnHand4", stockOnHand4),
+                New SqlParameter("@stockUnit1", stockUnit1),
+                New SqlParameter("@stockUnit2", stockUnit2),
+                New SqlParameter("@stockUnit3", stockUnit3),
+                New SqlParameter("@stockUnit4", stockUnit4),
+                New SqlParameter("@apply", apply),
+                New SqlParameter("@readyToApply", readyToApply),
+                New SqlParameter("@createDate", createDate),
+                New SqlParameter("@countTime", countTime),
+                New SqlParameter("@vendorEntityItemID", vendorEntityItemID),
+                New SqlParameter("@transactionValue", transactionValue),
+                New SqlParameter("@value19", value19),
+                New SqlParameter("@value20", value20)}, Nothing, transaction)
         End Function
     End Class
 

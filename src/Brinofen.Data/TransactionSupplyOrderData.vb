@@ -4,92 +4,395 @@ Namespace Global.Brinofen.Data
 
     Public Class TransactionSupplyOrderData
 
-        Public Shared Function qryMMSTransactionSupplyOrderDetail_AddToOrderQty(ByVal transactionSupplyOrderDetailID As Long, ByVal orderQtyToAdd As Double, Optional ByVal transaction As SqlTransaction = Nothing, Optional ByVal timeout As Integer = 0, Optional ByVal flag As Boolean = False) As Integer
-            Return DataUtility.ExecuteNonQuery("qryMMSTransactionSupplyOrderDetail_AddToOrderQty", {New SqlParameter("@transactionSupplyOrderDetailID", transactionSupplyOrderDetailID), New SqlParameter("@orderQtyToAdd", orderQtyToAdd)}, Nothing, transaction, timeout)
+        Public Shared Function qryMMSTransactionSupplyOrderDetail_AddToOrderQty(
+            ByVal transactionSupplyOrderDetailID As Long,
+            ByVal orderQtyToAdd As Double,
+            Optional ByVal transaction As SqlTransaction = Nothing,
+            Optional ByVal timeout As Integer = 0,
+            Optional ByVal flag As Boolean = False) As Integer
+            Return DataUtility.ExecuteNonQuery("qryMMSTransactionSupplyOrderDetail_AddToOrderQty", {
+                New SqlParameter("@transactionSupplyOrderDetailID", transactionSupplyOrderDetailID),
+                New SqlParameter("@orderQtyToAdd", orderQtyToAdd)}, Nothing, transaction, timeout)
         End Function
 
-        Public Shared Function qryMMSTransactionSupplyOrderDetail_CheckItemExists_Scalar(ByVal id As Long, ByVal vendorCode As String, ByVal itemID As Long, Optional ByVal transaction As SqlTransaction = Nothing) As Integer
-            Return CInt(DataUtility.ExecuteScalar("qryMMSTransactionSupplyOrderDetail_CheckItemExists", {New SqlParameter("@id", id), New SqlParameter("@vendorCode", vendorCode), New SqlParameter("@itemID", itemID)}, Nothing, transaction))
+        Public Shared Function qryMMSTransactionSupplyOrderDetail_CheckItemExists_Scalar(
+            ByVal id As Long,
+            ByVal vendorCode As String,
+            ByVal itemID As Long,
+            Optional ByVal transaction As SqlTransaction = Nothing) As Integer
+            Return CInt(DataUtility.ExecuteScalar("qryMMSTransactionSupplyOrderDetail_CheckItemExists", {
+                New SqlParameter("@id", id),
+                New SqlParameter("@vendorCode", vendorCode),
+                New SqlParameter("@itemID", itemID)}, Nothing, transaction))
         End Function
 
-        Public Shared Function qryMMSTransactionSupplyOrderDetail_ClearBackOrder(ByVal id As Long, ByVal qty As Double, Optional ByVal transaction As SqlTransaction = Nothing, Optional ByVal timeout As Integer = 0, Optional ByVal flag As Boolean = False) As Integer
+        Public Shared Function qryMMSTransactionSupplyOrderDetail_ClearBackOrder(
+            ByVal id As Long,
+            ByVal qty As Double,
+            Optional ByVal transaction As SqlTransaction = Nothing,
+            Optional ByVal timeout As Integer = 0,
+            Optional ByVal flag As Boolean = False) As Integer
             Return DataUtility.ExecuteNonQuery("qryMMSTransactionSupplyOrderDetail_ClearBackOrder", {New SqlParameter("@id", id), New SqlParameter("@qty", qty)}, Nothing, transaction, timeout)
         End Function
 
-        Public Shared Function qryMMSTransactionSupplyOrderDetail_Delete(ByVal id As Long, Optional ByVal transaction As SqlTransaction = Nothing, Optional ByVal timeout As Integer = 0, Optional ByVal flag As Boolean = False) As Integer
+        Public Shared Function qryMMSTransactionSupplyOrderDetail_Delete(
+            ByVal id As Long,
+            Optional ByVal transaction As SqlTransaction = Nothing,
+            Optional ByVal timeout As Integer = 0,
+            Optional ByVal flag As Boolean = False) As Integer
             Return DataUtility.ExecuteNonQuery("qryMMSTransactionSupplyOrderDetail_Delete", {New SqlParameter("@id", id)}, Nothing, transaction, timeout)
         End Function
 
-        Public Shared Function qryMMSTransactionSupplyOrderDetail_GetByID_Reader(ByVal id As Long, Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader
+        Public Shared Function qryMMSTransactionSupplyOrderDetail_GetByID_Reader(
+            ByVal id As Long,
+            Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader
             Return DataUtility.ExecuteReader("qryMMSTransactionSupplyOrderDetail_GetByID", {New SqlParameter("@id", id)}, Nothing, transaction)
         End Function
 
-        Public Shared Function qryMMSTransactionSupplyOrderDetail_GetByOrderID_Reader(ByVal orderID As Long, Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader
+        Public Shared Function qryMMSTransactionSupplyOrderDetail_GetByOrderID_Reader(
+            ByVal orderID As Long,
+            Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader
             Return DataUtility.ExecuteReader("qryMMSTransactionSupplyOrderDetail_GetByOrderID", {New SqlParameter("@orderID", orderID)}, Nothing, transaction)
         End Function
 
-        Public Shared Function qryMMSTransactionSupplyOrderDetail_GetBySupplyOrderIDAndItem_Scalar(ByVal transactionSupplyOrderID As Long, ByVal itemID As Long, ByVal itemCode As String, Optional ByVal transaction As SqlTransaction = Nothing) As Long
-            Return CLng(DataUtility.ExecuteScalar("qryMMSTransactionSupplyOrderDetail_GetBySupplyOrderIDAndItem", {New SqlParameter("@transactionSupplyOrderID", transactionSupplyOrderID), New SqlParameter("@itemID", itemID), New SqlParameter("@itemCode", itemCode)}, Nothing, transaction))
+        Public Shared Function qryMMSTransactionSupplyOrderDetail_GetBySupplyOrderIDAndItem_Scalar(
+            ByVal transactionSupplyOrderID As Long,
+            ByVal itemID As Long,
+            ByVal itemCode As String,
+            Optional ByVal transaction As SqlTransaction = Nothing) As Long
+            Return CLng(DataUtility.ExecuteScalar("qryMMSTransactionSupplyOrderDetail_GetBySupplyOrderIDAndItem", {
+                New SqlParameter("@transactionSupplyOrderID", transactionSupplyOrderID),
+                New SqlParameter("@itemID", itemID),
+                New SqlParameter("@itemCode", itemCode)}, Nothing, transaction))
         End Function
 
-        Public Shared Function qryMMSTransactionSupplyOrderDetail_InsertGeneric(ByVal iTransaction_typ As Object, ByVal iTransaction_num As Object, ByVal iDetail_num As Object, ByVal iStatus_typ As Object, ByVal sItem_cd As Object, ByVal sLocation_cd As Object, ByVal iApply_dt As Object, ByVal iEntry_dt As Object, ByVal sDescription As Object, ByVal fOrdered_qty As Object, ByVal fShipped_qty As Object, ByVal fBackorder_qty As Object, ByVal fReturned_qty As Object, ByVal sSellUnit_cd As Object, ByVal mSellUnitPrice_amt As Object, ByVal mSellUnitExtended_amt As Object, ByVal sUnit_cd As Object, ByVal mUnitPrice_amt As Object, ByVal mExtended_amt As Object, ByVal sTax_cd As Object, ByVal sJob_cd As Object, ByVal sRevenueAcct_cd As Object, ByVal mCost_amt As Object, ByVal mTax_amt As Object, ByVal fTax_pc As Object, ByVal mDiscount_amt As Object, ByVal fDiscount_pc As Object, ByVal sIVUnit_cd As Object, ByVal fInIVUnit_qty As Object, ByVal iItem_typ As Object, ByVal fConversionRate As Object, ByVal iLine_id As Object, ByVal iKit_id As Object, ByVal iSourceDetail_num As Object, ByVal entityID As Object, ByVal itemID As Object, ByVal supplyOrderDate As Object, ByVal iTaxableFlag As Object, ByVal sortOrder As Object, ByVal authorisedOrderQty As Object, ByVal vendorShippedQty As Object, ByVal iVRate As Double, ByVal transactionSupplyOrderDetailID As Object, Optional ByVal transaction As SqlTransaction = Nothing, Optional ByVal timeout As Integer = 0, Optional ByVal flag As Boolean = False) As Integer
-            Return DataUtility.ExecuteNonQuery("qryMMSTransactionSupplyOrderDetail_InsertGeneric", {New SqlParameter("@iTransaction_typ", iTransaction_typ), New SqlParameter("@iTransaction_num", iTransaction_num), New SqlParameter("@iDetail_num", iDetail_num), New SqlParameter("@iStatus_typ", iStatus_typ), New SqlParameter("@sItem_cd", sItem_cd), New SqlParameter("@sLocation_cd", sLocation_cd), New SqlParameter("@iApply_dt", iApply_dt), New SqlParameter("@iEntry_dt", iEntry_dt), New SqlParameter("@sDescription", sDescription), New SqlParameter("@fOrdered_qty", fOrdered_qty), New SqlParameter("@fShipped_qty", fShipped_qty), New SqlParameter("@fBackorder_qty", fBackorder_qty), New SqlParameter("@fReturned_qty", fReturned_qty), New SqlParameter("@sSellUnit_cd", sSellUnit_cd), New SqlParameter("@mSellUnitPrice_amt", mSellUnitPrice_amt), New SqlParameter("@mSellUnitExtended_amt", mSellUnitExtended_amt), New SqlParameter("@sUnit_cd", sUnit_cd), New SqlParameter("@mUnitPrice_amt", mUnitPrice_amt), New SqlParameter("@mExtended_amt", mExtended_amt), New SqlParameter("@sTax_cd", sTax_cd), New SqlParameter("@sJob_cd", sJob_cd), New SqlParameter("@sRevenueAcct_cd", sRevenueAcct_cd), New SqlParameter("@mCost_amt", mCost_amt), New SqlParameter("@mTax_amt", mTax_amt), New SqlParameter("@fTax_pc", fTax_pc), New SqlParameter("@mDiscount_amt", mDiscount_amt), New SqlParameter("@fDiscount_pc", fDiscount_pc), New SqlParameter("@sIVUnit_cd", sIVUnit_cd), New SqlParameter("@fInIVUnit_qty", fInIVUnit_qty), New SqlParameter("@iItem_typ", iItem_typ), New SqlParameter("@fConversionRate", fConversionRate), New SqlParameter("@iLine_id", iLine_id), New SqlParameter("@iKit_id", iKit_id), New SqlParameter("@iSourceDetail_num", iSourceDetail_num), New SqlParameter("@entityID", entityID), New SqlParameter("@itemID", itemID), New SqlParameter("@supplyOrderDate", supplyOrderDate), New SqlParameter("@iTaxableFlag", iTaxableFlag), New SqlParameter("@sortOrder", sortOrder), New SqlParameter("@authorisedOrderQty", authorisedOrderQty), New SqlParameter("@vendorShippedQty", vendorShippedQty), New SqlParameter("@iVRate", iVRate), New SqlParameter("@transactionSupplyOrderDetailID", transactionSupplyOrderDetailID)}, Nothing, transaction, timeout)
+        Public Shared Function qryMMSTransactionSupplyOrderDetail_InsertGeneric(
+            ByVal iTransaction_typ As Object,
+            ByVal iTransaction_num As Object,
+            ByVal iDetail_num As Object,
+            ByVal iStatus_typ As Object,
+            ByVal sItem_cd As Object,
+            ByVal sLocation_cd As Object,
+            ByVal iApply_dt As Object,
+            ByVal iEntry_dt As Object,
+            ByVal sDescription As Object,
+            ByVal fOrdered_qty As Object,
+            ByVal fShipped_qty As Object,
+            ByVal fBackorder_qty As Object,
+            ByVal fReturned_qty As Object,
+            ByVal sSellUnit_cd As Object,
+            ByVal mSellUnitPrice_amt As Object,
+            ByVal mSellUnitExtended_amt As Object,
+            ByVal sUnit_cd As Object,
+            ByVal mUnitPrice_amt As Object,
+            ByVal mExtended_amt As Object,
+            ByVal sTax_cd As Object,
+            ByVal sJob_cd As Object,
+            ByVal sRevenueAcct_cd As Object,
+            ByVal mCost_amt As Object,
+            ByVal mTax_amt As Object,
+            ByVal fTax_pc As Object,
+            ByVal mDiscount_amt As Object,
+            ByVal fDiscount_pc As Object,
+            ByVal sIVUnit_cd As Object,
+            ByVal fInIVUnit_qty As Object,
+            ByVal iItem_typ As Object,
+            ByVal fConversionRate As Object,
+            ByVal iLine_id As Object,
+            ByVal iKit_id As Object,
+            ByVal iSourceDetail_num As Object,
+            ByVal entityID As Object,
+            ByVal itemID As Object,
+            ByVal supplyOrderDate As Object,
+            ByVal iTaxableFlag As Object,
+            ByVal sortOrder As Object,
+            ByVal authorisedOrderQty As Object,
+            ByVal vendorShippedQty As Object,
+            ByVal iVRate As Double,
+            ByVal transactionSupplyOrderDetailID As Object,
+            Optional ByVal transaction As SqlTransaction = Nothing,
+            Optional ByVal timeout As Integer = 0,
+            Optional ByVal flag As Boolean = False) As Integer
+            Return DataUtility.ExecuteNonQuery("qryMMSTransactionSupplyOrderDetail_InsertGeneric", {
+                New SqlParameter("@iTransaction_typ", iTransaction_typ),
+                New SqlParameter("@iTransaction_num", iTransaction_num),
+                New SqlParameter("@iDetail_num", iDetail_num),
+                New SqlParameter("@iStatus_typ", iStatus_typ),
+                New SqlParameter("@sItem_cd", sItem_cd),
+                New SqlParameter("@sLocation_cd", sLocation_cd),
+                New SqlParameter("@iApply_dt", iApply_dt),
+                New SqlParameter("@iEntry_dt", iEntry_dt),
+                New SqlParameter("@sDescription", sDescription),
+                New SqlParameter("@fOrdered_qty", fOrdered_qty),
+                New SqlParameter("@fShipped_qty", fShipped_qty),
+                New SqlParameter("@fBackorder_qty", fBackorder_qty),
+                New SqlParameter("@fReturned_qty", fReturned_qty),
+                New SqlParameter("@sSellUnit_cd", sSellUnit_cd),
+                New SqlParameter("@mSellUnitPrice_amt", mSellUnitPrice_amt),
+                New SqlParameter("@mSellUnitExtended_amt", mSellUnitExtended_amt),
+                New SqlParameter("@sUnit_cd", sUnit_cd),
+                New SqlParameter("@mUnitPrice_amt", mUnitPrice_amt),
+                New SqlParameter("@mExtended_amt", mExtended_amt),
+                New SqlParameter("@sTax_cd", sTax_cd),
+                New SqlParameter("@sJob_cd", sJob_cd),
+                New SqlParameter("@sRevenueAcct_cd", sRevenueAcct_cd),
+                New SqlParameter("@mCost_amt", mCost_amt),
+                New SqlParameter("@mTax_amt", mTax_amt),
+                New SqlParameter("@fTax_pc", fTax_pc),
+                New SqlParameter("@mDiscount_amt", mDiscount_amt),
+                New SqlParameter("@fDiscount_pc", fDiscount_pc),
+                New SqlParameter("@sIVUnit_cd", sIVUnit_cd),
+                New SqlParameter("@fInIVUnit_qty", fInIVUnit_qty),
+                New SqlParameter("@iItem_typ", iItem_typ),
+                New SqlParameter("@fConversionRate", fConversionRate),
+                New SqlParameter("@iLine_id", iLine_id),
+                New SqlParameter("@iKit_id", iKit_id),
+                New SqlParameter("@iSourceDetail_num", iSourceDetail_num),
+                New SqlParameter("@entityID", entityID),
+                New SqlParameter("@itemID", itemID),
+                New SqlParameter("@supplyOrderDate", supplyOrderDate),
+                New SqlParameter("@iTaxableFlag", iTaxableFlag),
+                New SqlParameter("@sortOrder", sortOrder),
+                New SqlParameter("@authorisedOrderQty", authorisedOrderQty),
+                New SqlParameter("@vendorShippedQty", vendorShippedQty),
+                New SqlParameter("@iVRate", iVRate),
+                New SqlParameter("@transactionSupplyOrderDetailID", transactionSupplyOrderDetailID)}, Nothing, transaction, timeout)
         End Function
 
-        Public Shared Function qryMMSTransactionSupplyOrderDetail_InsertNew(ByVal iTransaction_num As Object, ByVal itemID As Object, ByVal fOrdered_qty As Object, ByVal sTax_cd As Object, ByVal fTax_pc As Object, ByVal fInIVUnit_qty As Object, ByVal fConversionRate As Object, ByVal entityID As Object, ByVal mSellUnitPrice_amt As Object, ByVal vendorID As Long, ByVal sSellUnit_cd As Object, ByVal sIVUnit_cd As Object, ByVal iTaxableFlag As Object, ByVal vendorEntityItemID As Long, ByVal recostRequired As Boolean, ByVal addedOnReceive As Object, ByVal iVRate As Double, ByVal transactionSupplyOrderDetailID As Long, Optional ByVal transaction As SqlTransaction = Nothing, Optional ByVal timeout As Integer = 0, Optional ByVal flag As Boolean = False) As Integer
-            Return DataUtility.ExecuteNonQuery("qryMMSTransactionSupplyOrderDetail_InsertNew", {New SqlParameter("@iTransaction_num", iTransaction_num), New SqlParameter("@itemID", itemID), New SqlParameter("@fOrdered_qty", fOrdered_qty), New SqlParameter("@sTax_cd", sTax_cd), New SqlParameter("@fTax_pc", fTax_pc), New SqlParameter("@fInIVUnit_qty", fInIVUnit_qty), New SqlParameter("@fConversionRate", fConversionRate), New SqlParameter("@entityID", entityID), New SqlParameter("@mSellUnitPrice_amt", mSellUnitPrice_amt), New SqlParameter("@vendorID", vendorID), New SqlParameter("@sSellUnit_cd", sSellUnit_cd), New SqlParameter("@sIVUnit_cd", sIVUnit_cd), New SqlParameter("@iTaxableFlag", iTaxableFlag), New SqlParameter("@vendorEntityItemID", vendorEntityItemID), New SqlParameter("@recostRequired", recostRequired), New SqlParameter("@addedOnReceive", addedOnReceive), New SqlParameter("@iVRate", iVRate), New SqlParameter("@transactionSupplyOrderDetailID", transactionSupplyOrderDetailID)}, Nothing, transaction, timeout)
+        Public Shared Function qryMMSTransactionSupplyOrderDetail_InsertNew(
+            ByVal iTransaction_num As Object,
+            ByVal itemID As Object,
+            ByVal fOrdered_qty As Object,
+            ByVal sTax_cd As Object,
+            ByVal fTax_pc As Object,
+            ByVal fInIVUnit_qty As Object,
+            ByVal fConversionRate As Object,
+            ByVal entityID As Object,
+            ByVal mSellUnitPrice_amt As Object,
+            ByVal vendorID As Long,
+            ByVal sSellUnit_cd As Object,
+            ByVal sIVUnit_cd As Object,
+            ByVal iTaxableFlag As Object,
+            ByVal vendorEntityItemID As Long,
+            ByVal recostRequired As Boolean,
+            ByVal addedOnReceive As Object,
+            ByVal iVRate As Double,
+            ByVal transactionSupplyOrderDetailID As Long,
+            Optional ByVal transaction As SqlTransaction = Nothing,
+            Optional ByVal timeout As Integer = 0,
+            Optional ByVal flag As Boolean = False) As Integer
+            Return DataUtility.ExecuteNonQuery("qryMMSTransactionSupplyOrderDetail_InsertNew", {
+                New SqlParameter("@iTransaction_num", iTransaction_num),
+                New SqlParameter("@itemID", itemID),
+                New SqlParameter("@fOrdered_qty", fOrdered_qty),
+                New SqlParameter("@sTax_cd", sTax_cd),
+                New SqlParameter("@fTax_pc", fTax_pc),
+                New SqlParameter("@fInIVUnit_qty", fInIVUnit_qty),
+                New SqlParameter("@fConversionRate", fConversionRate),
+                New SqlParameter("@entityID", entityID),
+                New SqlParameter("@mSellUnitPrice_amt", mSellUnitPrice_amt),
+                New SqlParameter("@vendorID", vendorID),
+                New SqlParameter("@sSellUnit_cd", sSellUnit_cd),
+                New SqlParameter("@sIVUnit_cd", sIVUnit_cd),
+                New SqlParameter("@iTaxableFlag", iTaxableFlag),
+                New SqlParameter("@vendorEntityItemID", vendorEntityItemID),
+                New SqlParameter("@recostRequired", recostRequired),
+                New SqlParameter("@addedOnReceive", addedOnReceive),
+                New SqlParameter("@iVRate", iVRate),
+                New SqlParameter("@transactionSupplyOrderDetailID", transactionSupplyOrderDetailID)}, Nothing, transaction, timeout)
         End Function
 
-        Public Shared Function qryMMSTransactionSupplyOrderDetail_InsertOnceOffNew(ByVal iTransaction_num As Object, ByVal itemID As Object, ByVal fOrdered_qty As Object, ByVal sTax_cd As Object, ByVal fTax_pc As Object, ByVal fInIVUnit_qty As Object, ByVal fConversionRate As Object, ByVal entityID As Object, ByVal mSellUnitPrice_amt As Object, ByVal vendorID As Long, ByVal sSellUnit_cd As Object, ByVal sIVUnit_cd As Object, ByVal iVRate As Double, Optional ByVal transaction As SqlTransaction = Nothing, Optional ByVal timeout As Integer = 0, Optional ByVal flag As Boolean = False) As Integer
-            Return DataUtility.ExecuteNonQuery("qryMMSTransactionSupplyOrderDetail_InsertOnceOffNew", {New SqlParameter("@iTransaction_num", iTransaction_num), New SqlParameter("@itemID", itemID), New SqlParameter("@fOrdered_qty", fOrdered_qty), New SqlParameter("@sTax_cd", sTax_cd), New SqlParameter("@fTax_pc", fTax_pc), New SqlParameter("@fInIVUnit_qty", fInIVUnit_qty), New SqlParameter("@fConversionRate", fConversionRate), New SqlParameter("@entityID", entityID), New SqlParameter("@mSellUnitPrice_amt", mSellUnitPrice_amt), New SqlParameter("@vendorID", vendorID), New SqlParameter("@sSellUnit_cd", sSellUnit_cd), New SqlParameter("@sIVUnit_cd", sIVUnit_cd), New SqlParameter("@iVRate", iVRate)}, Nothing, transaction, timeout)
+        Public Shared Function qryMMSTransactionSupplyOrderDetail_InsertOnceOffNew(
+            ByVal iTransaction_num As Object,
+            ByVal itemID As Object,
+            ByVal fOrdered_qty As Object,
+            ByVal sTax_cd As Object,
+            ByVal fTax_pc As Object,
+            ByVal fInIVUnit_qty As Object,
+            ByVal fConversionRate As Object,
+            ByVal entityID As Object,
+            ByVal mSellUnitPrice_amt As Object,
+            ByVal vendorID As Long,
+            ByVal sSellUnit_cd As Object,
+            ByVal sIVUnit_cd As Object,
+            ByVal iVRate As Double,
+            Optional ByVal transaction As SqlTransaction = Nothing,
+            Optional ByVal timeout As Integer = 0,
+            Optional ByVal flag As Boolean = False) As Integer
+            Return DataUtility.ExecuteNonQuery("qryMMSTransactionSupplyOrderDetail_InsertOnceOffNew", {
+                New SqlParameter("@iTransaction_num", iTransaction_num),
+                New SqlParameter("@itemID", itemID),
+                New SqlParameter("@fOrdered_qty", fOrdered_qty),
+                New SqlParameter("@sTax_cd", sTax_cd),
+                New SqlParameter("@fTax_pc", fTax_pc),
+                New SqlParameter("@fInIVUnit_qty", fInIVUnit_qty),
+                New SqlParameter("@fConversionRate", fConversionRate),
+                New SqlParameter("@entityID", entityID),
+                New SqlParameter("@mSellUnitPrice_amt", mSellUnitPrice_amt),
+                New SqlParameter("@vendorID", vendorID),
+                New SqlParameter("@sSellUnit_cd", sSellUnit_cd),
+                New SqlParameter("@sIVUnit_cd", sIVUnit_cd),
+                New SqlParameter("@iVRate", iVRate)}, Nothing, transaction, timeout)
         End Function
 
-        Public Shared Function qryMMSTransactionSupplyOrderDetail_ListByTX_Num(ByVal tX_Num As Long, ByVal sortByDescriptionAlpha As Boolean, Optional ByVal tableName As String = "table0", Optional ByVal connection As SqlConnection = Nothing, Optional ByVal transaction As SqlTransaction = Nothing, Optional ByVal timeout As Integer = 0, Optional ByVal flag As Boolean = False) As DataSet
-            Return DataUtility.ExecuteDataSet("qryMMSTransactionSupplyOrderDetail_ListByTX_Num", {New SqlParameter("@tX_Num", tX_Num), New SqlParameter("@sortByDescriptionAlpha", sortByDescriptionAlpha)}, tableName, connection, transaction, timeout)
+        Public Shared Function qryMMSTransactionSupplyOrderDetail_ListByTX_Num(
+            ByVal tX_Num As Long,
+            ByVal sortByDescriptionAlpha As Boolean,
+            Optional ByVal tableName As String = "table0",
+            Optional ByVal connection As SqlConnection = Nothing,
+            Optional ByVal transaction As SqlTransaction = Nothing,
+            Optional ByVal timeout As Integer = 0,
+            Optional ByVal flag As Boolean = False) As DataSet
+            Return DataUtility.ExecuteDataSet("qryMMSTransactionSupplyOrderDetail_ListByTX_Num", {
+                New SqlParameter("@tX_Num", tX_Num),
+                New SqlParameter("@sortByDescriptionAlpha", sortByDescriptionAlpha)}, tableName, connection, transaction, timeout)
         End Function
 
-        Public Shared Function qryMMSTransactionSupplyOrderDetail_ListByTX_Num_Reader(ByVal tX_num As Long, ByVal value2 As Boolean, Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader
+        Public Shared Function qryMMSTransactionSupplyOrderDetail_ListByTX_Num_Reader(
+            ByVal tX_num As Long,
+            ByVal value2 As Boolean,
+            Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader
             Return DataUtility.ExecuteReader("qryMMSTransactionSupplyOrderDetail_ListByTX_Num", {New SqlParameter("@tX_num", tX_num), New SqlParameter("@value2", value2)}, Nothing, transaction)
         End Function
 
-        Public Shared Function qryMMSTransactionSupplyOrderDetail_ListForReceive(ByVal tX_Num As Long, ByVal enablePurchasePrice As Boolean, Optional ByVal tableName As String = "table0", Optional ByVal connection As SqlConnection = Nothing, Optional ByVal transaction As SqlTransaction = Nothing, Optional ByVal timeout As Integer = 0, Optional ByVal flag As Boolean = False) As DataSet
+        Public Shared Function qryMMSTransactionSupplyOrderDetail_ListForReceive(
+            ByVal tX_Num As Long,
+            ByVal enablePurchasePrice As Boolean,
+            Optional ByVal tableName As String = "table0",
+            Optional ByVal connection As SqlConnection = Nothing,
+            Optional ByVal transaction As SqlTransaction = Nothing,
+            Optional ByVal timeout As Integer = 0,
+            Optional ByVal flag As Boolean = False) As DataSet
             Return DataUtility.ExecuteDataSet("qryMMSTransactionSupplyOrderDetail_ListForReceive", {New SqlParameter("@tX_Num", tX_Num), New SqlParameter("@enablePurchasePrice", enablePurchasePrice)}, tableName, connection, transaction, timeout)
         End Function
 
-        Public Shared Function qryMMSTransactionSupplyOrderDetail_ListForReceiveFulfillmentOrder(ByVal tX_Num As Long, ByVal enablePurchasePrice As Boolean, Optional ByVal tableName As String = "table0", Optional ByVal connection As SqlConnection = Nothing, Optional ByVal transaction As SqlTransaction = Nothing, Optional ByVal timeout As Integer = 0, Optional ByVal flag As Boolean = False) As DataSet
+        Public Shared Function qryMMSTransactionSupplyOrderDetail_ListForReceiveFulfillmentOrder(
+            ByVal tX_Num As Long,
+            ByVal enablePurchasePrice As Boolean,
+            Optional ByVal tableName As String = "table0",
+            Optional ByVal connection As SqlConnection = Nothing,
+            Optional ByVal transaction As SqlTransaction = Nothing,
+            Optional ByVal timeout As Integer = 0,
+            Optional ByVal flag As Boolean = False) As DataSet
             Return DataUtility.ExecuteDataSet("qryMMSTransactionSupplyOrderDetail_ListForReceiveFulfillmentOrder", {New SqlParameter("@tX_Num", tX_Num), New SqlParameter("@enablePurchasePrice", enablePurchasePrice)}, tableName, connection, transaction, timeout)
         End Function
 
-        Public Shared Function qryMMSTransactionSupplyOrderDetail_ListForSimpleReceive_Reader(ByVal tX_Num As Long, Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader
+        Public Shared Function qryMMSTransactionSupplyOrderDetail_ListForSimpleReceive_Reader(
+            ByVal tX_Num As Long,
+            Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader
             Return DataUtility.ExecuteReader("qryMMSTransactionSupplyOrderDetail_ListForSimpleReceive", {New SqlParameter("@tX_Num", tX_Num)}, Nothing, transaction)
         End Function
 
-        Public Shared Function qryMMSTransactionSupplyOrderDetail_Update(ByVal id As Long, ByVal description As String, ByVal quantity As Double, ByVal price As Decimal, ByVal taxable As Integer, ByVal iVQty As Double, ByVal iVRate As Double, ByVal vendorShippedQty As Double, ByVal orderedQuantity As Double, ByVal backOrderedQty As Double, Optional ByVal transaction As SqlTransaction = Nothing, Optional ByVal timeout As Integer = 0, Optional ByVal flag As Boolean = False) As Integer
-            Return DataUtility.ExecuteNonQuery("qryMMSTransactionSupplyOrderDetail_Update", {New SqlParameter("@id", id), New SqlParameter("@description", description), New SqlParameter("@quantity", quantity), New SqlParameter("@price", price), New SqlParameter("@taxable", taxable), New SqlParameter("@iVQty", iVQty), New SqlParameter("@iVRate", iVRate), New SqlParameter("@vendorShippedQty", vendorShippedQty), New SqlParameter("@orderedQuantity", orderedQuantity), New SqlParameter("@backOrderedQty", backOrderedQty)}, Nothing, transaction, timeout)
+        Public Shared Function qryMMSTransactionSupplyOrderDetail_Update(
+            ByVal id As Long,
+            ByVal description As String,
+            ByVal quantity As Double,
+            ByVal price As Decimal,
+            ByVal taxable As Integer,
+            ByVal iVQty As Double,
+            ByVal iVRate As Double,
+            ByVal vendorShippedQty As Double,
+            ByVal orderedQuantity As Double,
+            ByVal backOrderedQty As Double,
+            Optional ByVal transaction As SqlTransaction = Nothing,
+            Optional ByVal timeout As Integer = 0,
+            Optional ByVal flag As Boolean = False) As Integer
+            Return DataUtility.ExecuteNonQuery("qryMMSTransactionSupplyOrderDetail_Update", {
+                New SqlParameter("@id", id),
+                New SqlParameter("@description", description),
+                New SqlParameter("@quantity", quantity),
+                New SqlParameter("@price", price),
+                New SqlParameter("@taxable", taxable),
+                New SqlParameter("@iVQty", iVQty),
+                New SqlParameter("@iVRate", iVRate),
+                New SqlParameter("@vendorShippedQty", vendorShippedQty),
+                New SqlParameter("@orderedQuantity", orderedQuantity),
+                New SqlParameter("@backOrderedQty", backOrderedQty)}, Nothing, transaction, timeout)
         End Function
 
-        Public Shared Function qryMMSTransactionSupplyOrderDetail_UpdateAuthorisedOrderQty(ByVal id As Long, Optional ByVal transaction As SqlTransaction = Nothing, Optional ByVal timeout As Integer = 0, Optional ByVal flag As Boolean = False) As Integer
+        Public Shared Function qryMMSTransactionSupplyOrderDetail_UpdateAuthorisedOrderQty(
+            ByVal id As Long,
+            Optional ByVal transaction As SqlTransaction = Nothing,
+            Optional ByVal timeout As Integer = 0,
+            Optional ByVal flag As Boolean = False) As Integer
             Return DataUtility.ExecuteNonQuery("qryMMSTransactionSupplyOrderDetail_UpdateAuthorisedOrderQty", {New SqlParameter("@id", id)}, Nothing, transaction, timeout)
         End Function
 
-        Public Shared Function qryMMSTransactionSupplyOrderDetail_UpdateErrorCorrect(ByVal id As Long, ByVal receivedQty As Double, ByVal receivedPrice As Decimal, Optional ByVal transaction As SqlTransaction = Nothing, Optional ByVal timeout As Integer = 0, Optional ByVal flag As Boolean = False) As Integer
-            Return DataUtility.ExecuteNonQuery("qryMMSTransactionSupplyOrderDetail_UpdateErrorCorrect", {New SqlParameter("@id", id), New SqlParameter("@receivedQty", receivedQty), New SqlParameter("@receivedPrice", receivedPrice)}, Nothing, transaction, timeout)
+        Public Shared Function qryMMSTransactionSupplyOrderDetail_UpdateErrorCorrect(
+            ByVal id As Long,
+            ByVal receivedQty As Double,
+            ByVal receivedPrice As Decimal,
+            Optional ByVal transaction As SqlTransaction = Nothing,
+            Optional ByVal timeout As Integer = 0,
+            Optional ByVal flag As Boolean = False) As Integer
+            Return DataUtility.ExecuteNonQuery("qryMMSTransactionSupplyOrderDetail_UpdateErrorCorrect", {
+                New SqlParameter("@id", id),
+                New SqlParameter("@receivedQty", receivedQty),
+                New SqlParameter("@receivedPrice", receivedPrice)}, Nothing, transaction, timeout)
         End Function
 
-        Public Shared Function qryMMSTransactionSupplyOrderDetail_UpdateItemTax(ByVal id As Long, ByVal itemTaxRate As Double, Optional ByVal transaction As SqlTransaction = Nothing, Optional ByVal timeout As Integer = 0, Optional ByVal flag As Boolean = False) As Integer
+        Public Shared Function qryMMSTransactionSupplyOrderDetail_UpdateItemTax(
+            ByVal id As Long,
+            ByVal itemTaxRate As Double,
+            Optional ByVal transaction As SqlTransaction = Nothing,
+            Optional ByVal timeout As Integer = 0,
+            Optional ByVal flag As Boolean = False) As Integer
             Return DataUtility.ExecuteNonQuery("qryMMSTransactionSupplyOrderDetail_UpdateItemTax", {New SqlParameter("@id", id), New SqlParameter("@itemTaxRate", itemTaxRate)}, Nothing, transaction, timeout)
         End Function
 
-        Public Shared Function qryMMSTransactionSupplyOrderDetail_UpdatePurchaseReturn(ByVal id As Long, ByVal price As Decimal, ByVal returnedQty As Double, Optional ByVal transaction As SqlTransaction = Nothing, Optional ByVal timeout As Integer = 0, Optional ByVal flag As Boolean = False) As Integer
-            Return DataUtility.ExecuteNonQuery("qryMMSTransactionSupplyOrderDetail_UpdatePurchaseReturn", {New SqlParameter("@id", id), New SqlParameter("@price", price), New SqlParameter("@returnedQty", returnedQty)}, Nothing, transaction, timeout)
+        Public Shared Function qryMMSTransactionSupplyOrderDetail_UpdatePurchaseReturn(
+            ByVal id As Long,
+            ByVal price As Decimal,
+            ByVal returnedQty As Double,
+            Optional ByVal transaction As SqlTransaction = Nothing,
+            Optional ByVal timeout As Integer = 0,
+            Optional ByVal flag As Boolean = False) As Integer
+            Return DataUtility.ExecuteNonQuery("qryMMSTransactionSupplyOrderDetail_UpdatePurchaseReturn", {
+                New SqlParameter("@id", id),
+                New SqlParameter("@price", price),
+                New SqlParameter("@returnedQty", returnedQty)}, Nothing, transaction, timeout)
         End Function
 
-        Public Shared Function qryMMSTransactionSupplyOrderDetail_UpdateReceive(ByVal id As Long, ByVal price As Decimal, ByVal overOrder As Double, ByVal returnedQty As Double, ByVal receivedQty As Double, ByVal lotNumber As String, ByVal receiveUnit As String, Optional ByVal transaction As SqlTransaction = Nothing, Optional ByVal timeout As Integer = 0, Optional ByVal flag As Boolean = False) As Integer
-            Return DataUtility.ExecuteNonQuery("qryMMSTransactionSupplyOrderDetail_UpdateReceive", {New SqlParameter("@id", id), New SqlParameter("@price", price), New SqlParameter("@overOrder", overOrder), New SqlParameter("@returnedQty", returnedQty), New SqlParameter("@receivedQty", receivedQty), New SqlParameter("@lotNumber", lotNumber), New SqlParameter("@receiveUnit", receiveUnit)}, Nothing, transaction, timeout)
+        Public Shared Function qryMMSTransactionSupplyOrderDetail_UpdateReceive(
+            ByVal id As Long,
+            ByVal price As Decimal,
+            ByVal overOrder As Double,
+            ByVal returnedQty As Double,
+            ByVal receivedQty As Double,
+            ByVal lotNumber As String,
+            ByVal receiveUnit As String,
+            Optional ByVal transaction As SqlTransaction = Nothing,
+            Optional ByVal timeout As Integer = 0,
+            Optional ByVal flag As Boolean = False) As Integer
+            Return DataUtility.ExecuteNonQuery("qryMMSTransactionSupplyOrderDetail_UpdateReceive", {
+                New SqlParameter("@id", id),
+                New SqlParameter("@price", price),
+                New SqlParameter("@overOrder", overOrder),
+                New SqlParameter("@returnedQty", returnedQty),
+                New SqlParameter("@receivedQty", receivedQty),
+                New SqlParameter("@lotNumber", lotNumber),
+                New SqlParameter("@receiveUnit", receiveUnit)}, Nothing, transaction, timeout)
         End Function
 
-        Public Shared Function qryMMSTransactionSupplyOrderDetail_UpdateSimpleOrderReceive(ByVal transactionSupplyOrderDetailID As Object, ByVal overReceive As Object, ByVal shortValue As Object, ByVal damaged As Object, ByVal lowQuality As Object, ByVal overShelf As Object, ByVal comments As Object, Optional ByVal transaction As SqlTransaction = Nothing, Optional ByVal timeout As Integer = 0, Optional ByVal flag As Boolean = False) As Integer
-            Return DataUtility.ExecuteNonQuery("qryMMSTransactionSupplyOrderDetail_UpdateSimpleOrderReceive", {New SqlParameter("@transactionSupplyOrderDetailID", transactionSupplyOrderDetailID), New SqlParameter("@overReceive", overReceive), New SqlParameter("@shortValue", shortValue), New SqlParameter("@damaged", damaged), New SqlParameter("@lowQuality", lowQuality), New SqlParameter("@overShelf", overShelf), New SqlParameter("@comments", comments)}, Nothing, transaction, timeout)
+        Public Shared Function qryMMSTransactionSupplyOrderDetail_UpdateSimpleOrderReceive(
+            ByVal transactionSupplyOrderDetailID As Object,
+            ByVal overReceive As Object,
+            ByVal shortValue As Object,
+            ByVal damaged As Object,
+            ByVal lowQuality As Object,
+            ByVal overShelf As Object,
+            ByVal comments As Object,
+            Optional ByVal transaction As SqlTransaction = Nothing,
+            Optional ByVal timeout As Integer = 0,
+            Optional ByVal flag As Boolean = False) As Integer
+            Return DataUtility.ExecuteNonQuery("qryMMSTransactionSupplyOrderDetail_UpdateSimpleOrderReceive", {
+                New SqlParameter("@transactionSupplyOrderDetailID", transactionSupplyOrderDetailID),
+                New SqlParameter("@overReceive", overReceive),
+                New SqlParameter("@shortValue", shortValue),
+                New SqlParameter("@damaged", damaged),
+                New SqlParameter("@lowQuality", lowQuality),
+                New SqlParameter("@overShelf", overShelf),
+                New SqlParameter("@comments", comments)}, Nothing, transaction, timeout)
         End Function
     End Class
 

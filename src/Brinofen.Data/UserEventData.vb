@@ -4,8 +4,19 @@ Namespace Global.Brinofen.Data
 
     Public Class UserEventData
 
-        Public Shared Function qryRENVATECUserEvent_Insert(ByVal userID As Object, ByVal eventDateTime As Object, ByVal eventEnum As Object, ByVal byUserFullName As Object, ByVal userEventID As Object, Optional ByVal transaction As SqlTransaction = Nothing) As Integer
-            Return DataUtility.ExecuteNonQuery("qryRENVATECUserEvent_Insert", {New SqlParameter("@userID", userID), New SqlParameter("@eventDateTime", eventDateTime), New SqlParameter("@eventEnum", eventEnum), New SqlParameter("@byUserFullName", byUserFullName), New SqlParameter("@userEventID", userEventID)}, Nothing, transaction)
+        Public Shared Function qryRENVATECUserEvent_Insert(
+            ByVal userID As Object,
+            ByVal eventDateTime As Object,
+            ByVal eventEnum As Object,
+            ByVal byUserFullName As Object,
+            ByVal userEventID As Object,
+            Optional ByVal transaction As SqlTransaction = Nothing) As Integer
+            Return DataUtility.ExecuteNonQuery("qryRENVATECUserEvent_Insert", {
+                New SqlParameter("@userID", userID),
+                New SqlParameter("@eventDateTime", eventDateTime),
+                New SqlParameter("@eventEnum", eventEnum),
+                New SqlParameter("@byUserFullName", byUserFullName),
+                New SqlParameter("@userEventID", userEventID)}, Nothing, transaction)
         End Function
     End Class
 

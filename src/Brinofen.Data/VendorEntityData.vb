@@ -4,35 +4,93 @@ Namespace Global.Brinofen.Data
 
     Public Class VendorEntityData
 
-        Public Shared Function qryMMSVendorEntityStandardOrder_Clone(ByVal vendorEntityStandardOrderId As Long, ByVal toEntityId As Long, ByVal newStandardOrderId As Short, Optional ByVal transaction As SqlTransaction = Nothing) As Integer
-            Return DataUtility.ExecuteNonQuery("qryMMSVendorEntityStandardOrder_Clone", {New SqlParameter("@vendorEntityStandardOrderId", vendorEntityStandardOrderId), New SqlParameter("@toEntityId", toEntityId), New SqlParameter("@newStandardOrderId", newStandardOrderId)}, Nothing, transaction)
+        Public Shared Function qryMMSVendorEntityStandardOrder_Clone(
+            ByVal vendorEntityStandardOrderId As Long,
+            ByVal toEntityId As Long,
+            ByVal newStandardOrderId As Short,
+            Optional ByVal transaction As SqlTransaction = Nothing) As Integer
+            Return DataUtility.ExecuteNonQuery("qryMMSVendorEntityStandardOrder_Clone", {
+                New SqlParameter("@vendorEntityStandardOrderId", vendorEntityStandardOrderId),
+                New SqlParameter("@toEntityId", toEntityId),
+                New SqlParameter("@newStandardOrderId", newStandardOrderId)}, Nothing, transaction)
         End Function
 
-        Public Shared Function qryMMSVendorEntityStandardOrder_Delete(ByVal vendorEntityStandardOrderID As Long, Optional ByVal transaction As SqlTransaction = Nothing, Optional ByVal timeout As Integer = 0, Optional ByVal flag As Boolean = False) As Integer
+        Public Shared Function qryMMSVendorEntityStandardOrder_Delete(
+            ByVal vendorEntityStandardOrderID As Long,
+            Optional ByVal transaction As SqlTransaction = Nothing,
+            Optional ByVal timeout As Integer = 0,
+            Optional ByVal flag As Boolean = False) As Integer
             Return DataUtility.ExecuteNonQuery("qryMMSVendorEntityStandardOrder_Delete", {New SqlParameter("@vendorEntityStandardOrderID", vendorEntityStandardOrderID)}, Nothing, transaction, timeout)
         End Function
 
-        Public Shared Function qryMMSVendorEntityStandardOrderDetail_Delete(ByVal vendorEntityStandardOrderDetailID As Long, Optional ByVal transaction As SqlTransaction = Nothing, Optional ByVal timeout As Integer = 0, Optional ByVal flag As Boolean = False) As Integer
+        Public Shared Function qryMMSVendorEntityStandardOrderDetail_Delete(
+            ByVal vendorEntityStandardOrderDetailID As Long,
+            Optional ByVal transaction As SqlTransaction = Nothing,
+            Optional ByVal timeout As Integer = 0,
+            Optional ByVal flag As Boolean = False) As Integer
             Return DataUtility.ExecuteNonQuery("qryMMSVendorEntityStandardOrderDetail_Delete", {New SqlParameter("@vendorEntityStandardOrderDetailID", vendorEntityStandardOrderDetailID)}, Nothing, transaction, timeout)
         End Function
 
-        Public Shared Function qryMMSVendorEntityStandardOrderDetail_Insert(ByVal vendorEntityStandarOrderID As Long, ByVal vendorID As Long, ByVal entityID As Long, ByVal itemID As Long, ByVal standarOrderQty As Double, ByVal sortOrder As Integer, Optional ByVal transaction As SqlTransaction = Nothing, Optional ByVal timeout As Integer = 0, Optional ByVal flag As Boolean = False) As Integer
-            Return DataUtility.ExecuteNonQuery("qryMMSVendorEntityStandardOrderDetail_Insert", {New SqlParameter("@vendorEntityStandarOrderID", vendorEntityStandarOrderID), New SqlParameter("@vendorID", vendorID), New SqlParameter("@entityID", entityID), New SqlParameter("@itemID", itemID), New SqlParameter("@standarOrderQty", standarOrderQty), New SqlParameter("@sortOrder", sortOrder)}, Nothing, transaction, timeout)
+        Public Shared Function qryMMSVendorEntityStandardOrderDetail_Insert(
+            ByVal vendorEntityStandarOrderID As Long,
+            ByVal vendorID As Long,
+            ByVal entityID As Long,
+            ByVal itemID As Long,
+            ByVal standarOrderQty As Double,
+            ByVal sortOrder As Integer,
+            Optional ByVal transaction As SqlTransaction = Nothing,
+            Optional ByVal timeout As Integer = 0,
+            Optional ByVal flag As Boolean = False) As Integer
+            Return DataUtility.ExecuteNonQuery("qryMMSVendorEntityStandardOrderDetail_Insert", {
+                New SqlParameter("@vendorEntityStandarOrderID", vendorEntityStandarOrderID),
+                New SqlParameter("@vendorID", vendorID),
+                New SqlParameter("@entityID", entityID),
+                New SqlParameter("@itemID", itemID),
+                New SqlParameter("@standarOrderQty", standarOrderQty),
+                New SqlParameter("@sortOrder", sortOrder)}, Nothing, transaction, timeout)
         End Function
 
-        Public Shared Function qryMMSVendorEntityStandardOrderDetail_ListByVendorEntityStandardOrderID_Reader(ByVal vendorEntityStandardOrderID As Long, Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader
+        Public Shared Function qryMMSVendorEntityStandardOrderDetail_ListByVendorEntityStandardOrderID_Reader(
+            ByVal vendorEntityStandardOrderID As Long,
+            Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader
             Return DataUtility.ExecuteReader("qryMMSVendorEntityStandardOrderDetail_ListByVendorEntityStandardOrderID", {New SqlParameter("@vendorEntityStandardOrderID", vendorEntityStandardOrderID)}, Nothing, transaction)
         End Function
 
-        Public Shared Function qryMMSVendorEntityStandardOrderDetail_Update(ByVal vendorEntityStandardOrderDetailID As Long, ByVal newQuantity As Double, ByVal newSortOrder As Integer, Optional ByVal transaction As SqlTransaction = Nothing, Optional ByVal timeout As Integer = 0, Optional ByVal flag As Boolean = False) As Integer
-            Return DataUtility.ExecuteNonQuery("qryMMSVendorEntityStandardOrderDetail_Update", {New SqlParameter("@vendorEntityStandardOrderDetailID", vendorEntityStandardOrderDetailID), New SqlParameter("@newQuantity", newQuantity), New SqlParameter("@newSortOrder", newSortOrder)}, Nothing, transaction, timeout)
+        Public Shared Function qryMMSVendorEntityStandardOrderDetail_Update(
+            ByVal vendorEntityStandardOrderDetailID As Long,
+            ByVal newQuantity As Double,
+            ByVal newSortOrder As Integer,
+            Optional ByVal transaction As SqlTransaction = Nothing,
+            Optional ByVal timeout As Integer = 0,
+            Optional ByVal flag As Boolean = False) As Integer
+            Return DataUtility.ExecuteNonQuery("qryMMSVendorEntityStandardOrderDetail_Update", {
+                New SqlParameter("@vendorEntityStandardOrderDetailID", vendorEntityStandardOrderDetailID),
+                New SqlParameter("@newQuantity", newQuantity),
+                New SqlParameter("@newSortOrder", newSortOrder)}, Nothing, transaction, timeout)
         End Function
 
-        Public Shared Function qryMMSVendorEntityStandardOrderDetail_VendorEntityItemInsert(ByVal vendorEntityStandarOrderID As Long, ByVal vendorID As Long, ByVal entityID As Long, ByVal itemID As Long, ByVal standarOrderQty As Double, ByVal sortOrder As Integer, Optional ByVal transaction As SqlTransaction = Nothing, Optional ByVal timeout As Integer = 0, Optional ByVal flag As Boolean = False) As Integer
-            Return DataUtility.ExecuteNonQuery("qryMMSVendorEntityStandardOrderDetail_VendorEntityItemInsert", {New SqlParameter("@vendorEntityStandarOrderID", vendorEntityStandarOrderID), New SqlParameter("@vendorID", vendorID), New SqlParameter("@entityID", entityID), New SqlParameter("@itemID", itemID), New SqlParameter("@standarOrderQty", standarOrderQty), New SqlParameter("@sortOrder", sortOrder)}, Nothing, transaction, timeout)
+        Public Shared Function qryMMSVendorEntityStandardOrderDetail_VendorEntityItemInsert(
+            ByVal vendorEntityStandarOrderID As Long,
+            ByVal vendorID As Long,
+            ByVal entityID As Long,
+            ByVal itemID As Long,
+            ByVal standarOrderQty As Double,
+            ByVal sortOrder As Integer,
+            Optional ByVal transaction As SqlTransaction = Nothing,
+            Optional ByVal timeout As Integer = 0,
+            Optional ByVal flag As Boolean = False) As Integer
+            Return DataUtility.ExecuteNonQuery("qryMMSVendorEntityStandardOrderDetail_VendorEntityItemInsert", {
+                New SqlParameter("@vendorEntityStandarOrderID", vendorEntityStandarOrderID),
+                New SqlParameter("@vendorID", vendorID),
+                New SqlParameter("@entityID", entityID),
+                New SqlParameter("@itemID", itemID),
+                New SqlParameter("@standarOrderQty", standarOrderQty),
+                New SqlParameter("@sortOrder", sortOrder)}, Nothing, transaction, timeout)
         End Function
 
-        Public Shared Function qryMMSVendorEntityStandardOrderDetailVendorEntityItem_ListByVendorEntityStandardOrderID_Reader(ByVal vendorEntityStandardOrderID As Long, Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader
+        Public Shared Function qryMMSVendorEntityStandardOrderDetailVendorEntityItem_ListByVendorEntityStandardOrderID_Reader(
+            ByVal vendorEntityStandardOrderID As Long,
+            Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader
             Return DataUtility.ExecuteReader("qryMMSVendorEntityStandardOrderDetailVendorEntityItem_ListByVendorEntityStandardOrderID", {New SqlParameter("@vendorEntityStandardOrderID", vendorEntityStandardOrderID)}, Nothing, transaction)
         End Function
     End Class

@@ -4,115 +4,435 @@ Namespace Global.Brinofen.Data
 
     Public Class VendorItemData
 
-        Public Shared Function qryMMSVendorItem_CheckUniqueForItem_Scalar(ByVal itemID As Long, ByVal vendorID As Long, ByVal vendorCode As String, ByVal excludeVendorItemID As Long, Optional ByVal transaction As SqlTransaction = Nothing) As Integer
-            Return CInt(DataUtility.ExecuteScalar("qryMMSVendorItem_CheckUniqueForItem", {New SqlParameter("@itemID", itemID), New SqlParameter("@vendorID", vendorID), New SqlParameter("@vendorCode", vendorCode), New SqlParameter("@excludeVendorItemID", excludeVendorItemID)}, Nothing, transaction))
+        Public Shared Function qryMMSVendorItem_CheckUniqueForItem_Scalar(
+            ByVal itemID As Long,
+            ByVal vendorID As Long,
+            ByVal vendorCode As String,
+            ByVal excludeVendorItemID As Long,
+            Optional ByVal transaction As SqlTransaction = Nothing) As Integer
+            Return CInt(DataUtility.ExecuteScalar("qryMMSVendorItem_CheckUniqueForItem", {
+                New SqlParameter("@itemID", itemID),
+                New SqlParameter("@vendorID", vendorID),
+                New SqlParameter("@vendorCode", vendorCode),
+                New SqlParameter("@excludeVendorItemID", excludeVendorItemID)}, Nothing, transaction))
         End Function
 
         Public Shared Function qryMMSVendorItem_Delete(ByVal vendorItemID As Long, Optional ByVal transaction As SqlTransaction = Nothing) As Integer
             Return DataUtility.ExecuteNonQuery("qryMMSVendorItem_Delete", {New SqlParameter("@vendorItemID", vendorItemID)}, Nothing, transaction)
         End Function
 
-        Public Shared Function qryMMSVendorItem_DeleteByVendorIDItemID(ByVal vendorID As Long, ByVal itemID As Long, Optional ByVal transaction As SqlTransaction = Nothing) As Integer
+        Public Shared Function qryMMSVendorItem_DeleteByVendorIDItemID(
+            ByVal vendorID As Long,
+            ByVal itemID As Long,
+            Optional ByVal transaction As SqlTransaction = Nothing) As Integer
             Return DataUtility.ExecuteNonQuery("qryMMSVendorItem_DeleteByVendorIDItemID", {New SqlParameter("@vendorID", vendorID), New SqlParameter("@itemID", itemID)}, Nothing, transaction)
         End Function
 
-        Public Shared Function qryMMSVendorItem_GetByItemId_Reader(ByVal itemID As Long, Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader
+        Public Shared Function qryMMSVendorItem_GetByItemId_Reader(
+            ByVal itemID As Long,
+            Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader
             Return DataUtility.ExecuteReader("qryMMSVendorItem_GetByItemId", {New SqlParameter("@itemID", itemID)}, Nothing, transaction)
         End Function
 
-        Public Shared Function qryMMSVendorItem_GetByItemIdLocalVendorUserId_Reader(ByVal itemID As Long, ByVal vendorId As Long, ByVal getLocalVendor As Byte, ByVal userId As Long, Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader
-            Return DataUtility.ExecuteReader("qryMMSVendorItem_GetByItemIdLocalVendorUserId", {New SqlParameter("@itemID", itemID), New SqlParameter("@vendorId", vendorId), New SqlParameter("@getLocalVendor", getLocalVendor), New SqlParameter("@userId", userId)}, Nothing, transaction)
+        Public Shared Function qryMMSVendorItem_GetByItemIdLocalVendorUserId_Reader(
+            ByVal itemID As Long,
+            ByVal vendorId As Long,
+            ByVal getLocalVendor As Byte,
+            ByVal userId As Long,
+            Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader
+            Return DataUtility.ExecuteReader("qryMMSVendorItem_GetByItemIdLocalVendorUserId", {
+                New SqlParameter("@itemID", itemID),
+                New SqlParameter("@vendorId", vendorId),
+                New SqlParameter("@getLocalVendor", getLocalVendor),
+                New SqlParameter("@userId", userId)}, Nothing, transaction)
         End Function
 
-        Public Shared Function qryMMSVendorItem_GetByVendorCode_Reader(ByVal vendorCode As String, Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader
+        Public Shared Function qryMMSVendorItem_GetByVendorCode_Reader(
+            ByVal vendorCode As String,
+            Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader
             Return DataUtility.ExecuteReader("qryMMSVendorItem_GetByVendorCode", {New SqlParameter("@vendorCode", vendorCode)}, Nothing, transaction)
         End Function
 
-        Public Shared Function qryMMSVendorItem_GetByVendorIDItemID(ByVal vendorID As Long, ByVal itemID As Long, Optional ByVal tableName As String = "table0", Optional ByVal connection As SqlConnection = Nothing, Optional ByVal transaction As SqlTransaction = Nothing, Optional ByVal timeout As Integer = 0, Optional ByVal flag As Boolean = False) As DataSet
+        Public Shared Function qryMMSVendorItem_GetByVendorIDItemID(
+            ByVal vendorID As Long,
+            ByVal itemID As Long,
+            Optional ByVal tableName As String = "table0",
+            Optional ByVal connection As SqlConnection = Nothing,
+            Optional ByVal transaction As SqlTransaction = Nothing,
+            Optional ByVal timeout As Integer = 0,
+            Optional ByVal flag As Boolean = False) As DataSet
             Return DataUtility.ExecuteDataSet("qryMMSVendorItem_GetByVendorIDItemID", {New SqlParameter("@vendorID", vendorID), New SqlParameter("@itemID", itemID)}, tableName, connection, transaction, timeout)
         End Function
 
-        Public Shared Function qryMMSVendorItem_GetByVendorIDItemID_Reader(ByVal vendor As Long, ByVal itemID As Long, Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader
+        Public Shared Function qryMMSVendorItem_GetByVendorIDItemID_Reader(
+            ByVal vendor As Long,
+            ByVal itemID As Long,
+            Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader
             Return DataUtility.ExecuteReader("qryMMSVendorItem_GetByVendorIDItemID", {New SqlParameter("@vendor", vendor), New SqlParameter("@itemID", itemID)}, Nothing, transaction)
         End Function
 
-        Public Shared Function qryMMSVendorItem_GetByVendorIDItemIDVendorCode_Reader(ByVal vendor As Long, ByVal itemID As Long, ByVal vendorCode As String, Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader
-            Return DataUtility.ExecuteReader("qryMMSVendorItem_GetByVendorIDItemIDVendorCode", {New SqlParameter("@vendor", vendor), New SqlParameter("@itemID", itemID), New SqlParameter("@vendorCode", vendorCode)}, Nothing, transaction)
+        Public Shared Function qryMMSVendorItem_GetByVendorIDItemIDVendorCode_Reader(
+            ByVal vendor As Long,
+            ByVal itemID As Long,
+            ByVal vendorCode As String,
+            Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader
+            Return DataUtility.ExecuteReader("qryMMSVendorItem_GetByVendorIDItemIDVendorCode", {
+                New SqlParameter("@vendor", vendor),
+                New SqlParameter("@itemID", itemID),
+                New SqlParameter("@vendorCode", vendorCode)}, Nothing, transaction)
         End Function
 
-        Public Shared Function qryMMSVendorItem_GetByVendorIDVendorCode_Reader(ByVal vendorID As Long, ByVal vendorCode As String, Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader
+        Public Shared Function qryMMSVendorItem_GetByVendorIDVendorCode_Reader(
+            ByVal vendorID As Long,
+            ByVal vendorCode As String,
+            Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader
             Return DataUtility.ExecuteReader("qryMMSVendorItem_GetByVendorIDVendorCode", {New SqlParameter("@vendorID", vendorID), New SqlParameter("@vendorCode", vendorCode)}, Nothing, transaction)
         End Function
 
-        Public Shared Function qryMMSVendorItem_GetByVendorItemID_Reader(ByVal vendorItemId As Long, Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader
+        Public Shared Function qryMMSVendorItem_GetByVendorItemID_Reader(
+            ByVal vendorItemId As Long,
+            Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader
             Return DataUtility.ExecuteReader("qryMMSVendorItem_GetByVendorItemID", {New SqlParameter("@vendorItemId", vendorItemId)}, Nothing, transaction)
         End Function
 
-        Public Shared Function qryMMSVendorItem_GetGenericVendorCode_Scalar(ByVal vendorID As Long, ByVal vendorCode As String, Optional ByVal transaction As SqlTransaction = Nothing) As String
+        Public Shared Function qryMMSVendorItem_GetGenericVendorCode_Scalar(
+            ByVal vendorID As Long,
+            ByVal vendorCode As String,
+            Optional ByVal transaction As SqlTransaction = Nothing) As String
             Return CStr(DataUtility.ExecuteScalar("qryMMSVendorItem_GetGenericVendorCode", {New SqlParameter("@vendorID", vendorID), New SqlParameter("@vendorCode", vendorCode)}, Nothing, transaction))
         End Function
 
-        Public Shared Function qryMMSVendorItem_GetItemsNotInVendorItem_Reader(ByVal vendorID As Long, ByVal itemGroupId As Long, ByVal showLocalOrderItemOnly As Boolean, ByVal searchText As String, Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader
-            Return DataUtility.ExecuteReader("qryMMSVendorItem_GetItemsNotInVendorItem", {New SqlParameter("@vendorID", vendorID), New SqlParameter("@itemGroupId", itemGroupId), New SqlParameter("@showLocalOrderItemOnly", showLocalOrderItemOnly), New SqlParameter("@searchText", searchText)}, Nothing, transaction)
+        Public Shared Function qryMMSVendorItem_GetItemsNotInVendorItem_Reader(
+            ByVal vendorID As Long,
+            ByVal itemGroupId As Long,
+            ByVal showLocalOrderItemOnly As Boolean,
+            ByVal searchText As String,
+            Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader
+            Return DataUtility.ExecuteReader("qryMMSVendorItem_GetItemsNotInVendorItem", {
+                New SqlParameter("@vendorID", vendorID),
+                New SqlParameter("@itemGroupId", itemGroupId),
+                New SqlParameter("@showLocalOrderItemOnly", showLocalOrderItemOnly),
+                New SqlParameter("@searchText", searchText)}, Nothing, transaction)
         End Function
 
-        Public Shared Function qryMMSVendorItem_GetMaxVendorCodeCountForItem_Scalar(ByVal itemID As Long, Optional ByVal transaction As SqlTransaction = Nothing) As Integer
+        Public Shared Function qryMMSVendorItem_GetMaxVendorCodeCountForItem_Scalar(
+            ByVal itemID As Long,
+            Optional ByVal transaction As SqlTransaction = Nothing) As Integer
             Return CInt(DataUtility.ExecuteScalar("qryMMSVendorItem_GetMaxVendorCodeCountForItem", {New SqlParameter("@itemID", itemID)}, Nothing, transaction))
         End Function
 
-        Public Shared Function qryMMSVendorItem_GetVendorsByItemID(ByVal itemID As Long, Optional ByVal tableName As String = "table0", Optional ByVal connection As SqlConnection = Nothing, Optional ByVal transaction As SqlTransaction = Nothing) As DataSet
+        Public Shared Function qryMMSVendorItem_GetVendorsByItemID(
+            ByVal itemID As Long,
+            Optional ByVal tableName As String = "table0",
+            Optional ByVal connection As SqlConnection = Nothing,
+            Optional ByVal transaction As SqlTransaction = Nothing) As DataSet
             Return DataUtility.ExecuteDataSet("qryMMSVendorItem_GetVendorsByItemID", {New SqlParameter("@itemID", itemID)}, tableName, connection, transaction)
         End Function
 
-        Public Shared Function qryMMSVendorItem_Insert(ByVal vendorID As Long, ByVal itemID As Long, Optional ByVal transaction As SqlTransaction = Nothing) As Integer
+        Public Shared Function qryMMSVendorItem_Insert(
+            ByVal vendorID As Long,
+            ByVal itemID As Long,
+            Optional ByVal transaction As SqlTransaction = Nothing) As Integer
             Return DataUtility.ExecuteNonQuery("qryMMSVendorItem_Insert", {New SqlParameter("@vendorID", vendorID), New SqlParameter("@itemID", itemID)}, Nothing, transaction)
         End Function
 
-        Public Shared Function qryMMSVendorItem_InsertLocal(ByVal vendorID As Object, ByVal itemID As Object, ByVal purchasePrice As Object, ByVal purchaseUnitID As Object, ByVal innerUnitID As Object, ByVal vendorCode As Object, ByVal vendorDescription As Object, ByVal minOrderQty As Object, ByVal maxOrderQty As Object, ByVal restrictedOrder As Object, ByVal value11 As Object, ByVal value12 As Object, Optional ByVal transaction As SqlTransaction = Nothing) As Integer
-            Return DataUtility.ExecuteNonQuery("qryMMSVendorItem_InsertLocal", {New SqlParameter("@vendorID", vendorID), New SqlParameter("@itemID", itemID), New SqlParameter("@purchasePrice", purchasePrice), New SqlParameter("@purchaseUnitID", purchaseUnitID), New SqlParameter("@innerUnitID", innerUnitID), New SqlParameter("@vendorCode", vendorCode), New SqlParameter("@vendorDescription", vendorDescription), New SqlParameter("@minOrderQty", minOrderQty), New SqlParameter("@maxOrderQty", maxOrderQty), New SqlParameter("@restrictedOrder", restrictedOrder), New SqlParameter("@value11", value11), New SqlParameter("@value12", value12)}, Nothing, transaction)
+        Public Shared Function qryMMSVendorItem_InsertLocal(
+            ByVal vendorID As Object,
+            ByVal itemID As Object,
+            ByVal purchasePrice As Object,
+            ByVal purchaseUnitID As Object,
+            ByVal innerUnitID As Object,
+            ByVal vendorCode As Object,
+            ByVal vendorDescription As Object,
+            ByVal minOrderQty As Object,
+            ByVal maxOrderQty As Object,
+            ByVal restrictedOrder As Object,
+            ByVal value11 As Object,
+            ByVal value12 As Object,
+            Optional ByVal transaction As SqlTransaction = Nothing) As Integer
+            Return DataUtility.ExecuteNonQuery("qryMMSVendorItem_InsertLocal", {
+                New SqlParameter("@vendorID", vendorID),
+                New SqlParameter("@itemID", itemID),
+                New SqlParameter("@purchasePrice", purchasePrice),
+                New SqlParameter("@purchaseUnitID", purchaseUnitID),
+                New SqlParameter("@innerUnitID", innerUnitID),
+                New SqlParameter("@vendorCode", vendorCode),
+                New SqlParameter("@vendorDescription", vendorDescription),
+                New SqlParameter("@minOrderQty", minOrderQty),
+                New SqlParameter("@maxOrderQty", maxOrderQty),
+                New SqlParameter("@restrictedOrder", restrictedOrder),
+                New SqlParameter("@value11", value11),
+                New SqlParameter("@value12", value12)}, Nothing, transaction)
         End Function
 
-        Public Shared Function qryMMSVendorItem_InsertNewItems(ByVal vendorID As Long, ByVal itemGroupID As Long, Optional ByVal transaction As SqlTransaction = Nothing) As Integer
+        Public Shared Function qryMMSVendorItem_InsertNewItems(
+            ByVal vendorID As Long,
+            ByVal itemGroupID As Long,
+            Optional ByVal transaction As SqlTransaction = Nothing) As Integer
             Return DataUtility.ExecuteNonQuery("qryMMSVendorItem_InsertNewItems", {New SqlParameter("@vendorID", vendorID), New SqlParameter("@itemGroupID", itemGroupID)}, Nothing, transaction)
         End Function
 
-        Public Shared Function qryMMSVendorItem_InsertVendorItem(ByVal vendorID As Object, ByVal itemID As Object, ByVal vendorPrice As Object, ByVal vendorCode As Object, ByVal vendorBin As Object, ByVal vendorDescription As Object, ByVal purchaseUnitID As Object, ByVal innerUnitID As Object, ByVal minOrderQty As Object, ByVal maxOrderQty As Object, ByVal restrictedOrder As Object, ByVal value12 As Object, ByVal value13 As Object, ByVal value14 As Object, ByVal purchaseUnitTranslation As Object, ByVal newVendorItemComment As Object, ByVal vendorItemID As Object, Optional ByVal transaction As SqlTransaction = Nothing) As Integer
-            Return DataUtility.ExecuteNonQuery("qryMMSVendorItem_InsertVendorItem", {New SqlParameter("@vendorID", vendorID), New SqlParameter("@itemID", itemID), New SqlParameter("@vendorPrice", vendorPrice), New SqlParameter("@vendorCode", vendorCode), New SqlParameter("@vendorBin", vendorBin), New SqlParameter("@vendorDescription", vendorDescription), New SqlParameter("@purchaseUnitID", purchaseUnitID), New SqlParameter("@innerUnitID", innerUnitID), New SqlParameter("@minOrderQty", minOrderQty), New SqlParameter("@maxOrderQty", maxOrderQty), New SqlParameter("@restrictedOrder", restrictedOrder), New SqlParameter("@value12", value12), New SqlParameter("@value13", value13), New SqlParameter("@value14", value14), New SqlParameter("@purchaseUnitTranslation", purchaseUnitTranslation), New SqlParameter("@newVendorItemComment", newVendorItemComment), New SqlParameter("@vendorItemID", vendorItemID)}, Nothing, transaction)
+        Public Shared Function qryMMSVendorItem_InsertVendorItem(
+            ByVal vendorID As Object,
+            ByVal itemID As Object,
+            ByVal vendorPrice As Object,
+            ByVal vendorCode As Object,
+            ByVal vendorBin As Object,
+            ByVal vendorDescription As Object,
+            ByVal purchaseUnitID As Object,
+            ByVal innerUnitID As Object,
+            ByVal minOrderQty As Object,
+            ByVal maxOrderQty As Object,
+            ByVal restrictedOrder As Object,
+            ByVal value12 As Object,
+            ByVal value13 As Object,
+            ByVal value14 As Object,
+            ByVal purchaseUnitTranslation As Object,
+            ByVal newVendorItemComment As Object,
+            ByVal vendorItemID As Object,
+            Optional ByVal transaction As SqlTransaction = Nothing) As Integer
+            Return DataUtility.ExecuteNonQuery("qryMMSVendorItem_InsertVendorItem", {
+                New SqlParameter("@vendorID", vendorID),
+                New SqlParameter("@itemID", itemID),
+                New SqlParameter("@vendorPrice", vendorPrice),
+                New SqlParameter("@vendorCode", vendorCode),
+                New SqlParameter("@vendorBin", vendorBin),
+                New SqlParameter("@vendorDescription", vendorDescription),
+                New SqlParameter("@purchaseUnitID", purchaseUnitID),
+                New SqlParameter("@innerUnitID", innerUnitID),
+                New SqlParameter("@minOrderQty", minOrderQty),
+                New SqlParameter("@maxOrderQty", maxOrderQty),
+                New SqlParameter("@restrictedOrder", restrictedOrder),
+                New SqlParameter("@value12", value12),
+                New SqlParameter("@value13", value13),
+                New SqlParameter("@value14", value14),
+                New SqlParameter("@purchaseUnitTranslation", purchaseUnitTranslation),
+                New SqlParameter("@newVendorItemComment", newVendorItemComment),
+                New SqlParameter("@vendorItemID", vendorItemID)}, Nothing, transaction)
         End Function
 
-        Public Shared Function qryMMSVendorItem_InsertVendorItemForImport(ByVal vendorID As Object, ByVal itemID As Object, ByVal vendorPrice As Object, ByVal vendorCode As Object, ByVal vendorBin As Object, ByVal vendorDescription As Object, ByVal purchaseUnitID As Object, ByVal innerUnitID As Object, ByVal minOrderQty As Object, ByVal maxOrderQty As Object, ByVal restrictedOrder As Object, ByVal value12 As Object, ByVal value13 As Object, ByVal value14 As Object, ByVal purchaseUnitTranslation As Object, ByVal newVendorItemComment As Object, ByVal entityDiscontinueDateOverrideEnabled As Object, ByVal entityDiscontinueDateOverridden As Object, ByVal setCostToLastPurchasePrice As Object, ByVal performStockCount As Object, ByVal insertVendorEntityItem_VendorItemCode As Object, ByVal updateEntityItem_PurchaseUnit As Object, ByVal updateEntityItem_StockTakeInner As Object, ByVal defaultToReportingUnit_PurchaseUnit As Object, ByVal vendorItemID As Object, Optional ByVal transaction As SqlTransaction = Nothing) As Integer
-            Return DataUtility.ExecuteNonQuery("qryMMSVendorItem_InsertVendorItemForImport", {New SqlParameter("@vendorID", vendorID), New SqlParameter("@itemID", itemID), New SqlParameter("@vendorPrice", vendorPrice), New SqlParameter("@vendorCode", vendorCode), New SqlParameter("@vendorBin", vendorBin), New SqlParameter("@vendorDescription", vendorDescription), New SqlParameter("@purchaseUnitID", purchaseUnitID), New SqlParameter("@innerUnitID", innerUnitID), New SqlParameter("@minOrderQty", minOrderQty), New SqlParameter("@maxOrderQty", maxOrderQty), New SqlParameter("@restrictedOrder", restrictedOrder), New SqlParameter("@value12", value12), New SqlParameter("@value13", value13), New SqlParameter("@value14", value14), New SqlParameter("@purchaseUnitTranslation", purchaseUnitTranslation), New SqlParameter("@newVendorItemComment", newVendorItemComment), New SqlParameter("@entityDiscontinueDateOverrideEnabled", entityDiscontinueDateOverrideEnabled), New SqlParameter("@entityDiscontinueDateOverridden", entityDiscontinueDateOverridden), New SqlParameter("@setCostToLastPurchasePrice", setCostToLastPurchasePrice), New SqlParameter("@performStockCount", performStockCount), New SqlParameter("@insertVendorEntityItem_VendorItemCode", insertVendorEntityItem_VendorItemCode), New SqlParameter("@updateEntityItem_PurchaseUnit", updateEntityItem_PurchaseUnit), New SqlParameter("@updateEntityItem_StockTakeInner", updateEntityItem_StockTakeInner), New SqlParameter("@defaultToReportingUnit_PurchaseUnit", defaultToReportingUnit_PurchaseUnit), New SqlParameter("@vendorItemID", vendorItemID)}, Nothing, transaction)
+        Public Shared Function qryMMSVendorItem_InsertVendorItemForImport(
+            ByVal vendorID As Object,
+            ByVal itemID As Object,
+            ByVal vendorPrice As Object,
+            ByVal vendorCode As Object,
+            ByVal vendorBin As Object,
+            ByVal vendorDescription As Object,
+            ByVal purchaseUnitID As Object,
+            ByVal innerUnitID As Object,
+            ByVal minOrderQty As Object,
+            ByVal maxOrderQty As Object,
+            ByVal restrictedOrder As Object,
+            ByVal value12 As Object,
+            ByVal value13 As Object,
+            ByVal value14 As Object,
+            ByVal purchaseUnitTranslation As Object,
+            ByVal newVendorItemComment As Object,
+            ByVal entityDiscontinueDateOverrideEnabled As Object,
+            ByVal entityDiscontinueDateOverridden As Object,
+            ByVal setCostToLastPurchasePrice As Object,
+            ByVal performStockCount As Object,
+            ByVal insertVendorEntityItem_VendorItemCode As Object,
+            ByVal updateEntityItem_PurchaseUnit As Object,
+            ByVal updateEntityItem_StockTakeInner As Object,
+            ByVal defaultToReportingUnit_PurchaseUnit As Object,
+            ByVal vendorItemID As Object,
+            Optional ByVal transaction As SqlTransaction = Nothing) As Integer
+            Return DataUtility.ExecuteNonQuery("qryMMSVendorItem_InsertVendorItemForImport", {
+                New SqlParameter("@vendorID", vendorID),
+                New SqlParameter("@itemID", itemID),
+                New SqlParameter("@vendorPrice", vendorPrice),
+                New SqlParameter("@vendorCode", vendorCode),
+                New SqlParameter("@vendorBin", vendorBin),
+                New SqlParameter("@vendorDescription", vendorDescription),
+                New SqlParameter("@purchaseUnitID", purchaseUnitID),
+                New SqlParameter("@innerUnitID", innerUnitID),
+                New SqlParameter("@minOrderQty", minOrderQty),
+                New SqlParameter("@maxOrderQty", maxOrderQty),
+                New SqlParameter("@restrictedOrder", restrictedOrder),
+                New SqlParameter("@value12", value12),
+                New SqlParameter("@value13", value13),
+                New SqlParameter("@value14", value14),
+                New SqlParameter("@purchaseUnitTranslation", purchaseUnitTranslation),
+                New SqlParameter("@newVendorItemComment", newVendorItemComment),
+                New SqlParameter("@entityDiscontinueDateOverrideEnabled", entityDiscontinueDateOverrideEnabled),
+                New SqlParameter("@entityDiscontinueDateOverridden", entityDiscontinueDateOverridden),
+                New SqlParameter("@setCostToLastPurchasePrice", setCostToLastPurchasePrice),
+                New SqlParameter("@performStockCount", performStockCount),
+                New SqlParameter("@insertVendorEntityItem_VendorItemCode", insertVendorEntityItem_VendorItemCode),
+                New SqlParameter("@updateEntityItem_PurchaseUnit", updateEntityItem_PurchaseUnit),
+                New SqlParameter("@updateEntityItem_StockTakeInner", updateEntityItem_StockTakeInner),
+                New SqlParameter("@defaultToReportingUnit_PurchaseUnit", defaultToReportingUnit_PurchaseUnit),
+                New SqlParameter("@vendorItemID", vendorItemID)}, Nothing, transaction)
         End Function
 
         Public Shared Function qryMMSVendorItem_ListAllForExport_Reader(Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader
             Return DataUtility.ExecuteReader("qryMMSVendorItem_ListAllForExport", New SqlParameter() {}, Nothing, transaction)
         End Function
 
-        Public Shared Function qryMMSVendorItem_ListByVendor_Reader(ByVal vendorID As Long, Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader
+        Public Shared Function qryMMSVendorItem_ListByVendor_Reader(
+            ByVal vendorID As Long,
+            Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader
             Return DataUtility.ExecuteReader("qryMMSVendorItem_ListByVendor", {New SqlParameter("@vendorID", vendorID)}, Nothing, transaction)
         End Function
 
-        Public Shared Function qryMMSVendorItem_ListByVendorID(ByVal vendorID As Long, ByVal search As String, Optional ByVal tableName As String = "table0", Optional ByVal connection As SqlConnection = Nothing, Optional ByVal transaction As SqlTransaction = Nothing) As DataSet
+        Public Shared Function qryMMSVendorItem_ListByVendorID(
+            ByVal vendorID As Long,
+            ByVal search As String,
+            Optional ByVal tableName As String = "table0",
+            Optional ByVal connection As SqlConnection = Nothing,
+            Optional ByVal transaction As SqlTransaction = Nothing) As DataSet
             Return DataUtility.ExecuteDataSet("qryMMSVendorItem_ListByVendorID", {New SqlParameter("@vendorID", vendorID), New SqlParameter("@search", search)}, tableName, connection, transaction)
         End Function
 
-        Public Shared Function qryMMSVendorItem_UpdatePriceCodeByVendorIDItemID(ByVal vendorID As Long, ByVal itemID As Long, ByVal vendorPrice As Decimal, ByVal vendorCode As String, Optional ByVal transaction As SqlTransaction = Nothing) As Integer
-            Return DataUtility.ExecuteNonQuery("qryMMSVendorItem_UpdatePriceCodeByVendorIDItemID", {New SqlParameter("@vendorID", vendorID), New SqlParameter("@itemID", itemID), New SqlParameter("@vendorPrice", vendorPrice), New SqlParameter("@vendorCode", vendorCode)}, Nothing, transaction)
+        Public Shared Function qryMMSVendorItem_UpdatePriceCodeByVendorIDItemID(
+            ByVal vendorID As Long,
+            ByVal itemID As Long,
+            ByVal vendorPrice As Decimal,
+            ByVal vendorCode As String,
+            Optional ByVal transaction As SqlTransaction = Nothing) As Integer
+            Return DataUtility.ExecuteNonQuery("qryMMSVendorItem_UpdatePriceCodeByVendorIDItemID", {
+                New SqlParameter("@vendorID", vendorID),
+                New SqlParameter("@itemID", itemID),
+                New SqlParameter("@vendorPrice", vendorPrice),
+                New SqlParameter("@vendorCode", vendorCode)}, Nothing, transaction)
         End Function
 
-        Public Shared Function qryMMSVendorItem_UpdateVendor(ByVal id As Long, ByVal vendorCode As String, ByVal vendorBin As String, ByVal vendorPrice As Decimal, ByVal vendorDesc As String, ByVal minOrderQty As Double, ByVal maxOrderQty As Double, ByVal restrictedOrder As Boolean, ByVal introductionDate As Date, ByVal discontinueDate As Date, Optional ByVal transaction As SqlTransaction = Nothing) As Integer
-            Return DataUtility.ExecuteNonQuery("qryMMSVendorItem_UpdateVendor", {New SqlParameter("@id", id), New SqlParameter("@vendorCode", vendorCode), New SqlParameter("@vendorBin", vendorBin), New SqlParameter("@vendorPrice", vendorPrice), New SqlParameter("@vendorDesc", vendorDesc), New SqlParameter("@minOrderQty", minOrderQty), New SqlParameter("@maxOrderQty", maxOrderQty), New SqlParameter("@restrictedOrder", restrictedOrder), New SqlParameter("@introductionDate", introductionDate), New SqlParameter("@discontinueDate", discontinueDate)}, Nothing, transaction)
+        Public Shared Function qryMMSVendorItem_UpdateVendor(
+            ByVal id As Long,
+            ByVal vendorCode As String,
+            ByVal vendorBin As String,
+            ByVal vendorPrice As Decimal,
+            ByVal vendorDesc As String,
+            ByVal minOrderQty As Double,
+            ByVal maxOrderQty As Double,
+            ByVal restrictedOrder As Boolean,
+            ByVal introductionDate As Date,
+            ByVal discontinueDate As Date,
+            Optional ByVal transaction As SqlTransaction = Nothing) As Integer
+            Return DataUtility.ExecuteNonQuery("qryMMSVendorItem_UpdateVendor", {
+                New SqlParameter("@id", id),
+                New SqlParameter("@vendorCode", vendorCode),
+                New SqlParameter("@vendorBin", vendorBin),
+                New SqlParameter("@vendorPrice", vendorPrice),
+                New SqlParameter("@vendorDesc", vendorDesc),
+                New SqlParameter("@minOrderQty", minOrderQty),
+                New SqlParameter("@maxOrderQty", maxOrderQty),
+                New SqlParameter("@restrictedOrder", restrictedOrder),
+                New SqlParameter("@introductionDate", introductionDate),
+                New SqlParameter("@discontinueDate", discontinueDate)}, Nothing, transaction)
         End Function
 
-        Public Shared Function qryMMSVendorItem_UpdateVendorItem(ByVal vendorItemID As Object, ByVal vendorCode As Object, ByVal vendorBin As Object, ByVal vendorPrice As Object, ByVal vendorDescription As Object, ByVal purchaseUnitID As Object, ByVal innerUnitID As Object, ByVal restrictedOrder As Object, ByVal minOrderQty As Object, ByVal maxOrderQty As Object, ByVal value11 As Object, ByVal value12 As Object, ByVal value13 As Object, ByVal updateStores As Object, ByVal purchaseUnitTranslation As Object, ByVal newVendorItemComment As Object, Optional ByVal transaction As SqlTransaction = Nothing) As Integer
-            Return DataUtility.ExecuteNonQuery("qryMMSVendorItem_UpdateVendorItem", {New SqlParameter("@vendorItemID", vendorItemID), New SqlParameter("@vendorCode", vendorCode), New SqlParameter("@vendorBin", vendorBin), New SqlParameter("@vendorPrice", vendorPrice), New SqlParameter("@vendorDescription", vendorDescription), New SqlParameter("@purchaseUnitID", purchaseUnitID), New SqlParameter("@innerUnitID", innerUnitID), New SqlParameter("@restrictedOrder", restrictedOrder), New SqlParameter("@minOrderQty", minOrderQty), New SqlParameter("@maxOrderQty", maxOrderQty), New SqlParameter("@value11", value11), New SqlParameter("@value12", value12), New SqlParameter("@value13", value13), New SqlParameter("@updateStores", updateStores), New SqlParameter("@purchaseUnitTranslation", purchaseUnitTranslation), New SqlParameter("@newVendorItemComment", newVendorItemComment)}, Nothing, transaction)
+        Public Shared Function qryMMSVendorItem_UpdateVendorItem(
+            ByVal vendorItemID As Object,
+            ByVal vendorCode As Object,
+            ByVal vendorBin As Object,
+            ByVal vendorPrice As Object,
+            ByVal vendorDescription As Object,
+            ByVal purchaseUnitID As Object,
+            ByVal innerUnitID As Object,
+            ByVal restrictedOrder As Object,
+            ByVal minOrderQty As Object,
+            ByVal maxOrderQty As Object,
+            ByVal value11 As Object,
+            ByVal value12 As Object,
+            ByVal value13 As Object,
+            ByVal updateStores As Object,
+            ByVal purchaseUnitTranslation As Object,
+            ByVal newVendorItemComment As Object,
+            Optional ByVal transaction As SqlTransaction = Nothing) As Integer
+            Return DataUtility.ExecuteNonQuery("qryMMSVendorItem_UpdateVendorItem", {
+                New SqlParameter("@vendorItemID", vendorItemID),
+                New SqlParameter("@vendorCode", vendorCode),
+                New SqlParameter("@vendorBin", vendorBin),
+                New SqlParameter("@vendorPrice", vendorPrice),
+                New SqlParameter("@vendorDescription", vendorDescription),
+                New SqlParameter("@purchaseUnitID", purchaseUnitID),
+                New SqlParameter("@innerUnitID", innerUnitID),
+                New SqlParameter("@restrictedOrder", restrictedOrder),
+                New SqlParameter("@minOrderQty", minOrderQty),
+                New SqlParameter("@maxOrderQty", maxOrderQty),
+                New SqlParameter("@value11", value11),
+                New SqlParameter("@value12", value12),
+                New SqlParameter("@value13", value13),
+                New SqlParameter("@updateStores", updateStores),
+                New SqlParameter("@purchaseUnitTranslation", purchaseUnitTranslation),
+                New SqlParameter("@newVendorItemComment", newVendorItemComment)}, Nothing, transaction)
         End Function
 
-        Public Shared Function qryMMSVendorItem_UpdateVendorItemForImport(ByVal vendorItemID As Object, ByVal vendorID As Object, ByVal itemID As Object, ByVal vendorCode As Object, ByVal vendorBin As Object, ByVal vendorPrice As Object, ByVal vendorDescription As Object, ByVal purchaseUnitID As Object, ByVal restrictedOrder As Object, ByVal minOrderQty As Object, ByVal maxOrderQty As Object, ByVal value12 As Object, ByVal value13 As Object, ByVal updateEntityPrice As Object, ByVal updateEntityUnit As Object, ByVal entityDiscontinueDateOverrideEnabled As Object, ByVal entityDiscontinueDateOverridden As Object, ByVal purchaseUnitTranslation As Object, ByVal performStockCount As Object, ByVal innerUnitID As Object, ByVal setCostToLastPurchasePrice As Object, ByVal replacedVendorItemCode As Object, ByVal updateVendorEntityItem_PurchaseUnit As Object, ByVal updateVendorEntityItem_DiscontinueDate As Object, ByVal updateVendorEntityItem_PerformStockCount As Object, ByVal updateVendorEntityItem_StockTakeInner As Object, ByVal updateVendorEntityItem_SetCostToLastPurchasePrice As Object, ByVal updateVendorEntityItem_ReplacedVendorItemCode As Object, ByVal updateEntityItem_PurchaseUnit As Object, ByVal updateEntityItem_StockTakeInner As Object, ByVal defaultToReportingUnit_PurchaseUnit As Object, Optional ByVal transaction As SqlTransaction = Nothing) As Integer
-            Return DataUtility.ExecuteNonQuery("qryMMSVendorItem_UpdateVendorItemForImport", {New SqlParameter("@vendorItemID", vendorItemID), New SqlParameter("@vendorID", vendorID), New SqlParameter("@itemID", itemID), New SqlParameter("@vendorCode", vendorCode), New SqlParameter("@vendorBin", vendorBin), New SqlParameter("@vendorPrice", vendorPrice), New SqlParameter("@vendorDescription", vendorDescription), New SqlParameter("@purchaseUnitID", purchaseUnitID), New SqlParameter("@restrictedOrder", restrictedOrder), New SqlParameter("@minOrderQty", minOrderQty), New SqlParameter("@maxOrderQty", maxOrderQty), New SqlParameter("@value12", value12), New SqlParameter("@value13", value13), New SqlParameter("@updateEntityPrice", updateEntityPrice), New SqlParameter("@updateEntityUnit", updateEntityUnit), New SqlParameter("@entityDiscontinueDateOverrideEnabled", entityDiscontinueDateOverrideEnabled), New SqlParameter("@entityDiscontinueDateOverridden", entityDiscontinueDateOverridden), New SqlParameter("@purchaseUnitTranslation", purchaseUnitTranslation), New SqlParameter("@performStockCount", performStockCount), New SqlParameter("@innerUnitID", innerUnitID), New SqlParameter("@setCostToLastPurchasePrice", setCostToLastPurchasePrice), New SqlParameter("@replacedVendorItemCode", replacedVendorItemCode), New SqlParameter("@updateVendorEntityItem_PurchaseUnit", updateVendorEntityItem_PurchaseUnit), New SqlParameter("@updateVendorEntityItem_DiscontinueDate", updateVendorEntityItem_DiscontinueDate), New SqlParameter("@updateVendorEntityItem_PerformStockCount", updateVendorEntityItem_PerformStockCount), New SqlParameter("@updateVendorEntityItem_StockTakeInner", updateVendorEntityItem_StockTakeInner), New SqlParameter("@updateVendorEntityItem_SetCostToLastPurchasePrice", updateVendorEntityItem_SetCostToLastPurchasePrice), New SqlParameter("@updateVendorEntityItem_ReplacedVendorItemCode", updateVendorEntityItem_ReplacedVendorItemCode), New SqlParameter("@updateEntityItem_PurchaseUnit", updateEntityItem_PurchaseUnit), New SqlParameter("@updateEntityItem_StockTakeInner", updateEntityItem_StockTakeInner), New SqlParameter("@defaultToReportingUnit_PurchaseUnit", defaultToReportingUnit_PurchaseUnit)}, Nothing, transaction)
+        Public Shared Function qryMMSVendorItem_UpdateVendorItemForImport(
+            ByVal vendorItemID As Object,
+            ByVal vendorID As Object,
+            ByVal itemID As Object,
+            ByVal vendorCode As Object,
+            ByVal vendorBin As Object,
+            ByVal vendorPrice As Object,
+            ByVal vendorDescription As Object,
+            ByVal purchaseUnitID As Object,
+            ByVal restrictedOrder As Object,
+            ByVal minOrderQty As Object,
+            ByVal maxOrderQty As Object,
+            ByVal value12 As Object,
+            ByVal value13 As Object,
+            ByVal updateEntityPrice As Object,
+            ByVal updateEntityUnit As Object,
+            ByVal entityDiscontinueDateOverrideEnabled As Object,
+            ByVal entityDiscontinueDateOverridden As Object,
+            ByVal purchaseUnitTranslation As Object,
+            ByVal performStockCount As Object,
+            ByVal innerUnitID As Object,
+            ByVal setCostToLastPurchasePrice As Object,
+            ByVal replacedVendorItemCode As Object,
+            ByVal updateVendorEntityItem_PurchaseUnit As Object,
+            ByVal updateVendorEntityItem_DiscontinueDate As Object,
+            ByVal updateVendorEntityItem_PerformStockCount As Object,
+            ByVal updateVendorEntityItem_StockTakeInner As Object,
+            ByVal updateVendorEntityItem_SetCostToLastPurchasePrice As Object,
+            ByVal updateVendorEntityItem_ReplacedVendorItemCode As Object,
+            ByVal updateEntityItem_PurchaseUnit As Object,
+            ByVal updateEntityItem_StockTakeInner As Object,
+            ByVal defaultToReportingUnit_PurchaseUnit As Object,
+            Optional ByVal transaction As SqlTransaction = Nothing) As Integer
+            Return DataUtility.ExecuteNonQuery("qryMMSVendorItem_UpdateVendorItemForImport", {
+                New SqlParameter("@vendorItemID", vendorItemID),
+                New SqlParameter("@vendorID", vendorID),
+                New SqlParameter("@itemID", itemID),
+                New SqlParameter("@vendorCode", vendorCode),
+                New SqlParameter("@vendorBin", vendorBin),
+                New SqlParameter("@vendorPrice", vendorPrice),
+                New SqlParameter("@vendorDescription", vendorDescription),
+                New SqlParameter("@purchaseUnitID", purchaseUnitID),
+                New SqlParameter("@restrictedOrder", restrictedOrder),
+                New SqlParameter("@minOrderQty", minOrderQty),
+                New SqlParameter("@maxOrderQty", maxOrderQty),
+                New SqlParameter("@value12", value12),
+                New SqlParameter("@value13", value13),
+                New SqlParameter("@updateEntityPrice", updateEntityPrice),
+                New SqlParameter("@updateEntityUnit", updateEntityUnit),
+                New SqlParameter("@entityDiscontinueDateOverrideEnabled", entityDiscontinueDateOverrideEnabled),
+                New SqlParameter("@entityDiscontinueDateOverridden", entityDiscontinueDateOverridden),
+                New SqlParameter("@purchaseUnitTranslation", purchaseUnitTranslation),
+                New SqlParameter("@performStockCount", performStockCount),
+                New SqlParameter("@innerUnitID", innerUnitID),
+                New SqlParameter("@setCostToLastPurchasePrice", setCostToLastPurchasePrice),
+                New SqlParameter("@replacedVendorItemCode", replacedVendorItemCode),
+                New SqlParameter("@updateVendorEntityItem_PurchaseUnit", updateVendorEntityItem_PurchaseUnit),
+                New SqlParameter("@updateVendorEntityItem_DiscontinueDate", updateVendorEntityItem_DiscontinueDate),
+                New SqlParameter("@updateVendorEntityItem_PerformStockCount", updateVendorEntityItem_PerformStockCount),
+                New SqlParameter("@updateVendorEntityItem_StockTakeInner", updateVendorEntityItem_StockTakeInner),
+                New SqlParameter("@updateVendorEntityItem_SetCostToLastPurchasePrice", updateVendorEntityItem_SetCostToLastPurchasePrice),
+                New SqlParameter("@updateVendorEntityItem_ReplacedVendorItemCode", updateVendorEntityItem_ReplacedVendorItemCode),
+                New SqlParameter("@updateEntityItem_PurchaseUnit", updateEntityItem_PurchaseUnit),
+                New SqlParameter("@updateEntityItem_StockTakeInner", updateEntityItem_StockTakeInner),
+                New SqlParameter("@defaultToReportingUnit_PurchaseUnit", defaultToReportingUnit_PurchaseUnit)}, Nothing, transaction)
         End Function
 
-        Public Shared Function qryMMSVendorItemPreferred_SearchItem(ByVal vendorID As Long, ByVal searchText As String, Optional ByVal tableName As String = "table0", Optional ByVal connection As SqlConnection = Nothing, Optional ByVal transaction As SqlTransaction = Nothing) As DataSet
+        Public Shared Function qryMMSVendorItemPreferred_SearchItem(
+            ByVal vendorID As Long,
+            ByVal searchText As String,
+            Optional ByVal tableName As String = "table0",
+            Optional ByVal connection As SqlConnection = Nothing,
+            Optional ByVal transaction As SqlTransaction = Nothing) As DataSet
             Return DataUtility.ExecuteDataSet("qryMMSVendorItemPreferred_SearchItem", {New SqlParameter("@vendorID", vendorID), New SqlParameter("@searchText", searchText)}, tableName, connection, transaction)
         End Function
     End Class

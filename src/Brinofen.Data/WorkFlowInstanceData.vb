@@ -4,48 +4,116 @@ Namespace Global.Brinofen.Data
 
     Public Class WorkFlowInstanceData
 
-        Public Shared Function qryRENVATECWorkFlow_CreateInstanceTasksDefault_Reader(ByVal entityID As Long, ByVal userID As Long, ByVal currentDate As Date, ByVal businessDay As Date, ByVal templateName As String, Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader
-            Return DataUtility.ExecuteReader("qryRENVATECWorkFlow_CreateInstanceTasksDefault", {New SqlParameter("@entityID", entityID), New SqlParameter("@userID", userID), New SqlParameter("@currentDate", currentDate), New SqlParameter("@businessDay", businessDay), New SqlParameter("@templateName", templateName)}, Nothing, transaction)
+        Public Shared Function qryRENVATECWorkFlow_CreateInstanceTasksDefault_Reader(
+            ByVal entityID As Long,
+            ByVal userID As Long,
+            ByVal currentDate As Date,
+            ByVal businessDay As Date,
+            ByVal templateName As String,
+            Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader
+            Return DataUtility.ExecuteReader("qryRENVATECWorkFlow_CreateInstanceTasksDefault", {
+                New SqlParameter("@entityID", entityID),
+                New SqlParameter("@userID", userID),
+                New SqlParameter("@currentDate", currentDate),
+                New SqlParameter("@businessDay", businessDay),
+                New SqlParameter("@templateName", templateName)}, Nothing, transaction)
         End Function
 
-        Public Shared Function qryRENVATECWorkFlow_DeleteInstanceTask(ByVal workFlowStatusID As Object, Optional ByVal transaction As SqlTransaction = Nothing) As Integer
+        Public Shared Function qryRENVATECWorkFlow_DeleteInstanceTask(
+            ByVal workFlowStatusID As Object,
+            Optional ByVal transaction As SqlTransaction = Nothing) As Integer
             Return DataUtility.ExecuteNonQuery("qryRENVATECWorkFlow_DeleteInstanceTask", {New SqlParameter("@workFlowStatusID", workFlowStatusID)}, Nothing, transaction)
         End Function
 
-        Public Shared Function qryRENVATECWorkFlow_DeleteOverridenTasksInInstance(ByVal instanceID As Long, Optional ByVal transaction As SqlTransaction = Nothing) As Integer
+        Public Shared Function qryRENVATECWorkFlow_DeleteOverridenTasksInInstance(
+            ByVal instanceID As Long,
+            Optional ByVal transaction As SqlTransaction = Nothing) As Integer
             Return DataUtility.ExecuteNonQuery("qryRENVATECWorkFlow_DeleteOverridenTasksInInstance", {New SqlParameter("@instanceID", instanceID)}, Nothing, transaction)
         End Function
 
-        Public Shared Function qryRENVATECWorkFlow_GetSchedule_Reader(ByVal datePatternID As Long, Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader
+        Public Shared Function qryRENVATECWorkFlow_GetSchedule_Reader(
+            ByVal datePatternID As Long,
+            Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader
             Return DataUtility.ExecuteReader("qryRENVATECWorkFlow_GetSchedule", {New SqlParameter("@datePatternID", datePatternID)}, Nothing, transaction)
         End Function
 
-        Public Shared Function qryRENVATECWorkFlow_GetTaskInstanceByWorkflowStatusID_Reader(ByVal workflowStatusID As Long, Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader
+        Public Shared Function qryRENVATECWorkFlow_GetTaskInstanceByWorkflowStatusID_Reader(
+            ByVal workflowStatusID As Long,
+            Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader
             Return DataUtility.ExecuteReader("qryRENVATECWorkFlow_GetTaskInstanceByWorkflowStatusID", {New SqlParameter("@workflowStatusID", workflowStatusID)}, Nothing, transaction)
         End Function
 
-        Public Shared Function qryRENVATECWorkFlow_GetTasksByInstanceID(ByVal instanceID As Long, Optional ByVal tableName As String = "table0", Optional ByVal connection As SqlConnection = Nothing, Optional ByVal transaction As SqlTransaction = Nothing) As DataSet
+        Public Shared Function qryRENVATECWorkFlow_GetTasksByInstanceID(
+            ByVal instanceID As Long,
+            Optional ByVal tableName As String = "table0",
+            Optional ByVal connection As SqlConnection = Nothing,
+            Optional ByVal transaction As SqlTransaction = Nothing) As DataSet
             Return DataUtility.ExecuteDataSet("qryRENVATECWorkFlow_GetTasksByInstanceID", {New SqlParameter("@instanceID", instanceID)}, tableName, connection, transaction)
         End Function
 
-        Public Shared Function qryRENVATECWorkFlow_InstanceExists(ByVal entityId As Long, ByVal value2 As Object, Optional ByVal tableName As String = "table0", Optional ByVal connection As SqlConnection = Nothing, Optional ByVal transaction As SqlTransaction = Nothing) As DataSet
+        Public Shared Function qryRENVATECWorkFlow_InstanceExists(
+            ByVal entityId As Long,
+            ByVal value2 As Object,
+            Optional ByVal tableName As String = "table0",
+            Optional ByVal connection As SqlConnection = Nothing,
+            Optional ByVal transaction As SqlTransaction = Nothing) As DataSet
             Return DataUtility.ExecuteDataSet("qryRENVATECWorkFlow_InstanceExists", {New SqlParameter("@entityId", entityId), New SqlParameter("@value2", value2)}, tableName, connection, transaction)
         End Function
 
-        Public Shared Function qryRENVATECWorkFlow_MarkWorkFlowActionItemInstanceComplete(ByVal actionItemInstanceID As Long, ByVal currentEntityTime As DateTime, Optional ByVal transaction As SqlTransaction = Nothing) As Integer
-            Return DataUtility.ExecuteNonQuery("qryRENVATECWorkFlow_MarkWorkFlowActionItemInstanceComplete", {New SqlParameter("@actionItemInstanceID", actionItemInstanceID), New SqlParameter("@currentEntityTime", currentEntityTime)}, Nothing, transaction)
+        Public Shared Function qryRENVATECWorkFlow_MarkWorkFlowActionItemInstanceComplete(
+            ByVal actionItemInstanceID As Long,
+            ByVal currentEntityTime As DateTime,
+            Optional ByVal transaction As SqlTransaction = Nothing) As Integer
+            Return DataUtility.ExecuteNonQuery("qryRENVATECWorkFlow_MarkWorkFlowActionItemInstanceComplete", {
+                New SqlParameter("@actionItemInstanceID", actionItemInstanceID),
+                New SqlParameter("@currentEntityTime", currentEntityTime)}, Nothing, transaction)
         End Function
 
-        Public Shared Function qryRENVATECWorkFlow_SelectInstanceDescription(ByVal instanceID As Long, Optional ByVal tableName As String = "table0", Optional ByVal connection As SqlConnection = Nothing, Optional ByVal transaction As SqlTransaction = Nothing) As DataSet
+        Public Shared Function qryRENVATECWorkFlow_SelectInstanceDescription(
+            ByVal instanceID As Long,
+            Optional ByVal tableName As String = "table0",
+            Optional ByVal connection As SqlConnection = Nothing,
+            Optional ByVal transaction As SqlTransaction = Nothing) As DataSet
             Return DataUtility.ExecuteDataSet("qryRENVATECWorkFlow_SelectInstanceDescription", {New SqlParameter("@instanceID", instanceID)}, tableName, connection, transaction)
         End Function
 
-        Public Shared Function qryRENVATECWorkFlowTasksStatus_Delete(ByVal workFlowStatusID As Long, Optional ByVal transaction As SqlTransaction = Nothing) As Integer
+        Public Shared Function qryRENVATECWorkFlowTasksStatus_Delete(
+            ByVal workFlowStatusID As Long,
+            Optional ByVal transaction As SqlTransaction = Nothing) As Integer
             Return DataUtility.ExecuteNonQuery("qryRENVATECWorkFlowTasksStatus_Delete", {New SqlParameter("@workFlowStatusID", workFlowStatusID)}, Nothing, transaction)
         End Function
 
-        Public Shared Function qryRENVATECWorkFlowTasksStatus_InsertUpdate(ByVal workFlowStatusID As Object, ByVal taskID As Object, ByVal instanceID As Object, ByVal statusID As Object, ByVal override As Object, ByVal overrideReason As Object, ByVal overrideUserID As Object, ByVal userID As Object, ByVal actionDate As Object, ByVal startTime As Object, ByVal endTime As Object, ByVal workFlowStatusParentID As Object, ByVal confirmComplete As Object, ByVal actionItemID As Object, Optional ByVal transaction As SqlTransaction = Nothing) As Integer
-            Return DataUtility.ExecuteNonQuery("qryRENVATECWorkFlowTasksStatus_InsertUpdate", {New SqlParameter("@workFlowStatusID", workFlowStatusID), New SqlParameter("@taskID", taskID), New SqlParameter("@instanceID", instanceID), New SqlParameter("@statusID", statusID), New SqlParameter("@override", override), New SqlParameter("@overrideReason", overrideReason), New SqlParameter("@overrideUserID", overrideUserID), New SqlParameter("@userID", userID), New SqlParameter("@actionDate", actionDate), New SqlParameter("@startTime", startTime), New SqlParameter("@endTime", endTime), New SqlParameter("@workFlowStatusParentID", workFlowStatusParentID), New SqlParameter("@confirmComplete", confirmComplete), New SqlParameter("@actionItemID", actionItemID)}, Nothing, transaction)
+        Public Shared Function qryRENVATECWorkFlowTasksStatus_InsertUpdate(
+            ByVal workFlowStatusID As Object,
+            ByVal taskID As Object,
+            ByVal instanceID As Object,
+            ByVal statusID As Object,
+            ByVal override As Object,
+            ByVal overrideReason As Object,
+            ByVal overrideUserID As Object,
+            ByVal userID As Object,
+            ByVal actionDate As Object,
+            ByVal startTime As Object,
+            ByVal endTime As Object,
+            ByVal workFlowStatusParentID As Object,
+            ByVal confirmComplete As Object,
+            ByVal actionItemID As Object,
+            Optional ByVal transaction As SqlTransaction = Nothing) As Integer
+            Return DataUtility.ExecuteNonQuery("qryRENVATECWorkFlowTasksStatus_InsertUpdate", {
+                New SqlParameter("@workFlowStatusID", workFlowStatusID),
+                New SqlParameter("@taskID", taskID),
+                New SqlParameter("@instanceID", instanceID),
+                New SqlParameter("@statusID", statusID),
+                New SqlParameter("@override", override),
+                New SqlParameter("@overrideReason", overrideReason),
+                New SqlParameter("@overrideUserID", overrideUserID),
+                New SqlParameter("@userID", userID),
+                New SqlParameter("@actionDate", actionDate),
+                New SqlParameter("@startTime", startTime),
+                New SqlParameter("@endTime", endTime),
+                New SqlParameter("@workFlowStatusParentID", workFlowStatusParentID),
+                New SqlParameter("@confirmComplete", confirmComplete),
+                New SqlParameter("@actionItemID", actionItemID)}, Nothing, transaction)
         End Function
     End Class
 

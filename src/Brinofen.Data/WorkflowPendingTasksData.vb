@@ -4,19 +4,37 @@ Namespace Global.Brinofen.Data
 
     Public Class WorkflowPendingTasksData
 
-        Public Shared Function qryRENVATECWorkFlowPendingTasks_Delete(ByVal taskStatusId As Object, ByVal taskState As Integer, Optional ByVal transaction As SqlTransaction = Nothing) As Integer
+        Public Shared Function qryRENVATECWorkFlowPendingTasks_Delete(
+            ByVal taskStatusId As Object,
+            ByVal taskState As Integer,
+            Optional ByVal transaction As SqlTransaction = Nothing) As Integer
             Return DataUtility.ExecuteNonQuery("qryRENVATECWorkFlowPendingTasks_Delete", {New SqlParameter("@taskStatusId", taskStatusId), New SqlParameter("@taskState", taskState)}, Nothing, transaction)
         End Function
 
-        Public Shared Function qryRENVATECWorkFlowPendingTasks_Insert(ByVal workflowStatusID As Long, Optional ByVal transaction As SqlTransaction = Nothing) As Integer
+        Public Shared Function qryRENVATECWorkFlowPendingTasks_Insert(
+            ByVal workflowStatusID As Long,
+            Optional ByVal transaction As SqlTransaction = Nothing) As Integer
             Return DataUtility.ExecuteNonQuery("qryRENVATECWorkFlowPendingTasks_Insert", {New SqlParameter("@workflowStatusID", workflowStatusID)}, Nothing, transaction)
         End Function
 
-        Public Shared Function qryRENVATECWorkFlowPendingTasks_RunConfirmationQuery(ByVal confirmationQuery As String, ByVal storeEntityId As Long, ByVal storeDate As DateTime, ByVal status As Integer, Optional ByVal transaction As SqlTransaction = Nothing) As Integer
-            Return DataUtility.ExecuteNonQuery("qryRENVATECWorkFlowPendingTasks_RunConfirmationQuery", {New SqlParameter("@confirmationQuery", confirmationQuery), New SqlParameter("@storeEntityId", storeEntityId), New SqlParameter("@storeDate", storeDate), New SqlParameter("@status", status)}, Nothing, transaction)
+        Public Shared Function qryRENVATECWorkFlowPendingTasks_RunConfirmationQuery(
+            ByVal confirmationQuery As String,
+            ByVal storeEntityId As Long,
+            ByVal storeDate As DateTime,
+            ByVal status As Integer,
+            Optional ByVal transaction As SqlTransaction = Nothing) As Integer
+            Return DataUtility.ExecuteNonQuery("qryRENVATECWorkFlowPendingTasks_RunConfirmationQuery", {
+                New SqlParameter("@confirmationQuery", confirmationQuery),
+                New SqlParameter("@storeEntityId", storeEntityId),
+                New SqlParameter("@storeDate", storeDate),
+                New SqlParameter("@status", status)}, Nothing, transaction)
         End Function
 
-        Public Shared Function qryRENVATECWorkFlowPendingTasks_SelectByInstance(ByVal instanceID As Long, Optional ByVal tableName As String = "table0", Optional ByVal connection As SqlConnection = Nothing, Optional ByVal transaction As SqlTransaction = Nothing) As DataSet
+        Public Shared Function qryRENVATECWorkFlowPendingTasks_SelectByInstance(
+            ByVal instanceID As Long,
+            Optional ByVal tableName As String = "table0",
+            Optional ByVal connection As SqlConnection = Nothing,
+            Optional ByVal transaction As SqlTransaction = Nothing) As DataSet
             Return DataUtility.ExecuteDataSet("qryRENVATECWorkFlowPendingTasks_SelectByInstance", {New SqlParameter("@instanceID", instanceID)}, tableName, connection, transaction)
         End Function
     End Class

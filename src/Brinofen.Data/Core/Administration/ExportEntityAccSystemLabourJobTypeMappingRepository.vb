@@ -4,11 +4,29 @@ Namespace Global.Brinofen.Data.Core.Administration
 
     Public Class ExportEntityAccSystemLabourJobTypeMappingRepository
 
-        Public Shared Function InsertUpdate(ByVal exportEntityID As Object, ByVal accSystemID As Object, ByVal jobID As Object, ByVal accountName As Object, ByVal accountNumber As Object, ByVal accountNameAdditional As Object, ByVal accountNumberAdditional As Object, Optional ByVal transaction As SqlTransaction = Nothing) As Integer
-            Return CInt(DataUtility.ExecuteScalar("InsertUpdate", {New SqlParameter("@exportEntityID", exportEntityID), New SqlParameter("@accSystemID", accSystemID), New SqlParameter("@jobID", jobID), New SqlParameter("@accountName", accountName), New SqlParameter("@accountNumber", accountNumber), New SqlParameter("@accountNameAdditional", accountNameAdditional), New SqlParameter("@accountNumberAdditional", accountNumberAdditional)}, Nothing, transaction))
+        Public Shared Function InsertUpdate(
+            ByVal exportEntityID As Object,
+            ByVal accSystemID As Object,
+            ByVal jobID As Object,
+            ByVal accountName As Object,
+            ByVal accountNumber As Object,
+            ByVal accountNameAdditional As Object,
+            ByVal accountNumberAdditional As Object,
+            Optional ByVal transaction As SqlTransaction = Nothing) As Integer
+            Return CInt(DataUtility.ExecuteScalar("InsertUpdate", {
+                New SqlParameter("@exportEntityID", exportEntityID),
+                New SqlParameter("@accSystemID", accSystemID),
+                New SqlParameter("@jobID", jobID),
+                New SqlParameter("@accountName", accountName),
+                New SqlParameter("@accountNumber", accountNumber),
+                New SqlParameter("@accountNameAdditional", accountNameAdditional),
+                New SqlParameter("@accountNumberAdditional", accountNumberAdditional)}, Nothing, transaction))
         End Function
 
-        Public Shared Function ListByExportEntityIDAndAccSystemID_Reader(ByVal exportEntityID As Long, ByVal accSystemID As Long, Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader
+        Public Shared Function ListByExportEntityIDAndAccSystemID_Reader(
+            ByVal exportEntityID As Long,
+            ByVal accSystemID As Long,
+            Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader
             Return DataUtility.ExecuteReader("ListByExportEntityIDAndAccSystemID", {New SqlParameter("@exportEntityID", exportEntityID), New SqlParameter("@accSystemID", accSystemID)}, Nothing, transaction)
         End Function
     End Class

@@ -4,8 +4,21 @@ Namespace Global.Brinofen.Data.Core.Customer
 
     Public Class RewardsRepository
 
-        Public Shared Function qryRENVATECRewards_Report_Vouchers_ByDateCustomer(ByVal startDate As String, ByVal endDate As String, ByVal customerInformationID As Long, ByVal dataSet As DataSet, ByVal value5 As Object, Optional ByVal tableName As String = "table0", Optional ByVal connection As SqlConnection = Nothing, Optional ByVal transaction As SqlTransaction = Nothing) As DataSet
-            Return DataUtility.ExecuteDataSet("qryRENVATECRewards_Report_Vouchers_ByDateCustomer", {New SqlParameter("@startDate", startDate), New SqlParameter("@endDate", endDate), New SqlParameter("@customerInformationID", customerInformationID), New SqlParameter("@dataSet", dataSet), New SqlParameter("@value5", value5)}, tableName, connection, transaction)
+        Public Shared Function qryRENVATECRewards_Report_Vouchers_ByDateCustomer(
+            ByVal startDate As String,
+            ByVal endDate As String,
+            ByVal customerInformationID As Long,
+            ByVal dataSet As DataSet,
+            ByVal value5 As Object,
+            Optional ByVal tableName As String = "table0",
+            Optional ByVal connection As SqlConnection = Nothing,
+            Optional ByVal transaction As SqlTransaction = Nothing) As DataSet
+            Return DataUtility.ExecuteDataSet("qryRENVATECRewards_Report_Vouchers_ByDateCustomer", {
+                New SqlParameter("@startDate", startDate),
+                New SqlParameter("@endDate", endDate),
+                New SqlParameter("@customerInformationID", customerInformationID),
+                New SqlParameter("@dataSet", dataSet),
+                New SqlParameter("@value5", value5)}, tableName, connection, transaction)
         End Function
     End Class
 

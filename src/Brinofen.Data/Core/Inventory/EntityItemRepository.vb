@@ -8,7 +8,10 @@ Namespace Global.Brinofen.Data.Core.Inventory
             Return DataUtility.ExecuteNonQuery("UpdateAllEntityItemsUOMFromVendor", New SqlParameter() {}, Nothing, transaction)
         End Function
 
-        Public Shared Function UpdateEntityItemUnitsFromVendor(ByVal entityID As Long, ByVal vendorId As Long, Optional ByVal transaction As SqlTransaction = Nothing) As Integer
+        Public Shared Function UpdateEntityItemUnitsFromVendor(
+            ByVal entityID As Long,
+            ByVal vendorId As Long,
+            Optional ByVal transaction As SqlTransaction = Nothing) As Integer
             Return DataUtility.ExecuteNonQuery("UpdateEntityItemUnitsFromVendor", {New SqlParameter("@entityID", entityID), New SqlParameter("@vendorId", vendorId)}, Nothing, transaction)
         End Function
     End Class

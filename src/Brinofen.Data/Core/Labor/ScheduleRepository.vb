@@ -8,8 +8,19 @@ Namespace Global.Brinofen.Data.Core.Labor
             Return DataUtility.ExecuteReader("ListAllSchedules", New SqlParameter() {}, Nothing, transaction)
         End Function
 
-        Public Shared Function UpdateTargetLabourTime(ByVal entityID As Long, ByVal targetLabourTime As Double, ByVal totalManagementHours As Double, ByVal totalCrewHours As Double, ByVal value5 As Integer, Optional ByVal transaction As SqlTransaction = Nothing) As Integer
-            Return DataUtility.ExecuteNonQuery("UpdateTargetLabourTime", {New SqlParameter("@entityID", entityID), New SqlParameter("@targetLabourTime", targetLabourTime), New SqlParameter("@totalManagementHours", totalManagementHours), New SqlParameter("@totalCrewHours", totalCrewHours), New SqlParameter("@value5", value5)}, Nothing, transaction)
+        Public Shared Function UpdateTargetLabourTime(
+            ByVal entityID As Long,
+            ByVal targetLabourTime As Double,
+            ByVal totalManagementHours As Double,
+            ByVal totalCrewHours As Double,
+            ByVal value5 As Integer,
+            Optional ByVal transaction As SqlTransaction = Nothing) As Integer
+            Return DataUtility.ExecuteNonQuery("UpdateTargetLabourTime", {
+                New SqlParameter("@entityID", entityID),
+                New SqlParameter("@targetLabourTime", targetLabourTime),
+                New SqlParameter("@totalManagementHours", totalManagementHours),
+                New SqlParameter("@totalCrewHours", totalCrewHours),
+                New SqlParameter("@value5", value5)}, Nothing, transaction)
         End Function
     End Class
 

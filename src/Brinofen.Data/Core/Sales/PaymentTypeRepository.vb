@@ -4,7 +4,9 @@ Namespace Global.Brinofen.Data.Core.Sales
 
     Public Class PaymentTypeRepository
 
-        Public Shared Function ListByPollPosID_Reader(ByVal pollPosID As Integer, Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader
+        Public Shared Function ListByPollPosID_Reader(
+            ByVal pollPosID As Integer,
+            Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader
             Return DataUtility.ExecuteReader("ListByPollPosID", {New SqlParameter("@pollPosID", pollPosID)}, Nothing, transaction)
         End Function
     End Class

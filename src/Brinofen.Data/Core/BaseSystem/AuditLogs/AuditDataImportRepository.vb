@@ -4,15 +4,38 @@ Namespace Global.Brinofen.Data.Core.BaseSystem.AuditLogs
 
     Public Class AuditDataImportRepository
 
-        Public Shared Function InsertAuditDataImport(ByVal auditDataImportID As Object, ByVal auditID As Object, ByVal recordNumber As Object, ByVal dataImportTypeID As Object, ByVal dataImportEventTypeID As Object, ByVal auditDetails As Object, ByVal dataImportOperationID As Object, ByVal importType As Object, Optional ByVal transaction As SqlTransaction = Nothing) As Integer
-            Return DataUtility.ExecuteNonQuery("InsertAuditDataImport", {New SqlParameter("@auditDataImportID", auditDataImportID), New SqlParameter("@auditID", auditID), New SqlParameter("@recordNumber", recordNumber), New SqlParameter("@dataImportTypeID", dataImportTypeID), New SqlParameter("@dataImportEventTypeID", dataImportEventTypeID), New SqlParameter("@auditDetails", auditDetails), New SqlParameter("@dataImportOperationID", dataImportOperationID), New SqlParameter("@importType", importType)}, Nothing, transaction)
+        Public Shared Function InsertAuditDataImport(
+            ByVal auditDataImportID As Object,
+            ByVal auditID As Object,
+            ByVal recordNumber As Object,
+            ByVal dataImportTypeID As Object,
+            ByVal dataImportEventTypeID As Object,
+            ByVal auditDetails As Object,
+            ByVal dataImportOperationID As Object,
+            ByVal importType As Object,
+            Optional ByVal transaction As SqlTransaction = Nothing) As Integer
+            Return DataUtility.ExecuteNonQuery("InsertAuditDataImport", {
+                New SqlParameter("@auditDataImportID", auditDataImportID),
+                New SqlParameter("@auditID", auditID),
+                New SqlParameter("@recordNumber", recordNumber),
+                New SqlParameter("@dataImportTypeID", dataImportTypeID),
+                New SqlParameter("@dataImportEventTypeID", dataImportEventTypeID),
+                New SqlParameter("@auditDetails", auditDetails),
+                New SqlParameter("@dataImportOperationID", dataImportOperationID),
+                New SqlParameter("@importType", importType)}, Nothing, transaction)
         End Function
 
-        Public Shared Function ListAuditDataImportsByAuditId(ByVal auditId As Long, Optional ByVal tableName As String = "table0", Optional ByVal connection As SqlConnection = Nothing, Optional ByVal transaction As SqlTransaction = Nothing) As DataSet
+        Public Shared Function ListAuditDataImportsByAuditId(
+            ByVal auditId As Long,
+            Optional ByVal tableName As String = "table0",
+            Optional ByVal connection As SqlConnection = Nothing,
+            Optional ByVal transaction As SqlTransaction = Nothing) As DataSet
             Return DataUtility.ExecuteDataSet("ListAuditDataImportsByAuditId", {New SqlParameter("@auditId", auditId)}, tableName, connection, transaction)
         End Function
 
-        Public Shared Function ListCompletedDataImportByImportType_Reader(ByVal importType As Short, Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader
+        Public Shared Function ListCompletedDataImportByImportType_Reader(
+            ByVal importType As Short,
+            Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader
             Return DataUtility.ExecuteReader("ListCompletedDataImportByImportType", {New SqlParameter("@importType", importType)}, Nothing, transaction)
         End Function
     End Class

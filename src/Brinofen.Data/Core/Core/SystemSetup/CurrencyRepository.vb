@@ -4,7 +4,9 @@ Namespace Global.Brinofen.Data.Core.Core.SystemSetup
 
     Public Class CurrencyRepository
 
-        Public Shared Function GetByMerchantCurrencyCode_Reader(ByVal merchantCurrencyCode As String, Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader
+        Public Shared Function GetByMerchantCurrencyCode_Reader(
+            ByVal merchantCurrencyCode As String,
+            Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader
             Return DataUtility.ExecuteReader("GetByMerchantCurrencyCode", {New SqlParameter("@merchantCurrencyCode", merchantCurrencyCode)}, Nothing, transaction)
         End Function
 

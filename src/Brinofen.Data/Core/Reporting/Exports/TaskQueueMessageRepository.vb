@@ -4,19 +4,65 @@ Namespace Global.Brinofen.Data.Core.Reporting.Exports
 
     Public Class TaskQueueMessageRepository
 
-        Public Shared Function GetEventDrivenServiceMethodTaskById_Reader(ByVal taskNameId As Integer, Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader
+        Public Shared Function GetEventDrivenServiceMethodTaskById_Reader(
+            ByVal taskNameId As Integer,
+            Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader
             Return DataUtility.ExecuteReader("GetEventDrivenServiceMethodTaskById", {New SqlParameter("@taskNameId", taskNameId)}, Nothing, transaction)
         End Function
 
-        Public Shared Function InsertTaskQueueMessage(ByVal taskQueueMessageID As Object, ByVal taskNameID As Object, ByVal eventID As Object, ByVal eventName As Object, ByVal entityEventTime As Object, ByVal entityID As Object, ByVal businessDay As Object, ByVal vendorID As Object, ByVal integerKeyType As Object, ByVal integerKey As Object, ByVal longKeyType As Object, ByVal longKey As Object, ByVal stringKeyType As Object, ByVal stringKey As Object, ByVal executionTime As Object, ByVal retryCount As Object, ByVal status As Object, ByVal comment As Object, ByVal completeTime As Object, Optional ByVal transaction As SqlTransaction = Nothing) As Integer
-            Return DataUtility.ExecuteNonQuery("InsertTaskQueueMessage", {New SqlParameter("@taskQueueMessageID", taskQueueMessageID), New SqlParameter("@taskNameID", taskNameID), New SqlParameter("@eventID", eventID), New SqlParameter("@eventName", eventName), New SqlParameter("@entityEventTime", entityEventTime), New SqlParameter("@entityID", entityID), New SqlParameter("@businessDay", businessDay), New SqlParameter("@vendorID", vendorID), New SqlParameter("@integerKeyType", integerKeyType), New SqlParameter("@integerKey", integerKey), New SqlParameter("@longKeyType", longKeyType), New SqlParameter("@longKey", longKey), New SqlParameter("@stringKeyType", stringKeyType), New SqlParameter("@stringKey", stringKey), New SqlParameter("@executionTime", executionTime), New SqlParameter("@retryCount", retryCount), New SqlParameter("@status", status), New SqlParameter("@comment", comment), New SqlParameter("@completeTime", completeTime)}, Nothing, transaction)
+        Public Shared Function InsertTaskQueueMessage(
+            ByVal taskQueueMessageID As Object,
+            ByVal taskNameID As Object,
+            ByVal eventID As Object,
+            ByVal eventName As Object,
+            ByVal entityEventTime As Object,
+            ByVal entityID As Object,
+            ByVal businessDay As Object,
+            ByVal vendorID As Object,
+            ByVal integerKeyType As Object,
+            ByVal integerKey As Object,
+            ByVal longKeyType As Object,
+            ByVal longKey As Object,
+            ByVal stringKeyType As Object,
+            ByVal stringKey As Object,
+            ByVal executionTime As Object,
+            ByVal retryCount As Object,
+            ByVal status As Object,
+            ByVal comment As Object,
+            ByVal completeTime As Object,
+            Optional ByVal transaction As SqlTransaction = Nothing) As Integer
+            Return DataUtility.ExecuteNonQuery("InsertTaskQueueMessage", {
+                New SqlParameter("@taskQueueMessageID", taskQueueMessageID),
+                New SqlParameter("@taskNameID", taskNameID),
+                New SqlParameter("@eventID", eventID),
+                New SqlParameter("@eventName", eventName),
+                New SqlParameter("@entityEventTime", entityEventTime),
+                New SqlParameter("@entityID", entityID),
+                New SqlParameter("@businessDay", businessDay),
+                New SqlParameter("@vendorID", vendorID),
+                New SqlParameter("@integerKeyType", integerKeyType),
+                New SqlParameter("@integerKey", integerKey),
+                New SqlParameter("@longKeyType", longKeyType),
+                New SqlParameter("@longKey", longKey),
+                New SqlParameter("@stringKeyType", stringKeyType),
+                New SqlParameter("@stringKey", stringKey),
+                New SqlParameter("@executionTime", executionTime),
+                New SqlParameter("@retryCount", retryCount),
+                New SqlParameter("@status", status),
+                New SqlParameter("@comment", comment),
+                New SqlParameter("@completeTime", completeTime)}, Nothing, transaction)
         End Function
 
-        Public Shared Function IsEntityIncluded_Scalar(ByVal taskId As Integer, ByVal entityId As Long, Optional ByVal transaction As SqlTransaction = Nothing) As Boolean
+        Public Shared Function IsEntityIncluded_Scalar(
+            ByVal taskId As Integer,
+            ByVal entityId As Long,
+            Optional ByVal transaction As SqlTransaction = Nothing) As Boolean
             Return CBool(DataUtility.ExecuteScalar("IsEntityIncluded", {New SqlParameter("@taskId", taskId), New SqlParameter("@entityId", entityId)}, Nothing, transaction))
         End Function
 
-        Public Shared Function ListEventDrivenServiceMethodTasksByEvent_Reader(ByVal eventId As Integer, Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader
+        Public Shared Function ListEventDrivenServiceMethodTasksByEvent_Reader(
+            ByVal eventId As Integer,
+            Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader
             Return DataUtility.ExecuteReader("ListEventDrivenServiceMethodTasksByEvent", {New SqlParameter("@eventId", eventId)}, Nothing, transaction)
         End Function
 
@@ -24,16 +70,59 @@ Namespace Global.Brinofen.Data.Core.Reporting.Exports
             Return DataUtility.ExecuteReader("ListWaitingQueueTasks", New SqlParameter() {}, Nothing, transaction)
         End Function
 
-        Public Shared Function QueueTaskRetryCount_Scalar(ByVal taskQueueMessageID As Long, Optional ByVal transaction As SqlTransaction = Nothing) As Boolean
+        Public Shared Function QueueTaskRetryCount_Scalar(
+            ByVal taskQueueMessageID As Long,
+            Optional ByVal transaction As SqlTransaction = Nothing) As Boolean
             Return CBool(DataUtility.ExecuteScalar("QueueTaskRetryCount", {New SqlParameter("@taskQueueMessageID", taskQueueMessageID)}, Nothing, transaction))
         End Function
 
-        Public Shared Function SelectTaskQueueMessage_Reader(ByVal taskQueueMessageID As Long, Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader
+        Public Shared Function SelectTaskQueueMessage_Reader(
+            ByVal taskQueueMessageID As Long,
+            Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader
             Return DataUtility.ExecuteReader("SelectTaskQueueMessage", {New SqlParameter("@taskQueueMessageID", taskQueueMessageID)}, Nothing, transaction)
         End Function
 
-        Public Shared Function UpdateTaskQueueMessage(ByVal taskQueueMessageID As Object, ByVal taskNameID As Object, ByVal eventID As Object, ByVal eventName As Object, ByVal entityEventTime As Object, ByVal entityID As Object, ByVal businessDay As Object, ByVal vendorID As Object, ByVal integerKeyType As Object, ByVal integerKey As Object, ByVal longKeyType As Object, ByVal longKey As Object, ByVal stringKeyType As Object, ByVal stringKey As Object, ByVal executionTime As Object, ByVal retryCount As Object, ByVal status As Object, ByVal comment As Object, ByVal completeTime As Object, Optional ByVal transaction As SqlTransaction = Nothing) As Integer
-            Return DataUtility.ExecuteNonQuery("UpdateTaskQueueMessage", {New SqlParameter("@taskQueueMessageID", taskQueueMessageID), New SqlParameter("@taskNameID", taskNameID), New SqlParameter("@eventID", eventID), New SqlParameter("@eventName", eventName), New SqlParameter("@entityEventTime", entityEventTime), New SqlParameter("@entityID", entityID), New SqlParameter("@businessDay", businessDay), New SqlParameter("@vendorID", vendorID), New SqlParameter("@integerKeyType", integerKeyType), New SqlParameter("@integerKey", integerKey), New SqlParameter("@longKeyType", longKeyType), New SqlParameter("@longKey", longKey), New SqlParameter("@stringKeyType", stringKeyType), New SqlParameter("@stringKey", stringKey), New SqlParameter("@executionTime", executionTime), New SqlParameter("@retryCount", retryCount), New SqlParameter("@status", status), New SqlParameter("@comment", comment), New SqlParameter("@completeTime", completeTime)}, Nothing, transaction)
+        Public Shared Function UpdateTaskQueueMessage(
+            ByVal taskQueueMessageID As Object,
+            ByVal taskNameID As Object,
+            ByVal eventID As Object,
+            ByVal eventName As Object,
+            ByVal entityEventTime As Object,
+            ByVal entityID As Object,
+            ByVal businessDay As Object,
+            ByVal vendorID As Object,
+            ByVal integerKeyType As Object,
+            ByVal integerKey As Object,
+            ByVal longKeyType As Object,
+            ByVal longKey As Object,
+            ByVal stringKeyType As Object,
+            ByVal stringKey As Object,
+            ByVal executionTime As Object,
+            ByVal retryCount As Object,
+            ByVal status As Object,
+            ByVal comment As Object,
+            ByVal completeTime As Object,
+            Optional ByVal transaction As SqlTransaction = Nothing) As Integer
+            Return DataUtility.ExecuteNonQuery("UpdateTaskQueueMessage", {
+                New SqlParameter("@taskQueueMessageID", taskQueueMessageID),
+                New SqlParameter("@taskNameID", taskNameID),
+                New SqlParameter("@eventID", eventID),
+                New SqlParameter("@eventName", eventName),
+                New SqlParameter("@entityEventTime", entityEventTime),
+                New SqlParameter("@entityID", entityID),
+                New SqlParameter("@businessDay", businessDay),
+                New SqlParameter("@vendorID", vendorID),
+                New SqlParameter("@integerKeyType", integerKeyType),
+                New SqlParameter("@integerKey", integerKey),
+                New SqlParameter("@longKeyType", longKeyType),
+                New SqlParameter("@longKey", longKey),
+                New SqlParameter("@stringKeyType", stringKeyType),
+                New SqlParameter("@stringKey", stringKey),
+                New SqlParameter("@executionTime", executionTime),
+                New SqlParameter("@retryCount", retryCount),
+                New SqlParameter("@status", status),
+                New SqlParameter("@comment", comment),
+                New SqlParameter("@completeTime", completeTime)}, Nothing, transaction)
         End Function
     End Class
 

@@ -4,8 +4,15 @@ Namespace Global.Brinofen.Data.Core.BaseSystem.AuditLogs.Reporting
 
     Public Class ReportingData
 
-        Public Shared Function qryRENVATECCashierSettlementAudit_Report_Reader(ByVal start As Object, ByVal endValue As Object, ByVal entityID As Long, Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader
-            Return DataUtility.ExecuteReader("qryRENVATECCashierSettlementAudit_Report", {New SqlParameter("@start", start), New SqlParameter("@endValue", endValue), New SqlParameter("@entityID", entityID)}, Nothing, transaction)
+        Public Shared Function qryRENVATECCashierSettlementAudit_Report_Reader(
+            ByVal start As Object,
+            ByVal endValue As Object,
+            ByVal entityID As Long,
+            Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader
+            Return DataUtility.ExecuteReader("qryRENVATECCashierSettlementAudit_Report", {
+                New SqlParameter("@start", start),
+                New SqlParameter("@endValue", endValue),
+                New SqlParameter("@entityID", entityID)}, Nothing, transaction)
         End Function
     End Class
 
