@@ -1,11 +1,12 @@
 Imports System.Data.SqlClient
+Imports Brinofen.Common.Contracts
 
 Namespace Global.Brinofen.Data
 
     Partial Public Class TablePurgeInfoRepository
-        Implements Brinofen.Common.Contracts.ITablePurgeInfoRepository
+        Implements ITablePurgeInfoRepository
 
-        Public Function GetAnnualItems() As IList(Of TablePurgeInfo) Implements Brinofen.Common.Contracts.ITablePurgeInfoRepository.GetAnnualItems
+        Public Function GetAnnualItems() As IList(Of TablePurgeInfo) Implements ITablePurgeInfoRepository.GetAnnualItems
             Using reader As IDataReader = DataUtility.ExecuteReader("TablePurgeInfo_GetAnnualItems", New SqlParameter() {})
                 Return RepositoryMapper.ReadList(Of List(Of TablePurgeInfo))(reader)
             End Using

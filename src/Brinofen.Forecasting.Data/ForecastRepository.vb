@@ -8,31 +8,36 @@ Imports Brinofen.BusinessObjects.Forecasting
 Imports Brinofen.Forecasting.BusinessObjects
 Imports Brinofen.Forecasting.BusinessObjects.Forecasting
 Imports Brinofen.Data
+Imports Brinofen.Forecasting.Data.Interfaces
 
 Namespace Global.Brinofen.Forecasting.Data
 
     Partial Public Class ForecastRepository
-        Implements Brinofen.Forecasting.Data.Interfaces.IForecastRepository
+        Implements IForecastRepository
 
-        Public Function GetForecastsByEntityIdAndDateRange(ByVal entityId As Long, ByVal startDate As DateTime, ByVal addDays As DateTime) As List(Of Brinofen.Forecasting.BusinessObjects.Forecast) Implements Brinofen.Forecasting.Data.Interfaces.IForecastRepository.GetForecastsByEntityIdAndDateRange
+        Public Function GetForecastsByEntityIdAndDateRange(ByVal entityId As Long, ByVal startDate As DateTime, ByVal addDays As DateTime) As List(Of Brinofen.Forecasting.BusinessObjects.Forecast) Implements IForecastRepository.GetForecastsByEntityIdAndDateRange
             Using reader As IDataReader = DataUtility.ExecuteReader("Forecast_GetForecastsByEntityIdAndDateRange", RepositoryMapper.Parameters("entityId,startDate,addDays", entityId, startDate, addDays))
                 Return RepositoryMapper.ReadList(Of List(Of Brinofen.Forecasting.BusinessObjects.Forecast))(reader)
             End Using
         End Function
 
-        Public Function GetForecastsWithManagerAdjustmentsByDate(ByVal businessDay As Object) As IList(Of BusinessObjects.Forecast) Implements Brinofen.Forecasting.Data.Interfaces.IForecastRepository.GetForecastsWithManagerAdjustmentsByDate
+        Public Function GetForecastsWithManagerAdjustmentsByDate(ByVal businessDay As Object) As IList(Of BusinessObjects.Forecast) Implements IForecastRepository.GetForecastsWithManagerAdjustmentsByDate
             Using reader As IDataReader = DataUtility.ExecuteReader("Forecast_GetForecastsWithManagerAdjustmentsByDate", RepositoryMapper.Parameters("businessDay", businessDay))
                 Return RepositoryMapper.ReadList(Of List(Of BusinessObjects.Forecast))(reader)
             End Using
         End Function
 
-        Public Function GetForecastsWithManagerSalesItemAdjustmentsByDate(ByVal businessDay As Object) As IList(Of BusinessObjects.Forecast) Implements Brinofen.Forecasting.Data.Interfaces.IForecastRepository.GetForecastsWithManagerSalesItemAdjustmentsByDate
+        Public Function GetForecastsWithManagerSalesItemAdjustmentsByDate(ByVal businessDay As Object) As IList(Of BusinessObjects.Forecast) Implements IForecastRepository.GetForecastsWithManagerSalesItemAdjustmentsByDate
             Using reader As IDataReader = DataUtility.ExecuteReader("Forecast_GetForecastsWithManagerSalesItemAdjustmentsByDate", RepositoryMapper.Parameters("businessDay", businessDay))
                 Return RepositoryMapper.ReadList(Of List(Of BusinessObjects.Forecast))(reader)
             End Using
         End Function
 
-        Public Sub UpdateReadOnlyFlag(ByVal entityId As Long, ByVal toString As String, ByVal endDate As DateTime, ByVal value4 As Boolean) Implements Brinofen.Forecasting.Data.Interfaces.IForecastRepository.UpdateReadOnlyFlag
+        Public Sub UpdateReadOnlyFlag(
+            ByVal entityId As Long,
+            ByVal toString As String,
+            ByVal endDate As DateTime,
+            ByVal value4 As Boolean) Implements IForecastRepository.UpdateReadOnlyFlag
             DataUtility.ExecuteNonQuery("Forecast_UpdateReadOnlyFlag", RepositoryMapper.Parameters("entityId,toString,endDate,value4", entityId, toString, endDate, value4))
         End Sub
     End Class

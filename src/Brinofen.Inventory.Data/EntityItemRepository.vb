@@ -1,17 +1,18 @@
 Imports System.Data.SqlClient
 Imports Brinofen.BusinessObjects
 Imports Brinofen.Data
+Imports Brinofen.Inventory.Data.Interfaces
 
 Namespace Global.Brinofen.Inventory.Data
 
     Partial Public Class EntityItemRepository
-        Implements Brinofen.Inventory.Data.Interfaces.IEntityItemRepository
+        Implements IEntityItemRepository
 
-        Public Sub SyncAutoOrderTypeForSuggestedOrderEntityItems(ByVal entityId As Long) Implements Brinofen.Inventory.Data.Interfaces.IEntityItemRepository.SyncAutoOrderTypeForSuggestedOrderEntityItems
+        Public Sub SyncAutoOrderTypeForSuggestedOrderEntityItems(ByVal entityId As Long) Implements IEntityItemRepository.SyncAutoOrderTypeForSuggestedOrderEntityItems
             DataUtility.ExecuteNonQuery("EntityItem_SyncAutoOrderTypeForSuggestedOrderEntityItems", RepositoryMapper.Parameters("entityId", entityId))
         End Sub
 
-        Public Sub SyncAutoOrderTypeForUsageOrderEntityItems(ByVal entityId As Long) Implements Brinofen.Inventory.Data.Interfaces.IEntityItemRepository.SyncAutoOrderTypeForUsageOrderEntityItems
+        Public Sub SyncAutoOrderTypeForUsageOrderEntityItems(ByVal entityId As Long) Implements IEntityItemRepository.SyncAutoOrderTypeForUsageOrderEntityItems
             DataUtility.ExecuteNonQuery("EntityItem_SyncAutoOrderTypeForUsageOrderEntityItems", RepositoryMapper.Parameters("entityId", entityId))
         End Sub
     End Class

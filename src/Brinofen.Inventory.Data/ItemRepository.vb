@@ -2,13 +2,14 @@ Imports System.Data.SqlClient
 Imports Brinofen.BusinessObjects
 Imports Brinofen.Inventory.BusinessObjects
 Imports Brinofen.Data
+Imports Brinofen.Inventory.Data.Interfaces
 
 Namespace Global.Brinofen.Inventory.Data
 
     Partial Public Class ItemRepository
-        Implements Brinofen.Inventory.Data.Interfaces.IItemRepository
+        Implements IItemRepository
 
-        Public Function GetItemByItemID(ByVal itemID As Long) As Item Implements Brinofen.Inventory.Data.Interfaces.IItemRepository.GetItemByItemID
+        Public Function GetItemByItemID(ByVal itemID As Long) As Item Implements IItemRepository.GetItemByItemID
             Using reader As IDataReader = DataUtility.ExecuteReader("Item_GetItemByItemID", RepositoryMapper.Parameters("itemID", itemID))
                 Return RepositoryMapper.ReadObject(Of Item)(reader)
             End Using

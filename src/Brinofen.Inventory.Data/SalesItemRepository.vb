@@ -3,13 +3,14 @@ Imports Brinofen.BusinessObjects
 Imports Brinofen.BusinessObjects.Inventory
 Imports Brinofen.BusinessObjects.Sales
 Imports Brinofen.Data
+Imports Brinofen.Inventory.Data.Interfaces
 
 Namespace Global.Brinofen.Inventory.Data
 
     Partial Public Class SalesItemRepository
-        Implements Brinofen.Inventory.Data.Interfaces.ISalesItemRepository
+        Implements ISalesItemRepository
 
-        Public Sub UpdateWaste() Implements Brinofen.Inventory.Data.Interfaces.ISalesItemRepository.UpdateWaste
+        Public Sub UpdateWaste() Implements ISalesItemRepository.UpdateWaste
             DataUtility.ExecuteNonQuery("SalesItem_UpdateWaste", New SqlParameter() {})
         End Sub
     End Class

@@ -1,12 +1,13 @@
 Imports System.Data.SqlClient
 Imports Brinofen.Data
+Imports Brinofen.Inventory.Data.Interfaces
 
 Namespace Global.Brinofen.Inventory.Data
 
     Partial Public Class TransactionTransferRepository
-        Implements Brinofen.Inventory.Data.Interfaces.ITransactionTransferRepository
+        Implements ITransactionTransferRepository
 
-        Public Function CheckTransferExists(ByVal target As BusinessObjects.IValidatable) As Boolean Implements Brinofen.Inventory.Data.Interfaces.ITransactionTransferRepository.CheckTransferExists
+        Public Function CheckTransferExists(ByVal target As BusinessObjects.IValidatable) As Boolean Implements ITransactionTransferRepository.CheckTransferExists
             Return CBool(DataUtility.ExecuteScalar("TransactionTransfer_CheckTransferExists", RepositoryMapper.Parameters("target", target)))
         End Function
     End Class

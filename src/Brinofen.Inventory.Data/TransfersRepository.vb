@@ -1,10 +1,11 @@
 Imports System.Data.SqlClient
 Imports Brinofen.Data
+Imports Brinofen.Inventory.Data.Interfaces
 
 Namespace Global.Brinofen.Inventory.Data
 
     Partial Public Class TransfersRepository
-        Implements Brinofen.Inventory.Data.Interfaces.ITransfersRepository
+        Implements ITransfersRepository
     End Class
 
 End Namespace

@@ -1,19 +1,29 @@
 Imports System.Data.SqlClient
 Imports Brinofen.BusinessObjects.DataValidation
+Imports Brinofen.Data.Core.DataValidation.Interfaces
 
 Namespace Global.Brinofen.Data.Core.DataValidation
 
     Partial Public Class ValidationDetailTypeRepository
-        Implements Brinofen.Data.Core.DataValidation.Interfaces.IValidationDetailTypeRepository
+        Implements IValidationDetailTypeRepository
 
-        Public Function GetByID(ByVal validationDetailTypeID As Long) As ValidationDetailType Implements Brinofen.Data.Core.DataValidation.Interfaces.IValidationDetailTypeRepository.GetByID
+        Public Function GetByID(ByVal validationDetailTypeID As Long) As ValidationDetailType Implements IValidationDetailTypeRepository.GetByID
             Using reader As IDataReader = DataUtility.ExecuteReader("ValidationDetailType_GetByID", RepositoryMapper.Parameters("validationDetailTypeID", validationDetailTypeID))
                 Return RepositoryMapper.ReadObject(Of ValidationDetailType)(reader)
             End Using
         End Function
 
-        Public Sub Insert(ByVal validationDetailTypeID As Object, ByVal pollPOSID As Object, ByVal code As Object, ByVal description As Object, ByVal currentTime As DateTime, ByVal value6 As Boolean, Optional ByVal transaction As SqlTransaction = Nothing) Implements Brinofen.Data.Core.DataValidation.Interfaces.IValidationDetailTypeRepository.Insert
-            DataUtility.ExecuteNonQuery("ValidationDetailType_Insert", RepositoryMapper.Parameters("validationDetailTypeID,pollPOSID,code,description,currentTime,value6", validationDetailTypeID, pollPOSID, code, description, currentTime, value6), Nothing, transaction)
+        Public Sub Insert(
+            ByVal validationDetailTypeID As Object,
+            ByVal pollPOSID As Object,
+            ByVal code As Object,
+            ByVal description As Object,
+            ByVal currentTime As DateTime,
+            ByVal value6 As Boolean,
+            Optional ByVal transaction As SqlTransaction = Nothing) Implements IValidationDetailTypeRepository.Insert
+            DataUtility.ExecuteNonQuery("ValidationDetailType_Insert", RepositoryMapper.Parameters(
+                "validationDetailTypeID,pollPOSID,code,description,currentTime,value6",
+                validationDetailTypeID, pollPOSID, code, description, currentTime, value6), Nothing, transaction)
         End Sub
     End Class
 

@@ -2,13 +2,14 @@ Imports System.Data.SqlClient
 Imports Brinofen.BusinessObjects
 Imports Brinofen.BusinessObjects.Administration.Entity
 Imports Brinofen.BusinessObjects.MxEnums
+Imports Brinofen.Data.Core.Interfaces.Administration.Entity
 
 Namespace Global.Brinofen.Data.Core.Administration.Entity
 
     Partial Public Class DaySegmentRepository
-        Implements Brinofen.Data.Core.Interfaces.Administration.Entity.IDaySegmentRepository
+        Implements IDaySegmentRepository
 
-        Public Function GetDaySegmentByDescription(ByVal daySegment As Object, ByVal entityID As Object) As DaySegment Implements Brinofen.Data.Core.Interfaces.Administration.Entity.IDaySegmentRepository.GetDaySegmentByDescription
+        Public Function GetDaySegmentByDescription(ByVal daySegment As Object, ByVal entityID As Object) As DaySegment Implements IDaySegmentRepository.GetDaySegmentByDescription
             Using reader As IDataReader = DataUtility.ExecuteReader("DaySegment_GetDaySegmentByDescription", RepositoryMapper.Parameters("daySegment,entityID", daySegment, entityID))
                 Return RepositoryMapper.ReadObject(Of DaySegment)(reader)
             End Using

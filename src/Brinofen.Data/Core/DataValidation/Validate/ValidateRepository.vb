@@ -1,13 +1,14 @@
 Imports System.Data.SqlClient
 Imports Brinofen.BusinessObjects
 Imports Brinofen.BusinessObjects.DataValidation
+Imports Brinofen.Data.Core.DataValidation.Validate.Interfaces
 
 Namespace Global.Brinofen.Data.Core.DataValidation.Validate
 
     Partial Public Class ValidateRepository
-        Implements Brinofen.Data.Core.DataValidation.Validate.Interfaces.IValidateRepository
+        Implements IValidateRepository
 
-        Public Sub UpdateStatus(ByVal validationID As Object, ByVal calculatedStatus As Validation.StatusEnum) Implements Brinofen.Data.Core.DataValidation.Validate.Interfaces.IValidateRepository.UpdateStatus
+        Public Sub UpdateStatus(ByVal validationID As Object, ByVal calculatedStatus As Validation.StatusEnum) Implements IValidateRepository.UpdateStatus
             DataUtility.ExecuteNonQuery("Validate_UpdateStatus", RepositoryMapper.Parameters("validationID,calculatedStatus", validationID, calculatedStatus))
         End Sub
     End Class

@@ -1,13 +1,14 @@
 Imports System.Data.SqlClient
 Imports Brinofen.BusinessObjects.Projections
 Imports Brinofen.Common.Utils
+Imports Brinofen.Data.Core.Interfaces.Operations.Forecasting
 
 Namespace Global.Brinofen.Data.Core.Operations.Forecasting
 
     Partial Public Class ForecastingRollingCacheRepository
-        Implements Brinofen.Data.Core.Interfaces.Operations.Forecasting.IForecastingRollingCacheRepository
+        Implements IForecastingRollingCacheRepository
 
-        Public Sub ClearAllCacheData() Implements Brinofen.Data.Core.Interfaces.Operations.Forecasting.IForecastingRollingCacheRepository.ClearAllCacheData
+        Public Sub ClearAllCacheData() Implements IForecastingRollingCacheRepository.ClearAllCacheData
             DataUtility.ExecuteNonQuery("ForecastingRollingCache_ClearAllCacheData", New SqlParameter() {})
         End Sub
     End Class

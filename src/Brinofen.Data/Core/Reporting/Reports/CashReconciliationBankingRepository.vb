@@ -1,12 +1,13 @@
 Imports System.Data.SqlClient
 Imports Brinofen.BusinessObjects.Reporting
+Imports Brinofen.Data.Core.Interfaces.Reporting.Reports
 
 Namespace Global.Brinofen.Data.Core.Reporting.Reports
 
     Partial Public Class CashReconciliationBankingRepository
-        Implements Brinofen.Data.Core.Interfaces.Reporting.Reports.ICashReconciliationBankingRepository
+        Implements ICashReconciliationBankingRepository
 
-        Public Function GetCashReconciliationBankingList(ByVal entityID As Long, ByVal fromDate As Date, ByVal toDate As Date) As CashReconciliationBankingList Implements Brinofen.Data.Core.Interfaces.Reporting.Reports.ICashReconciliationBankingRepository.GetCashReconciliationBankingList
+        Public Function GetCashReconciliationBankingList(ByVal entityID As Long, ByVal fromDate As Date, ByVal toDate As Date) As CashReconciliationBankingList Implements ICashReconciliationBankingRepository.GetCashReconciliationBankingList
             Using reader As IDataReader = DataUtility.ExecuteReader("CashReconciliationBanking_GetCashReconciliationBankingList", RepositoryMapper.Parameters("entityID,fromDate,toDate", entityID, fromDate, toDate))
                 Return RepositoryMapper.ReadList(Of CashReconciliationBankingList)(reader)
             End Using
