@@ -353,40 +353,40 @@ Namespace Global.Brinofen.Data
 
         Public Shared Function qryMMSBanking_UpdateAndOverrideBankedOnSalesSummary(
             ByVal entityID As Long,
-            ByVal value2 As Object,
+            ByVal dateValue As Object,
             ByVal amount As Double,
             Optional ByVal transaction As SqlTransaction = Nothing,
             Optional ByVal timeout As Integer = 0,
             Optional ByVal flag As Boolean = False) As Integer
             Return DataUtility.ExecuteNonQuery("qryMMSBanking_UpdateAndOverrideBankedOnSalesSummary", {
                 New SqlParameter("@entityID", entityID),
-                New SqlParameter("@value2", value2),
+                New SqlParameter("@dateValue", dateValue),
                 New SqlParameter("@amount", amount)}, Nothing, transaction, timeout)
         End Function
 
         Public Shared Function qryMMSBanking_UpdateBankedOnSalesSummary(
             ByVal entityID As Long,
-            ByVal bankingDate As Date,
+            ByVal dateValue As Date,
             ByVal amount As Double,
             Optional ByVal transaction As SqlTransaction = Nothing,
             Optional ByVal timeout As Integer = 0,
             Optional ByVal flag As Boolean = False) As Integer
             Return DataUtility.ExecuteNonQuery("qryMMSBanking_UpdateBankedOnSalesSummary", {
                 New SqlParameter("@entityID", entityID),
-                New SqlParameter("@bankingDate", bankingDate),
+                New SqlParameter("@dateValue", dateValue),
                 New SqlParameter("@amount", amount)}, Nothing, transaction, timeout)
         End Function
 
         Public Shared Function qryMMSBanking_UpdateEftposOnSalesSummary(
             ByVal entityID As Long,
-            ByVal value2 As Object,
+            ByVal dateValue As Object,
             ByVal eftpos As Double,
             Optional ByVal transaction As SqlTransaction = Nothing,
             Optional ByVal timeout As Integer = 0,
             Optional ByVal flag As Boolean = False) As Integer
             Return DataUtility.ExecuteNonQuery("qryMMSBanking_UpdateEftposOnSalesSummary", {
                 New SqlParameter("@entityID", entityID),
-                New SqlParameter("@value2", value2),
+                New SqlParameter("@dateValue", dateValue),
                 New SqlParameter("@eftpos", eftpos)}, Nothing, transaction, timeout)
         End Function
 

@@ -6,7 +6,7 @@ Namespace Global.Brinofen.Data
 
         Public Function qryMMSBankingEftposRecon_InsertOrUpdateAmountDeposit(
             ByVal entityID As Long,
-            ByVal value2 As Object,
+            ByVal dateValue As Object,
             ByVal bankingCloseID As Long,
             ByVal eftpos As Decimal,
             ByVal value5 As Decimal,
@@ -15,7 +15,7 @@ Namespace Global.Brinofen.Data
             Optional ByVal flag As Boolean = False) As Integer
             Return DataUtility.ExecuteNonQuery("qryMMSBankingEftposRecon_InsertOrUpdateAmountDeposit", {
                 New SqlParameter("@entityID", entityID),
-                New SqlParameter("@value2", value2),
+                New SqlParameter("@dateValue", dateValue),
                 New SqlParameter("@bankingCloseID", bankingCloseID),
                 New SqlParameter("@eftpos", eftpos),
                 New SqlParameter("@value5", value5)}, Nothing, transaction, timeout)

@@ -6,21 +6,21 @@ Namespace Global.Brinofen.Data
 
         Public Function qryRENVATECBankingTransaction_CheckPettyCashExists(
             ByVal transactionPettyCashID As Long,
-            ByRef value2 As Boolean,
+            ByRef count As Boolean,
             Optional ByVal transaction As SqlTransaction = Nothing) As Integer
-            Dim value2Parameter As New SqlParameter("@value2", value2) With {.Direction = ParameterDirection.Output}
-            Dim result As Integer = DataUtility.ExecuteNonQuery("qryRENVATECBankingTransaction_CheckPettyCashExists", {New SqlParameter("@transactionPettyCashID", transactionPettyCashID), value2Parameter}, Nothing, transaction)
-            value2 = If(IsDBNull(value2Parameter.Value), Nothing, value2Parameter.Value)
+            Dim countParameter As New SqlParameter("@count", count) With {.Direction = ParameterDirection.Output}
+            Dim result As Integer = DataUtility.ExecuteNonQuery("qryRENVATECBankingTransaction_CheckPettyCashExists", {New SqlParameter("@transactionPettyCashID", transactionPettyCashID), countParameter}, Nothing, transaction)
+            count = If(IsDBNull(countParameter.Value), Nothing, countParameter.Value)
             Return result
         End Function
 
         Public Function qryRENVATECBankingTransaction_CheckPettyCashUpdate(
             ByVal transactionPettyCashID As Long,
-            ByVal value2 As Boolean,
+            ByVal count As Boolean,
             Optional ByVal transaction As SqlTransaction = Nothing) As Integer
             Return DataUtility.ExecuteNonQuery("qryRENVATECBankingTransaction_CheckPettyCashUpdate", {
                 New SqlParameter("@transactionPettyCashID", transactionPettyCashID),
-                New SqlParameter("@value2", value2)}, Nothing, transaction)
+                New SqlParameter("@count", count)}, Nothing, transaction)
         End Function
 
         Public Function qryRENVATECBankingTransaction_DeleteByBankingTransaction(

@@ -14,7 +14,7 @@ Namespace Global.Brinofen.Data
 
         Public Shared Function qryRENVATECCashDeposits_Insert(
             ByVal entityID As Long,
-            ByVal value2 As Object,
+            ByVal dateValue As Object,
             ByVal amount As Double,
             ByVal userName As String,
             Optional ByVal transaction As SqlTransaction = Nothing,
@@ -22,7 +22,7 @@ Namespace Global.Brinofen.Data
             Optional ByVal flag As Boolean = False) As Integer
             Return DataUtility.ExecuteNonQuery("qryRENVATECCashDeposits_Insert", {
                 New SqlParameter("@entityID", entityID),
-                New SqlParameter("@value2", value2),
+                New SqlParameter("@dateValue", dateValue),
                 New SqlParameter("@amount", amount),
                 New SqlParameter("@userName", userName)}, Nothing, transaction, timeout)
         End Function

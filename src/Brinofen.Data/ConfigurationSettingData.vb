@@ -28,11 +28,11 @@ Namespace Global.Brinofen.Data
 
         Public Shared Function qryRENVATECConfigurationSetting_UpdateValue(
             ByVal configurationEnum As Integer,
-            ByVal value2 As String,
+            ByVal value As String,
             Optional ByVal transaction As SqlTransaction = Nothing,
             Optional ByVal timeout As Integer = 0,
             Optional ByVal flag As Boolean = False) As Integer
-            Return DataUtility.ExecuteNonQuery("qryRENVATECConfigurationSetting_UpdateValue", {New SqlParameter("@configurationEnum", configurationEnum), New SqlParameter("@value2", value2)}, Nothing, transaction, timeout)
+            Return DataUtility.ExecuteNonQuery("qryRENVATECConfigurationSetting_UpdateValue", {New SqlParameter("@configurationEnum", configurationEnum), New SqlParameter("@value", value)}, Nothing, transaction, timeout)
         End Function
     End Class
 

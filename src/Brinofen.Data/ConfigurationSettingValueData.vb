@@ -21,7 +21,7 @@ Namespace Global.Brinofen.Data
         Public Shared Function qryRENVATECConfigurationSettingValue_Insert(
             ByVal configurationSettingID As Integer,
             ByVal configurationTemplateID As Integer,
-            ByVal value3 As String,
+            ByVal value As String,
             ByVal configurationSettingValueID As Integer,
             Optional ByVal transaction As SqlTransaction = Nothing,
             Optional ByVal timeout As Integer = 0,
@@ -29,7 +29,7 @@ Namespace Global.Brinofen.Data
             Return DataUtility.ExecuteNonQuery("qryRENVATECConfigurationSettingValue_Insert", {
                 New SqlParameter("@configurationSettingID", configurationSettingID),
                 New SqlParameter("@configurationTemplateID", configurationTemplateID),
-                New SqlParameter("@value3", value3),
+                New SqlParameter("@value", value),
                 New SqlParameter("@configurationSettingValueID", configurationSettingValueID)}, Nothing, transaction, timeout)
         End Function
 
@@ -53,13 +53,13 @@ Namespace Global.Brinofen.Data
 
         Public Shared Function qryRENVATECConfigurationSettingValue_Update(
             ByVal configurationSettingValueID As Integer,
-            ByVal value2 As String,
+            ByVal value As String,
             Optional ByVal transaction As SqlTransaction = Nothing,
             Optional ByVal timeout As Integer = 0,
             Optional ByVal flag As Boolean = False) As Integer
             Return DataUtility.ExecuteNonQuery("qryRENVATECConfigurationSettingValue_Update", {
                 New SqlParameter("@configurationSettingValueID", configurationSettingValueID),
-                New SqlParameter("@value2", value2)}, Nothing, transaction, timeout)
+                New SqlParameter("@value", value)}, Nothing, transaction, timeout)
         End Function
     End Class
 

@@ -45,13 +45,13 @@ Namespace Global.Brinofen.Data
 
         Public Shared Function qryMMSPOSDay_GetByDateAndEntity(
             ByVal entityID As Long,
-            ByVal value2 As Object,
+            ByVal dateValue As Object,
             Optional ByVal tableName As String = "table0",
             Optional ByVal connection As SqlConnection = Nothing,
             Optional ByVal transaction As SqlTransaction = Nothing,
             Optional ByVal timeout As Integer = 0,
             Optional ByVal flag As Boolean = False) As DataSet
-            Return DataUtility.ExecuteDataSet("qryMMSPOSDay_GetByDateAndEntity", {New SqlParameter("@entityID", entityID), New SqlParameter("@value2", value2)}, tableName, connection, transaction, timeout)
+            Return DataUtility.ExecuteDataSet("qryMMSPOSDay_GetByDateAndEntity", {New SqlParameter("@entityID", entityID), New SqlParameter("@dateValue", dateValue)}, tableName, connection, transaction, timeout)
         End Function
 
         Public Shared Function qryMMSPOSDay_GetByOpenDate(

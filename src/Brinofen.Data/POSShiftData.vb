@@ -52,7 +52,7 @@ Namespace Global.Brinofen.Data
             ByVal entityID As Long,
             ByVal clerkID As Integer,
             ByVal clerkname As String,
-            ByVal value4 As Object,
+            ByVal dateValue As Object,
             Optional ByVal tableName As String = "table0",
             Optional ByVal connection As SqlConnection = Nothing,
             Optional ByVal transaction As SqlTransaction = Nothing) As DataSet
@@ -60,7 +60,7 @@ Namespace Global.Brinofen.Data
                 New SqlParameter("@entityID", entityID),
                 New SqlParameter("@clerkID", clerkID),
                 New SqlParameter("@clerkname", clerkname),
-                New SqlParameter("@value4", value4)}, tableName, connection, transaction)
+                New SqlParameter("@dateValue", dateValue)}, tableName, connection, transaction)
         End Function
 
         Public Shared Function qryMMSPOSShift_GetPreviousShiftByCashierForCurrentDay(

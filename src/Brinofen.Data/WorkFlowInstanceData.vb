@@ -53,11 +53,11 @@ Namespace Global.Brinofen.Data
 
         Public Shared Function qryRENVATECWorkFlow_InstanceExists(
             ByVal entityId As Long,
-            ByVal value2 As Object,
+            ByVal dateValue As Object,
             Optional ByVal tableName As String = "table0",
             Optional ByVal connection As SqlConnection = Nothing,
             Optional ByVal transaction As SqlTransaction = Nothing) As DataSet
-            Return DataUtility.ExecuteDataSet("qryRENVATECWorkFlow_InstanceExists", {New SqlParameter("@entityId", entityId), New SqlParameter("@value2", value2)}, tableName, connection, transaction)
+            Return DataUtility.ExecuteDataSet("qryRENVATECWorkFlow_InstanceExists", {New SqlParameter("@entityId", entityId), New SqlParameter("@dateValue", dateValue)}, tableName, connection, transaction)
         End Function
 
         Public Shared Function qryRENVATECWorkFlow_MarkWorkFlowActionItemInstanceComplete(
