@@ -12,10 +12,10 @@ Namespace Global.Brinofen.Data.Cash
             ByVal transactionCashDepositID As Object,
             ByVal financialGroupID As Object,
             ByVal amount As Decimal,
-            ByVal value4 As Double) Implements ICashDepositFinancialGroupRepository.UpdateAmountQuantity
+            ByVal count As Double) Implements ICashDepositFinancialGroupRepository.UpdateAmountQuantity
             DataUtility.ExecuteNonQuery("CashDepositFinancialGroup_UpdateAmountQuantity", RepositoryMapper.Parameters(
-                "transactionCashDepositID,financialGroupID,amount,value4",
-                transactionCashDepositID, financialGroupID, amount, value4))
+                "transactionCashDepositID,financialGroupID,amount,count",
+                transactionCashDepositID, financialGroupID, amount, count))
         End Sub
 
         Public Function UpdateForCashier(

@@ -1,6 +1,7 @@
 Imports System.Data.SqlClient
+Imports Brinofen.Data
 
-Namespace Global.Brinofen.Data.Core.Inventory
+Namespace Inventory.Data.Core.Inventory
 
     Public Class VendorEntityItemSubstituteRepository
 

@@ -2,7 +2,7 @@ Imports System.Data.SqlClient
 Imports Brinofen.BusinessObjects
 Imports Brinofen.Inventory.BusinessObjects
 
-Namespace Global.Brinofen.Inventory.Data.Interfaces
+Namespace Inventory.Data.Interfaces
 
     Public Interface IItemRepository
         Function GetItemByItemID(ByVal itemID As Long) As Item

@@ -1,6 +1,6 @@
 Imports System.Data.SqlClient
 
-Namespace Global.Brinofen.Inventory.Data.Interfaces
+Namespace Inventory.Data.Interfaces
 
     Public Interface ITransfersRepository
     End Interface

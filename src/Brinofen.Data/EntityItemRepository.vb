@@ -1,9 +1,8 @@
 Imports System.Data.SqlClient
 Imports Brinofen.BusinessObjects
-Imports Brinofen.Data
-Imports Brinofen.Inventory.Data.Interfaces
+Imports Brinofen.Services.Inventory.Data.Interfaces
 
-Namespace Global.Brinofen.Inventory.Data
+Namespace Global.Brinofen.Data
 
     Partial Public Class EntityItemRepository
         Implements IEntityItemRepository

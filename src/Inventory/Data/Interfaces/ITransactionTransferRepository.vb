@@ -1,6 +1,6 @@
 Imports System.Data.SqlClient
 
-Namespace Global.Brinofen.Inventory.Data.Interfaces
+Namespace Inventory.Data.Interfaces
 
     Public Interface ITransactionTransferRepository
         Function CheckTransferExists(ByVal target As BusinessObjects.IValidatable) As Boolean

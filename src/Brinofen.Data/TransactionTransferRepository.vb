@@ -1,8 +1,7 @@
 Imports System.Data.SqlClient
-Imports Brinofen.Data
-Imports Brinofen.Inventory.Data.Interfaces
+Imports Brinofen.Services.Inventory.Data.Interfaces
 
-Namespace Global.Brinofen.Inventory.Data
+Namespace Global.Brinofen.Data
 
     Partial Public Class TransactionTransferRepository
         Implements ITransactionTransferRepository

@@ -1,10 +1,9 @@
 Imports System.Data.SqlClient
 Imports Brinofen.BusinessObjects
 Imports Brinofen.Inventory.BusinessObjects
-Imports Brinofen.Data
-Imports Brinofen.Inventory.Data.Interfaces
+Imports Brinofen.Services.Inventory.Data.Interfaces
 
-Namespace Global.Brinofen.Inventory.Data
+Namespace Global.Brinofen.Data
 
     Partial Public Class ItemRepository
         Implements IItemRepository

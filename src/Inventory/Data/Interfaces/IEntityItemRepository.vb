@@ -1,7 +1,7 @@
 Imports System.Data.SqlClient
 Imports Brinofen.BusinessObjects
 
-Namespace Global.Brinofen.Inventory.Data.Interfaces
+Namespace Inventory.Data.Interfaces
 
     Public Interface IEntityItemRepository
         Sub SyncAutoOrderTypeForSuggestedOrderEntityItems(ByVal entityId As Long)
