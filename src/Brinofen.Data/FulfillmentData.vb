@@ -228,8 +228,8 @@ Namespace Global.Brinofen.Data
             ByVal packQty As Object,
             ByVal dispatchQty As Object,
             ByVal returnQty As Object,
-            ByVal getValueOrDefault As Object,
-            ByVal getValueOrDefault2 As Object,
+            ByVal generatedSupplyOrderID As Object,
+            ByVal generatedProductionOrderID As Object,
             ByVal transactionFulfillmentOrderDetailID As Object,
             Optional ByVal transaction As SqlTransaction = Nothing) As Integer
             Return DataUtility.ExecuteNonQuery("qryRENVATECTransactionFulfillmentOrderDetail_Insert", {
@@ -242,8 +242,8 @@ Namespace Global.Brinofen.Data
                 New SqlParameter("@packQty", packQty),
                 New SqlParameter("@dispatchQty", dispatchQty),
                 New SqlParameter("@returnQty", returnQty),
-                New SqlParameter("@getValueOrDefault", getValueOrDefault),
-                New SqlParameter("@getValueOrDefault2", getValueOrDefault2),
+                New SqlParameter("@generatedSupplyOrderID", generatedSupplyOrderID),
+                New SqlParameter("@generatedProductionOrderID", generatedProductionOrderID),
                 New SqlParameter("@transactionFulfillmentOrderDetailID", transactionFulfillmentOrderDetailID)}, Nothing, transaction)
         End Function
 
@@ -256,8 +256,8 @@ Namespace Global.Brinofen.Data
             ByVal packQty As Object,
             ByVal dispatchQty As Object,
             ByVal returnQty As Object,
-            ByVal valueOrDefault As Object,
-            ByVal valueOrDefault2 As Object,
+            ByVal generatedSupplyOrderID As Object,
+            ByVal generatedProductionOrderID As Object,
             Optional ByVal transaction As SqlTransaction = Nothing) As Integer
             Return DataUtility.ExecuteNonQuery("qryRENVATECTransactionFulfillmentOrderDetail_Update", {
                 New SqlParameter("@transactionFulfillmentOrderDetailID", transactionFulfillmentOrderDetailID),
@@ -268,8 +268,8 @@ Namespace Global.Brinofen.Data
                 New SqlParameter("@packQty", packQty),
                 New SqlParameter("@dispatchQty", dispatchQty),
                 New SqlParameter("@returnQty", returnQty),
-                New SqlParameter("@valueOrDefault", valueOrDefault),
-                New SqlParameter("@valueOrDefault2", valueOrDefault2)}, Nothing, transaction)
+                New SqlParameter("@generatedSupplyOrderID", generatedSupplyOrderID),
+                New SqlParameter("@generatedProductionOrderID", generatedProductionOrderID)}, Nothing, transaction)
         End Function
 
         Public Function qryRENVATECTransactionFulfillmentOrderDetails_ListByTransactionFulfillmentOrderDetailID_Reader(

@@ -1,4 +1,5 @@
 Imports System.Data.SqlClient
+Imports Brinofen.Common.Interfaces.Model
 Imports Brinofen.Common.Contracts
 
 Namespace Global.Brinofen.Data

@@ -2,6 +2,7 @@ Imports System.Data.SqlClient
 Imports Brinofen.BusinessObjects
 Imports Brinofen.BusinessObjects.MxCustomisation
 Imports Brinofen.Ordering.BusinessObjects
+Imports Brinofen.Services.Models
 Imports Brinofen.Data
 Imports Brinofen.Ordering.Data.Interfaces
 

@@ -1,4 +1,5 @@
 Imports System.Data.SqlClient
+Imports Brinofen.Common.Interfaces.Model
 
 Namespace Global.Brinofen.Common.Contracts
 
