@@ -210,12 +210,12 @@ Namespace Global.Brinofen.Data
         Public Shared Function qryMMSCheckedListInstance_GetByActionItemDetails_Reader(
             ByVal entityID As Long,
             ByVal actionItemID As Integer,
-            ByVal value3 As Object,
+            ByVal actionItemDate As Object,
             Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader
             Return DataUtility.ExecuteReader("qryMMSCheckedListInstance_GetByActionItemDetails", {
                 New SqlParameter("@entityID", entityID),
                 New SqlParameter("@actionItemID", actionItemID),
-                New SqlParameter("@value3", value3)}, Nothing, transaction)
+                New SqlParameter("@actionItemDate", actionItemDate)}, Nothing, transaction)
         End Function
 
         Public Shared Function qryMMSCheckedListInstance_GetWithDetails_2_Reader(

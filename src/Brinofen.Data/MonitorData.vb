@@ -66,10 +66,10 @@ Namespace Global.Brinofen.Data
             ByVal warningMaxThreshold As Object,
             ByVal errorMinThreshold As Object,
             ByVal errorMaxThreshold As Object,
-            ByVal value9 As Object,
+            ByVal restrictToTradingTimes As Object,
             ByVal alarmActive As Object,
             ByVal reactivateAlarm As Object,
-            ByVal value12 As Object,
+            ByVal inUse As Object,
             ByVal alarmWarningRepeatHours As Object,
             ByVal alarmErrorRepeatHours As Object,
             Optional ByVal transaction As SqlTransaction = Nothing) As Object
@@ -82,10 +82,10 @@ Namespace Global.Brinofen.Data
                 New SqlParameter("@warningMaxThreshold", warningMaxThreshold),
                 New SqlParameter("@errorMinThreshold", errorMinThreshold),
                 New SqlParameter("@errorMaxThreshold", errorMaxThreshold),
-                New SqlParameter("@value9", value9),
+                New SqlParameter("@restrictToTradingTimes", restrictToTradingTimes),
                 New SqlParameter("@alarmActive", alarmActive),
                 New SqlParameter("@reactivateAlarm", reactivateAlarm),
-                New SqlParameter("@value12", value12),
+                New SqlParameter("@inUse", inUse),
                 New SqlParameter("@alarmWarningRepeatHours", alarmWarningRepeatHours),
                 New SqlParameter("@alarmErrorRepeatHours", alarmErrorRepeatHours)}, Nothing, transaction)
         End Function

@@ -157,31 +157,31 @@ Namespace Global.Brinofen.Data
             ByVal reportID As Long,
             ByVal title As String,
             ByVal notes As String,
-            ByVal value4 As Object,
-            ByVal value5 As Object,
+            ByVal active As Object,
+            ByVal securityGroupOverride As Object,
             ByVal defaultReportFormat As String,
             Optional ByVal transaction As SqlTransaction = Nothing) As Integer
             Return DataUtility.ExecuteNonQuery("qryRENVATECReportNotes_Insert", {
                 New SqlParameter("@reportID", reportID),
                 New SqlParameter("@title", title),
                 New SqlParameter("@notes", notes),
-                New SqlParameter("@value4", value4),
-                New SqlParameter("@value5", value5),
+                New SqlParameter("@active", active),
+                New SqlParameter("@securityGroupOverride", securityGroupOverride),
                 New SqlParameter("@defaultReportFormat", defaultReportFormat)}, Nothing, transaction)
         End Function
 
         Public Shared Function qryRENVATECReportNotes_UpdateActiveAndNotes(
             ByVal reportID As Long,
             ByVal notes As String,
-            ByVal value3 As Object,
-            ByVal value4 As Object,
+            ByVal active As Object,
+            ByVal securityGroupOverride As Object,
             ByVal defaultReportFormat As String,
             Optional ByVal transaction As SqlTransaction = Nothing) As Integer
             Return DataUtility.ExecuteNonQuery("qryRENVATECReportNotes_UpdateActiveAndNotes", {
                 New SqlParameter("@reportID", reportID),
                 New SqlParameter("@notes", notes),
-                New SqlParameter("@value3", value3),
-                New SqlParameter("@value4", value4),
+                New SqlParameter("@active", active),
+                New SqlParameter("@securityGroupOverride", securityGroupOverride),
                 New SqlParameter("@defaultReportFormat", defaultReportFormat)}, Nothing, transaction)
         End Function
 

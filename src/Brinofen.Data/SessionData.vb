@@ -152,7 +152,7 @@ Namespace Global.Brinofen.Data
             ByVal serviceType As String,
             ByVal commandType As String,
             ByVal commandText As String,
-            ByVal value5 As Object,
+            ByVal preventDuplicates As Object,
             ByVal multiCommand As Byte,
             ByRef newId As Integer,
             Optional ByVal transaction As SqlTransaction = Nothing) As Integer
@@ -162,7 +162,7 @@ Namespace Global.Brinofen.Data
                 New SqlParameter("@serviceType", serviceType),
                 New SqlParameter("@commandType", commandType),
                 New SqlParameter("@commandText", commandText),
-                New SqlParameter("@value5", value5),
+                New SqlParameter("@preventDuplicates", preventDuplicates),
                 New SqlParameter("@multiCommand", multiCommand),
                 newIdParameter}, Nothing, transaction)
             newId = If(IsDBNull(newIdParameter.Value), Nothing, newIdParameter.Value)

@@ -390,14 +390,14 @@ Namespace Global.Brinofen.Data
         Public Shared Function qryMMSTransactionStockCountLocation_Update(
             ByVal lID As Long,
             ByVal applyDate As Object,
-            ByVal value3 As Object,
+            ByVal originalApplyDate As Object,
             ByVal sStockCountName As String,
             ByVal value5 As Integer,
             Optional ByVal transaction As SqlTransaction = Nothing) As Integer
             Return DataUtility.ExecuteNonQuery("qryMMSTransactionStockCountLocation_Update", {
                 New SqlParameter("@lID", lID),
                 New SqlParameter("@applyDate", applyDate),
-                New SqlParameter("@value3", value3),
+                New SqlParameter("@originalApplyDate", originalApplyDate),
                 New SqlParameter("@sStockCountName", sStockCountName),
                 New SqlParameter("@value5", value5)}, Nothing, transaction)
         End Function

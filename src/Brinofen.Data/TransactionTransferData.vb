@@ -68,7 +68,7 @@ Namespace Global.Brinofen.Data
             ByVal transferUnitCost As Decimal,
             ByVal code As String,
             ByVal description As String,
-            ByVal value14 As Object,
+            ByVal vendorID As Object,
             Optional ByVal transaction As SqlTransaction = Nothing) As Integer
             Return DataUtility.ExecuteNonQuery("qryMMSTransactionTransferDetail_Insert", {
                 New SqlParameter("@transactionTransferID", transactionTransferID),
@@ -84,7 +84,7 @@ Namespace Global.Brinofen.Data
                 New SqlParameter("@transferUnitCost", transferUnitCost),
                 New SqlParameter("@code", code),
                 New SqlParameter("@description", description),
-                New SqlParameter("@value14", value14)}, Nothing, transaction)
+                New SqlParameter("@vendorID", vendorID)}, Nothing, transaction)
         End Function
 
         Public Shared Function qryMMSTransactionTransferDetail_ListByTransactionTransferID(
