@@ -210,7 +210,7 @@ Namespace Global.Brinofen.Data
         Public Shared Function qryMMSCheckedListInstance_GetByActionItemDetails_Reader(
             ByVal entityID As Long,
             ByVal actionItemID As Integer,
-            ByVal actionItemDate As Object,
+            ByVal actionItemDate As DateTime,
             Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader
             Return DataUtility.ExecuteReader("qryMMSCheckedListInstance_GetByActionItemDetails", {
                 New SqlParameter("@entityID", entityID),

@@ -956,7 +956,7 @@ Namespace Global.Brinofen.Data
             ByVal zeroLineOnDeliveryFlag As Object,
             ByVal receiveUnitID As Object,
             ByVal source As String,
-            ByVal taxCodeID As Object,
+            ByVal taxCodeID As Short,
             ByVal taxEffectiveFrom As Object,
             ByVal taxDiscontinueFrom As Object,
             ByVal defaultTaxStatus As Short,

@@ -66,10 +66,10 @@ Namespace Global.Brinofen.Data
             ByVal warningMaxThreshold As Object,
             ByVal errorMinThreshold As Object,
             ByVal errorMaxThreshold As Object,
-            ByVal restrictToTradingTimes As Object,
+            ByVal restrictToTradingTimes As Integer,
             ByVal alarmActive As Object,
             ByVal reactivateAlarm As Object,
-            ByVal inUse As Object,
+            ByVal inUse As Integer,
             ByVal alarmWarningRepeatHours As Object,
             ByVal alarmErrorRepeatHours As Object,
             Optional ByVal transaction As SqlTransaction = Nothing) As Object

@@ -157,8 +157,8 @@ Namespace Global.Brinofen.Data
             ByVal reportID As Long,
             ByVal title As String,
             ByVal notes As String,
-            ByVal active As Object,
-            ByVal securityGroupOverride As Object,
+            ByVal active As Integer,
+            ByVal securityGroupOverride As Integer,
             ByVal defaultReportFormat As String,
             Optional ByVal transaction As SqlTransaction = Nothing) As Integer
             Return DataUtility.ExecuteNonQuery("qryRENVATECReportNotes_Insert", {
@@ -173,8 +173,8 @@ Namespace Global.Brinofen.Data
         Public Shared Function qryRENVATECReportNotes_UpdateActiveAndNotes(
             ByVal reportID As Long,
             ByVal notes As String,
-            ByVal active As Object,
-            ByVal securityGroupOverride As Object,
+            ByVal active As Integer,
+            ByVal securityGroupOverride As Integer,
             ByVal defaultReportFormat As String,
             Optional ByVal transaction As SqlTransaction = Nothing) As Integer
             Return DataUtility.ExecuteNonQuery("qryRENVATECReportNotes_UpdateActiveAndNotes", {

@@ -58,7 +58,7 @@ Namespace Global.Brinofen.Data
             ByVal grossSales As Object,
             ByVal tax As Object,
             ByVal fullName As Object,
-            ByVal value6 As Object,
+            ByVal value6 As Integer,
             ByVal startDate As DateTime,
             ByVal endDate As DateTime,
             ByVal periodNo As Integer,

@@ -152,7 +152,7 @@ Namespace Global.Brinofen.Data
             ByVal serviceType As String,
             ByVal commandType As String,
             ByVal commandText As String,
-            ByVal preventDuplicates As Object,
+            ByVal preventDuplicates As Integer,
             ByVal multiCommand As Byte,
             ByRef newId As Integer,
             Optional ByVal transaction As SqlTransaction = Nothing) As Integer

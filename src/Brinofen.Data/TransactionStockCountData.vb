@@ -390,7 +390,7 @@ Namespace Global.Brinofen.Data
         Public Shared Function qryMMSTransactionStockCountLocation_Update(
             ByVal lID As Long,
             ByVal applyDate As Object,
-            ByVal originalApplyDate As Object,
+            ByVal originalApplyDate As DateTime,
             ByVal sStockCountName As String,
             ByVal value5 As Integer,
             Optional ByVal transaction As SqlTransaction = Nothing) As Integer

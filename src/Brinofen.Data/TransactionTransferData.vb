@@ -68,7 +68,7 @@ Namespace Global.Brinofen.Data
             ByVal transferUnitCost As Decimal,
             ByVal code As String,
             ByVal description As String,
-            ByVal vendorID As Object,
+            ByVal vendorID As Long,
             Optional ByVal transaction As SqlTransaction = Nothing) As Integer
             Return DataUtility.ExecuteNonQuery("qryMMSTransactionTransferDetail_Insert", {
                 New SqlParameter("@transactionTransferID", transactionTransferID),

@@ -8,7 +8,7 @@ Namespace Global.Brinofen.Data.Core.Administration
             ByVal exportEntityID As Object,
             ByVal accSystemID As Object,
             ByVal pettyCashTypeID As Object,
-            ByVal pettyCashSubTypeID As Object,
+            ByVal pettyCashSubTypeID As Integer,
             ByVal accountNumber As Object,
             ByVal accountName As Object,
             ByVal accountNumberAdditional As Object,
