@@ -8,14 +8,11 @@ Namespace Global.Brinofen.MdxData.Sales
         Public Shared Function LastYearSalesItemProductMixByDateRange(
             ByVal entityID As Long,
             ByVal startDate As DateTime,
-            ByVal endDate As DateTime,
-            Optional ByVal tableName As String = "table0",
-            Optional ByVal connection As SqlConnection = Nothing,
-            Optional ByVal transaction As SqlTransaction = Nothing) As DataSet
+            ByVal endDate As DateTime) As DataSet
             Return DataUtility.ExecuteDataSet("LastYearSalesItemProductMixByDateRange", {
                 New SqlParameter("@entityID", entityID),
                 New SqlParameter("@startDate", startDate),
-                New SqlParameter("@endDate", endDate)}, tableName, connection, transaction)
+                New SqlParameter("@endDate", endDate)})
         End Function
     End Class
 
