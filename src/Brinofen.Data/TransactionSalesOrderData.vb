@@ -133,9 +133,8 @@ Namespace Global.Brinofen.Data
             ByVal orderNote As String,
             ByVal requiredDate As Date,
             ByVal daysToCover As Integer,
-            ByVal transactionValue As Object,
-            ByVal orderReference As Object,
-            Optional ByVal transaction As SqlTransaction = Nothing) As Integer
+            Optional ByVal transaction As SqlTransaction = Nothing,
+            Optional ByVal orderReference As Object = Nothing) As Integer
             Return DataUtility.ExecuteNonQuery("qryMMSTransactionSalesOrder_Update", {
                 New SqlParameter("@id", id),
                 New SqlParameter("@freight", freight),
@@ -144,7 +143,6 @@ Namespace Global.Brinofen.Data
                 New SqlParameter("@orderNote", orderNote),
                 New SqlParameter("@requiredDate", requiredDate),
                 New SqlParameter("@daysToCover", daysToCover),
-                New SqlParameter("@transactionValue", transactionValue),
                 New SqlParameter("@orderReference", orderReference)}, Nothing, transaction)
         End Function
 
