@@ -1,17 +1,16 @@
 Imports System.Data.SqlClient
-Imports Brinofen.Common.Interfaces.Model
 Imports Brinofen.Common.Interfaces
 
 Namespace Global.Brinofen.Data
 
-    Partial Public Class AnnualPartitionMaintenanceRepository
+    Public Class AnnualPartitionMaintenanceRepository
         Implements IAnnualPartitionMaintenanceRepository
 
-        Public Sub RunPartitionMaintenance(
-            ByVal updatePartitionScript As Object,
-            Optional ByVal transaction As SqlTransaction = Nothing) Implements IAnnualPartitionMaintenanceRepository.RunPartitionMaintenance
-            DataUtility.ExecuteNonQuery("AnnualPartitionMaintenance_RunPartitionMaintenance", RepositoryMapper.Parameters("updatePartitionScript", updatePartitionScript), Nothing, transaction)
+        ''' <summary>Runs one table's partition script (TablePurgeInfo's update or purge script).</summary>
+        Public Sub RunPartitionMaintenance(ByVal script As String, ByVal transaction As SqlTransaction) Implements IAnnualPartitionMaintenanceRepository.RunPartitionMaintenance
+            DataUtility.ExecuteNonQuery("AnnualPartitionMaintenance_RunPartitionMaintenance", {New SqlParameter("@script", script)}, Nothing, transaction)
         End Sub
+
     End Class
 
 End Namespace

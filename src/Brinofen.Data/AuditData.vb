@@ -5,25 +5,25 @@ Imports Brinofen.Data
 Public Class AuditData
 
     Public Enum ImportAccessLevel
-        Master
+        Master = 1
     End Enum
 
     Public Enum ImportLogSeverity
-        Info
-        Fail
+        Info = 1
+        Fail = 2
     End Enum
 
     Public Enum ImportAction
-        Validate
+        Validate = 1
     End Enum
 
     Public Enum AuditTypes
-        UserUpdate
+        UserUpdate = 1
     End Enum
 
     Public Enum AuditEventTypes
-        LOAD
-        NO_CHANGE
+        LOAD = 1
+        NO_CHANGE = 2
     End Enum
 
     Public Shared Function qryRENVATECAudit_Delete(ByVal auditID As Object, Optional ByVal transaction As SqlTransaction = Nothing) As Integer
