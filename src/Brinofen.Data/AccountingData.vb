@@ -322,16 +322,16 @@ Namespace Global.Brinofen.Data
         End Function
 
         Public Shared Function qryMMSEntityAccSystemTaxMapping_InsertUpdate(
-            ByVal exportEntityID As Object,
-            ByVal accSystemID As Object,
-            ByVal itemMappingLevel As Object,
-            ByVal itemMappingID As Object,
-            ByVal taxZoneDesc As Object,
-            ByVal accountName As Object,
-            ByVal accountNumber As Object,
-            ByVal taxTypeID As Object,
-            ByVal taxRate As Object,
-            ByVal taxMappingTypeID As Object,
+            ByVal exportEntityID As Long,
+            ByVal accSystemID As Long,
+            ByVal itemMappingLevel As Integer,
+            ByVal itemMappingID As Long,
+            ByVal taxZoneDesc As String,
+            ByVal accountName As String,
+            ByVal accountNumber As String,
+            ByVal taxTypeID As Long,
+            ByVal taxRate As Decimal,
+            ByVal taxMappingTypeID As Long,
             Optional ByVal transaction As SqlTransaction = Nothing,
             Optional ByVal timeout As Integer = 0,
             Optional ByVal flag As Boolean = False) As Integer

@@ -5,8 +5,8 @@ Namespace Global.Brinofen.Data
     Public Class ApplicationData
 
         Public Shared Function qryRENVATECApplication_Insert(
-            ByVal applicationId As Object,
-            ByVal created As Object,
+            ByVal applicationId As Long,
+            ByVal created As DateTime,
             Optional ByVal transaction As SqlTransaction = Nothing) As Integer
             Return DataUtility.ExecuteNonQuery("qryRENVATECApplication_Insert", {New SqlParameter("@applicationId", applicationId), New SqlParameter("@created", created)}, Nothing, transaction)
         End Function

@@ -21,13 +21,13 @@ Namespace Global.Brinofen.Data
         End Function
 
         Public Shared Function qryRENVATECApplicationEntity_Insert(
-            ByVal applicationId As Object,
-            ByVal entityId As Object,
-            ByVal status As Object,
-            ByVal isPreferredInstallVersion As Object,
-            ByVal created As Object,
-            ByVal updated As Object,
-            ByVal applicationEntityId As Object,
+            ByVal applicationId As Long,
+            ByVal entityId As Long,
+            ByVal status As String,
+            ByVal isPreferredInstallVersion As Boolean,
+            ByVal created As DateTime,
+            ByVal updated As DateTime,
+            ByVal applicationEntityId As Long,
             Optional ByVal transaction As SqlTransaction = Nothing) As Integer
             Return DataUtility.ExecuteNonQuery("qryRENVATECApplicationEntity_Insert", {
                 New SqlParameter("@applicationId", applicationId),
@@ -40,12 +40,12 @@ Namespace Global.Brinofen.Data
         End Function
 
         Public Shared Function qryRENVATECApplicationEntity_Update(
-            ByVal applicationId As Object,
-            ByVal entityId As Object,
-            ByVal status As Object,
-            ByVal isPreferredInstallVersion As Object,
-            ByVal created As Object,
-            ByVal updated As Object,
+            ByVal applicationId As Long,
+            ByVal entityId As Long,
+            ByVal status As String,
+            ByVal isPreferredInstallVersion As Boolean,
+            ByVal created As DateTime,
+            ByVal updated As DateTime,
             Optional ByVal transaction As SqlTransaction = Nothing) As Integer
             Return DataUtility.ExecuteNonQuery("qryRENVATECApplicationEntity_Update", {
                 New SqlParameter("@applicationId", applicationId),

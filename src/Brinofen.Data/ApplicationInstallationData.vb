@@ -5,13 +5,13 @@ Namespace Global.Brinofen.Data
     Public Class ApplicationInstallationData
 
         Public Shared Function qryRENVATECApplicationInstallation_Insert(
-            ByVal applicationInstallationId As Object,
-            ByVal applicationId As Object,
-            ByVal entityId As Object,
-            ByVal machineIP As Object,
-            ByVal machineName As Object,
-            ByVal installDate As Object,
-            ByVal synced As Object,
+            ByVal applicationInstallationId As Long,
+            ByVal applicationId As Long,
+            ByVal entityId As Long,
+            ByVal machineIP As String,
+            ByVal machineName As String,
+            ByVal installDate As DateTime,
+            ByVal synced As Boolean,
             Optional ByVal transaction As SqlTransaction = Nothing) As Integer
             Return DataUtility.ExecuteNonQuery("qryRENVATECApplicationInstallation_Insert", {
                 New SqlParameter("@applicationInstallationId", applicationInstallationId),
@@ -24,8 +24,8 @@ Namespace Global.Brinofen.Data
         End Function
 
         Public Shared Function qryRENVATECApplicationInstallation_UpdateSynced(
-            ByVal applicationInstallationId As Object,
-            ByVal synced As Object,
+            ByVal applicationInstallationId As Long,
+            ByVal synced As Boolean,
             Optional ByVal transaction As SqlTransaction = Nothing) As Integer
             Return DataUtility.ExecuteNonQuery("qryRENVATECApplicationInstallation_UpdateSynced", {
                 New SqlParameter("@applicationInstallationId", applicationInstallationId),

@@ -5,12 +5,12 @@ Namespace Global.Brinofen.Data
     Public Class AuditAttendanceData
 
         Public Shared Function qryRENVATECAuditAttendance_Insert(
-            ByVal auditID As Object,
-            ByVal auditDetails As Object,
-            ByVal auditField As Object,
-            ByVal oldValue As Object,
-            ByVal newValue As Object,
-            ByVal auditAttendanceID As Object,
+            ByVal auditID As Long,
+            ByVal auditDetails As String,
+            ByVal auditField As String,
+            ByVal oldValue As String,
+            ByVal newValue As String,
+            ByVal auditAttendanceID As Long,
             Optional ByVal transaction As SqlTransaction = Nothing) As Integer
             Return DataUtility.ExecuteNonQuery("qryRENVATECAuditAttendance_Insert", {
                 New SqlParameter("@auditID", auditID),

@@ -5,13 +5,13 @@ Namespace Global.Brinofen.Data
     Public Class AuditCashDepositData
 
         Public Shared Function qryRENVATECAuditCashDeposit_Insert(
-            ByVal auditID As Object,
-            ByVal auditDetails As Object,
-            ByVal auditField As Object,
-            ByVal oldValue As Object,
-            ByVal newValue As Object,
-            ByVal transactionCashDepositID As Object,
-            ByVal auditCashDepositID As Object,
+            ByVal auditID As Long,
+            ByVal auditDetails As String,
+            ByVal auditField As String,
+            ByVal oldValue As String,
+            ByVal newValue As String,
+            ByVal transactionCashDepositID As Long,
+            ByVal auditCashDepositID As Long,
             Optional ByVal transaction As SqlTransaction = Nothing) As Integer
             Return DataUtility.ExecuteNonQuery("qryRENVATECAuditCashDeposit_Insert", {
                 New SqlParameter("@auditID", auditID),

@@ -5,14 +5,14 @@ Namespace Global.Brinofen.Data
     Public Class AuditDataImportData
 
         Public Shared Function qryRENVATECAuditDataImport_Insert(
-            ByVal auditID As Object,
-            ByVal recordNumber As Object,
-            ByVal dataImportTypeID As Object,
-            ByVal dataImportEventTypeID As Object,
-            ByVal dataImportOperationID As Object,
-            ByVal auditDetails As Object,
-            ByVal importType As Object,
-            ByVal auditDataImportID As Object,
+            ByVal auditID As Long,
+            ByVal recordNumber As Integer,
+            ByVal dataImportTypeID As Integer,
+            ByVal dataImportEventTypeID As Integer,
+            ByVal dataImportOperationID As Integer,
+            ByVal auditDetails As String,
+            ByVal importType As Integer,
+            ByVal auditDataImportID As Long,
             Optional ByVal transaction As SqlTransaction = Nothing) As Integer
             Return DataUtility.ExecuteNonQuery("qryRENVATECAuditDataImport_Insert", {
                 New SqlParameter("@auditID", auditID),

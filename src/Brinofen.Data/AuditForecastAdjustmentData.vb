@@ -5,12 +5,12 @@ Namespace Global.Brinofen.Data
     Public Class AuditForecastAdjustmentData
 
         Public Shared Function qryRENVATECAuditForecastAdjustment_Insert(
-            ByVal auditID As Object,
-            ByVal startDate As Object,
-            ByVal endDate As Object,
+            ByVal auditID As Long,
+            ByVal startDate As DateTime,
+            ByVal endDate As DateTime,
             ByVal adjustmentType As Integer,
-            ByVal adjustmentValue As Object,
-            ByVal reason As Object,
+            ByVal adjustmentValue As Decimal,
+            ByVal reason As String,
             Optional ByVal transaction As SqlTransaction = Nothing) As Integer
             Return DataUtility.ExecuteNonQuery("qryRENVATECAuditForecastAdjustment_Insert", {
                 New SqlParameter("@auditID", auditID),

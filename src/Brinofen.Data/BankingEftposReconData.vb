@@ -22,10 +22,10 @@ Namespace Global.Brinofen.Data
         End Function
 
         Public Function qryRENVATECBankingEftposRecon_AuthoriseByBankingCloseId(
-            ByVal bankingCloseID As Object,
-            ByVal hoConfirmedByUserID As Object,
-            ByVal collected As Object,
-            ByVal amountCollected As Object,
+            ByVal bankingCloseID As Long,
+            ByVal hoConfirmedByUserID As Long,
+            ByVal collected As Boolean,
+            ByVal amountCollected As Decimal,
             Optional ByVal transaction As SqlTransaction = Nothing) As Integer
             Return DataUtility.ExecuteNonQuery("qryRENVATECBankingEftposRecon_AuthoriseByBankingCloseId", {
                 New SqlParameter("@bankingCloseID", bankingCloseID),
@@ -81,11 +81,11 @@ Namespace Global.Brinofen.Data
         End Function
 
         Public Function qryRENVATECBankingEftposRecon_Update(
-            ByVal bankingEftposReconID As Object,
-            ByVal amountDeposit As Object,
-            ByVal cashOut As Object,
-            ByVal amountCollected As Object,
-            ByVal variance As Object,
+            ByVal bankingEftposReconID As Long,
+            ByVal amountDeposit As Decimal,
+            ByVal cashOut As Decimal,
+            ByVal amountCollected As Decimal,
+            ByVal variance As Decimal,
             Optional ByVal transaction As SqlTransaction = Nothing) As Integer
             Return DataUtility.ExecuteNonQuery("qryRENVATECBankingEftposRecon_Update", {
                 New SqlParameter("@bankingEftposReconID", bankingEftposReconID),
@@ -96,13 +96,13 @@ Namespace Global.Brinofen.Data
         End Function
 
         Public Function qryRENVATECBankingEftposRecon_Update_Authorise(
-            ByVal bankingEftposReconID As Object,
-            ByVal amountDeposit As Object,
-            ByVal cashOut As Object,
-            ByVal amountCollected As Object,
-            ByVal variance As Object,
-            ByVal hoConfirmedByUserID As Object,
-            ByVal collected As Object,
+            ByVal bankingEftposReconID As Long,
+            ByVal amountDeposit As Decimal,
+            ByVal cashOut As Decimal,
+            ByVal amountCollected As Decimal,
+            ByVal variance As Decimal,
+            ByVal hoConfirmedByUserID As Long,
+            ByVal collected As Boolean,
             Optional ByVal transaction As SqlTransaction = Nothing) As Integer
             Return DataUtility.ExecuteNonQuery("qryRENVATECBankingEftposRecon_Update_Authorise", {
                 New SqlParameter("@bankingEftposReconID", bankingEftposReconID),

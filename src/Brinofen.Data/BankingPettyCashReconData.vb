@@ -5,7 +5,7 @@ Namespace Global.Brinofen.Data
     Public Class BankingPettyCashReconData
 
         Public Shared Function qryMMSBankingPettyCashRecon_Delete(
-            ByVal bankingPettyCashReconID As Object,
+            ByVal bankingPettyCashReconID As Long,
             Optional ByVal transaction As SqlTransaction = Nothing,
             Optional ByVal timeout As Integer = 0,
             Optional ByVal flag As Boolean = False) As Integer
@@ -37,17 +37,17 @@ Namespace Global.Brinofen.Data
         End Function
 
         Public Shared Function qryMMSBankingPettyCashRecon_InsertReconPettyCash(
-            ByVal entityID As Object,
-            ByVal transactionDate As Object,
-            ByVal bankingCloseID As Object,
-            ByVal reconGLAccountNumber As Object,
-            ByVal reconInvoiceNumber As Object,
-            ByVal reconRegisterId As Object,
-            ByVal reconClerkIDName As Object,
-            ByVal reconComments As Object,
-            ByVal amountDeposit As Object,
-            ByVal taxable As Object,
-            ByVal gst As Object,
+            ByVal entityID As Long,
+            ByVal transactionDate As DateTime,
+            ByVal bankingCloseID As Long,
+            ByVal reconGLAccountNumber As String,
+            ByVal reconInvoiceNumber As String,
+            ByVal reconRegisterId As Long,
+            ByVal reconClerkIDName As String,
+            ByVal reconComments As String,
+            ByVal amountDeposit As Decimal,
+            ByVal taxable As Boolean,
+            ByVal gst As Decimal,
             Optional ByVal transaction As SqlTransaction = Nothing,
             Optional ByVal timeout As Integer = 0,
             Optional ByVal flag As Boolean = False) As Integer
@@ -66,16 +66,16 @@ Namespace Global.Brinofen.Data
         End Function
 
         Public Shared Function qryMMSBankingPettyCashRecon_UpdateAmountCollected(
-            ByVal bankingPettyCashReconID As Object,
-            ByVal bankingCloseID As Object,
-            ByVal reconGLAccountNumber As Object,
-            ByVal taxable As Object,
-            ByVal gst As Object,
-            ByVal amountCollected As Object,
-            ByVal gstCollected As Object,
-            ByVal updateAuthorise As Object,
-            ByVal collected As Object,
-            ByVal hoConfirmedByUserID As Object,
+            ByVal bankingPettyCashReconID As Long,
+            ByVal bankingCloseID As Long,
+            ByVal reconGLAccountNumber As String,
+            ByVal taxable As Boolean,
+            ByVal gst As Decimal,
+            ByVal amountCollected As Decimal,
+            ByVal gstCollected As Decimal,
+            ByVal updateAuthorise As String,
+            ByVal collected As Boolean,
+            ByVal hoConfirmedByUserID As Long,
             ByVal lHoClerkAuth As Boolean,
             Optional ByVal transaction As SqlTransaction = Nothing,
             Optional ByVal timeout As Integer = 0,

@@ -5,10 +5,10 @@ Namespace Global.Brinofen.Data
     Public Class BankingVoucherReconData
 
         Public Shared Function qryMMSBankingVoucherRecon_AuthoriseByBankingCloseId(
-            ByVal bankingCloseID As Object,
-            ByVal hoConfirmedByUserID As Object,
-            ByVal collected As Object,
-            ByVal amountCollected As Object,
+            ByVal bankingCloseID As Long,
+            ByVal hoConfirmedByUserID As Long,
+            ByVal collected As Boolean,
+            ByVal amountCollected As Decimal,
             Optional ByVal transaction As SqlTransaction = Nothing) As Integer
             Return DataUtility.ExecuteNonQuery("qryMMSBankingVoucherRecon_AuthoriseByBankingCloseId", {
                 New SqlParameter("@bankingCloseID", bankingCloseID),
@@ -64,10 +64,10 @@ Namespace Global.Brinofen.Data
         End Function
 
         Public Shared Function qryMMSBankingVoucherRecon_Update(
-            ByVal bankingVoucherReconID As Object,
-            ByVal amount As Object,
-            ByVal amountCollected As Object,
-            ByVal variance As Object,
+            ByVal bankingVoucherReconID As Long,
+            ByVal amount As Decimal,
+            ByVal amountCollected As Decimal,
+            ByVal variance As Decimal,
             Optional ByVal transaction As SqlTransaction = Nothing) As Integer
             Return DataUtility.ExecuteNonQuery("qryMMSBankingVoucherRecon_Update", {
                 New SqlParameter("@bankingVoucherReconID", bankingVoucherReconID),
@@ -77,12 +77,12 @@ Namespace Global.Brinofen.Data
         End Function
 
         Public Shared Function qryMMSBankingVoucherRecon_Update_Authorise(
-            ByVal bankingVoucherReconID As Object,
-            ByVal amount As Object,
-            ByVal amountCollected As Object,
-            ByVal variance As Object,
-            ByVal hoConfirmedByUserID As Object,
-            ByVal collected As Object,
+            ByVal bankingVoucherReconID As Long,
+            ByVal amount As Decimal,
+            ByVal amountCollected As Decimal,
+            ByVal variance As Decimal,
+            ByVal hoConfirmedByUserID As Long,
+            ByVal collected As Boolean,
             Optional ByVal transaction As SqlTransaction = Nothing) As Integer
             Return DataUtility.ExecuteNonQuery("qryMMSBankingVoucherRecon_Update_Authorise", {
                 New SqlParameter("@bankingVoucherReconID", bankingVoucherReconID),

@@ -16,13 +16,13 @@ Namespace Global.Brinofen.Data
         End Function
 
         Public Shared Function qryRENVATECBlanketOrder_Insert(
-            ByVal entityID As Object,
-            ByVal vendorID As Object,
-            ByVal startDate As Object,
-            ByVal endDate As Object,
-            ByVal amount As Object,
-            ByVal externalNo As Object,
-            ByVal blanketOrderID As Object,
+            ByVal entityID As Long,
+            ByVal vendorID As Long,
+            ByVal startDate As DateTime,
+            ByVal endDate As DateTime,
+            ByVal amount As Decimal,
+            ByVal externalNo As String,
+            ByVal blanketOrderID As Long,
             Optional ByVal transaction As SqlTransaction = Nothing,
             Optional ByVal timeout As Integer = 0,
             Optional ByVal flag As Boolean = False) As Integer

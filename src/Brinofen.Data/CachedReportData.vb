@@ -5,7 +5,7 @@ Namespace Global.Brinofen.Data
     Public Class CachedReportData
 
         Public Shared Function qryRENVATECCachedReport_Delete(
-            ByVal cachedReportID As Object,
+            ByVal cachedReportID As Long,
             ByVal updateDate As String,
             Optional ByVal transaction As SqlTransaction = Nothing,
             Optional ByVal timeout As Integer = 0,

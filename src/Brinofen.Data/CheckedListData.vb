@@ -5,11 +5,11 @@ Namespace Global.Brinofen.Data
     Public Class CheckedListData
 
         Public Shared Function qryMMSCheckedList_Insert(
-            ByVal title As Object,
-            ByVal description As Object,
-            ByVal reportLinkName As Object,
-            ByVal active As Object,
-            ByVal checkedListID As Object,
+            ByVal title As String,
+            ByVal description As String,
+            ByVal reportLinkName As String,
+            ByVal active As Boolean,
+            ByVal checkedListID As Long,
             Optional ByVal transaction As SqlTransaction = Nothing) As Integer
             Return DataUtility.ExecuteNonQuery("qryMMSCheckedList_Insert", {
                 New SqlParameter("@title", title),
@@ -34,11 +34,11 @@ Namespace Global.Brinofen.Data
         End Function
 
         Public Shared Function qryMMSCheckedList_Update(
-            ByVal checkedListID As Object,
-            ByVal title As Object,
-            ByVal description As Object,
-            ByVal reportLinkName As Object,
-            ByVal active As Object,
+            ByVal checkedListID As Long,
+            ByVal title As String,
+            ByVal description As String,
+            ByVal reportLinkName As String,
+            ByVal active As Boolean,
             Optional ByVal transaction As SqlTransaction = Nothing) As Integer
             Return DataUtility.ExecuteNonQuery("qryMMSCheckedList_Update", {
                 New SqlParameter("@checkedListID", checkedListID),
@@ -61,30 +61,30 @@ Namespace Global.Brinofen.Data
         End Function
 
         Public Shared Function qryMMSCheckedListDetail_Delete(
-            ByVal checkedListDetailID As Object,
+            ByVal checkedListDetailID As Long,
             Optional ByVal transaction As SqlTransaction = Nothing) As Integer
             Return DataUtility.ExecuteNonQuery("qryMMSCheckedListDetail_Delete", {New SqlParameter("@checkedListDetailID", checkedListDetailID)}, Nothing, transaction)
         End Function
 
         Public Shared Function qryMMSCheckedListDetail_Insert(
-            ByVal checkedListID As Object,
-            ByVal title As Object,
-            ByVal sortOrder As Object,
-            ByVal answerType As Object,
-            ByVal allowedValues As Object,
-            ByVal minScore As Object,
-            ByVal maxScore As Object,
-            ByVal minAcceptable As Object,
-            ByVal maxAcceptable As Object,
-            ByVal weight As Object,
-            ByVal standard As Object,
-            ByVal checkedListCorrectiveActionID As Object,
-            ByVal question As Object,
-            ByVal help As Object,
-            ByVal isOptional As Object,
-            ByVal checkedListDetailCategoryID As Object,
-            ByVal checkedListDetailSubCategoryID As Object,
-            ByVal canAssignUser As Object,
+            ByVal checkedListID As Long,
+            ByVal title As String,
+            ByVal sortOrder As Integer,
+            ByVal answerType As String,
+            ByVal allowedValues As String,
+            ByVal minScore As Decimal,
+            ByVal maxScore As Decimal,
+            ByVal minAcceptable As Decimal,
+            ByVal maxAcceptable As Decimal,
+            ByVal weight As Decimal,
+            ByVal standard As String,
+            ByVal checkedListCorrectiveActionID As Long,
+            ByVal question As String,
+            ByVal help As String,
+            ByVal isOptional As Boolean,
+            ByVal checkedListDetailCategoryID As Long,
+            ByVal checkedListDetailSubCategoryID As Long,
+            ByVal canAssignUser As Boolean,
             ByRef identity As Nullable(Of Integer),
             Optional ByVal transaction As SqlTransaction = Nothing) As Integer
             Dim identityParameter As New SqlParameter("@identity", identity) With {.Direction = ParameterDirection.Output}
@@ -125,25 +125,25 @@ Namespace Global.Brinofen.Data
         End Function
 
         Public Shared Function qryMMSCheckedListDetail_Update(
-            ByVal checkedListDetailID As Object,
-            ByVal checkedListID As Object,
-            ByVal title As Object,
-            ByVal sortOrder As Object,
-            ByVal answerType As Object,
-            ByVal allowedValues As Object,
-            ByVal minScore As Object,
-            ByVal maxScore As Object,
-            ByVal minAcceptable As Object,
-            ByVal maxAcceptable As Object,
-            ByVal weight As Object,
-            ByVal standard As Object,
-            ByVal checkedListCorrectiveActionID As Object,
-            ByVal question As Object,
-            ByVal help As Object,
-            ByVal isOptional As Object,
-            ByVal checkedListDetailCategoryID As Object,
-            ByVal checkedListDetailSubCategoryID As Object,
-            ByVal canAssignUser As Object,
+            ByVal checkedListDetailID As Long,
+            ByVal checkedListID As Long,
+            ByVal title As String,
+            ByVal sortOrder As Integer,
+            ByVal answerType As String,
+            ByVal allowedValues As String,
+            ByVal minScore As Decimal,
+            ByVal maxScore As Decimal,
+            ByVal minAcceptable As Decimal,
+            ByVal maxAcceptable As Decimal,
+            ByVal weight As Decimal,
+            ByVal standard As String,
+            ByVal checkedListCorrectiveActionID As Long,
+            ByVal question As String,
+            ByVal help As String,
+            ByVal isOptional As Boolean,
+            ByVal checkedListDetailCategoryID As Long,
+            ByVal checkedListDetailSubCategoryID As Long,
+            ByVal canAssignUser As Boolean,
             Optional ByVal transaction As SqlTransaction = Nothing) As Integer
             Return DataUtility.ExecuteNonQuery("qryMMSCheckedListDetail_Update", {
                 New SqlParameter("@checkedListDetailID", checkedListDetailID),
@@ -176,15 +176,15 @@ Namespace Global.Brinofen.Data
         End Function
 
         Public Shared Function qryMMSCheckedListGroup_Delete(
-            ByVal groupID As Object,
-            ByVal checkedListID As Object,
+            ByVal groupID As Long,
+            ByVal checkedListID As Long,
             Optional ByVal transaction As SqlTransaction = Nothing) As Integer
             Return DataUtility.ExecuteNonQuery("qryMMSCheckedListGroup_Delete", {New SqlParameter("@groupID", groupID), New SqlParameter("@checkedListID", checkedListID)}, Nothing, transaction)
         End Function
 
         Public Shared Function qryMMSCheckedListGroup_Insert(
-            ByVal groupID As Object,
-            ByVal checkedListID As Object,
+            ByVal groupID As Long,
+            ByVal checkedListID As Long,
             Optional ByVal transaction As SqlTransaction = Nothing) As Integer
             Return DataUtility.ExecuteNonQuery("qryMMSCheckedListGroup_Insert", {New SqlParameter("@groupID", groupID), New SqlParameter("@checkedListID", checkedListID)}, Nothing, transaction)
         End Function
@@ -241,16 +241,16 @@ Namespace Global.Brinofen.Data
         End Function
 
         Public Shared Function qryMMSCheckedListInstance_Insert(
-            ByVal actionItemInstanceID As Object,
-            ByVal title As Object,
-            ByVal description As Object,
-            ByVal isComplete As Object,
-            ByVal userID As Object,
-            ByVal completionDate As Object,
-            ByVal notes As Object,
-            ByVal reportLinkName As Object,
-            ByVal entityID As Object,
-            ByVal checkedListInstanceID As Object,
+            ByVal actionItemInstanceID As Long,
+            ByVal title As String,
+            ByVal description As String,
+            ByVal isComplete As Boolean,
+            ByVal userID As Long,
+            ByVal completionDate As DateTime,
+            ByVal notes As String,
+            ByVal reportLinkName As String,
+            ByVal entityID As Long,
+            ByVal checkedListInstanceID As Long,
             Optional ByVal transaction As SqlTransaction = Nothing) As Integer
             Return DataUtility.ExecuteNonQuery("qryMMSCheckedListInstance_Insert", {
                 New SqlParameter("@actionItemInstanceID", actionItemInstanceID),
@@ -272,15 +272,15 @@ Namespace Global.Brinofen.Data
         End Function
 
         Public Shared Function qryMMSCheckedListInstance_Update(
-            ByVal checkedListInstanceID As Object,
-            ByVal actionItemInstanceID As Object,
-            ByVal title As Object,
-            ByVal description As Object,
-            ByVal isComplete As Object,
-            ByVal userID As Object,
-            ByVal completionDate As Object,
-            ByVal notes As Object,
-            ByVal reportLinkName As Object,
+            ByVal checkedListInstanceID As Long,
+            ByVal actionItemInstanceID As Long,
+            ByVal title As String,
+            ByVal description As String,
+            ByVal isComplete As Boolean,
+            ByVal userID As Long,
+            ByVal completionDate As DateTime,
+            ByVal notes As String,
+            ByVal reportLinkName As String,
             Optional ByVal transaction As SqlTransaction = Nothing) As Integer
             Return DataUtility.ExecuteNonQuery("qryMMSCheckedListInstance_Update", {
                 New SqlParameter("@checkedListInstanceID", checkedListInstanceID),
@@ -295,18 +295,18 @@ Namespace Global.Brinofen.Data
         End Function
 
         Public Shared Function qryMMSCheckedListInstanceCorrectiveAction_Insert(
-            ByVal checkedListInstanceID As Object,
-            ByVal title As Object,
-            ByVal question As Object,
-            ByVal help As Object,
-            ByVal answerType As Object,
-            ByVal allowedValues As Object,
-            ByVal isComplete As Object,
-            ByVal isOptional As Object,
-            ByVal completionDate As Object,
-            ByVal textAnswer As Object,
-            ByVal canAssignUser As Object,
-            ByVal assignedTaskUserID As Object,
+            ByVal checkedListInstanceID As Long,
+            ByVal title As String,
+            ByVal question As String,
+            ByVal help As String,
+            ByVal answerType As String,
+            ByVal allowedValues As String,
+            ByVal isComplete As Boolean,
+            ByVal isOptional As Boolean,
+            ByVal completionDate As DateTime,
+            ByVal textAnswer As String,
+            ByVal canAssignUser As Boolean,
+            ByVal assignedTaskUserID As Long,
             ByRef identity As Nullable(Of Integer),
             Optional ByVal transaction As SqlTransaction = Nothing) As Integer
             Dim identityParameter As New SqlParameter("@identity", identity) With {.Direction = ParameterDirection.Output}
@@ -329,31 +329,31 @@ Namespace Global.Brinofen.Data
         End Function
 
         Public Shared Function qryMMSCheckedListInstanceDetail_Insert(
-            ByVal checkedListInstanceID As Object,
-            ByVal title As Object,
-            ByVal question As Object,
-            ByVal help As Object,
-            ByVal sortOrder As Object,
-            ByVal answerType As Object,
-            ByVal allowedValues As Object,
-            ByVal minScore As Object,
-            ByVal maxScore As Object,
-            ByVal minAcceptable As Object,
-            ByVal maxAcceptable As Object,
-            ByVal weight As Object,
-            ByVal standard As Object,
-            ByVal comment As Object,
-            ByVal isComplete As Object,
-            ByVal isOptional As Object,
-            ByVal completionDate As Object,
-            ByVal textAnswer As Object,
-            ByVal numericAnswer As Object,
-            ByVal checkedListInstanceCorrectiveActionID As Object,
-            ByVal checkedListDetailCategoryID As Object,
-            ByVal checkedListDetailSubCategoryID As Object,
-            ByVal canAssignUser As Object,
-            ByVal assignedTaskUserID As Object,
-            ByVal completedByUserID As Object,
+            ByVal checkedListInstanceID As Long,
+            ByVal title As String,
+            ByVal question As String,
+            ByVal help As String,
+            ByVal sortOrder As Integer,
+            ByVal answerType As String,
+            ByVal allowedValues As String,
+            ByVal minScore As Decimal,
+            ByVal maxScore As Decimal,
+            ByVal minAcceptable As Decimal,
+            ByVal maxAcceptable As Decimal,
+            ByVal weight As Decimal,
+            ByVal standard As String,
+            ByVal comment As String,
+            ByVal isComplete As Boolean,
+            ByVal isOptional As Boolean,
+            ByVal completionDate As DateTime,
+            ByVal textAnswer As String,
+            ByVal numericAnswer As Decimal,
+            ByVal checkedListInstanceCorrectiveActionID As Nullable(Of Long),
+            ByVal checkedListDetailCategoryID As Long,
+            ByVal checkedListDetailSubCategoryID As Long,
+            ByVal canAssignUser As Boolean,
+            ByVal assignedTaskUserID As Long,
+            ByVal completedByUserID As Long,
             ByRef identity As Nullable(Of Integer),
             Optional ByVal transaction As SqlTransaction = Nothing) As Integer
             Dim identityParameter As New SqlParameter("@identity", identity) With {.Direction = ParameterDirection.Output}
@@ -395,11 +395,11 @@ Namespace Global.Brinofen.Data
         End Function
 
         Public Shared Function qryMMSCheckedListInstanceDetail_Update(
-            ByVal checkedListInstanceDetailID As Object,
-            ByVal isComplete As Object,
-            ByVal textAnswer As Object,
-            ByVal numericAnswer As Object,
-            ByVal canAssignUser As Object,
+            ByVal checkedListInstanceDetailID As Long,
+            ByVal isComplete As Boolean,
+            ByVal textAnswer As String,
+            ByVal numericAnswer As Decimal,
+            ByVal canAssignUser As Boolean,
             Optional ByVal transaction As SqlTransaction = Nothing) As Integer
             Return DataUtility.ExecuteNonQuery("qryMMSCheckedListInstanceDetail_Update", {
                 New SqlParameter("@checkedListInstanceDetailID", checkedListInstanceDetailID),

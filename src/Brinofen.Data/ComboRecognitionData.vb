@@ -19,10 +19,10 @@ Namespace Global.Brinofen.Data
         End Function
 
         Public Shared Function qryMMSComboAddInItem_Insert(
-            ByVal addInItemPLU As Object,
-            ByVal description As Object,
-            ByVal polledDataTranslationID As Object,
-            ByVal comboAddInItemID As Object,
+            ByVal addInItemPLU As String,
+            ByVal description As String,
+            ByVal polledDataTranslationID As Long,
+            ByVal comboAddInItemID As Long,
             Optional ByVal transaction As SqlTransaction = Nothing,
             Optional ByVal timeout As Integer = 0,
             Optional ByVal flag As Boolean = False) As Integer
@@ -45,7 +45,7 @@ Namespace Global.Brinofen.Data
         End Function
 
         Public Shared Function qryRENVATECComboRecognition_Delete(
-            ByVal comboRecognitionID As Object,
+            ByVal comboRecognitionID As Long,
             Optional ByVal transaction As SqlTransaction = Nothing,
             Optional ByVal timeout As Integer = 0,
             Optional ByVal flag As Boolean = False) As Integer
@@ -60,10 +60,10 @@ Namespace Global.Brinofen.Data
         End Function
 
         Public Shared Function qryRENVATECComboRecognition_Insert(
-            ByVal comboPartPLU As Object,
-            ByVal comboMappingID As Object,
-            ByVal comboPartDescription As Object,
-            ByVal quantity As Object,
+            ByVal comboPartPLU As String,
+            ByVal comboMappingID As Long,
+            ByVal comboPartDescription As String,
+            ByVal quantity As Decimal,
             Optional ByVal transaction As SqlTransaction = Nothing,
             Optional ByVal timeout As Integer = 0,
             Optional ByVal flag As Boolean = False) As Integer
@@ -119,9 +119,9 @@ Namespace Global.Brinofen.Data
         End Function
 
         Public Shared Function qryRENVATECComboReplaceItem_Insert(
-            ByVal pluToReplace As Object,
-            ByVal description As Object,
-            ByVal polledDataTranslationID As Object,
+            ByVal pluToReplace As String,
+            ByVal description As String,
+            ByVal polledDataTranslationID As Long,
             Optional ByVal transaction As SqlTransaction = Nothing,
             Optional ByVal timeout As Integer = 0,
             Optional ByVal flag As Boolean = False) As Integer

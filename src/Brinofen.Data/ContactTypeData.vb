@@ -11,8 +11,8 @@ Namespace Global.Brinofen.Data
         End Function
 
         Public Shared Function qryRENVATEC_ContactType_Insert(
-            ByVal description As Object,
-            ByVal contactTypeID As Object,
+            ByVal description As String,
+            ByVal contactTypeID As Integer,
             Optional ByVal transaction As SqlTransaction = Nothing) As Integer
             Return DataUtility.ExecuteNonQuery("qryRENVATEC_ContactType_Insert", {New SqlParameter("@description", description), New SqlParameter("@contactTypeID", contactTypeID)}, Nothing, transaction)
         End Function

@@ -63,7 +63,7 @@ Namespace Global.Brinofen.Data
         End Function
 
         Public Shared Function qryMMSGroupUser_IsUserInGroup(
-            ByVal userID As Object,
+            ByVal userID As Long,
             ByVal groupList As Object,
             ByRef isInGroup As Boolean,
             Optional ByVal transaction As SqlTransaction = Nothing,

@@ -174,10 +174,10 @@ Namespace Global.Brinofen.Data
         End Function
 
         Public Shared Function qryRENVATECImportMapSourceItem_Insert(
-            ByVal importMapSourceID As Object,
-            ByVal importEntityID As Object,
-            ByVal sourceItemID As Object,
-            ByVal itemID As Object,
+            ByVal importMapSourceID As Long,
+            ByVal importEntityID As Long,
+            ByVal sourceItemID As String,
+            ByVal itemID As Long,
             Optional ByVal transaction As SqlTransaction = Nothing,
             Optional ByVal timeout As Integer = 0,
             Optional ByVal flag As Boolean = False) As Integer
@@ -198,10 +198,10 @@ Namespace Global.Brinofen.Data
         End Function
 
         Public Shared Function qryRENVATECImportMapSourceItemGroup_Insert(
-            ByVal importMapSourceID As Object,
-            ByVal importEntityID As Object,
-            ByVal sourceItemGroupID As Object,
-            ByVal itemGroupID As Object,
+            ByVal importMapSourceID As Long,
+            ByVal importEntityID As Long,
+            ByVal sourceItemGroupID As String,
+            ByVal itemGroupID As Long,
             Optional ByVal transaction As SqlTransaction = Nothing,
             Optional ByVal timeout As Integer = 0,
             Optional ByVal flag As Boolean = False) As Integer
@@ -222,10 +222,10 @@ Namespace Global.Brinofen.Data
         End Function
 
         Public Shared Function qryRENVATECImportMapSourceItemSubGroup_Insert(
-            ByVal importMapSourceID As Object,
-            ByVal importEntityID As Object,
-            ByVal sourceItemSubGroupID As Object,
-            ByVal itemSubGroupID As Object,
+            ByVal importMapSourceID As Long,
+            ByVal importEntityID As Long,
+            ByVal sourceItemSubGroupID As String,
+            ByVal itemSubGroupID As Long,
             Optional ByVal transaction As SqlTransaction = Nothing,
             Optional ByVal timeout As Integer = 0,
             Optional ByVal flag As Boolean = False) As Integer

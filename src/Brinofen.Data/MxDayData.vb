@@ -2,9 +2,9 @@ Imports System.Data.SqlClient
 
 Namespace Global.Brinofen.Data
 
-    Public Module MxDayData
+    Public Class MxDayData
 
-        Public Function fn_GetCalendarDayListForTradingDayRange_Reader(
+        Public Shared Function fn_GetCalendarDayListForTradingDayRange_Reader(
             ByVal entityID As Long,
             ByVal startDate As DateTime,
             ByVal endDate As DateTime,
@@ -15,7 +15,7 @@ Namespace Global.Brinofen.Data
                 New SqlParameter("@endDate", endDate)}, Nothing, transaction)
         End Function
 
-        Public Function qryMMSMXDay_DeleteDaysByRange(
+        Public Shared Function qryMMSMXDay_DeleteDaysByRange(
             ByVal entityId As Long,
             ByVal startTime As DateTime,
             ByVal endTime As DateTime,
@@ -26,7 +26,7 @@ Namespace Global.Brinofen.Data
                 New SqlParameter("@endTime", endTime)}, Nothing, transaction)
         End Function
 
-        Public Function qryMMSMXDay_GetByIdList(
+        Public Shared Function qryMMSMXDay_GetByIdList(
             ByVal mxDayIDs As String,
             Optional ByVal tableName As String = "table0",
             Optional ByVal connection As SqlConnection = Nothing,
@@ -34,7 +34,7 @@ Namespace Global.Brinofen.Data
             Return DataUtility.ExecuteDataSet("qryMMSMXDay_GetByIdList", {New SqlParameter("@mxDayIDs", mxDayIDs)}, tableName, connection, transaction)
         End Function
 
-        Public Function qryMMSMXDay_GetForCalendarDay(
+        Public Shared Function qryMMSMXDay_GetForCalendarDay(
             ByVal entityID As Long,
             ByVal startCalendarDay As DateTime,
             ByVal startTime As DateTime,
@@ -47,14 +47,14 @@ Namespace Global.Brinofen.Data
                 New SqlParameter("@endTime", endTime)}, Nothing, transaction)
         End Function
 
-        Public Function qryMMSMXDay_GetForCalendarDay_ReturnDay_Reader(
+        Public Shared Function qryMMSMXDay_GetForCalendarDay_ReturnDay_Reader(
             ByVal entityID As Long,
             ByVal startCalendarDay As DateTime,
             Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader
             Return DataUtility.ExecuteReader("qryMMSMXDay_GetForCalendarDay_ReturnDay", {New SqlParameter("@entityID", entityID), New SqlParameter("@startCalendarDay", startCalendarDay)}, Nothing, transaction)
         End Function
 
-        Public Function qryMMSMXDay_GetForCalendarDayRange(
+        Public Shared Function qryMMSMXDay_GetForCalendarDayRange(
             ByVal entityID As Long,
             ByVal startCalendarDay As DateTime,
             ByVal endCalendarDay As DateTime,
@@ -69,7 +69,7 @@ Namespace Global.Brinofen.Data
                 New SqlParameter("@endTime", endTime)}, Nothing, transaction)
         End Function
 
-        Public Function qryMMSMXDay_GetForTradingDate_Reader(
+        Public Shared Function qryMMSMXDay_GetForTradingDate_Reader(
             ByVal entityID As Long,
             ByVal tradingDate As DateTime,
             ByVal includeNonTradingDays As Boolean,
@@ -80,7 +80,7 @@ Namespace Global.Brinofen.Data
                 New SqlParameter("@includeNonTradingDays", includeNonTradingDays)}, Nothing, transaction)
         End Function
 
-        Public Function qryMMSMXDay_GetIDForCalendarDay(
+        Public Shared Function qryMMSMXDay_GetIDForCalendarDay(
             ByVal entityID As Long,
             ByVal calendarDay As DateTime,
             ByVal mxDayID As Long,
@@ -91,13 +91,13 @@ Namespace Global.Brinofen.Data
                 New SqlParameter("@mxDayID", mxDayID)}, Nothing, transaction)
         End Function
 
-        Public Function qryMMSMXDay_GetLastMxDayByEntity_Reader(
+        Public Shared Function qryMMSMXDay_GetLastMxDayByEntity_Reader(
             ByVal entityID As Long,
             Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader
             Return DataUtility.ExecuteReader("qryMMSMXDay_GetLastMxDayByEntity", {New SqlParameter("@entityID", entityID)}, Nothing, transaction)
         End Function
 
-        Public Function qryMMSMXDay_GetNextMxDayByCalendarDay_Reader(
+        Public Shared Function qryMMSMXDay_GetNextMxDayByCalendarDay_Reader(
             ByVal entityID As Long,
             ByVal calendarDay As DateTime,
             ByVal includeNonTradingDays As Boolean,
@@ -108,14 +108,14 @@ Namespace Global.Brinofen.Data
                 New SqlParameter("@includeNonTradingDays", includeNonTradingDays)}, Nothing, transaction)
         End Function
 
-        Public Function qryMMSMXDay_GetPendingDays_ForAccountsExport(
+        Public Shared Function qryMMSMXDay_GetPendingDays_ForAccountsExport(
             Optional ByVal tableName As String = "table0",
             Optional ByVal connection As SqlConnection = Nothing,
             Optional ByVal transaction As SqlTransaction = Nothing) As DataSet
             Return DataUtility.ExecuteDataSet("qryMMSMXDay_GetPendingDays_ForAccountsExport", New SqlParameter() {}, tableName, connection, transaction)
         End Function
 
-        Public Function qryMMSMXDay_GetPendingWeeks_ForAccountsExport(
+        Public Shared Function qryMMSMXDay_GetPendingWeeks_ForAccountsExport(
             ByVal exportType As Integer,
             Optional ByVal tableName As String = "table0",
             Optional ByVal connection As SqlConnection = Nothing,
@@ -123,7 +123,7 @@ Namespace Global.Brinofen.Data
             Return DataUtility.ExecuteDataSet("qryMMSMXDay_GetPendingWeeks_ForAccountsExport", {New SqlParameter("@exportType", exportType)}, tableName, connection, transaction)
         End Function
 
-        Public Function qryMMSMXDay_GetPeriodByTradingDayFrequency(
+        Public Shared Function qryMMSMXDay_GetPeriodByTradingDayFrequency(
             ByVal mXDayID As Long,
             ByVal periodType As String,
             Optional ByVal tableName As String = "table0",
@@ -132,7 +132,7 @@ Namespace Global.Brinofen.Data
             Return DataUtility.ExecuteDataSet("qryMMSMXDay_GetPeriodByTradingDayFrequency", {New SqlParameter("@mXDayID", mXDayID), New SqlParameter("@periodType", periodType)}, tableName, connection, transaction)
         End Function
 
-        Public Function qryMMSMXDay_GetPreviousMxDayByCalendarDay_Reader(
+        Public Shared Function qryMMSMXDay_GetPreviousMxDayByCalendarDay_Reader(
             ByVal entityID As Long,
             ByVal calendarDay As DateTime,
             ByVal includeNonTradingDays As Boolean,
@@ -143,7 +143,7 @@ Namespace Global.Brinofen.Data
                 New SqlParameter("@includeNonTradingDays", includeNonTradingDays)}, Nothing, transaction)
         End Function
 
-        Public Function qryMMSMXDay_GetPreviousMxDayForTradingTime_Reader(
+        Public Shared Function qryMMSMXDay_GetPreviousMxDayForTradingTime_Reader(
             ByVal entityID As Long,
             ByVal tradingDate As DateTime,
             ByVal includeNonTradingDays As Boolean,
@@ -154,11 +154,13 @@ Namespace Global.Brinofen.Data
                 New SqlParameter("@includeNonTradingDays", includeNonTradingDays)}, Nothing, transaction)
         End Function
 
-        Public Function qryMMSMXDay_GetShiftDay_Reader(ByVal mxShiftID As Long, Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader
+        Public Shared Function qryMMSMXDay_GetShiftDay_Reader(
+            ByVal mxShiftID As Long,
+            Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader
             Return DataUtility.ExecuteReader("qryMMSMXDay_GetShiftDay", {New SqlParameter("@mxShiftID", mxShiftID)}, Nothing, transaction)
         End Function
 
-        Public Function qryMMSMXDay_Insert(
+        Public Shared Function qryMMSMXDay_Insert(
             ByVal EntityID As Object,
             ByVal DayOpen As Object,
             ByVal DayClose As Object,
@@ -177,7 +179,7 @@ Namespace Global.Brinofen.Data
                 New SqlParameter("@MXDayID", MXDayID)}, Nothing, transaction)
         End Function
 
-        Public Function qryMMSMXDay_ListAllByCalendarDay(
+        Public Shared Function qryMMSMXDay_ListAllByCalendarDay(
             ByVal entityID As Long,
             ByVal calendarDay As DateTime,
             Optional ByVal tableName As String = "table0",
@@ -186,14 +188,14 @@ Namespace Global.Brinofen.Data
             Return DataUtility.ExecuteDataSet("qryMMSMXDay_ListAllByCalendarDay", {New SqlParameter("@entityID", entityID), New SqlParameter("@calendarDay", calendarDay)}, tableName, connection, transaction)
         End Function
 
-        Public Function qryMMSMXDay_ListAllByCalendarDay_Reader(
+        Public Shared Function qryMMSMXDay_ListAllByCalendarDay_Reader(
             ByVal entityID As Long,
             ByVal calendarDay As DateTime,
             Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader
             Return DataUtility.ExecuteReader("qryMMSMXDay_ListAllByCalendarDay", {New SqlParameter("@entityID", entityID), New SqlParameter("@calendarDay", calendarDay)}, Nothing, transaction)
         End Function
 
-        Public Function qryMMSMXDay_ListByCalendarDay(
+        Public Shared Function qryMMSMXDay_ListByCalendarDay(
             ByVal entityID As Long,
             ByVal calendarDay As DateTime,
             ByVal periodOpen As DateTime,
@@ -208,7 +210,7 @@ Namespace Global.Brinofen.Data
                 New SqlParameter("@periodClose", periodClose)}, tableName, connection, transaction)
         End Function
 
-        Public Function qryMMSMXDay_ListByEntityAndTime(
+        Public Shared Function qryMMSMXDay_ListByEntityAndTime(
             ByVal entityID As Long,
             ByVal time As DateTime,
             Optional ByVal tableName As String = "table0",
@@ -217,7 +219,7 @@ Namespace Global.Brinofen.Data
             Return DataUtility.ExecuteDataSet("qryMMSMXDay_ListByEntityAndTime", {New SqlParameter("@entityID", entityID), New SqlParameter("@time", time)}, tableName, connection, transaction)
         End Function
 
-        Public Function qryMMSMXDay_ListByEntityDates(
+        Public Shared Function qryMMSMXDay_ListByEntityDates(
             ByVal entityID As Long,
             ByVal startDate As DateTime,
             ByVal endDate As DateTime,
@@ -230,7 +232,7 @@ Namespace Global.Brinofen.Data
                 New SqlParameter("@endDate", endDate)}, tableName, connection, transaction)
         End Function
 
-        Public Function qryMMSMXDay_ListByEntityDates_Reader(
+        Public Shared Function qryMMSMXDay_ListByEntityDates_Reader(
             ByVal entityID As Long,
             ByVal startDate As DateTime,
             ByVal endDate As DateTime,
@@ -241,7 +243,7 @@ Namespace Global.Brinofen.Data
                 New SqlParameter("@endDate", endDate)}, Nothing, transaction)
         End Function
 
-        Public Function qryMMSMXDay_ListDatesWithoutTradingDayForEntityDateRange_Reader(
+        Public Shared Function qryMMSMXDay_ListDatesWithoutTradingDayForEntityDateRange_Reader(
             ByVal entityID As Long,
             ByVal startDate As DateTime,
             ByVal endDate As DateTime,
@@ -252,35 +254,35 @@ Namespace Global.Brinofen.Data
                 New SqlParameter("@endDate", endDate)}, Nothing, transaction)
         End Function
 
-        Public Function qryMMSMXDay_UpdateAccountsExport(
+        Public Shared Function qryMMSMXDay_UpdateAccountsExport(
             ByVal mXDayID As Long,
             ByVal exportType As Integer,
             Optional ByVal transaction As SqlTransaction = Nothing) As Integer
             Return DataUtility.ExecuteNonQuery("qryMMSMXDay_UpdateAccountsExport", {New SqlParameter("@mXDayID", mXDayID), New SqlParameter("@exportType", exportType)}, Nothing, transaction)
         End Function
 
-        Public Function qryMMSMXDay_UpdateByEntityBusinessDay(
+        Public Shared Function qryMMSMXDay_UpdateByEntityBusinessDay(
             ByVal entityID As Long,
             ByVal businessDay As DateTime,
             Optional ByVal transaction As SqlTransaction = Nothing) As Integer
             Return DataUtility.ExecuteNonQuery("qryMMSMXDay_UpdateByEntityBusinessDay", {New SqlParameter("@entityID", entityID), New SqlParameter("@businessDay", businessDay)}, Nothing, transaction)
         End Function
 
-        Public Function qryMMSMXDay_UpdateDayType_ByMxDayId(
+        Public Shared Function qryMMSMXDay_UpdateDayType_ByMxDayId(
             ByVal mXDayIDs As String,
             ByVal markerType As Integer,
             Optional ByVal transaction As SqlTransaction = Nothing) As Integer
             Return DataUtility.ExecuteNonQuery("qryMMSMXDay_UpdateDayType_ByMxDayId", {New SqlParameter("@mXDayIDs", mXDayIDs), New SqlParameter("@markerType", markerType)}, Nothing, transaction)
         End Function
 
-        Public Function qryMMSMXDay_UpdateStatus(
+        Public Shared Function qryMMSMXDay_UpdateStatus(
             ByVal mXDayID As Long,
             ByVal status As Integer,
             Optional ByVal transaction As SqlTransaction = Nothing) As Integer
             Return DataUtility.ExecuteNonQuery("qryMMSMXDay_UpdateStatus", {New SqlParameter("@mXDayID", mXDayID), New SqlParameter("@status", status)}, Nothing, transaction)
         End Function
 
-        Public Function qryMMSMXDayRules_GetRuleByEntityID(
+        Public Shared Function qryMMSMXDayRules_GetRuleByEntityID(
             ByVal entityID As Long,
             Optional ByVal tableName As String = "table0",
             Optional ByVal connection As SqlConnection = Nothing,
@@ -288,13 +290,13 @@ Namespace Global.Brinofen.Data
             Return DataUtility.ExecuteDataSet("qryMMSMXDayRules_GetRuleByEntityID", {New SqlParameter("@entityID", entityID)}, tableName, connection, transaction)
         End Function
 
-        Public Function qryMMSMXDayRules_ListByRuleType_Reader(
+        Public Shared Function qryMMSMXDayRules_ListByRuleType_Reader(
             ByVal ruleType As Short,
             Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader
             Return DataUtility.ExecuteReader("qryMMSMXDayRules_ListByRuleType", {New SqlParameter("@ruleType", ruleType)}, Nothing, transaction)
         End Function
 
-        Public Function qryMMSMXDayRules_SetRuleByEntityID(
+        Public Shared Function qryMMSMXDayRules_SetRuleByEntityID(
             ByVal entityID As Object,
             ByVal type As Object,
             ByVal startTime As Object,
@@ -323,7 +325,7 @@ Namespace Global.Brinofen.Data
                 New SqlParameter("@priorDaysToFix", priorDaysToFix)}, Nothing, transaction)
         End Function
 
-        Public Function qryMMSMXDayShift_Insert(
+        Public Shared Function qryMMSMXDayShift_Insert(
             ByVal MXDayID As Object,
             ByVal ShiftType As Object,
             ByVal ShiftNumber As Object,
@@ -358,7 +360,7 @@ Namespace Global.Brinofen.Data
                 New SqlParameter("@MXDayShiftID", MXDayShiftID)}, Nothing, transaction)
         End Function
 
-        Public Function qryMMSMXDayShift_ListByEntityDates_Reader(
+        Public Shared Function qryMMSMXDayShift_ListByEntityDates_Reader(
             ByVal entityID As Long,
             ByVal startTime As DateTime,
             ByVal endTime As DateTime,
@@ -369,14 +371,14 @@ Namespace Global.Brinofen.Data
                 New SqlParameter("@endTime", endTime)}, Nothing, transaction)
         End Function
 
-        Public Function qryMMSMXDayShiftMarker_Delete(
+        Public Shared Function qryMMSMXDayShiftMarker_Delete(
             ByVal mxDayShiftMarkerID As Object,
             ByVal value2 As Object,
             Optional ByVal transaction As SqlTransaction = Nothing) As Integer
             Return DataUtility.ExecuteNonQuery("qryMMSMXDayShiftMarker_Delete", {New SqlParameter("@mxDayShiftMarkerID", mxDayShiftMarkerID), New SqlParameter("@value2", value2)}, Nothing, transaction)
         End Function
 
-        Public Function qryMMSMXDayShiftMarker_DeleteDaysAndShiftsByDateRange(
+        Public Shared Function qryMMSMXDayShiftMarker_DeleteDaysAndShiftsByDateRange(
             ByVal entityId As Long,
             ByVal startDate As DateTime,
             ByVal endDate As DateTime,
@@ -387,21 +389,21 @@ Namespace Global.Brinofen.Data
                 New SqlParameter("@endDate", endDate)}, Nothing, transaction)
         End Function
 
-        Public Function qryMMSMXDayShiftMarker_GetLastDayMarkerDate(
+        Public Shared Function qryMMSMXDayShiftMarker_GetLastDayMarkerDate(
             ByVal entityID As Long,
             ByVal lastDayMarkerDate As DateTime,
             Optional ByVal transaction As SqlTransaction = Nothing) As Integer
             Return DataUtility.ExecuteNonQuery("qryMMSMXDayShiftMarker_GetLastDayMarkerDate", {New SqlParameter("@entityID", entityID), New SqlParameter("@lastDayMarkerDate", lastDayMarkerDate)}, Nothing, transaction)
         End Function
 
-        Public Function qryMMSMXDayShiftMarker_InjectEndOfDay(
+        Public Shared Function qryMMSMXDayShiftMarker_InjectEndOfDay(
             ByVal entityID As Long,
             ByVal markerDate As DateTime,
             Optional ByVal transaction As SqlTransaction = Nothing) As Integer
             Return DataUtility.ExecuteNonQuery("qryMMSMXDayShiftMarker_InjectEndOfDay", {New SqlParameter("@entityID", entityID), New SqlParameter("@markerDate", markerDate)}, Nothing, transaction)
         End Function
 
-        Public Function qryMMSMXDayShiftMarker_Insert(
+        Public Shared Function qryMMSMXDayShiftMarker_Insert(
             ByVal MarkerType As Object,
             ByVal EntityID As Object,
             ByVal Description As Object,
@@ -426,7 +428,7 @@ Namespace Global.Brinofen.Data
                 New SqlParameter("@mxDayShiftMarkerId", mxDayShiftMarkerId)}, Nothing, transaction)
         End Function
 
-        Public Function qryMMSMXDayShiftMarker_ListByEntityDates_Reader(
+        Public Shared Function qryMMSMXDayShiftMarker_ListByEntityDates_Reader(
             ByVal entityID As Long,
             ByVal startTime As DateTime,
             ByVal endTime As DateTime,
@@ -437,7 +439,7 @@ Namespace Global.Brinofen.Data
                 New SqlParameter("@endTime", endTime)}, Nothing, transaction)
         End Function
 
-        Public Function qryMMSMXDayShiftMarker_ListMarkerTypeByEntityDates_Reader(
+        Public Shared Function qryMMSMXDayShiftMarker_ListMarkerTypeByEntityDates_Reader(
             ByVal entityID As Long,
             ByVal startDate As DateTime,
             ByVal endDate As DateTime,
@@ -450,7 +452,7 @@ Namespace Global.Brinofen.Data
                 New SqlParameter("@markerType", markerType)}, Nothing, transaction)
         End Function
 
-        Public Function qryMMSMXDayShiftMarker_SelectDayMarkersByEntityTime(
+        Public Shared Function qryMMSMXDayShiftMarker_SelectDayMarkersByEntityTime(
             ByVal entityID As Object,
             ByVal markerDate As Object,
             ByVal markerType As Object,
@@ -461,7 +463,7 @@ Namespace Global.Brinofen.Data
                 New SqlParameter("@markerType", markerType)}, "table0", Nothing, transaction)
         End Function
 
-        Public Function qryMMSMXDayShiftMarker_Update(
+        Public Shared Function qryMMSMXDayShiftMarker_Update(
             ByVal mxDayShiftMarkerID As Object,
             ByVal markerDateTime As Object,
             ByVal posCalendarDay As Object,
@@ -476,7 +478,7 @@ Namespace Global.Brinofen.Data
                 New SqlParameter("@value5", value5)}, Nothing, transaction)
         End Function
 
-        Public Function qryRENVATECMxDayShift_GetList_Reader(
+        Public Shared Function qryRENVATECMxDayShift_GetList_Reader(
             ByVal entityId As Long,
             ByVal fiscalYear As String,
             ByVal periodNo As Integer,
@@ -487,7 +489,7 @@ Namespace Global.Brinofen.Data
                 New SqlParameter("@periodNo", periodNo)}, Nothing, transaction)
         End Function
 
-        Public Function qryRENVATECMxDayShiftMarkers_GetList_Reader(
+        Public Shared Function qryRENVATECMxDayShiftMarkers_GetList_Reader(
             ByVal entityId As Long,
             ByVal periodNo As Integer,
             ByVal fiscalYr As String,
@@ -497,24 +499,6 @@ Namespace Global.Brinofen.Data
                 New SqlParameter("@periodNo", periodNo),
                 New SqlParameter("@fiscalYr", fiscalYr)}, Nothing, transaction)
         End Function
-
-        Public Function RebuildDaysAndDayShifts(
-            ByVal entityid As Long,
-            ByVal lastDayMarkerDate As DateTime,
-            ByVal rebuildStartDate As DateTime,
-            Optional ByVal transaction As SqlTransaction = Nothing) As Integer
-            Return DataUtility.ExecuteNonQuery("RebuildDaysAndDayShifts", {
-                New SqlParameter("@entityid", entityid),
-                New SqlParameter("@lastDayMarkerDate", lastDayMarkerDate),
-                New SqlParameter("@rebuildStartDate", rebuildStartDate)}, Nothing, transaction)
-        End Function
-
-        Public Function RebuildDayShiftsForOneDay(
-            ByVal mxDay As Object,
-            ByVal dayRule As Integer,
-            Optional ByVal transaction As SqlTransaction = Nothing) As Integer
-            Return DataUtility.ExecuteNonQuery("RebuildDayShiftsForOneDay", {New SqlParameter("@mxDay", mxDay), New SqlParameter("@dayRule", dayRule)}, Nothing, transaction)
-        End Function
-    End Module
+    End Class
 
 End Namespace

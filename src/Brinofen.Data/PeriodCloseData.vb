@@ -204,8 +204,8 @@ Namespace Global.Brinofen.Data
 
         Public Shared Function qryMMSPeriodCloseMXModule_Insert(
             ByVal entityID As Long,
-            ByVal mxModuleID As Integer,
-            ByVal currentOpenDay As Date,
+            ByVal mxModuleID As Long,
+            ByVal currentOpenDay As Object,
             ByVal status As Integer,
             Optional ByVal transaction As SqlTransaction = Nothing,
             Optional ByVal timeout As Integer = 0,
@@ -218,10 +218,10 @@ Namespace Global.Brinofen.Data
         End Function
 
         Public Shared Function qryMMSPeriodCloseMXModule_Update(
-            ByVal entityID As Object,
-            ByVal mxModuleID As Object,
-            ByVal currentOpenDay As Object,
-            ByVal status As Object,
+            ByVal entityID As Long,
+            ByVal mxModuleID As Long,
+            ByVal currentOpenDay As Integer,
+            ByVal status As Integer,
             ByVal utcNow As DateTime,
             Optional ByVal transaction As SqlTransaction = Nothing,
             Optional ByVal timeout As Integer = 0,

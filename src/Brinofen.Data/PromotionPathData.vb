@@ -48,8 +48,8 @@ Namespace Global.Brinofen.Data
         End Function
 
         Public Shared Function qryMMSPromotionPath_Insert(
-            ByVal promotionPathName As Object,
-            ByVal promotionPathID As Object,
+            ByVal promotionPathName As String,
+            ByVal promotionPathID As Long,
             Optional ByVal transaction As SqlTransaction = Nothing) As Integer
             Return DataUtility.ExecuteNonQuery("qryMMSPromotionPath_Insert", {
                 New SqlParameter("@promotionPathName", promotionPathName),
@@ -57,8 +57,8 @@ Namespace Global.Brinofen.Data
         End Function
 
         Public Shared Function qryMMSPromotionPath_Update(
-            ByVal promotionPathID As Object,
-            ByVal promotionPathName As Object,
+            ByVal promotionPathID As Long,
+            ByVal promotionPathName As String,
             Optional ByVal transaction As SqlTransaction = Nothing) As Integer
             Return DataUtility.ExecuteNonQuery("qryMMSPromotionPath_Update", {
                 New SqlParameter("@promotionPathID", promotionPathID),
@@ -66,9 +66,9 @@ Namespace Global.Brinofen.Data
         End Function
 
         Public Shared Function qryMMSPromotionPathJobActions_CheckExist_Scalar(
-            ByVal promotionPathJobActionId As Object,
-            ByVal promotionPathJobID As Object,
-            ByVal toJobID As Object,
+            ByVal promotionPathJobActionId As Long,
+            ByVal promotionPathJobID As Long,
+            ByVal toJobID As Long,
             Optional ByVal transaction As SqlTransaction = Nothing) As Boolean
             Return CBool(DataUtility.ExecuteScalar("qryMMSPromotionPathJobActions_CheckExist", {
                 New SqlParameter("@promotionPathJobActionId", promotionPathJobActionId),
@@ -83,10 +83,10 @@ Namespace Global.Brinofen.Data
         End Function
 
         Public Shared Function qryMMSPromotionPathJobActions_Insert(
-            ByVal promotionPathJobID As Object,
-            ByVal toJobID As Object,
-            ByVal jobAction As Object,
-            ByVal promotionPathJobActionId As Object,
+            ByVal promotionPathJobID As Long,
+            ByVal toJobID As Long,
+            ByVal jobAction As String,
+            ByVal promotionPathJobActionId As Long,
             Optional ByVal transaction As SqlTransaction = Nothing) As Integer
             Return DataUtility.ExecuteNonQuery("qryMMSPromotionPathJobActions_Insert", {
                 New SqlParameter("@promotionPathJobID", promotionPathJobID),
@@ -96,9 +96,9 @@ Namespace Global.Brinofen.Data
         End Function
 
         Public Shared Function qryMMSPromotionPathJobActions_Update(
-            ByVal promotionPathJobActionId As Object,
-            ByVal toJobID As Object,
-            ByVal jobAction As Object,
+            ByVal promotionPathJobActionId As Long,
+            ByVal toJobID As Long,
+            ByVal jobAction As String,
             Optional ByVal transaction As SqlTransaction = Nothing) As Integer
             Return DataUtility.ExecuteNonQuery("qryMMSPromotionPathJobActions_Update", {
                 New SqlParameter("@promotionPathJobActionId", promotionPathJobActionId),
@@ -107,9 +107,9 @@ Namespace Global.Brinofen.Data
         End Function
 
         Public Shared Function qryMMSPromotionPathJobs_CheckExist_Scalar(
-            ByVal promotionPathJobID As Object,
-            ByVal promotionPathID As Object,
-            ByVal jobID As Object,
+            ByVal promotionPathJobID As Long,
+            ByVal promotionPathID As Long,
+            ByVal jobID As Long,
             Optional ByVal transaction As SqlTransaction = Nothing) As Boolean
             Return CBool(DataUtility.ExecuteScalar("qryMMSPromotionPathJobs_CheckExist", {
                 New SqlParameter("@promotionPathJobID", promotionPathJobID),
@@ -124,9 +124,9 @@ Namespace Global.Brinofen.Data
         End Function
 
         Public Shared Function qryMMSPromotionPathJobs_Insert(
-            ByVal promotionPathID As Object,
-            ByVal jobID As Object,
-            ByVal promotionPathJobID As Object,
+            ByVal promotionPathID As Long,
+            ByVal jobID As Long,
+            ByVal promotionPathJobID As Long,
             Optional ByVal transaction As SqlTransaction = Nothing) As Integer
             Return DataUtility.ExecuteNonQuery("qryMMSPromotionPathJobs_Insert", {
                 New SqlParameter("@promotionPathID", promotionPathID),
@@ -135,8 +135,8 @@ Namespace Global.Brinofen.Data
         End Function
 
         Public Shared Function qryMMSPromotionPathJobs_Update(
-            ByVal promotionPathJobID As Object,
-            ByVal jobID As Object,
+            ByVal promotionPathJobID As Long,
+            ByVal jobID As Long,
             Optional ByVal transaction As SqlTransaction = Nothing) As Integer
             Return DataUtility.ExecuteNonQuery("qryMMSPromotionPathJobs_Update", {New SqlParameter("@promotionPathJobID", promotionPathJobID), New SqlParameter("@jobID", jobID)}, Nothing, transaction)
         End Function

@@ -31,10 +31,10 @@ Namespace Global.Brinofen.Data
         End Function
 
         Public Shared Function qryMMSPromotion_Insert(
-            ByVal promotionGroup As Object,
-            ByVal promotionTitle As Object,
-            ByVal promotionNumber As Object,
-            ByVal promotionID As Object,
+            ByVal promotionGroup As String,
+            ByVal promotionTitle As String,
+            ByVal promotionNumber As Integer,
+            ByVal promotionID As Long,
             Optional ByVal transaction As SqlTransaction = Nothing,
             Optional ByVal timeout As Integer = 0,
             Optional ByVal flag As Boolean = False) As Integer

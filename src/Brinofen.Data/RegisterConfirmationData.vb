@@ -5,10 +5,10 @@ Namespace Global.Brinofen.Data
     Public Class RegisterConfirmationData
 
         Public Shared Function qryRENVATECRegisterConfirmation_Insert(
-            ByVal floatNumber As Object,
-            ByVal bankingFloatCountId As Object,
-            ByVal confirmed As Object,
-            ByVal registerConfirmationId As Object,
+            ByVal floatNumber As Integer,
+            ByVal bankingFloatCountId As Long,
+            ByVal confirmed As Boolean,
+            ByVal registerConfirmationId As Long,
             Optional ByVal transaction As SqlTransaction = Nothing,
             Optional ByVal timeout As Integer = 0,
             Optional ByVal flag As Boolean = False) As Integer

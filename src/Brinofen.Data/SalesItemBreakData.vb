@@ -5,8 +5,8 @@ Namespace Global.Brinofen.Data
     Public Class SalesItemBreakData
 
         Public Shared Function qryMMSSalesItemBreak_Delete(
-            ByVal salesItemBreakTypeID As Object,
-            ByVal salesItemID As Object,
+            ByVal salesItemBreakTypeID As Long,
+            ByVal salesItemID As Long,
             Optional ByVal transaction As SqlTransaction = Nothing,
             Optional ByVal timeout As Integer = 0,
             Optional ByVal flag As Boolean = False) As Integer
@@ -25,18 +25,18 @@ Namespace Global.Brinofen.Data
         End Function
 
         Public Shared Function qryMMSSalesItemBreak_Insert(
-            ByVal salesItemBreakTypeID As Object,
-            ByVal salesItemID As Object,
-            ByVal quantity1 As Object,
-            ByVal quantity2 As Object,
-            ByVal quantity3 As Object,
-            ByVal quantity4 As Object,
-            ByVal quantity5 As Object,
-            ByVal quantity6 As Object,
-            ByVal quantity7 As Object,
-            ByVal quantity8 As Object,
-            ByVal quantity9 As Object,
-            ByVal quantity10 As Object,
+            ByVal salesItemBreakTypeID As Long,
+            ByVal salesItemID As Long,
+            ByVal quantity1 As Decimal,
+            ByVal quantity2 As Decimal,
+            ByVal quantity3 As Decimal,
+            ByVal quantity4 As Decimal,
+            ByVal quantity5 As Decimal,
+            ByVal quantity6 As Decimal,
+            ByVal quantity7 As Decimal,
+            ByVal quantity8 As Decimal,
+            ByVal quantity9 As Decimal,
+            ByVal quantity10 As Decimal,
             Optional ByVal transaction As SqlTransaction = Nothing,
             Optional ByVal timeout As Integer = 0,
             Optional ByVal flag As Boolean = False) As Integer
@@ -56,18 +56,18 @@ Namespace Global.Brinofen.Data
         End Function
 
         Public Shared Function qryMMSSalesItemBreak_Update(
-            ByVal salesItemBreakTypeID As Object,
-            ByVal salesItemID As Object,
-            ByVal quantity1 As Object,
-            ByVal quantity2 As Object,
-            ByVal quantity3 As Object,
-            ByVal quantity4 As Object,
-            ByVal quantity5 As Object,
-            ByVal quantity6 As Object,
-            ByVal quantity7 As Object,
-            ByVal quantity8 As Object,
-            ByVal quantity9 As Object,
-            ByVal quantity10 As Object,
+            ByVal salesItemBreakTypeID As Long,
+            ByVal salesItemID As Long,
+            ByVal quantity1 As Decimal,
+            ByVal quantity2 As Decimal,
+            ByVal quantity3 As Decimal,
+            ByVal quantity4 As Decimal,
+            ByVal quantity5 As Decimal,
+            ByVal quantity6 As Decimal,
+            ByVal quantity7 As Decimal,
+            ByVal quantity8 As Decimal,
+            ByVal quantity9 As Decimal,
+            ByVal quantity10 As Decimal,
             Optional ByVal transaction As SqlTransaction = Nothing,
             Optional ByVal timeout As Integer = 0,
             Optional ByVal flag As Boolean = False) As Integer

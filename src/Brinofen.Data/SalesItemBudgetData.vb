@@ -16,7 +16,7 @@ Namespace Global.Brinofen.Data
         End Function
 
         Public Shared Function qryMMSSalesItemBudget_Delete(
-            ByVal salesItemBudgetID As Object,
+            ByVal salesItemBudgetID As Long,
             Optional ByVal transaction As SqlTransaction = Nothing,
             Optional ByVal timeout As Integer = 0,
             Optional ByVal flag As Boolean = False) As Integer
@@ -54,10 +54,10 @@ Namespace Global.Brinofen.Data
         End Function
 
         Public Shared Function qryMMSSalesItemBudget_Insert(
-            ByVal entityID As Object,
+            ByVal entityID As Long,
             ByVal value2 As DateTime,
-            ByVal salesItemID As Object,
-            ByVal salesItemBudgetID As Object,
+            ByVal salesItemID As Long,
+            ByVal salesItemBudgetID As Long,
             Optional ByVal transaction As SqlTransaction = Nothing) As Integer
             Return DataUtility.ExecuteNonQuery("qryMMSSalesItemBudget_Insert", {
                 New SqlParameter("@entityID", entityID),
@@ -67,16 +67,16 @@ Namespace Global.Brinofen.Data
         End Function
 
         Public Shared Function qryMMSSalesItemBudget_InsertAll(
-            ByVal entityID As Object,
+            ByVal entityID As Long,
             ByVal value2 As DateTime,
             Optional ByVal transaction As SqlTransaction = Nothing) As Integer
             Return DataUtility.ExecuteNonQuery("qryMMSSalesItemBudget_InsertAll", {New SqlParameter("@entityID", entityID), New SqlParameter("@value2", value2)}, Nothing, transaction)
         End Function
 
         Public Shared Function qryMMSSalesItemBudget_InsertSalesItemGroup(
-            ByVal entityID As Object,
+            ByVal entityID As Long,
             ByVal value2 As DateTime,
-            ByVal salesItemGroupID As Object,
+            ByVal salesItemGroupID As Long,
             Optional ByVal transaction As SqlTransaction = Nothing) As Integer
             Return DataUtility.ExecuteNonQuery("qryMMSSalesItemBudget_InsertSalesItemGroup", {
                 New SqlParameter("@entityID", entityID),
@@ -85,12 +85,12 @@ Namespace Global.Brinofen.Data
         End Function
 
         Public Shared Function qryMMSSalesItemBudget_UpdateBySalesItemBudgetID(
-            ByVal salesItemBudgetID As Object,
-            ByVal entityID As Object,
+            ByVal salesItemBudgetID As Long,
+            ByVal entityID As Long,
             ByVal value3 As DateTime,
-            ByVal salesItemID As Object,
-            ByVal budgetAmount As Object,
-            ByVal budgetQuantity As Object,
+            ByVal salesItemID As Long,
+            ByVal budgetAmount As Decimal,
+            ByVal budgetQuantity As Decimal,
             Optional ByVal transaction As SqlTransaction = Nothing,
             Optional ByVal timeout As Integer = 0,
             Optional ByVal flag As Boolean = False) As Integer
@@ -135,8 +135,8 @@ Namespace Global.Brinofen.Data
         Public Shared Function qryMMSSalesItemBudget_UpdateWithAlgorithmSetWeeklyBudget(
             ByVal entityID As Long,
             ByVal groupID As Long,
-            ByVal iPeriodBegin_dt As Object,
-            ByVal iPeriodEnd_dt As Object,
+            ByVal iPeriodBegin_dt As DateTime,
+            ByVal iPeriodEnd_dt As DateTime,
             ByVal inProportionWith As String,
             ByVal setAmount As Decimal,
             ByVal minDate As Date,

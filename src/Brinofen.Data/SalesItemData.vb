@@ -33,12 +33,12 @@ Namespace Global.Brinofen.Data
         End Function
 
         Public Shared Function qryMMSSalesItemDept_UpdateAll(
-            ByVal salesItemDeptID As Object,
-            ByVal salesItemDept As Object,
-            ByVal description As Object,
-            ByVal applyGST As Object,
+            ByVal salesItemDeptID As Long,
+            ByVal salesItemDept As String,
+            ByVal description As String,
+            ByVal applyGST As Boolean,
             ByVal sortCode As Object,
-            ByVal status As Object,
+            ByVal status As Integer,
             Optional ByVal transaction As SqlTransaction = Nothing,
             Optional ByVal timeout As Integer = 0,
             Optional ByVal flag As Boolean = False) As Integer
@@ -79,14 +79,14 @@ Namespace Global.Brinofen.Data
         End Function
 
         Public Shared Function qryRENVATECItemSalesCategory_Update(
-            ByVal itemSalesCategoryID As Object,
-            ByVal posDepartmentCode As Object,
-            ByVal itemSalesCategory As Object,
-            ByVal description As Object,
-            ByVal status As Object,
+            ByVal itemSalesCategoryID As Long,
+            ByVal posDepartmentCode As String,
+            ByVal itemSalesCategory As String,
+            ByVal description As String,
+            ByVal status As Integer,
             ByVal sortCode As Object,
-            ByVal applyGST As Object,
-            ByVal salesItemDeptID As Object,
+            ByVal applyGST As Boolean,
+            ByVal salesItemDeptID As Long,
             Optional ByVal transaction As SqlTransaction = Nothing) As Integer
             Return DataUtility.ExecuteNonQuery("qryRENVATECItemSalesCategory_Update", {
                 New SqlParameter("@itemSalesCategoryID", itemSalesCategoryID),

@@ -44,9 +44,9 @@ Namespace Global.Brinofen.Data
         End Function
 
         Public Shared Function qryMMSSalesItemGroup_Update(
-            ByVal salesItemGroupID As Object,
-            ByVal salesItemGroup As Object,
-            ByVal description As Object,
+            ByVal salesItemGroupID As Long,
+            ByVal salesItemGroup As String,
+            ByVal description As String,
             Optional ByVal transaction As SqlTransaction = Nothing,
             Optional ByVal timeout As Integer = 0,
             Optional ByVal flag As Boolean = False) As Integer

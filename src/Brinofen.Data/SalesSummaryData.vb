@@ -55,16 +55,16 @@ Namespace Global.Brinofen.Data
         Public Function qryMMSTransactionSummary_SaveNonPolled(
             ByVal entityID As Long,
             ByVal transactionDate As DateTime,
-            ByVal grossSales As Object,
-            ByVal tax As Object,
-            ByVal fullName As Object,
+            ByVal grossSales As Decimal,
+            ByVal tax As Decimal,
+            ByVal fullName As String,
             ByVal value6 As Integer,
             ByVal startDate As DateTime,
             ByVal endDate As DateTime,
             ByVal periodNo As Integer,
             ByVal fiscalYear As String,
-            ByVal discounts As Object,
-            ByVal customerCount As Object,
+            ByVal discounts As Decimal,
+            ByVal customerCount As Integer,
             ByRef transactionSummaryID As Long,
             Optional ByVal transaction As SqlTransaction = Nothing) As Integer
             Dim transactionSummaryIDParameter As New SqlParameter("@transactionSummaryID", transactionSummaryID) With {.Direction = ParameterDirection.Output}

@@ -244,13 +244,13 @@ Namespace Global.Brinofen.Data
         End Function
 
         Public Shared Function qryRENVATECSessionCommandResponse_Insert(
-            ByVal sessionCommandID As Object,
-            ByVal entityID As Object,
-            ByVal machineID As Object,
-            ByVal responseID As Object,
-            ByVal responseDate As Object,
-            ByVal response As Object,
-            ByVal status As Object,
+            ByVal sessionCommandID As Long,
+            ByVal entityID As Long,
+            ByVal machineID As Long,
+            ByVal responseID As Long,
+            ByVal responseDate As DateTime,
+            ByVal response As String,
+            ByVal status As Integer,
             ByRef id As Integer,
             Optional ByVal transaction As SqlTransaction = Nothing) As Integer
             Dim idParameter As New SqlParameter("@id", id) With {.Direction = ParameterDirection.Output}

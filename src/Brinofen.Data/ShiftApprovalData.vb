@@ -5,7 +5,7 @@ Namespace Global.Brinofen.Data
     Public Class ShiftApprovalData
 
         Public Shared Function qryRENVATECShiftApproval_Delete(
-            ByVal shiftApprovalID As Object,
+            ByVal shiftApprovalID As Long,
             Optional ByVal transaction As SqlTransaction = Nothing) As Integer
             Return DataUtility.ExecuteNonQuery("qryRENVATECShiftApproval_Delete", {New SqlParameter("@shiftApprovalID", shiftApprovalID)}, Nothing, transaction)
         End Function
@@ -26,15 +26,15 @@ Namespace Global.Brinofen.Data
         End Function
 
         Public Shared Function qryRENVATECShiftApproval_Insert(
-            ByVal entityID As Object,
-            ByVal userID As Object,
-            ByVal startTime As Object,
-            ByVal endTime As Object,
-            ByVal jobID As Object,
-            ByVal status As Object,
-            ByVal authorised As Object,
-            ByVal authorisedByUserID As Object,
-            ByVal shiftApprovalID As Object,
+            ByVal entityID As Long,
+            ByVal userID As Long,
+            ByVal startTime As DateTime,
+            ByVal endTime As DateTime,
+            ByVal jobID As Long,
+            ByVal status As Integer,
+            ByVal authorised As Boolean,
+            ByVal authorisedByUserID As Long,
+            ByVal shiftApprovalID As Long,
             Optional ByVal transaction As SqlTransaction = Nothing) As Integer
             Return DataUtility.ExecuteNonQuery("qryRENVATECShiftApproval_Insert", {
                 New SqlParameter("@entityID", entityID),
@@ -49,16 +49,16 @@ Namespace Global.Brinofen.Data
         End Function
 
         Public Shared Function qryRENVATECShiftApproval_Update(
-            ByVal shiftApprovalID As Object,
-            ByVal entityID As Object,
-            ByVal userID As Object,
-            ByVal startTime As Object,
-            ByVal endTime As Object,
-            ByVal jobID As Object,
-            ByVal status As Object,
-            ByVal authorised As Object,
-            ByVal authorisedByUserID As Object,
-            ByVal updateAuthorise As Object,
+            ByVal shiftApprovalID As Long,
+            ByVal entityID As Long,
+            ByVal userID As Long,
+            ByVal startTime As DateTime,
+            ByVal endTime As DateTime,
+            ByVal jobID As Long,
+            ByVal status As Integer,
+            ByVal authorised As Boolean,
+            ByVal authorisedByUserID As Long,
+            ByVal updateAuthorise As DateTime,
             Optional ByVal transaction As SqlTransaction = Nothing) As Integer
             Return DataUtility.ExecuteNonQuery("qryRENVATECShiftApproval_Update", {
                 New SqlParameter("@shiftApprovalID", shiftApprovalID),

@@ -44,16 +44,16 @@ Namespace Global.Brinofen.Data
         End Function
 
         Public Shared Function qryMMSExportData_TaxZone_Insert(
-            ByVal exportEntityID As Object,
-            ByVal accSystemID As Object,
-            ByVal itemMappingLevel As Object,
-            ByVal itemMappingID As Object,
-            ByVal taxZoneDesc As Object,
-            ByVal accountName As Object,
-            ByVal accountNumber As Object,
-            ByVal taxTypeID As Object,
-            ByVal taxRate As Object,
-            ByVal taxMappingTypeID As Object,
+            ByVal exportEntityID As Long,
+            ByVal accSystemID As Long,
+            ByVal itemMappingLevel As Integer,
+            ByVal itemMappingID As Long,
+            ByVal taxZoneDesc As String,
+            ByVal accountName As String,
+            ByVal accountNumber As String,
+            ByVal taxTypeID As Long,
+            ByVal taxRate As Decimal,
+            ByVal taxMappingTypeID As Long,
             Optional ByVal transaction As SqlTransaction = Nothing) As Integer
             Return DataUtility.ExecuteNonQuery("qryMMSExportData_TaxZone_Insert", {
                 New SqlParameter("@exportEntityID", exportEntityID),
@@ -69,16 +69,16 @@ Namespace Global.Brinofen.Data
         End Function
 
         Public Shared Function qryMMSExportData_TaxZone_Update(
-            ByVal exportEntityID As Object,
-            ByVal accSystemID As Object,
-            ByVal itemMappingLevel As Object,
-            ByVal itemMappingID As Object,
-            ByVal taxZoneDesc As Object,
-            ByVal accountName As Object,
-            ByVal accountNumber As Object,
-            ByVal taxTypeID As Object,
-            ByVal taxRate As Object,
-            ByVal taxMappingTypeID As Object,
+            ByVal exportEntityID As Long,
+            ByVal accSystemID As Long,
+            ByVal itemMappingLevel As Integer,
+            ByVal itemMappingID As Long,
+            ByVal taxZoneDesc As String,
+            ByVal accountName As String,
+            ByVal accountNumber As String,
+            ByVal taxTypeID As Long,
+            ByVal taxRate As Decimal,
+            ByVal taxMappingTypeID As Long,
             Optional ByVal transaction As SqlTransaction = Nothing) As Integer
             Return DataUtility.ExecuteNonQuery("qryMMSExportData_TaxZone_Update", {
                 New SqlParameter("@exportEntityID", exportEntityID),

@@ -5,7 +5,7 @@ Namespace Global.Brinofen.Data
     Public Class TrainingQualificationCourseData
 
         Public Shared Function qryRENVATECTrainingCourse_Delete(
-            ByVal trainingCourseID As Object,
+            ByVal trainingCourseID As Long,
             Optional ByVal transaction As SqlTransaction = Nothing) As Integer
             Return DataUtility.ExecuteNonQuery("qryRENVATECTrainingCourse_Delete", {New SqlParameter("@trainingCourseID", trainingCourseID)}, Nothing, transaction)
         End Function
@@ -17,9 +17,9 @@ Namespace Global.Brinofen.Data
         End Function
 
         Public Shared Function qryRENVATECTrainingCourse_Insert(
-            ByVal courseID As Object,
-            ByVal trainingQualificationID As Object,
-            ByVal trainingCourseID As Object,
+            ByVal courseID As Long,
+            ByVal trainingQualificationID As Long,
+            ByVal trainingCourseID As Long,
             Optional ByVal transaction As SqlTransaction = Nothing) As Integer
             Return DataUtility.ExecuteNonQuery("qryRENVATECTrainingCourse_Insert", {
                 New SqlParameter("@courseID", courseID),
@@ -28,9 +28,9 @@ Namespace Global.Brinofen.Data
         End Function
 
         Public Shared Function qryRENVATECTrainingCourse_Update(
-            ByVal trainingCourseID As Object,
-            ByVal courseID As Object,
-            ByVal trainingQualificationID As Object,
+            ByVal trainingCourseID As Long,
+            ByVal courseID As Long,
+            ByVal trainingQualificationID As Long,
             Optional ByVal transaction As SqlTransaction = Nothing) As Integer
             Return DataUtility.ExecuteNonQuery("qryRENVATECTrainingCourse_Update", {
                 New SqlParameter("@trainingCourseID", trainingCourseID),
@@ -39,7 +39,7 @@ Namespace Global.Brinofen.Data
         End Function
 
         Public Shared Function qryRENVATECTrainingQualification_Delete(
-            ByVal trainingQualificationID As Object,
+            ByVal trainingQualificationID As Long,
             Optional ByVal transaction As SqlTransaction = Nothing) As Integer
             Return DataUtility.ExecuteNonQuery("qryRENVATECTrainingQualification_Delete", {New SqlParameter("@trainingQualificationID", trainingQualificationID)}, Nothing, transaction)
         End Function
@@ -49,14 +49,14 @@ Namespace Global.Brinofen.Data
         End Function
 
         Public Shared Function qryRENVATECTrainingQualification_Insert(
-            ByVal name As Object,
-            ByVal code As Object,
-            ByVal description As Object,
-            ByVal isExternal As Object,
-            ByVal learningDuration As Object,
-            ByVal validDuration As Object,
-            ByVal equivalentQualificationID As Object,
-            ByVal trainingQualificationID As Object,
+            ByVal name As String,
+            ByVal code As String,
+            ByVal description As String,
+            ByVal isExternal As Boolean,
+            ByVal learningDuration As Integer,
+            ByVal validDuration As Integer,
+            ByVal equivalentQualificationID As Long,
+            ByVal trainingQualificationID As Long,
             Optional ByVal transaction As SqlTransaction = Nothing) As Integer
             Return DataUtility.ExecuteNonQuery("qryRENVATECTrainingQualification_Insert", {
                 New SqlParameter("@name", name),
@@ -70,14 +70,14 @@ Namespace Global.Brinofen.Data
         End Function
 
         Public Shared Function qryRENVATECTrainingQualification_Update(
-            ByVal trainingQualificationID As Object,
-            ByVal name As Object,
-            ByVal code As Object,
-            ByVal description As Object,
-            ByVal isExternal As Object,
-            ByVal learningDuration As Object,
-            ByVal validDuration As Object,
-            ByVal equivalentQualificationID As Object,
+            ByVal trainingQualificationID As Long,
+            ByVal name As String,
+            ByVal code As String,
+            ByVal description As String,
+            ByVal isExternal As Boolean,
+            ByVal learningDuration As Integer,
+            ByVal validDuration As Integer,
+            ByVal equivalentQualificationID As Long,
             Optional ByVal transaction As SqlTransaction = Nothing) As Integer
             Return DataUtility.ExecuteNonQuery("qryRENVATECTrainingQualification_Update", {
                 New SqlParameter("@trainingQualificationID", trainingQualificationID),

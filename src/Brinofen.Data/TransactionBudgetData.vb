@@ -48,7 +48,7 @@ Namespace Global.Brinofen.Data
 
         Public Shared Function qryMMSTransactionBudget_UpdateBudgetFromBudgetDetail(
             ByVal entityID As Long,
-            ByVal budgetDate As Date,
+            ByVal budgetDate As DateTime,
             Optional ByVal transaction As SqlTransaction = Nothing,
             Optional ByVal timeout As Integer = 0,
             Optional ByVal flag As Boolean = False) As Integer

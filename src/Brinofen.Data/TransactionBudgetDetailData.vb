@@ -138,24 +138,24 @@ Namespace Global.Brinofen.Data
         End Function
 
         Public Shared Function qryMMSTransactionBudgetDetail_InsertDetailBudgetRecord(
-            ByVal entityID As Object,
-            ByVal entityTypeID As Object,
-            ByVal ownerEntityID As Object,
-            ByVal fiscalYear As Object,
-            ByVal startDate As Object,
-            ByVal endDate As Object,
-            ByVal periodNo As Object,
-            ByVal budgetDate As Object,
-            ByVal budgetStatus As Object,
-            ByVal budgetType As Object,
-            ByVal adjust As Object,
-            ByVal budget As Object,
+            ByVal entityID As Long,
+            ByVal entityTypeID As Long,
+            ByVal ownerEntityID As Long,
+            ByVal fiscalYear As Integer,
+            ByVal startDate As DateTime,
+            ByVal endDate As DateTime,
+            ByVal periodNo As Integer,
+            ByVal budgetDate As DateTime,
+            ByVal budgetStatus As Integer,
+            ByVal budgetType As Integer,
+            ByVal adjust As Decimal,
+            ByVal budget As Decimal,
             ByVal zero As Object,
-            ByVal comment As Object,
-            ByVal forecast As Object,
-            ByVal plan As Object,
-            ByVal quantity As Object,
-            ByVal forecastQty As Object,
+            ByVal comment As String,
+            ByVal forecast As Decimal,
+            ByVal plan As String,
+            ByVal quantity As Decimal,
+            ByVal forecastQty As Decimal,
             Optional ByVal transaction As SqlTransaction = Nothing) As Integer
             Return DataUtility.ExecuteNonQuery("qryMMSTransactionBudgetDetail_InsertDetailBudgetRecord", {
                 New SqlParameter("@entityID", entityID),
@@ -179,16 +179,16 @@ Namespace Global.Brinofen.Data
         End Function
 
         Public Shared Function qryMMSTransactionBudgetDetail_InsertDetailBudgetRecordFromImportedRecord(
-            ByVal entityID As Object,
-            ByVal entityTypeID As Object,
-            ByVal ownerEntityID As Object,
-            ByVal budgetDate As Object,
-            ByVal budgetStatus As Object,
-            ByVal budgetType As Object,
-            ByVal budget As Object,
-            ByVal forecast As Object,
-            ByVal quantity As Object,
-            ByVal forecastQty As Object,
+            ByVal entityID As Long,
+            ByVal entityTypeID As Long,
+            ByVal ownerEntityID As Long,
+            ByVal budgetDate As DateTime,
+            ByVal budgetStatus As Integer,
+            ByVal budgetType As Integer,
+            ByVal budget As Decimal,
+            ByVal forecast As Decimal,
+            ByVal quantity As Decimal,
+            ByVal forecastQty As Decimal,
             Optional ByVal transaction As SqlTransaction = Nothing) As Integer
             Return DataUtility.ExecuteNonQuery("qryMMSTransactionBudgetDetail_InsertDetailBudgetRecordFromImportedRecord", {
                 New SqlParameter("@entityID", entityID),
@@ -204,13 +204,13 @@ Namespace Global.Brinofen.Data
         End Function
 
         Public Shared Function qryMMSTransactionBudgetDetail_Update(
-            ByVal transactionBudgetDetailID As Object,
-            ByVal adjust As Object,
-            ByVal budget As Object,
-            ByVal forecast As Object,
-            ByVal comment As Object,
-            ByVal quantity As Object,
-            ByVal forecastQty As Object,
+            ByVal transactionBudgetDetailID As Long,
+            ByVal adjust As Decimal,
+            ByVal budget As Decimal,
+            ByVal forecast As Decimal,
+            ByVal comment As String,
+            ByVal quantity As Decimal,
+            ByVal forecastQty As Decimal,
             Optional ByVal transaction As SqlTransaction = Nothing) As Integer
             Return DataUtility.ExecuteNonQuery("qryMMSTransactionBudgetDetail_Update", {
                 New SqlParameter("@transactionBudgetDetailID", transactionBudgetDetailID),

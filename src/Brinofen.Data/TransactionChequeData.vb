@@ -74,11 +74,11 @@ Namespace Global.Brinofen.Data
         End Function
 
         Public Shared Function qryRENVATECTransactionCheque_Update(
-            ByVal transactionChequeID As Object,
-            ByVal bank As Object,
-            ByVal chequeNumber As Object,
-            ByVal totalAmount As Object,
-            ByVal comments As Object,
+            ByVal transactionChequeID As Long,
+            ByVal bank As String,
+            ByVal chequeNumber As Integer,
+            ByVal totalAmount As Decimal,
+            ByVal comments As String,
             Optional ByVal transaction As SqlTransaction = Nothing,
             Optional ByVal timeout As Integer = 0,
             Optional ByVal flag As Boolean = False) As Integer

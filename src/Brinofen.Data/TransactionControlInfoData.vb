@@ -60,7 +60,7 @@ Namespace Global.Brinofen.Data
             ByVal entityID As Long,
             ByVal entityTypeID As Long,
             ByVal ownerEntityID As Long,
-            ByVal fiscalYear As String,
+            ByVal fiscalYear As Object,
             ByVal startDate As DateTime,
             ByVal endDate As DateTime,
             ByVal periodNo As Integer,
@@ -77,8 +77,8 @@ Namespace Global.Brinofen.Data
             ByVal otherInfo2 As String,
             ByVal otherInfo3 As String,
             ByVal systemTransactionID As Long,
-            ByVal businessDay As DateTime,
-            ByVal clerkID As Integer,
+            ByVal businessDay As Object,
+            ByVal clerkID As Long,
             Optional ByVal tableName As String = "table0",
             Optional ByVal connection As SqlConnection = Nothing,
             Optional ByVal transaction As SqlTransaction = Nothing) As DataSet
@@ -227,12 +227,12 @@ Namespace Global.Brinofen.Data
         End Function
 
         Public Shared Function qryRENVATECTransactionControlInfo_Update_POS(
-            ByVal transactionControlInfoID As Object,
-            ByVal controlInfoAmount As Object,
-            ByVal controlInfoCount As Object,
-            ByVal otherInfo1 As Object,
-            ByVal otherInfo2 As Object,
-            ByVal otherInfo3 As Object,
+            ByVal transactionControlInfoID As Long,
+            ByVal controlInfoAmount As Decimal,
+            ByVal controlInfoCount As Integer,
+            ByVal otherInfo1 As String,
+            ByVal otherInfo2 As String,
+            ByVal otherInfo3 As String,
             Optional ByVal transaction As SqlTransaction = Nothing) As Integer
             Return DataUtility.ExecuteNonQuery("qryRENVATECTransactionControlInfo_Update_POS", {
                 New SqlParameter("@transactionControlInfoID", transactionControlInfoID),

@@ -5,8 +5,8 @@ Namespace Global.Brinofen.Data
     Public Class TransactionControlInfoManageData
 
         Public Shared Function qryRENVATECTransactionControlInfo_Manage_Delete(
-            ByVal transactionControlInfoID As Object,
-            ByVal userName As Object,
+            ByVal transactionControlInfoID As Long,
+            ByVal userName As String,
             Optional ByVal transaction As SqlTransaction = Nothing,
             Optional ByVal timeout As Integer = 0,
             Optional ByVal flag As Boolean = False) As Integer
@@ -42,14 +42,14 @@ Namespace Global.Brinofen.Data
         End Function
 
         Public Shared Function qryRENVATECTransactionControlInfo_Manage_Update(
-            ByVal transactionControlInfoID As Object,
-            ByVal transactionDate As Object,
-            ByVal clerkID As Object,
-            ByVal clerkName As Object,
-            ByVal controlInfoAmount As Object,
-            ByVal controlInfoCount As Object,
-            ByVal userName As Object,
-            ByVal entityID As Object,
+            ByVal transactionControlInfoID As Long,
+            ByVal transactionDate As DateTime,
+            ByVal clerkID As Long,
+            ByVal clerkName As String,
+            ByVal controlInfoAmount As Decimal,
+            ByVal controlInfoCount As Integer,
+            ByVal userName As String,
+            ByVal entityID As Long,
             Optional ByVal transaction As SqlTransaction = Nothing,
             Optional ByVal timeout As Integer = 0,
             Optional ByVal flag As Boolean = False) As Integer

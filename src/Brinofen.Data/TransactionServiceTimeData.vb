@@ -57,16 +57,16 @@ Namespace Global.Brinofen.Data
         End Function
 
         Public Shared Function qryRENVATECTransactionServiceTime_Insert(
-            ByVal entityID As Integer,
-            ByVal driverID As Integer,
+            ByVal entityID As Long,
+            ByVal driverID As Long,
             ByVal driverName As String,
             ByVal serviceTime As DateTime,
             ByVal serviceEvent As String,
-            ByVal value As Double,
+            ByVal value As Decimal,
             ByVal transactionSummaryID As Long,
-            ByVal clerkID As Nullable(Of Integer),
+            ByVal clerkID As Object,
             ByVal clerkName As String,
-            ByVal deviceID As Nullable(Of Byte),
+            ByVal deviceID As Object,
             Optional ByVal tableName As String = "table0",
             Optional ByVal connection As SqlConnection = Nothing,
             Optional ByVal transaction As SqlTransaction = Nothing) As DataSet
@@ -84,8 +84,8 @@ Namespace Global.Brinofen.Data
         End Function
 
         Public Shared Function qryRENVATECTransactionServiceTime_Update(
-            ByVal transactionServiceTimeID As Object,
-            ByVal value2 As Object,
+            ByVal transactionServiceTimeID As Long,
+            ByVal value2 As Decimal,
             Optional ByVal transaction As SqlTransaction = Nothing) As Integer
             Return DataUtility.ExecuteNonQuery("qryRENVATECTransactionServiceTime_Update", {
                 New SqlParameter("@transactionServiceTimeID", transactionServiceTimeID),

@@ -5,9 +5,9 @@ Namespace Global.Brinofen.Data
     Public Class TransactionSupplyOrderCreditNoteDetailData
 
         Public Shared Function qryMMSTransactionSupplyOrderCreditNoteDetail_Delete(
-            ByVal transactionSupplyOrderCreditNoteDetailID As Object,
-            ByVal transactionSupplyOrderCreditNoteID As Object,
-            ByVal iTransaction_num As Object,
+            ByVal transactionSupplyOrderCreditNoteDetailID As Long,
+            ByVal transactionSupplyOrderCreditNoteID As Long,
+            ByVal iTransaction_num As Integer,
             Optional ByVal transaction As SqlTransaction = Nothing) As Integer
             Return DataUtility.ExecuteNonQuery("qryMMSTransactionSupplyOrderCreditNoteDetail_Delete", {
                 New SqlParameter("@transactionSupplyOrderCreditNoteDetailID", transactionSupplyOrderCreditNoteDetailID),
@@ -27,11 +27,11 @@ Namespace Global.Brinofen.Data
         End Function
 
         Public Shared Function qryMMSTransactionSupplyOrderCreditNoteDetail_InsertCreditAndInvoice(
-            ByVal transactionSupplyOrderDetailID As Object,
-            ByVal creditQty As Object,
-            ByVal invoiceQty As Object,
-            ByVal transactionSupplyOrderCreditNoteID As Object,
-            ByVal iTransaction_num As Object,
+            ByVal transactionSupplyOrderDetailID As Long,
+            ByVal creditQty As Decimal,
+            ByVal invoiceQty As Decimal,
+            ByVal transactionSupplyOrderCreditNoteID As Long,
+            ByVal iTransaction_num As Integer,
             Optional ByVal transaction As SqlTransaction = Nothing) As Integer
             Return DataUtility.ExecuteNonQuery("qryMMSTransactionSupplyOrderCreditNoteDetail_InsertCreditAndInvoice", {
                 New SqlParameter("@transactionSupplyOrderDetailID", transactionSupplyOrderDetailID),
@@ -56,11 +56,11 @@ Namespace Global.Brinofen.Data
         End Function
 
         Public Shared Function qryMMSTransactionSupplyOrderCreditNoteDetail_UpdateCreditAndInvoice(
-            ByVal transactionSupplyOrderCreditNoteDetailID As Object,
-            ByVal transactionSupplyOrderCreditNoteID As Object,
-            ByVal iTransaction_num As Object,
-            ByVal creditQty As Object,
-            ByVal invoiceQty As Object,
+            ByVal transactionSupplyOrderCreditNoteDetailID As Long,
+            ByVal transactionSupplyOrderCreditNoteID As Long,
+            ByVal iTransaction_num As Integer,
+            ByVal creditQty As Decimal,
+            ByVal invoiceQty As Decimal,
             Optional ByVal transaction As SqlTransaction = Nothing) As Integer
             Return DataUtility.ExecuteNonQuery("qryMMSTransactionSupplyOrderCreditNoteDetail_UpdateCreditAndInvoice", {
                 New SqlParameter("@transactionSupplyOrderCreditNoteDetailID", transactionSupplyOrderCreditNoteDetailID),

@@ -5,11 +5,11 @@ Namespace Global.Brinofen.Data
     Public Class UserEventData
 
         Public Shared Function qryRENVATECUserEvent_Insert(
-            ByVal userID As Object,
-            ByVal eventDateTime As Object,
-            ByVal eventEnum As Object,
-            ByVal byUserFullName As Object,
-            ByVal userEventID As Object,
+            ByVal userID As Long,
+            ByVal eventDateTime As DateTime,
+            ByVal eventEnum As Integer,
+            ByVal byUserFullName As String,
+            ByVal userEventID As Long,
             Optional ByVal transaction As SqlTransaction = Nothing) As Integer
             Return DataUtility.ExecuteNonQuery("qryRENVATECUserEvent_Insert", {
                 New SqlParameter("@userID", userID),

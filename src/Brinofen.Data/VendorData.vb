@@ -185,10 +185,10 @@ Namespace Global.Brinofen.Data
         End Function
 
         Public Function qryMMSVendorEntityStandardOrder_Insert_Scalar(
-            ByVal entityID As Object,
-            ByVal vendorID As Object,
-            ByVal standardOrder As Object,
-            ByVal orderClassID As Object,
+            ByVal entityID As Long,
+            ByVal vendorID As Long,
+            ByVal standardOrder As Integer,
+            ByVal orderClassID As Long,
             Optional ByVal transaction As SqlTransaction = Nothing) As Decimal
             Return CDec(DataUtility.ExecuteScalar("qryMMSVendorEntityStandardOrder_Insert", {
                 New SqlParameter("@entityID", entityID),
@@ -227,9 +227,9 @@ Namespace Global.Brinofen.Data
         End Function
 
         Public Function qryMMSVendorEntityStandardOrder_Update(
-            ByVal vendorEntityStandardOrderID As Object,
-            ByVal standardOrder As Object,
-            ByVal orderClassID As Object,
+            ByVal vendorEntityStandardOrderID As Long,
+            ByVal standardOrder As Integer,
+            ByVal orderClassID As Long,
             Optional ByVal transaction As SqlTransaction = Nothing,
             Optional ByVal timeout As Integer = 0,
             Optional ByVal flag As Boolean = False) As Integer

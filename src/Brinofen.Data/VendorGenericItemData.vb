@@ -5,8 +5,8 @@ Namespace Global.Brinofen.Data
     Public Class VendorGenericItemData
 
         Public Shared Function qryRENVATECVendorGenericItem_Delete(
-            ByVal vendorItemId As Object,
-            ByVal genericVendorItemId As Object,
+            ByVal vendorItemId As Long,
+            ByVal genericVendorItemId As Long,
             Optional ByVal transaction As SqlTransaction = Nothing,
             Optional ByVal timeout As Integer = 0,
             Optional ByVal flag As Boolean = False) As Integer
@@ -16,8 +16,8 @@ Namespace Global.Brinofen.Data
         End Function
 
         Public Shared Function qryRENVATECVendorGenericItem_Insert(
-            ByVal vendorItemId As Object,
-            ByVal genericVendorItemId As Object,
+            ByVal vendorItemId As Long,
+            ByVal genericVendorItemId As Long,
             Optional ByVal transaction As SqlTransaction = Nothing,
             Optional ByVal timeout As Integer = 0,
             Optional ByVal flag As Boolean = False) As Integer

@@ -20,7 +20,7 @@ Namespace Global.Brinofen.Data
             End Using
         End Function
 
-        Public Function GetVendorCodesByEntityIds(ByVal entityIdList As Object) As IList(Of String) Implements IVendorItemEntityRuleRepository.GetVendorCodesByEntityIds
+        Public Function GetVendorCodesByEntityIds(ByVal entityIdList As List(Of Long)) As IList(Of String) Implements IVendorItemEntityRuleRepository.GetVendorCodesByEntityIds
             Using reader As IDataReader = DataUtility.ExecuteReader("VendorItemEntityRule_GetVendorCodesByEntityIds", RepositoryMapper.Parameters("entityIdList", entityIdList))
                 Return RepositoryMapper.ReadList(Of List(Of String))(reader)
             End Using

@@ -402,8 +402,8 @@ Namespace Global.Brinofen.Data
         End Function
 
         Public Shared Function qryRENVATECWorkflowTasksZones_DeleteZoneFromTaskID(
-            ByVal taskID As Object,
-            ByVal zoneID As Object,
+            ByVal taskID As Long,
+            ByVal zoneID As Long,
             Optional ByVal transaction As SqlTransaction = Nothing) As Integer
             Return DataUtility.ExecuteNonQuery("qryRENVATECWorkflowTasksZones_DeleteZoneFromTaskID", {New SqlParameter("@taskID", taskID), New SqlParameter("@zoneID", zoneID)}, Nothing, transaction)
         End Function

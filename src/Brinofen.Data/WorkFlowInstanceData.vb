@@ -20,7 +20,7 @@ Namespace Global.Brinofen.Data
         End Function
 
         Public Shared Function qryRENVATECWorkFlow_DeleteInstanceTask(
-            ByVal workFlowStatusID As Object,
+            ByVal workFlowStatusID As Long,
             Optional ByVal transaction As SqlTransaction = Nothing) As Integer
             Return DataUtility.ExecuteNonQuery("qryRENVATECWorkFlow_DeleteInstanceTask", {New SqlParameter("@workFlowStatusID", workFlowStatusID)}, Nothing, transaction)
         End Function
@@ -84,20 +84,20 @@ Namespace Global.Brinofen.Data
         End Function
 
         Public Shared Function qryRENVATECWorkFlowTasksStatus_InsertUpdate(
-            ByVal workFlowStatusID As Object,
-            ByVal taskID As Object,
-            ByVal instanceID As Object,
-            ByVal statusID As Object,
-            ByVal override As Object,
-            ByVal overrideReason As Object,
-            ByVal overrideUserID As Object,
-            ByVal userID As Object,
-            ByVal actionDate As Object,
-            ByVal startTime As Object,
-            ByVal endTime As Object,
-            ByVal workFlowStatusParentID As Object,
-            ByVal confirmComplete As Object,
-            ByVal actionItemID As Object,
+            ByVal workFlowStatusID As Long,
+            ByVal taskID As Long,
+            ByVal instanceID As Long,
+            ByVal statusID As Long,
+            ByVal override As String,
+            ByVal overrideReason As String,
+            ByVal overrideUserID As Long,
+            ByVal userID As Long,
+            ByVal actionDate As DateTime,
+            ByVal startTime As DateTime,
+            ByVal endTime As DateTime,
+            ByVal workFlowStatusParentID As Long,
+            ByVal confirmComplete As Boolean,
+            ByVal actionItemID As Long,
             Optional ByVal transaction As SqlTransaction = Nothing) As Integer
             Return DataUtility.ExecuteNonQuery("qryRENVATECWorkFlowTasksStatus_InsertUpdate", {
                 New SqlParameter("@workFlowStatusID", workFlowStatusID),

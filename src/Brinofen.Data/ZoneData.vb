@@ -126,7 +126,7 @@ Namespace Global.Brinofen.Data
 
         Public Shared Function qryMMSZone_InsertExistingType(
             ByVal newZone As String,
-            ByVal zoneTypeId As Object,
+            ByVal zoneTypeId As Long,
             ByRef newZoneId As Integer,
             ByVal value4 As String,
             Optional ByVal transaction As SqlTransaction = Nothing,
@@ -284,7 +284,7 @@ Namespace Global.Brinofen.Data
         End Function
 
         Public Shared Function qryRENVATECZone_SelectByZoneType(
-            ByVal zoneType As Integer,
+            ByVal zoneType As Object,
             Optional ByVal tableName As String = "table0",
             Optional ByVal connection As SqlConnection = Nothing,
             Optional ByVal transaction As SqlTransaction = Nothing,

@@ -7,7 +7,7 @@ Namespace Global.Brinofen.MessageQueuing.Interfaces
     Public Interface IVendorItemEntityRuleRepository
         Function GetExpiredExludedRulesVendorCodes() As IList(Of String)
         Function GetUnAppliedRulesVendorCodes() As IList(Of String)
-        Function GetVendorCodesByEntityIds(ByVal entityIdList As Object) As IList(Of String)
+        Function GetVendorCodesByEntityIds(ByVal entityIdList As List(Of Long)) As IList(Of String)
     End Interface
 
 End Namespace

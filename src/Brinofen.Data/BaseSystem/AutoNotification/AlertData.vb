@@ -23,17 +23,17 @@ Namespace Global.Brinofen.Data.BaseSystem.AutoNotification
         End Function
 
         Public Shared Function qryMMSAlert_Insert(
-            ByVal createdByUser As Object,
-            ByVal dateCreated As Object,
-            ByVal subject As Object,
-            ByVal description As Object,
-            ByVal sentTo As Object,
-            ByVal startDate As Object,
-            ByVal endDate As Object,
-            ByVal frequency As Object,
-            ByVal autoOpen As Object,
-            ByVal type As Object,
-            ByVal entityId As Object,
+            ByVal createdByUser As String,
+            ByVal dateCreated As DateTime,
+            ByVal subject As String,
+            ByVal description As String,
+            ByVal sentTo As String,
+            ByVal startDate As DateTime,
+            ByVal endDate As DateTime,
+            ByVal frequency As Integer,
+            ByVal autoOpen As Boolean,
+            ByVal type As String,
+            ByVal entityId As Long,
             ByRef newAlertID As Nullable(Of Integer),
             Optional ByVal transaction As SqlTransaction = Nothing) As Integer
             Dim newAlertIDParameter As New SqlParameter("@newAlertID", newAlertID) With {.Direction = ParameterDirection.Output}
@@ -80,18 +80,18 @@ Namespace Global.Brinofen.Data.BaseSystem.AutoNotification
         End Function
 
         Public Shared Function qryMMSAlert_Update(
-            ByVal alertID As Object,
-            ByVal createdByUser As Object,
-            ByVal dateCreated As Object,
-            ByVal subject As Object,
-            ByVal description As Object,
-            ByVal sentTo As Object,
-            ByVal startDate As Object,
-            ByVal endDate As Object,
-            ByVal frequency As Object,
-            ByVal autoOpen As Object,
-            ByVal type As Object,
-            ByVal entityId As Object,
+            ByVal alertID As Long,
+            ByVal createdByUser As String,
+            ByVal dateCreated As DateTime,
+            ByVal subject As String,
+            ByVal description As String,
+            ByVal sentTo As String,
+            ByVal startDate As DateTime,
+            ByVal endDate As DateTime,
+            ByVal frequency As Integer,
+            ByVal autoOpen As Boolean,
+            ByVal type As String,
+            ByVal entityId As Long,
             Optional ByVal transaction As SqlTransaction = Nothing) As Integer
             Return DataUtility.ExecuteNonQuery("qryMMSAlert_Update", {
                 New SqlParameter("@alertID", alertID),

@@ -23,14 +23,14 @@ Namespace Global.Brinofen.Data.Core.DataValidation
         End Function
 
         Public Function Insert(
-            ByVal validationDetailID As Object,
-            ByVal validationID As Object,
-            ByVal validationDetailTypeID As Object,
-            ByVal expectedAmount As Object,
-            ByVal expectedQuantity As Object,
-            ByVal amount As Object,
-            ByVal quantity As Object,
-            ByVal status As Object,
+            ByVal validationDetailID As Nullable(Of Long),
+            ByVal validationID As Long,
+            ByVal validationDetailTypeID As Long,
+            ByVal expectedAmount As Decimal,
+            ByVal expectedQuantity As Decimal,
+            ByVal amount As Decimal,
+            ByVal quantity As Decimal,
+            ByVal status As Integer,
             Optional ByVal transaction As SqlTransaction = Nothing) As Integer Implements IValidationDetailRepository.Insert
             Return CInt(DataUtility.ExecuteScalar("ValidationDetail_Insert", RepositoryMapper.Parameters(
                 "validationDetailID,validationID,validationDetailTypeID,expectedAmount,expectedQuantity,amount,quantity,status",
@@ -38,14 +38,14 @@ Namespace Global.Brinofen.Data.Core.DataValidation
         End Function
 
         Public Function Update(
-            ByVal validationDetailID As Object,
-            ByVal validationID As Object,
-            ByVal validationDetailTypeID As Object,
-            ByVal expectedAmount As Object,
-            ByVal expectedQuantity As Object,
-            ByVal amount As Object,
-            ByVal quantity As Object,
-            ByVal status As Object,
+            ByVal validationDetailID As Nullable(Of Long),
+            ByVal validationID As Long,
+            ByVal validationDetailTypeID As Long,
+            ByVal expectedAmount As Decimal,
+            ByVal expectedQuantity As Decimal,
+            ByVal amount As Decimal,
+            ByVal quantity As Decimal,
+            ByVal status As Integer,
             Optional ByVal transaction As SqlTransaction = Nothing) As Integer Implements IValidationDetailRepository.Update
             Return DataUtility.ExecuteNonQuery("ValidationDetail_Update", RepositoryMapper.Parameters(
                 "validationDetailID,validationID,validationDetailTypeID,expectedAmount,expectedQuantity,amount,quantity,status",

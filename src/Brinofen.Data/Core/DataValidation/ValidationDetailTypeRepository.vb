@@ -14,10 +14,10 @@ Namespace Global.Brinofen.Data.Core.DataValidation
         End Function
 
         Public Sub Insert(
-            ByVal validationDetailTypeID As Object,
-            ByVal pollPOSID As Object,
-            ByVal code As Object,
-            ByVal description As Object,
+            ByVal validationDetailTypeID As Nullable(Of Long),
+            ByVal pollPOSID As Long,
+            ByVal code As String,
+            ByVal description As String,
             ByVal currentTime As DateTime,
             ByVal value6 As Boolean,
             Optional ByVal transaction As SqlTransaction = Nothing) Implements IValidationDetailTypeRepository.Insert

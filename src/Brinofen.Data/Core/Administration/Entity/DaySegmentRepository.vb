@@ -9,7 +9,7 @@ Namespace Global.Brinofen.Data.Core.Administration.Entity
     Partial Public Class DaySegmentRepository
         Implements IDaySegmentRepository
 
-        Public Function GetDaySegmentByDescription(ByVal daySegment As Object, ByVal entityID As Object) As DaySegment Implements IDaySegmentRepository.GetDaySegmentByDescription
+        Public Function GetDaySegmentByDescription(ByVal daySegment As String, ByVal entityID As Long) As DaySegment Implements IDaySegmentRepository.GetDaySegmentByDescription
             Using reader As IDataReader = DataUtility.ExecuteReader("DaySegment_GetDaySegmentByDescription", RepositoryMapper.Parameters("daySegment,entityID", daySegment, entityID))
                 Return RepositoryMapper.ReadObject(Of DaySegment)(reader)
             End Using

@@ -5,14 +5,14 @@ Namespace Global.Brinofen.Data.Core.BaseSystem.AuditLogs
     Public Class AuditDataImportRepository
 
         Public Shared Function InsertAuditDataImport(
-            ByVal auditDataImportID As Object,
-            ByVal auditID As Object,
-            ByVal recordNumber As Object,
-            ByVal dataImportTypeID As Object,
-            ByVal dataImportEventTypeID As Object,
-            ByVal auditDetails As Object,
-            ByVal dataImportOperationID As Object,
-            ByVal importType As Object,
+            ByVal auditDataImportID As Long,
+            ByVal auditID As Long,
+            ByVal recordNumber As Integer,
+            ByVal dataImportTypeID As Integer,
+            ByVal dataImportEventTypeID As Integer,
+            ByVal auditDetails As String,
+            ByVal dataImportOperationID As Integer,
+            ByVal importType As Integer,
             Optional ByVal transaction As SqlTransaction = Nothing) As Integer
             Return DataUtility.ExecuteNonQuery("InsertAuditDataImport", {
                 New SqlParameter("@auditDataImportID", auditDataImportID),

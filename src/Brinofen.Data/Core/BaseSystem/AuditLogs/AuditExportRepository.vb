@@ -5,12 +5,12 @@ Namespace Global.Brinofen.Data.Core.BaseSystem.AuditLogs
     Public Class AuditExportRepository
 
         Public Shared Function InsertAuditExport(
-            ByVal auditID As Object,
-            ByVal startDate As Object,
-            ByVal endDate As Object,
-            ByVal currentDay As Object,
-            ByVal xsltManagerId As Object,
-            ByVal status As Object,
+            ByVal auditID As Long,
+            ByVal startDate As Date,
+            ByVal endDate As Date,
+            ByVal currentDay As Date,
+            ByVal xsltManagerId As Long,
+            ByVal status As Boolean,
             Optional ByVal transaction As SqlTransaction = Nothing) As Integer
             Return DataUtility.ExecuteNonQuery("InsertAuditExport", {
                 New SqlParameter("@auditID", auditID),

@@ -5,13 +5,13 @@ Namespace Global.Brinofen.Data.Core.BaseSystem.AuditLogs
     Public Class AuditOrderingRepository
 
         Public Shared Function InsertAuditOrdering(
-            ByVal auditID As Object,
-            ByVal auditDetails As Object,
-            ByVal auditField As Object,
-            ByVal oldValue As Object,
-            ByVal newValue As Object,
-            ByVal orderNumber As Object,
-            ByVal orderDetailID As Object,
+            ByVal auditID As Long,
+            ByVal auditDetails As String,
+            ByVal auditField As String,
+            ByVal oldValue As String,
+            ByVal newValue As String,
+            ByVal orderNumber As String,
+            ByVal orderDetailID As Long,
             Optional ByVal transaction As SqlTransaction = Nothing) As Integer
             Return DataUtility.ExecuteNonQuery("InsertAuditOrdering", {
                 New SqlParameter("@auditID", auditID),

@@ -52,7 +52,7 @@ Namespace Global.Brinofen.Data.Core.DataValidation.Validate
             End Using
         End Function
 
-        Public Function ListByValidationID(ByVal validationID As Object) As ValidationDetailList Implements IValidateDetailRepository.ListByValidationID
+        Public Function ListByValidationID(ByVal validationID As Nullable(Of Long)) As ValidationDetailList Implements IValidateDetailRepository.ListByValidationID
             Using reader As IDataReader = DataUtility.ExecuteReader("ValidateDetail_ListByValidationID", RepositoryMapper.Parameters("validationID", validationID))
                 Return RepositoryMapper.ReadList(Of ValidationDetailList)(reader)
             End Using

@@ -5,7 +5,7 @@ Namespace Global.Brinofen.Data.Core.BaseSystem.AuditLogs.Reporting
     Public Class ReportingData
 
         Public Shared Function qryRENVATECCashierSettlementAudit_Report_Reader(
-            ByVal start As Object,
+            ByVal start As DateTime,
             ByVal endValue As Object,
             ByVal entityID As Long,
             Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader

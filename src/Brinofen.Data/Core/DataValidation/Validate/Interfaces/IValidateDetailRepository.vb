@@ -14,7 +14,7 @@ Namespace Global.Brinofen.Data.Core.DataValidation.Validate.Interfaces
         Function GetRefundTotal(ByVal businessDay As MxDay) As ValidateAmount
         Function GetTaxTotal(ByVal businessDay As MxDay) As ValidateAmount
         Function GetVoidTotal(ByVal businessDay As MxDay) As ValidateAmount
-        Function ListByValidationID(ByVal validationID As Object) As ValidationDetailList
+        Function ListByValidationID(ByVal validationID As Nullable(Of Long)) As ValidationDetailList
         Sub UpdateAmounts(ByVal detail As ValidationDetail)
     End Interface
 

@@ -5,7 +5,7 @@ Imports Brinofen.BusinessObjects.DataValidation
 Namespace Global.Brinofen.Data.Core.DataValidation.Validate.Interfaces
 
     Public Interface IValidateRepository
-        Sub UpdateStatus(ByVal validationID As Object, ByVal calculatedStatus As Validation.StatusEnum)
+        Sub UpdateStatus(ByVal validationID As Nullable(Of Long), ByVal calculatedStatus As Validation.StatusEnum)
     End Interface
 
 End Namespace

@@ -6,7 +6,7 @@ Imports Brinofen.BusinessObjects.MxEnums
 Namespace Global.Brinofen.Data.Core.Interfaces.Administration.Entity
 
     Public Interface IDaySegmentRepository
-        Function GetDaySegmentByDescription(ByVal daySegment As Object, ByVal entityID As Object) As DaySegment
+        Function GetDaySegmentByDescription(ByVal daySegment As String, ByVal entityID As Long) As DaySegment
     End Interface
 
 End Namespace
