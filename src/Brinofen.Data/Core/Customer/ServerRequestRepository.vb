@@ -1,0 +1,15 @@
+Imports System.Data.SqlClient
+Imports Brinofen.BusinessObjects.BaseSystem.ServerManager
+Imports Brinofen.Data.Core.Customer.Interfaces
+
+Namespace Global.Brinofen.Data.Core.Customer
+
+    Partial Public Class ServerRequestRepository
+        Implements IServerRequestRepository
+
+        Public Function Save(ByVal model As ServerRequest) As Boolean Implements IServerRequestRepository.Save
+            Return DataUtility.ExecuteNonQuery("ServerRequest_Save", RepositoryMapper.Parameters("model", model)) > 0
+        End Function
+    End Class
+
+End Namespace
