@@ -45,11 +45,14 @@ Public Class AutoNotificationService
         Return CInt(AutoNotificationData.qryMMSAutoNotification_CountByTypeTask_Scalar(CInt(noticeType), taskNameId, True)) > 0
     End Function
 
-    ''' <summary>Sends to the notifications of the type for the entity (any entity for 0); False when none is set up or none was sent.</summary>
-    Public Shared Function SendAutoNotificationByNoticeType(ByVal noticeType As AutoNotificationType, ByVal systemGeneratedSubject As String, ByVal systemGeneratedBody As String, ByVal userId As Long, ByVal entityId As Long, Optional ByVal attachments As String = Nothing) As Boolean
+    ''' <summary>
+    ''' Sends to the notifications of the type for the entity (any entity for 0), adding the address
+    ''' the system picked, if any; False when none is set up or none was sent.
+    ''' </summary>
+    Public Shared Function SendAutoNotificationByNoticeType(ByVal noticeType As AutoNotificationType, ByVal systemGeneratedSubject As String, ByVal systemGeneratedBody As String, ByVal userId As Long, ByVal entityId As Long, Optional ByVal attachments As String = Nothing, Optional ByVal systemAutoSelectEmailAddress As String = Nothing, Optional ByVal systemAutoSelectSMS As String = Nothing) As Boolean
         Dim entities As New List(Of Long)
         If entityId > 0 Then entities.Add(entityId)
-        Return Send(GetByNoticeType(noticeType, entities), systemGeneratedSubject, systemGeneratedBody, Nothing, attachments, Nothing, Nothing)
+        Return Send(GetByNoticeType(noticeType, entities), systemGeneratedSubject, systemGeneratedBody, Nothing, attachments, Nothing, systemAutoSelectEmailAddress)
     End Function
 
     Public Shared Function SendSmartAutoNotification(ByVal noticeType As AutoNotificationType, ByVal systemGeneratedSubject As String, ByVal systemGeneratedBody As String, ByVal userId As Long, ByVal entityId As Long) As Boolean
@@ -77,7 +80,7 @@ Public Class AutoNotificationService
     End Function
 
     ''' <summary>serializeCustomDataToXml gives the records as XML, attached to each mail as fileName (data.xml by default).</summary>
-    Public Shared Function SendAutoNotificationByNoticeTypeAndTask(ByVal notifications As AutoNotificationList, ByVal noticeType As AutoNotificationType, ByVal systemGeneratedSubject As String, ByVal systemGeneratedBody As String, ByVal userId As Long, ByVal entityId As Long, ByVal serializeCustomDataToXml As Func(Of MemoryStream), Optional ByVal attachments As String = Nothing, Optional ByVal fileName As String = Nothing) As Boolean
+    Public Shared Function SendAutoNotificationByNoticeTypeAndTask(ByVal notifications As AutoNotificationList, ByVal noticeType As AutoNotificationType, ByVal systemGeneratedSubject As String, ByVal systemGeneratedBody As String, ByVal userId As Long, ByVal entityId As Long, ByVal serializeCustomDataToXml As Func(Of MemoryStream), ByVal attachments As String, ByVal fileName As String) As Boolean
         Return Send(notifications, systemGeneratedSubject, systemGeneratedBody, serializeCustomDataToXml, attachments, fileName, Nothing)
     End Function
 

@@ -25,6 +25,14 @@ Public Class EntityService
         Return entity
     End Function
 
+    ''' <summary>Read on the caller's transaction, so an entity it has just written is seen.</summary>
+    Public Shared Function GetEntityByEntityID(ByVal entityID As Long, ByVal transaction As SqlTransaction, ByVal useCache As Boolean) As Entity
+        If transaction Is Nothing Then Return GetEntityByEntityID(entityID, useCache)
+        Using reader As IDataReader = EntityData.qryMMSEntity_GetByEntityID_Reader(entityID, transaction)
+            Return New EntityList(reader).FirstOrDefault()
+        End Using
+    End Function
+
     Public Shared Function GetByEntityID_Row(ByVal entityID As Long) As DataRow
         Return ServicesUtility.GetFirstRow(EntityData.qryMMSEntity_GetByEntityID(entityID))
     End Function
