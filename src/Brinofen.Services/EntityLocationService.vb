@@ -9,7 +9,7 @@ Public Class EntityLocationService
         Dim locations As New EntityLocationList
         Using reader
             While reader.Read()
-                locations.Add(New EntityLocation(reader))
+                locations.Add(New EntityLocation With {.EntityLocationID = CLng(reader("EntityLocationID")), .EntityID = CLng(reader("EntityID")), .LocationType = CStr(reader("LocationType"))})
             End While
         End Using
         Return locations
