@@ -1,3 +1,4 @@
+Imports System.Data.SqlClient
 Imports Brinofen.BusinessObjects.BaseSystem.Characteristics
 Imports Brinofen.Data
 
@@ -18,7 +19,7 @@ Namespace BaseSystem.Characteristics
             Return If(id Is Nothing OrElse IsDBNull(id), 0L, CLng(id))
         End Function
 
-        Public Shared Function GetCharacteristicValues(ByVal characteristicId As Integer, ByVal transaction As SqlClient.SqlTransaction) As CharacteristicValueList
+        Public Shared Function GetCharacteristicValues(ByVal characteristicId As Integer, ByVal transaction As SqlTransaction) As CharacteristicValueList
             Using reader As IDataReader = CharacteristicData.qryRENVATECCharacteristicValue_ListByCharacteristicID_Reader(characteristicId, transaction)
                 Return New CharacteristicValueList(reader)
             End Using
@@ -54,7 +55,7 @@ Namespace BaseSystem.Characteristics
 
         ''' <summary>The sales item ends up with exactly the characteristic values listed.</summary>
         Public Shared Sub UpdateSalesItemCharacteristics(ByVal salesItemID As Long, ByVal characteristicValueIDs As List(Of Integer))
-            Dim transaction As SqlClient.SqlTransaction = DataUtility.BeginTransaction()
+            Dim transaction As SqlTransaction = DataUtility.BeginTransaction()
             Try
                 CharacteristicData.qryRENVATECSalesItemCharacteristic_DeleteBySalesItemID(salesItemID, transaction)
                 For Each valueID In characteristicValueIDs.Distinct()

@@ -1,3 +1,4 @@
+Imports System.Data.SqlClient
 Imports System.IO
 Imports System.Xml.Serialization
 Imports Brinofen.BusinessObjects.BaseSystem.Rules
@@ -78,7 +79,7 @@ Namespace BaseSystem.Rules
 
         ''' <summary>Stores the ruleset's groups in place of the ones held, and gives a new ruleset its ID.</summary>
         Public Shared Sub Save(ByRef ruleSet As LabourRulesetBase, Optional ByVal useNewArchitectureOverride As Boolean? = Nothing)
-            Dim transaction As SqlClient.SqlTransaction = DataUtility.BeginTransaction()
+            Dim transaction As SqlTransaction = DataUtility.BeginTransaction()
             Try
                 If ruleSet.RulesetID = 0 Then
                     ruleSet.RulesetID = CInt(RuleData.qryMMSRuleset_Insert_Scalar(CInt(ruleSet.RuleModule), ruleSet.EntityID, transaction))
