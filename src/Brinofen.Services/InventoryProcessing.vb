@@ -60,15 +60,21 @@ Public Class InventoryProcessing
         End Try
     End Sub
 
-    ''' <summary>Returns part of a received line to the vendor: the quantity leaves stock at the price, as of applyDate.</summary>
+    ''' <summary>Returns part of a received line to the vendor: the quantity (in the line's purchase unit) leaves stock at the price, as of applyDate.</summary>
     Public Shared Sub ProcessPurchaseReturn(ByVal entityId As Long, ByVal transactionSupplyOrderDetailId As Long, ByVal quantity As Double, ByVal price As Decimal, ByVal applyDate As Date, ByVal userName As String, Optional ByVal transaction As SqlTransaction = Nothing)
         TransactionSupplyOrderDetailService.UpdatePurchaseReturn(transactionSupplyOrderDetailId, price, quantity, transaction)
-        InventoryData.qryMMSInventory_PostPurchaseReturn(entityId, transactionSupplyOrderDetailId, quantity, price, applyDate, userName, transaction)
+        PostReturn(entityId, transactionSupplyOrderDetailId, quantity, price, applyDate, userName, transaction)
     End Sub
 
     ''' <summary>Reverses a credit note line: the credited quantity is taken off the line's receipt in stock.</summary>
     Public Shared Sub ProcessCreditNoteReverse(ByVal entityId As Long, ByVal transactionSupplyOrderDetailId As Long, ByVal quantity As Double, ByVal unitPrice As Decimal, ByVal applyDate As Date, ByVal userName As String, Optional ByVal transaction As SqlTransaction = Nothing)
-        InventoryData.qryMMSInventory_PostPurchaseReturn(entityId, transactionSupplyOrderDetailId, quantity, unitPrice, applyDate, userName, transaction)
+        PostReturn(entityId, transactionSupplyOrderDetailId, quantity, unitPrice, applyDate, userName, transaction)
+    End Sub
+
+    Private Shared Sub PostReturn(ByVal entityId As Long, ByVal transactionSupplyOrderDetailId As Long, ByVal quantity As Double, ByVal price As Decimal, ByVal applyDate As Date, ByVal userName As String, ByVal transaction As SqlTransaction)
+        Dim detail = TransactionSupplyOrderDetailService.ListByID_Reader(transactionSupplyOrderDetailId, transaction)
+        Dim inventoryQuantity = quantity * CDbl(If(detail.fConversionRate = 0, 1D, detail.fConversionRate))
+        InventoryService.PurchaseReturn(entityId, detail.ItemID, applyDate, applyDate.Date, applyDate.Date.AddDays(1), inventoryQuantity, price * CDec(quantity), userName, transaction)
     End Sub
 
     ''' <summary>Returns every received line of an invoiced order, each as of its own receipt.</summary>
