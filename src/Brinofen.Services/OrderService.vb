@@ -1,0 +1,34 @@
+Imports Brinofen.BusinessObjects
+Imports Brinofen.Data
+
+''' <summary>Order classes, scheduled orders and deliveries of a day, and simple order headers.</summary>
+Public Class OrderService
+
+    Public Shared Function GetOrderClassByOrderClass(ByVal orderClass As String) As OrderClass
+        Using reader As IDataReader = OrderData.qryMMSOrderClass_GetByOrderClass_Reader(orderClass)
+            Return If(reader.Read(), New OrderClass(reader), Nothing)
+        End Using
+    End Function
+
+    ''' <summary>The trackers of the orders scheduled (by their workflow tasks) to be placed on the day.</summary>
+    Public Shared Function GetScheduledOrdersForDay(ByVal day As Date) As ScheduledOrderTrackerCollection
+        Using reader As IDataReader = OrderData.qryMMSScheduledOrderTracker_ListForDay_Reader(day.Date)
+            Return New ScheduledOrderTrackerCollection(reader)
+        End Using
+    End Function
+
+    ''' <summary>The delivery tasks (RENVATECActionItemInstance) that fall on the day.</summary>
+    Public Shared Function GetScheduledDeliveriesForDay(ByVal day As Date) As ActionItemInstanceList
+        Using reader As IDataReader = OrderData.qryRENVATECActionItemInstance_ListDeliveriesForDay_Reader(day.Date)
+            Return New ActionItemInstanceList(reader)
+        End Using
+    End Function
+
+    ''' <summary>The RENVATECTransactionSupplyOrder row as a simple order, or Nothing.</summary>
+    Public Shared Function GetSimpleOrder(ByVal transactionSupplyOrderId As Long) As SimpleOrder
+        Using reader As IDataReader = OrderData.qryRENVATECTransactionSupplyOrder_GetSimpleOrder_Reader(transactionSupplyOrderId)
+            Return If(reader.Read(), New SimpleOrder(reader), Nothing)
+        End Using
+    End Function
+
+End Class
