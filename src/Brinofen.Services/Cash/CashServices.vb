@@ -1,0 +1,51 @@
+Imports Brinofen.BusinessObjects
+Imports Brinofen.BusinessObjects.Cash
+Imports Brinofen.Data
+Imports RENVATEC.Utilities
+
+Namespace Cash
+    ''' <summary>A store counts as new for float counts until its first float count is saved.</summary>
+    Public Class BankingFloatCountValidationService
+        Implements Cash.Interfaces.IBankingFloatCountValidationService
+
+        Public Function IsNewStore(ByVal entityId As Long) As Boolean Implements Cash.Interfaces.IBankingFloatCountValidationService.IsNewStore
+            Return CInt(BankingData.qryMMSBankingFloatCount_CountByEntityID_Scalar(entityId)) = 0
+        End Function
+    End Class
+
+    ''' <summary>The reimbursable part (department, subject, item) of a petty cash transaction.</summary>
+    Public Class TransactionPettyCashReimbursableService
+        Implements Cash.Interfaces.ITransactionPettyCashReimbursableService
+
+        Public Function GetTransactionPettyCashReimbursableById(ByVal transactionPettyCashId As Long) As TransactionPettyCashReimbursable Implements Cash.Interfaces.ITransactionPettyCashReimbursableService.GetTransactionPettyCashReimbursableById
+            Using reader As IDataReader = TransactionPettyCashData.qryMMSTransactionPettyCashReimbursable_GetByID_Reader(transactionPettyCashId)
+                Return If(reader.Read(), New TransactionPettyCashReimbursable(reader), Nothing)
+            End Using
+        End Function
+
+        Public Sub DeleteTransactionPettyCashReimbursable(ByVal reimbursable As TransactionPettyCashReimbursable) Implements Cash.Interfaces.ITransactionPettyCashReimbursableService.DeleteTransactionPettyCashReimbursable
+            TransactionPettyCashData.qryMMSTransactionPettyCashReimbursable_Delete(reimbursable.TransactionPettyCashID)
+        End Sub
+    End Class
+
+    ''' <summary>The store's net sales (terminal less sub account) over a range.</summary>
+    Public Class NetSalesKpi
+        Implements Cash.Interfaces.INetSalesKpi
+
+        Public Property EntityId As Long Implements Cash.Interfaces.INetSalesKpi.EntityId
+
+        Public Function GetTotal(ByVal range As DateRange) As Decimal? Implements Cash.Interfaces.INetSalesKpi.GetTotal
+            Return CDec(TransactionCashDetailService.GetNetSalesByEntityDateRange(EntityId, range.Start, range.End))
+        End Function
+    End Class
+End Namespace
+
+''' <summary>Corrections of polled transaction summaries.</summary>
+Public Class TransactionSummaryService
+    Implements Interfaces.ITransactionSummaryService
+
+    ''' <summary>Applies the correction to the store's transaction summary and the totals built from it.</summary>
+    Public Sub DataCorrection(ByVal dataCorrection As TransactionDataCorrection) Implements Interfaces.ITransactionSummaryService.DataCorrection
+        TransactionSummaryData.qryMMSTransactionSummary_DataCorrection(dataCorrection)
+    End Sub
+End Class
