@@ -15,7 +15,7 @@ Namespace Forecasting
         Public Sub GenerateSystemForecast(ByVal entityId As Integer, ByVal request As SystemForecastGenerationRequest) Implements Global.Brinofen.Forecasting.Services.Interfaces.IForecastRestClient.GenerateSystemForecast
             Dim address = String.Format("{0}/entities/{1}/system-forecasts", ConfigurationManager.AppSettings("ForecastRestApiUrl").TrimEnd("/"c), entityId)
             Using client As New HttpClient()
-                Using content As New StringContent(JsonConvert.SerializeObject(request), Text.Encoding.UTF8, "application/json")
+                Using content As New StringContent(JsonConvert.SerializeObject(request), System.Text.Encoding.UTF8, "application/json")
                     client.PostAsync(address, content).Result.EnsureSuccessStatusCode()
                 End Using
             End Using
