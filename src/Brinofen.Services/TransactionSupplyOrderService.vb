@@ -35,7 +35,7 @@ Public Class TransactionSupplyOrderService
 
     Public Shared Function IsOrderReceived(ByVal transactionSupplyOrderId As Long) As Boolean
         Dim order = GetSupplyOrder(transactionSupplyOrderId)
-        Return order IsNot Nothing AndAlso order.sStatus = "Received"
+        Return order IsNot Nothing AndAlso IsReceived(order)
     End Function
 
     ''' <summary>Hours by which the vendor extends the receive window of the order (0 when none).</summary>
@@ -80,7 +80,7 @@ Public Class TransactionSupplyOrderService
     ''' <summary>Cancels an order not yet received; with audit the cancellation is audited. True when it was cancelled.</summary>
     Public Shared Function CancelSupplyOrder(ByVal transactionSupplyOrderId As Long, ByVal currentUser As BusinessUser, ByVal audit As Boolean, ByVal transaction As SqlTransaction) As Boolean
         Dim order = GetSupplyOrder(transactionSupplyOrderId, transaction)
-        If order Is Nothing OrElse order.sStatus = "Received" Then Return False
+        If order Is Nothing OrElse IsReceived(order) Then Return False
         Dim cancelled = TransactionSupplyOrderData.qryMMSTransactionSupplyOrder_Cancel(transactionSupplyOrderId, currentUser.FullName, transaction) > 0
         If cancelled AndAlso audit Then
             AuditService.Audit(New AuditableItem(AuditService.GetStandardAuditItem(AuditItem.AuditCategory.Ordering, AuditItem.AuditEvent.Ordering_OrderBatchCancelled, "Supply order cancelled",
@@ -129,6 +129,11 @@ Public Class TransactionSupplyOrderService
             End While
         End Using
         Return values
+    End Function
+
+    ''' <summary>Received, or received and then invoiced.</summary>
+    Private Shared Function IsReceived(ByVal order As TransactionSupplyOrder) As Boolean
+        Return order.sStatus = "Received" OrElse order.sStatus = "Invoiced"
     End Function
 
     Private Shared Function ToList(ByVal ds As DataSet) As TransactionSupplyOrderList
