@@ -1,3 +1,5 @@
+Imports MMS.Utilities
+
 Namespace Global.Brinofen.BusinessObjects
 
     Public Class PeriodCloseMxModule
@@ -8,6 +10,13 @@ Namespace Global.Brinofen.BusinessObjects
         Public Property Status As Integer
 
         Public Sub New()
+        End Sub
+
+        Public Sub New(ByVal reader As IDataReader, Optional ByVal includeLinkedObjectData As Boolean = False)
+            EntityID = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "EntityID", Nothing)
+            MxModuleID = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "MxModuleID", Nothing)
+            CurrentOpenDay = MxDataUtility.TryGetValueFromReader(Of Integer)(reader, "CurrentOpenDay", Nothing)
+            Status = MxDataUtility.TryGetValueFromReader(Of Integer)(reader, "Status", Nothing)
         End Sub
 
     End Class

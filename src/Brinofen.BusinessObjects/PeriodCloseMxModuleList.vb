@@ -6,6 +6,12 @@ Namespace Global.Brinofen.BusinessObjects
         Public Sub New()
         End Sub
 
+        Public Sub New(ByVal reader As IDataReader, Optional ByVal includeLinkedObjectData As Boolean = False)
+            While reader.Read()
+                Add(New PeriodCloseMxModule(reader, includeLinkedObjectData))
+            End While
+        End Sub
+
     End Class
 
 End Namespace

@@ -1,3 +1,5 @@
+Imports MMS.Utilities
+
 Namespace Global.Brinofen.BusinessObjects
 
     Public Class PeriodOpenTime
@@ -8,6 +10,13 @@ Namespace Global.Brinofen.BusinessObjects
         Public Property MxModuleID As Long
 
         Public Sub New()
+        End Sub
+
+        Public Sub New(ByVal reader As IDataReader, Optional ByVal includeLinkedObjectData As Boolean = False)
+            CurrentOpenTime = MxDataUtility.TryGetValueFromReader(Of DateTime)(reader, "CurrentOpenTime", Nothing)
+            CurrentOpenDay = MxDataUtility.TryGetValueFromReader(Of Integer)(reader, "CurrentOpenDay", Nothing)
+            EntityID = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "EntityID", Nothing)
+            MxModuleID = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "MxModuleID", Nothing)
         End Sub
 
     End Class

@@ -1,3 +1,5 @@
+Imports MMS.Utilities
+
 Namespace Global.Brinofen.BusinessObjects
 
     Public Class RegisterFloatMovement
@@ -21,6 +23,26 @@ Namespace Global.Brinofen.BusinessObjects
         Public Property RegisterFloatMovementID As Long
 
         Public Sub New()
+        End Sub
+
+        Public Sub New(ByVal reader As IDataReader, Optional ByVal includeLinkedObjectData As Boolean = False)
+            SyncId = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "SyncId", Nothing)
+            EntityID = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "EntityID", Nothing)
+            RegisterFloatMovementTypeID = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "RegisterFloatMovementTypeID", Nothing)
+            StoreTimeStamp = MxDataUtility.TryGetValueFromReader(Of DateTime)(reader, "StoreTimeStamp", Nothing)
+            CalendarDay = MxDataUtility.TryGetValueFromReader(Of DateTime)(reader, "CalendarDay", Nothing)
+            FloatNumber = MxDataUtility.TryGetValueFromReader(Of Integer)(reader, "FloatNumber", Nothing)
+            Amount = MxDataUtility.TryGetValueFromReader(Of Decimal)(reader, "Amount", Nothing)
+            ExpectedAmount = MxDataUtility.TryGetValueFromReader(Of Decimal)(reader, "ExpectedAmount", Nothing)
+            Variance = MxDataUtility.TryGetValueFromReader(Of Decimal)(reader, "Variance", Nothing)
+            RunningTotal = MxDataUtility.TryGetValueFromReader(Of Decimal)(reader, "RunningTotal", Nothing)
+            RunningTotalAllRegisterFloats = MxDataUtility.TryGetValueFromReader(Of Decimal)(reader, "RunningTotalAllRegisterFloats", Nothing)
+            ManagerID = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "ManagerID", Nothing)
+            TeamMemberID = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "TeamMemberID", Nothing)
+            ReferenceID = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "ReferenceID", Nothing)
+            IsCurrentValue = MxDataUtility.TryGetValueFromReader(Of Boolean)(reader, "IsCurrentValue", Nothing)
+            RegisterFloatMovementSummaryID = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "RegisterFloatMovementSummaryID", Nothing)
+            RegisterFloatMovementID = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "RegisterFloatMovementID", Nothing)
         End Sub
 
     End Class

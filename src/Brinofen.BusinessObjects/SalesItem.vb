@@ -4,6 +4,17 @@ Namespace Global.Brinofen.BusinessObjects
 
     Public Class SalesItem
 
+        Public Enum SalesItemType
+            Combo = 0
+            Standard = 1
+            Sales = 2
+        End Enum
+
+        Public Enum LinkedItemType
+            Item = 0
+            [Class] = 1
+        End Enum
+
         Public Property [Type] As String
         Public Property SalesItemID As Long
         Public Property InventoryLink As String

@@ -6,7 +6,7 @@ Namespace Global.Brinofen.BusinessObjects
         Public Sub New()
         End Sub
 
-        Public Sub New(ByVal row As DataRow, Optional ByVal includeLinkedObjectData As Boolean = False)
+        Public Sub New(ByVal reader As IDataReader, Optional ByVal includeLinkedObjectData As Boolean = False)
         End Sub
 
     End Class
@@ -15,6 +15,12 @@ Namespace Global.Brinofen.BusinessObjects
         Inherits List(Of SalesItemRecipe)
 
         Public Sub New()
+        End Sub
+
+        Public Sub New(ByVal reader As IDataReader, Optional ByVal includeLinkedObjectData As Boolean = False)
+            While reader.Read()
+                Add(New SalesItemRecipe(reader, includeLinkedObjectData))
+            End While
         End Sub
 
     End Class

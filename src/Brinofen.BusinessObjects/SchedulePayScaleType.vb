@@ -1,3 +1,5 @@
+Imports MMS.Utilities
+
 Namespace Global.Brinofen.BusinessObjects
 
     Public Class SchedulePayScaleType
@@ -5,6 +7,10 @@ Namespace Global.Brinofen.BusinessObjects
         Public Property SchedulePayScaleTypeID As Long
 
         Public Sub New()
+        End Sub
+
+        Public Sub New(ByVal reader As IDataReader, Optional ByVal includeLinkedObjectData As Boolean = False)
+            SchedulePayScaleTypeID = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "SchedulePayScaleTypeID", Nothing)
         End Sub
 
     End Class

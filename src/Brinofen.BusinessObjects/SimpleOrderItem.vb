@@ -11,6 +11,11 @@ Namespace Global.Brinofen.BusinessObjects
         Public Property MultiOrder As MultiOrderEnum
         Public Property InventoryUnit As String
         Public Property TaxableFlag As Boolean
+        Public Property AutoOrderTypeID As Long?
+        Public Property UPTQty As Decimal
+        Public Property ItemID As Long
+        Public Property StockroomParentItemId As Long?
+        Public Property BuildToLevel_qty As Decimal
 
         Public Sub New()
         End Sub

@@ -1,3 +1,5 @@
+Imports MMS.Utilities
+
 Namespace Global.Brinofen.BusinessObjects
 
     Public Class StockTakeGroup
@@ -5,6 +7,10 @@ Namespace Global.Brinofen.BusinessObjects
         Public Property StocktakeGroupID As Long
 
         Public Sub New()
+        End Sub
+
+        Public Sub New(ByVal reader As IDataReader, Optional ByVal includeLinkedObjectData As Boolean = False)
+            StocktakeGroupID = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "StocktakeGroupID", Nothing)
         End Sub
 
     End Class

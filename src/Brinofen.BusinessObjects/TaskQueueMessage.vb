@@ -43,6 +43,7 @@ Namespace Global.Brinofen.BusinessObjects
             TaskQueueMessageID = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "TaskQueueMessageID", Nothing)
             TaskNameID = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "TaskNameID", Nothing)
             ExecutionTime = MxDataUtility.TryGetValueFromReader(Of DateTime)(reader, "ExecutionTime", Nothing)
+            Status = CType(MxDataUtility.TryGetValueFromReader(Of Integer)(reader, "Status", Nothing), TaskQueueMessageStatus)
             RetryCount = MxDataUtility.TryGetValueFromReader(Of Integer)(reader, "RetryCount", Nothing)
             Comment = MxDataUtility.TryGetValueFromReader(Of String)(reader, "Comment", Nothing)
             CompleteTime = MxDataUtility.TryGetValueFromReader(Of DateTime)(reader, "CompleteTime", Nothing)

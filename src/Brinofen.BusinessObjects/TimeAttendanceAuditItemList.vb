@@ -1,12 +1,24 @@
+Imports MMS.Utilities
+
 Namespace Global.Brinofen.BusinessObjects
 
     Public Class TimeAttendanceAuditItem
 
+        Public Property AuditDetails As String
+        Public Property PartnerFullName As String
+        Public Property PartnerEmployeeNumber As String
+        Public Property StartTime As DateTime
+        Public Property EndTime As DateTime
 
         Public Sub New()
         End Sub
 
         Public Sub New(ByVal reader As IDataReader, Optional ByVal includeLinkedObjectData As Boolean = False)
+            AuditDetails = MxDataUtility.TryGetValueFromReader(Of String)(reader, "AuditDetails", Nothing)
+            PartnerFullName = MxDataUtility.TryGetValueFromReader(Of String)(reader, "PartnerFullName", Nothing)
+            PartnerEmployeeNumber = MxDataUtility.TryGetValueFromReader(Of String)(reader, "PartnerEmployeeNumber", Nothing)
+            StartTime = MxDataUtility.TryGetValueFromReader(Of DateTime)(reader, "StartTime", Nothing)
+            EndTime = MxDataUtility.TryGetValueFromReader(Of DateTime)(reader, "EndTime", Nothing)
         End Sub
 
     End Class

@@ -33,6 +33,18 @@ Namespace Global.Brinofen.BusinessObjects
             PayAmount = source.PayAmount
         End Sub
 
+        ''' <summary>The two summaries' amounts added, with the first one's bank details; the caller sets the account.</summary>
+        Public Shared Operator +(ByVal first As TransactionEntityPaymentSummary, ByVal second As TransactionEntityPaymentSummary) As TransactionEntityPaymentSummary
+            Return New TransactionEntityPaymentSummary() With {
+                .BankAccount = first.BankAccount,
+                .BSBNumber = first.BSBNumber,
+                .BankAccountNumber = first.BankAccountNumber,
+                .FeeTotal = first.FeeTotal + second.FeeTotal,
+                .InvoiceTotal = first.InvoiceTotal + second.InvoiceTotal,
+                .TotalDue = first.TotalDue + second.TotalDue,
+                .PayAmount = first.PayAmount + second.PayAmount}
+        End Operator
+
     End Class
 
 End Namespace

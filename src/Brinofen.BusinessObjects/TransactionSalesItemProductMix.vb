@@ -6,6 +6,9 @@ Namespace Global.Brinofen.BusinessObjects
         Public Sub New()
         End Sub
 
+        Public Sub New(ByVal reader As IDataReader, Optional ByVal includeLinkedObjectData As Boolean = False)
+        End Sub
+
         Public Sub New(ByVal row As DataRow, Optional ByVal includeLinkedObjectData As Boolean = False)
         End Sub
 

@@ -237,6 +237,15 @@ Namespace Global.Brinofen.BusinessObjects
             End Set
         End Property
 
+        ''' <summary>Supply order lines are compared by reference.</summary>
+        Public Shared Operator =(ByVal first As TransactionSupplyOrder, ByVal second As TransactionSupplyOrder) As Boolean
+            Return first Is second
+        End Operator
+
+        Public Shared Operator <>(ByVal first As TransactionSupplyOrder, ByVal second As TransactionSupplyOrder) As Boolean
+            Return first IsNot second
+        End Operator
+
         Public Sub New()
         End Sub
 

@@ -24,6 +24,8 @@ Namespace Global.Brinofen.BusinessObjects
             TransferToEntityID = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "TransferToEntityID", Nothing)
             TransferDate = MxDataUtility.TryGetValueFromReader(Of DateTime)(reader, "TransferDate", Nothing)
             ReceiveDate = MxDataUtility.TryGetValueFromReader(Of DateTime)(reader, "ReceiveDate", Nothing)
+            TransferedBy = CType(MxDataUtility.TryGetValueFromReader(Of Integer)(reader, "TransferedBy", Nothing), MasterAudit)
+            ReceivedBy = CType(MxDataUtility.TryGetValueFromReader(Of Integer)(reader, "ReceivedBy", Nothing), MasterAudit)
             TransferStoreDateTime = MxDataUtility.TryGetValueFromReader(Of DateTime)(reader, "TransferStoreDateTime", Nothing)
             ReceiveStoreDateTime = MxDataUtility.TryGetValueFromReader(Of DateTime)(reader, "ReceiveStoreDateTime", Nothing)
             Comment = MxDataUtility.TryGetValueFromReader(Of String)(reader, "Comment", Nothing)

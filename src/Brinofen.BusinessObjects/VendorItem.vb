@@ -55,6 +55,7 @@ Namespace Global.Brinofen.BusinessObjects
             VendorBin = MxDataUtility.TryGetValueFromReader(Of String)(reader, "VendorBin", Nothing)
             VendorDescription = MxDataUtility.TryGetValueFromReader(Of String)(reader, "VendorDescription", Nothing)
             PurchaseUnitID = MxDataUtility.TryGetValueFromReader(Of Long?)(reader, "PurchaseUnitID", Nothing)
+            InnerUnitID = CType(MxDataUtility.TryGetValueFromReader(Of Integer)(reader, "InnerUnitID", Nothing), BusinessObjects.MxConstants)
             MinOrderQty = MxDataUtility.TryGetValueFromReader(Of Decimal)(reader, "MinOrderQty", Nothing)
             MaxOrderQty = MxDataUtility.TryGetValueFromReader(Of Decimal)(reader, "MaxOrderQty", Nothing)
             RestrictedOrder = MxDataUtility.TryGetValueFromReader(Of Boolean)(reader, "RestrictedOrder", Nothing)

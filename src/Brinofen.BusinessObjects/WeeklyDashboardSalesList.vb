@@ -1,12 +1,18 @@
+Imports MMS.Utilities
+
 Namespace Global.Brinofen.BusinessObjects
 
     Public Class WeeklyDashboardSales
 
+        Public Property WeekEndingDate As DateTime
+        Public Property StoreName As String
 
         Public Sub New()
         End Sub
 
         Public Sub New(ByVal row As DataRow, Optional ByVal includeLinkedObjectData As Boolean = False)
+            WeekEndingDate = MxDataUtility.TryGetValueFromRow(Of DateTime)(row, "WeekEndingDate", Nothing)
+            StoreName = MxDataUtility.TryGetValueFromRow(Of String)(row, "StoreName", Nothing)
         End Sub
 
     End Class

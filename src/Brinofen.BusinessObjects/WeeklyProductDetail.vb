@@ -6,6 +6,8 @@ Namespace Global.Brinofen.BusinessObjects
 
         Public Property SortOrder As Integer
         Public Property Category As String
+        Public Property WeekEndDate As DateTime
+        Public Property EntityName As String
 
         Public Sub New()
         End Sub
@@ -13,6 +15,8 @@ Namespace Global.Brinofen.BusinessObjects
         Public Sub New(ByVal row As DataRow, Optional ByVal includeLinkedObjectData As Boolean = False)
             SortOrder = MxDataUtility.TryGetValueFromRow(Of Integer)(row, "SortOrder", Nothing)
             Category = MxDataUtility.TryGetValueFromRow(Of String)(row, "Category", Nothing)
+            WeekEndDate = MxDataUtility.TryGetValueFromRow(Of DateTime)(row, "WeekEndDate", Nothing)
+            EntityName = MxDataUtility.TryGetValueFromRow(Of String)(row, "EntityName", Nothing)
         End Sub
 
     End Class

@@ -1,12 +1,18 @@
+Imports MMS.Utilities
+
 Namespace Global.Brinofen.BusinessObjects
 
     Public Class WeeklySalesDrillDown
 
+        Public Property StoreName As String
+        Public Property WeekEndingDate As DateTime
 
         Public Sub New()
         End Sub
 
         Public Sub New(ByVal row As DataRow, Optional ByVal includeLinkedObjectData As Boolean = False)
+            StoreName = MxDataUtility.TryGetValueFromRow(Of String)(row, "StoreName", Nothing)
+            WeekEndingDate = MxDataUtility.TryGetValueFromRow(Of DateTime)(row, "WeekEndingDate", Nothing)
         End Sub
 
     End Class

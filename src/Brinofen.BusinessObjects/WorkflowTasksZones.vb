@@ -1,3 +1,5 @@
+Imports MMS.Utilities
+
 Namespace Global.Brinofen.BusinessObjects
 
     Public Class WorkflowTasksZones
@@ -6,6 +8,11 @@ Namespace Global.Brinofen.BusinessObjects
         Public Property TaskID As Long
 
         Public Sub New()
+        End Sub
+
+        Public Sub New(ByVal reader As IDataReader, Optional ByVal includeLinkedObjectData As Boolean = False)
+            ZoneID = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "ZoneID", Nothing)
+            TaskID = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "TaskID", Nothing)
         End Sub
 
     End Class

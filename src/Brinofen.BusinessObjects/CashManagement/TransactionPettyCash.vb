@@ -44,6 +44,7 @@ Namespace Global.Brinofen.BusinessObjects.CashManagement
             Comments = MxDataUtility.TryGetValueFromReader(Of String)(reader, "Comments", Nothing)
             ClerkIDName = MxDataUtility.TryGetValueFromReader(Of String)(reader, "ClerkIDName", Nothing)
             ClerkID = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "ClerkID", Nothing)
+            PettyCashTypeID = CType(MxDataUtility.TryGetValueFromReader(Of Integer)(reader, "PettyCashTypeID", Nothing), PettyCashType)
             TotalAmount = MxDataUtility.TryGetValueFromReader(Of Decimal)(reader, "TotalAmount", Nothing)
             Taxable = MxDataUtility.TryGetValueFromReader(Of Boolean)(reader, "Taxable", Nothing)
             TransactioncashDepositId = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "TransactioncashDepositId", Nothing)

@@ -4,6 +4,12 @@ Namespace Global.Brinofen.BusinessObjects.DataValidation
 
     Public Class Validation
 
+        Public Enum StatusEnum
+            Valid = 0
+            Invalid = 1
+            ValidationNotDefined = 2
+        End Enum
+
         Public Property ValidationID As Long?
         Public Property EntityID As Long
         Public Property TransactionDate As DateTime
@@ -20,6 +26,7 @@ Namespace Global.Brinofen.BusinessObjects.DataValidation
             TransactionDate = MxDataUtility.TryGetValueFromReader(Of DateTime)(reader, "TransactionDate", Nothing)
             BusinessDay = MxDataUtility.TryGetValueFromReader(Of DateTime)(reader, "BusinessDay", Nothing)
             ClerkID = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "ClerkID", Nothing)
+            ValidationType = CType(MxDataUtility.TryGetValueFromReader(Of Integer)(reader, "ValidationType", Nothing), DataValidationType)
         End Sub
 
     End Class

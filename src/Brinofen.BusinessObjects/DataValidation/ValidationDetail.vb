@@ -6,7 +6,7 @@ Namespace Global.Brinofen.BusinessObjects.DataValidation
         Public Property Code As String
         Public Property Amount As Decimal
         Public Property Quantity As Decimal
-        Public Property Status As Integer
+        Public Property Status As Validation.StatusEnum
         Public Property Visible As Boolean?
         Public Property ValidationDetailTypeID As Long
         Public Property ExpectedAmount As Decimal

@@ -6,7 +6,7 @@ Namespace Global.Brinofen.BusinessObjects.Reporting
         Public Sub New()
         End Sub
 
-        Public Sub New(ByVal row As DataRow, Optional ByVal includeLinkedObjectData As Boolean = False)
+        Public Sub New(ByVal reader As IDataReader, Optional ByVal includeLinkedObjectData As Boolean = False)
         End Sub
 
     End Class

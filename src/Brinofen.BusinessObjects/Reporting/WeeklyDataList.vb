@@ -2,6 +2,9 @@ Namespace Global.Brinofen.BusinessObjects.Reporting
 
     Public Class WeeklyData
 
+        Public Property FiscalYear As Integer
+        Public Property EntityID As Long
+        Public Property PeriodNo As Integer
 
         Public Sub New()
         End Sub

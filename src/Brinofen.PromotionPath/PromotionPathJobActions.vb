@@ -1,4 +1,4 @@
-Namespace Global.Brinofen.BusinessObjects.BaseSystem.PromotionPath
+Namespace Global.Brinofen.PromotionPath
 
     Public Class PromotionPathJobActions
 

@@ -1,6 +1,6 @@
 Imports MMS.Utilities
 
-Namespace Global.Brinofen.BusinessObjects.BaseSystem.PromotionPath
+Namespace Global.Brinofen.PromotionPath
 
     Public Class PromotionPath
 

@@ -1,0 +1,14 @@
+Namespace Global.Brinofen.BusinessObjects
+
+    Public Class SmartSelector
+
+
+        Public Sub New()
+        End Sub
+
+        Public Sub New(ByVal reader As IDataReader, Optional ByVal includeLinkedObjectData As Boolean = False)
+        End Sub
+
+    End Class
+
+End Namespace

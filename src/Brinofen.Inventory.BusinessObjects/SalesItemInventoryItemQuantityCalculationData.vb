@@ -1,0 +1,11 @@
+Namespace Global.Brinofen.Inventory.BusinessObjects
+
+    Public Class SalesItemInventoryItemQuantityCalculationData
+
+
+        Public Sub New()
+        End Sub
+
+    End Class
+
+End Namespace
