@@ -23,44 +23,44 @@ Namespace Global.Brinofen.BusinessObjects
         Public Property EmployeeState As String
         Public Property EmployeeZip As String
         Public Property EmployeeCountry As String
-        Public Property Birthday As Integer
+        Public Property Birthday As DateTime
         Public Property Commissionable As Boolean
         Public Property CommissionPerc As Decimal
         Public Property EmployeePhone As String
         Public Property CommissionCalcMethod As String
         Public Property EmployeeFax As String
-        Public Property EmployeeSSNumber As Integer
+        Public Property EmployeeSSNumber As String
         Public Property EmployeeEmailAddress As String
         Public Property PictureURL As String
         Public Property HireDate As DateTime
-        Public Property NextOfKinNumber As Integer
-        Public Property MonthToDateGross As DateTime
+        Public Property NextOfKinNumber As String
+        Public Property MonthToDateGross As Decimal
         Public Property EmployeeManager As String
-        Public Property MonthToDateFICA As DateTime
+        Public Property MonthToDateFICA As Decimal
         Public Property EmployeeRegionID As Long
         Public Property EmployeeSourceID As Long
         Public Property EmployeeIndustryID As Long
         Public Property Notes As String
         Public Property NextOfKinName As String
-        Public Property QuarterToDateFICA As DateTime
-        Public Property MonthToDateFederal As DateTime
-        Public Property MonthToDateState As DateTime
-        Public Property MonthToDateLocal As DateTime
-        Public Property MonthToDateOther As DateTime
-        Public Property QuarterToDateGross As DateTime
-        Public Property YearToDateGross As DateTime
-        Public Property YearToDateFICA As DateTime
-        Public Property QuarterToDateFederal As DateTime
-        Public Property QuarterToDateState As DateTime
-        Public Property QuarterToDateLocal As DateTime
-        Public Property QuarterToDateOther As DateTime
+        Public Property QuarterToDateFICA As Decimal
+        Public Property MonthToDateFederal As Decimal
+        Public Property MonthToDateState As Decimal
+        Public Property MonthToDateLocal As Decimal
+        Public Property MonthToDateOther As Decimal
+        Public Property QuarterToDateGross As Decimal
+        Public Property YearToDateGross As Decimal
+        Public Property YearToDateFICA As Decimal
+        Public Property QuarterToDateFederal As Decimal
+        Public Property QuarterToDateState As Decimal
+        Public Property QuarterToDateLocal As Decimal
+        Public Property QuarterToDateOther As Decimal
         Public Property Approved As Boolean
         Public Property ApprovedBy As String
         Public Property ApprovedDate As DateTime
-        Public Property YearToDateFederal As DateTime
-        Public Property YearToDateState As DateTime
-        Public Property YearToDateLocal As DateTime
-        Public Property YearToDateOther As DateTime
+        Public Property YearToDateFederal As Decimal
+        Public Property YearToDateState As Decimal
+        Public Property YearToDateLocal As Decimal
+        Public Property YearToDateOther As Decimal
         Public Property EmployeeCounty As String
         Public Property PayrollAgeGroup As String
         Public Property NormalPayRate As Decimal
@@ -70,8 +70,8 @@ Namespace Global.Brinofen.BusinessObjects
         Public Property Bank As String
         Public Property Branch As String
         Public Property BSB As String
-        Public Property AccountNumber As Integer
-        Public Property Account As Integer
+        Public Property AccountNumber As String
+        Public Property Account As String
         Public Property EmployementType As Integer
         Public Property SchedulePayrollID As Long
         Public Property LockedBy As String
@@ -105,44 +105,44 @@ Namespace Global.Brinofen.BusinessObjects
             EmployeeState = MxDataUtility.TryGetValueFromReader(Of String)(reader, "EmployeeState", Nothing)
             EmployeeZip = MxDataUtility.TryGetValueFromReader(Of String)(reader, "EmployeeZip", Nothing)
             EmployeeCountry = MxDataUtility.TryGetValueFromReader(Of String)(reader, "EmployeeCountry", Nothing)
-            Birthday = MxDataUtility.TryGetValueFromReader(Of Integer)(reader, "Birthday", Nothing)
+            Birthday = MxDataUtility.TryGetValueFromReader(Of DateTime)(reader, "Birthday", Nothing)
             Commissionable = MxDataUtility.TryGetValueFromReader(Of Boolean)(reader, "Commissionable", Nothing)
             CommissionPerc = MxDataUtility.TryGetValueFromReader(Of Decimal)(reader, "CommissionPerc", Nothing)
             EmployeePhone = MxDataUtility.TryGetValueFromReader(Of String)(reader, "EmployeePhone", Nothing)
             CommissionCalcMethod = MxDataUtility.TryGetValueFromReader(Of String)(reader, "CommissionCalcMethod", Nothing)
             EmployeeFax = MxDataUtility.TryGetValueFromReader(Of String)(reader, "EmployeeFax", Nothing)
-            EmployeeSSNumber = MxDataUtility.TryGetValueFromReader(Of Integer)(reader, "EmployeeSSNumber", Nothing)
+            EmployeeSSNumber = MxDataUtility.TryGetValueFromReader(Of String)(reader, "EmployeeSSNumber", Nothing)
             EmployeeEmailAddress = MxDataUtility.TryGetValueFromReader(Of String)(reader, "EmployeeEmailAddress", Nothing)
             PictureURL = MxDataUtility.TryGetValueFromReader(Of String)(reader, "PictureURL", Nothing)
             HireDate = MxDataUtility.TryGetValueFromReader(Of DateTime)(reader, "HireDate", Nothing)
-            NextOfKinNumber = MxDataUtility.TryGetValueFromReader(Of Integer)(reader, "NextOfKinNumber", Nothing)
-            MonthToDateGross = MxDataUtility.TryGetValueFromReader(Of DateTime)(reader, "MonthToDateGross", Nothing)
+            NextOfKinNumber = MxDataUtility.TryGetValueFromReader(Of String)(reader, "NextOfKinNumber", Nothing)
+            MonthToDateGross = MxDataUtility.TryGetValueFromReader(Of Decimal)(reader, "MonthToDateGross", Nothing)
             EmployeeManager = MxDataUtility.TryGetValueFromReader(Of String)(reader, "EmployeeManager", Nothing)
-            MonthToDateFICA = MxDataUtility.TryGetValueFromReader(Of DateTime)(reader, "MonthToDateFICA", Nothing)
+            MonthToDateFICA = MxDataUtility.TryGetValueFromReader(Of Decimal)(reader, "MonthToDateFICA", Nothing)
             EmployeeRegionID = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "EmployeeRegionID", Nothing)
             EmployeeSourceID = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "EmployeeSourceID", Nothing)
             EmployeeIndustryID = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "EmployeeIndustryID", Nothing)
             Notes = MxDataUtility.TryGetValueFromReader(Of String)(reader, "Notes", Nothing)
             NextOfKinName = MxDataUtility.TryGetValueFromReader(Of String)(reader, "NextOfKinName", Nothing)
-            QuarterToDateFICA = MxDataUtility.TryGetValueFromReader(Of DateTime)(reader, "QuarterToDateFICA", Nothing)
-            MonthToDateFederal = MxDataUtility.TryGetValueFromReader(Of DateTime)(reader, "MonthToDateFederal", Nothing)
-            MonthToDateState = MxDataUtility.TryGetValueFromReader(Of DateTime)(reader, "MonthToDateState", Nothing)
-            MonthToDateLocal = MxDataUtility.TryGetValueFromReader(Of DateTime)(reader, "MonthToDateLocal", Nothing)
-            MonthToDateOther = MxDataUtility.TryGetValueFromReader(Of DateTime)(reader, "MonthToDateOther", Nothing)
-            QuarterToDateGross = MxDataUtility.TryGetValueFromReader(Of DateTime)(reader, "QuarterToDateGross", Nothing)
-            YearToDateGross = MxDataUtility.TryGetValueFromReader(Of DateTime)(reader, "YearToDateGross", Nothing)
-            YearToDateFICA = MxDataUtility.TryGetValueFromReader(Of DateTime)(reader, "YearToDateFICA", Nothing)
-            QuarterToDateFederal = MxDataUtility.TryGetValueFromReader(Of DateTime)(reader, "QuarterToDateFederal", Nothing)
-            QuarterToDateState = MxDataUtility.TryGetValueFromReader(Of DateTime)(reader, "QuarterToDateState", Nothing)
-            QuarterToDateLocal = MxDataUtility.TryGetValueFromReader(Of DateTime)(reader, "QuarterToDateLocal", Nothing)
-            QuarterToDateOther = MxDataUtility.TryGetValueFromReader(Of DateTime)(reader, "QuarterToDateOther", Nothing)
+            QuarterToDateFICA = MxDataUtility.TryGetValueFromReader(Of Decimal)(reader, "QuarterToDateFICA", Nothing)
+            MonthToDateFederal = MxDataUtility.TryGetValueFromReader(Of Decimal)(reader, "MonthToDateFederal", Nothing)
+            MonthToDateState = MxDataUtility.TryGetValueFromReader(Of Decimal)(reader, "MonthToDateState", Nothing)
+            MonthToDateLocal = MxDataUtility.TryGetValueFromReader(Of Decimal)(reader, "MonthToDateLocal", Nothing)
+            MonthToDateOther = MxDataUtility.TryGetValueFromReader(Of Decimal)(reader, "MonthToDateOther", Nothing)
+            QuarterToDateGross = MxDataUtility.TryGetValueFromReader(Of Decimal)(reader, "QuarterToDateGross", Nothing)
+            YearToDateGross = MxDataUtility.TryGetValueFromReader(Of Decimal)(reader, "YearToDateGross", Nothing)
+            YearToDateFICA = MxDataUtility.TryGetValueFromReader(Of Decimal)(reader, "YearToDateFICA", Nothing)
+            QuarterToDateFederal = MxDataUtility.TryGetValueFromReader(Of Decimal)(reader, "QuarterToDateFederal", Nothing)
+            QuarterToDateState = MxDataUtility.TryGetValueFromReader(Of Decimal)(reader, "QuarterToDateState", Nothing)
+            QuarterToDateLocal = MxDataUtility.TryGetValueFromReader(Of Decimal)(reader, "QuarterToDateLocal", Nothing)
+            QuarterToDateOther = MxDataUtility.TryGetValueFromReader(Of Decimal)(reader, "QuarterToDateOther", Nothing)
             Approved = MxDataUtility.TryGetValueFromReader(Of Boolean)(reader, "Approved", Nothing)
             ApprovedBy = MxDataUtility.TryGetValueFromReader(Of String)(reader, "ApprovedBy", Nothing)
             ApprovedDate = MxDataUtility.TryGetValueFromReader(Of DateTime)(reader, "ApprovedDate", Nothing)
-            YearToDateFederal = MxDataUtility.TryGetValueFromReader(Of DateTime)(reader, "YearToDateFederal", Nothing)
-            YearToDateState = MxDataUtility.TryGetValueFromReader(Of DateTime)(reader, "YearToDateState", Nothing)
-            YearToDateLocal = MxDataUtility.TryGetValueFromReader(Of DateTime)(reader, "YearToDateLocal", Nothing)
-            YearToDateOther = MxDataUtility.TryGetValueFromReader(Of DateTime)(reader, "YearToDateOther", Nothing)
+            YearToDateFederal = MxDataUtility.TryGetValueFromReader(Of Decimal)(reader, "YearToDateFederal", Nothing)
+            YearToDateState = MxDataUtility.TryGetValueFromReader(Of Decimal)(reader, "YearToDateState", Nothing)
+            YearToDateLocal = MxDataUtility.TryGetValueFromReader(Of Decimal)(reader, "YearToDateLocal", Nothing)
+            YearToDateOther = MxDataUtility.TryGetValueFromReader(Of Decimal)(reader, "YearToDateOther", Nothing)
             EmployeeCounty = MxDataUtility.TryGetValueFromReader(Of String)(reader, "EmployeeCounty", Nothing)
             PayrollAgeGroup = MxDataUtility.TryGetValueFromReader(Of String)(reader, "PayrollAgeGroup", Nothing)
             NormalPayRate = MxDataUtility.TryGetValueFromReader(Of Decimal)(reader, "NormalPayRate", Nothing)
@@ -152,8 +152,8 @@ Namespace Global.Brinofen.BusinessObjects
             Bank = MxDataUtility.TryGetValueFromReader(Of String)(reader, "Bank", Nothing)
             Branch = MxDataUtility.TryGetValueFromReader(Of String)(reader, "Branch", Nothing)
             BSB = MxDataUtility.TryGetValueFromReader(Of String)(reader, "BSB", Nothing)
-            AccountNumber = MxDataUtility.TryGetValueFromReader(Of Integer)(reader, "AccountNumber", Nothing)
-            Account = MxDataUtility.TryGetValueFromReader(Of Integer)(reader, "Account", Nothing)
+            AccountNumber = MxDataUtility.TryGetValueFromReader(Of String)(reader, "AccountNumber", Nothing)
+            Account = MxDataUtility.TryGetValueFromReader(Of String)(reader, "Account", Nothing)
             EmployementType = MxDataUtility.TryGetValueFromReader(Of Integer)(reader, "EmployementType", Nothing)
             SchedulePayrollID = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "SchedulePayrollID", Nothing)
             LockedBy = MxDataUtility.TryGetValueFromReader(Of String)(reader, "LockedBy", Nothing)

@@ -48,17 +48,17 @@ Namespace Global.Brinofen.BusinessObjects
         Public Property PreTaxedAmount As Decimal
         Public Property BlankCheckHourlyRate As Decimal
         Public Property BlankCheckOvertimeRate As Decimal
-        Public Property YearToDateGross As DateTime
-        Public Property YearToDateAGI As DateTime
-        Public Property YearToDateFICA As DateTime
-        Public Property YearToDateFIT As DateTime
-        Public Property YearToDateFICAMed As DateTime
-        Public Property YearToDateFUTA As DateTime
-        Public Property YearToDateSUTA As DateTime
-        Public Property YearToDateSIT As DateTime
-        Public Property YearToDateSDI As DateTime
-        Public Property YearToDateLocal As DateTime
-        Public Property YearToDateLUI As DateTime
+        Public Property YearToDateGross As Decimal
+        Public Property YearToDateAGI As Decimal
+        Public Property YearToDateFICA As Decimal
+        Public Property YearToDateFIT As Decimal
+        Public Property YearToDateFICAMed As Decimal
+        Public Property YearToDateFUTA As Decimal
+        Public Property YearToDateSUTA As Decimal
+        Public Property YearToDateSIT As Decimal
+        Public Property YearToDateSDI As Decimal
+        Public Property YearToDateLocal As Decimal
+        Public Property YearToDateLUI As Decimal
         Public Property LastGross As Decimal
         Public Property LastAGI As Decimal
         Public Property LastFICA As Decimal
@@ -71,8 +71,8 @@ Namespace Global.Brinofen.BusinessObjects
         Public Property LastLocal As Decimal
         Public Property LastLUI As Decimal
         Public Property LastCommissionAmount As Decimal
-        Public Property YearToDateRegularHours As DateTime
-        Public Property YearToDateOvertimeHours As DateTime
+        Public Property YearToDateRegularHours As Decimal
+        Public Property YearToDateOvertimeHours As Decimal
         Public Property LastHours As Integer
         Public Property LastPayDate As DateTime
         Public Property LockedBy As String
@@ -136,17 +136,17 @@ Namespace Global.Brinofen.BusinessObjects
             PreTaxedAmount = MxDataUtility.TryGetValueFromReader(Of Decimal)(reader, "PreTaxedAmount", Nothing)
             BlankCheckHourlyRate = MxDataUtility.TryGetValueFromReader(Of Decimal)(reader, "BlankCheckHourlyRate", Nothing)
             BlankCheckOvertimeRate = MxDataUtility.TryGetValueFromReader(Of Decimal)(reader, "BlankCheckOvertimeRate", Nothing)
-            YearToDateGross = MxDataUtility.TryGetValueFromReader(Of DateTime)(reader, "YearToDateGross", Nothing)
-            YearToDateAGI = MxDataUtility.TryGetValueFromReader(Of DateTime)(reader, "YearToDateAGI", Nothing)
-            YearToDateFICA = MxDataUtility.TryGetValueFromReader(Of DateTime)(reader, "YearToDateFICA", Nothing)
-            YearToDateFIT = MxDataUtility.TryGetValueFromReader(Of DateTime)(reader, "YearToDateFIT", Nothing)
-            YearToDateFICAMed = MxDataUtility.TryGetValueFromReader(Of DateTime)(reader, "YearToDateFICAMed", Nothing)
-            YearToDateFUTA = MxDataUtility.TryGetValueFromReader(Of DateTime)(reader, "YearToDateFUTA", Nothing)
-            YearToDateSUTA = MxDataUtility.TryGetValueFromReader(Of DateTime)(reader, "YearToDateSUTA", Nothing)
-            YearToDateSIT = MxDataUtility.TryGetValueFromReader(Of DateTime)(reader, "YearToDateSIT", Nothing)
-            YearToDateSDI = MxDataUtility.TryGetValueFromReader(Of DateTime)(reader, "YearToDateSDI", Nothing)
-            YearToDateLocal = MxDataUtility.TryGetValueFromReader(Of DateTime)(reader, "YearToDateLocal", Nothing)
-            YearToDateLUI = MxDataUtility.TryGetValueFromReader(Of DateTime)(reader, "YearToDateLUI", Nothing)
+            YearToDateGross = MxDataUtility.TryGetValueFromReader(Of Decimal)(reader, "YearToDateGross", Nothing)
+            YearToDateAGI = MxDataUtility.TryGetValueFromReader(Of Decimal)(reader, "YearToDateAGI", Nothing)
+            YearToDateFICA = MxDataUtility.TryGetValueFromReader(Of Decimal)(reader, "YearToDateFICA", Nothing)
+            YearToDateFIT = MxDataUtility.TryGetValueFromReader(Of Decimal)(reader, "YearToDateFIT", Nothing)
+            YearToDateFICAMed = MxDataUtility.TryGetValueFromReader(Of Decimal)(reader, "YearToDateFICAMed", Nothing)
+            YearToDateFUTA = MxDataUtility.TryGetValueFromReader(Of Decimal)(reader, "YearToDateFUTA", Nothing)
+            YearToDateSUTA = MxDataUtility.TryGetValueFromReader(Of Decimal)(reader, "YearToDateSUTA", Nothing)
+            YearToDateSIT = MxDataUtility.TryGetValueFromReader(Of Decimal)(reader, "YearToDateSIT", Nothing)
+            YearToDateSDI = MxDataUtility.TryGetValueFromReader(Of Decimal)(reader, "YearToDateSDI", Nothing)
+            YearToDateLocal = MxDataUtility.TryGetValueFromReader(Of Decimal)(reader, "YearToDateLocal", Nothing)
+            YearToDateLUI = MxDataUtility.TryGetValueFromReader(Of Decimal)(reader, "YearToDateLUI", Nothing)
             LastGross = MxDataUtility.TryGetValueFromReader(Of Decimal)(reader, "LastGross", Nothing)
             LastAGI = MxDataUtility.TryGetValueFromReader(Of Decimal)(reader, "LastAGI", Nothing)
             LastFICA = MxDataUtility.TryGetValueFromReader(Of Decimal)(reader, "LastFICA", Nothing)
@@ -159,8 +159,8 @@ Namespace Global.Brinofen.BusinessObjects
             LastLocal = MxDataUtility.TryGetValueFromReader(Of Decimal)(reader, "LastLocal", Nothing)
             LastLUI = MxDataUtility.TryGetValueFromReader(Of Decimal)(reader, "LastLUI", Nothing)
             LastCommissionAmount = MxDataUtility.TryGetValueFromReader(Of Decimal)(reader, "LastCommissionAmount", Nothing)
-            YearToDateRegularHours = MxDataUtility.TryGetValueFromReader(Of DateTime)(reader, "YearToDateRegularHours", Nothing)
-            YearToDateOvertimeHours = MxDataUtility.TryGetValueFromReader(Of DateTime)(reader, "YearToDateOvertimeHours", Nothing)
+            YearToDateRegularHours = MxDataUtility.TryGetValueFromReader(Of Decimal)(reader, "YearToDateRegularHours", Nothing)
+            YearToDateOvertimeHours = MxDataUtility.TryGetValueFromReader(Of Decimal)(reader, "YearToDateOvertimeHours", Nothing)
             LastHours = MxDataUtility.TryGetValueFromReader(Of Integer)(reader, "LastHours", Nothing)
             LastPayDate = MxDataUtility.TryGetValueFromReader(Of DateTime)(reader, "LastPayDate", Nothing)
             LockedBy = MxDataUtility.TryGetValueFromReader(Of String)(reader, "LockedBy", Nothing)

@@ -31,7 +31,7 @@ Namespace Global.Brinofen.BusinessObjects
         Public Property UndefinedSaleItemID As Long
         Public Property CalcCategories As Boolean
         Public Property CalcFinancial As Boolean
-        Public Property CalcVariance As Decimal
+        Public Property CalcVariance As Boolean
         Public Property CalcSalesGeneral As Boolean
         Public Property BackAfterMidnight As Boolean
         Public Property PrintRewardsSummary As Boolean
@@ -71,7 +71,7 @@ Namespace Global.Brinofen.BusinessObjects
             UndefinedSaleItemID = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "UndefinedSaleItemID", Nothing)
             CalcCategories = MxDataUtility.TryGetValueFromReader(Of Boolean)(reader, "CalcCategories", Nothing)
             CalcFinancial = MxDataUtility.TryGetValueFromReader(Of Boolean)(reader, "CalcFinancial", Nothing)
-            CalcVariance = MxDataUtility.TryGetValueFromReader(Of Decimal)(reader, "CalcVariance", Nothing)
+            CalcVariance = MxDataUtility.TryGetValueFromReader(Of Boolean)(reader, "CalcVariance", Nothing)
             CalcSalesGeneral = MxDataUtility.TryGetValueFromReader(Of Boolean)(reader, "CalcSalesGeneral", Nothing)
             BackAfterMidnight = MxDataUtility.TryGetValueFromReader(Of Boolean)(reader, "BackAfterMidnight", Nothing)
             PrintRewardsSummary = MxDataUtility.TryGetValueFromReader(Of Boolean)(reader, "PrintRewardsSummary", Nothing)

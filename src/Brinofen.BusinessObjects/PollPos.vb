@@ -6,7 +6,7 @@ Namespace Global.Brinofen.BusinessObjects
 
         Public Property DayShiftProcessing As Boolean
         Public Property PollPOSID As Long
-        Public Property FilePathName As Boolean
+        Public Property FilePathName As String
 
         Public Sub New()
         End Sub
@@ -14,7 +14,7 @@ Namespace Global.Brinofen.BusinessObjects
         Public Sub New(ByVal reader As IDataReader, Optional ByVal includeLinkedObjectData As Boolean = False)
             DayShiftProcessing = MxDataUtility.TryGetValueFromReader(Of Boolean)(reader, "DayShiftProcessing", Nothing)
             PollPOSID = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "PollPOSID", Nothing)
-            FilePathName = MxDataUtility.TryGetValueFromReader(Of Boolean)(reader, "FilePathName", Nothing)
+            FilePathName = MxDataUtility.TryGetValueFromReader(Of String)(reader, "FilePathName", Nothing)
         End Sub
 
     End Class

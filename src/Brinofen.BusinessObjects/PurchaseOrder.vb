@@ -5,7 +5,7 @@ Namespace Global.Brinofen.BusinessObjects
     Public Class PurchaseOrder
 
         Public Property OrderNumber As Integer
-        Public Property InvoiceNumber As Integer
+        Public Property InvoiceNumber As String
         Public Property Comment As String
         Public Property VendorID As Long
         Public Property EntityID As Long
@@ -17,7 +17,7 @@ Namespace Global.Brinofen.BusinessObjects
 
         Public Sub New(ByVal reader As IDataReader, Optional ByVal includeLinkedObjectData As Boolean = False)
             OrderNumber = MxDataUtility.TryGetValueFromReader(Of Integer)(reader, "OrderNumber", Nothing)
-            InvoiceNumber = MxDataUtility.TryGetValueFromReader(Of Integer)(reader, "InvoiceNumber", Nothing)
+            InvoiceNumber = MxDataUtility.TryGetValueFromReader(Of String)(reader, "InvoiceNumber", Nothing)
             Comment = MxDataUtility.TryGetValueFromReader(Of String)(reader, "Comment", Nothing)
             VendorID = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "VendorID", Nothing)
             EntityID = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "EntityID", Nothing)

@@ -16,7 +16,7 @@ Namespace Global.Brinofen.BusinessObjects
         Public Property ServiceTypeID As Long
         Public Property AdjustmentReason As String
         Public Property AdjustmentReasonID As Long
-        Public Property UserName As Brinofen.BusinessObjects.MxProfile.CurrentOrSystemUser
+        Public Property UserName As String
         Public Property GrossSales As Decimal
         Public Property Tax As Decimal
         Public Property Discounts As Decimal

@@ -4,21 +4,21 @@ Namespace Global.Brinofen.BusinessObjects
         Inherits ImportRecordBase
 
         Public Property SalesItemCategoryCode As String
-        Public Property Description As Boolean
-        Public Property SalesItemDeptCode As Boolean
+        Public Property Description As String
+        Public Property SalesItemDeptCode As String
         Public Property PosDepartmentCode As String
         Public Property SortCode As String
-        Public Property Status As Boolean
+        Public Property Status As String
         Public Property SalesItemDeptID As Long
 
         Public Sub New(ByVal values As IDictionary)
             MyBase.New(values)
             SalesItemCategoryCode = Field(Of String)("SalesItemCategoryCode")
-            Description = Field(Of Boolean)("Description")
-            SalesItemDeptCode = Field(Of Boolean)("SalesItemDeptCode")
+            Description = Field(Of String)("Description")
+            SalesItemDeptCode = Field(Of String)("SalesItemDeptCode")
             PosDepartmentCode = Field(Of String)("PosDepartmentCode")
             SortCode = Field(Of String)("SortCode")
-            Status = Field(Of Boolean)("Status")
+            Status = Field(Of String)("Status")
         End Sub
 
     End Class

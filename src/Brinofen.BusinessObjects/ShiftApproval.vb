@@ -13,7 +13,7 @@ Namespace Global.Brinofen.BusinessObjects
         Public Property AuthorisedByUserID As Long
         Public Property EntityID As Long
         Public Property UserID As Long
-        Public Property UpdateAuthorise As DateTime
+        Public Property UpdateAuthorise As Boolean
 
         Public Sub New()
         End Sub
@@ -28,7 +28,7 @@ Namespace Global.Brinofen.BusinessObjects
             AuthorisedByUserID = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "AuthorisedByUserID", Nothing)
             EntityID = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "EntityID", Nothing)
             UserID = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "UserID", Nothing)
-            UpdateAuthorise = MxDataUtility.TryGetValueFromReader(Of DateTime)(reader, "UpdateAuthorise", Nothing)
+            UpdateAuthorise = MxDataUtility.TryGetValueFromReader(Of Boolean)(reader, "UpdateAuthorise", Nothing)
         End Sub
 
     End Class

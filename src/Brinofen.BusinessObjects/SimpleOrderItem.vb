@@ -5,7 +5,7 @@ Namespace Global.Brinofen.BusinessObjects
         Public Property fOnHand_qty As Decimal
         Public Property BackOrder_qty As Decimal
         Public Property SafetyStockUnit As String
-        Public Property SafetyStockNumber As Integer
+        Public Property SafetyStockNumber As Decimal
         Public Property MinLevel_qty As Decimal
         Public Property MaxLevel_qty As Decimal
         Public Property MultiOrder As MultiOrderEnum

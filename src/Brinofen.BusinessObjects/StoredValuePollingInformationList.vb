@@ -1,5 +1,6 @@
 Namespace Global.Brinofen.BusinessObjects
 
+    <Serializable()>
     Public Class StoredValuePollingInformation
 
 
@@ -8,6 +9,7 @@ Namespace Global.Brinofen.BusinessObjects
 
     End Class
 
+    <Serializable()>
     Public Class StoredValuePollingInformationList
         Inherits List(Of StoredValuePollingInformation)
 

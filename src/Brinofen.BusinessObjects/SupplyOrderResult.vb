@@ -1,5 +1,6 @@
 Namespace Global.Brinofen.BusinessObjects
 
+    <Serializable()>
     Public Class SupplyOrderResult
 
         Public Property EntityId As Long

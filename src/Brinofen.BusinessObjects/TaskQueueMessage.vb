@@ -2,6 +2,7 @@ Imports MMS.Utilities
 
 Namespace Global.Brinofen.BusinessObjects
 
+    <Serializable()>
     Public Class TaskQueueMessage
 
         Public Property EventName As String
@@ -10,13 +11,13 @@ Namespace Global.Brinofen.BusinessObjects
         Public Property BusinessDay As DateTime
         Public Property EventID As Long
         Public Property VendorID As Long?
-        Public Property IntegerKey As Integer
+        Public Property IntegerKey As Integer?
         Public Property IntegerKeyType As Integer
-        Public Property LongKey As Long
+        Public Property LongKey As Long?
         Public Property LongKeyType As Integer
         Public Property StringKey As String
         Public Property StringKeyType As Integer
-        Public Property TaskQueueMessageID As Long
+        Public Property TaskQueueMessageID As Long?
         Public Property TaskNameID As Long
         Public Property ExecutionTime As DateTime
         Public Property Status As TaskQueueMessageStatus
@@ -34,13 +35,13 @@ Namespace Global.Brinofen.BusinessObjects
             BusinessDay = MxDataUtility.TryGetValueFromReader(Of DateTime)(reader, "BusinessDay", Nothing)
             EventID = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "EventID", Nothing)
             VendorID = MxDataUtility.TryGetValueFromReader(Of Long?)(reader, "VendorID", Nothing)
-            IntegerKey = MxDataUtility.TryGetValueFromReader(Of Integer)(reader, "IntegerKey", Nothing)
+            IntegerKey = MxDataUtility.TryGetValueFromReader(Of Integer?)(reader, "IntegerKey", Nothing)
             IntegerKeyType = MxDataUtility.TryGetValueFromReader(Of Integer)(reader, "IntegerKeyType", Nothing)
-            LongKey = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "LongKey", Nothing)
+            LongKey = MxDataUtility.TryGetValueFromReader(Of Long?)(reader, "LongKey", Nothing)
             LongKeyType = MxDataUtility.TryGetValueFromReader(Of Integer)(reader, "LongKeyType", Nothing)
             StringKey = MxDataUtility.TryGetValueFromReader(Of String)(reader, "StringKey", Nothing)
             StringKeyType = MxDataUtility.TryGetValueFromReader(Of Integer)(reader, "StringKeyType", Nothing)
-            TaskQueueMessageID = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "TaskQueueMessageID", Nothing)
+            TaskQueueMessageID = MxDataUtility.TryGetValueFromReader(Of Long?)(reader, "TaskQueueMessageID", Nothing)
             TaskNameID = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "TaskNameID", Nothing)
             ExecutionTime = MxDataUtility.TryGetValueFromReader(Of DateTime)(reader, "ExecutionTime", Nothing)
             Status = CType(MxDataUtility.TryGetValueFromReader(Of Integer)(reader, "Status", Nothing), TaskQueueMessageStatus)

@@ -18,7 +18,7 @@ Namespace Global.Brinofen.BusinessObjects
         Public Property Budget As Decimal
         Public Property Comment As String
         Public Property Forecast As Decimal
-        Public Property Plan As String
+        Public Property Plan As Decimal
         Public Property Quantity As Decimal
         Public Property ForecastQty As Decimal
         Public Property TransactionBudgetDetailID As Long
@@ -47,7 +47,7 @@ Namespace Global.Brinofen.BusinessObjects
             Budget = MxDataUtility.TryGetValueFromReader(Of Decimal)(reader, "Budget", Nothing)
             Comment = MxDataUtility.TryGetValueFromReader(Of String)(reader, "Comment", Nothing)
             Forecast = MxDataUtility.TryGetValueFromReader(Of Decimal)(reader, "Forecast", Nothing)
-            Plan = MxDataUtility.TryGetValueFromReader(Of String)(reader, "Plan", Nothing)
+            Plan = MxDataUtility.TryGetValueFromReader(Of Decimal)(reader, "Plan", Nothing)
             Quantity = MxDataUtility.TryGetValueFromReader(Of Decimal)(reader, "Quantity", Nothing)
             ForecastQty = MxDataUtility.TryGetValueFromReader(Of Decimal)(reader, "ForecastQty", Nothing)
             TransactionBudgetDetailID = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "TransactionBudgetDetailID", Nothing)

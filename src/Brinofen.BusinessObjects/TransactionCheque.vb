@@ -5,7 +5,7 @@ Namespace Global.Brinofen.BusinessObjects
     Public Class TransactionCheque
 
         Public Property Bank As String
-        Public Property ChequeNumber As Integer
+        Public Property ChequeNumber As String
         Public Property TotalAmount As Decimal
         Public Property Comments As String
         Public Property TransactionChequeID As Long
@@ -15,7 +15,7 @@ Namespace Global.Brinofen.BusinessObjects
 
         Public Sub New(ByVal reader As IDataReader, Optional ByVal includeLinkedObjectData As Boolean = False)
             Bank = MxDataUtility.TryGetValueFromReader(Of String)(reader, "Bank", Nothing)
-            ChequeNumber = MxDataUtility.TryGetValueFromReader(Of Integer)(reader, "ChequeNumber", Nothing)
+            ChequeNumber = MxDataUtility.TryGetValueFromReader(Of String)(reader, "ChequeNumber", Nothing)
             TotalAmount = MxDataUtility.TryGetValueFromReader(Of Decimal)(reader, "TotalAmount", Nothing)
             Comments = MxDataUtility.TryGetValueFromReader(Of String)(reader, "Comments", Nothing)
             TransactionChequeID = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "TransactionChequeID", Nothing)

@@ -22,7 +22,7 @@ Namespace Global.Brinofen.BusinessObjects
         Public Property OtherInfo2 As String
         Public Property OtherInfo3 As String
         Public Property SystemTransactionID As Long
-        Public Property BusinessDay As Integer
+        Public Property BusinessDay As DateTime
         Public Property ClerkID As Long
         Public Property ClerkName As String
         Public Property ControlInfoAmount As Decimal
@@ -51,7 +51,7 @@ Namespace Global.Brinofen.BusinessObjects
             OtherInfo2 = MxDataUtility.TryGetValueFromReader(Of String)(reader, "OtherInfo2", Nothing)
             OtherInfo3 = MxDataUtility.TryGetValueFromReader(Of String)(reader, "OtherInfo3", Nothing)
             SystemTransactionID = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "SystemTransactionID", Nothing)
-            BusinessDay = MxDataUtility.TryGetValueFromReader(Of Integer)(reader, "BusinessDay", Nothing)
+            BusinessDay = MxDataUtility.TryGetValueFromReader(Of DateTime)(reader, "BusinessDay", Nothing)
             ClerkID = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "ClerkID", Nothing)
             ClerkName = MxDataUtility.TryGetValueFromReader(Of String)(reader, "ClerkName", Nothing)
             ControlInfoAmount = MxDataUtility.TryGetValueFromReader(Of Decimal)(reader, "ControlInfoAmount", Nothing)

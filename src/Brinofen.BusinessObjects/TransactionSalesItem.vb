@@ -8,7 +8,7 @@ Namespace Global.Brinofen.BusinessObjects
         Public Property EntityID As Long
         Public Property TransactionTime As DateTime
         Public Property Quantity As Decimal
-        Public Property BusinessDay As Integer?
+        Public Property BusinessDay As DateTime?
         Public Property Sales_Excl_GST As Decimal
         Public Property TotalToppingCount As Integer
         Public Property ZoneID As Long
@@ -65,7 +65,7 @@ Namespace Global.Brinofen.BusinessObjects
             EntityID = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "EntityID", Nothing)
             TransactionTime = MxDataUtility.TryGetValueFromReader(Of DateTime)(reader, "TransactionTime", Nothing)
             Quantity = MxDataUtility.TryGetValueFromReader(Of Decimal)(reader, "Quantity", Nothing)
-            BusinessDay = MxDataUtility.TryGetValueFromReader(Of Integer?)(reader, "BusinessDay", Nothing)
+            BusinessDay = MxDataUtility.TryGetValueFromReader(Of DateTime?)(reader, "BusinessDay", Nothing)
             Sales_Excl_GST = MxDataUtility.TryGetValueFromReader(Of Decimal)(reader, "Sales_Excl_GST", Nothing)
             TotalToppingCount = MxDataUtility.TryGetValueFromReader(Of Integer)(reader, "TotalToppingCount", Nothing)
             ZoneID = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "ZoneID", Nothing)

@@ -8,8 +8,8 @@ Namespace Global.Brinofen.BusinessObjects
         Public Property TransferToEntityID As Long
         Public Property TransferDate As DateTime
         Public Property ReceiveDate As DateTime
-        Public Property TransferedBy As MasterAudit
-        Public Property ReceivedBy As MasterAudit
+        Public Property TransferedBy As String
+        Public Property ReceivedBy As String
         Public Property TransferStoreDateTime As DateTime
         Public Property ReceiveStoreDateTime As DateTime
         Public Property Comment As String
@@ -24,8 +24,8 @@ Namespace Global.Brinofen.BusinessObjects
             TransferToEntityID = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "TransferToEntityID", Nothing)
             TransferDate = MxDataUtility.TryGetValueFromReader(Of DateTime)(reader, "TransferDate", Nothing)
             ReceiveDate = MxDataUtility.TryGetValueFromReader(Of DateTime)(reader, "ReceiveDate", Nothing)
-            TransferedBy = CType(MxDataUtility.TryGetValueFromReader(Of Integer)(reader, "TransferedBy", Nothing), MasterAudit)
-            ReceivedBy = CType(MxDataUtility.TryGetValueFromReader(Of Integer)(reader, "ReceivedBy", Nothing), MasterAudit)
+            TransferedBy = MxDataUtility.TryGetValueFromReader(Of String)(reader, "TransferedBy", Nothing)
+            ReceivedBy = MxDataUtility.TryGetValueFromReader(Of String)(reader, "ReceivedBy", Nothing)
             TransferStoreDateTime = MxDataUtility.TryGetValueFromReader(Of DateTime)(reader, "TransferStoreDateTime", Nothing)
             ReceiveStoreDateTime = MxDataUtility.TryGetValueFromReader(Of DateTime)(reader, "ReceiveStoreDateTime", Nothing)
             Comment = MxDataUtility.TryGetValueFromReader(Of String)(reader, "Comment", Nothing)

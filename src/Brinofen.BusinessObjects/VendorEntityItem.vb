@@ -10,16 +10,16 @@ Namespace Global.Brinofen.BusinessObjects
         Public Property VendorCode As String
         Public Property VendorDescription As String
         Public Property EntityIds As List(Of Long)
-        Public Property UpdateEntityItemPurchaseUnit As DateTime
-        Public Property UpdateEntityItemStockTakeInner As DateTime
-        Public Property UpdateEntityItemPerformStockCount As DateTime
+        Public Property UpdateEntityItemPurchaseUnit As Boolean
+        Public Property UpdateEntityItemStockTakeInner As Boolean
+        Public Property UpdateEntityItemPerformStockCount As Boolean
         Public Property EntityID As Long
         Public Property StandardOrderQty As Decimal
         Public Property OrderRatio As Decimal
-        Public Property PerformStockCount As Integer
+        Public Property PerformStockCount As Boolean
         Public Property StockCountUnit2ID As Long
         Public Property StockCountUnit2Name As String
-        Public Property UpdateWithLastPurchasePrice As DateTime
+        Public Property UpdateWithLastPurchasePrice As Boolean
         Public Property MaxOrderQty As Decimal
         Public Property MinOrderQty As Decimal
         Public Property IntroductionDate As DateTime

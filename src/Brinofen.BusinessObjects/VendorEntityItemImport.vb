@@ -5,7 +5,7 @@ Namespace Global.Brinofen.BusinessObjects
 
         Public Property VendorID As Long?
         Public Property VendorItemCode As String
-        Public Property PurchaseUnit As Boolean
+        Public Property PurchaseUnit As String
         Public Property ItemCode As String
         Public Property PurchaseUnitID As Long?
         Public Property InventoryUnit As String
@@ -13,7 +13,7 @@ Namespace Global.Brinofen.BusinessObjects
         Public Property VendorCode As String
         Public Property Operation As String
         Public Property EntityID As Long?
-        Public Property StoreNumber As Boolean
+        Public Property StoreNumber As String
         Public Property Zone As String
         Public Property UpdateEntityItemPerformStockCount As Boolean
         Public Property UpdateEntityItemPurchaseUnit As Boolean
@@ -26,21 +26,21 @@ Namespace Global.Brinofen.BusinessObjects
         Public Property VendorPrice As Decimal
         Public Property PerformStockCount As Boolean
         Public Property StockTakeInnerID As Long?
-        Public Property SetCostToLastPurchasePrice As Decimal
+        Public Property SetCostToLastPurchasePrice As Boolean
         Public Property MaxOrderQty As Decimal
         Public Property MinOrderQty As Decimal
         Public Property IntroductionDate As DateTime
         Public Property DiscontinueDate As DateTime
         Public Property DiscontinueDateOverrideEnabled As Boolean
         Public Property RestrictedOrder As Integer
-        Public Property ReplacedVendorItemCode As Boolean
+        Public Property ReplacedVendorItemCode As String
         Public Property OverrideLocalStatus As Integer
 
         Public Sub New(ByVal values As IDictionary)
             MyBase.New(values)
             VendorID = Field(Of Long?)("VendorID")
             VendorItemCode = Field(Of String)("VendorItemCode")
-            PurchaseUnit = Field(Of Boolean)("PurchaseUnit")
+            PurchaseUnit = Field(Of String)("PurchaseUnit")
             ItemCode = Field(Of String)("ItemCode")
             PurchaseUnitID = Field(Of Long?)("PurchaseUnitID")
             InventoryUnit = Field(Of String)("InventoryUnit")
@@ -48,7 +48,7 @@ Namespace Global.Brinofen.BusinessObjects
             VendorCode = Field(Of String)("VendorCode")
             Operation = Field(Of String)("Operation")
             EntityID = Field(Of Long?)("EntityID")
-            StoreNumber = Field(Of Boolean)("StoreNumber")
+            StoreNumber = Field(Of String)("StoreNumber")
             Zone = Field(Of String)("Zone")
             UpdateEntityItemPerformStockCount = Field(Of Boolean)("UpdateEntityItemPerformStockCount")
             UpdateEntityItemPurchaseUnit = Field(Of Boolean)("UpdateEntityItemPurchaseUnit")
@@ -61,14 +61,14 @@ Namespace Global.Brinofen.BusinessObjects
             VendorPrice = Field(Of Decimal)("VendorPrice")
             PerformStockCount = Field(Of Boolean)("PerformStockCount")
             StockTakeInnerID = Field(Of Long?)("StockTakeInnerID")
-            SetCostToLastPurchasePrice = Field(Of Decimal)("SetCostToLastPurchasePrice")
+            SetCostToLastPurchasePrice = Field(Of Boolean)("SetCostToLastPurchasePrice")
             MaxOrderQty = Field(Of Decimal)("MaxOrderQty")
             MinOrderQty = Field(Of Decimal)("MinOrderQty")
             IntroductionDate = Field(Of DateTime)("IntroductionDate")
             DiscontinueDate = Field(Of DateTime)("DiscontinueDate")
             DiscontinueDateOverrideEnabled = Field(Of Boolean)("DiscontinueDateOverrideEnabled")
             RestrictedOrder = Field(Of Integer)("RestrictedOrder")
-            ReplacedVendorItemCode = Field(Of Boolean)("ReplacedVendorItemCode")
+            ReplacedVendorItemCode = Field(Of String)("ReplacedVendorItemCode")
             OverrideLocalStatus = Field(Of Integer)("OverrideLocalStatus")
         End Sub
 

@@ -8,7 +8,7 @@ Namespace Global.Brinofen.BusinessObjects
         Public Property VendorBin As String
         Public Property VendorDescription As String
         Public Property PurchaseUnitID As Long?
-        Public Property InnerUnitID As BusinessObjects.MxConstants
+        Public Property InnerUnitID As Long?
         Public Property MinOrderQty As Decimal
         Public Property MaxOrderQty As Decimal
         Public Property RestrictedOrder As Boolean
@@ -24,10 +24,10 @@ Namespace Global.Brinofen.BusinessObjects
         Public Property EntityDiscontinueDateOverrideEnabled As Boolean
         Public Property EntityDiscontinueDateOverridden As Boolean
         Public Property SetCostToLastPurchasePrice As Boolean
-        Public Property PerformStockCount As Integer
+        Public Property PerformStockCount As Boolean
         Public Property InsertVendorEntityItem_VendorItemCode As Boolean
-        Public Property UpdateEntityItem_PurchaseUnit As DateTime
-        Public Property UpdateEntityItem_StockTakeInner As DateTime
+        Public Property UpdateEntityItem_PurchaseUnit As Boolean
+        Public Property UpdateEntityItem_StockTakeInner As Boolean
         Public Property DefaultToReportingUnit_PurchaseUnit As Boolean
         Public Property CurrentUser As BusinessUser
         Public Property EntityIds As List(Of Long)
@@ -36,15 +36,15 @@ Namespace Global.Brinofen.BusinessObjects
         Public Property UpdateVendorEntityItem_PerformStockCount As Boolean
         Public Property VendorName As String
         Public Property LocalVendor As Boolean
-        Public Property UpdateStores As DateTime
-        Public Property UpdateEntityPrice As DateTime
-        Public Property UpdateEntityUnit As DateTime
+        Public Property UpdateStores As Boolean
+        Public Property UpdateEntityPrice As Boolean
+        Public Property UpdateEntityUnit As Boolean
         Public Property ReplacedVendorItemCode As String
         Public Property UpdateVendorEntityItem_DiscontinueDate As DateTime
-        Public Property UpdateVendorEntityItem_SetCostToLastPurchasePrice As DateTime
-        Public Property UpdateVendorEntityItem_ReplacedVendorItemCode As DateTime
+        Public Property UpdateVendorEntityItem_SetCostToLastPurchasePrice As Boolean
+        Public Property UpdateVendorEntityItem_ReplacedVendorItemCode As Boolean
         Public Property AddUOMMapping_PurchaseUnit As Boolean
-        Public Property UpdateFromItem_PurchaseUnit As DateTime
+        Public Property UpdateFromItem_PurchaseUnit As Boolean
         Public Property PurchaseUnit As String
 
         Public Sub New()
@@ -55,7 +55,7 @@ Namespace Global.Brinofen.BusinessObjects
             VendorBin = MxDataUtility.TryGetValueFromReader(Of String)(reader, "VendorBin", Nothing)
             VendorDescription = MxDataUtility.TryGetValueFromReader(Of String)(reader, "VendorDescription", Nothing)
             PurchaseUnitID = MxDataUtility.TryGetValueFromReader(Of Long?)(reader, "PurchaseUnitID", Nothing)
-            InnerUnitID = CType(MxDataUtility.TryGetValueFromReader(Of Integer)(reader, "InnerUnitID", Nothing), BusinessObjects.MxConstants)
+            InnerUnitID = MxDataUtility.TryGetValueFromReader(Of Long?)(reader, "InnerUnitID", Nothing)
             MinOrderQty = MxDataUtility.TryGetValueFromReader(Of Decimal)(reader, "MinOrderQty", Nothing)
             MaxOrderQty = MxDataUtility.TryGetValueFromReader(Of Decimal)(reader, "MaxOrderQty", Nothing)
             RestrictedOrder = MxDataUtility.TryGetValueFromReader(Of Boolean)(reader, "RestrictedOrder", Nothing)
@@ -71,25 +71,25 @@ Namespace Global.Brinofen.BusinessObjects
             EntityDiscontinueDateOverrideEnabled = MxDataUtility.TryGetValueFromReader(Of Boolean)(reader, "EntityDiscontinueDateOverrideEnabled", Nothing)
             EntityDiscontinueDateOverridden = MxDataUtility.TryGetValueFromReader(Of Boolean)(reader, "EntityDiscontinueDateOverridden", Nothing)
             SetCostToLastPurchasePrice = MxDataUtility.TryGetValueFromReader(Of Boolean)(reader, "SetCostToLastPurchasePrice", Nothing)
-            PerformStockCount = MxDataUtility.TryGetValueFromReader(Of Integer)(reader, "PerformStockCount", Nothing)
+            PerformStockCount = MxDataUtility.TryGetValueFromReader(Of Boolean)(reader, "PerformStockCount", Nothing)
             InsertVendorEntityItem_VendorItemCode = MxDataUtility.TryGetValueFromReader(Of Boolean)(reader, "InsertVendorEntityItem_VendorItemCode", Nothing)
-            UpdateEntityItem_PurchaseUnit = MxDataUtility.TryGetValueFromReader(Of DateTime)(reader, "UpdateEntityItem_PurchaseUnit", Nothing)
-            UpdateEntityItem_StockTakeInner = MxDataUtility.TryGetValueFromReader(Of DateTime)(reader, "UpdateEntityItem_StockTakeInner", Nothing)
+            UpdateEntityItem_PurchaseUnit = MxDataUtility.TryGetValueFromReader(Of Boolean)(reader, "UpdateEntityItem_PurchaseUnit", Nothing)
+            UpdateEntityItem_StockTakeInner = MxDataUtility.TryGetValueFromReader(Of Boolean)(reader, "UpdateEntityItem_StockTakeInner", Nothing)
             DefaultToReportingUnit_PurchaseUnit = MxDataUtility.TryGetValueFromReader(Of Boolean)(reader, "DefaultToReportingUnit_PurchaseUnit", Nothing)
             UpdateVendorEntityItem_PurchaseUnit = MxDataUtility.TryGetValueFromReader(Of Boolean)(reader, "UpdateVendorEntityItem_PurchaseUnit", Nothing)
             UpdateVendorEntityItem_StockTakeInner = MxDataUtility.TryGetValueFromReader(Of Boolean)(reader, "UpdateVendorEntityItem_StockTakeInner", Nothing)
             UpdateVendorEntityItem_PerformStockCount = MxDataUtility.TryGetValueFromReader(Of Boolean)(reader, "UpdateVendorEntityItem_PerformStockCount", Nothing)
             VendorName = MxDataUtility.TryGetValueFromReader(Of String)(reader, "VendorName", Nothing)
             LocalVendor = MxDataUtility.TryGetValueFromReader(Of Boolean)(reader, "LocalVendor", Nothing)
-            UpdateStores = MxDataUtility.TryGetValueFromReader(Of DateTime)(reader, "UpdateStores", Nothing)
-            UpdateEntityPrice = MxDataUtility.TryGetValueFromReader(Of DateTime)(reader, "UpdateEntityPrice", Nothing)
-            UpdateEntityUnit = MxDataUtility.TryGetValueFromReader(Of DateTime)(reader, "UpdateEntityUnit", Nothing)
+            UpdateStores = MxDataUtility.TryGetValueFromReader(Of Boolean)(reader, "UpdateStores", Nothing)
+            UpdateEntityPrice = MxDataUtility.TryGetValueFromReader(Of Boolean)(reader, "UpdateEntityPrice", Nothing)
+            UpdateEntityUnit = MxDataUtility.TryGetValueFromReader(Of Boolean)(reader, "UpdateEntityUnit", Nothing)
             ReplacedVendorItemCode = MxDataUtility.TryGetValueFromReader(Of String)(reader, "ReplacedVendorItemCode", Nothing)
             UpdateVendorEntityItem_DiscontinueDate = MxDataUtility.TryGetValueFromReader(Of DateTime)(reader, "UpdateVendorEntityItem_DiscontinueDate", Nothing)
-            UpdateVendorEntityItem_SetCostToLastPurchasePrice = MxDataUtility.TryGetValueFromReader(Of DateTime)(reader, "UpdateVendorEntityItem_SetCostToLastPurchasePrice", Nothing)
-            UpdateVendorEntityItem_ReplacedVendorItemCode = MxDataUtility.TryGetValueFromReader(Of DateTime)(reader, "UpdateVendorEntityItem_ReplacedVendorItemCode", Nothing)
+            UpdateVendorEntityItem_SetCostToLastPurchasePrice = MxDataUtility.TryGetValueFromReader(Of Boolean)(reader, "UpdateVendorEntityItem_SetCostToLastPurchasePrice", Nothing)
+            UpdateVendorEntityItem_ReplacedVendorItemCode = MxDataUtility.TryGetValueFromReader(Of Boolean)(reader, "UpdateVendorEntityItem_ReplacedVendorItemCode", Nothing)
             AddUOMMapping_PurchaseUnit = MxDataUtility.TryGetValueFromReader(Of Boolean)(reader, "AddUOMMapping_PurchaseUnit", Nothing)
-            UpdateFromItem_PurchaseUnit = MxDataUtility.TryGetValueFromReader(Of DateTime)(reader, "UpdateFromItem_PurchaseUnit", Nothing)
+            UpdateFromItem_PurchaseUnit = MxDataUtility.TryGetValueFromReader(Of Boolean)(reader, "UpdateFromItem_PurchaseUnit", Nothing)
             PurchaseUnit = MxDataUtility.TryGetValueFromReader(Of String)(reader, "PurchaseUnit", Nothing)
         End Sub
 

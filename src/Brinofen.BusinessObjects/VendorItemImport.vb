@@ -18,14 +18,14 @@ Namespace Global.Brinofen.BusinessObjects
         Public Property InsertVendorEntityItem_VendorItemCode As Boolean
         Public Property AddUOMMapping_PurchaseUnit As Boolean
         Public Property DefaultToReportingUnit_PurchaseUnit As Boolean
-        Public Property UpdateEntityItem_PurchaseUnit As DateTime
+        Public Property UpdateEntityItem_PurchaseUnit As Boolean
         Public Property UpdateEntityItem_StockTakeInner As Boolean
         Public Property UpdateFromItem_PurchaseUnit As Boolean
         Public Property UpdateVendorEntityItem_DiscontinueDate As DateTime
-        Public Property UpdateVendorEntityItem_PerformStockCount As DateTime
-        Public Property UpdateVendorEntityItem_PurchaseUnit As DateTime
-        Public Property UpdateVendorEntityItem_ReplacedVendorItemCode As DateTime
-        Public Property UpdateVendorEntityItem_SetCostToLastPurchasePrice As DateTime
+        Public Property UpdateVendorEntityItem_PerformStockCount As Boolean
+        Public Property UpdateVendorEntityItem_PurchaseUnit As Boolean
+        Public Property UpdateVendorEntityItem_ReplacedVendorItemCode As Boolean
+        Public Property UpdateVendorEntityItem_SetCostToLastPurchasePrice As Boolean
         Public Property UpdateVendorEntityItem_StockTakeInner As Boolean
         Public Property PurchaseUnit As String
         Public Property PurchaseUnitID As Long?

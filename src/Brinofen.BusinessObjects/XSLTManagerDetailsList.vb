@@ -5,16 +5,16 @@ Namespace Global.Brinofen.BusinessObjects
     Public Class XSLTManagerDetails
 
         Public Property Name As String
-        Public Property [Type] As Integer
-        Public Property TestValue As Decimal
+        Public Property [Type] As String
+        Public Property TestValue As String
 
         Public Sub New()
         End Sub
 
         Public Sub New(ByVal reader As IDataReader, Optional ByVal includeLinkedObjectData As Boolean = False)
             Name = MxDataUtility.TryGetValueFromReader(Of String)(reader, "Name", Nothing)
-            [Type] = MxDataUtility.TryGetValueFromReader(Of Integer)(reader, "Type", Nothing)
-            TestValue = MxDataUtility.TryGetValueFromReader(Of Decimal)(reader, "TestValue", Nothing)
+            [Type] = MxDataUtility.TryGetValueFromReader(Of String)(reader, "Type", Nothing)
+            TestValue = MxDataUtility.TryGetValueFromReader(Of String)(reader, "TestValue", Nothing)
         End Sub
 
     End Class

@@ -5,11 +5,11 @@ Namespace Global.Brinofen.BusinessObjects.CashManagement
     Public Class TransactionPettyCash
 
         Public Property EntityId As Long
-        Public Property GLAccountNumber As Integer
+        Public Property GLAccountNumber As String
         Public Property Transactiondate As DateTime
-        Public Property InvoiceNumber As Integer
+        Public Property InvoiceNumber As String
         Public Property TransactionpettyCashId As Long
-        Public Property GST As Integer
+        Public Property GST As Decimal
         Public Property Comments As String
         Public Property ClerkIDName As String
         Public Property ClerkID As Long
@@ -18,7 +18,7 @@ Namespace Global.Brinofen.BusinessObjects.CashManagement
         Public Property Taxable As Boolean
         Public Property TransactioncashDepositId As Long
         Public Property ShiftNumber As Integer
-        Public Property BusinessDay As Integer
+        Public Property BusinessDay As DateTime
         Public Property RegisterId As Long
         Public Property OwnerEntityId As Long
         Public Property FiscalYear As Integer
@@ -36,11 +36,11 @@ Namespace Global.Brinofen.BusinessObjects.CashManagement
 
         Public Sub New(ByVal reader As IDataReader, Optional ByVal includeLinkedObjectData As Boolean = False)
             EntityId = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "EntityId", Nothing)
-            GLAccountNumber = MxDataUtility.TryGetValueFromReader(Of Integer)(reader, "GLAccountNumber", Nothing)
+            GLAccountNumber = MxDataUtility.TryGetValueFromReader(Of String)(reader, "GLAccountNumber", Nothing)
             Transactiondate = MxDataUtility.TryGetValueFromReader(Of DateTime)(reader, "Transactiondate", Nothing)
-            InvoiceNumber = MxDataUtility.TryGetValueFromReader(Of Integer)(reader, "InvoiceNumber", Nothing)
+            InvoiceNumber = MxDataUtility.TryGetValueFromReader(Of String)(reader, "InvoiceNumber", Nothing)
             TransactionpettyCashId = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "TransactionpettyCashId", Nothing)
-            GST = MxDataUtility.TryGetValueFromReader(Of Integer)(reader, "GST", Nothing)
+            GST = MxDataUtility.TryGetValueFromReader(Of Decimal)(reader, "GST", Nothing)
             Comments = MxDataUtility.TryGetValueFromReader(Of String)(reader, "Comments", Nothing)
             ClerkIDName = MxDataUtility.TryGetValueFromReader(Of String)(reader, "ClerkIDName", Nothing)
             ClerkID = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "ClerkID", Nothing)
@@ -49,7 +49,7 @@ Namespace Global.Brinofen.BusinessObjects.CashManagement
             Taxable = MxDataUtility.TryGetValueFromReader(Of Boolean)(reader, "Taxable", Nothing)
             TransactioncashDepositId = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "TransactioncashDepositId", Nothing)
             ShiftNumber = MxDataUtility.TryGetValueFromReader(Of Integer)(reader, "ShiftNumber", Nothing)
-            BusinessDay = MxDataUtility.TryGetValueFromReader(Of Integer)(reader, "BusinessDay", Nothing)
+            BusinessDay = MxDataUtility.TryGetValueFromReader(Of DateTime)(reader, "BusinessDay", Nothing)
             RegisterId = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "RegisterId", Nothing)
             OwnerEntityId = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "OwnerEntityId", Nothing)
             FiscalYear = MxDataUtility.TryGetValueFromReader(Of Integer)(reader, "FiscalYear", Nothing)

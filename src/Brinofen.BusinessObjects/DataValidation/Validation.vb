@@ -2,6 +2,7 @@ Imports MMS.Utilities
 
 Namespace Global.Brinofen.BusinessObjects.DataValidation
 
+    <Serializable()>
     Public Class Validation
 
         Public Enum StatusEnum

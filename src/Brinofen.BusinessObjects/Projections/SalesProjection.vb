@@ -3,7 +3,7 @@ Namespace Global.Brinofen.BusinessObjects.Projections
     Public Class SalesProjection
 
         Public Property AdjustedForecastAmount As Decimal
-        Public Property ItemID As ProjectionItem
+        Public Property ItemID As Long
         Public Property AdjustedForecastQuantity As Decimal
 
         Public Sub New()
