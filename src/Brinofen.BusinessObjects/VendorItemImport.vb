@@ -37,6 +37,11 @@ Namespace Global.Brinofen.BusinessObjects
         Public Property VendorDescription As String
         Public Property VendorPrice As Decimal
         Public Property PerformStockCount As Boolean
+        Public Property VendorDistributionCenterCode As String
+        Public Property EntityDiscontinueDateOverrideEnabled As String
+        Public Property EntityDiscontinueDateOverridden As Integer
+        Public Property PurchaseUnitTranslation As String
+        Public Property BillingVendorCode As String
 
         Public Sub New(ByVal values As IDictionary)
             MyBase.New(values)
@@ -57,6 +62,11 @@ Namespace Global.Brinofen.BusinessObjects
             VendorDescription = Field(Of String)("VendorDescription")
             VendorPrice = Field(Of Decimal)("VendorPrice")
             PerformStockCount = Field(Of Boolean)("PerformStockCount")
+            VendorDistributionCenterCode = Field(Of String)("VendorDistributionCenterCode")
+            EntityDiscontinueDateOverrideEnabled = Field(Of String)("EntityDiscontinueDateOverrideEnabled")
+            EntityDiscontinueDateOverridden = Field(Of Integer)("EntityDiscontinueDateOverridden")
+            PurchaseUnitTranslation = Field(Of String)("PurchaseUnitTranslation")
+            BillingVendorCode = Field(Of String)("BillingVendorCode")
         End Sub
 
     End Class

@@ -1,0 +1,16 @@
+Namespace Global.Brinofen.BusinessObjects
+
+    Public Class SystemForecastGenerationRequest
+
+        Public Property EntityId As Long
+        Public Property ForecastDate As DateTime
+        Public Property ForecastId As Long
+        Public Property SalesItemId As Long
+        Public Property ResetManagerForecast As String
+
+        Public Sub New()
+        End Sub
+
+    End Class
+
+End Namespace

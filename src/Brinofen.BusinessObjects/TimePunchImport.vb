@@ -1,0 +1,39 @@
+Namespace Global.Brinofen.BusinessObjects
+
+    Public Class TimePunchImport
+        Inherits ImportRecordBase
+
+        Public Property StoreNumber As String
+        Public Property EmployeeName As String
+        Public Property EmployeeNumber As String
+        Public Property PunchType As String
+        Public Property Time As DateTime
+        Public Property LaborDay As DateTime
+        Public Property JobCode As String
+        Public Property JobName As String
+        Public Property PosJobCode As String
+        Public Property RoleCode As String
+        Public Property RoleName As String
+        Public Property PayRate As Decimal
+        Public Property Source As String
+
+        Public Sub New(ByVal values As IDictionary)
+            MyBase.New(values)
+            StoreNumber = Field(Of String)("StoreNumber")
+            EmployeeName = Field(Of String)("EmployeeName")
+            EmployeeNumber = Field(Of String)("EmployeeNumber")
+            PunchType = Field(Of String)("PunchType")
+            Time = Field(Of DateTime)("Time")
+            LaborDay = Field(Of DateTime)("LaborDay")
+            JobCode = Field(Of String)("JobCode")
+            JobName = Field(Of String)("JobName")
+            PosJobCode = Field(Of String)("PosJobCode")
+            RoleCode = Field(Of String)("RoleCode")
+            RoleName = Field(Of String)("RoleName")
+            PayRate = Field(Of Decimal)("PayRate")
+            Source = Field(Of String)("Source")
+        End Sub
+
+    End Class
+
+End Namespace

@@ -1,0 +1,13 @@
+Namespace Global.Brinofen.Inventory.BusinessObjects
+
+    Public Class ProductCostClassification
+
+        Public Property Name As String
+        Public Property Description As String
+
+        Public Sub New()
+        End Sub
+
+    End Class
+
+End Namespace
