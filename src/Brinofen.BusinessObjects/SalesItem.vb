@@ -39,7 +39,6 @@ Namespace Global.Brinofen.BusinessObjects
         Public Property Flavour_Model As String
         Public Property ItemSize As String
         Public Property BrandID As Long
-        Public Property SalesItemProductCostClassification As String
 
         Public Sub New()
         End Sub
@@ -69,7 +68,6 @@ Namespace Global.Brinofen.BusinessObjects
             Flavour_Model = MxDataUtility.TryGetValueFromReader(Of String)(reader, "Flavour_Model", Nothing)
             ItemSize = MxDataUtility.TryGetValueFromReader(Of String)(reader, "ItemSize", Nothing)
             BrandID = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "BrandID", Nothing)
-            SalesItemProductCostClassification = MxDataUtility.TryGetValueFromReader(Of String)(reader, "SalesItemProductCostClassification", Nothing)
         End Sub
 
     End Class
