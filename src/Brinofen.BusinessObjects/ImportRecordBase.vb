@@ -5,7 +5,7 @@ Namespace Global.Brinofen.BusinessObjects
     ''' number and errors, and validation by the import's validator.
     ''' </summary>
     Public MustInherit Class ImportRecordBase
-        Implements IImportable
+        Implements IImportable, IValidatable
 
         Public Shared ReadOnly Empty As IDictionary = New Hashtable()
 

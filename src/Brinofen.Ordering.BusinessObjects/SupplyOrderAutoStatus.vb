@@ -1,4 +1,4 @@
-Namespace Global.Brinofen.BusinessObjects
+Namespace Global.Brinofen.Ordering.BusinessObjects
 
     Public Enum SupplyOrderAutoStatus
         MANUAL = 0

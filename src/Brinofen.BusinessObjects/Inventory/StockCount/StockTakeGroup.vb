@@ -1,6 +1,6 @@
 Imports MMS.Utilities
 
-Namespace Global.Brinofen.BusinessObjects
+Namespace Global.Brinofen.BusinessObjects.Inventory.StockCount
 
     Public Class StockTakeGroup
 
