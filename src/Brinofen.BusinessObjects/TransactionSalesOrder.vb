@@ -4,8 +4,8 @@ Namespace Global.Brinofen.BusinessObjects
 
     Public Class TransactionSalesOrder
 
-        Public Property CustomSortByField As String
-        Public Property CustomerSortDirection As String
+        Public Property CustomSortByField As Integer
+        Public Property CustomerSortDirection As Integer
         Public Property sStatus As Integer
         Public Property iTransaction_num As Integer
         Public Property iEntry_dt As DateTime
@@ -14,8 +14,8 @@ Namespace Global.Brinofen.BusinessObjects
         End Sub
 
         Public Sub New(ByVal reader As IDataReader, Optional ByVal includeLinkedObjectData As Boolean = False)
-            CustomSortByField = MxDataUtility.TryGetValueFromReader(Of String)(reader, "CustomSortByField", Nothing)
-            CustomerSortDirection = MxDataUtility.TryGetValueFromReader(Of String)(reader, "CustomerSortDirection", Nothing)
+            CustomSortByField = MxDataUtility.TryGetValueFromReader(Of Integer)(reader, "CustomSortByField", Nothing)
+            CustomerSortDirection = MxDataUtility.TryGetValueFromReader(Of Integer)(reader, "CustomerSortDirection", Nothing)
             sStatus = MxDataUtility.TryGetValueFromReader(Of Integer)(reader, "sStatus", Nothing)
             iTransaction_num = MxDataUtility.TryGetValueFromReader(Of Integer)(reader, "iTransaction_num", Nothing)
             iEntry_dt = MxDataUtility.TryGetValueFromReader(Of DateTime)(reader, "iEntry_dt", Nothing)
