@@ -4,6 +4,17 @@ Namespace Global.Brinofen.BusinessObjects
 
     Public Class SalesItem
 
+        Public Enum SalesItemType
+            Combo = 0
+            Standard = 1
+            Sales = 2
+        End Enum
+
+        Public Enum LinkedItemType
+            Item = 0
+            [Class] = 1
+        End Enum
+
         Public Property [Type] As String
         Public Property SalesItemID As Long
         Public Property InventoryLink As String
@@ -28,7 +39,6 @@ Namespace Global.Brinofen.BusinessObjects
         Public Property Flavour_Model As String
         Public Property ItemSize As String
         Public Property BrandID As Long
-        Public Property SalesItemProductCostClassification As String
 
         Public Sub New()
         End Sub
@@ -58,7 +68,6 @@ Namespace Global.Brinofen.BusinessObjects
             Flavour_Model = MxDataUtility.TryGetValueFromReader(Of String)(reader, "Flavour_Model", Nothing)
             ItemSize = MxDataUtility.TryGetValueFromReader(Of String)(reader, "ItemSize", Nothing)
             BrandID = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "BrandID", Nothing)
-            SalesItemProductCostClassification = MxDataUtility.TryGetValueFromReader(Of String)(reader, "SalesItemProductCostClassification", Nothing)
         End Sub
 
     End Class

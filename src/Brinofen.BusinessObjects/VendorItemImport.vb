@@ -18,14 +18,14 @@ Namespace Global.Brinofen.BusinessObjects
         Public Property InsertVendorEntityItem_VendorItemCode As Boolean
         Public Property AddUOMMapping_PurchaseUnit As Boolean
         Public Property DefaultToReportingUnit_PurchaseUnit As Boolean
-        Public Property UpdateEntityItem_PurchaseUnit As DateTime
+        Public Property UpdateEntityItem_PurchaseUnit As Boolean
         Public Property UpdateEntityItem_StockTakeInner As Boolean
         Public Property UpdateFromItem_PurchaseUnit As Boolean
         Public Property UpdateVendorEntityItem_DiscontinueDate As DateTime
-        Public Property UpdateVendorEntityItem_PerformStockCount As DateTime
-        Public Property UpdateVendorEntityItem_PurchaseUnit As DateTime
-        Public Property UpdateVendorEntityItem_ReplacedVendorItemCode As DateTime
-        Public Property UpdateVendorEntityItem_SetCostToLastPurchasePrice As DateTime
+        Public Property UpdateVendorEntityItem_PerformStockCount As Boolean
+        Public Property UpdateVendorEntityItem_PurchaseUnit As Boolean
+        Public Property UpdateVendorEntityItem_ReplacedVendorItemCode As Boolean
+        Public Property UpdateVendorEntityItem_SetCostToLastPurchasePrice As Boolean
         Public Property UpdateVendorEntityItem_StockTakeInner As Boolean
         Public Property PurchaseUnit As String
         Public Property PurchaseUnitID As Long?
@@ -37,6 +37,11 @@ Namespace Global.Brinofen.BusinessObjects
         Public Property VendorDescription As String
         Public Property VendorPrice As Decimal
         Public Property PerformStockCount As Boolean
+        Public Property VendorDistributionCenterCode As String
+        Public Property EntityDiscontinueDateOverrideEnabled As String
+        Public Property EntityDiscontinueDateOverridden As Integer
+        Public Property PurchaseUnitTranslation As String
+        Public Property BillingVendorCode As String
 
         Public Sub New(ByVal values As IDictionary)
             MyBase.New(values)
@@ -57,6 +62,11 @@ Namespace Global.Brinofen.BusinessObjects
             VendorDescription = Field(Of String)("VendorDescription")
             VendorPrice = Field(Of Decimal)("VendorPrice")
             PerformStockCount = Field(Of Boolean)("PerformStockCount")
+            VendorDistributionCenterCode = Field(Of String)("VendorDistributionCenterCode")
+            EntityDiscontinueDateOverrideEnabled = Field(Of String)("EntityDiscontinueDateOverrideEnabled")
+            EntityDiscontinueDateOverridden = Field(Of Integer)("EntityDiscontinueDateOverridden")
+            PurchaseUnitTranslation = Field(Of String)("PurchaseUnitTranslation")
+            BillingVendorCode = Field(Of String)("BillingVendorCode")
         End Sub
 
     End Class

@@ -1,8 +1,7 @@
 Namespace Global.Brinofen.BusinessObjects
 
-    Public Class StockTakeGroup
-
-        Public Property StocktakeGroupID As Long
+    Public Class XSLTQueueExportList
+        Inherits List(Of XSLTQueueExport)
 
         Public Sub New()
         End Sub
