@@ -181,7 +181,7 @@ Namespace BaseSystem.Queues
         ''' Calling this twice has no further effect. Afterwards only the byte array holds the
         ''' correction.
         ''' </summary>
-        Sub Compress()
+        Sub Compress() Implements IMxMessage.Compress
             If (Not IsCompressed) Then
                 CompressedTransactionDataCorrection = UnCompressedTransactionDataCorrection.CompressObject()
                 UnCompressedTransactionDataCorrection = Nothing

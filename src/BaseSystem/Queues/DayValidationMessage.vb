@@ -128,7 +128,7 @@ Public Class DayValidationMessage
     Public IsCompressed As Boolean
     Public UnCompressed As Validation
     Public Compressed() As Byte
-    Public Sub Compress()
+    Public Sub Compress() Implements IMxMessage.Compress
         If IsCompressed Then Return
 
         Compressed = CompressObject(Me.UnCompressed, CompressionFormat.Binary, Xceed.Compression.CompressionMethod.Deflated)

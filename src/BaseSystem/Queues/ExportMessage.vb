@@ -140,7 +140,7 @@ Public Class ExportMessage
     ''' Does nothing when already compressed. Otherwise Compressed replaces UnCompressed, so only
     ''' one form is ever held.
     ''' </summary>
-    Public Sub Compress()
+    Public Sub Compress() Implements IMxMessage.Compress
         If IsCompressed Then Return
 
         Compressed = CompressObject(Me.UnCompressed, CompressionFormat.Binary, Xceed.Compression.CompressionMethod.Deflated)

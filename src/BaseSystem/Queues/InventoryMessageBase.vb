@@ -126,8 +126,12 @@ Public MustInherit Class InventoryMessageBase
     ''' <summary>
     ''' Does nothing here. Subclasses may override it.
     ''' </summary>
-    Public Overridable Sub Compress()
+    Public Overridable Sub Compress() Implements IMxMessage.Compress
     End Sub
+
+    Public MustOverride Function PerformAction(message As System.Messaging.Message, taskController As ITaskController) As ActionResult Implements IMxMessage.PerformAction
+
+    Public MustOverride ReadOnly Property DataSource As System.Collections.IList Implements IMxMessage.DataSource
 
     ''' <summary>
     ''' Writes the field directly, bypassing the overridable EntityId setter. TransactionId keeps

@@ -102,7 +102,7 @@ Namespace BaseSystem.Queues
             End Get
         End Property
 
-        Public Sub Compress()
+        Public Sub Compress() Implements IMxMessage.Compress
             ' Does nothing if the message is already compressed, so calling it twice is harmless.
             If Not IsCompressed Then
                 compressedBatchActivation = mod_RENVATEC_Compression.CompressObject(Of LoyaltyBatchActivation)(unCompressedBatchActivation, CompressionFormat.Zip, Xceed.Compression.CompressionMethod.Deflated)
@@ -155,8 +155,7 @@ Namespace BaseSystem.Queues
             Return returnValue
         End Function
 
-        Public Function Send(Optional queueType As MxQueueType = MxQueueType.Data, Optional priority As MessagePriority = MessagePriority.Normal) As Boolean _
-            Implements IMxMessage.Send
+        Public Function Send(Optional queueType As MxQueueType = MxQueueType.Data, Optional priority As MessagePriority = MessagePriority.Normal) As Boolean
             Return MessageUtility.Send(Me, queueType, QueueNumber, priority, Nothing)
         End Function
 

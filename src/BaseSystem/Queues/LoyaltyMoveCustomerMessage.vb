@@ -102,7 +102,7 @@ Namespace BaseSystem.Queues
         ''' Service exceptions never escape. They are logged with both customer IDs and the card
         ''' number, then returned as Failure, so the caller acts on the result alone.
         ''' </summary>
-        Public Function PerformAction(ByVal message As System.Messaging.Message, ByVal taskController As MMS.Utilities.ITaskController) As ActionResult Implements IMxMessage.PerformAction
+        Public Function PerformAction(ByVal message As System.Messaging.Message, ByVal taskController As RENVATEC.Utilities.ITaskController) As ActionResult Implements IMxMessage.PerformAction
             Dim result As ActionResult = ActionResult.Success
             Try
                 LoyaltyCardService.FinaliseMoveCustomerCard(Me.NewCustomerInformationID, Me.OldCustomerInformationID, Me.CardNumber, Me.ActivationDate, Me.NewLoyaltySchemeID)
@@ -122,7 +122,7 @@ Namespace BaseSystem.Queues
         ''' <summary>
         ''' With no arguments the message goes to the finalisation queue at normal priority.
         ''' </summary>
-        Public Function Send(Optional queueType As MxQueueType = MxQueueType.Finalisation, Optional Priority As MessagePriority = MessagePriority.Normal) As Boolean Implements IMxMessage.Send
+        Public Function Send(Optional queueType As MxQueueType = MxQueueType.Finalisation, Optional Priority As MessagePriority = MessagePriority.Normal) As Boolean
             Return MessageUtility.Send(Me, queueType, Me.QueueNumber, Priority, Nothing)
         End Function
     End Class

@@ -114,7 +114,7 @@ Namespace BaseSystem.Queues
             End Get
         End Property
 
-        Public ReadOnly Property QueueNumber As Integer Implements IMxMessage.QueueNumber
+        Public ReadOnly Property QueueNumber As Integer
             Get
                 ' Only a zero or negative number triggers the session lookup. The result is cached
                 ' and is not recomputed if the entity ID changes later.
@@ -161,7 +161,7 @@ Namespace BaseSystem.Queues
         Public UnCompressed As MobileAlertClient
         Public Compressed() As Byte
 
-        Public Sub Compress()
+        Public Sub Compress() Implements IMxMessage.Compress
             If IsCompressed = False Then
                 ' Clearing UnCompressed afterwards means only the byte array travels with the
                 ' message.
@@ -208,7 +208,7 @@ Namespace BaseSystem.Queues
             Return result
         End Function
 
-        Public Function Send(Optional priority As MessagePriority = MessagePriority.Normal) As Boolean Implements IMxMessage.Send, IMxMobileMessage.Send
+        Public Function Send(Optional priority As MessagePriority = MessagePriority.Normal) As Boolean Implements IMxMobileMessage.Send
             ' Sent at Normal priority unless a priority is given, to the mobile manager queue
             ' chosen by QueueNumber.
             Return MessageUtility.Send(Me, MxQueueType.MobileManager, QueueNumber, priority, Nothing)
@@ -295,7 +295,7 @@ Namespace BaseSystem.Queues
             End Get
         End Property
 
-        Public ReadOnly Property QueueNumber As Integer Implements IMxMessage.QueueNumber
+        Public ReadOnly Property QueueNumber As Integer
             Get
                 If _queueNumber <= 0 Then
                     _queueNumber = SessionService.GetMessageQueueNumber(_entityId, _serviceType)
@@ -328,7 +328,7 @@ Namespace BaseSystem.Queues
         Public UnCompressed As MobileCheckedListClient
         Public Compressed() As Byte
 
-        Public Sub Compress()
+        Public Sub Compress() Implements IMxMessage.Compress
             If IsCompressed = False Then
                 Compressed = RENVATEC.Utilities.mod_RENVATEC_Compression.CompressObject(Of MobileCheckedListClient)(UnCompressed, CompressionFormat.Xceed, Xceed.Compression.CompressionMethod.Deflated)
                 UnCompressed = Nothing
@@ -365,7 +365,7 @@ Namespace BaseSystem.Queues
             Return ActionResult.Success
         End Function
 
-        Public Function Send(Optional priority As MessagePriority = MessagePriority.Normal) As Boolean Implements IMxMessage.Send, IMxMobileMessage.Send
+        Public Function Send(Optional priority As MessagePriority = MessagePriority.Normal) As Boolean Implements IMxMobileMessage.Send
             Return MessageUtility.Send(Me, MxQueueType.MobileManager, QueueNumber, priority, Nothing)
         End Function
     End Class
@@ -449,7 +449,7 @@ Namespace BaseSystem.Queues
             End Get
         End Property
 
-        Public ReadOnly Property QueueNumber As Integer Implements IMxMessage.QueueNumber
+        Public ReadOnly Property QueueNumber As Integer
             Get
                 If _queueNumber <= 0 Then
                     _queueNumber = SessionService.GetMessageQueueNumber(_entityId, _serviceType)
@@ -482,7 +482,7 @@ Namespace BaseSystem.Queues
         Public UnCompressed As MobileCreatedOrderClient
         Public Compressed() As Byte
 
-        Public Sub Compress()
+        Public Sub Compress() Implements IMxMessage.Compress
             If IsCompressed = False Then
                 Compressed = RENVATEC.Utilities.mod_RENVATEC_Compression.CompressObject(Of MobileCreatedOrderClient)(UnCompressed, CompressionFormat.Xceed, Xceed.Compression.CompressionMethod.Deflated)
                 UnCompressed = Nothing
@@ -550,7 +550,7 @@ Namespace BaseSystem.Queues
             Return result
         End Function
 
-        Public Function Send(Optional priority As MessagePriority = MessagePriority.Normal) As Boolean Implements IMxMessage.Send, IMxMobileMessage.Send
+        Public Function Send(Optional priority As MessagePriority = MessagePriority.Normal) As Boolean Implements IMxMobileMessage.Send
             Return MessageUtility.Send(Me, MxQueueType.MobileManager, QueueNumber, priority, Nothing)
         End Function
 

@@ -142,7 +142,7 @@ Namespace BaseSystem.Queues
         End Sub
 
         'Compresses the on account sale object
-        Sub Compress()
+        Sub Compress() Implements IMxMessage.Compress
             ' The guard makes repeat calls do nothing. Clearing the uncompressed copy leaves only
             ' the bytes on the message.
             If IsCompressed = False Then
@@ -199,7 +199,7 @@ Namespace BaseSystem.Queues
 
         End Function
 
-        Public Function Send(Optional priority As System.Messaging.MessagePriority = MessagePriority.Normal) As Boolean Implements IMxMessage.Send
+        Public Function Send(Optional priority As System.Messaging.MessagePriority = MessagePriority.Normal) As Boolean
             ' Goes through QueueNumber so a queue number of zero or less is never sent.
             Return MessageUtility.Send(Me, MxQueueType.OnAccountSales, QueueNumber, priority, Nothing)
         End Function

@@ -85,7 +85,7 @@ Namespace BaseSystem.Queues
             End Get
         End Property
 
-        Public ReadOnly Property QueueNumber() As Integer Implements IMxMessage.QueueNumber
+        Public ReadOnly Property QueueNumber() As Integer
             Get
                 ' Only a value of zero or less triggers the lookup, and its result is kept for
                 ' later reads. The field starts at 1, so the lookup runs only if the field was
@@ -123,7 +123,7 @@ Namespace BaseSystem.Queues
             Me.IsCompressed = False
         End Sub
 
-        Public Sub Compress()
+        Public Sub Compress() Implements IMxMessage.Compress
             If Not Me.IsCompressed Then
                 Me.Compressed = RENVATEC.Utilities.CompressObject(Of SessionCommandResponse)(Me.UnCompressed, RENVATEC.Utilities.CompressionFormat.Standard, Xceed.Compression.CompressionMethod.Deflated)
                 ' Only one form is kept at a time. IsCompressed tells which of the two fields is
@@ -165,7 +165,7 @@ Namespace BaseSystem.Queues
             Return result
         End Function
 
-        Public Function Send(Optional ByVal priority As System.Messaging.MessagePriority = System.Messaging.MessagePriority.Normal) As Boolean Implements IMxMessage.Send
+        Public Function Send(Optional ByVal priority As System.Messaging.MessagePriority = System.Messaging.MessagePriority.Normal) As Boolean
             Return MessageQueuing.MessageUtility.Send(Me, MessageQueuing.Queues.MxQueueType.BASESYSTEM, Me.QueueNumber, priority, Nothing)
         End Function
 

@@ -144,7 +144,7 @@ Namespace BaseSystem.Queues
         ''' <summary>
         ''' Calling this twice has no further effect. Afterwards only the byte array holds the task.
         ''' </summary>
-        Sub Compress()
+        Sub Compress() Implements IMxMessage.Compress
             If (Not IsCompressed) Then
                 Compressed = UnCompressed.CompressObject()
                 UnCompressed = Nothing
