@@ -10,6 +10,7 @@ Namespace Global.Brinofen.MessageQueuing
         Public IsCompressed As Boolean
         Public Compressed As Byte()
 
+        <System.Xml.Serialization.XmlIgnore()>
         Public Overrides ReadOnly Property DataSource As IList
             Get
                 Return GetDataSource()

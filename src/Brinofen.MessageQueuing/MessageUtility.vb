@@ -1,4 +1,5 @@
 Imports System.Configuration
+Imports System.Data.SqlClient
 Imports System.Messaging
 Imports Brinofen.MessageQueuing.Interfaces
 Imports Brinofen.MessageQueuing.Queues
@@ -7,12 +8,31 @@ Namespace Global.Brinofen.MessageQueuing
 
     Public Class MessageUtility
 
-        ''' <summary>Sends the message to queue queueNumber of its type, labelled with its type description.</summary>
+        ''' <summary>Sends the message, binary-formatted and labelled with its type description, to queue queueNumber of its type.</summary>
         Public Shared Function Send(ByVal message As IMxMessage, ByVal queueType As MxQueueType, ByVal queueNumber As Integer, Optional ByVal priority As MessagePriority = MessagePriority.Normal, Optional ByVal transaction As MessageQueueTransaction = Nothing) As Boolean
-            Dim queue As New MxMessageQueue(Of IMxMessage)(queueType, queueNumber)
-            If message.DatabaseName = Brinofen.Services.BaseSystem.Queues.MxMessageConstants.UnknownDatabase Then message.DatabaseName = queue.Database
-            Return queue.Send(message, priority, message.MessageTypeDescription, transaction)
+            If message.DatabaseName = Brinofen.Services.BaseSystem.Queues.MxMessageConstants.UnknownDatabase Then message.DatabaseName = Database
+            Return Send($"{QueuePath(queueType)}-{queueNumber}", message, New BinaryMessageFormatter(), priority, message.MessageTypeDescription, transaction)
         End Function
+
+        Friend Shared Function Send(ByVal path As String, ByVal body As Object, ByVal formatter As IMessageFormatter, ByVal priority As MessagePriority, ByVal label As String, ByVal transaction As MessageQueueTransaction) As Boolean
+            Using queue = OpenQueue(path)
+                Dim message As New Message(body, formatter) With {.Label = label, .Priority = priority}
+                If transaction Is Nothing Then
+                    queue.Send(message)
+                Else
+                    queue.Send(message, transaction)
+                End If
+            End Using
+            Return True
+        End Function
+
+        ''' <summary>The database of the host's connection string, which the messages sent from here belong to.</summary>
+        Public Shared ReadOnly Property Database As String
+            Get
+                Dim setting = ConfigurationManager.ConnectionStrings(Brinofen.Data.DataUtility.ConnectionStringName)
+                Return If(setting Is Nothing, Brinofen.Services.BaseSystem.Queues.MxMessageConstants.UnknownDatabase, New SqlConnectionStringBuilder(setting.ConnectionString).InitialCatalog)
+            End Get
+        End Property
 
         Public Shared Function QueuePath(ByVal queueType As MxQueueType) As String
             Return If(ConfigurationManager.AppSettings($"MxQueue:{queueType}"), $".\private$\{queueType.ToString().ToLowerInvariant()}")
@@ -21,7 +41,7 @@ Namespace Global.Brinofen.MessageQueuing
         ''' <summary>Opens the queue at path, creating it (not transactional) when it does not exist yet.</summary>
         Public Shared Function OpenQueue(ByVal path As String) As MessageQueue
             If Not MessageQueue.Exists(path) Then MessageQueue.Create(path)
-            Return New MessageQueue(path) With {.Formatter = New BinaryMessageFormatter()}
+            Return New MessageQueue(path)
         End Function
 
         ''' <summary>The number (1 to queueCount) of the queue baseQueueName-n holding fewest messages.</summary>

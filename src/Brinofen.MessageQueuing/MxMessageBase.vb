@@ -16,6 +16,7 @@ Namespace Global.Brinofen.MessageQueuing.Messages
         Public Property DatabaseName As String = Brinofen.Services.BaseSystem.Queues.MxMessageConstants.UnknownDatabase Implements IMxMessage.DatabaseName
         Public Property UserInfo As String = String.Empty Implements IMxMessage.UserInfo
 
+        <System.Xml.Serialization.XmlIgnore()>
         Public Overridable ReadOnly Property DataSource As IList Implements IMxMessage.DataSource
             Get
                 Return MessageUtility.PropertyList(Me)

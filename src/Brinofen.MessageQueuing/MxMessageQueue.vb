@@ -1,10 +1,11 @@
-Imports System.Configuration
-Imports System.Data.SqlClient
 Imports System.Messaging
 
 Namespace Global.Brinofen.MessageQueuing.Queues
 
-    ''' <summary>One private queue of the product; its messages are binary-formatted objects.</summary>
+    ''' <summary>
+    ''' One private queue of the product, whose messages are XML-formatted: their public read-write
+    ''' members travel (a reader names the types it takes).
+    ''' </summary>
     Public Class MxMessageQueue(Of T)
 
         Public Sub New(ByVal queueType As MxQueueType, Optional ByVal queueNumber As Integer = 1)
@@ -17,11 +18,9 @@ Namespace Global.Brinofen.MessageQueuing.Queues
 
         Public ReadOnly Property QueueName As String
 
-        ''' <summary>The database of the host's connection string, which the messages sent from here belong to.</summary>
         Public ReadOnly Property Database As String
             Get
-                Dim setting = ConfigurationManager.ConnectionStrings(Brinofen.Data.DataUtility.ConnectionStringName)
-                Return If(setting Is Nothing, Brinofen.Services.BaseSystem.Queues.MxMessageConstants.UnknownDatabase, New SqlConnectionStringBuilder(setting.ConnectionString).InitialCatalog)
+                Return MessageUtility.Database
             End Get
         End Property
 
@@ -29,16 +28,8 @@ Namespace Global.Brinofen.MessageQueuing.Queues
             Return Send(message, MessagePriority.Normal, label)
         End Function
 
-        Public Function Send(ByVal message As T, ByVal priority As MessagePriority, ByVal label As String, Optional ByVal transaction As MessageQueueTransaction = Nothing) As Boolean
-            Using queue = MessageUtility.OpenQueue(QueueName)
-                Dim queueMessage As New Message(message, New BinaryMessageFormatter()) With {.Label = label, .Priority = priority}
-                If transaction Is Nothing Then
-                    queue.Send(queueMessage)
-                Else
-                    queue.Send(queueMessage, transaction)
-                End If
-            End Using
-            Return True
+        Public Function Send(ByVal message As T, ByVal priority As MessagePriority, ByVal label As String) As Boolean
+            Return MessageUtility.Send(QueueName, message, New XmlMessageFormatter(), priority, label, Nothing)
         End Function
 
     End Class
