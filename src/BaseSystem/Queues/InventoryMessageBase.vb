@@ -131,7 +131,7 @@ Public MustInherit Class InventoryMessageBase
 
     Public MustOverride Function PerformAction(message As System.Messaging.Message, taskController As ITaskController) As ActionResult Implements IMxMessage.PerformAction
 
-    Public MustOverride ReadOnly Property DataSource As System.Collections.IList Implements IMxMessage.DataSource
+    <System.Xml.Serialization.XmlIgnore()> Public MustOverride ReadOnly Property DataSource As System.Collections.IList Implements IMxMessage.DataSource
 
     ''' <summary>
     ''' Writes the field directly, bypassing the overridable EntityId setter. TransactionId keeps
