@@ -22,7 +22,7 @@ Public Class DayValidationMessage
     Dim _userInfo As String = String.Empty
     Private _queueNumber As Integer = 1
 
-    Public Property EntityId() As Integer Implements Interfaces.IMxMessage.EntityId
+    Public Property EntityId() As Integer Implements IMxMessage.EntityId
         Get
             Return _entityId
         End Get
@@ -31,7 +31,7 @@ Public Class DayValidationMessage
         End Set
     End Property
 
-    Public Property PolledDate() As Date Implements Interfaces.IMxMessage.PolledDate
+    Public Property PolledDate() As Date Implements IMxMessage.PolledDate
         Get
             Return _polledDate
         End Get
@@ -40,7 +40,7 @@ Public Class DayValidationMessage
         End Set
     End Property
 
-    Public Property TransactionId() As Long Implements Interfaces.IMxMessage.TransactionId
+    Public Property TransactionId() As Long Implements IMxMessage.TransactionId
         Get
             Return _transactionId
         End Get
@@ -49,7 +49,7 @@ Public Class DayValidationMessage
         End Set
     End Property
 
-    Public Property DatabaseName() As String Implements Interfaces.IMxMessage.DatabaseName
+    Public Property DatabaseName() As String Implements IMxMessage.DatabaseName
         Get
             Return _databaseName
         End Get
@@ -58,7 +58,7 @@ Public Class DayValidationMessage
         End Set
     End Property
 
-    Public Property UserInfo() As String Implements Interfaces.IMxMessage.UserInfo
+    Public Property UserInfo() As String Implements IMxMessage.UserInfo
         Get
             Return _userInfo
         End Get
@@ -71,7 +71,7 @@ Public Class DayValidationMessage
     ''' Reading this decompresses the message in place. It stays uncompressed until Compress is
     ''' called again.
     ''' </summary>
-    Public ReadOnly Property DataSource As IList Implements Interfaces.IMxMessage.DataSource
+    Public ReadOnly Property DataSource As IList Implements IMxMessage.DataSource
         Get
             Dim result As New ValidationList
 
@@ -84,7 +84,7 @@ Public Class DayValidationMessage
         End Get
     End Property
 
-    Public ReadOnly Property MessageTypeDescription As String Implements Interfaces.IMxMessage.MessageTypeDescription
+    Public ReadOnly Property MessageTypeDescription As String Implements IMxMessage.MessageTypeDescription
         Get
             Return _messageTypeDescription
         End Get
@@ -143,7 +143,7 @@ Public Class DayValidationMessage
         IsCompressed = False
     End Sub
 
-    Public Sub TransformEntityId(entityId As Integer) Implements Interfaces.IMxMessage.TransformEntityId
+    Public Sub TransformEntityId(entityId As Integer) Implements IMxMessage.TransformEntityId
         _entityId = entityId
     End Sub
 

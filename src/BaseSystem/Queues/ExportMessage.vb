@@ -23,7 +23,7 @@ Public Class ExportMessage
     Dim _userInfo As String = String.Empty
     Private _queueNumber As Integer = 1
 
-    Public Property EntityId() As Integer Implements Interfaces.IMxMessage.EntityId
+    Public Property EntityId() As Integer Implements IMxMessage.EntityId
         Get
             Return _entityId
         End Get
@@ -32,7 +32,7 @@ Public Class ExportMessage
         End Set
     End Property
 
-    Public Property PolledDate() As Date Implements Interfaces.IMxMessage.PolledDate
+    Public Property PolledDate() As Date Implements IMxMessage.PolledDate
         Get
             Return _polledDate
         End Get
@@ -41,7 +41,7 @@ Public Class ExportMessage
         End Set
     End Property
 
-    Public Property TransactionId() As Long Implements Interfaces.IMxMessage.TransactionId
+    Public Property TransactionId() As Long Implements IMxMessage.TransactionId
         Get
             Return _transactionId
         End Get
@@ -50,7 +50,7 @@ Public Class ExportMessage
         End Set
     End Property
 
-    Public Property DatabaseName() As String Implements Interfaces.IMxMessage.DatabaseName
+    Public Property DatabaseName() As String Implements IMxMessage.DatabaseName
         Get
             Return _databaseName
         End Get
@@ -59,7 +59,7 @@ Public Class ExportMessage
         End Set
     End Property
 
-    Public Property UserInfo() As String Implements Interfaces.IMxMessage.UserInfo
+    Public Property UserInfo() As String Implements IMxMessage.UserInfo
         Get
             Return _userInfo
         End Get
@@ -72,7 +72,7 @@ Public Class ExportMessage
     ''' Reading this decompresses the message in place. It then stays uncompressed until Compress is
     ''' called again.
     ''' </summary>
-    Public ReadOnly Property DataSource As IList Implements Interfaces.IMxMessage.DataSource
+    Public ReadOnly Property DataSource As IList Implements IMxMessage.DataSource
         Get
             Dim result As New XSLTQueueExportList
 
@@ -85,7 +85,7 @@ Public Class ExportMessage
         End Get
     End Property
 
-    Public ReadOnly Property MessageTypeDescription As String Implements Interfaces.IMxMessage.MessageTypeDescription
+    Public ReadOnly Property MessageTypeDescription As String Implements IMxMessage.MessageTypeDescription
         Get
             Return _messageTypeDescription
         End Get
@@ -159,7 +159,7 @@ Public Class ExportMessage
         IsCompressed = False
     End Sub
 
-    Public Sub TransformEntityId(entityId As Integer) Implements Interfaces.IMxMessage.TransformEntityId
+    Public Sub TransformEntityId(entityId As Integer) Implements IMxMessage.TransformEntityId
         _entityId = entityId
     End Sub
 
