@@ -1,0 +1,7 @@
+Namespace Global.Brinofen.BusinessObjects.BaseSystem.Forms
+
+    Public Class EntityDateFormStructuredData
+
+    End Class
+
+End Namespace

@@ -1,0 +1,7 @@
+Namespace Global.Brinofen.BusinessObjects.CashManagement
+
+    Public Class FinancialGroupMember
+
+    End Class
+
+End Namespace

@@ -1,0 +1,7 @@
+Namespace Global.Brinofen.BusinessObjects.CashManagement
+
+    Public Enum MemberType
+        ControlInfoGroup = 0
+    End Enum
+
+End Namespace

@@ -1,0 +1,6 @@
+Namespace Global.Brinofen.BusinessObjects
+
+    Public Enum DaCategoryEnum
+    End Enum
+
+End Namespace

@@ -1,0 +1,7 @@
+Namespace Global.Brinofen.BusinessObjects
+
+    Public Class DataAssuranceActionItem
+
+    End Class
+
+End Namespace

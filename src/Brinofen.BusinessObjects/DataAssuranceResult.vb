@@ -1,0 +1,7 @@
+Namespace Global.Brinofen.BusinessObjects
+
+    Public Class DataAssuranceResult
+
+    End Class
+
+End Namespace

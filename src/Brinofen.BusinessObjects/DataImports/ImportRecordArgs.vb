@@ -1,0 +1,22 @@
+Namespace Global.Brinofen.BusinessObjects.DataImports
+
+    Public Class ImportRecordArgs
+
+        Public Property InsertedImportRecordDict As String
+        Public Property UpdatedImportRecordDict As String
+        Public Property SuccessImportRecordDict As String
+        Public Property ProcessLog As String
+        Public Property ImportReference As String
+        Public Property ValidationMode As Boolean
+        Public Property FailedImportRecordDict As String
+        Public Property WarningImportRecordDict As String
+        Public Property ImportRecordList As String
+        Public Property RecordCount As Integer
+        Public Property SuccessCount As Integer
+        Public Property Validator As String
+        Public Property LogLevel As Integer
+        Public Property TaskController As String
+
+    End Class
+
+End Namespace

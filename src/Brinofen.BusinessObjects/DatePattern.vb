@@ -1,0 +1,7 @@
+Namespace Global.Brinofen.BusinessObjects
+
+    Public Class DatePattern
+
+    End Class
+
+End Namespace

@@ -1,0 +1,7 @@
+Namespace Global.Brinofen.BusinessObjects
+
+    Public Enum DateTimeUnitType
+        DateRange = 0
+    End Enum
+
+End Namespace

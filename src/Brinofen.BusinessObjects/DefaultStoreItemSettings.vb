@@ -1,0 +1,84 @@
+Imports MMS.Utilities
+
+Namespace Global.Brinofen.BusinessObjects
+
+    Public Class DefaultStoreItemSettings
+
+        Public Property TaxableFlag As Boolean
+        Public Property PurchaseUnit As String
+        Public Property StocktakeUnit1 As String
+        Public Property ReportingUnitID As Long
+        Public Property ItemID As Long
+        Public Property InventoryUnitCost As Decimal
+        Public Property EasyOrderFlag As Boolean
+        Public Property StocktakeUnit2 As String
+        Public Property StocktakeUnit4 As String
+        Public Property CountType As String
+        Public Property InUse As String
+        Public Property PerformStockCount As Boolean
+        Public Property Waste As String
+        Public Property Transferable As String
+        Public Property OrderCategoryID As Long
+        Public Property UpdateEntityItem As String
+        Public Property AutoStockCount As Boolean
+        Public Property ZeroLineOnDeliveryFlag As Boolean
+        Public Property ReceiveUnitID As Long
+        Public Property TaxCodeID As Long
+        Public Property TaxEffectiveFrom As String
+        Public Property TaxDiscontinueFrom As String
+        Public Property ZeroCostItem As String
+        Public Property DisableCountStkUnit1 As String
+        Public Property DisableCountStkUnit2 As String
+        Public Property DisableCountStkInvUnit As String
+        Public Property DisableCountStkUnit4 As String
+        Public Property CanSample As Boolean
+        Public Property UPTAutoCalc As String
+        Public Property SafetyStockAutoCalc As String
+        Public Property IsSuggestedItem As Boolean
+        Public Property IsKeyItem As Boolean
+        Public Property ProcessingTime As DateTime
+        Public Property UseProcessingTime As Boolean
+
+        Public Sub New()
+        End Sub
+
+        Public Sub New(ByVal reader As IDataReader)
+            TaxableFlag = MxDataUtility.TryGetValueFromReader(Of Boolean)(reader, "TaxableFlag", Nothing)
+            PurchaseUnit = MxDataUtility.TryGetValueFromReader(Of String)(reader, "PurchaseUnit", Nothing)
+            StocktakeUnit1 = MxDataUtility.TryGetValueFromReader(Of String)(reader, "StocktakeUnit1", Nothing)
+            ReportingUnitID = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "ReportingUnitID", Nothing)
+            ItemID = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "ItemID", Nothing)
+            InventoryUnitCost = MxDataUtility.TryGetValueFromReader(Of Decimal)(reader, "InventoryUnitCost", Nothing)
+            EasyOrderFlag = MxDataUtility.TryGetValueFromReader(Of Boolean)(reader, "EasyOrderFlag", Nothing)
+            StocktakeUnit2 = MxDataUtility.TryGetValueFromReader(Of String)(reader, "StocktakeUnit2", Nothing)
+            StocktakeUnit4 = MxDataUtility.TryGetValueFromReader(Of String)(reader, "StocktakeUnit4", Nothing)
+            CountType = MxDataUtility.TryGetValueFromReader(Of String)(reader, "CountType", Nothing)
+            InUse = MxDataUtility.TryGetValueFromReader(Of String)(reader, "InUse", Nothing)
+            PerformStockCount = MxDataUtility.TryGetValueFromReader(Of Boolean)(reader, "PerformStockCount", Nothing)
+            Waste = MxDataUtility.TryGetValueFromReader(Of String)(reader, "Waste", Nothing)
+            Transferable = MxDataUtility.TryGetValueFromReader(Of String)(reader, "Transferable", Nothing)
+            OrderCategoryID = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "OrderCategoryID", Nothing)
+            UpdateEntityItem = MxDataUtility.TryGetValueFromReader(Of String)(reader, "UpdateEntityItem", Nothing)
+            AutoStockCount = MxDataUtility.TryGetValueFromReader(Of Boolean)(reader, "AutoStockCount", Nothing)
+            ZeroLineOnDeliveryFlag = MxDataUtility.TryGetValueFromReader(Of Boolean)(reader, "ZeroLineOnDeliveryFlag", Nothing)
+            ReceiveUnitID = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "ReceiveUnitID", Nothing)
+            TaxCodeID = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "TaxCodeID", Nothing)
+            TaxEffectiveFrom = MxDataUtility.TryGetValueFromReader(Of String)(reader, "TaxEffectiveFrom", Nothing)
+            TaxDiscontinueFrom = MxDataUtility.TryGetValueFromReader(Of String)(reader, "TaxDiscontinueFrom", Nothing)
+            ZeroCostItem = MxDataUtility.TryGetValueFromReader(Of String)(reader, "ZeroCostItem", Nothing)
+            DisableCountStkUnit1 = MxDataUtility.TryGetValueFromReader(Of String)(reader, "DisableCountStkUnit1", Nothing)
+            DisableCountStkUnit2 = MxDataUtility.TryGetValueFromReader(Of String)(reader, "DisableCountStkUnit2", Nothing)
+            DisableCountStkInvUnit = MxDataUtility.TryGetValueFromReader(Of String)(reader, "DisableCountStkInvUnit", Nothing)
+            DisableCountStkUnit4 = MxDataUtility.TryGetValueFromReader(Of String)(reader, "DisableCountStkUnit4", Nothing)
+            CanSample = MxDataUtility.TryGetValueFromReader(Of Boolean)(reader, "CanSample", Nothing)
+            UPTAutoCalc = MxDataUtility.TryGetValueFromReader(Of String)(reader, "UPTAutoCalc", Nothing)
+            SafetyStockAutoCalc = MxDataUtility.TryGetValueFromReader(Of String)(reader, "SafetyStockAutoCalc", Nothing)
+            IsSuggestedItem = MxDataUtility.TryGetValueFromReader(Of Boolean)(reader, "IsSuggestedItem", Nothing)
+            IsKeyItem = MxDataUtility.TryGetValueFromReader(Of Boolean)(reader, "IsKeyItem", Nothing)
+            ProcessingTime = MxDataUtility.TryGetValueFromReader(Of DateTime)(reader, "ProcessingTime", Nothing)
+            UseProcessingTime = MxDataUtility.TryGetValueFromReader(Of Boolean)(reader, "UseProcessingTime", Nothing)
+        End Sub
+
+    End Class
+
+End Namespace

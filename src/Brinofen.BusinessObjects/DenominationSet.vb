@@ -1,0 +1,7 @@
+Namespace Global.Brinofen.BusinessObjects
+
+    Public Class DenominationSet
+
+    End Class
+
+End Namespace

@@ -1,0 +1,7 @@
+Namespace Global.Brinofen.BusinessObjects
+
+    Public Class DlpsConfigurationCatalogSummary
+
+    End Class
+
+End Namespace

@@ -1,0 +1,7 @@
+Namespace Global.Brinofen.BusinessObjects
+
+    Public Class EmployeeAttendance
+
+    End Class
+
+End Namespace

@@ -1,0 +1,7 @@
+Namespace Global.Brinofen.BusinessObjects
+
+    Public Class EmployeeImport
+
+    End Class
+
+End Namespace

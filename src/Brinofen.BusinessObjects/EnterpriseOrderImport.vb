@@ -1,0 +1,7 @@
+Namespace Global.Brinofen.BusinessObjects
+
+    Public Class EnterpriseOrderImport
+
+    End Class
+
+End Namespace

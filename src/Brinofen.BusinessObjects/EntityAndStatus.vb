@@ -1,0 +1,6 @@
+Namespace Global.Brinofen.BusinessObjects
+
+    Public Enum EntityAndStatus
+    End Enum
+
+End Namespace

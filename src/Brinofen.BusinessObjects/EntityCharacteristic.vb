@@ -1,0 +1,10 @@
+Namespace Global.Brinofen.BusinessObjects
+
+    Public Class EntityCharacteristic
+
+        Public Property EntityID As Long
+        Public Property CharacteristicValueID As Long
+
+    End Class
+
+End Namespace

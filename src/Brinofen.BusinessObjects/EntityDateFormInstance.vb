@@ -1,0 +1,7 @@
+Namespace Global.Brinofen.BusinessObjects
+
+    Public Class EntityDateFormInstance
+
+    End Class
+
+End Namespace

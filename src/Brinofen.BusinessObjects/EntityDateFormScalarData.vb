@@ -1,0 +1,7 @@
+Namespace Global.Brinofen.BusinessObjects
+
+    Public Class EntityDateFormScalarData
+
+    End Class
+
+End Namespace

@@ -1,0 +1,7 @@
+Namespace Global.Brinofen.BusinessObjects
+
+    Public Class EntityDateFormStructuredData
+
+    End Class
+
+End Namespace

@@ -1,0 +1,7 @@
+Namespace Global.Brinofen.BusinessObjects
+
+    Public Class EntityItemImport
+
+    End Class
+
+End Namespace

@@ -1,0 +1,18 @@
+Namespace Global.Brinofen.BusinessObjects
+
+    Public Class EntityLocationItemList
+        Inherits List(Of EntityLocationItem)
+
+
+        Public Sub New()
+        End Sub
+
+        Public Sub New(ByVal reader As IDataReader)
+            While reader.Read()
+                Add(New EntityLocationItem(reader))
+            End While
+        End Sub
+
+    End Class
+
+End Namespace

@@ -1,0 +1,7 @@
+Namespace Global.Brinofen.BusinessObjects
+
+    Public Class EntityMxModule
+
+    End Class
+
+End Namespace

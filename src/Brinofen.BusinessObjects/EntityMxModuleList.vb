@@ -1,0 +1,8 @@
+Namespace Global.Brinofen.BusinessObjects
+
+    Public Class EntityMxModuleList
+        Inherits List(Of EntityMxModule)
+
+    End Class
+
+End Namespace

@@ -1,0 +1,18 @@
+Namespace Global.Brinofen.BusinessObjects
+
+    Public Class EntityRemittanceCollection
+        Inherits List(Of EntityRemittance)
+
+
+        Public Sub New()
+        End Sub
+
+        Public Sub New(ByVal reader As IDataReader)
+            While reader.Read()
+                Add(New EntityRemittance(reader))
+            End While
+        End Sub
+
+    End Class
+
+End Namespace

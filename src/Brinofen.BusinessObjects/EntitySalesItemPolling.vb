@@ -1,0 +1,7 @@
+Namespace Global.Brinofen.BusinessObjects
+
+    Public Class EntitySalesItemPolling
+
+    End Class
+
+End Namespace

@@ -1,0 +1,7 @@
+Namespace Global.Brinofen.BusinessObjects
+
+    Public Class EntityTime
+
+    End Class
+
+End Namespace

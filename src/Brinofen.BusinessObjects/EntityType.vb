@@ -1,0 +1,7 @@
+Namespace Global.Brinofen.BusinessObjects
+
+    Public Enum EntityType
+        Restaurant = 0
+    End Enum
+
+End Namespace

@@ -1,0 +1,20 @@
+Imports MMS.Utilities
+
+Namespace Global.Brinofen.BusinessObjects
+
+    Public Class EntityZone
+
+        Public Property ZoneID As Long
+        Public Property EntityID As Long
+
+        Public Sub New()
+        End Sub
+
+        Public Sub New(ByVal reader As IDataReader, Optional ByVal includeLinkedObjectData As Boolean = False)
+            ZoneID = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "ZoneID", Nothing)
+            EntityID = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "EntityID", Nothing)
+        End Sub
+
+    End Class
+
+End Namespace

@@ -1,0 +1,6 @@
+Namespace Global.Brinofen.BusinessObjects.Enums
+
+    Public Enum EventDrivenType
+    End Enum
+
+End Namespace

@@ -1,0 +1,16 @@
+Namespace Global.Brinofen.BusinessObjects
+
+    Public Class ExportEntityAccSystemInventoryMapping
+
+        Public Property ExportEntityID As Long
+        Public Property AccSystemID As Long
+        Public Property InventoryMappingID As Long
+        Public Property InventoryCategoryID As Long
+        Public Property AccountName As String
+        Public Property AccountNumber As String
+        Public Property AccountNameAdditional As String
+        Public Property AccountNumberAdditional As String
+
+    End Class
+
+End Namespace

@@ -1,0 +1,7 @@
+Namespace Global.Brinofen.BusinessObjects
+
+    Public Class ExportQueueParameter
+
+    End Class
+
+End Namespace

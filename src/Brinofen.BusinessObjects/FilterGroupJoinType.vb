@@ -1,0 +1,6 @@
+Namespace Global.Brinofen.BusinessObjects
+
+    Public Enum FilterGroupJoinType
+    End Enum
+
+End Namespace

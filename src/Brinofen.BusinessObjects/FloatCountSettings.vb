@@ -1,0 +1,16 @@
+Imports MMS.Utilities
+
+Namespace Global.Brinofen.BusinessObjects
+
+    Public Class FloatCountSettings
+
+
+        Public Sub New()
+        End Sub
+
+        Public Sub New(ByVal reader As IDataReader)
+        End Sub
+
+    End Class
+
+End Namespace

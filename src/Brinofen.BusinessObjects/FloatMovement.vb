@@ -1,0 +1,7 @@
+Namespace Global.Brinofen.BusinessObjects
+
+    Public Class FloatMovement
+
+    End Class
+
+End Namespace

@@ -1,0 +1,7 @@
+Namespace Global.Brinofen.BusinessObjects
+
+    Public Class FloatMovementRecord
+
+    End Class
+
+End Namespace

@@ -1,0 +1,7 @@
+Namespace Global.Brinofen.BusinessObjects
+
+    Public Class FloatMovementSummary
+
+    End Class
+
+End Namespace

@@ -1,0 +1,7 @@
+Namespace Global.Brinofen.BusinessObjects
+
+    Public Class ForecastAPIRejected
+
+    End Class
+
+End Namespace

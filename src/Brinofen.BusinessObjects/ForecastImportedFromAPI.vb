@@ -1,0 +1,7 @@
+Namespace Global.Brinofen.BusinessObjects
+
+    Public Class ForecastImportedFromAPI
+
+    End Class
+
+End Namespace

@@ -1,0 +1,7 @@
+Namespace Global.Brinofen.BusinessObjects
+
+    Public Class ForecastManagerEditOverwritten
+
+    End Class
+
+End Namespace

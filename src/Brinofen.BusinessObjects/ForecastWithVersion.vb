@@ -1,0 +1,7 @@
+Namespace Global.Brinofen.BusinessObjects
+
+    Public Class ForecastWithVersion
+
+    End Class
+
+End Namespace

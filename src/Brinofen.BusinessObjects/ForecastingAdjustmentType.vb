@@ -1,0 +1,6 @@
+Namespace Global.Brinofen.BusinessObjects
+
+    Public Enum ForecastingAdjustmentType
+    End Enum
+
+End Namespace

@@ -1,0 +1,7 @@
+Namespace Global.Brinofen.BusinessObjects
+
+    Public Class ForecastingIntroduceItem
+
+    End Class
+
+End Namespace

@@ -1,0 +1,8 @@
+Namespace Global.Brinofen.BusinessObjects
+
+    Public Class FormList
+        Inherits List(Of Form)
+
+    End Class
+
+End Namespace

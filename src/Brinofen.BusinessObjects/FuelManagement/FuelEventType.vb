@@ -1,0 +1,6 @@
+Namespace Global.Brinofen.BusinessObjects.FuelManagement
+
+    Public Enum FuelEventType
+    End Enum
+
+End Namespace

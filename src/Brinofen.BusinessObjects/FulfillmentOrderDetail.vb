@@ -1,0 +1,61 @@
+Imports MMS.Utilities
+
+Namespace Global.Brinofen.BusinessObjects
+
+    Public Class FulfillmentOrderDetail
+
+        Public Property TransactionFulfillmentOrderDetailID As Long
+        Public Property TransactionFulfillmentOrderID As Long
+        Public Property OrderQty As Decimal
+        Public Property FulfillmentDetailStatus As String
+        Public Property CommitedQty As Decimal
+        Public Property AllocateQty As Decimal
+        Public Property HasGeneratedProductionOrder As Boolean
+        Public Property GeneratedProductionOrderID As Long
+        Public Property BackorderQty As Decimal
+        Public Property ItemID As Long
+        Public Property OrderItemCode As String
+        Public Property RequiredDate As DateTime
+        Public Property OrderPurchaseUnitCode As String
+        Public Property GeneratedSupplyOrderID As Nullable(Of Long)
+        Public Property State As String
+        Public Property PickQty As Decimal
+        Public Property PackQty As Decimal
+        Public Property DispatchQty As Decimal
+        Public Property OrderItemConvRate As Decimal
+        Public Property OrderSaleUnitPrice As Decimal
+        Public Property HasGeneratedSupplyOrder As Boolean
+        Public Property TransactionSupplyOrderDetailID As Long
+        Public Property ReturnQty As Decimal
+
+        Public Sub New()
+        End Sub
+
+        Public Sub New(ByVal reader As IDataReader)
+            TransactionFulfillmentOrderDetailID = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "TransactionFulfillmentOrderDetailID", Nothing)
+            TransactionFulfillmentOrderID = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "TransactionFulfillmentOrderID", Nothing)
+            OrderQty = MxDataUtility.TryGetValueFromReader(Of Decimal)(reader, "OrderQty", Nothing)
+            FulfillmentDetailStatus = MxDataUtility.TryGetValueFromReader(Of String)(reader, "FulfillmentDetailStatus", Nothing)
+            CommitedQty = MxDataUtility.TryGetValueFromReader(Of Decimal)(reader, "CommitedQty", Nothing)
+            AllocateQty = MxDataUtility.TryGetValueFromReader(Of Decimal)(reader, "AllocateQty", Nothing)
+            HasGeneratedProductionOrder = MxDataUtility.TryGetValueFromReader(Of Boolean)(reader, "HasGeneratedProductionOrder", Nothing)
+            GeneratedProductionOrderID = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "GeneratedProductionOrderID", Nothing)
+            BackorderQty = MxDataUtility.TryGetValueFromReader(Of Decimal)(reader, "BackorderQty", Nothing)
+            ItemID = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "ItemID", Nothing)
+            OrderItemCode = MxDataUtility.TryGetValueFromReader(Of String)(reader, "OrderItemCode", Nothing)
+            RequiredDate = MxDataUtility.TryGetValueFromReader(Of DateTime)(reader, "RequiredDate", Nothing)
+            OrderPurchaseUnitCode = MxDataUtility.TryGetValueFromReader(Of String)(reader, "OrderPurchaseUnitCode", Nothing)
+            State = MxDataUtility.TryGetValueFromReader(Of String)(reader, "State", Nothing)
+            PickQty = MxDataUtility.TryGetValueFromReader(Of Decimal)(reader, "PickQty", Nothing)
+            PackQty = MxDataUtility.TryGetValueFromReader(Of Decimal)(reader, "PackQty", Nothing)
+            DispatchQty = MxDataUtility.TryGetValueFromReader(Of Decimal)(reader, "DispatchQty", Nothing)
+            OrderItemConvRate = MxDataUtility.TryGetValueFromReader(Of Decimal)(reader, "OrderItemConvRate", Nothing)
+            OrderSaleUnitPrice = MxDataUtility.TryGetValueFromReader(Of Decimal)(reader, "OrderSaleUnitPrice", Nothing)
+            HasGeneratedSupplyOrder = MxDataUtility.TryGetValueFromReader(Of Boolean)(reader, "HasGeneratedSupplyOrder", Nothing)
+            TransactionSupplyOrderDetailID = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "TransactionSupplyOrderDetailID", Nothing)
+            ReturnQty = MxDataUtility.TryGetValueFromReader(Of Decimal)(reader, "ReturnQty", Nothing)
+        End Sub
+
+    End Class
+
+End Namespace

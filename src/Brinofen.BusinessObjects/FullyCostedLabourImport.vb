@@ -1,0 +1,7 @@
+Namespace Global.Brinofen.BusinessObjects
+
+    Public Class FullyCostedLabourImport
+
+    End Class
+
+End Namespace

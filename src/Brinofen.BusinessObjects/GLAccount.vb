@@ -1,0 +1,7 @@
+Namespace Global.Brinofen.BusinessObjects
+
+    Public Class GLAccount
+
+    End Class
+
+End Namespace

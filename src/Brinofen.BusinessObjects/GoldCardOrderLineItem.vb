@@ -1,0 +1,7 @@
+Namespace Global.Brinofen.BusinessObjects
+
+    Public Class GoldCardOrderLineItem
+
+    End Class
+
+End Namespace

@@ -1,0 +1,7 @@
+Namespace Global.Brinofen.BusinessObjects
+
+    Public Class ImportCacheKeyExtras
+
+    End Class
+
+End Namespace

@@ -1,0 +1,10 @@
+Namespace Global.Brinofen.BusinessObjects
+
+    Public Class ImportXsltScript
+
+        Public Property Id As Long
+        Public Property XmlReader As String
+
+    End Class
+
+End Namespace

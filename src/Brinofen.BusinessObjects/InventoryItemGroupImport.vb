@@ -1,0 +1,7 @@
+Namespace Global.Brinofen.BusinessObjects
+
+    Public Class InventoryItemGroupImport
+
+    End Class
+
+End Namespace

@@ -1,0 +1,7 @@
+Namespace Global.Brinofen.BusinessObjects
+
+    Public Class InventoryItemMasterImport
+
+    End Class
+
+End Namespace

@@ -1,0 +1,7 @@
+Namespace Global.Brinofen.BusinessObjects
+
+    Public Class InventoryItemSubGroupImport
+
+    End Class
+
+End Namespace

@@ -1,0 +1,7 @@
+Namespace Global.Brinofen.BusinessObjects
+
+    Public Class ItemFormInstance
+
+    End Class
+
+End Namespace

@@ -1,0 +1,7 @@
+Namespace Global.Brinofen.BusinessObjects
+
+    Public Class ItemFormStructuredData
+
+    End Class
+
+End Namespace

@@ -1,0 +1,7 @@
+Namespace Global.Brinofen.BusinessObjects
+
+    Public Class KPISalesInfo
+
+    End Class
+
+End Namespace

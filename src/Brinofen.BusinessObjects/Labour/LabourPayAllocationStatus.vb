@@ -1,0 +1,6 @@
+Namespace Global.Brinofen.BusinessObjects.Labour
+
+    Public Enum LabourPayAllocationStatus
+    End Enum
+
+End Namespace

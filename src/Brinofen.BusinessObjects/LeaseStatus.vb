@@ -1,0 +1,6 @@
+Namespace Global.Brinofen.BusinessObjects
+
+    Public Enum LeaseStatus
+    End Enum
+
+End Namespace

@@ -1,0 +1,18 @@
+Namespace Global.Brinofen.BusinessObjects
+
+    Public Class LocalisationList
+        Inherits List(Of Localisation)
+
+
+        Public Sub New()
+        End Sub
+
+        Public Sub New(ByVal reader As IDataReader)
+            While reader.Read()
+                Add(New Localisation(reader))
+            End While
+        End Sub
+
+    End Class
+
+End Namespace

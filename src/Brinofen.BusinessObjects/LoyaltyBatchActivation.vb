@@ -1,0 +1,7 @@
+Namespace Global.Brinofen.BusinessObjects
+
+    Public Class LoyaltyBatchActivation
+
+    End Class
+
+End Namespace

@@ -1,0 +1,7 @@
+Namespace Global.Brinofen.BusinessObjects
+
+    Public Class LoyaltyPollingInformation
+
+    End Class
+
+End Namespace

@@ -1,0 +1,7 @@
+Namespace Global.Brinofen.BusinessObjects
+
+    Public Class LoyaltySchemeCustomerBalanceClass
+
+    End Class
+
+End Namespace

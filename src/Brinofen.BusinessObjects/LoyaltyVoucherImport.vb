@@ -1,0 +1,7 @@
+Namespace Global.Brinofen.BusinessObjects
+
+    Public Class LoyaltyVoucherImport
+
+    End Class
+
+End Namespace

@@ -1,0 +1,7 @@
+Namespace Global.Brinofen.BusinessObjects.Mobile
+
+    Public Class MobileTransferHeader
+
+    End Class
+
+End Namespace

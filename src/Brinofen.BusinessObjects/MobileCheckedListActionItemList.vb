@@ -1,0 +1,8 @@
+Namespace Global.Brinofen.BusinessObjects
+
+    Public Class MobileCheckedListActionItemList
+        Inherits List(Of MobileCheckedListActionItem)
+
+    End Class
+
+End Namespace

@@ -1,0 +1,7 @@
+Namespace Global.Brinofen.BusinessObjects
+
+    Public Class MobileDelivery
+
+    End Class
+
+End Namespace

@@ -1,0 +1,7 @@
+Namespace Global.Brinofen.BusinessObjects
+
+    Public Class MobileOffsiteLocation
+
+    End Class
+
+End Namespace

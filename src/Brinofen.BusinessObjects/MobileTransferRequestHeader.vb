@@ -1,0 +1,7 @@
+Namespace Global.Brinofen.BusinessObjects
+
+    Public Class MobileTransferRequestHeader
+
+    End Class
+
+End Namespace

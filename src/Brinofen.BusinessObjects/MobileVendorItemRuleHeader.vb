@@ -1,0 +1,13 @@
+Namespace Global.Brinofen.BusinessObjects
+
+    Public Class MobileVendorItemRuleHeader
+
+        Public Property ApplyDate As DateTime
+        Public Property Id As Long
+        Public Property VendorCodes As String
+        Public Property CurrentlyInZoneIds As List(Of Integer)
+        Public Property RemovedFromZoneIds As List(Of Integer)
+
+    End Class
+
+End Namespace

@@ -1,0 +1,7 @@
+Namespace Global.Brinofen.BusinessObjects
+
+    Public Class ModifierUsage
+
+    End Class
+
+End Namespace

@@ -1,0 +1,7 @@
+Namespace Global.Brinofen.BusinessObjects
+
+    Public Class MxCustomisationSet
+
+    End Class
+
+End Namespace

@@ -1,0 +1,8 @@
+Namespace Global.Brinofen.BusinessObjects
+
+    Public Class MxModuleList
+        Inherits List(Of MxModule)
+
+    End Class
+
+End Namespace

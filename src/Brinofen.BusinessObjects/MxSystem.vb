@@ -1,0 +1,7 @@
+Namespace Global.Brinofen.BusinessObjects
+
+    Public Class MxSystem
+
+    End Class
+
+End Namespace

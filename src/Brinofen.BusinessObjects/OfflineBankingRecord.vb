@@ -1,0 +1,7 @@
+Namespace Global.Brinofen.BusinessObjects
+
+    Public Class OfflineBankingRecord
+
+    End Class
+
+End Namespace

@@ -1,0 +1,7 @@
+Namespace Global.Brinofen.BusinessObjects
+
+    Public Class OfflineCashupRecord
+
+    End Class
+
+End Namespace

@@ -1,0 +1,7 @@
+Namespace Global.Brinofen.BusinessObjects
+
+    Public Class OfflineFloatCountRecord
+
+    End Class
+
+End Namespace

@@ -1,0 +1,7 @@
+Namespace Global.Brinofen.BusinessObjects
+
+    Public Class OfflineSync
+
+    End Class
+
+End Namespace

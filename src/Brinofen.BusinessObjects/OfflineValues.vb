@@ -1,0 +1,7 @@
+Namespace Global.Brinofen.BusinessObjects
+
+    Public Class OfflineValues
+
+    End Class
+
+End Namespace

@@ -1,0 +1,6 @@
+Namespace Global.Brinofen.BusinessObjects
+
+    Public Enum OrderType
+    End Enum
+
+End Namespace

@@ -1,0 +1,7 @@
+Namespace Global.Brinofen.BusinessObjects.Projections
+
+    Public Class ForecastCannibalisationImport
+
+    End Class
+
+End Namespace

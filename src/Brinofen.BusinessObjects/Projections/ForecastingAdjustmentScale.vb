@@ -1,0 +1,7 @@
+Namespace Global.Brinofen.BusinessObjects.Projections
+
+    Public Class ForecastingAdjustmentScale
+
+    End Class
+
+End Namespace

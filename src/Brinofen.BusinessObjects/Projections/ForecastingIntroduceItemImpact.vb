@@ -1,0 +1,7 @@
+Namespace Global.Brinofen.BusinessObjects.Projections
+
+    Public Class ForecastingIntroduceItemImpact
+
+    End Class
+
+End Namespace

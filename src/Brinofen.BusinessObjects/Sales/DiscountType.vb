@@ -1,0 +1,6 @@
+Namespace Global.Brinofen.BusinessObjects.Sales
+
+    Public Enum DiscountType
+    End Enum
+
+End Namespace

@@ -1,0 +1,7 @@
+Namespace Global.Brinofen.Forecasting.BusinessObjects
+
+    Public Class Forecast
+
+    End Class
+
+End Namespace

@@ -1,0 +1,7 @@
+Namespace Global.Brinofen.Forecasting.BusinessObjects
+
+    Public Enum ForecastFilterFunction
+        Average = 0
+    End Enum
+
+End Namespace

@@ -1,0 +1,8 @@
+Namespace Global.Brinofen.Inventory.BusinessObjects
+
+    Public Class ItemToppingList
+        Inherits List(Of ItemTopping)
+
+    End Class
+
+End Namespace

@@ -1,0 +1,7 @@
+Namespace Global.Brinofen.Inventory.BusinessObjects
+
+    Public Class ModifierRule
+
+    End Class
+
+End Namespace

@@ -1,0 +1,7 @@
+Namespace Global.Brinofen.QUAREBEX.BusinessObjects
+
+    Public Class OnAccountSalePolling
+
+    End Class
+
+End Namespace

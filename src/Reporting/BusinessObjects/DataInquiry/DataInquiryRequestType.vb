@@ -1,0 +1,6 @@
+Namespace Reporting.BusinessObjects.DataInquiry
+
+    Public Enum DataInquiryRequestType
+    End Enum
+
+End Namespace
