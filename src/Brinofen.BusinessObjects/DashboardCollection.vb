@@ -1,7 +1,7 @@
 Namespace Global.Brinofen.BusinessObjects
 
     Public Class DashboardCollection
-        Inherits List(Of Dashboard)
+        Inherits DataTable
 
     End Class
 

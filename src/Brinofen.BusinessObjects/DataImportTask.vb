@@ -27,6 +27,10 @@ Namespace Global.Brinofen.BusinessObjects
         Public Property Header As String
         Public Property DelimitedDelimiter As String
         Public Property DataImportXSLTList As String
+        Public Property DelimitedIncludesHeader As String
+        Public Property AuditLogFolder As String
+        Public Property AuditLogFileName As String
+        Public Property EdiMapping As String
 
     End Class
 

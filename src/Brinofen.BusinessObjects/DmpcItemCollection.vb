@@ -1,16 +1,14 @@
 Namespace Global.Brinofen.BusinessObjects
 
     Public Class DmpcItemCollection
-        Inherits List(Of DmpcItem)
+        Inherits DataTable
 
 
         Public Sub New()
         End Sub
 
         Public Sub New(ByVal reader As IDataReader)
-            While reader.Read()
-                Add(New DmpcItem(reader))
-            End While
+            Load(reader)
         End Sub
 
     End Class

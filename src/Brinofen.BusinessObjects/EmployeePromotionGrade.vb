@@ -1,3 +1,5 @@
+Imports MMS.Utilities
+
 Namespace Global.Brinofen.BusinessObjects
 
     Public Class EmployeePromotionGrade
@@ -7,6 +9,17 @@ Namespace Global.Brinofen.BusinessObjects
         Public Property Name As String
         Public Property Level As Integer
         Public Property TimeHeld As String
+
+        Public Sub New()
+        End Sub
+
+        Public Sub New(ByVal reader As IDataReader)
+            EmployeePromotionGradeID = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "EmployeePromotionGradeID", Nothing)
+            GradeCode = MxDataUtility.TryGetValueFromReader(Of String)(reader, "GradeCode", Nothing)
+            Name = MxDataUtility.TryGetValueFromReader(Of String)(reader, "Name", Nothing)
+            Level = MxDataUtility.TryGetValueFromReader(Of Integer)(reader, "Level", Nothing)
+            TimeHeld = MxDataUtility.TryGetValueFromReader(Of String)(reader, "TimeHeld", Nothing)
+        End Sub
 
     End Class
 

@@ -1,3 +1,5 @@
+Imports MMS.Utilities
+
 Namespace Global.Brinofen.BusinessObjects
 
     Public Class EmployeePromotionGradeDetail
@@ -6,6 +8,16 @@ Namespace Global.Brinofen.BusinessObjects
         Public Property EmployeePromotionGradeID As Long
         Public Property TrainingQualificationID As Long
         Public Property Note As String
+
+        Public Sub New()
+        End Sub
+
+        Public Sub New(ByVal reader As IDataReader)
+            EmployeePromotionGradeDetailID = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "EmployeePromotionGradeDetailID", Nothing)
+            EmployeePromotionGradeID = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "EmployeePromotionGradeID", Nothing)
+            TrainingQualificationID = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "TrainingQualificationID", Nothing)
+            Note = MxDataUtility.TryGetValueFromReader(Of String)(reader, "Note", Nothing)
+        End Sub
 
     End Class
 

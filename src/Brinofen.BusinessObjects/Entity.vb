@@ -1,3 +1,5 @@
+Imports MMS.Utilities
+
 Namespace Global.Brinofen.BusinessObjects
 
     Public Class Entity
@@ -8,6 +10,18 @@ Namespace Global.Brinofen.BusinessObjects
         Public Property StoreNumber As String
         Public Property EntityTypeID As Long
         Public Property OwnerEntityID As Long
+
+        Public Sub New()
+        End Sub
+
+        Public Sub New(ByVal reader As IDataReader)
+            Entity = MxDataUtility.TryGetValueFromReader(Of String)(reader, "Entity", Nothing)
+            CalendarID = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "CalendarID", Nothing)
+            EntityID = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "EntityID", Nothing)
+            StoreNumber = MxDataUtility.TryGetValueFromReader(Of String)(reader, "StoreNumber", Nothing)
+            EntityTypeID = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "EntityTypeID", Nothing)
+            OwnerEntityID = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "OwnerEntityID", Nothing)
+        End Sub
 
     End Class
 

@@ -1,6 +1,16 @@
+Imports MMS.Utilities
+
 Namespace Global.Brinofen.BusinessObjects
 
-    Public Enum EntityAndStatus
-    End Enum
+    Public Class EntityAndStatus
+
+
+        Public Sub New()
+        End Sub
+
+        Public Sub New(ByVal reader As IDataReader)
+        End Sub
+
+    End Class
 
 End Namespace

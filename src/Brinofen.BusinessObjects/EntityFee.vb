@@ -14,7 +14,7 @@ Namespace Global.Brinofen.BusinessObjects
         Public Property Tax As Decimal
         Public Property IsFeeTaxable As Boolean
         Public Property TaxCode As String
-        Public Property Date As DateTime
+        Public Property [Date] As DateTime
         Public Property CurrentFee As String
         Public Property ConcEntityFeeID As Long
         Public Property ConcStartDate As DateTime

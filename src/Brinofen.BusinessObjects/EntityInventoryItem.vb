@@ -1,9 +1,19 @@
+Imports MMS.Utilities
+
 Namespace Global.Brinofen.BusinessObjects
 
     Public Class EntityInventoryItem
 
         Public Property StocktakeUnit1ID As Long
         Public Property StockTakeUnit1 As String
+
+        Public Sub New()
+        End Sub
+
+        Public Sub New(ByVal reader As IDataReader)
+            StocktakeUnit1ID = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "StocktakeUnit1ID", Nothing)
+            StockTakeUnit1 = MxDataUtility.TryGetValueFromReader(Of String)(reader, "StockTakeUnit1", Nothing)
+        End Sub
 
     End Class
 

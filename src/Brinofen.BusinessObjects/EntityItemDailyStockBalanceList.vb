@@ -1,7 +1,7 @@
 Namespace Global.Brinofen.BusinessObjects
 
     Public Class EntityItemDailyStockBalanceList
-        Inherits List(Of EntityItemDailyStockBalance)
+        Inherits DataTable
 
     End Class
 

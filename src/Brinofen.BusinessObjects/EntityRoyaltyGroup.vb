@@ -1,3 +1,5 @@
+Imports MMS.Utilities
+
 Namespace Global.Brinofen.BusinessObjects
 
     Public Class EntityRoyaltyGroup
@@ -9,6 +11,19 @@ Namespace Global.Brinofen.BusinessObjects
         Public Property FixedServiceFeeAmount As Decimal
         Public Property VariableAdfundAmount As Decimal
         Public Property VariableServiceFeeAmount As Decimal
+
+        Public Sub New()
+        End Sub
+
+        Public Sub New(ByVal reader As IDataReader)
+            EntityRoyaltyGroupID = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "EntityRoyaltyGroupID", Nothing)
+            EntityID = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "EntityID", Nothing)
+            RoyaltyGroupID = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "RoyaltyGroupID", Nothing)
+            FixedAdfundAmount = MxDataUtility.TryGetValueFromReader(Of Decimal)(reader, "FixedAdfundAmount", Nothing)
+            FixedServiceFeeAmount = MxDataUtility.TryGetValueFromReader(Of Decimal)(reader, "FixedServiceFeeAmount", Nothing)
+            VariableAdfundAmount = MxDataUtility.TryGetValueFromReader(Of Decimal)(reader, "VariableAdfundAmount", Nothing)
+            VariableServiceFeeAmount = MxDataUtility.TryGetValueFromReader(Of Decimal)(reader, "VariableServiceFeeAmount", Nothing)
+        End Sub
 
     End Class
 

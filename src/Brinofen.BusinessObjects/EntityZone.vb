@@ -6,6 +6,7 @@ Namespace Global.Brinofen.BusinessObjects
 
         Public Property ZoneID As Long
         Public Property EntityID As Long
+        Public Property Entity As String
 
         Public Sub New()
         End Sub
@@ -13,6 +14,7 @@ Namespace Global.Brinofen.BusinessObjects
         Public Sub New(ByVal reader As IDataReader, Optional ByVal includeLinkedObjectData As Boolean = False)
             ZoneID = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "ZoneID", Nothing)
             EntityID = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "EntityID", Nothing)
+            Entity = MxDataUtility.TryGetValueFromReader(Of String)(reader, "Entity", Nothing)
         End Sub
 
     End Class

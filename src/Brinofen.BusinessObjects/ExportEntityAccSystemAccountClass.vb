@@ -1,3 +1,5 @@
+Imports MMS.Utilities
+
 Namespace Global.Brinofen.BusinessObjects
 
     Public Class ExportEntityAccSystemAccountClass
@@ -7,6 +9,17 @@ Namespace Global.Brinofen.BusinessObjects
         Public Property AccSystemID As Long
         Public Property AccountClassID As Long
         Public Property AccountCode As String
+
+        Public Sub New()
+        End Sub
+
+        Public Sub New(ByVal reader As IDataReader)
+            ExportEntityID = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "ExportEntityID", Nothing)
+            EntityID = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "EntityID", Nothing)
+            AccSystemID = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "AccSystemID", Nothing)
+            AccountClassID = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "AccountClassID", Nothing)
+            AccountCode = MxDataUtility.TryGetValueFromReader(Of String)(reader, "AccountCode", Nothing)
+        End Sub
 
     End Class
 

@@ -1,3 +1,5 @@
+Imports MMS.Utilities
+
 Namespace Global.Brinofen.BusinessObjects
 
     Public Class ExportEntityAccSystemInventoryMapping
@@ -10,6 +12,20 @@ Namespace Global.Brinofen.BusinessObjects
         Public Property AccountNumber As String
         Public Property AccountNameAdditional As String
         Public Property AccountNumberAdditional As String
+
+        Public Sub New()
+        End Sub
+
+        Public Sub New(ByVal reader As IDataReader)
+            ExportEntityID = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "ExportEntityID", Nothing)
+            AccSystemID = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "AccSystemID", Nothing)
+            InventoryMappingID = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "InventoryMappingID", Nothing)
+            InventoryCategoryID = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "InventoryCategoryID", Nothing)
+            AccountName = MxDataUtility.TryGetValueFromReader(Of String)(reader, "AccountName", Nothing)
+            AccountNumber = MxDataUtility.TryGetValueFromReader(Of String)(reader, "AccountNumber", Nothing)
+            AccountNameAdditional = MxDataUtility.TryGetValueFromReader(Of String)(reader, "AccountNameAdditional", Nothing)
+            AccountNumberAdditional = MxDataUtility.TryGetValueFromReader(Of String)(reader, "AccountNumberAdditional", Nothing)
+        End Sub
 
     End Class
 

@@ -1,16 +1,14 @@
 Namespace Global.Brinofen.BusinessObjects
 
     Public Class ExportEntityAccSystemList
-        Inherits List(Of ExportEntityAccSystem)
+        Inherits DataTable
 
 
         Public Sub New()
         End Sub
 
         Public Sub New(ByVal reader As IDataReader)
-            While reader.Read()
-                Add(New ExportEntityAccSystem(reader))
-            End While
+            Load(reader)
         End Sub
 
     End Class

@@ -1,3 +1,5 @@
+Imports MMS.Utilities
+
 Namespace Global.Brinofen.BusinessObjects
 
     Public Class ExportEntityAccSystemOwnershipMapping
@@ -9,6 +11,19 @@ Namespace Global.Brinofen.BusinessObjects
         Public Property AccountNumberAdditional As String
         Public Property AccountNameAdditional As String
         Public Property ExportEntityID As Long
+
+        Public Sub New()
+        End Sub
+
+        Public Sub New(ByVal reader As IDataReader)
+            AccSystemID = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "AccSystemID", Nothing)
+            EntityOwnershipID = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "EntityOwnershipID", Nothing)
+            AccountNumber = MxDataUtility.TryGetValueFromReader(Of String)(reader, "AccountNumber", Nothing)
+            AccountName = MxDataUtility.TryGetValueFromReader(Of String)(reader, "AccountName", Nothing)
+            AccountNumberAdditional = MxDataUtility.TryGetValueFromReader(Of String)(reader, "AccountNumberAdditional", Nothing)
+            AccountNameAdditional = MxDataUtility.TryGetValueFromReader(Of String)(reader, "AccountNameAdditional", Nothing)
+            ExportEntityID = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "ExportEntityID", Nothing)
+        End Sub
 
     End Class
 

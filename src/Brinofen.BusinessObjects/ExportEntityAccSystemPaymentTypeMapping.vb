@@ -1,3 +1,5 @@
+Imports MMS.Utilities
+
 Namespace Global.Brinofen.BusinessObjects
 
     Public Class ExportEntityAccSystemPaymentTypeMapping
@@ -9,6 +11,19 @@ Namespace Global.Brinofen.BusinessObjects
         Public Property AccountNumber As String
         Public Property AccountNameAdditional As String
         Public Property AccountNumberAdditional As String
+
+        Public Sub New()
+        End Sub
+
+        Public Sub New(ByVal reader As IDataReader)
+            ExportEntityID = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "ExportEntityID", Nothing)
+            AccSystemID = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "AccSystemID", Nothing)
+            PaymentTypeID = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "PaymentTypeID", Nothing)
+            AccountName = MxDataUtility.TryGetValueFromReader(Of String)(reader, "AccountName", Nothing)
+            AccountNumber = MxDataUtility.TryGetValueFromReader(Of String)(reader, "AccountNumber", Nothing)
+            AccountNameAdditional = MxDataUtility.TryGetValueFromReader(Of String)(reader, "AccountNameAdditional", Nothing)
+            AccountNumberAdditional = MxDataUtility.TryGetValueFromReader(Of String)(reader, "AccountNumberAdditional", Nothing)
+        End Sub
 
     End Class
 

@@ -1,6 +1,7 @@
 Namespace Global.Brinofen.BusinessObjects
 
     Public Class ExternalItemSummaryImport
+        Inherits ImportRecordBase
 
         Public Property BeginQuantity As Decimal
         Public Property EntityID As Long
@@ -19,6 +20,28 @@ Namespace Global.Brinofen.BusinessObjects
         Public Property PercentageOfSales As Decimal
         Public Property ActualCost As Decimal
         Public Property ExternalItemSummaryID As Long
+        Public Property ExternalLinkID As Long
+        Public Sub New(ByVal values As IDictionary)
+            MyBase.New(values)
+            BeginQuantity = Field(Of Decimal)("BeginQuantity")
+            EntityID = Field(Of Long)("EntityID")
+            BusinessDay = Field(Of String)("BusinessDay")
+            ItemID = Field(Of Long)("ItemID")
+            UnitType = Field(Of String)("UnitType")
+            TheoreticalUsage = Field(Of String)("TheoreticalUsage")
+            ReceivedQuantity = Field(Of Decimal)("ReceivedQuantity")
+            TransferQuantity = Field(Of Decimal)("TransferQuantity")
+            WasteQuantity = Field(Of Decimal)("WasteQuantity")
+            EndQuantity = Field(Of Decimal)("EndQuantity")
+            ActualUsage = Field(Of String)("ActualUsage")
+            VarianceQuantity = Field(Of Decimal)("VarianceQuantity")
+            VarianceCost = Field(Of Decimal)("VarianceCost")
+            VariancePercentage = Field(Of Decimal)("VariancePercentage")
+            PercentageOfSales = Field(Of Decimal)("PercentageOfSales")
+            ActualCost = Field(Of Decimal)("ActualCost")
+            ExternalItemSummaryID = Field(Of Long)("ExternalItemSummaryID")
+            ExternalLinkID = Field(Of Long)("ExternalLinkID")
+        End Sub
 
     End Class
 

@@ -1,16 +1,14 @@
 Namespace Global.Brinofen.BusinessObjects
 
     Public Class FoodOpportunityList
-        Inherits List(Of FoodOpportunity)
+        Inherits DataTable
 
 
         Public Sub New()
         End Sub
 
         Public Sub New(ByVal reader As IDataReader)
-            While reader.Read()
-                Add(New FoodOpportunity(reader))
-            End While
+            Load(reader)
         End Sub
 
     End Class

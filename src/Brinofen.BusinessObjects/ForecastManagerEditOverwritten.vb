@@ -2,6 +2,10 @@ Namespace Global.Brinofen.BusinessObjects
 
     Public Class ForecastManagerEditOverwritten
 
+        Public Property StoreName As String
+        Public Property ApplyDate As DateTime
+        Public Property EntityId As Long
+
     End Class
 
 End Namespace

@@ -1,15 +1,17 @@
 Namespace Global.Brinofen.BusinessObjects
 
-    Public Enum FulfillmentState
-        Backorder = 0
-        Committed = 1
-        Ordered = 2
-        InProgress = 3
-        Packing = 4
-        Complete = 5
-        Rejected = 6
-        Released = 7
-        Approved = 8
-    End Enum
+    Public Class FulfillmentState
+
+        Public Property Backorder As String
+        Public Property Committed As String
+        Public Property Ordered As String
+        Public Property InProgress As String
+        Public Property Packing As String
+        Public Property Complete As String
+        Public Property Rejected As String
+        Public Property Released As String
+        Public Property Approved As Boolean
+
+    End Class
 
 End Namespace

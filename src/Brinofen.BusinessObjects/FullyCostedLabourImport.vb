@@ -1,6 +1,20 @@
 Namespace Global.Brinofen.BusinessObjects
 
     Public Class FullyCostedLabourImport
+        Inherits ImportRecordBase
+
+        Public Property EntityID As Long
+        Public Property StoreNumber As String
+        Public Property EmployeeID As Long
+        Public Property EmployeeNumber As String
+        Public Property JobID As Long
+        Public Property Job As String
+        Public Sub New(ByVal values As IDictionary)
+            MyBase.New(values)
+            StoreNumber = Field(Of String)("StoreNumber")
+            EmployeeNumber = Field(Of String)("EmployeeNumber")
+            Job = Field(Of String)("Job")
+        End Sub
 
     End Class
 

@@ -1,6 +1,18 @@
 Namespace Global.Brinofen.BusinessObjects
 
     Public Class GoldCardOrderLineItem
+        Inherits ImportRecordBase
+
+        Public Property CardNumber As String
+        Public Property CustomerInformationID As Long
+        Public Property DateIssued As String
+        Public Property WebOrderID As String
+        Public Property PINCode As String
+        Public Sub New(ByVal values As IDictionary)
+            MyBase.New(values)
+            CardNumber = Field(Of String)("CardNumber")
+            WebOrderID = Field(Of String)("WebOrderID")
+        End Sub
 
     End Class
 

@@ -1,16 +1,14 @@
 Namespace Global.Brinofen.BusinessObjects
 
     Public Class HODetailedWasteList
-        Inherits List(Of HODetailedWaste)
+        Inherits DataTable
 
 
         Public Sub New()
         End Sub
 
         Public Sub New(ByVal table As DataTable)
-            For Each row As DataRow In table.Rows
-                Add(New HODetailedWaste(row))
-            Next
+            Merge(table)
         End Sub
 
     End Class

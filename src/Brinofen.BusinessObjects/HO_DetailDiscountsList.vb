@@ -1,16 +1,14 @@
 Namespace Global.Brinofen.BusinessObjects
 
     Public Class HO_DetailDiscountsList
-        Inherits List(Of HO_DetailDiscounts)
+        Inherits DataTable
 
 
         Public Sub New()
         End Sub
 
         Public Sub New(ByVal table As DataTable)
-            For Each row As DataRow In table.Rows
-                Add(New HO_DetailDiscounts(row))
-            Next
+            Merge(table)
         End Sub
 
     End Class

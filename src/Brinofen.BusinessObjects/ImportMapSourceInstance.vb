@@ -1,9 +1,22 @@
+Imports MMS.Utilities
+
 Namespace Global.Brinofen.BusinessObjects
 
-    Public Enum ImportMapSourceInstance
-        EntityID = 0
-        ImportMapSourceID = 1
-        ImportEntityID = 2
-    End Enum
+    Public Class ImportMapSourceInstance
+
+        Public Property EntityID As Long
+        Public Property ImportMapSourceID As Long
+        Public Property ImportEntityID As Long
+
+        Public Sub New()
+        End Sub
+
+        Public Sub New(ByVal reader As IDataReader)
+            EntityID = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "EntityID", Nothing)
+            ImportMapSourceID = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "ImportMapSourceID", Nothing)
+            ImportEntityID = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "ImportEntityID", Nothing)
+        End Sub
+
+    End Class
 
 End Namespace

@@ -4,6 +4,7 @@ Namespace Global.Brinofen.BusinessObjects
 
         Public Property Id As Long
         Public Property XmlReader As String
+        Public Property XmlResolver As String
 
     End Class
 

@@ -1,16 +1,14 @@
 Namespace Global.Brinofen.BusinessObjects
 
     Public Class InventoryItemDetailsList
-        Inherits List(Of InventoryItemDetails)
+        Inherits DataTable
 
 
         Public Sub New()
         End Sub
 
         Public Sub New(ByVal reader As IDataReader)
-            While reader.Read()
-                Add(New InventoryItemDetails(reader))
-            End While
+            Load(reader)
         End Sub
 
     End Class

@@ -1,6 +1,14 @@
 Namespace Global.Brinofen.BusinessObjects
 
     Public Class InventoryItemGroupImport
+        Inherits ImportRecordBase
+
+        Public Property Description As String
+        Public Property ItemGroupCode As String
+        Public Sub New(ByVal values As IDictionary)
+            MyBase.New(values)
+            ItemGroupCode = Field(Of String)("ItemGroupCode")
+        End Sub
 
     End Class
 

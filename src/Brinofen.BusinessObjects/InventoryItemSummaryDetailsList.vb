@@ -1,16 +1,14 @@
 Namespace Global.Brinofen.BusinessObjects
 
     Public Class InventoryItemSummaryDetailsList
-        Inherits List(Of InventoryItemSummaryDetails)
+        Inherits DataTable
 
 
         Public Sub New()
         End Sub
 
         Public Sub New(ByVal reader As IDataReader)
-            While reader.Read()
-                Add(New InventoryItemSummaryDetails(reader))
-            End While
+            Load(reader)
         End Sub
 
     End Class

@@ -19,6 +19,9 @@ Namespace Global.Brinofen.BusinessObjects
         Public Property ParentInventoryUpdateMethod As String
         Public Property ZoneID As Long
         Public Property ServiceTypeID As Long
+        Public Property BOMID As Long
+        Public Property BOMQty As Decimal
+        Public Property BOMInventoryUnit As String
 
         Public Sub New()
         End Sub
@@ -39,6 +42,9 @@ Namespace Global.Brinofen.BusinessObjects
             ParentInventoryUpdateMethod = MxDataUtility.TryGetValueFromReader(Of String)(reader, "ParentInventoryUpdateMethod", Nothing)
             ZoneID = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "ZoneID", Nothing)
             ServiceTypeID = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "ServiceTypeID", Nothing)
+            BOMID = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "BOMID", Nothing)
+            BOMQty = MxDataUtility.TryGetValueFromReader(Of Decimal)(reader, "BOMQty", Nothing)
+            BOMInventoryUnit = MxDataUtility.TryGetValueFromReader(Of String)(reader, "BOMInventoryUnit", Nothing)
         End Sub
 
     End Class

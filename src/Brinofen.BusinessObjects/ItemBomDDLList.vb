@@ -1,16 +1,14 @@
 Namespace Global.Brinofen.BusinessObjects
 
     Public Class ItemBomDDLList
-        Inherits List(Of ItemBomDDL)
+        Inherits DataTable
 
 
         Public Sub New()
         End Sub
 
         Public Sub New(ByVal reader As IDataReader)
-            While reader.Read()
-                Add(New ItemBomDDL(reader))
-            End While
+            Load(reader)
         End Sub
 
     End Class

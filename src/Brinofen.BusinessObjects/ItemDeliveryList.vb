@@ -1,16 +1,14 @@
 Namespace Global.Brinofen.BusinessObjects
 
     Public Class ItemDeliveryList
-        Inherits List(Of ItemDelivery)
+        Inherits DataTable
 
 
         Public Sub New()
         End Sub
 
         Public Sub New(ByVal reader As IDataReader)
-            While reader.Read()
-                Add(New ItemDelivery(reader))
-            End While
+            Load(reader)
         End Sub
 
     End Class

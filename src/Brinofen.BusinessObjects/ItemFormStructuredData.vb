@@ -1,6 +1,15 @@
+Imports MMS.Utilities
+
 Namespace Global.Brinofen.BusinessObjects
 
     Public Class ItemFormStructuredData
+
+
+        Public Sub New()
+        End Sub
+
+        Public Sub New(ByVal reader As IDataReader, Optional ByVal includeLinkedObjectData As Boolean = False)
+        End Sub
 
     End Class
 

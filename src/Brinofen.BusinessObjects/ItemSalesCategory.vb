@@ -4,11 +4,13 @@ Namespace Global.Brinofen.BusinessObjects
 
     Public Class ItemSalesCategory
 
+        Public Property ItemSalesCategoryID As Long
 
         Public Sub New()
         End Sub
 
         Public Sub New(ByVal reader As IDataReader, Optional ByVal includeLinkedObjectData As Boolean = False)
+            ItemSalesCategoryID = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "ItemSalesCategoryID", Nothing)
         End Sub
 
     End Class

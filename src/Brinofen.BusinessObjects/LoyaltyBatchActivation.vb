@@ -2,6 +2,9 @@ Namespace Global.Brinofen.BusinessObjects
 
     Public Class LoyaltyBatchActivation
 
+        Public Property BatchID As Long
+        Public Property ActivationDate As DateTime
+
     End Class
 
 End Namespace

@@ -1,7 +1,7 @@
 Namespace Global.Brinofen.BusinessObjects
 
     Public Class LoyaltyBatchActivationCardsList
-        Inherits List(Of LoyaltyBatchActivationCards)
+        Inherits DataTable
 
     End Class
 

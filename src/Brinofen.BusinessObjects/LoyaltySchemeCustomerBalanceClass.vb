@@ -2,6 +2,8 @@ Namespace Global.Brinofen.BusinessObjects
 
     Public Class LoyaltySchemeCustomerBalanceClass
 
+        Public Property Reason As String
+
     End Class
 
 End Namespace

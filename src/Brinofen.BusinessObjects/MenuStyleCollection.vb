@@ -1,7 +1,7 @@
 Namespace Global.Brinofen.BusinessObjects
 
     Public Class MenuStyleCollection
-        Inherits List(Of MenuStyle)
+        Inherits DataTable
 
     End Class
 

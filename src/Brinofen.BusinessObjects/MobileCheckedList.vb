@@ -1,7 +1,7 @@
 Namespace Global.Brinofen.BusinessObjects
 
     Public Class MobileCheckedList
-        Inherits List(Of MobileChecked)
+        Inherits DataTable
 
         Public Property List As String
         Public Property Detail As String

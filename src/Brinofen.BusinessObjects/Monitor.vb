@@ -1,3 +1,5 @@
+Imports MMS.Utilities
+
 Namespace Global.Brinofen.BusinessObjects
 
     Public Class Monitor
@@ -16,6 +18,26 @@ Namespace Global.Brinofen.BusinessObjects
         Public Property EntityID As Long
         Public Property EntityIDs As String
         Public Property ServiceType As String
+
+        Public Sub New()
+        End Sub
+
+        Public Sub New(ByVal reader As IDataReader)
+            ServiceFunction = MxDataUtility.TryGetValueFromReader(Of String)(reader, "ServiceFunction", Nothing)
+            WarningMinThreshold = MxDataUtility.TryGetValueFromReader(Of String)(reader, "WarningMinThreshold", Nothing)
+            WarningMaxThreshold = MxDataUtility.TryGetValueFromReader(Of String)(reader, "WarningMaxThreshold", Nothing)
+            ErrorMinThreshold = MxDataUtility.TryGetValueFromReader(Of String)(reader, "ErrorMinThreshold", Nothing)
+            ErrorMaxThreshold = MxDataUtility.TryGetValueFromReader(Of String)(reader, "ErrorMaxThreshold", Nothing)
+            RestrictToTradingTimes = MxDataUtility.TryGetValueFromReader(Of String)(reader, "RestrictToTradingTimes", Nothing)
+            AlarmActive = MxDataUtility.TryGetValueFromReader(Of String)(reader, "AlarmActive", Nothing)
+            ReactivateAlarm = MxDataUtility.TryGetValueFromReader(Of String)(reader, "ReactivateAlarm", Nothing)
+            InUse = MxDataUtility.TryGetValueFromReader(Of String)(reader, "InUse", Nothing)
+            AlarmWarningRepeatHours = MxDataUtility.TryGetValueFromReader(Of Decimal)(reader, "AlarmWarningRepeatHours", Nothing)
+            AlarmErrorRepeatHours = MxDataUtility.TryGetValueFromReader(Of Decimal)(reader, "AlarmErrorRepeatHours", Nothing)
+            EntityID = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "EntityID", Nothing)
+            EntityIDs = MxDataUtility.TryGetValueFromReader(Of String)(reader, "EntityIDs", Nothing)
+            ServiceType = MxDataUtility.TryGetValueFromReader(Of String)(reader, "ServiceType", Nothing)
+        End Sub
 
     End Class
 

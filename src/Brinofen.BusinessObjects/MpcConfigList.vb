@@ -1,16 +1,14 @@
 Namespace Global.Brinofen.BusinessObjects
 
     Public Class MpcConfigList
-        Inherits List(Of MpcConfig)
+        Inherits DataTable
 
 
         Public Sub New()
         End Sub
 
         Public Sub New(ByVal reader As IDataReader)
-            While reader.Read()
-                Add(New MpcConfig(reader))
-            End While
+            Load(reader)
         End Sub
 
     End Class

@@ -2,6 +2,9 @@ Namespace Global.Brinofen.BusinessObjects
 
     Public Class OfflineBankingRecord
 
+        Public Property BankingHeader As Banking
+        Public Property BankingDetail As OfflineBankingTransactionRecordList
+
     End Class
 
 End Namespace

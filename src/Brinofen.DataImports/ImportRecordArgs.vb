@@ -16,6 +16,7 @@ Namespace Global.Brinofen.DataImports
         Public Property Validator As String
         Public Property LogLevel As Integer
         Public Property TaskController As String
+        Public Property MasterAudit As AuditItem
 
     End Class
 

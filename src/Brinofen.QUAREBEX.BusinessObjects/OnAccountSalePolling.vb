@@ -2,6 +2,10 @@ Namespace Global.Brinofen.QUAREBEX.BusinessObjects
 
     Public Class OnAccountSalePolling
 
+        Public Property EntityId As Long
+        Public Property TransactionTime As DateTime
+        Public Property PosTransactionId As Long
+
     End Class
 
 End Namespace

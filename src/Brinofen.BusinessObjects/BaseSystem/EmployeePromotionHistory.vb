@@ -1,3 +1,5 @@
+Imports MMS.Utilities
+
 Namespace Global.Brinofen.BusinessObjects.BaseSystem
 
     Public Class EmployeePromotionHistory
@@ -8,6 +10,18 @@ Namespace Global.Brinofen.BusinessObjects.BaseSystem
         Public Property AuthorisedBy As String
         Public Property SystemEmployeeID As Long
         Public Property EffectiveDate As DateTime
+
+        Public Sub New()
+        End Sub
+
+        Public Sub New(ByVal reader As IDataReader)
+            Action = MxDataUtility.TryGetValueFromReader(Of String)(reader, "Action", Nothing)
+            ToJobID = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "ToJobID", Nothing)
+            Notes = MxDataUtility.TryGetValueFromReader(Of String)(reader, "Notes", Nothing)
+            AuthorisedBy = MxDataUtility.TryGetValueFromReader(Of String)(reader, "AuthorisedBy", Nothing)
+            SystemEmployeeID = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "SystemEmployeeID", Nothing)
+            EffectiveDate = MxDataUtility.TryGetValueFromReader(Of DateTime)(reader, "EffectiveDate", Nothing)
+        End Sub
 
     End Class
 

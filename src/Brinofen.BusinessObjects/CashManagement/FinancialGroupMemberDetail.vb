@@ -1,3 +1,5 @@
+Imports MMS.Utilities
+
 Namespace Global.Brinofen.BusinessObjects.CashManagement
 
     Public Class FinancialGroupMemberDetail
@@ -7,6 +9,17 @@ Namespace Global.Brinofen.BusinessObjects.CashManagement
         Public Property CalculationOptionEnum As String
         Public Property FinancialGroupMemberCategoryID As Long
         Public Property FinancialGroupMemberTypeID As Long
+
+        Public Sub New()
+        End Sub
+
+        Public Sub New(ByVal reader As IDataReader)
+            FinancialGroupMemberID = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "FinancialGroupMemberID", Nothing)
+            FinancialGroupID = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "FinancialGroupID", Nothing)
+            CalculationOptionEnum = MxDataUtility.TryGetValueFromReader(Of String)(reader, "CalculationOptionEnum", Nothing)
+            FinancialGroupMemberCategoryID = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "FinancialGroupMemberCategoryID", Nothing)
+            FinancialGroupMemberTypeID = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "FinancialGroupMemberTypeID", Nothing)
+        End Sub
 
     End Class
 

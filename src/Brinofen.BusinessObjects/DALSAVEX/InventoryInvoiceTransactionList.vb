@@ -1,16 +1,14 @@
 Namespace Global.Brinofen.BusinessObjects.DALSAVEX
 
     Public Class InventoryInvoiceTransactionList
-        Inherits List(Of InventoryInvoiceTransaction)
+        Inherits DataTable
 
 
         Public Sub New()
         End Sub
 
         Public Sub New(ByVal reader As IDataReader)
-            While reader.Read()
-                Add(New InventoryInvoiceTransaction(reader))
-            End While
+            Load(reader)
         End Sub
 
     End Class

@@ -1,7 +1,10 @@
 Namespace Global.Brinofen.BusinessObjects.Enums
 
-    Public Enum EventDrivenKeyType
-        None = 0
-    End Enum
+    Public Class EventDrivenKeyType
+
+        Public Shared Property None As String
+        Public Property ToString As String
+
+    End Class
 
 End Namespace

@@ -1,6 +1,10 @@
 Namespace Global.Brinofen.BusinessObjects.FuelManagement
 
-    Public Enum FuelEventType
-    End Enum
+    Public Class FuelEventType
+
+        Public Enum FuelEventTypeEnum
+        End Enum
+
+    End Class
 
 End Namespace

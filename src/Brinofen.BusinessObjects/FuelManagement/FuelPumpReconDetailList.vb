@@ -1,16 +1,14 @@
 Namespace Global.Brinofen.BusinessObjects.FuelManagement
 
     Public Class FuelPumpReconDetailList
-        Inherits List(Of FuelPumpReconDetail)
+        Inherits DataTable
 
 
         Public Sub New()
         End Sub
 
         Public Sub New(ByVal reader As IDataReader)
-            While reader.Read()
-                Add(New FuelPumpReconDetail(reader))
-            End While
+            Load(reader)
         End Sub
 
     End Class

@@ -1,7 +1,7 @@
 Namespace Global.Brinofen.BusinessObjects.Inventory
 
     Public Class DLPSDisplayItemList
-        Inherits List(Of DLPSDisplayItem)
+        Inherits DataTable
 
     End Class
 

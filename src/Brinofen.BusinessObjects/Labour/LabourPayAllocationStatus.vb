@@ -1,6 +1,24 @@
+Imports MMS.Utilities
+
 Namespace Global.Brinofen.BusinessObjects.Labour
 
-    Public Enum LabourPayAllocationStatus
-    End Enum
+    Public Class LabourPayAllocationStatus
+
+        Public Property ProcessTime As DateTime
+        Public Property LabourPayAllocationStatusId As Long
+        Public Property EntityId As Long
+        Public Property PayAllocationStatus As String
+
+        Public Sub New()
+        End Sub
+
+        Public Sub New(ByVal reader As IDataReader)
+            ProcessTime = MxDataUtility.TryGetValueFromReader(Of DateTime)(reader, "ProcessTime", Nothing)
+            LabourPayAllocationStatusId = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "LabourPayAllocationStatusId", Nothing)
+            EntityId = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "EntityId", Nothing)
+            PayAllocationStatus = MxDataUtility.TryGetValueFromReader(Of String)(reader, "PayAllocationStatus", Nothing)
+        End Sub
+
+    End Class
 
 End Namespace

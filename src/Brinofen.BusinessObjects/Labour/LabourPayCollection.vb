@@ -1,7 +1,7 @@
 Namespace Global.Brinofen.BusinessObjects.Labour
 
     Public Class LabourPayCollection
-        Inherits List(Of LabourPay)
+        Inherits DataTable
 
     End Class
 

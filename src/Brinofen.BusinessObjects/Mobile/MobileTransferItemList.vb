@@ -1,7 +1,7 @@
 Namespace Global.Brinofen.BusinessObjects.Mobile
 
     Public Class MobileTransferItemList
-        Inherits List(Of MobileTransferItem)
+        Inherits DataTable
 
     End Class
 

@@ -1,7 +1,7 @@
 Namespace Global.Brinofen.BusinessObjects.Projections
 
     Public Class ForecastingAdjustmentIdList
-        Inherits List(Of ForecastingAdjustmentId)
+        Inherits DataTable
 
     End Class
 

@@ -2,6 +2,16 @@ Namespace Global.Brinofen.BusinessObjects.Projections
 
     Public Class ForecastingAdjustmentScale
 
+        Public Property Reason As String
+        Public Property Scale As Double
+        Public Property Name As String
+        Public Property CreatedByEntityID As Long
+        Public Property AboveStore As String
+        Public Property StartDateTime As DateTime
+        Public Property EndDateTime As DateTime
+        Public Property EntityID As Long
+        Public Property EntityIds As String
+
     End Class
 
 End Namespace

@@ -1,6 +1,15 @@
+Imports MMS.Utilities
+
 Namespace Global.Brinofen.BusinessObjects.Reporting
 
     Public Class DailyReconciliationRS_Banking
+
+
+        Public Sub New()
+        End Sub
+
+        Public Sub New(ByVal reader As IDataReader)
+        End Sub
 
     End Class
 

@@ -1,7 +1,15 @@
 Namespace Global.Brinofen.BusinessObjects.Reporting
 
     Public Class DailyReconciliationRS_CashierList
-        Inherits List(Of DailyReconciliationRS_Cashier)
+        Inherits DataTable
+
+
+        Public Sub New()
+        End Sub
+
+        Public Sub New(ByVal reader As IDataReader)
+            Load(reader)
+        End Sub
 
     End Class
 

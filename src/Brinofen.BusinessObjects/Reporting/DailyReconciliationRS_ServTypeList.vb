@@ -1,7 +1,15 @@
 Namespace Global.Brinofen.BusinessObjects.Reporting
 
     Public Class DailyReconciliationRS_ServTypeList
-        Inherits List(Of DailyReconciliationRS_ServType)
+        Inherits DataTable
+
+
+        Public Sub New()
+        End Sub
+
+        Public Sub New(ByVal reader As IDataReader)
+            Load(reader)
+        End Sub
 
     End Class
 

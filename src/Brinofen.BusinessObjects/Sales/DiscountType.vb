@@ -1,6 +1,16 @@
+Imports MMS.Utilities
+
 Namespace Global.Brinofen.BusinessObjects.Sales
 
-    Public Enum DiscountType
-    End Enum
+    Public Class DiscountType
+
+
+        Public Sub New()
+        End Sub
+
+        Public Sub New(ByVal reader As IDataReader, Optional ByVal includeLinkedObjectData As Boolean = False)
+        End Sub
+
+    End Class
 
 End Namespace

@@ -1,16 +1,14 @@
 Namespace Global.Brinofen.BusinessObjects.Labour.Reporting
 
     Public Class DriverPerformanceList
-        Inherits List(Of DriverPerformance)
+        Inherits DataTable
 
 
         Public Sub New()
         End Sub
 
         Public Sub New(ByVal reader As IDataReader)
-            While reader.Read()
-                Add(New DriverPerformance(reader))
-            End While
+            Load(reader)
         End Sub
 
     End Class

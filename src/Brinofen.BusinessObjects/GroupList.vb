@@ -1,6 +1,7 @@
 Namespace Global.Brinofen.BusinessObjects
 
-    Public Class EmployeeAttendance
+    Public Class GroupList
+        Inherits List(Of Group)
 
     End Class
 

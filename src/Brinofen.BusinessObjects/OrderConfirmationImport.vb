@@ -1,6 +1,6 @@
 Namespace Global.Brinofen.BusinessObjects
 
-    Public Class EntitySalesItemPolling
+    Public Class OrderConfirmationImport
 
     End Class
 

@@ -1,6 +1,7 @@
 Namespace Global.Brinofen.BusinessObjects
 
-    Public Class DataAssuranceResult
+    Public Class EnterpriseOrderDetailList
+        Inherits DataTable
 
     End Class
 

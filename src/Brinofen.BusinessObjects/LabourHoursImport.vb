@@ -1,6 +1,6 @@
 Namespace Global.Brinofen.BusinessObjects
 
-    Public Class DataAssuranceActionItem
+    Public Class LabourHoursImport
 
     End Class
 

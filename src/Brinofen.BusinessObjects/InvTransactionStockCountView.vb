@@ -1,6 +1,6 @@
 Namespace Global.Brinofen.BusinessObjects
 
-    Public Class ItemFormInstance
+    Public Class InvTransactionStockCountView
 
     End Class
 

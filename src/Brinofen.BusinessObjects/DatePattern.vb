@@ -1,7 +1,0 @@
-Namespace Global.Brinofen.BusinessObjects
-
-    Public Class DatePattern
-
-    End Class
-
-End Namespace

@@ -1,7 +1,0 @@
-Namespace Global.Brinofen.BusinessObjects
-
-    Public Class EnterpriseOrderImport
-
-    End Class
-
-End Namespace

@@ -1,7 +1,0 @@
-Namespace Global.Brinofen.BusinessObjects
-
-    Public Class EntityDateFormInstance
-
-    End Class
-
-End Namespace

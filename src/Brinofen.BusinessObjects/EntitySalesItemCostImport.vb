@@ -1,0 +1,12 @@
+Namespace Global.Brinofen.BusinessObjects
+
+    Public Class EntitySalesItemCostImport
+        Inherits ImportRecordBase
+
+        Public Sub New(ByVal values As IDictionary)
+            MyBase.New(values)
+        End Sub
+
+    End Class
+
+End Namespace

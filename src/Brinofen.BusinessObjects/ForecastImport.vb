@@ -1,7 +1,0 @@
-Namespace Global.Brinofen.BusinessObjects
-
-    Public Class ForecastImport
-
-    End Class
-
-End Namespace

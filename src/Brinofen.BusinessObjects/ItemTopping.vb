@@ -1,0 +1,10 @@
+Namespace Global.Brinofen.BusinessObjects
+
+    Public Class ItemTopping
+
+        Public Property ToppingQty As Decimal
+        Public Property ToppingUnit As String
+
+    End Class
+
+End Namespace

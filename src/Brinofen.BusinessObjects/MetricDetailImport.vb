@@ -1,0 +1,11 @@
+Namespace Global.Brinofen.BusinessObjects
+
+    Public Class MetricDetailImport
+
+
+        Public Sub New()
+        End Sub
+
+    End Class
+
+End Namespace
