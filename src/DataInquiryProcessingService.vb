@@ -11,26 +11,26 @@ Public Module DataInquiryProcessingService
     ''' <summary>
     ''' Built once and reused, because constructing an XmlSerializer for a type is costly.
     ''' </summary>
-    Private ReadOnly _serializer As New XmlSerializer(GetType(List(Of Reporting.BusinessObjects.DataInquiry.DataInquiryRequestType)))
+    Private ReadOnly _serializer As New XmlSerializer(GetType(List(Of Acquire.DataInquiryRequestType)))
 
     ''' <summary>
     ''' The request is saved before the queue message is sent, and RequestNumber is read only after
     ''' Save. The message carries that number as both the request number and the transaction ID.
     ''' </summary>
-    Public Function QueueDataForProcessing(ByVal entityID As Long, ByVal businessDay As DateTime, ByVal clerkID As Integer?, ByVal startTime As DateTime?, ByVal endTime As DateTime?, ByVal requestedData As List(Of Reporting.BusinessObjects.DataInquiry.DataInquiryRequestType)) As Long
+    Public Function QueueDataForProcessing(ByVal entityID As Long, ByVal businessDay As DateTime, ByVal clerkID As Integer?, ByVal startTime As DateTime?, ByVal endTime As DateTime?, ByVal requestedData As List(Of Acquire.DataInquiryRequestType)) As Long
         Dim requestedDataXml As String = String.Empty
         Using sw As StringWriter = New StringWriter
             _serializer.Serialize(sw, requestedData)
             requestedDataXml = sw.ToString
         End Using
 
-        Dim request As Reporting.BusinessObjects.DataInquiry.DataInquiryQueuedRequest = New Reporting.BusinessObjects.DataInquiry.DataInquiryQueuedRequest
+        Dim request As Acquire.DataInquiryQueuedRequest = New Acquire.DataInquiryQueuedRequest
         request.EntityID = entityID
         request.BusinessDay = businessDay
         request.ClerkID = clerkID
         request.StartTime = startTime
         request.EndTime = endTime
-        request.RequestStatus = Reporting.BusinessObjects.DataInquiry.DataInquiryRequestStatus.Queued
+        request.RequestStatus = Acquire.DataInquiryRequestStatus.Queued
         request.RequestedData = requestedDataXml
         request.DataXml = Nothing
 
@@ -52,7 +52,7 @@ Public Module DataInquiryProcessingService
     ''' <summary>
     ''' Looks up a request by the number that QueueDataForProcessing returned.
     ''' </summary>
-    Public Function FetchData(ByVal requestNumber As Long) As Reporting.BusinessObjects.DataInquiry.DataInquiryQueuedRequest
+    Public Function FetchData(ByVal requestNumber As Long) As Acquire.DataInquiryQueuedRequest
         Return Common.IoC.Resolve(Of IDataInquiryService)().GetById(requestNumber)
     End Function
 

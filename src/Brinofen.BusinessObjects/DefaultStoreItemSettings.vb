@@ -4,7 +4,7 @@ Namespace Global.Brinofen.BusinessObjects
 
     Public Class DefaultStoreItemSettings
 
-        Public Property TaxableFlag As Boolean
+        Public Property TaxableFlag As Short
         Public Property PurchaseUnit As String
         Public Property StocktakeUnit1 As String
         Public Property ReportingUnitID As Long
@@ -43,7 +43,7 @@ Namespace Global.Brinofen.BusinessObjects
         End Sub
 
         Public Sub New(ByVal reader As IDataReader)
-            TaxableFlag = MxDataUtility.TryGetValueFromReader(Of Boolean)(reader, "TaxableFlag", Nothing)
+            TaxableFlag = MxDataUtility.TryGetValueFromReader(Of Short)(reader, "TaxableFlag", Nothing)
             PurchaseUnit = MxDataUtility.TryGetValueFromReader(Of String)(reader, "PurchaseUnit", Nothing)
             StocktakeUnit1 = MxDataUtility.TryGetValueFromReader(Of String)(reader, "StocktakeUnit1", Nothing)
             ReportingUnitID = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "ReportingUnitID", Nothing)

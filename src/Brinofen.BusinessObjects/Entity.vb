@@ -23,6 +23,15 @@ Namespace Global.Brinofen.BusinessObjects
             OwnerEntityID = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "OwnerEntityID", Nothing)
         End Sub
 
+        Public Sub New(ByVal row As DataRow)
+            Entity = MxDataUtility.TryGetValueFromRow(Of String)(row, "Entity", Nothing)
+            CalendarID = MxDataUtility.TryGetValueFromRow(Of Long)(row, "CalendarID", Nothing)
+            EntityID = MxDataUtility.TryGetValueFromRow(Of Long)(row, "EntityID", Nothing)
+            StoreNumber = MxDataUtility.TryGetValueFromRow(Of String)(row, "StoreNumber", Nothing)
+            EntityTypeID = MxDataUtility.TryGetValueFromRow(Of Long)(row, "EntityTypeID", Nothing)
+            OwnerEntityID = MxDataUtility.TryGetValueFromRow(Of Long)(row, "OwnerEntityID", Nothing)
+        End Sub
+
     End Class
 
 End Namespace

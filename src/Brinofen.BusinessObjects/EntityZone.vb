@@ -11,7 +11,7 @@ Namespace Global.Brinofen.BusinessObjects
         Public Sub New()
         End Sub
 
-        Public Sub New(ByVal reader As IDataReader, Optional ByVal includeLinkedObjectData As Boolean = False)
+        Public Sub New(ByVal reader As IDataReader)
             ZoneID = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "ZoneID", Nothing)
             EntityID = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "EntityID", Nothing)
             Entity = MxDataUtility.TryGetValueFromReader(Of String)(reader, "Entity", Nothing)

@@ -15,7 +15,7 @@ Namespace Global.Brinofen.BusinessObjects
         Public Property CopyDateStart As DateTime
         Public Property CopyDateEnd As DateTime
         Public Property EntityID As Long
-        Public Property EntityIDs As String
+        Public Property EntityIDs As List(Of Long)
 
     End Class
 

@@ -1,12 +1,7 @@
 Namespace Global.Brinofen.BusinessObjects
 
-    Public Class FormStructureDataImport
-        Inherits ImportRecordBase
-
-        Public Sub New(ByVal values As IDictionary)
-            MyBase.New(values)
-        End Sub
-
-    End Class
+    Public Enum FormStructureDataImport
+        Empty = 0
+    End Enum
 
 End Namespace

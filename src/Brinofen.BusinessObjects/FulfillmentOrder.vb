@@ -4,7 +4,7 @@ Namespace Global.Brinofen.BusinessObjects
 
     Public Class FulfillmentOrder
 
-        Public Property CurrentFulfillmentOrderDetailID As Long
+        Public Property CurrentFulfillmentOrderDetailID As Integer
         Public Property TransactionFulfillmentOrderID As Long
         Public Property FulfillmentCentreID As Long
         Public Property FulfillmentOrderDetailCollection As String
@@ -33,7 +33,7 @@ Namespace Global.Brinofen.BusinessObjects
         End Sub
 
         Public Sub New(ByVal reader As IDataReader)
-            CurrentFulfillmentOrderDetailID = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "CurrentFulfillmentOrderDetailID", Nothing)
+            CurrentFulfillmentOrderDetailID = MxDataUtility.TryGetValueFromReader(Of Integer)(reader, "CurrentFulfillmentOrderDetailID", Nothing)
             TransactionFulfillmentOrderID = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "TransactionFulfillmentOrderID", Nothing)
             FulfillmentCentreID = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "FulfillmentCentreID", Nothing)
             FulfillmentOrderDetailCollection = MxDataUtility.TryGetValueFromReader(Of String)(reader, "FulfillmentOrderDetailCollection", Nothing)

@@ -8,10 +8,10 @@ Namespace Global.Brinofen.BusinessObjects
         Public Property TransactionFulfillmentOrderID As Long
         Public Property OrderQty As Decimal
         Public Property FulfillmentDetailStatus As String
-        Public Property CommitedQty As Decimal
+        Public Property CommitedQty As Double
         Public Property AllocateQty As Decimal
         Public Property HasGeneratedProductionOrder As Boolean
-        Public Property GeneratedProductionOrderID As Long
+        Public Property GeneratedProductionOrderID As Nullable(Of Integer)
         Public Property BackorderQty As Decimal
         Public Property ItemID As Long
         Public Property OrderItemCode As String
@@ -19,9 +19,9 @@ Namespace Global.Brinofen.BusinessObjects
         Public Property OrderPurchaseUnitCode As String
         Public Property GeneratedSupplyOrderID As Nullable(Of Long)
         Public Property State As String
-        Public Property PickQty As Decimal
-        Public Property PackQty As Decimal
-        Public Property DispatchQty As Decimal
+        Public Property PickQty As Double
+        Public Property PackQty As Double
+        Public Property DispatchQty As Double
         Public Property OrderItemConvRate As Decimal
         Public Property OrderSaleUnitPrice As Decimal
         Public Property HasGeneratedSupplyOrder As Boolean
@@ -36,19 +36,18 @@ Namespace Global.Brinofen.BusinessObjects
             TransactionFulfillmentOrderID = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "TransactionFulfillmentOrderID", Nothing)
             OrderQty = MxDataUtility.TryGetValueFromReader(Of Decimal)(reader, "OrderQty", Nothing)
             FulfillmentDetailStatus = MxDataUtility.TryGetValueFromReader(Of String)(reader, "FulfillmentDetailStatus", Nothing)
-            CommitedQty = MxDataUtility.TryGetValueFromReader(Of Decimal)(reader, "CommitedQty", Nothing)
+            CommitedQty = MxDataUtility.TryGetValueFromReader(Of Double)(reader, "CommitedQty", Nothing)
             AllocateQty = MxDataUtility.TryGetValueFromReader(Of Decimal)(reader, "AllocateQty", Nothing)
             HasGeneratedProductionOrder = MxDataUtility.TryGetValueFromReader(Of Boolean)(reader, "HasGeneratedProductionOrder", Nothing)
-            GeneratedProductionOrderID = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "GeneratedProductionOrderID", Nothing)
             BackorderQty = MxDataUtility.TryGetValueFromReader(Of Decimal)(reader, "BackorderQty", Nothing)
             ItemID = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "ItemID", Nothing)
             OrderItemCode = MxDataUtility.TryGetValueFromReader(Of String)(reader, "OrderItemCode", Nothing)
             RequiredDate = MxDataUtility.TryGetValueFromReader(Of DateTime)(reader, "RequiredDate", Nothing)
             OrderPurchaseUnitCode = MxDataUtility.TryGetValueFromReader(Of String)(reader, "OrderPurchaseUnitCode", Nothing)
             State = MxDataUtility.TryGetValueFromReader(Of String)(reader, "State", Nothing)
-            PickQty = MxDataUtility.TryGetValueFromReader(Of Decimal)(reader, "PickQty", Nothing)
-            PackQty = MxDataUtility.TryGetValueFromReader(Of Decimal)(reader, "PackQty", Nothing)
-            DispatchQty = MxDataUtility.TryGetValueFromReader(Of Decimal)(reader, "DispatchQty", Nothing)
+            PickQty = MxDataUtility.TryGetValueFromReader(Of Double)(reader, "PickQty", Nothing)
+            PackQty = MxDataUtility.TryGetValueFromReader(Of Double)(reader, "PackQty", Nothing)
+            DispatchQty = MxDataUtility.TryGetValueFromReader(Of Double)(reader, "DispatchQty", Nothing)
             OrderItemConvRate = MxDataUtility.TryGetValueFromReader(Of Decimal)(reader, "OrderItemConvRate", Nothing)
             OrderSaleUnitPrice = MxDataUtility.TryGetValueFromReader(Of Decimal)(reader, "OrderSaleUnitPrice", Nothing)
             HasGeneratedSupplyOrder = MxDataUtility.TryGetValueFromReader(Of Boolean)(reader, "HasGeneratedSupplyOrder", Nothing)

@@ -12,6 +12,7 @@ Namespace Global.Brinofen.BusinessObjects
         SalesItemDepartment = 8
         SalesItemCategory = 9
         EntityGroup = 10
+        Store = 11
     End Enum
 
 End Namespace

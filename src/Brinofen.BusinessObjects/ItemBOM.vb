@@ -14,14 +14,9 @@ Namespace Global.Brinofen.BusinessObjects
         Public Property BomQty As Decimal
         Public Property BomInventoryUnit As String
         Public Property ItemLevel As Integer
-        Public Property ParentItemBomID As Long
-        Public Property ItemBomID As Long
         Public Property ParentInventoryUpdateMethod As String
         Public Property ZoneID As Long
         Public Property ServiceTypeID As Long
-        Public Property BOMID As Long
-        Public Property BOMQty As Decimal
-        Public Property BOMInventoryUnit As String
 
         Public Sub New()
         End Sub
@@ -37,14 +32,9 @@ Namespace Global.Brinofen.BusinessObjects
             BomQty = MxDataUtility.TryGetValueFromReader(Of Decimal)(reader, "BomQty", Nothing)
             BomInventoryUnit = MxDataUtility.TryGetValueFromReader(Of String)(reader, "BomInventoryUnit", Nothing)
             ItemLevel = MxDataUtility.TryGetValueFromReader(Of Integer)(reader, "ItemLevel", Nothing)
-            ParentItemBomID = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "ParentItemBomID", Nothing)
-            ItemBomID = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "ItemBomID", Nothing)
             ParentInventoryUpdateMethod = MxDataUtility.TryGetValueFromReader(Of String)(reader, "ParentInventoryUpdateMethod", Nothing)
             ZoneID = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "ZoneID", Nothing)
             ServiceTypeID = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "ServiceTypeID", Nothing)
-            BOMID = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "BOMID", Nothing)
-            BOMQty = MxDataUtility.TryGetValueFromReader(Of Decimal)(reader, "BOMQty", Nothing)
-            BOMInventoryUnit = MxDataUtility.TryGetValueFromReader(Of String)(reader, "BOMInventoryUnit", Nothing)
         End Sub
 
     End Class

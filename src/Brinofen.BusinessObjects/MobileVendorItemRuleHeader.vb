@@ -4,7 +4,7 @@ Namespace Global.Brinofen.BusinessObjects
 
         Public Property ApplyDate As DateTime
         Public Property Id As Long
-        Public Property VendorCodes As String
+        Public Property VendorCodes As List(Of String)
         Public Property CurrentlyInZoneIds As List(Of Integer)
         Public Property RemovedFromZoneIds As List(Of Integer)
 

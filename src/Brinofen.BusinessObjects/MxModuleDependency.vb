@@ -2,15 +2,18 @@ Imports MMS.Utilities
 
 Namespace Global.Brinofen.BusinessObjects
 
+    ''' <summary>A module whose open period the other module's period depends on.</summary>
     Public Class MxModuleDependency
 
-        Public Property DependentMxModuleID As Long
+        Public Property MxModuleID As MxModule.MXModuleType
+        Public Property DependentMxModuleID As MxModule.MXModuleType
 
         Public Sub New()
         End Sub
 
-        Public Sub New(ByVal reader As IDataReader)
-            DependentMxModuleID = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "DependentMxModuleID", Nothing)
+        Public Sub New(ByVal reader As IDataReader, Optional ByVal includeLinkedObjectData As Boolean = False)
+            MxModuleID = CType(MxDataUtility.TryGetValueFromReader(Of Integer)(reader, "MxModuleID", Nothing), MxModule.MXModuleType)
+            DependentMxModuleID = CType(MxDataUtility.TryGetValueFromReader(Of Integer)(reader, "DependentMxModuleID", Nothing), MxModule.MXModuleType)
         End Sub
 
     End Class

@@ -7,9 +7,9 @@ Namespace Global.Brinofen.BusinessObjects
         Public Sub New()
         End Sub
 
-        Public Sub New(ByVal reader As IDataReader)
+        Public Sub New(ByVal reader As IDataReader, Optional ByVal includeLinkedObjectData As Boolean = False)
             While reader.Read()
-                Add(New MxModule(reader))
+                Add(New MxModule(reader, includeLinkedObjectData))
             End While
         End Sub
 

@@ -2,10 +2,10 @@ Namespace Global.Brinofen.Inventory.BusinessObjects
 
     Public Class EntityDailyStockBalance
 
-        Public Property LastSentBusinessDay As String
-        Public Property BlockedUntilBusinessDay As String
+        Public Property LastSentBusinessDay As DateTime
+        Public Property BlockedUntilBusinessDay As DateTime
         Public Property EntityID As Long
-        Public Property LastBusinessDay As String
+        Public Property LastBusinessDay As DateTime
 
     End Class
 

@@ -4,7 +4,7 @@ Namespace Global.Brinofen.BusinessObjects.CashManagement
 
     Public Class FinancialTypeMember
 
-        Public Property SortOrder As Integer
+        Public Property SortOrder As Short
         Public Property OperationEnum As String
         Public Property Active As Boolean
         Public Property Status As String
@@ -18,7 +18,7 @@ Namespace Global.Brinofen.BusinessObjects.CashManagement
         End Sub
 
         Public Sub New(ByVal reader As IDataReader)
-            SortOrder = MxDataUtility.TryGetValueFromReader(Of Integer)(reader, "SortOrder", Nothing)
+            SortOrder = MxDataUtility.TryGetValueFromReader(Of Short)(reader, "SortOrder", Nothing)
             OperationEnum = MxDataUtility.TryGetValueFromReader(Of String)(reader, "OperationEnum", Nothing)
             Active = MxDataUtility.TryGetValueFromReader(Of Boolean)(reader, "Active", Nothing)
             Status = MxDataUtility.TryGetValueFromReader(Of String)(reader, "Status", Nothing)

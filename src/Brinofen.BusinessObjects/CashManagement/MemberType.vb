@@ -1,18 +1,10 @@
 Namespace Global.Brinofen.BusinessObjects.CashManagement
 
-    Public Class MemberType
-
-        Public Enum PaymentType
-        End Enum
-
-        Public Enum PettyCashType
-        End Enum
-
-        Public Enum CashDepositFinancialTypes
-        End Enum
-
-        Public Shared Property ControlInfoGroup As String
-
-    End Class
+    Public Enum MemberType
+        PaymentType = 0
+        ControlInfoGroup = 1
+        PettyCashType = 2
+        CashDepositFinancialTypes = 3
+    End Enum
 
 End Namespace

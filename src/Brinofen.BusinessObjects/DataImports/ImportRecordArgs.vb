@@ -14,7 +14,7 @@ Namespace Global.Brinofen.BusinessObjects.DataImports
         Public Property RecordCount As Integer
         Public Property SuccessCount As Integer
         Public Property Validator As String
-        Public Property LogLevel As Integer
+        Public Property LogLevel As ImportLoggingLevel
         Public Property TaskController As String
         Public Property MasterAudit As AuditItem
 

@@ -1,10 +1,9 @@
 Namespace Global.Brinofen.BusinessObjects.Enums
 
-    Public Class EventDrivenKeyType
-
-        Public Shared Property None As String
-        Public Property ToString As String
-
-    End Class
+    ''' <summary>What an event's integer, long or string key identifies; None leaves the key type empty.</summary>
+    Public Enum EventDrivenKeyType
+        None = 0
+        Task = 1
+    End Enum
 
 End Namespace

@@ -5,8 +5,8 @@ Namespace Global.Brinofen.BusinessObjects.Labour
     Public Class LabourPayAllocationStatus
 
         Public Property ProcessTime As DateTime
-        Public Property LabourPayAllocationStatusId As Long
-        Public Property EntityId As Long
+        Public Property LabourPayAllocationStatusId As LabourPayAllocationStatus
+        Public Property EntityId As Integer
         Public Property PayAllocationStatus As String
 
         Public Sub New()
@@ -14,8 +14,7 @@ Namespace Global.Brinofen.BusinessObjects.Labour
 
         Public Sub New(ByVal reader As IDataReader)
             ProcessTime = MxDataUtility.TryGetValueFromReader(Of DateTime)(reader, "ProcessTime", Nothing)
-            LabourPayAllocationStatusId = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "LabourPayAllocationStatusId", Nothing)
-            EntityId = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "EntityId", Nothing)
+            EntityId = MxDataUtility.TryGetValueFromReader(Of Integer)(reader, "EntityId", Nothing)
             PayAllocationStatus = MxDataUtility.TryGetValueFromReader(Of String)(reader, "PayAllocationStatus", Nothing)
         End Sub
 

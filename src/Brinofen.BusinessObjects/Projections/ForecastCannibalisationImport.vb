@@ -1,12 +1,12 @@
 Namespace Global.Brinofen.BusinessObjects.Projections
 
-    Public Class ForecastCannibalisationImport
-        Inherits ImportRecordBase
-
-        Public Sub New(ByVal values As IDictionary)
-            MyBase.New(values)
-        End Sub
-
-    End Class
+    Public Enum ForecastCannibalisationImport
+        PromotionName = 0
+        CannibalisedSalesItem = 1
+        AdjustmentPercentage = 2
+        MirrorStartDate = 3
+        MirrorEndDate = 4
+        Empty = 5
+    End Enum
 
 End Namespace

@@ -10,7 +10,7 @@ Namespace Global.Brinofen.BusinessObjects.Projections
         Public Property StartDateTime As DateTime
         Public Property EndDateTime As DateTime
         Public Property EntityID As Long
-        Public Property EntityIds As String
+        Public Property EntityIds As List(Of Long)
 
     End Class
 

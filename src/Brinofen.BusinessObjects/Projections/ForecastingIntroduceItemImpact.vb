@@ -1,7 +1,7 @@
 Namespace Global.Brinofen.BusinessObjects.Projections
 
-    Public Class ForecastingIntroduceItemImpact
-
-    End Class
+    Public Enum ForecastingIntroduceItemImpact
+        Any = 0
+    End Enum
 
 End Namespace

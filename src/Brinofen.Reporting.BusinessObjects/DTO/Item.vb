@@ -56,7 +56,7 @@ Namespace Global.Brinofen.Reporting.BusinessObjects.DTO
         Public Property CountType As String
         Public Property OtherID As Long
         Public Property OrderClassID As Long
-        Public Property MultiOrder As Integer
+        Public Property MultiOrder As Boolean
         Public Property ExpiryTime As DateTime
         Public Property OrderCategoryID As Long
         Public Property LocalOrderItem As String
@@ -140,7 +140,7 @@ Namespace Global.Brinofen.Reporting.BusinessObjects.DTO
             CountType = MxDataUtility.TryGetValueFromReader(Of String)(reader, "CountType", Nothing)
             OtherID = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "OtherID", Nothing)
             OrderClassID = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "OrderClassID", Nothing)
-            MultiOrder = MxDataUtility.TryGetValueFromReader(Of Integer)(reader, "MultiOrder", Nothing)
+            MultiOrder = MxDataUtility.TryGetValueFromReader(Of Boolean)(reader, "MultiOrder", Nothing)
             ExpiryTime = MxDataUtility.TryGetValueFromReader(Of DateTime)(reader, "ExpiryTime", Nothing)
             OrderCategoryID = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "OrderCategoryID", Nothing)
             LocalOrderItem = MxDataUtility.TryGetValueFromReader(Of String)(reader, "LocalOrderItem", Nothing)

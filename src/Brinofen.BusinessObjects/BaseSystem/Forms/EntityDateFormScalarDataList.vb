@@ -7,9 +7,9 @@ Namespace Global.Brinofen.BusinessObjects.BaseSystem.Forms
         Public Sub New()
         End Sub
 
-        Public Sub New(ByVal reader As IDataReader)
+        Public Sub New(ByVal reader As IDataReader, Optional ByVal includeLinkedObjectData As Boolean = False)
             While reader.Read()
-                Add(New EntityDateFormScalarData(reader))
+                Add(New EntityDateFormScalarData(reader, includeLinkedObjectData))
             End While
         End Sub
 

@@ -1,6 +1,0 @@
-Namespace Global.Brinofen.BusinessObjects
-
-    Public Enum FilterGroupJoinType
-    End Enum
-
-End Namespace

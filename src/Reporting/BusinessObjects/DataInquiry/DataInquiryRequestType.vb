@@ -1,6 +1,0 @@
-Namespace Reporting.BusinessObjects.DataInquiry
-
-    Public Enum DataInquiryRequestType
-    End Enum
-
-End Namespace
