@@ -1,0 +1,7 @@
+Namespace Global.Brinofen.BusinessObjects
+
+    Public Class InvTransactionStockCountView
+
+    End Class
+
+End Namespace

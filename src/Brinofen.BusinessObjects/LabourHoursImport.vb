@@ -1,0 +1,7 @@
+Namespace Global.Brinofen.BusinessObjects
+
+    Public Class LabourHoursImport
+
+    End Class
+
+End Namespace

@@ -1,0 +1,8 @@
+Namespace Global.Brinofen.BusinessObjects.Mobile
+
+    Public Class MobileTransferItemList
+        Inherits DataTable
+
+    End Class
+
+End Namespace

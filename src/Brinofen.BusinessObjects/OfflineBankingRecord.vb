@@ -1,0 +1,10 @@
+Namespace Global.Brinofen.BusinessObjects
+
+    Public Class OfflineBankingRecord
+
+        Public Property BankingHeader As Banking
+        Public Property BankingDetail As OfflineBankingTransactionRecordList
+
+    End Class
+
+End Namespace

@@ -1,0 +1,7 @@
+Namespace Global.Brinofen.BusinessObjects
+
+    Public Class OrderConfirmationImport
+
+    End Class
+
+End Namespace
