@@ -44,13 +44,16 @@ Namespace Global.Brinofen.MessageQueuing
             Return New MessageQueue(path)
         End Function
 
-        ''' <summary>The number (1 to queueCount) of the queue baseQueueName-n holding fewest messages.</summary>
+        ''' <summary>The number (1 to queueCount) of the queue baseQueueName-n holding fewest messages (one not made yet holds none).</summary>
         Public Shared Function GetSmallestQueue(ByVal baseQueueName As String, ByVal queueCount As Integer) As Integer
             Dim smallest As Integer = 1
             Dim fewest As Integer = Integer.MaxValue
             For number As Integer = 1 To queueCount
                 Dim count As Integer = 0
-                If MessageQueue.Exists($"{baseQueueName}-{number}") Then count = ArrivedTimes($"{baseQueueName}-{number}", 0).Count
+                Try
+                    count = ArrivedTimes($"{baseQueueName}-{number}", 100).Count
+                Catch ex As MessageQueueException
+                End Try
                 If count < fewest Then
                     fewest = count
                     smallest = number
