@@ -77,7 +77,7 @@ Public Class ForecastAPIRejectedMessage
 
     ' Sent with the CurrentOrSystemUser id for the request's entity. A False result becomes
     ' ActionResult.Error.
-    Return AutoNotificationService.SendSmartAutoNotification(AutoNotification.AutoNotificationType.Forecast_API_Rejected,
+    Return AutoNotificationService.SendSmartAutoNotification(Brinofen.BusinessObjects.AutoNotification.AutoNotificationType.Forecast_API_Rejected,
                                                              "Forecast Import Request Error",
                                                              emailBody,
                                                              MxProfile.CurrentOrSystemUser.UserID,

@@ -77,7 +77,7 @@ Public Class ForecastImportedFromAPIMessage
       emailBody = FormatEmailLine("The forecast import has been initiated from the API for store " + _request.StoreNumber) +
                   FormatEmailLine("for the date of " + _request.ApplyDate.ToLongDateString())
 
-      Return AutoNotificationService.SendSmartAutoNotification(AutoNotification.AutoNotificationType.Forecast_API_Import_Initiated,
+      Return AutoNotificationService.SendSmartAutoNotification(Brinofen.BusinessObjects.AutoNotification.AutoNotificationType.Forecast_API_Import_Initiated,
                                                                "Forecast import Requested from API",
                                                                emailBody,
                                                                MxProfile.CurrentOrSystemUser.UserID,

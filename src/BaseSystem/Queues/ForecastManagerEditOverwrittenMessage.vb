@@ -88,7 +88,7 @@ Public Class ForecastManagerEditOverwrittenMessage
         emailSubject = "Forecast updated for " + _request.StoreName + " on " + _request.ApplyDate.ToLongDateString()
 
         ' Unlike the other forecast notices, this one passes its own subject line with the notice.
-        Return AutoNotificationService.SendAutoNotificationByNoticeType(AutoNotification.AutoNotificationType.Forecast_API_Edit_Overwritten,
+        Return AutoNotificationService.SendAutoNotificationByNoticeType(Brinofen.BusinessObjects.AutoNotification.AutoNotificationType.Forecast_API_Edit_Overwritten,
                                                                        emailSubject, emailBody, MxProfile.CurrentOrSystemUser.UserID, _request.EntityId)
 
     End Function

@@ -124,7 +124,7 @@ Public Class MobileClientElectronicOrderMessage
          ' it names the vendor.
          Dim vendorText As String = IIf(String.IsNullOrEmpty(VendorName), Translate("from the Admin Order History page"), $"{Translate("for")} {VendorName}")
          Dim emailBody As String = $"{Translate("There was an error sending the backup electronic order")} {OrderNumber}, {vendorText}."
-         AutoNotificationService.SendAutoNotificationByNoticeType(AutoNotification.AutoNotificationType.Backup_Electronic_Order_Transmission_Failed, emailSubject, emailBody, MxProfile.CurrentOrSystemUser.UserID, EntityId)
+         AutoNotificationService.SendAutoNotificationByNoticeType(Brinofen.BusinessObjects.AutoNotification.AutoNotificationType.Backup_Electronic_Order_Transmission_Failed, emailSubject, emailBody, MxProfile.CurrentOrSystemUser.UserID, EntityId)
          Return True
       Catch ex As Exception
          Microsoft.Practices.EnterpriseLibrary.ExceptionHandling.ExceptionPolicy.HandleException(ex, "Service Policy")

@@ -4,7 +4,6 @@ Imports System.Data
 Imports Brinofen.MessageQueuing
 Imports Brinofen.MessageQueuing.Interfaces
 Imports Xceed.Compression
-Imports RENVATEC.Utilities.ITaskController
 Imports System.Messaging
 
 Namespace BaseSystem.Queues
