@@ -702,6 +702,12 @@ Namespace Global.Brinofen.Data
                 New SqlParameter("@bankingDate", bankingDate),
                 New SqlParameter("@entityId", entityId)}, Nothing, transaction, timeout)
         End Function
+
+        Public Shared Function qryMMSBankingFloatCount_CountByEntityID_Scalar(
+            ByVal entityId As Long,
+            Optional ByVal transaction As SqlTransaction = Nothing) As Object
+            Return DataUtility.ExecuteScalar("qryMMSBankingFloatCount_CountByEntityID", {New SqlParameter("@entityId", entityId)}, Nothing, transaction)
+        End Function
     End Class
 
 End Namespace

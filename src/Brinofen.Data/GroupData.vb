@@ -112,6 +112,16 @@ Namespace Global.Brinofen.Data
             Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader
             Return DataUtility.ExecuteReader("qryMMSUser_GetUsersInFranchiseeGroupByEntityID", {New SqlParameter("@entityId", entityId)}, Nothing, transaction)
         End Function
+
+        Public Shared Function qryMMSGroup_GetByGroupID_Reader(
+            ByVal groupID As Long,
+            Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader
+            Return DataUtility.ExecuteReader("qryMMSGroup_GetByGroupID", {New SqlParameter("@groupID", groupID)}, Nothing, transaction)
+        End Function
+
+        Public Shared Function qryMMSGroup_ListAll_Reader(Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader
+            Return DataUtility.ExecuteReader("qryMMSGroup_ListAll", New SqlParameter() {}, Nothing, transaction)
+        End Function
     End Class
 
 End Namespace

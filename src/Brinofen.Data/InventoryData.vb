@@ -592,6 +592,174 @@ Namespace Global.Brinofen.Data
                 New SqlParameter("@itemID", itemID),
                 New SqlParameter("@commitQty", commitQty)}, Nothing, transaction)
         End Function
+
+        Public Function qryMMSDLPS_Calculate(
+            ByVal entityId As Long,
+            ByVal businessDate As Date,
+            ByVal interval As Double,
+            ByVal raiseEvents As Boolean,
+            Optional ByVal transaction As SqlTransaction = Nothing) As Integer
+            Return DataUtility.ExecuteNonQuery("qryMMSDLPS_Calculate", {
+                New SqlParameter("@entityId", entityId),
+                New SqlParameter("@businessDate", businessDate),
+                New SqlParameter("@interval", interval),
+                New SqlParameter("@raiseEvents", raiseEvents)}, Nothing, transaction)
+        End Function
+
+        Public Function qryMMSDLPS_CalculateForDate(
+            ByVal entityId As Long,
+            ByVal businessDate As Date,
+            ByVal raiseEvents As Boolean,
+            Optional ByVal transaction As SqlTransaction = Nothing) As Integer
+            Return DataUtility.ExecuteNonQuery("qryMMSDLPS_CalculateForDate", {
+                New SqlParameter("@entityId", entityId),
+                New SqlParameter("@businessDate", businessDate),
+                New SqlParameter("@raiseEvents", raiseEvents)}, Nothing, transaction)
+        End Function
+
+        Public Function qryMMSDLPS_ProcessCleanup(
+            ByVal entityId As Long,
+            ByVal businessDate As Date,
+            Optional ByVal transaction As SqlTransaction = Nothing) As Integer
+            Return DataUtility.ExecuteNonQuery("qryMMSDLPS_ProcessCleanup", {New SqlParameter("@entityId", entityId), New SqlParameter("@businessDate", businessDate)}, Nothing, transaction)
+        End Function
+
+        Public Function qryMMSInventoryItem_GetByIDWithCostClassification_Reader(
+            ByVal itemId As Long,
+            Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader
+            Return DataUtility.ExecuteReader("qryMMSInventoryItem_GetByIDWithCostClassification", {New SqlParameter("@itemId", itemId)}, Nothing, transaction)
+        End Function
+
+        Public Function qryMMSInventoryItem_SaveCostClassification(
+            ByVal itemID As Object,
+            ByVal name As Object,
+            Optional ByVal transaction As SqlTransaction = Nothing) As Integer
+            Return DataUtility.ExecuteNonQuery("qryMMSInventoryItem_SaveCostClassification", {New SqlParameter("@itemID", itemID), New SqlParameter("@name", name)}, Nothing, transaction)
+        End Function
+
+        Public Function qryMMSInventory_AdjustDailyStockBalance(
+            ByVal entityId As Long,
+            ByVal itemId As Object,
+            ByVal adjustDate As Date,
+            ByVal adjustType As Integer,
+            ByVal dataInitialization As Boolean,
+            Optional ByVal transaction As SqlTransaction = Nothing) As Integer
+            Return DataUtility.ExecuteNonQuery("qryMMSInventory_AdjustDailyStockBalance", {
+                New SqlParameter("@entityId", entityId),
+                New SqlParameter("@itemId", itemId),
+                New SqlParameter("@adjustDate", adjustDate),
+                New SqlParameter("@adjustType", adjustType),
+                New SqlParameter("@dataInitialization", dataInitialization)}, Nothing, transaction)
+        End Function
+
+        Public Function qryMMSInventory_AdjustItemBalance(
+            ByVal entityId As Long,
+            ByVal itemId As Long,
+            ByVal adjustDate As Date,
+            ByVal adjustType As Integer,
+            ByVal adjustCountVariance As Boolean,
+            Optional ByVal transaction As SqlTransaction = Nothing) As Integer
+            Return DataUtility.ExecuteNonQuery("qryMMSInventory_AdjustItemBalance", {
+                New SqlParameter("@entityId", entityId),
+                New SqlParameter("@itemId", itemId),
+                New SqlParameter("@adjustDate", adjustDate),
+                New SqlParameter("@adjustType", adjustType),
+                New SqlParameter("@adjustCountVariance", adjustCountVariance)}, Nothing, transaction)
+        End Function
+
+        Public Function qryMMSInventory_ApplyStockCount_Reader(
+            ByVal transactionStockCountLocationID As Long,
+            Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader
+            Return DataUtility.ExecuteReader("qryMMSInventory_ApplyStockCount", {New SqlParameter("@transactionStockCountLocationID", transactionStockCountLocationID)}, Nothing, transaction)
+        End Function
+
+        Public Function qryMMSInventory_ClearOnHand(
+            ByVal entityId As Long,
+            ByVal applyDate As Date,
+            ByVal transactionStockCountId As Object,
+            ByVal userName As String,
+            ByVal reason As String,
+            ByVal itemId As Object,
+            Optional ByVal transaction As SqlTransaction = Nothing) As Integer
+            Return DataUtility.ExecuteNonQuery("qryMMSInventory_ClearOnHand", {
+                New SqlParameter("@entityId", entityId),
+                New SqlParameter("@applyDate", applyDate),
+                New SqlParameter("@transactionStockCountId", transactionStockCountId),
+                New SqlParameter("@userName", userName),
+                New SqlParameter("@reason", reason),
+                New SqlParameter("@itemId", itemId)}, Nothing, transaction)
+        End Function
+
+        Public Function qryMMSInventory_CorrectBusinessDayApplyDates_Scalar(
+            ByVal entityId As Long,
+            ByVal businessDay As Date,
+            Optional ByVal transaction As SqlTransaction = Nothing) As Object
+            Return DataUtility.ExecuteScalar("qryMMSInventory_CorrectBusinessDayApplyDates", {New SqlParameter("@entityId", entityId), New SqlParameter("@businessDay", businessDay)}, Nothing, transaction)
+        End Function
+
+        Public Function qryMMSInventory_PostSupplyOrderDetailReceive(
+            ByVal transactionSupplyOrderDetailID As Long,
+            Optional ByVal transaction As SqlTransaction = Nothing) As Integer
+            Return DataUtility.ExecuteNonQuery("qryMMSInventory_PostSupplyOrderDetailReceive", {New SqlParameter("@transactionSupplyOrderDetailID", transactionSupplyOrderDetailID)}, Nothing, transaction)
+        End Function
+
+        Public Function qryMMSInventory_ProcessStockCount(
+            ByVal entityId As Long,
+            ByVal itemId As Long,
+            ByVal adjustDate As Date,
+            ByVal processType As Integer,
+            Optional ByVal transaction As SqlTransaction = Nothing) As Integer
+            Return DataUtility.ExecuteNonQuery("qryMMSInventory_ProcessStockCount", {
+                New SqlParameter("@entityId", entityId),
+                New SqlParameter("@itemId", itemId),
+                New SqlParameter("@adjustDate", adjustDate),
+                New SqlParameter("@processType", processType)}, Nothing, transaction)
+        End Function
+
+        Public Function qryMMSProductCostClassification_GetByName_Reader(
+            ByVal name As String,
+            Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader
+            Return DataUtility.ExecuteReader("qryMMSProductCostClassification_GetByName", {New SqlParameter("@name", name)}, Nothing, transaction)
+        End Function
+
+        Public Function qryMMSProductCostClassification_Save(
+            ByVal productCostClassification As Object,
+            Optional ByVal transaction As SqlTransaction = Nothing) As Integer
+            Return DataUtility.ExecuteNonQuery("qryMMSProductCostClassification_Save", RepositoryMapper.Parameters("productCostClassification", productCostClassification), Nothing, transaction)
+        End Function
+
+        Public Function qryMMSSalesItemInventoryItemQuantity_Recalculate(
+            ByVal salesItemId As Object,
+            ByVal itemId As Object,
+            ByVal entityId As Object,
+            Optional ByVal transaction As SqlTransaction = Nothing) As Integer
+            Return DataUtility.ExecuteNonQuery("qryMMSSalesItemInventoryItemQuantity_Recalculate", {
+                New SqlParameter("@salesItemId", salesItemId),
+                New SqlParameter("@itemId", itemId),
+                New SqlParameter("@entityId", entityId)}, Nothing, transaction)
+        End Function
+
+        Public Function qryMMSTransactionStockCountLocationDetail_InsertNewItemsIntoOpenCounts(
+            ByVal entityIds As String,
+            ByVal itemIds As String,
+            Optional ByVal transaction As SqlTransaction = Nothing) As Integer
+            Return DataUtility.ExecuteNonQuery("qryMMSTransactionStockCountLocationDetail_InsertNewItemsIntoOpenCounts", {New SqlParameter("@entityIds", entityIds), New SqlParameter("@itemIds", itemIds)}, Nothing, transaction)
+        End Function
+
+        Public Function qryMMSTransactionStockCount_ListVarianceExceedTolerance_Reader(
+            ByVal entityId As Long,
+            ByVal startDate As DateTime,
+            ByVal endDate As DateTime,
+            ByVal toleranceCount As Integer,
+            ByVal stockCountType As Integer,
+            Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader
+            Return DataUtility.ExecuteReader("qryMMSTransactionStockCount_ListVarianceExceedTolerance", {
+                New SqlParameter("@entityId", entityId),
+                New SqlParameter("@startDate", startDate),
+                New SqlParameter("@endDate", endDate),
+                New SqlParameter("@toleranceCount", toleranceCount),
+                New SqlParameter("@stockCountType", stockCountType)}, Nothing, transaction)
+        End Function
     End Module
 
 End Namespace

@@ -84,6 +84,21 @@ Namespace Global.Brinofen.Data
                 New SqlParameter("@startDate", startDate),
                 New SqlParameter("@endDate", endDate)}, tableName, connection, transaction, timeout)
         End Function
+
+        Public Shared Function qryMMSUsageCost_GetTotalTheoreticalCost_Scalar(
+            ByVal entityId As Long,
+            ByVal startDate As DateTime,
+            ByVal endDate As DateTime,
+            ByVal itemGroupIds As String,
+            ByVal itemSubGroupIds As String,
+            Optional ByVal transaction As SqlTransaction = Nothing) As Object
+            Return DataUtility.ExecuteScalar("qryMMSUsageCost_GetTotalTheoreticalCost", {
+                New SqlParameter("@entityId", entityId),
+                New SqlParameter("@startDate", startDate),
+                New SqlParameter("@endDate", endDate),
+                New SqlParameter("@itemGroupIds", itemGroupIds),
+                New SqlParameter("@itemSubGroupIds", itemSubGroupIds)}, Nothing, transaction)
+        End Function
     End Class
 
 End Namespace

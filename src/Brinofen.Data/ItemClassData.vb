@@ -111,6 +111,61 @@ Namespace Global.Brinofen.Data
                 New SqlParameter("@itemID", itemID),
                 New SqlParameter("@stocktakeGroupID", stocktakeGroupID)}, Nothing, transaction)
         End Function
+
+        Public Function qryMMSEntityItemClass_UpdateCost_Scalar(
+            ByVal entityId As Long,
+            ByVal itemClassId As Long,
+            Optional ByVal transaction As SqlTransaction = Nothing) As Object
+            Return DataUtility.ExecuteScalar("qryMMSEntityItemClass_UpdateCost", {New SqlParameter("@entityId", entityId), New SqlParameter("@itemClassId", itemClassId)}, Nothing, transaction)
+        End Function
+
+        Public Function qryMMSTransactionItemClassAdjust_Insert(
+            ByVal entityId As Long,
+            ByVal itemClassId As Long,
+            ByVal transactionDate As Date,
+            ByVal adjustType As String,
+            ByVal unit As String,
+            ByVal cost As Decimal,
+            ByVal quantity As Double,
+            ByVal reason As String,
+            ByVal salesItemId As Nullable(Of Long),
+            ByVal transactionWasteId As Nullable(Of Long),
+            ByVal businessDay As Date,
+            Optional ByVal transaction As SqlTransaction = Nothing) As Integer
+            Return DataUtility.ExecuteNonQuery("qryMMSTransactionItemClassAdjust_Insert", {
+                New SqlParameter("@entityId", entityId),
+                New SqlParameter("@itemClassId", itemClassId),
+                New SqlParameter("@transactionDate", transactionDate),
+                New SqlParameter("@adjustType", adjustType),
+                New SqlParameter("@unit", unit),
+                New SqlParameter("@cost", cost),
+                New SqlParameter("@quantity", quantity),
+                New SqlParameter("@reason", reason),
+                New SqlParameter("@salesItemId", salesItemId),
+                New SqlParameter("@transactionWasteId", transactionWasteId),
+                New SqlParameter("@businessDay", businessDay)}, Nothing, transaction)
+        End Function
+
+        Public Function qryMMSTransactionItemClass_Insert(
+            ByVal itemClassId As Long,
+            ByVal entityId As Long,
+            ByVal transactionDate As Date,
+            ByVal quantity As Double,
+            ByVal cost As Decimal,
+            ByVal unit As String,
+            ByVal transactionSalesItemId As Long,
+            ByVal businessDay As Date,
+            Optional ByVal transaction As SqlTransaction = Nothing) As Integer
+            Return DataUtility.ExecuteNonQuery("qryMMSTransactionItemClass_Insert", {
+                New SqlParameter("@itemClassId", itemClassId),
+                New SqlParameter("@entityId", entityId),
+                New SqlParameter("@transactionDate", transactionDate),
+                New SqlParameter("@quantity", quantity),
+                New SqlParameter("@cost", cost),
+                New SqlParameter("@unit", unit),
+                New SqlParameter("@transactionSalesItemId", transactionSalesItemId),
+                New SqlParameter("@businessDay", businessDay)}, Nothing, transaction)
+        End Function
     End Module
 
 End Namespace

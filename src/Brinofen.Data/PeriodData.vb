@@ -83,6 +83,40 @@ Namespace Global.Brinofen.Data
                 New SqlParameter("@monthName", monthName),
                 New SqlParameter("@numberOfMonths", numberOfMonths)}, tableName, connection, transaction, timeout)
         End Function
+
+        Public Shared Function qryRENVATECPeriodDetail_GetByCalendarDate_Reader(
+            ByVal calendarDate As Date,
+            Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader
+            Return DataUtility.ExecuteReader("qryRENVATECPeriodDetail_GetByCalendarDate", {New SqlParameter("@calendarDate", calendarDate)}, Nothing, transaction)
+        End Function
+
+        Public Shared Function qryRENVATECPeriodDetail_GetByDate(
+            ByVal day As Date,
+            Optional ByVal tableName As String = "table0",
+            Optional ByVal connection As SqlConnection = Nothing,
+            Optional ByVal transaction As SqlTransaction = Nothing) As DataSet
+            Return DataUtility.ExecuteDataSet("qryRENVATECPeriodDetail_GetByDate", {New SqlParameter("@day", day)}, tableName, connection, transaction)
+        End Function
+
+        Public Shared Function qryRENVATECPeriodDetail_GetByEntityCalendarDate_Reader(
+            ByVal entityID As Long,
+            ByVal day As Date,
+            Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader
+            Return DataUtility.ExecuteReader("qryRENVATECPeriodDetail_GetByEntityCalendarDate", {New SqlParameter("@entityID", entityID), New SqlParameter("@day", day)}, Nothing, transaction)
+        End Function
+
+        Public Shared Function qryRENVATECPeriodDetail_ListByDateRange_Reader(
+            ByVal startDate As Date,
+            ByVal endDate As Date,
+            Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader
+            Return DataUtility.ExecuteReader("qryRENVATECPeriodDetail_ListByDateRange", {New SqlParameter("@startDate", startDate), New SqlParameter("@endDate", endDate)}, Nothing, transaction)
+        End Function
+
+        Public Shared Function qryRENVATECPeriodDetail_ListByFiscalYear_Reader(
+            ByVal fiscalYear As String,
+            Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader
+            Return DataUtility.ExecuteReader("qryRENVATECPeriodDetail_ListByFiscalYear", {New SqlParameter("@fiscalYear", fiscalYear)}, Nothing, transaction)
+        End Function
     End Class
 
 End Namespace

@@ -177,6 +177,23 @@ Namespace Global.Brinofen.Data
                 New SqlParameter("@message", message),
                 New SqlParameter("@voucherExpires", voucherExpires)}, tableName, connection, transaction)
         End Function
+
+        Public Shared Function qryMMSRewardsCustomerCards_GetByCardNumber_Reader(
+            ByVal cardNumber As String,
+            Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader
+            Return DataUtility.ExecuteReader("qryMMSRewardsCustomerCards_GetByCardNumber", {New SqlParameter("@cardNumber", cardNumber)}, Nothing, transaction)
+        End Function
+
+        Public Shared Function qryMMSRewardsCustomerCards_InsertWithCustomer_Scalar(
+            ByVal cardNumber As String,
+            ByVal pinCode As String,
+            ByVal entityId As Long,
+            Optional ByVal transaction As SqlTransaction = Nothing) As Object
+            Return DataUtility.ExecuteScalar("qryMMSRewardsCustomerCards_InsertWithCustomer", {
+                New SqlParameter("@cardNumber", cardNumber),
+                New SqlParameter("@pinCode", pinCode),
+                New SqlParameter("@entityId", entityId)}, Nothing, transaction)
+        End Function
     End Class
 
 End Namespace

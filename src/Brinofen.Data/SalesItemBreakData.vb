@@ -91,6 +91,12 @@ Namespace Global.Brinofen.Data
             Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader
             Return DataUtility.ExecuteReader("qryMMSSalesItemBreaks_ListBySalesItemBreakTypeID", {New SqlParameter("@salesItemBreakTypeID", salesItemBreakTypeID)}, Nothing, transaction)
         End Function
+
+        Public Shared Function qryMMSItemTopping_ListByBreakSetID_Reader(
+            ByVal breakSetId As Integer,
+            Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader
+            Return DataUtility.ExecuteReader("qryMMSItemTopping_ListByBreakSetID", {New SqlParameter("@breakSetId", breakSetId)}, Nothing, transaction)
+        End Function
     End Class
 
 End Namespace

@@ -162,6 +162,21 @@ Namespace Global.Brinofen.Data
             Optional ByVal transaction As SqlTransaction = Nothing) As Integer
             Return DataUtility.ExecuteNonQuery("qryMMSSalesItemCombo_UpdateCostByComboID", {New SqlParameter("@comboItemID", comboItemID)}, Nothing, transaction)
         End Function
+
+        Public Shared Function qryItemPricesList_ByItemID(
+            ByVal comboId As Long,
+            Optional ByVal tableName As String = "table0",
+            Optional ByVal connection As SqlConnection = Nothing,
+            Optional ByVal transaction As SqlTransaction = Nothing) As DataSet
+            Return DataUtility.ExecuteDataSet("qryItemPricesList_ByItemID", {New SqlParameter("@comboId", comboId)}, tableName, connection, transaction)
+        End Function
+
+        Public Shared Function qryMMSCombo_UpdateCost(
+            ByVal comboId As Long,
+            ByVal totalCost As Double,
+            Optional ByVal transaction As SqlTransaction = Nothing) As Integer
+            Return DataUtility.ExecuteNonQuery("qryMMSCombo_UpdateCost", {New SqlParameter("@comboId", comboId), New SqlParameter("@totalCost", totalCost)}, Nothing, transaction)
+        End Function
     End Class
 
 End Namespace

@@ -1,4 +1,5 @@
 Imports System.Data.SqlClient
+Imports Brinofen.BusinessObjects
 
 Namespace Global.Brinofen.Data
 
@@ -97,6 +98,57 @@ Namespace Global.Brinofen.Data
                 New SqlParameter("@sortCode", sortCode),
                 New SqlParameter("@applyGST", applyGST),
                 New SqlParameter("@salesItemDeptID", salesItemDeptID)}, Nothing, transaction)
+        End Function
+
+        Public Shared Function qryMMSSalesItem_GetByID_Reader(
+            ByVal salesItemId As Long,
+            Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader
+            Return DataUtility.ExecuteReader("qryMMSSalesItem_GetByID", {New SqlParameter("@salesItemId", salesItemId)}, Nothing, transaction)
+        End Function
+
+        Public Shared Function qryMMSSalesItem_GetBySalesItemCodeOptimized_Reader(
+            ByVal salesItemCode As String,
+            Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader
+            Return DataUtility.ExecuteReader("qryMMSSalesItem_GetBySalesItemCodeOptimized", {New SqlParameter("@salesItemCode", salesItemCode)}, Nothing, transaction)
+        End Function
+
+        Public Shared Function qryMMSSalesItem_GetBySalesItemCode_Reader(
+            ByVal salesItemCode As String,
+            Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader
+            Return DataUtility.ExecuteReader("qryMMSSalesItem_GetBySalesItemCode", {New SqlParameter("@salesItemCode", salesItemCode)}, Nothing, transaction)
+        End Function
+
+        Public Shared Function qryMMSSalesItem_GetPollingInfo_Reader(
+            ByVal salesItemId As Long,
+            Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader
+            Return DataUtility.ExecuteReader("qryMMSSalesItem_GetPollingInfo", {New SqlParameter("@salesItemId", salesItemId)}, Nothing, transaction)
+        End Function
+
+        Public Shared Function qryMMSSalesItem_Insert_Scalar(
+            ByVal salesItem As SalesItem,
+            Optional ByVal transaction As SqlTransaction = Nothing) As Object
+            Return DataUtility.ExecuteScalar("qryMMSSalesItem_Insert", RepositoryMapper.Parameters("salesItem", salesItem), Nothing, transaction)
+        End Function
+
+        Public Shared Function qryMMSSalesItem_Update(
+            ByVal salesItem As SalesItem,
+            Optional ByVal transaction As SqlTransaction = Nothing) As Integer
+            Return DataUtility.ExecuteNonQuery("qryMMSSalesItem_Update", RepositoryMapper.Parameters("salesItem", salesItem), Nothing, transaction)
+        End Function
+
+        Public Shared Function qryMMSSalesItem_UpdateCostFromRecipe(
+            ByVal salesItemId As Long,
+            ByVal foodCost As Double,
+            ByVal wasteCost As Double,
+            ByVal labourCost As Double,
+            ByVal packagingCost As Double,
+            Optional ByVal transaction As SqlTransaction = Nothing) As Integer
+            Return DataUtility.ExecuteNonQuery("qryMMSSalesItem_UpdateCostFromRecipe", {
+                New SqlParameter("@salesItemId", salesItemId),
+                New SqlParameter("@foodCost", foodCost),
+                New SqlParameter("@wasteCost", wasteCost),
+                New SqlParameter("@labourCost", labourCost),
+                New SqlParameter("@packagingCost", packagingCost)}, Nothing, transaction)
         End Function
     End Class
 

@@ -234,6 +234,18 @@ Namespace Global.Brinofen.Data
                 New SqlParameter("@transactionCashDepositID", transactionCashDepositID),
                 New SqlParameter("@byShift", byShift)}, Nothing, transaction)
         End Function
+
+        Public Shared Function qryMMSTransactionPettyCashReimbursable_Delete(
+            ByVal transactionPettyCashID As Object,
+            Optional ByVal transaction As SqlTransaction = Nothing) As Integer
+            Return DataUtility.ExecuteNonQuery("qryMMSTransactionPettyCashReimbursable_Delete", {New SqlParameter("@transactionPettyCashID", transactionPettyCashID)}, Nothing, transaction)
+        End Function
+
+        Public Shared Function qryMMSTransactionPettyCashReimbursable_GetByID_Reader(
+            ByVal transactionPettyCashId As Long,
+            Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader
+            Return DataUtility.ExecuteReader("qryMMSTransactionPettyCashReimbursable_GetByID", {New SqlParameter("@transactionPettyCashId", transactionPettyCashId)}, Nothing, transaction)
+        End Function
     End Class
 
 End Namespace

@@ -394,6 +394,188 @@ Namespace Global.Brinofen.Data
                 New SqlParameter("@overShelf", overShelf),
                 New SqlParameter("@comments", comments)}, Nothing, transaction, timeout)
         End Function
+
+        Public Shared Function qryMMSTransactionReceiveLog_ListReturnForReverse_Reader(
+            ByVal transactionSupplyOrderDetailId As Long,
+            Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader
+            Return DataUtility.ExecuteReader("qryMMSTransactionReceiveLog_ListReturnForReverse", {New SqlParameter("@transactionSupplyOrderDetailId", transactionSupplyOrderDetailId)}, Nothing, transaction)
+        End Function
+
+        Public Shared Function qryMMSTransactionSupplyOrder_Cancel(
+            ByVal transactionSupplyOrderId As Long,
+            ByVal fullName As String,
+            Optional ByVal transaction As SqlTransaction = Nothing) As Integer
+            Return DataUtility.ExecuteNonQuery("qryMMSTransactionSupplyOrder_Cancel", {New SqlParameter("@transactionSupplyOrderId", transactionSupplyOrderId), New SqlParameter("@fullName", fullName)}, Nothing, transaction)
+        End Function
+
+        Public Shared Function qryMMSTransactionSupplyOrder_CheckNonInvoicedOrdersExists_Reader(
+            ByVal entityId As Long,
+            ByVal startDate As DateTime,
+            ByVal endDate As DateTime,
+            Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader
+            Return DataUtility.ExecuteReader("qryMMSTransactionSupplyOrder_CheckNonInvoicedOrdersExists", {
+                New SqlParameter("@entityId", entityId),
+                New SqlParameter("@startDate", startDate),
+                New SqlParameter("@endDate", endDate)}, Nothing, transaction)
+        End Function
+
+        Public Shared Function qryMMSTransactionSupplyOrder_CheckNonReceivedItemsExists_Reader(
+            ByVal entityId As Long,
+            ByVal startDate As DateTime,
+            ByVal endDate As DateTime,
+            Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader
+            Return DataUtility.ExecuteReader("qryMMSTransactionSupplyOrder_CheckNonReceivedItemsExists", {
+                New SqlParameter("@entityId", entityId),
+                New SqlParameter("@startDate", startDate),
+                New SqlParameter("@endDate", endDate)}, Nothing, transaction)
+        End Function
+
+        Public Shared Function qryMMSTransactionSupplyOrder_CheckOrderReceiveDateExtended_Scalar(
+            ByVal transactionSupplyOrderId As Long,
+            Optional ByVal transaction As SqlTransaction = Nothing) As Object
+            Return DataUtility.ExecuteScalar("qryMMSTransactionSupplyOrder_CheckOrderReceiveDateExtended", {New SqlParameter("@transactionSupplyOrderId", transactionSupplyOrderId)}, Nothing, transaction)
+        End Function
+
+        Public Shared Function qryMMSTransactionSupplyOrder_FulfillmentApprove(
+            ByVal transactionSupplyOrderId As Long,
+            ByVal userName As String,
+            ByVal applyDate As Date,
+            Optional ByVal transaction As SqlTransaction = Nothing) As Integer
+            Return DataUtility.ExecuteNonQuery("qryMMSTransactionSupplyOrder_FulfillmentApprove", {
+                New SqlParameter("@transactionSupplyOrderId", transactionSupplyOrderId),
+                New SqlParameter("@userName", userName),
+                New SqlParameter("@applyDate", applyDate)}, Nothing, transaction)
+        End Function
+
+        Public Shared Function qryMMSTransactionSupplyOrder_FulfillmentDispatch(
+            ByVal transactionSupplyOrderId As Long,
+            ByVal transactionFulfillmentOrderId As Long,
+            ByVal userName As String,
+            ByVal applyDate As Date,
+            Optional ByVal transaction As SqlTransaction = Nothing) As Integer
+            Return DataUtility.ExecuteNonQuery("qryMMSTransactionSupplyOrder_FulfillmentDispatch", {
+                New SqlParameter("@transactionSupplyOrderId", transactionSupplyOrderId),
+                New SqlParameter("@transactionFulfillmentOrderId", transactionFulfillmentOrderId),
+                New SqlParameter("@userName", userName),
+                New SqlParameter("@applyDate", applyDate)}, Nothing, transaction)
+        End Function
+
+        Public Shared Function qryMMSTransactionSupplyOrder_GetByID(
+            ByVal transactionSupplyOrderId As Long,
+            Optional ByVal tableName As String = "table0",
+            Optional ByVal connection As SqlConnection = Nothing,
+            Optional ByVal transaction As SqlTransaction = Nothing) As DataSet
+            Return DataUtility.ExecuteDataSet("qryMMSTransactionSupplyOrder_GetByID", {New SqlParameter("@transactionSupplyOrderId", transactionSupplyOrderId)}, tableName, connection, transaction)
+        End Function
+
+        Public Shared Function qryMMSTransactionSupplyOrder_GetByStatus_Scalar(
+            ByVal entityId As Long,
+            ByVal supplierId As String,
+            ByVal holdStatus As String,
+            Optional ByVal transaction As SqlTransaction = Nothing) As Object
+            Return DataUtility.ExecuteScalar("qryMMSTransactionSupplyOrder_GetByStatus", {
+                New SqlParameter("@entityId", entityId),
+                New SqlParameter("@supplierId", supplierId),
+                New SqlParameter("@holdStatus", holdStatus)}, Nothing, transaction)
+        End Function
+
+        Public Shared Function qryMMSTransactionSupplyOrder_GetByVendorIDAndInvoiceNo(
+            ByVal vendorId As String,
+            ByVal invoiceNumber As String,
+            Optional ByVal tableName As String = "table0",
+            Optional ByVal connection As SqlConnection = Nothing,
+            Optional ByVal transaction As SqlTransaction = Nothing) As DataSet
+            Return DataUtility.ExecuteDataSet("qryMMSTransactionSupplyOrder_GetByVendorIDAndInvoiceNo", {New SqlParameter("@vendorId", vendorId), New SqlParameter("@invoiceNumber", invoiceNumber)}, tableName, connection, transaction)
+        End Function
+
+        Public Shared Function qryMMSTransactionSupplyOrder_Insert_Scalar(
+            ByVal entityId As Long,
+            ByVal supplierId As String,
+            ByVal requiredDate As Date,
+            ByVal userName As String,
+            ByVal holdStatus As String,
+            Optional ByVal transaction As SqlTransaction = Nothing) As Object
+            Return DataUtility.ExecuteScalar("qryMMSTransactionSupplyOrder_Insert", {
+                New SqlParameter("@entityId", entityId),
+                New SqlParameter("@supplierId", supplierId),
+                New SqlParameter("@requiredDate", requiredDate),
+                New SqlParameter("@userName", userName),
+                New SqlParameter("@holdStatus", holdStatus)}, Nothing, transaction)
+        End Function
+
+        Public Shared Function qryMMSTransactionSupplyOrder_ListBySalesOrderID(
+            ByVal transactionSalesOrderId As Long,
+            Optional ByVal tableName As String = "table0",
+            Optional ByVal connection As SqlConnection = Nothing,
+            Optional ByVal transaction As SqlTransaction = Nothing) As DataSet
+            Return DataUtility.ExecuteDataSet("qryMMSTransactionSupplyOrder_ListBySalesOrderID", {New SqlParameter("@transactionSalesOrderId", transactionSalesOrderId)}, tableName, connection, transaction)
+        End Function
+
+        Public Shared Function qryMMSTransactionSupplyOrder_ListForMobile(
+            ByVal entityId As Long,
+            ByVal fromDate As Date,
+            ByVal toDate As Date,
+            Optional ByVal tableName As String = "table0",
+            Optional ByVal connection As SqlConnection = Nothing,
+            Optional ByVal transaction As SqlTransaction = Nothing) As DataSet
+            Return DataUtility.ExecuteDataSet("qryMMSTransactionSupplyOrder_ListForMobile", {
+                New SqlParameter("@entityId", entityId),
+                New SqlParameter("@fromDate", fromDate),
+                New SqlParameter("@toDate", toDate)}, tableName, connection, transaction)
+        End Function
+
+        Public Shared Function qryMMSTransactionSupplyOrder_Receive(
+            ByVal iTransaction_num As Integer,
+            ByVal authorizedBy As String,
+            ByVal applyDate As Date,
+            ByVal receiveDate As Date,
+            ByVal supplyOrderAutoStatus As Integer,
+            Optional ByVal transaction As SqlTransaction = Nothing) As Integer
+            Return DataUtility.ExecuteNonQuery("qryMMSTransactionSupplyOrder_Receive", {
+                New SqlParameter("@iTransaction_num", iTransaction_num),
+                New SqlParameter("@authorizedBy", authorizedBy),
+                New SqlParameter("@applyDate", applyDate),
+                New SqlParameter("@receiveDate", receiveDate),
+                New SqlParameter("@supplyOrderAutoStatus", supplyOrderAutoStatus)}, Nothing, transaction)
+        End Function
+
+        Public Shared Function qryMMSTransactionSupplyOrder_ShippingConfirmation(
+            ByVal id As Object,
+            ByVal invoiceNumber As Object,
+            ByVal updateStatus As Boolean,
+            Optional ByVal transaction As SqlTransaction = Nothing) As Integer
+            Return DataUtility.ExecuteNonQuery("qryMMSTransactionSupplyOrder_ShippingConfirmation", {
+                New SqlParameter("@id", id),
+                New SqlParameter("@invoiceNumber", invoiceNumber),
+                New SqlParameter("@updateStatus", updateStatus)}, Nothing, transaction)
+        End Function
+
+        Public Shared Function qryMMSTransactionSupplyOrder_Update(
+            ByVal iTransaction_num As Integer,
+            ByVal iRequired_dt As Nullable(Of DateTime),
+            ByVal iEntry_dt As DateTime,
+            ByVal transactionSalesOrderID As Long,
+            Optional ByVal transaction As SqlTransaction = Nothing) As Integer
+            Return DataUtility.ExecuteNonQuery("qryMMSTransactionSupplyOrder_Update", {
+                New SqlParameter("@iTransaction_num", iTransaction_num),
+                New SqlParameter("@iRequired_dt", iRequired_dt),
+                New SqlParameter("@iEntry_dt", iEntry_dt),
+                New SqlParameter("@transactionSalesOrderID", transactionSalesOrderID)}, Nothing, transaction)
+        End Function
+
+        Public Shared Function qryMMSTransactionSupplyOrder_UpdateInvoiceNumber(
+            ByVal transactionSupplyOrderId As Long,
+            ByVal invoiceNumber As String,
+            Optional ByVal transaction As SqlTransaction = Nothing) As Integer
+            Return DataUtility.ExecuteNonQuery("qryMMSTransactionSupplyOrder_UpdateInvoiceNumber", {New SqlParameter("@transactionSupplyOrderId", transactionSupplyOrderId), New SqlParameter("@invoiceNumber", invoiceNumber)}, Nothing, transaction)
+        End Function
+
+        Public Shared Function qryMMSTransactionSupplyOrder_UpdateOrderNote(
+            ByVal transactionSupplyOrderId As Long,
+            ByVal orderNote As String,
+            Optional ByVal transaction As SqlTransaction = Nothing) As Integer
+            Return DataUtility.ExecuteNonQuery("qryMMSTransactionSupplyOrder_UpdateOrderNote", {New SqlParameter("@transactionSupplyOrderId", transactionSupplyOrderId), New SqlParameter("@orderNote", orderNote)}, Nothing, transaction)
+        End Function
     End Class
 
 End Namespace

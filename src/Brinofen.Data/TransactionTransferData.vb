@@ -111,6 +111,33 @@ Namespace Global.Brinofen.Data
                 New SqlParameter("@transferQty2", transferQty2),
                 New SqlParameter("@transferQty3", transferQty3)}, Nothing, transaction)
         End Function
+
+        Public Shared Function qryMMSTransactionTransfer_Insert_Scalar(
+            ByVal fromEntityId As Long,
+            ByVal toEntityId As Long,
+            ByVal status As Integer,
+            ByVal transferDate As Date,
+            ByVal receiveDate As Date,
+            ByVal transferedBy As String,
+            ByVal receivedBy As String,
+            ByVal transferStoreDateTime As Date,
+            ByVal receiveStoreDateTime As Date,
+            ByVal requestedBy As String,
+            ByVal comment As String,
+            Optional ByVal transaction As SqlTransaction = Nothing) As Object
+            Return DataUtility.ExecuteScalar("qryMMSTransactionTransfer_Insert", {
+                New SqlParameter("@fromEntityId", fromEntityId),
+                New SqlParameter("@toEntityId", toEntityId),
+                New SqlParameter("@status", status),
+                New SqlParameter("@transferDate", transferDate),
+                New SqlParameter("@receiveDate", receiveDate),
+                New SqlParameter("@transferedBy", transferedBy),
+                New SqlParameter("@receivedBy", receivedBy),
+                New SqlParameter("@transferStoreDateTime", transferStoreDateTime),
+                New SqlParameter("@receiveStoreDateTime", receiveStoreDateTime),
+                New SqlParameter("@requestedBy", requestedBy),
+                New SqlParameter("@comment", comment)}, Nothing, transaction)
+        End Function
     End Class
 
 End Namespace

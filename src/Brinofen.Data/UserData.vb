@@ -10,6 +10,60 @@ Namespace Global.Brinofen.Data
             Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader
             Return DataUtility.ExecuteReader("qryMMSUser_GetByEmployeeNumber", {New SqlParameter("@employeeNumber", employeeNumber), New SqlParameter("@entityID", entityID)}, Nothing, transaction)
         End Function
+
+        Public Shared Function qryMMSUser_GetByEmployeeID_Reader(
+            ByVal employeeID As Long,
+            Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader
+            Return DataUtility.ExecuteReader("qryMMSUser_GetByEmployeeID", {New SqlParameter("@employeeID", employeeID)}, Nothing, transaction)
+        End Function
+
+        Public Shared Function qryMMSUser_GetByFullName_Reader(
+            ByVal fullName As String,
+            Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader
+            Return DataUtility.ExecuteReader("qryMMSUser_GetByFullName", {New SqlParameter("@fullName", fullName)}, Nothing, transaction)
+        End Function
+
+        Public Shared Function qryMMSUser_GetByPersonID_Reader(
+            ByVal personID As Long,
+            Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader
+            Return DataUtility.ExecuteReader("qryMMSUser_GetByPersonID", {New SqlParameter("@personID", personID)}, Nothing, transaction)
+        End Function
+
+        Public Shared Function qryMMSUser_GetByUserID_Reader(
+            ByVal userID As Long,
+            Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader
+            Return DataUtility.ExecuteReader("qryMMSUser_GetByUserID", {New SqlParameter("@userID", userID)}, Nothing, transaction)
+        End Function
+
+        Public Shared Function qryMMSUser_GetByUserName_Reader(
+            ByVal userName As String,
+            Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader
+            Return DataUtility.ExecuteReader("qryMMSUser_GetByUserName", {New SqlParameter("@userName", userName)}, Nothing, transaction)
+        End Function
+
+        Public Shared Function qryMMSUser_GetEmailByUserID_Scalar(
+            ByVal userID As Long,
+            Optional ByVal transaction As SqlTransaction = Nothing) As Object
+            Return DataUtility.ExecuteScalar("qryMMSUser_GetEmailByUserID", {New SqlParameter("@userID", userID)}, Nothing, transaction)
+        End Function
+
+        Public Shared Function qryMMSUser_GetEmployeeByEmployeeID_Reader(
+            ByVal employeeID As Long,
+            Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader
+            Return DataUtility.ExecuteReader("qryMMSUser_GetEmployeeByEmployeeID", {New SqlParameter("@employeeID", employeeID)}, Nothing, transaction)
+        End Function
+
+        Public Shared Function qryMMSUser_ListAllByEntityID_Reader(
+            ByVal entityID As Long,
+            Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader
+            Return DataUtility.ExecuteReader("qryMMSUser_ListAllByEntityID", {New SqlParameter("@entityID", entityID)}, Nothing, transaction)
+        End Function
+
+        Public Shared Function qryMMSUser_ListByEntityID_Reader(
+            ByVal entityID As Long,
+            Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader
+            Return DataUtility.ExecuteReader("qryMMSUser_ListByEntityID", {New SqlParameter("@entityID", entityID)}, Nothing, transaction)
+        End Function
     End Class
 
 End Namespace

@@ -93,6 +93,32 @@ Namespace Global.Brinofen.Data
             Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader
             Return DataUtility.ExecuteReader("qryMMSVendorEntityStandardOrderDetailVendorEntityItem_ListByVendorEntityStandardOrderID", {New SqlParameter("@vendorEntityStandardOrderID", vendorEntityStandardOrderID)}, Nothing, transaction)
         End Function
+
+        Public Shared Function qryMMSVendorEntity_GetByVendorIDEntityID_Reader(
+            ByVal vendorId As Long,
+            ByVal entityId As Long,
+            Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader
+            Return DataUtility.ExecuteReader("qryMMSVendorEntity_GetByVendorIDEntityID", {New SqlParameter("@vendorId", vendorId), New SqlParameter("@entityId", entityId)}, Nothing, transaction)
+        End Function
+
+        Public Shared Function qryMMSVendorEntity_Insert(
+            ByVal vendorId As Long,
+            ByVal entityId As Long,
+            ByVal status As Integer,
+            Optional ByVal transaction As SqlTransaction = Nothing) As Integer
+            Return DataUtility.ExecuteNonQuery("qryMMSVendorEntity_Insert", {
+                New SqlParameter("@vendorId", vendorId),
+                New SqlParameter("@entityId", entityId),
+                New SqlParameter("@status", status)}, Nothing, transaction)
+        End Function
+
+        Public Shared Function qryMMSVendorEntity_ListByEntityID(
+            ByVal entityId As Long,
+            Optional ByVal tableName As String = "table0",
+            Optional ByVal connection As SqlConnection = Nothing,
+            Optional ByVal transaction As SqlTransaction = Nothing) As DataSet
+            Return DataUtility.ExecuteDataSet("qryMMSVendorEntity_ListByEntityID", {New SqlParameter("@entityId", entityId)}, tableName, connection, transaction)
+        End Function
     End Class
 
 End Namespace
