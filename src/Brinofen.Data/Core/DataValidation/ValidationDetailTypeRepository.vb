@@ -13,6 +13,12 @@ Namespace Global.Brinofen.Data.Core.DataValidation
             End Using
         End Function
 
+        Public Function [Select](ByVal pollPosID As Long, ByVal code As String, Optional ByVal transaction As SqlTransaction = Nothing) As ValidationDetailType Implements IValidationDetailTypeRepository.Select
+            Using reader As IDataReader = DataUtility.ExecuteReader("ValidationDetailType_Select", RepositoryMapper.Parameters("pollPosID,code", pollPosID, code), Nothing, transaction)
+                Return RepositoryMapper.ReadObject(Of ValidationDetailType)(reader)
+            End Using
+        End Function
+
         Public Sub Insert(
             ByVal validationDetailTypeID As Nullable(Of Long),
             ByVal pollPOSID As Long,
