@@ -2,7 +2,7 @@ Namespace Global.Brinofen.BusinessObjects
 
     Public Class DataImportTask
 
-        Public Property TaskNameId As Long
+        Public Property TaskNameId As Integer
         Public Property TaskName As String
         Public Property ImportMapSourceSystemID As Long
         Public Property ImportEntityID As Long

@@ -7,7 +7,7 @@ Namespace Global.Brinofen.BusinessObjects
         Public Property TaxableFlag As Short
         Public Property PurchaseUnit As String
         Public Property StocktakeUnit1 As String
-        Public Property ReportingUnitID As Long
+        Public Property ReportingUnitID As Brinofen.BusinessObjects.UnitOfMeasure
         Public Property ItemID As Long
         Public Property InventoryUnitCost As Decimal
         Public Property EasyOrderFlag As Boolean
@@ -46,7 +46,6 @@ Namespace Global.Brinofen.BusinessObjects
             TaxableFlag = MxDataUtility.TryGetValueFromReader(Of Short)(reader, "TaxableFlag", Nothing)
             PurchaseUnit = MxDataUtility.TryGetValueFromReader(Of String)(reader, "PurchaseUnit", Nothing)
             StocktakeUnit1 = MxDataUtility.TryGetValueFromReader(Of String)(reader, "StocktakeUnit1", Nothing)
-            ReportingUnitID = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "ReportingUnitID", Nothing)
             ItemID = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "ItemID", Nothing)
             InventoryUnitCost = MxDataUtility.TryGetValueFromReader(Of Decimal)(reader, "InventoryUnitCost", Nothing)
             EasyOrderFlag = MxDataUtility.TryGetValueFromReader(Of Boolean)(reader, "EasyOrderFlag", Nothing)

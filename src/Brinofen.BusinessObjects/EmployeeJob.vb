@@ -1,5 +1,6 @@
 Namespace Global.Brinofen.BusinessObjects
 
+    ''' <summary>One of the jobs of an employee import record, with its schedule pay scale type.</summary>
     Public Class EmployeeJob
         Inherits ImportRecordBase
 
@@ -7,8 +8,10 @@ Namespace Global.Brinofen.BusinessObjects
         Public Property JobID As Long
         Public Property SchedulePayScaleType As String
         Public Property SchedulePayScaleTypeID As Long
+
         Public Sub New(ByVal values As IDictionary)
             MyBase.New(values)
+            Job = Field(Of String)("Job")
             SchedulePayScaleType = Field(Of String)("SchedulePayScaleType")
         End Sub
 

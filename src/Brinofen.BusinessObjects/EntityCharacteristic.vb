@@ -3,7 +3,7 @@ Namespace Global.Brinofen.BusinessObjects
     Public Class EntityCharacteristic
 
         Public Property EntityID As Long
-        Public Property CharacteristicValueID As Long
+        Public Property CharacteristicValueID As Integer
 
     End Class
 

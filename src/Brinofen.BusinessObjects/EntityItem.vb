@@ -11,23 +11,23 @@ Namespace Global.Brinofen.BusinessObjects
         Public Property DistributorID As Long
         Public Property InventoryUnit As String
         Public Property DisplayUnit As String
-        Public Property UPTQty As Decimal
+        Public Property UPTQty As Double
         Public Property SafetyStockAutoCalc As String
         Public Property ItemID As Long
-        Public Property UnitsToDisplay As String
+        Public Property UnitsToDisplay As Integer
         Public Property PurchaseUnit As String
         Public Property StockTakeUnit1 As String
-        Public Property StocktakeUnit1ID As Long
+        Public Property StocktakeUnit1ID As Short
         Public Property ReportingUnit As String
-        Public Property ReportingUnitID As Long
+        Public Property ReportingUnitID As Short
         Public Property SafetyStockNumber As String
         Public Property SafetyStockUnit As String
-        Public Property StocktakeUnit2ID As Long
+        Public Property StocktakeUnit2ID As Short
         Public Property InUse As String
         Public Property EntityID As Long
-        Public Property PerformStockCount As Boolean
-        Public Property CountTypeDefault As String
-        Public Property CountTypeSpecific As String
+        Public Property PerformStockCount As String
+        Public Property CountTypeDefault As Long
+        Public Property CountTypeSpecific As Long
         Public Property DisableCountStkInvUnit As String
         Public Property DisableCountStkUnit2 As String
         Public Property DisableCountStkUnit1 As String
@@ -59,23 +59,23 @@ Namespace Global.Brinofen.BusinessObjects
             DistributorID = MxDataUtility.TryGetValueFromRow(Of Long)(row, "DistributorID", Nothing)
             InventoryUnit = MxDataUtility.TryGetValueFromRow(Of String)(row, "InventoryUnit", Nothing)
             DisplayUnit = MxDataUtility.TryGetValueFromRow(Of String)(row, "DisplayUnit", Nothing)
-            UPTQty = MxDataUtility.TryGetValueFromRow(Of Decimal)(row, "UPTQty", Nothing)
+            UPTQty = MxDataUtility.TryGetValueFromRow(Of Double)(row, "UPTQty", Nothing)
             SafetyStockAutoCalc = MxDataUtility.TryGetValueFromRow(Of String)(row, "SafetyStockAutoCalc", Nothing)
             ItemID = MxDataUtility.TryGetValueFromRow(Of Long)(row, "ItemID", Nothing)
-            UnitsToDisplay = MxDataUtility.TryGetValueFromRow(Of String)(row, "UnitsToDisplay", Nothing)
+            UnitsToDisplay = MxDataUtility.TryGetValueFromRow(Of Integer)(row, "UnitsToDisplay", Nothing)
             PurchaseUnit = MxDataUtility.TryGetValueFromRow(Of String)(row, "PurchaseUnit", Nothing)
             StockTakeUnit1 = MxDataUtility.TryGetValueFromRow(Of String)(row, "StockTakeUnit1", Nothing)
-            StocktakeUnit1ID = MxDataUtility.TryGetValueFromRow(Of Long)(row, "StocktakeUnit1ID", Nothing)
+            StocktakeUnit1ID = MxDataUtility.TryGetValueFromRow(Of Short)(row, "StocktakeUnit1ID", Nothing)
             ReportingUnit = MxDataUtility.TryGetValueFromRow(Of String)(row, "ReportingUnit", Nothing)
-            ReportingUnitID = MxDataUtility.TryGetValueFromRow(Of Long)(row, "ReportingUnitID", Nothing)
+            ReportingUnitID = MxDataUtility.TryGetValueFromRow(Of Short)(row, "ReportingUnitID", Nothing)
             SafetyStockNumber = MxDataUtility.TryGetValueFromRow(Of String)(row, "SafetyStockNumber", Nothing)
             SafetyStockUnit = MxDataUtility.TryGetValueFromRow(Of String)(row, "SafetyStockUnit", Nothing)
-            StocktakeUnit2ID = MxDataUtility.TryGetValueFromRow(Of Long)(row, "StocktakeUnit2ID", Nothing)
+            StocktakeUnit2ID = MxDataUtility.TryGetValueFromRow(Of Short)(row, "StocktakeUnit2ID", Nothing)
             InUse = MxDataUtility.TryGetValueFromRow(Of String)(row, "InUse", Nothing)
             EntityID = MxDataUtility.TryGetValueFromRow(Of Long)(row, "EntityID", Nothing)
-            PerformStockCount = MxDataUtility.TryGetValueFromRow(Of Boolean)(row, "PerformStockCount", Nothing)
-            CountTypeDefault = MxDataUtility.TryGetValueFromRow(Of String)(row, "CountTypeDefault", Nothing)
-            CountTypeSpecific = MxDataUtility.TryGetValueFromRow(Of String)(row, "CountTypeSpecific", Nothing)
+            PerformStockCount = MxDataUtility.TryGetValueFromRow(Of String)(row, "PerformStockCount", Nothing)
+            CountTypeDefault = MxDataUtility.TryGetValueFromRow(Of Long)(row, "CountTypeDefault", Nothing)
+            CountTypeSpecific = MxDataUtility.TryGetValueFromRow(Of Long)(row, "CountTypeSpecific", Nothing)
             DisableCountStkInvUnit = MxDataUtility.TryGetValueFromRow(Of String)(row, "DisableCountStkInvUnit", Nothing)
             DisableCountStkUnit2 = MxDataUtility.TryGetValueFromRow(Of String)(row, "DisableCountStkUnit2", Nothing)
             DisableCountStkUnit1 = MxDataUtility.TryGetValueFromRow(Of String)(row, "DisableCountStkUnit1", Nothing)

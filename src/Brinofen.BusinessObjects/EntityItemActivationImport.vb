@@ -4,11 +4,11 @@ Namespace Global.Brinofen.BusinessObjects
         Inherits ImportRecordBase
 
         Public Property OnHandQuantity As Decimal
-        Public Property Item As String
+        Public Property Item As Item
         Public Property StoreNumber As String
         Public Property ActivationDate As DateTime
-        Public Property MinLevel As Integer
-        Public Property EntityItem As String
+        Public Property MinLevel As Double
+        Public Property EntityItem As EntityItem
         Public Property EntityID As Long
         Public Property AverageCost As Decimal
         Public Property ItemCode As String
@@ -17,7 +17,8 @@ Namespace Global.Brinofen.BusinessObjects
             OnHandQuantity = Field(Of Decimal)("OnHandQuantity")
             StoreNumber = Field(Of String)("StoreNumber")
             ActivationDate = Field(Of DateTime)("ActivationDate")
-            MinLevel = Field(Of Integer)("MinLevel")
+            MinLevel = Field(Of Double)("MinLevel")
+            AverageCost = Field(Of Decimal)("AverageCost")
             ItemCode = Field(Of String)("ItemCode")
         End Sub
 

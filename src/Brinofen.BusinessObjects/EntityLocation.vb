@@ -4,6 +4,7 @@ Namespace Global.Brinofen.BusinessObjects
 
         Public Property EntityID As Long
         Public Property EntityLocationID As Long
+        Public Property LocationType As String
 
     End Class
 

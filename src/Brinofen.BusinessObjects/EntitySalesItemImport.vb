@@ -8,7 +8,7 @@ Namespace Global.Brinofen.BusinessObjects
         Public Property StoreNumber As String
         Public Property EntityID As Long
         Public Property Zone As String
-        Public Property ZoneID As Long
+        Public Property ZoneID As Integer
         Public Property Status As String
         Public Property InUse As String
         Public Property Taxable As String
@@ -22,6 +22,7 @@ Namespace Global.Brinofen.BusinessObjects
             Zone = Field(Of String)("Zone")
             Status = Field(Of String)("Status")
             Taxable = Field(Of String)("Taxable")
+            Waste = Field(Of String)("Waste")
         End Sub
 
     End Class

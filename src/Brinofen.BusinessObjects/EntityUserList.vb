@@ -1,8 +1,8 @@
 Namespace Global.Brinofen.BusinessObjects
 
+    ''' <summary>The entities a user may work at; one of them can be the user's default.</summary>
     Public Class EntityUserList
         Inherits List(Of EntityUser)
-
 
         Public Sub New()
         End Sub
@@ -12,6 +12,13 @@ Namespace Global.Brinofen.BusinessObjects
                 Add(New EntityUser(reader))
             End While
         End Sub
+
+        ''' <summary>The user's default entity, or Nothing when none is marked default.</summary>
+        Public Function GetDefaultEntityID() As Long?
+            Dim defaultUser As EntityUser = Find(Function(u) u.IsDefault)
+            If defaultUser Is Nothing Then Return Nothing
+            Return defaultUser.EntityID
+        End Function
 
     End Class
 

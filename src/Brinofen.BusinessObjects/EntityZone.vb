@@ -4,16 +4,14 @@ Namespace Global.Brinofen.BusinessObjects
 
     Public Class EntityZone
 
-        Public Property ZoneID As Long
-        Public Property EntityID As Long
+        Public Property ZoneID As TKey
+        Public Property EntityID As TKey
         Public Property Entity As String
 
         Public Sub New()
         End Sub
 
         Public Sub New(ByVal reader As IDataReader)
-            ZoneID = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "ZoneID", Nothing)
-            EntityID = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "EntityID", Nothing)
             Entity = MxDataUtility.TryGetValueFromReader(Of String)(reader, "Entity", Nothing)
         End Sub
 

@@ -21,6 +21,9 @@ Namespace Global.Brinofen.BusinessObjects
         Public Property ActualCost As Decimal
         Public Property ExternalItemSummaryID As Long
         Public Property ExternalLinkID As Long
+        Public Property ImportMapSourceID As Long
+        Public Property ImportEntityID As Long
+        Public Property ImportCacheKeyExtras As String
         Public Sub New(ByVal values As IDictionary)
             MyBase.New(values)
             BeginQuantity = Field(Of Decimal)("BeginQuantity")

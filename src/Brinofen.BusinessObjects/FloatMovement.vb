@@ -4,7 +4,7 @@ Namespace Global.Brinofen.BusinessObjects
 
     Public Class FloatMovement
 
-        Public Property SyncId As Long
+        Public Property SyncId As Guid
         Public Property EntityID As Long
         Public Property FloatMovementTypeID As Long
         Public Property StoreTimestamp As DateTime
@@ -24,7 +24,7 @@ Namespace Global.Brinofen.BusinessObjects
         End Sub
 
         Public Sub New(ByVal reader As IDataReader)
-            SyncId = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "SyncId", Nothing)
+            SyncId = MxDataUtility.TryGetValueFromReader(Of Guid)(reader, "SyncId", Nothing)
             EntityID = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "EntityID", Nothing)
             FloatMovementTypeID = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "FloatMovementTypeID", Nothing)
             StoreTimestamp = MxDataUtility.TryGetValueFromReader(Of DateTime)(reader, "StoreTimestamp", Nothing)

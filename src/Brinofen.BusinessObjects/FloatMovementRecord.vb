@@ -2,6 +2,9 @@ Namespace Global.Brinofen.BusinessObjects
 
     Public Class FloatMovementRecord
 
+        Public Property Summary As FloatMovementSummary
+        Public Property Movements As FloatMovementList
+
     End Class
 
 End Namespace

@@ -4,7 +4,7 @@ Namespace Global.Brinofen.BusinessObjects
 
     Public Class FloatMovementSummary
 
-        Public Property SyncId As Long
+        Public Property SyncId As Guid
         Public Property EntityID As Long
         Public Property TradingDay As String
         Public Property LastClosing As String
@@ -21,7 +21,7 @@ Namespace Global.Brinofen.BusinessObjects
         End Sub
 
         Public Sub New(ByVal reader As IDataReader, Optional ByVal includeLinkedObjectData As Boolean = False)
-            SyncId = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "SyncId", Nothing)
+            SyncId = MxDataUtility.TryGetValueFromReader(Of Guid)(reader, "SyncId", Nothing)
             EntityID = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "EntityID", Nothing)
             TradingDay = MxDataUtility.TryGetValueFromReader(Of String)(reader, "TradingDay", Nothing)
             LastClosing = MxDataUtility.TryGetValueFromReader(Of String)(reader, "LastClosing", Nothing)

@@ -1,5 +1,6 @@
 Namespace Global.Brinofen.BusinessObjects
 
+    ''' <summary>The measures a projection can be asked for.</summary>
     Public Enum ForecastMeasures
         Sales = 0
         TotalSales = 1

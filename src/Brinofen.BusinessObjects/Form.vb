@@ -5,9 +5,9 @@ Namespace Global.Brinofen.BusinessObjects
     Public Class Form
 
         Public Property FormID As Long
+        Public Property Name As String
         Public Property Version As Integer
         Public Property Contents As String
-        Public Property Name As String
         Public Property ZoomFactor As Decimal
 
         Public Sub New()
@@ -15,9 +15,9 @@ Namespace Global.Brinofen.BusinessObjects
 
         Public Sub New(ByVal reader As IDataReader, Optional ByVal includeLinkedObjectData As Boolean = False)
             FormID = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "FormID", Nothing)
+            Name = MxDataUtility.TryGetValueFromReader(Of String)(reader, "Name", Nothing)
             Version = MxDataUtility.TryGetValueFromReader(Of Integer)(reader, "Version", Nothing)
             Contents = MxDataUtility.TryGetValueFromReader(Of String)(reader, "Contents", Nothing)
-            Name = MxDataUtility.TryGetValueFromReader(Of String)(reader, "Name", Nothing)
             ZoomFactor = MxDataUtility.TryGetValueFromReader(Of Decimal)(reader, "ZoomFactor", Nothing)
         End Sub
 

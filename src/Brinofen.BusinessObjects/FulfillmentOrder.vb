@@ -6,11 +6,11 @@ Namespace Global.Brinofen.BusinessObjects
 
         Public Property CurrentFulfillmentOrderDetailID As Integer
         Public Property TransactionFulfillmentOrderID As Long
-        Public Property FulfillmentCentreID As Long
+        Public Property FulfillmentCentreID As Integer
         Public Property FulfillmentOrderDetailCollection As String
         Public Property TransactionSupplyOrderID As Long
         Public Property EntityID As Long
-        Public Property State As String
+        Public Property State As State
         Public Property ApproveBy As String
         Public Property ApproveDate As DateTime
         Public Property PickBy As String
@@ -35,11 +35,10 @@ Namespace Global.Brinofen.BusinessObjects
         Public Sub New(ByVal reader As IDataReader)
             CurrentFulfillmentOrderDetailID = MxDataUtility.TryGetValueFromReader(Of Integer)(reader, "CurrentFulfillmentOrderDetailID", Nothing)
             TransactionFulfillmentOrderID = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "TransactionFulfillmentOrderID", Nothing)
-            FulfillmentCentreID = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "FulfillmentCentreID", Nothing)
+            FulfillmentCentreID = MxDataUtility.TryGetValueFromReader(Of Integer)(reader, "FulfillmentCentreID", Nothing)
             FulfillmentOrderDetailCollection = MxDataUtility.TryGetValueFromReader(Of String)(reader, "FulfillmentOrderDetailCollection", Nothing)
             TransactionSupplyOrderID = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "TransactionSupplyOrderID", Nothing)
             EntityID = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "EntityID", Nothing)
-            State = MxDataUtility.TryGetValueFromReader(Of String)(reader, "State", Nothing)
             ApproveBy = MxDataUtility.TryGetValueFromReader(Of String)(reader, "ApproveBy", Nothing)
             ApproveDate = MxDataUtility.TryGetValueFromReader(Of DateTime)(reader, "ApproveDate", Nothing)
             PickBy = MxDataUtility.TryGetValueFromReader(Of String)(reader, "PickBy", Nothing)

@@ -4,21 +4,21 @@ Namespace Global.Brinofen.BusinessObjects
 
     Public Class FulfillmentOrderDetail
 
-        Public Property TransactionFulfillmentOrderDetailID As Long
+        Public Property TransactionFulfillmentOrderDetailID As TKey
         Public Property TransactionFulfillmentOrderID As Long
-        Public Property OrderQty As Decimal
+        Public Property OrderQty As Double
         Public Property FulfillmentDetailStatus As String
         Public Property CommitedQty As Double
-        Public Property AllocateQty As Decimal
+        Public Property AllocateQty As Double
         Public Property HasGeneratedProductionOrder As Boolean
         Public Property GeneratedProductionOrderID As Nullable(Of Integer)
-        Public Property BackorderQty As Decimal
+        Public Property BackorderQty As TValue
         Public Property ItemID As Long
         Public Property OrderItemCode As String
         Public Property RequiredDate As DateTime
         Public Property OrderPurchaseUnitCode As String
         Public Property GeneratedSupplyOrderID As Nullable(Of Long)
-        Public Property State As String
+        Public Property State As State
         Public Property PickQty As Double
         Public Property PackQty As Double
         Public Property DispatchQty As Double
@@ -32,19 +32,16 @@ Namespace Global.Brinofen.BusinessObjects
         End Sub
 
         Public Sub New(ByVal reader As IDataReader)
-            TransactionFulfillmentOrderDetailID = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "TransactionFulfillmentOrderDetailID", Nothing)
             TransactionFulfillmentOrderID = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "TransactionFulfillmentOrderID", Nothing)
-            OrderQty = MxDataUtility.TryGetValueFromReader(Of Decimal)(reader, "OrderQty", Nothing)
+            OrderQty = MxDataUtility.TryGetValueFromReader(Of Double)(reader, "OrderQty", Nothing)
             FulfillmentDetailStatus = MxDataUtility.TryGetValueFromReader(Of String)(reader, "FulfillmentDetailStatus", Nothing)
             CommitedQty = MxDataUtility.TryGetValueFromReader(Of Double)(reader, "CommitedQty", Nothing)
-            AllocateQty = MxDataUtility.TryGetValueFromReader(Of Decimal)(reader, "AllocateQty", Nothing)
+            AllocateQty = MxDataUtility.TryGetValueFromReader(Of Double)(reader, "AllocateQty", Nothing)
             HasGeneratedProductionOrder = MxDataUtility.TryGetValueFromReader(Of Boolean)(reader, "HasGeneratedProductionOrder", Nothing)
-            BackorderQty = MxDataUtility.TryGetValueFromReader(Of Decimal)(reader, "BackorderQty", Nothing)
             ItemID = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "ItemID", Nothing)
             OrderItemCode = MxDataUtility.TryGetValueFromReader(Of String)(reader, "OrderItemCode", Nothing)
             RequiredDate = MxDataUtility.TryGetValueFromReader(Of DateTime)(reader, "RequiredDate", Nothing)
             OrderPurchaseUnitCode = MxDataUtility.TryGetValueFromReader(Of String)(reader, "OrderPurchaseUnitCode", Nothing)
-            State = MxDataUtility.TryGetValueFromReader(Of String)(reader, "State", Nothing)
             PickQty = MxDataUtility.TryGetValueFromReader(Of Double)(reader, "PickQty", Nothing)
             PackQty = MxDataUtility.TryGetValueFromReader(Of Double)(reader, "PackQty", Nothing)
             DispatchQty = MxDataUtility.TryGetValueFromReader(Of Double)(reader, "DispatchQty", Nothing)

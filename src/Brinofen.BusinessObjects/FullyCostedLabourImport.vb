@@ -4,13 +4,17 @@ Namespace Global.Brinofen.BusinessObjects
         Inherits ImportRecordBase
 
         Public Property EntityID As Long
-        Public Property StoreNumber As String
+        Public Property TradingDay As String
         Public Property EmployeeID As Long
-        Public Property EmployeeNumber As String
         Public Property JobID As Long
+        Public Property ActualCost As Decimal
+        Public Property StoreNumber As String
+        Public Property EmployeeNumber As String
         Public Property Job As String
         Public Sub New(ByVal values As IDictionary)
             MyBase.New(values)
+            TradingDay = Field(Of String)("TradingDay")
+            ActualCost = Field(Of Decimal)("ActualCost")
             StoreNumber = Field(Of String)("StoreNumber")
             EmployeeNumber = Field(Of String)("EmployeeNumber")
             Job = Field(Of String)("Job")

@@ -7,6 +7,7 @@ Namespace Global.Brinofen.BusinessObjects
         Public Property ItemGroupCode As String
         Public Sub New(ByVal values As IDictionary)
             MyBase.New(values)
+            Description = Field(Of String)("Description")
             ItemGroupCode = Field(Of String)("ItemGroupCode")
         End Sub
 

@@ -9,6 +9,7 @@ Namespace Global.Brinofen.BusinessObjects
         Public Property ItemGroupID As Long
         Public Sub New(ByVal values As IDictionary)
             MyBase.New(values)
+            Description = Field(Of String)("Description")
             ItemSubGroupCode = Field(Of String)("ItemSubGroupCode")
             ItemGroupCode = Field(Of String)("ItemGroupCode")
         End Sub

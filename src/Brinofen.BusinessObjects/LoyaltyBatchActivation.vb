@@ -4,6 +4,7 @@ Namespace Global.Brinofen.BusinessObjects
 
         Public Property BatchID As Long
         Public Property ActivationDate As DateTime
+        Public Property LoyaltyBatchActivationID As Long
 
     End Class
 

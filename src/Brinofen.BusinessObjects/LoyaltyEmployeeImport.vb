@@ -16,6 +16,7 @@ Namespace Global.Brinofen.BusinessObjects
             EmployeeNumber = Field(Of String)("EmployeeNumber")
             CardNumber = Field(Of String)("CardNumber")
             EmploymentStatus = Field(Of String)("EmploymentStatus")
+            CardComment = Field(Of String)("CardComment")
         End Sub
 
     End Class

@@ -3,22 +3,24 @@ Namespace Global.Brinofen.BusinessObjects
     Public Class LoyaltyVoucherImport
         Inherits ImportRecordBase
 
+        Public Property Value As Decimal
+        Public Property CustomerInformationID As Long
+        Public Property LoyaltySchemeID As Long
+        Public Property VoucherValue As Decimal
         Public Property DateIssued As String
         Public Property DateExpires As String
-        Public Property CustomerInformationID As Long
-        Public Property CardNumber As String
-        Public Property LoyaltySchemeID As Long
         Public Property LoyaltyScheme As String
-        Public Property VoucherValue As Decimal
+        Public Property CardNumber As String
         Public Sub New(ByVal values As IDictionary)
             MyBase.New(values)
+            Value = Field(Of Decimal)("Value")
+            CustomerInformationID = Field(Of Long)("CustomerInformationID")
+            LoyaltySchemeID = Field(Of Long)("LoyaltySchemeID")
+            VoucherValue = Field(Of Decimal)("VoucherValue")
             DateIssued = Field(Of String)("DateIssued")
             DateExpires = Field(Of String)("DateExpires")
-            CustomerInformationID = Field(Of Long)("CustomerInformationID")
-            CardNumber = Field(Of String)("CardNumber")
-            LoyaltySchemeID = Field(Of Long)("LoyaltySchemeID")
             LoyaltyScheme = Field(Of String)("LoyaltyScheme")
-            VoucherValue = Field(Of Decimal)("VoucherValue")
+            CardNumber = Field(Of String)("CardNumber")
         End Sub
 
     End Class

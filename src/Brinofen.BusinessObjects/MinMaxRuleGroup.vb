@@ -2,8 +2,8 @@ Namespace Global.Brinofen.BusinessObjects
 
     Public Class MinMaxRuleGroup
 
-        Public Property TotalOrders As String
-        Public Property TotalStandardDeviations As String
+        Public Property TotalOrders As Integer
+        Public Property TotalStandardDeviations As Double
         Public Property UseZeroValues As Boolean
 
     End Class

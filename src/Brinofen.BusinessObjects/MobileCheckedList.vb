@@ -3,9 +3,9 @@ Namespace Global.Brinofen.BusinessObjects
     Public Class MobileCheckedList
         Inherits DataTable
 
-        Public Property List As String
-        Public Property Detail As String
-        Public Property CorrectiveActions As String
+        Public Property List As CheckedList
+        Public Property Detail As CheckedListDetailList
+        Public Property CorrectiveActions As CheckedListCorrectiveActionList
 
     End Class
 

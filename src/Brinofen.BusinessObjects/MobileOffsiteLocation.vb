@@ -3,8 +3,8 @@ Namespace Global.Brinofen.BusinessObjects
     Public Class MobileOffsiteLocation
 
         Public Property Active As Boolean
-        Public Property StoreName As String
         Public Property LocationName As String
+        Public Property StoreName As String
         Public Property Address1 As String
         Public Property Address2 As String
         Public Property Address3 As String

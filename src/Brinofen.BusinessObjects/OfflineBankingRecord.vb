@@ -2,7 +2,7 @@ Namespace Global.Brinofen.BusinessObjects
 
     Public Class OfflineBankingRecord
 
-        Public Property BankingHeader As Banking
+        Public Property BankingHeader As Brinofen.BusinessObjects.Banking
         Public Property BankingDetail As OfflineBankingTransactionRecordList
 
     End Class

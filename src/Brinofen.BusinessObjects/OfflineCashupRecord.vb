@@ -2,9 +2,9 @@ Namespace Global.Brinofen.BusinessObjects
 
     Public Class OfflineCashupRecord
 
-        Public Property CashUpDetail As String
-        Public Property StartingFloatCount As Integer
-        Public Property CashCount As Integer
+        Public Property CashCount As CashCount
+        Public Property CashUpDetail As TransactionCashDeposit
+        Public Property StartingFloatCount As CashCount
 
     End Class
 

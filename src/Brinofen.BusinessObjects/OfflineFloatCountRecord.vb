@@ -2,9 +2,9 @@ Namespace Global.Brinofen.BusinessObjects
 
     Public Class OfflineFloatCountRecord
 
-        Public Property CashCount As Integer
-        Public Property FloatCountDetail As String
-        Public Property RegisterConfirmations As String
+        Public Property CashCount As CashCount
+        Public Property FloatCountDetail As FloatCount
+        Public Property RegisterConfirmations As RegisterConfirmationList
 
     End Class
 

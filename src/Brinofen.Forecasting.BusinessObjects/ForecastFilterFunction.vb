@@ -1,7 +1,11 @@
 Namespace Global.Brinofen.Forecasting.BusinessObjects
 
-    Public Enum ForecastFilterFunction
-        Average = 0
-    End Enum
+    Public Class ForecastFilterFunction
+
+        Public Shared Property Average As String
+        Public Property HasValue As Boolean
+        Public Property Value As Decimal
+
+    End Class
 
 End Namespace

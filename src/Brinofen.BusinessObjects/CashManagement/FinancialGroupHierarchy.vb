@@ -4,7 +4,7 @@ Namespace Global.Brinofen.BusinessObjects.CashManagement
 
     Public Class FinancialGroupHierarchy
 
-        Public Property ParentFinancialGroupID As Long
+        Public Property ParentFinancialGroupID As Short
         Public Property SortOrder As Integer
         Public Property FinancialGroupID As Long
 
@@ -12,7 +12,7 @@ Namespace Global.Brinofen.BusinessObjects.CashManagement
         End Sub
 
         Public Sub New(ByVal reader As IDataReader)
-            ParentFinancialGroupID = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "ParentFinancialGroupID", Nothing)
+            ParentFinancialGroupID = MxDataUtility.TryGetValueFromReader(Of Short)(reader, "ParentFinancialGroupID", Nothing)
             SortOrder = MxDataUtility.TryGetValueFromReader(Of Integer)(reader, "SortOrder", Nothing)
             FinancialGroupID = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "FinancialGroupID", Nothing)
         End Sub

@@ -9,7 +9,7 @@ Namespace Global.Brinofen.BusinessObjects.CashManagement
         Public Property FgDescription As String
         Public Property FgOperation As String
         Public Property FgStatus As String
-        Public Property FgZoneID As Long
+        Public Property FgZoneID As Integer
 
         Public Sub New()
         End Sub
@@ -20,7 +20,7 @@ Namespace Global.Brinofen.BusinessObjects.CashManagement
             FgDescription = MxDataUtility.TryGetValueFromReader(Of String)(reader, "FgDescription", Nothing)
             FgOperation = MxDataUtility.TryGetValueFromReader(Of String)(reader, "FgOperation", Nothing)
             FgStatus = MxDataUtility.TryGetValueFromReader(Of String)(reader, "FgStatus", Nothing)
-            FgZoneID = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "FgZoneID", Nothing)
+            FgZoneID = MxDataUtility.TryGetValueFromReader(Of Integer)(reader, "FgZoneID", Nothing)
         End Sub
 
     End Class

@@ -4,6 +4,7 @@ Namespace Global.Brinofen.BusinessObjects.Projections
 
         Public Property [Date] As DateTime
         Public Property AmountOverride As String
+        Public Property EntityID As Long
 
     End Class
 
