@@ -11,7 +11,7 @@ Namespace Global.Brinofen.BusinessObjects
         Public Sub New()
         End Sub
 
-        Public Sub New(ByVal reader As IDataReader)
+        Public Sub New(ByVal reader As IDataReader, Optional ByVal includeLinkedObjectData As Boolean = False)
             Entity = MxDataUtility.TryGetValueFromReader(Of String)(reader, "Entity", Nothing)
         End Sub
 

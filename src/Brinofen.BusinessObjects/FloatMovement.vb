@@ -23,7 +23,7 @@ Namespace Global.Brinofen.BusinessObjects
         Public Sub New()
         End Sub
 
-        Public Sub New(ByVal reader As IDataReader)
+        Public Sub New(ByVal reader As IDataReader, Optional ByVal includeLinkedObjectData As Boolean = False)
             SyncId = MxDataUtility.TryGetValueFromReader(Of Guid)(reader, "SyncId", Nothing)
             EntityID = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "EntityID", Nothing)
             FloatMovementTypeID = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "FloatMovementTypeID", Nothing)
