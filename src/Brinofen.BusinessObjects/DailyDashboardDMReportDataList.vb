@@ -1,14 +1,16 @@
 Namespace Global.Brinofen.BusinessObjects
 
     Public Class DailyDashboardDMReportDataList
-        Inherits DataTable
+        Inherits List(Of DailyDashboardDMReportData)
 
 
         Public Sub New()
         End Sub
 
         Public Sub New(ByVal reader As IDataReader)
-            Load(reader)
+            While reader.Read()
+                Add(New DailyDashboardDMReportData(reader))
+            End While
         End Sub
 
     End Class

@@ -1,14 +1,16 @@
 Namespace Global.Brinofen.BusinessObjects
 
     Public Class DailyDashboardSalesList
-        Inherits DataTable
+        Inherits List(Of DailyDashboardSales)
 
 
         Public Sub New()
         End Sub
 
         Public Sub New(ByVal reader As IDataReader)
-            Load(reader)
+            While reader.Read()
+                Add(New DailyDashboardSales(reader))
+            End While
         End Sub
 
     End Class

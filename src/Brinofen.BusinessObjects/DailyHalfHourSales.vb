@@ -14,6 +14,17 @@ Namespace Global.Brinofen.BusinessObjects
         Public Property CalendarDay As String
         Public Property Count As Integer
         Public Shared Property CompareByDateTimeHour As String
+        Public Property EntityName As String
+        Public Property PeriodNo As String
+        Public Property StoreName As String
+        Public Property WeekEndingDate As DateTime
+        Public Property WeekEndDate As DateTime
+        Public Property ReportDate As DateTime
+        Public Property Forecast As String
+        Public Property FormatDate As String
+        Public Property ShowDetails As Boolean
+        Public Property IsSales As Integer
+        Public Property Entity As String
         Public Sub New()
         End Sub
 
@@ -27,6 +38,17 @@ Namespace Global.Brinofen.BusinessObjects
             HalfHour = MxDataUtility.TryGetValueFromRow(Of String)(row, "HalfHour", Nothing)
             CalendarDay = MxDataUtility.TryGetValueFromRow(Of String)(row, "CalendarDay", Nothing)
             Count = MxDataUtility.TryGetValueFromRow(Of Integer)(row, "Count", Nothing)
+            EntityName = MxDataUtility.TryGetValueFromRow(Of String)(row, "EntityName", Nothing)
+            PeriodNo = MxDataUtility.TryGetValueFromRow(Of String)(row, "PeriodNo", Nothing)
+            StoreName = MxDataUtility.TryGetValueFromRow(Of String)(row, "StoreName", Nothing)
+            WeekEndingDate = MxDataUtility.TryGetValueFromRow(Of DateTime)(row, "WeekEndingDate", Nothing)
+            WeekEndDate = MxDataUtility.TryGetValueFromRow(Of DateTime)(row, "WeekEndDate", Nothing)
+            ReportDate = MxDataUtility.TryGetValueFromRow(Of DateTime)(row, "ReportDate", Nothing)
+            Forecast = MxDataUtility.TryGetValueFromRow(Of String)(row, "Forecast", Nothing)
+            FormatDate = MxDataUtility.TryGetValueFromRow(Of String)(row, "FormatDate", Nothing)
+            ShowDetails = MxDataUtility.TryGetValueFromRow(Of Boolean)(row, "ShowDetails", Nothing)
+            IsSales = MxDataUtility.TryGetValueFromRow(Of Integer)(row, "IsSales", Nothing)
+            Entity = MxDataUtility.TryGetValueFromRow(Of String)(row, "Entity", Nothing)
         End Sub
 
     End Class

@@ -6,12 +6,34 @@ Namespace Global.Brinofen.BusinessObjects
 
         Public Property SortOrder As Integer
         Public Property RowHeading As String
+        Public Property EntityName As String
+        Public Property StoreName As String
+        Public Property WeekEndingDate As DateTime
+        Public Property WeekEndDate As DateTime
+        Public Property PeriodNo As String
+        Public Property ReportDate As DateTime
+        Public Property Forecast As String
+        Public Property FormatDate As String
+        Public Property ShowDetails As Boolean
+        Public Property IsSales As Integer
+        Public Property Entity As String
         Public Sub New()
         End Sub
 
         Public Sub New(ByVal row As DataRow)
             SortOrder = MxDataUtility.TryGetValueFromRow(Of Integer)(row, "SortOrder", Nothing)
             RowHeading = MxDataUtility.TryGetValueFromRow(Of String)(row, "RowHeading", Nothing)
+            EntityName = MxDataUtility.TryGetValueFromRow(Of String)(row, "EntityName", Nothing)
+            StoreName = MxDataUtility.TryGetValueFromRow(Of String)(row, "StoreName", Nothing)
+            WeekEndingDate = MxDataUtility.TryGetValueFromRow(Of DateTime)(row, "WeekEndingDate", Nothing)
+            WeekEndDate = MxDataUtility.TryGetValueFromRow(Of DateTime)(row, "WeekEndDate", Nothing)
+            PeriodNo = MxDataUtility.TryGetValueFromRow(Of String)(row, "PeriodNo", Nothing)
+            ReportDate = MxDataUtility.TryGetValueFromRow(Of DateTime)(row, "ReportDate", Nothing)
+            Forecast = MxDataUtility.TryGetValueFromRow(Of String)(row, "Forecast", Nothing)
+            FormatDate = MxDataUtility.TryGetValueFromRow(Of String)(row, "FormatDate", Nothing)
+            ShowDetails = MxDataUtility.TryGetValueFromRow(Of Boolean)(row, "ShowDetails", Nothing)
+            IsSales = MxDataUtility.TryGetValueFromRow(Of Integer)(row, "IsSales", Nothing)
+            Entity = MxDataUtility.TryGetValueFromRow(Of String)(row, "Entity", Nothing)
         End Sub
 
     End Class

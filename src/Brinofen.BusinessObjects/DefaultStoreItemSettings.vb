@@ -7,7 +7,7 @@ Namespace Global.Brinofen.BusinessObjects
         Public Property TaxableFlag As Short
         Public Property PurchaseUnit As String
         Public Property StocktakeUnit1 As String
-        Public Property ReportingUnitID As Brinofen.BusinessObjects.UnitOfMeasure
+        Public Property ReportingUnitID As Long
         Public Property ItemID As Long
         Public Property InventoryUnitCost As Decimal
         Public Property EasyOrderFlag As Boolean
@@ -38,6 +38,7 @@ Namespace Global.Brinofen.BusinessObjects
         Public Property IsKeyItem As Boolean
         Public Property ProcessingTime As DateTime
         Public Property UseProcessingTime As Boolean
+        Public Property StocktakeUnit1ID As Short
 
         Public Sub New()
         End Sub
@@ -46,6 +47,7 @@ Namespace Global.Brinofen.BusinessObjects
             TaxableFlag = MxDataUtility.TryGetValueFromReader(Of Short)(reader, "TaxableFlag", Nothing)
             PurchaseUnit = MxDataUtility.TryGetValueFromReader(Of String)(reader, "PurchaseUnit", Nothing)
             StocktakeUnit1 = MxDataUtility.TryGetValueFromReader(Of String)(reader, "StocktakeUnit1", Nothing)
+            ReportingUnitID = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "ReportingUnitID", Nothing)
             ItemID = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "ItemID", Nothing)
             InventoryUnitCost = MxDataUtility.TryGetValueFromReader(Of Decimal)(reader, "InventoryUnitCost", Nothing)
             EasyOrderFlag = MxDataUtility.TryGetValueFromReader(Of Boolean)(reader, "EasyOrderFlag", Nothing)
@@ -76,6 +78,7 @@ Namespace Global.Brinofen.BusinessObjects
             IsKeyItem = MxDataUtility.TryGetValueFromReader(Of Boolean)(reader, "IsKeyItem", Nothing)
             ProcessingTime = MxDataUtility.TryGetValueFromReader(Of DateTime)(reader, "ProcessingTime", Nothing)
             UseProcessingTime = MxDataUtility.TryGetValueFromReader(Of Boolean)(reader, "UseProcessingTime", Nothing)
+            StocktakeUnit1ID = MxDataUtility.TryGetValueFromReader(Of Short)(reader, "StocktakeUnit1ID", Nothing)
         End Sub
 
     End Class

@@ -4,7 +4,7 @@ Namespace Global.Brinofen.BusinessObjects
 
     Public Class DirectDebitBatch
 
-        Public Property AccountsLinkID As TKey
+        Public Property AccountsLinkID As Long
         Public Property TransactionDirectDebitTotalID As Long
         Public Property Title As String
 
@@ -12,6 +12,7 @@ Namespace Global.Brinofen.BusinessObjects
         End Sub
 
         Public Sub New(ByVal reader As IDataReader, Optional ByVal includeLinkedObjectData As Boolean = False)
+            AccountsLinkID = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "AccountsLinkID", Nothing)
             TransactionDirectDebitTotalID = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "TransactionDirectDebitTotalID", Nothing)
             Title = MxDataUtility.TryGetValueFromReader(Of String)(reader, "Title", Nothing)
         End Sub

@@ -26,6 +26,9 @@ Namespace Global.Brinofen.BusinessObjects
         Public Property UserEntityID As Long
         Public Property UserEntityList As EntityUserList
         Public Property OperatorId As Long
+        Public Property PrimaryPayRate As Decimal
+        Public Property AllowBlankPassword As Boolean
+        Public Property RemoveUnassignedEntities As Boolean
         Public Property MultiStoreNumberList As New List(Of String)
         Public Property MultiEntityIDList As New List(Of Long)
         Public Property MultiJobList As New List(Of EmployeeJob)
@@ -45,6 +48,7 @@ Namespace Global.Brinofen.BusinessObjects
             PrimarySchedulePayScaleType = Field(Of String)("PrimarySchedulePayScaleType")
             PosID = Field(Of Long)("PosID")
             PersonID = Field(Of Long)("PersonID")
+            PrimaryPayRate = Field(Of Decimal?)("PrimaryPayRate").GetValueOrDefault(Decimal.MinValue)
         End Sub
 
     End Class

@@ -1,7 +1,7 @@
 Namespace Global.Brinofen.BusinessObjects
 
     Public Class EnterpriseOrderDetailList
-        Inherits DataTable
+        Inherits List(Of EnterpriseOrderDetail)
 
     End Class
 

@@ -7,9 +7,9 @@ Namespace Global.Brinofen.BusinessObjects
         Public Property EntityID As Long
         Public Property DateKey As String
         Public Property ExtraKey As String
-        Public Property FloatValue As Decimal
-        Public Property IntegerValue As Decimal
-        Public Property MoneyValue As Decimal
+        Public Property FloatValue As Integer
+        Public Property IntegerValue As Integer
+        Public Property MoneyValue As Integer
         Public Property StringValue As String
 
         Public Sub New()
@@ -19,9 +19,9 @@ Namespace Global.Brinofen.BusinessObjects
             EntityID = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "EntityID", Nothing)
             DateKey = MxDataUtility.TryGetValueFromReader(Of String)(reader, "DateKey", Nothing)
             ExtraKey = MxDataUtility.TryGetValueFromReader(Of String)(reader, "ExtraKey", Nothing)
-            FloatValue = MxDataUtility.TryGetValueFromReader(Of Decimal)(reader, "FloatValue", Nothing)
-            IntegerValue = MxDataUtility.TryGetValueFromReader(Of Decimal)(reader, "IntegerValue", Nothing)
-            MoneyValue = MxDataUtility.TryGetValueFromReader(Of Decimal)(reader, "MoneyValue", Nothing)
+            FloatValue = MxDataUtility.TryGetValueFromReader(Of Integer)(reader, "FloatValue", Nothing)
+            IntegerValue = MxDataUtility.TryGetValueFromReader(Of Integer)(reader, "IntegerValue", Nothing)
+            MoneyValue = MxDataUtility.TryGetValueFromReader(Of Integer)(reader, "MoneyValue", Nothing)
             StringValue = MxDataUtility.TryGetValueFromReader(Of String)(reader, "StringValue", Nothing)
         End Sub
 

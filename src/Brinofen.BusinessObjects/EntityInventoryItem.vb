@@ -1,17 +1,14 @@
-Imports MMS.Utilities
-
 Namespace Global.Brinofen.BusinessObjects
 
+    ''' <summary>An entity item as the multi-store item setup lists it, with the name of its first stock-take unit.</summary>
     Public Class EntityInventoryItem
-
-        Public Property StocktakeUnit1ID As Short
-        Public Property StockTakeUnit1 As Brinofen.BusinessObjects.UnitOfMeasure
+        Inherits EntityItem
 
         Public Sub New()
         End Sub
 
         Public Sub New(ByVal reader As IDataReader)
-            StocktakeUnit1ID = MxDataUtility.TryGetValueFromReader(Of Short)(reader, "StocktakeUnit1ID", Nothing)
+            MyBase.New(reader)
         End Sub
 
     End Class

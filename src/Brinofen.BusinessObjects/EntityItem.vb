@@ -2,7 +2,9 @@ Imports MMS.Utilities
 
 Namespace Global.Brinofen.BusinessObjects
 
+    ''' <summary>An item's settings at an entity: its units, levels, safety stock, counting and ordering settings.</summary>
     Public Class EntityItem
+        Inherits UOMConvertibleBase
 
         Public Enum EntityItemSafetyStock
             NumberOfUnits = 0
@@ -10,18 +12,16 @@ Namespace Global.Brinofen.BusinessObjects
 
         Public Property DistributorID As Long
         Public Property InventoryUnit As String
-        Public Property DisplayUnit As String
         Public Property UPTQty As Double
         Public Property SafetyStockAutoCalc As String
         Public Property ItemID As Long
-        Public Property UnitsToDisplay As Integer
         Public Property PurchaseUnit As String
         Public Property StockTakeUnit1 As String
         Public Property StocktakeUnit1ID As Short
         Public Property ReportingUnit As String
         Public Property ReportingUnitID As Short
-        Public Property SafetyStockNumber As String
-        Public Property SafetyStockUnit As String
+        Public Property SafetyStockNumber As Decimal
+        Public Property SafetyStockUnit As EntityItemSafetyStock
         Public Property StocktakeUnit2ID As Short
         Public Property InUse As String
         Public Property EntityID As Long
@@ -52,6 +52,8 @@ Namespace Global.Brinofen.BusinessObjects
         Public Property LastVendor As String
         Public Property ReceiveUnitID As Long
         Public Property CanSample As Boolean
+        Public Property TaxCodeID As Long
+        Public Property AutoOrderTypeID As Long
         Public Sub New()
         End Sub
 
@@ -100,6 +102,82 @@ Namespace Global.Brinofen.BusinessObjects
             LastVendor = MxDataUtility.TryGetValueFromRow(Of String)(row, "LastVendor", Nothing)
             ReceiveUnitID = MxDataUtility.TryGetValueFromRow(Of Long)(row, "ReceiveUnitID", Nothing)
             CanSample = MxDataUtility.TryGetValueFromRow(Of Boolean)(row, "CanSample", Nothing)
+            TaxCodeID = MxDataUtility.TryGetValueFromRow(Of Long)(row, "TaxCodeID", Nothing)
+            AutoOrderTypeID = MxDataUtility.TryGetValueFromRow(Of Long)(row, "AutoOrderTypeID", Nothing)
+        End Sub
+
+        Public Sub New(ByVal reader As IDataReader)
+            DistributorID = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "DistributorID", Nothing)
+            InventoryUnit = MxDataUtility.TryGetValueFromReader(Of String)(reader, "InventoryUnit", Nothing)
+            DisplayUnit = MxDataUtility.TryGetValueFromReader(Of String)(reader, "DisplayUnit", Nothing)
+            UPTQty = MxDataUtility.TryGetValueFromReader(Of Double)(reader, "UPTQty", Nothing)
+            SafetyStockAutoCalc = MxDataUtility.TryGetValueFromReader(Of String)(reader, "SafetyStockAutoCalc", Nothing)
+            ItemID = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "ItemID", Nothing)
+            UnitsToDisplay = MxDataUtility.TryGetValueFromReader(Of Integer)(reader, "UnitsToDisplay", Nothing)
+            PurchaseUnit = MxDataUtility.TryGetValueFromReader(Of String)(reader, "PurchaseUnit", Nothing)
+            StockTakeUnit1 = MxDataUtility.TryGetValueFromReader(Of String)(reader, "StockTakeUnit1", Nothing)
+            StocktakeUnit1ID = MxDataUtility.TryGetValueFromReader(Of Short)(reader, "StocktakeUnit1ID", Nothing)
+            ReportingUnit = MxDataUtility.TryGetValueFromReader(Of String)(reader, "ReportingUnit", Nothing)
+            ReportingUnitID = MxDataUtility.TryGetValueFromReader(Of Short)(reader, "ReportingUnitID", Nothing)
+            SafetyStockNumber = MxDataUtility.TryGetValueFromReader(Of String)(reader, "SafetyStockNumber", Nothing)
+            SafetyStockUnit = MxDataUtility.TryGetValueFromReader(Of String)(reader, "SafetyStockUnit", Nothing)
+            StocktakeUnit2ID = MxDataUtility.TryGetValueFromReader(Of Short)(reader, "StocktakeUnit2ID", Nothing)
+            InUse = MxDataUtility.TryGetValueFromReader(Of String)(reader, "InUse", Nothing)
+            EntityID = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "EntityID", Nothing)
+            PerformStockCount = MxDataUtility.TryGetValueFromReader(Of String)(reader, "PerformStockCount", Nothing)
+            CountTypeDefault = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "CountTypeDefault", Nothing)
+            CountTypeSpecific = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "CountTypeSpecific", Nothing)
+            DisableCountStkInvUnit = MxDataUtility.TryGetValueFromReader(Of String)(reader, "DisableCountStkInvUnit", Nothing)
+            DisableCountStkUnit2 = MxDataUtility.TryGetValueFromReader(Of String)(reader, "DisableCountStkUnit2", Nothing)
+            DisableCountStkUnit1 = MxDataUtility.TryGetValueFromReader(Of String)(reader, "DisableCountStkUnit1", Nothing)
+            DisableCountStkUnit4 = MxDataUtility.TryGetValueFromReader(Of String)(reader, "DisableCountStkUnit4", Nothing)
+            Waste = MxDataUtility.TryGetValueFromReader(Of String)(reader, "Waste", Nothing)
+            StocktakeUnit4ID = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "StocktakeUnit4ID", Nothing)
+            NewItemForCountLocation = MxDataUtility.TryGetValueFromReader(Of Boolean)(reader, "NewItemForCountLocation", Nothing)
+            YieldCorrectionFactor = MxDataUtility.TryGetValueFromReader(Of Decimal)(reader, "YieldCorrectionFactor", Nothing)
+            InventoryUnitCost = MxDataUtility.TryGetValueFromReader(Of Decimal)(reader, "InventoryUnitCost", Nothing)
+            UPTAutoCalc = MxDataUtility.TryGetValueFromReader(Of String)(reader, "UPTAutoCalc", Nothing)
+            UPTImported = MxDataUtility.TryGetValueFromReader(Of Boolean)(reader, "UPTImported", Nothing)
+            StandardCost = MxDataUtility.TryGetValueFromReader(Of Decimal)(reader, "StandardCost", Nothing)
+            OrderCategoryID = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "OrderCategoryID", Nothing)
+            Transferable = MxDataUtility.TryGetValueFromReader(Of String)(reader, "Transferable", Nothing)
+            EasyOrderFlag = MxDataUtility.TryGetValueFromReader(Of Boolean)(reader, "EasyOrderFlag", Nothing)
+            MinLevel_qty = MxDataUtility.TryGetValueFromReader(Of Decimal)(reader, "MinLevel_qty", Nothing)
+            MaxLevel_qty = MxDataUtility.TryGetValueFromReader(Of Decimal)(reader, "MaxLevel_qty", Nothing)
+            ReorderLevel_qty = MxDataUtility.TryGetValueFromReader(Of Decimal)(reader, "ReorderLevel_qty", Nothing)
+            ForecastSimilarItemID = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "ForecastSimilarItemID", Nothing)
+            IntroductionDate = MxDataUtility.TryGetValueFromReader(Of DateTime)(reader, "IntroductionDate", Nothing)
+            DiscontinueDate = MxDataUtility.TryGetValueFromReader(Of DateTime)(reader, "DiscontinueDate", Nothing)
+            LastVendor = MxDataUtility.TryGetValueFromReader(Of String)(reader, "LastVendor", Nothing)
+            ReceiveUnitID = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "ReceiveUnitID", Nothing)
+            CanSample = MxDataUtility.TryGetValueFromReader(Of Boolean)(reader, "CanSample", Nothing)
+            TaxCodeID = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "TaxCodeID", Nothing)
+            AutoOrderTypeID = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "AutoOrderTypeID", Nothing)
+        End Sub
+
+        ''' <summary>Quantities are stored in the InventoryUnit.</summary>
+        Public Overrides Property BaseUnit As String
+            Get
+                Return InventoryUnit
+            End Get
+            Set(value As String)
+                InventoryUnit = value
+            End Set
+        End Property
+
+        ''' <summary>Base units to display units, rounded to UnitsToDisplay decimals.</summary>
+        Public Overrides Sub ConvertToDisplayUnits()
+            MinLevel_qty = Math.Round(MinLevel_qty * ConversionRate, UnitsToDisplay)
+            MaxLevel_qty = Math.Round(MaxLevel_qty * ConversionRate, UnitsToDisplay)
+            ReorderLevel_qty = Math.Round(ReorderLevel_qty * ConversionRate, UnitsToDisplay)
+            If SafetyStockUnit = EntityItemSafetyStock.NumberOfUnits Then SafetyStockNumber = Math.Round(SafetyStockNumber * ConversionRate, UnitsToDisplay)
+        End Sub
+
+        Public Overrides Sub ConvertToBaseUnits()
+            MinLevel_qty = MinLevel_qty / ConversionRate
+            MaxLevel_qty = MaxLevel_qty / ConversionRate
+            ReorderLevel_qty = ReorderLevel_qty / ConversionRate
+            If SafetyStockUnit = EntityItemSafetyStock.NumberOfUnits Then SafetyStockNumber = SafetyStockNumber / ConversionRate
         End Sub
 
     End Class

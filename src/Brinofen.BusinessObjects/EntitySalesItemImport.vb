@@ -10,11 +10,11 @@ Namespace Global.Brinofen.BusinessObjects
         Public Property Zone As String
         Public Property ZoneID As Integer
         Public Property Status As String
-        Public Property InUse As String
+        Public Property InUse As Integer
         Public Property Taxable As String
-        Public Property IsTaxable As Boolean
+        Public Property IsTaxable As Integer
         Public Property Waste As String
-        Public Property IsWaste As Boolean
+        Public Property IsWaste As Integer
         Public Sub New(ByVal values As IDictionary)
             MyBase.New(values)
             ItemCode = Field(Of String)("ItemCode")

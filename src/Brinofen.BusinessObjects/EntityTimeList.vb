@@ -1,7 +1,7 @@
 Namespace Global.Brinofen.BusinessObjects
 
     Public Class EntityTimeList
-        Inherits List(Of EntityTime)
+        Inherits DataTable
 
     End Class
 

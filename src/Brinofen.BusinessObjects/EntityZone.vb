@@ -4,15 +4,19 @@ Namespace Global.Brinofen.BusinessObjects
 
     Public Class EntityZone
 
-        Public Property ZoneID As TKey
-        Public Property EntityID As TKey
+        Public Property ZoneID As Long
+        Public Property EntityID As Long
         Public Property Entity As String
+        Public Property StoreNumber As String
 
         Public Sub New()
         End Sub
 
         Public Sub New(ByVal reader As IDataReader, Optional ByVal includeLinkedObjectData As Boolean = False)
+            ZoneID = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "ZoneID", Nothing)
+            EntityID = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "EntityID", Nothing)
             Entity = MxDataUtility.TryGetValueFromReader(Of String)(reader, "Entity", Nothing)
+            StoreNumber = MxDataUtility.TryGetValueFromReader(Of String)(reader, "StoreNumber", Nothing)
         End Sub
 
     End Class

@@ -1,10 +1,12 @@
+Imports RENVATEC.Utilities
+
 Namespace Global.Brinofen.BusinessObjects
 
     ''' <summary>The outcome of one action on one object; the Reference slots carry what the caller packs into them.</summary>
     Public Class ExecutionStatus
 
         Public Property ExecutionCode As ExecutionStatusCode
-        Public Property ExecutionState As FulfillmentState
+        Public Property ExecutionState As State
         Public Property ExecutionText As String
         Public Property ObjectType As Type
         Public Property ObjectID As Long

@@ -1,14 +1,16 @@
 Namespace Global.Brinofen.BusinessObjects
 
     Public Class ExportEntityAccSystemList
-        Inherits DataTable
+        Inherits List(Of ExportEntityAccSystem)
 
 
         Public Sub New()
         End Sub
 
         Public Sub New(ByVal reader As IDataReader)
-            Load(reader)
+            While reader.Read()
+                Add(New ExportEntityAccSystem(reader))
+            End While
         End Sub
 
     End Class

@@ -1,9 +1,8 @@
 Namespace Global.Brinofen.BusinessObjects
 
+    ''' <summary>The XSLT script of an export; cached apart from the other kinds by its type name and id.</summary>
     Public Class ExportXsltScript
-
-        Public Property Id As Long
-        Public Property XmlReader As String
+        Inherits XsltScript
 
     End Class
 

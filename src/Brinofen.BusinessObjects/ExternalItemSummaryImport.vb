@@ -24,6 +24,7 @@ Namespace Global.Brinofen.BusinessObjects
         Public Property ImportMapSourceID As Long
         Public Property ImportEntityID As Long
         Public Property ImportCacheKeyExtras As String
+        Public Property StoreNumber As String
         Public Sub New(ByVal values As IDictionary)
             MyBase.New(values)
             BeginQuantity = Field(Of Decimal)("BeginQuantity")
@@ -44,6 +45,7 @@ Namespace Global.Brinofen.BusinessObjects
             ActualCost = Field(Of Decimal)("ActualCost")
             ExternalItemSummaryID = Field(Of Long)("ExternalItemSummaryID")
             ExternalLinkID = Field(Of Long)("ExternalLinkID")
+            StoreNumber = Field(Of String)("StoreNumber")
         End Sub
 
     End Class

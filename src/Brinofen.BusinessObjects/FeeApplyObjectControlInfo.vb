@@ -3,8 +3,8 @@ Namespace Global.Brinofen.BusinessObjects
     Public Class FeeApplyObjectControlInfo
 
         Public Property SubtractValue As Decimal
-        Public Property FormulaName As TKey
-        Public Property ControlInfoID As TKey
+        Public Property FormulaName As String
+        Public Property ControlInfoID As Long
 
     End Class
 

@@ -4,6 +4,8 @@ Namespace Global.Brinofen.BusinessObjects
 
         Public Property IncludeFeesInPayment As Boolean
         Public Property IncludeInvoicesInPayment As Boolean
+        Public Property PolledSalesThreshold As Decimal
+        Public Property IncludeInvoiceStepInBA As Boolean
 
     End Class
 

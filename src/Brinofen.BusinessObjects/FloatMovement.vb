@@ -2,6 +2,7 @@ Imports MMS.Utilities
 
 Namespace Global.Brinofen.BusinessObjects
 
+    <Serializable()>
     Public Class FloatMovement
 
         Public Property SyncId As Guid

@@ -1,5 +1,6 @@
 Namespace Global.Brinofen.BusinessObjects
 
+    <Serializable()>
     Public Class FloatMovementRecord
 
         Public Property Summary As FloatMovementSummary

@@ -1,14 +1,16 @@
 Namespace Global.Brinofen.BusinessObjects
 
     Public Class FoodOpportunityList
-        Inherits DataTable
+        Inherits List(Of FoodOpportunity)
 
 
         Public Sub New()
         End Sub
 
         Public Sub New(ByVal reader As IDataReader)
-            Load(reader)
+            While reader.Read()
+                Add(New FoodOpportunity(reader))
+            End While
         End Sub
 
     End Class

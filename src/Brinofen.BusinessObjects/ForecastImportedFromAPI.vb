@@ -1,5 +1,6 @@
 Namespace Global.Brinofen.BusinessObjects
 
+    <Serializable()>
     Public Class ForecastImportedFromAPI
 
         Public Property StoreNumber As String

@@ -1,5 +1,6 @@
 Namespace Global.Brinofen.BusinessObjects
 
+    <Serializable()>
     Public Class ForecastManagerEditOverwritten
 
         Public Property StoreName As String

@@ -9,6 +9,7 @@ Namespace Global.Brinofen.BusinessObjects
         Public Property Version As Integer
         Public Property Contents As String
         Public Property ZoomFactor As Decimal
+        Public Property DateKey As String
 
         Public Sub New()
         End Sub
@@ -19,6 +20,7 @@ Namespace Global.Brinofen.BusinessObjects
             Version = MxDataUtility.TryGetValueFromReader(Of Integer)(reader, "Version", Nothing)
             Contents = MxDataUtility.TryGetValueFromReader(Of String)(reader, "Contents", Nothing)
             ZoomFactor = MxDataUtility.TryGetValueFromReader(Of Decimal)(reader, "ZoomFactor", Nothing)
+            DateKey = MxDataUtility.TryGetValueFromReader(Of String)(reader, "DateKey", Nothing)
         End Sub
 
     End Class

@@ -1,17 +1,18 @@
+Imports MMS.Utilities
+
 Namespace Global.Brinofen.BusinessObjects
 
-    Public Class FulfillmentState
-
-        Public Property Backorder As String
-        Public Property Committed As String
-        Public Property Ordered As String
-        Public Property InProgress As String
-        Public Property Packing As String
-        Public Property Complete As String
-        Public Property Rejected As String
-        Public Property Released As String
-        Public Property Approved As Boolean
-
-    End Class
+    ''' <summary>Where a fulfilment order or order line is in its workflow; the value is stored as its status code.</summary>
+    Public Enum FulfillmentState As Short
+        <EnumDescription("Ordered")> Ordered = 0
+        <EnumDescription("Approved")> Approved = 1
+        <EnumDescription("Rejected")> Rejected = 2
+        <EnumDescription("Released")> Released = 3
+        <EnumDescription("Committed")> Committed = 4
+        <EnumDescription("Backorder")> Backorder = 5
+        <EnumDescription("In Progress")> InProgress = 6
+        <EnumDescription("Packing")> Packing = 7
+        <EnumDescription("Complete")> Complete = 8
+    End Enum
 
 End Namespace

@@ -1,14 +1,16 @@
 Namespace Global.Brinofen.BusinessObjects
 
     Public Class HODetailedWasteList
-        Inherits DataTable
+        Inherits List(Of HODetailedWaste)
 
 
         Public Sub New()
         End Sub
 
         Public Sub New(ByVal table As DataTable)
-            Merge(table)
+            For Each row As DataRow In table.Rows
+                Add(New HODetailedWaste(row))
+            Next
         End Sub
 
     End Class

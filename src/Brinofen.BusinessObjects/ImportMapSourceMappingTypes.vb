@@ -12,7 +12,8 @@ Namespace Global.Brinofen.BusinessObjects
         SalesItemDepartment = 8
         SalesItemCategory = 9
         EntityGroup = 10
-        Store = 11
+        Item = 11
+        Store = 12
     End Enum
 
 End Namespace

@@ -1,10 +1,8 @@
 Namespace Global.Brinofen.BusinessObjects
 
+    ''' <summary>The XSLT script of a data import; cached apart from the other kinds by its type name and id.</summary>
     Public Class ImportXsltScript
-
-        Public Property Id As Long
-        Public Property XmlReader As String
-        Public Property XmlResolver As String
+        Inherits XsltScript
 
     End Class
 

@@ -1,14 +1,16 @@
 Namespace Global.Brinofen.BusinessObjects
 
     Public Class InventoryActivityList
-        Inherits DataTable
+        Inherits List(Of InventoryActivity)
 
 
         Public Sub New()
         End Sub
 
         Public Sub New(ByVal reader As IDataReader)
-            Load(reader)
+            While reader.Read()
+                Add(New InventoryActivity(reader))
+            End While
         End Sub
 
     End Class

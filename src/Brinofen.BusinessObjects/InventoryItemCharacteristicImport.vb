@@ -4,7 +4,7 @@ Namespace Global.Brinofen.BusinessObjects
         Inherits ImportRecordBase
 
         Public Property InventoryItemCode As String
-        Public Property ItemID As Item
+        Public Property ItemID As Long
         Public Sub New(ByVal values As IDictionary)
             MyBase.New(values)
             InventoryItemCode = Field(Of String)("InventoryItemCode")

@@ -83,6 +83,7 @@ Namespace Global.Brinofen.BusinessObjects
         Public Property ItemID As Long
         Public Property ZeroLineOnDeliveryFlag As Boolean
         Public Property BOMImportHash As String
+        Public Property StocktakeUnit1ID As Short
 
         Public Sub New()
         End Sub
@@ -167,6 +168,7 @@ Namespace Global.Brinofen.BusinessObjects
             ItemID = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "ItemID", Nothing)
             ZeroLineOnDeliveryFlag = MxDataUtility.TryGetValueFromReader(Of Boolean)(reader, "ZeroLineOnDeliveryFlag", Nothing)
             BOMImportHash = MxDataUtility.TryGetValueFromReader(Of String)(reader, "BOMImportHash", Nothing)
+            StocktakeUnit1ID = MxDataUtility.TryGetValueFromReader(Of Short)(reader, "StocktakeUnit1ID", Nothing)
         End Sub
 
     End Class

@@ -1,14 +1,16 @@
 Namespace Global.Brinofen.BusinessObjects
 
     Public Class ItemDeliveryList
-        Inherits DataTable
+        Inherits List(Of ItemDelivery)
 
 
         Public Sub New()
         End Sub
 
         Public Sub New(ByVal reader As IDataReader)
-            Load(reader)
+            While reader.Read()
+                Add(New ItemDelivery(reader))
+            End While
         End Sub
 
     End Class

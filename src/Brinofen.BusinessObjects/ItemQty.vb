@@ -2,7 +2,9 @@ Imports MMS.Utilities
 
 Namespace Global.Brinofen.BusinessObjects
 
+    ''' <summary>An item's quantities at an entity: available stock and its build-to, minimum, maximum and reorder levels.</summary>
     Public Class ItemQty
+        Inherits UOMConvertibleBase
 
         Public Property fAvailable_qty As Decimal
         Public Property EntityID As Long
@@ -23,6 +25,23 @@ Namespace Global.Brinofen.BusinessObjects
             MinLevel_qty = MxDataUtility.TryGetValueFromReader(Of Decimal)(reader, "MinLevel_qty", Nothing)
             MaxLevel_qty = MxDataUtility.TryGetValueFromReader(Of Decimal)(reader, "MaxLevel_qty", Nothing)
             ReorderLevel_qty = MxDataUtility.TryGetValueFromReader(Of Decimal)(reader, "ReorderLevel_qty", Nothing)
+        End Sub
+
+        ''' <summary>Base units to display units, rounded to UnitsToDisplay decimals.</summary>
+        Public Overrides Sub ConvertToDisplayUnits()
+            fAvailable_qty = Math.Round(fAvailable_qty * ConversionRate, UnitsToDisplay)
+            BuildToLevel_qty = Math.Round(BuildToLevel_qty * ConversionRate, UnitsToDisplay)
+            MinLevel_qty = Math.Round(MinLevel_qty * ConversionRate, UnitsToDisplay)
+            MaxLevel_qty = Math.Round(MaxLevel_qty * ConversionRate, UnitsToDisplay)
+            ReorderLevel_qty = Math.Round(ReorderLevel_qty * ConversionRate, UnitsToDisplay)
+        End Sub
+
+        Public Overrides Sub ConvertToBaseUnits()
+            fAvailable_qty = fAvailable_qty / ConversionRate
+            BuildToLevel_qty = BuildToLevel_qty / ConversionRate
+            MinLevel_qty = MinLevel_qty / ConversionRate
+            MaxLevel_qty = MaxLevel_qty / ConversionRate
+            ReorderLevel_qty = ReorderLevel_qty / ConversionRate
         End Sub
 
     End Class

@@ -1,14 +1,16 @@
 Namespace Global.Brinofen.BusinessObjects
 
     Public Class ItemRecipeUsageList
-        Inherits DataTable
+        Inherits List(Of ItemRecipeUsage)
 
 
         Public Sub New()
         End Sub
 
         Public Sub New(ByVal reader As IDataReader)
-            Load(reader)
+            While reader.Read()
+                Add(New ItemRecipeUsage(reader))
+            End While
         End Sub
 
     End Class

@@ -1,14 +1,16 @@
 Namespace Global.Brinofen.BusinessObjects
 
     Public Class ItemTransferInList
-        Inherits DataTable
+        Inherits List(Of ItemTransferIn)
 
 
         Public Sub New()
         End Sub
 
         Public Sub New(ByVal reader As IDataReader)
-            Load(reader)
+            While reader.Read()
+                Add(New ItemTransferIn(reader))
+            End While
         End Sub
 
     End Class

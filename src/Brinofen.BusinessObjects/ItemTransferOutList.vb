@@ -1,14 +1,16 @@
 Namespace Global.Brinofen.BusinessObjects
 
     Public Class ItemTransferOutList
-        Inherits DataTable
+        Inherits List(Of ItemTransferOut)
 
 
         Public Sub New()
         End Sub
 
         Public Sub New(ByVal reader As IDataReader)
-            Load(reader)
+            While reader.Read()
+                Add(New ItemTransferOut(reader))
+            End While
         End Sub
 
     End Class

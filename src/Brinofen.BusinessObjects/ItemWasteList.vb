@@ -1,14 +1,16 @@
 Namespace Global.Brinofen.BusinessObjects
 
     Public Class ItemWasteList
-        Inherits DataTable
+        Inherits List(Of ItemWaste)
 
 
         Public Sub New()
         End Sub
 
         Public Sub New(ByVal reader As IDataReader)
-            Load(reader)
+            While reader.Read()
+                Add(New ItemWaste(reader))
+            End While
         End Sub
 
     End Class

@@ -1,6 +1,11 @@
 Namespace Global.Brinofen.BusinessObjects
 
     Public Class LabourHoursImport
+        Inherits ImportRecordBase
+
+        Public Sub New(ByVal values As IDictionary)
+            MyBase.New(values)
+        End Sub
 
     End Class
 

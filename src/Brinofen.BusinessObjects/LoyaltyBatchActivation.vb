@@ -1,5 +1,6 @@
 Namespace Global.Brinofen.BusinessObjects
 
+    <Serializable()>
     Public Class LoyaltyBatchActivation
 
         Public Property BatchID As Long

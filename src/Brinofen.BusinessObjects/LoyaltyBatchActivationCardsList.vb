@@ -1,7 +1,8 @@
 Namespace Global.Brinofen.BusinessObjects
 
+    <Serializable()>
     Public Class LoyaltyBatchActivationCardsList
-        Inherits DataTable
+        Inherits List(Of LoyaltyBatchActivationCards)
 
     End Class
 

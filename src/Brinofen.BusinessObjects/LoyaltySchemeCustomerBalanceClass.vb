@@ -1,5 +1,6 @@
 Namespace Global.Brinofen.BusinessObjects
 
+    <Serializable()>
     Public Class LoyaltySchemeCustomerBalanceClass
 
         Public Property Reason As String

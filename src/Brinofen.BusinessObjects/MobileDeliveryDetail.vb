@@ -1,5 +1,6 @@
 Namespace Global.Brinofen.BusinessObjects
 
+    <Serializable()>
     Public Class MobileDeliveryDetail
 
         Public Property ReturnedQuantity As Decimal

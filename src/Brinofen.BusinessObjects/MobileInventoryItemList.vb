@@ -1,14 +1,16 @@
 Namespace Global.Brinofen.BusinessObjects
 
     Public Class MobileInventoryItemList
-        Inherits DataTable
+        Inherits List(Of MobileInventoryItem)
 
 
         Public Sub New()
         End Sub
 
         Public Sub New(ByVal reader As IDataReader)
-            Load(reader)
+            While reader.Read()
+                Add(New MobileInventoryItem(reader))
+            End While
         End Sub
 
     End Class

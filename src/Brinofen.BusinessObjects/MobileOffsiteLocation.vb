@@ -1,5 +1,6 @@
 Namespace Global.Brinofen.BusinessObjects
 
+    <Serializable()>
     Public Class MobileOffsiteLocation
 
         Public Property Active As Boolean

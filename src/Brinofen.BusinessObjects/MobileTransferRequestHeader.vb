@@ -1,5 +1,6 @@
 Namespace Global.Brinofen.BusinessObjects
 
+    <Serializable()>
     Public Class MobileTransferRequestHeader
 
         Public Property TransferDirection As String

@@ -2,16 +2,24 @@ Namespace Global.Brinofen.BusinessObjects
 
     Public Class MxCustomisation
 
+        ''' <summary>The customisable functions whose per-entity settings CustomisationService reads.</summary>
         Public Enum CustomisationFunction
-            AllowDuplicateVendorsInterchanges = 0
-            ClubToHO_PettyCashCollected_Update_HOClerkAuth = 1
-            ControllerDjisGraphDisplay = 2
-            Employee_CanUpdatePrimaryStore = 3
-            ItemTransferImportMapping = 4
-            LikeStores = 5
-            PurchaseProductSelection = 6
-            SupplyOrderHeaderAddSupplierCode = 7
-            ZoneTypesToUse = 8
+            AllowDuplicateVendorsInterchanges
+            ClubToHO_PettyCashCollected_Update_HOClerkAuth
+            ControllerDjisGraphDisplay
+            Employee_CanUpdatePrimaryStore
+            ForecastAdjustmentNumberOfQueues
+            HOMenuUseIndentedViewForAllEntitiesOnVendorPages
+            ItemTransferImportMapping
+            LikeStores
+            MessageQueuingQueueCount
+            PurchaseOrderLongDescriptionFromVendorItem
+            PurchaseProductSelection
+            SOEZOrderCustomisationFlag
+            SOZImportUseItemDescription
+            SuggestedOrderUseCubeBasedForecast
+            SupplyOrderHeaderAddSupplierCode
+            ZoneTypesToUse
         End Enum
 
     End Class

@@ -1,5 +1,6 @@
 Namespace Global.Brinofen.BusinessObjects
 
+    <Serializable()>
     Public Class OfflineBankingRecord
 
         Public Property BankingHeader As Brinofen.BusinessObjects.Banking

@@ -1,5 +1,6 @@
 Namespace Global.Brinofen.BusinessObjects
 
+    <Serializable()>
     Public Class OfflineCashupRecord
 
         Public Property CashCount As CashCount

@@ -15,7 +15,7 @@ Namespace Global.Brinofen.Forecasting.BusinessObjects
         Public Property [ReadOnly] As Boolean
         Public Property ForecastBasis As String
         Public Property MetricDetail As New List(Of MetricDetail)
-        Public Property SalesItemDetail As New List(Of SalesItemDetail)
+        Public Property SalesItemDetail As New List(Of ForecastSalesItemDetail)
         Public Property InventoryItemDetail As New List(Of InventoryItemDetail)
 
     End Class

@@ -1,5 +1,6 @@
 Namespace Global.Brinofen.QUAREBEX.BusinessObjects
 
+    <Serializable()>
     Public Class OnAccountSalePolling
 
         Public Property EntityId As Long

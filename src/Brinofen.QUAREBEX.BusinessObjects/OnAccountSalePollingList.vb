@@ -1,5 +1,6 @@
 Namespace Global.Brinofen.QUAREBEX.BusinessObjects
 
+    <Serializable()>
     Public Class OnAccountSalePollingList
         Inherits List(Of OnAccountSalePolling)
 

@@ -1,16 +1,14 @@
 Namespace Global.Brinofen.BusinessObjects.CashManagement
 
     Public Class FinancialGroupMemberList
-        Inherits List(Of FinancialGroupMember)
+        Inherits DataTable
 
 
         Public Sub New()
         End Sub
 
         Public Sub New(ByVal reader As IDataReader)
-            While reader.Read()
-                Add(New FinancialGroupMember(reader))
-            End While
+            Load(reader)
         End Sub
 
     End Class

@@ -1,5 +1,6 @@
 Namespace Global.Brinofen.BusinessObjects.Mobile
 
+    <Serializable()>
     Public Class MobileTransferHeader
 
         Public Property TransferDirection As String

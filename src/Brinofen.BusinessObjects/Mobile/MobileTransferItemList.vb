@@ -1,5 +1,6 @@
 Namespace Global.Brinofen.BusinessObjects.Mobile
 
+    <Serializable()>
     Public Class MobileTransferItemList
         Inherits DataTable
 

@@ -25,6 +25,17 @@ Namespace Global.Brinofen.BusinessObjects.Projections
         Public Property PromotionMirrorItemID As Long
         Public Property ActualMirrorStartDate As DateTime
         Public Property ActualMirrorEndDate As DateTime
+        Public Property AdjustmentType As String
+        Public Property Zone As String
+        Public Property AdjustmentStartDate As String
+        Public Property AdjustmentEndDate As String
+        Public Property AdjustmentPercentage As String
+        Public Property PromotionSalesItem As String
+        Public Property PromotionMirrorItem As String
+        Public Property MirrorStartDate As String
+        Public Property MirrorEndDate As String
+        Public Property BaseStoreNumber As String
+        Public Property ZoneID As Long
         Public Sub New(ByVal values As IDictionary)
             MyBase.New(values)
             [Date] = Field(Of DateTime)("Date")
@@ -38,6 +49,16 @@ Namespace Global.Brinofen.BusinessObjects.Projections
             PromotionMirrorItemID = Field(Of Long)("PromotionMirrorItemID")
             ActualMirrorStartDate = Field(Of DateTime)("ActualMirrorStartDate")
             ActualMirrorEndDate = Field(Of DateTime)("ActualMirrorEndDate")
+            AdjustmentType = Field(Of String)("AdjustmentType")
+            Zone = Field(Of String)("Zone")
+            AdjustmentStartDate = Field(Of String)("AdjustmentStartDate")
+            AdjustmentEndDate = Field(Of String)("AdjustmentEndDate")
+            AdjustmentPercentage = Field(Of String)("AdjustmentPercentage")
+            PromotionSalesItem = Field(Of String)("PromotionSalesItem")
+            PromotionMirrorItem = Field(Of String)("PromotionMirrorItem")
+            MirrorStartDate = Field(Of String)("MirrorStartDate")
+            MirrorEndDate = Field(Of String)("MirrorEndDate")
+            BaseStoreNumber = Field(Of String)("BaseStoreNumber")
         End Sub
 
     End Class

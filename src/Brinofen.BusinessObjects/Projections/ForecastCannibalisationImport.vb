@@ -1,12 +1,15 @@
 Namespace Global.Brinofen.BusinessObjects.Projections
 
-    Public Enum ForecastCannibalisationImport
-        PromotionName = 0
-        CannibalisedSalesItem = 1
-        AdjustmentPercentage = 2
-        MirrorStartDate = 3
-        MirrorEndDate = 4
-        Empty = 5
-    End Enum
+    Public Class ForecastCannibalisationImport
+        Inherits ImportRecordBase
+
+        Public Property CannibalisedSalesItemID As Long
+        Public Property ActualMirrorStartDate As DateTime
+        Public Property ActualAdjustmentPercentage As Decimal
+        Public Sub New(ByVal values As IDictionary)
+            MyBase.New(values)
+        End Sub
+
+    End Class
 
 End Namespace

@@ -1,5 +1,6 @@
 Namespace Global.Brinofen.BusinessObjects.Projections
 
+    <Serializable()>
     Public Class ForecastingAdjustmentScale
 
         Public Property Reason As String

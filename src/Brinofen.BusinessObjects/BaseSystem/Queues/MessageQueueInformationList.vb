@@ -1,7 +1,8 @@
 Namespace Global.Brinofen.BusinessObjects.BaseSystem.Queues
 
+    ''' <summary>Information about the message queues, one row per queue with the columns its query returns.</summary>
     Public Class MessageQueueInformationList
-        Inherits List(Of MessageQueueInformation)
+        Inherits DataTable
 
     End Class
 

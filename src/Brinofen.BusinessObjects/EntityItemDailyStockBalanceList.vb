@@ -1,8 +1,0 @@
-Namespace Global.Brinofen.BusinessObjects
-
-    Public Class EntityItemDailyStockBalanceList
-        Inherits DataTable
-
-    End Class
-
-End Namespace

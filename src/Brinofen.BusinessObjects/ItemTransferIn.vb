@@ -1,0 +1,20 @@
+Imports MMS.Utilities
+
+Namespace Global.Brinofen.BusinessObjects
+
+    Public Class ItemTransferIn
+
+        Public Property StocktakeUnit1ID As Short
+        Public Property StockTakeUnit1 As String
+
+        Public Sub New()
+        End Sub
+
+        Public Sub New(ByVal reader As IDataReader)
+            StocktakeUnit1ID = MxDataUtility.TryGetValueFromReader(Of Short)(reader, "StocktakeUnit1ID", Nothing)
+            StockTakeUnit1 = MxDataUtility.TryGetValueFromReader(Of String)(reader, "StockTakeUnit1", Nothing)
+        End Sub
+
+    End Class
+
+End Namespace

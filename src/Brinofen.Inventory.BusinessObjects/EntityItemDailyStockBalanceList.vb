@@ -1,0 +1,8 @@
+Namespace Global.Brinofen.Inventory.BusinessObjects
+
+    Public Class EntityItemDailyStockBalanceList
+        Inherits List(Of EntityItemDailyStockBalance)
+
+    End Class
+
+End Namespace
