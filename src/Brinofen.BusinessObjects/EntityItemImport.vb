@@ -54,6 +54,7 @@ Namespace Global.Brinofen.BusinessObjects
         Public Property SafetyStockValue As Decimal
         Public Property SafetyStockType As String
         Public Property DatabaseRecordAction As String
+        Public Property Sampling As String
         Public Sub New(ByVal values As IDictionary)
             MyBase.New(values)
             StoreNumber = Field(Of String)("StoreNumber")
@@ -93,6 +94,7 @@ Namespace Global.Brinofen.BusinessObjects
             IntroductionDate = Field(Of DateTime)("IntroductionDate")
             SafetyStockValue = Field(Of Decimal)("SafetyStockValue")
             SafetyStockType = Field(Of String)("SafetyStockType")
+            Sampling = Field(Of String)("Sampling")
         End Sub
 
     End Class

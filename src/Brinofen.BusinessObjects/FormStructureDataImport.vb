@@ -5,9 +5,13 @@ Namespace Global.Brinofen.BusinessObjects
 
         Public Property StoreNumber As String
         Public Property EntityId As Long
+        Public Property DateKey As String
+        Public Property ExtraKey As String
+        Public Property XmlData As String
         Public Sub New(ByVal values As IDictionary)
             MyBase.New(values)
             StoreNumber = Field(Of String)("StoreNumber")
+            XmlData = Field(Of String)("XmlData")
         End Sub
 
     End Class

@@ -1,4 +1,3 @@
-Imports MMS.Utilities
 Imports RENVATEC.Utilities
 
 Namespace Global.Brinofen.BusinessObjects

@@ -80,6 +80,16 @@ Namespace Global.Brinofen.BusinessObjects
         Public Property UpdateEntityItemDisableUnit4Count As Integer
         Public Property UpdateEntityItemStocktakeUnit4ID As Long
         Public Property UpdateEntityItemWaste As String
+        Public Property DefaultCost As Decimal
+        Public Property Transferable As String
+        Public Property Waste As String
+        Public Property DisableInventoryUnitCount As String
+        Public Property DisableInnerUnitCount As String
+        Public Property DisableOuterUnitCount As String
+        Public Property DisableUnit4Count As String
+        Public Property Sampling As String
+        Public Property UPTAutoCalc As String
+        Public Property SafetyStockAutoCalc As String
         Public Sub New(ByVal values As IDictionary)
             MyBase.New(values)
             ItemCode = Field(Of String)("ItemCode")
@@ -127,6 +137,16 @@ Namespace Global.Brinofen.BusinessObjects
             ReportingUnit = Field(Of String)("ReportingUnit")
             VendorCode = Field(Of String)("VendorCode")
             Brand = Field(Of String)("Brand")
+            DefaultCost = Field(Of Decimal)("DefaultCost")
+            Transferable = Field(Of String)("Transferable")
+            Waste = Field(Of String)("Waste")
+            DisableInventoryUnitCount = Field(Of String)("DisableInventoryUnitCount")
+            DisableInnerUnitCount = Field(Of String)("DisableInnerUnitCount")
+            DisableOuterUnitCount = Field(Of String)("DisableOuterUnitCount")
+            DisableUnit4Count = Field(Of String)("DisableUnit4Count")
+            Sampling = Field(Of String)("Sampling")
+            UPTAutoCalc = Field(Of String)("UPTAutoCalc")
+            SafetyStockAutoCalc = Field(Of String)("SafetyStockAutoCalc")
         End Sub
 
     End Class

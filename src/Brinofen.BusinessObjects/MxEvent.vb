@@ -17,6 +17,11 @@ Namespace Global.Brinofen.BusinessObjects
             Failure
         End Enum
 
+        ''' <summary>The process an audited event belongs to.</summary>
+        Public Enum EventProcess
+            Import
+        End Enum
+
         Public Property Type As EventType
         Public Property Text As String
 

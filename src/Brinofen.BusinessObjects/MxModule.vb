@@ -11,14 +11,14 @@ Namespace Global.Brinofen.BusinessObjects
         End Enum
 
         Public Property MxModuleID As MXModuleType
-        Public Property Description As String
+        Public Property MxModuleName As String
 
         Public Sub New()
         End Sub
 
         Public Sub New(ByVal reader As IDataReader, Optional ByVal includeLinkedObjectData As Boolean = False)
             MxModuleID = CType(MxDataUtility.TryGetValueFromReader(Of Integer)(reader, "MxModuleID", Nothing), MXModuleType)
-            Description = MxDataUtility.TryGetValueFromReader(Of String)(reader, "Description", Nothing)
+            MxModuleName = MxDataUtility.TryGetValueFromReader(Of String)(reader, "MxModuleName", Nothing)
         End Sub
 
     End Class

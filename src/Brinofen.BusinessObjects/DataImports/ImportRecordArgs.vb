@@ -10,6 +10,7 @@ Namespace Global.Brinofen.BusinessObjects.DataImports
         Public Property LogLevel As Global.Brinofen.Services.ImportService.ImportLoggingLevel
         Public Property TaskController As ITaskController
         Public Property Validator As IValidator
+        Public Property MasterAudit As AuditItem
         Public Property ProcessLog As New List(Of String)
         Public Property RecordCount As Integer
         Public Property SuccessCount As Integer

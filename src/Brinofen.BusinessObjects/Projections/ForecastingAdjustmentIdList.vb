@@ -1,7 +1,7 @@
 Namespace Global.Brinofen.BusinessObjects.Projections
 
     Public Class ForecastingAdjustmentIdList
-        Inherits DataTable
+        Inherits List(Of ForecastingAdjustmentId)
 
     End Class
 

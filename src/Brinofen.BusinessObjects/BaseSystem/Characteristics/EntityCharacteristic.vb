@@ -1,4 +1,4 @@
-Namespace Global.Brinofen.BusinessObjects
+Namespace Global.Brinofen.BusinessObjects.BaseSystem.Characteristics
 
     Public Class EntityCharacteristic
 
