@@ -38,6 +38,7 @@ Namespace Global.Brinofen.BusinessObjects
         Public Property IsKeyItem As Boolean
         Public Property ProcessingTime As DateTime
         Public Property UseProcessingTime As Boolean
+        Public Property StocktakeUnit1ID As Short
 
         Public Sub New()
         End Sub
@@ -77,6 +78,7 @@ Namespace Global.Brinofen.BusinessObjects
             IsKeyItem = MxDataUtility.TryGetValueFromReader(Of Boolean)(reader, "IsKeyItem", Nothing)
             ProcessingTime = MxDataUtility.TryGetValueFromReader(Of DateTime)(reader, "ProcessingTime", Nothing)
             UseProcessingTime = MxDataUtility.TryGetValueFromReader(Of Boolean)(reader, "UseProcessingTime", Nothing)
+            StocktakeUnit1ID = MxDataUtility.TryGetValueFromReader(Of Short)(reader, "StocktakeUnit1ID", Nothing)
         End Sub
 
     End Class

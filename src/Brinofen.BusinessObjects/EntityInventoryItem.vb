@@ -1,18 +1,14 @@
-Imports MMS.Utilities
-
 Namespace Global.Brinofen.BusinessObjects
 
+    ''' <summary>An entity item as the multi-store item setup lists it, with the name of its first stock-take unit.</summary>
     Public Class EntityInventoryItem
-
-        Public Property StocktakeUnit1ID As Long
-        Public Property StockTakeUnit1 As String
+        Inherits EntityItem
 
         Public Sub New()
         End Sub
 
         Public Sub New(ByVal reader As IDataReader)
-            StocktakeUnit1ID = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "StocktakeUnit1ID", Nothing)
-            StockTakeUnit1 = MxDataUtility.TryGetValueFromReader(Of String)(reader, "StockTakeUnit1", Nothing)
+            MyBase.New(reader)
         End Sub
 
     End Class

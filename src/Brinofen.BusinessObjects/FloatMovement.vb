@@ -2,9 +2,10 @@ Imports MMS.Utilities
 
 Namespace Global.Brinofen.BusinessObjects
 
+    <Serializable()>
     Public Class FloatMovement
 
-        Public Property SyncId As Long
+        Public Property SyncId As Guid
         Public Property EntityID As Long
         Public Property FloatMovementTypeID As Long
         Public Property StoreTimestamp As DateTime
@@ -23,8 +24,8 @@ Namespace Global.Brinofen.BusinessObjects
         Public Sub New()
         End Sub
 
-        Public Sub New(ByVal reader As IDataReader)
-            SyncId = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "SyncId", Nothing)
+        Public Sub New(ByVal reader As IDataReader, Optional ByVal includeLinkedObjectData As Boolean = False)
+            SyncId = MxDataUtility.TryGetValueFromReader(Of Guid)(reader, "SyncId", Nothing)
             EntityID = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "EntityID", Nothing)
             FloatMovementTypeID = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "FloatMovementTypeID", Nothing)
             StoreTimestamp = MxDataUtility.TryGetValueFromReader(Of DateTime)(reader, "StoreTimestamp", Nothing)

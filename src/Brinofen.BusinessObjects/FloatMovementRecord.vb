@@ -1,6 +1,10 @@
 Namespace Global.Brinofen.BusinessObjects
 
+    <Serializable()>
     Public Class FloatMovementRecord
+
+        Public Property Summary As FloatMovementSummary
+        Public Property Movements As FloatMovementList
 
     End Class
 

@@ -2,9 +2,10 @@ Imports MMS.Utilities
 
 Namespace Global.Brinofen.BusinessObjects
 
+    <Serializable()>
     Public Class FloatMovementSummary
 
-        Public Property SyncId As Long
+        Public Property SyncId As Guid
         Public Property EntityID As Long
         Public Property TradingDay As String
         Public Property LastClosing As String
@@ -21,7 +22,7 @@ Namespace Global.Brinofen.BusinessObjects
         End Sub
 
         Public Sub New(ByVal reader As IDataReader, Optional ByVal includeLinkedObjectData As Boolean = False)
-            SyncId = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "SyncId", Nothing)
+            SyncId = MxDataUtility.TryGetValueFromReader(Of Guid)(reader, "SyncId", Nothing)
             EntityID = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "EntityID", Nothing)
             TradingDay = MxDataUtility.TryGetValueFromReader(Of String)(reader, "TradingDay", Nothing)
             LastClosing = MxDataUtility.TryGetValueFromReader(Of String)(reader, "LastClosing", Nothing)

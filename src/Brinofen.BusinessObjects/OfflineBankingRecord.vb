@@ -1,8 +1,9 @@
 Namespace Global.Brinofen.BusinessObjects
 
+    <Serializable()>
     Public Class OfflineBankingRecord
 
-        Public Property BankingHeader As Banking
+        Public Property BankingHeader As Brinofen.BusinessObjects.Banking
         Public Property BankingDetail As OfflineBankingTransactionRecordList
 
     End Class

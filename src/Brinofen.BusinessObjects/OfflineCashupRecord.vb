@@ -1,10 +1,11 @@
 Namespace Global.Brinofen.BusinessObjects
 
+    <Serializable()>
     Public Class OfflineCashupRecord
 
-        Public Property CashUpDetail As String
-        Public Property StartingFloatCount As Integer
-        Public Property CashCount As Integer
+        Public Property CashCount As CashCount
+        Public Property CashUpDetail As TransactionCashDeposit
+        Public Property StartingFloatCount As CashCount
 
     End Class
 
