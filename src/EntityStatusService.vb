@@ -29,7 +29,7 @@ Public Class EntityStatusService
         Return ServicesUtility.GetFirstRow(dsEntityStatus)
     End Function
 
-Public Shared Function getEntityStatusByEntityID(ByVal entityID As Long, Optional ByVal transaction As Data.SqlClient.SqlTransaction = Nothing) As EntityAndStatus
+Public Shared Function getEntityStatusByEntityID(ByVal entityID As Long, Optional ByVal transaction As SqlClient.SqlTransaction = Nothing) As EntityAndStatus
 Dim entityStatus As EntityAndStatus = Nothing
 Try
 ' Only the first row is read. Using disposes the reader even when the
@@ -51,7 +51,7 @@ End Try
 Return entityStatus
 End Function
 
-Public Shared Function GetCurrentPeriod(ByVal entityID As Long, Optional ByVal transaction As Data.SqlClient.SqlTransaction = Nothing) As MxPeriod
+Public Shared Function GetCurrentPeriod(ByVal entityID As Long, Optional ByVal transaction As SqlClient.SqlTransaction = Nothing) As MxPeriod
 Dim period As MxPeriod = Nothing
 Try
 Using rdr As IDataReader = Data.EntityData.qryMMSEntityStatus_GetByEntityID_mxPeriod_Reader(entityID, transaction)
@@ -69,7 +69,7 @@ End Try
 Return period
 End Function
 
-    Public Shared Function GetStatus(ByVal entityID As Long, Optional ByVal transaction As Data.SqlClient.SqlTransaction = Nothing) As DataSet
+    Public Shared Function GetStatus(ByVal entityID As Long, Optional ByVal transaction As SqlClient.SqlTransaction = Nothing) As DataSet
         Dim ds As DataSet = Nothing
         Try
             ' The two skipped arguments keep their defaults, so transaction goes in as the
@@ -92,7 +92,7 @@ End Function
     End Function
 
     Public Shared Function UpdateCurrentPeriod(ByVal entityID As Long, ByVal periodNo As Integer, _
-                                               Optional ByVal transaction As Data.SqlClient.SqlTransaction = Nothing) As Integer
+                                               Optional ByVal transaction As SqlClient.SqlTransaction = Nothing) As Integer
 
         ' -1 stays in ret only when the update throws and the policy swallows the error.
         Dim ret As Integer = -1
@@ -111,7 +111,7 @@ End Function
     End Function
 
     Public Shared Function UpdateCurrentFiscalYear(ByVal entityID As Long, ByVal sFiscalYear As String, ByVal periodNo As Integer, _
-                                               Optional ByVal transaction As Data.SqlClient.SqlTransaction = Nothing) As Integer
+                                               Optional ByVal transaction As SqlClient.SqlTransaction = Nothing) As Integer
 
         ' Same as UpdateCurrentPeriod: -1 is kept when a failure is swallowed. The transaction
         ' lets the update join the caller's transaction.

@@ -1,6 +1,8 @@
 Imports System.Data.SqlClient
 Imports Brinofen.BusinessObjects
 Imports Brinofen.BusinessObjects.InventoryMovement
+Imports Item = Brinofen.BusinessObjects.InventoryMovement.Item
+Imports EntityItem = Brinofen.BusinessObjects.InventoryMovement.EntityItem
 Imports Brinofen.Inventory.BusinessObjects
 Imports RENVATEC.Utilities
 Imports Brinofen.Services.Interfaces.Inventory.InventoryItems

@@ -1,6 +1,7 @@
 Imports Brinofen.BusinessObjects
 Imports Brinofen.BusinessObjects.Cash
 Imports Brinofen.BusinessObjects.InventoryMovement
+Imports Item = Brinofen.BusinessObjects.InventoryMovement.Item
 Imports System.Web
 Imports System.Web.Caching
 

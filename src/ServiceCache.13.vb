@@ -9,6 +9,7 @@ Imports Brinofen.BusinessObjects.Cash
 Imports Brinofen.BusinessObjects.Core
 Imports Brinofen.BusinessObjects.WebService
 Imports Brinofen.BusinessObjects.InventoryMovement
+Imports EntityItem = Brinofen.BusinessObjects.InventoryMovement.EntityItem
 Imports Brinofen.BusinessObjects.ClientSpecific.QUAREBEX
 Imports Brinofen.BusinessObjects.Inventory
 Imports Brinofen.BusinessObjects.ClientSpecific.QUAREBEX.MxForecasting

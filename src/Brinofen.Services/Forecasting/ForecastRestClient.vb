@@ -3,7 +3,7 @@ Imports System.Net.Http
 Imports Brinofen.Forecasting.Services.Models.RequestModels
 Imports Newtonsoft.Json
 
-Namespace Forecasting
+Namespace Global.Brinofen.Forecasting.Services
     ''' <summary>
     ''' Client of the forecasting REST API, whose base address is the appSettings entry
     ''' "ForecastRestApiUrl" of the host's config file.

@@ -1,4 +1,4 @@
-Namespace Global.Brinofen.BusinessObjects
+Namespace Global.Brinofen.Forecasting.Services.Models.RequestModels
 
     Public Class SystemForecastGenerationRequest
 

@@ -1,7 +1,7 @@
 Imports Amazon.S3
 Imports Amazon.S3.Model
 
-Namespace Exports
+Namespace Global.Brinofen.Exports
     ''' <summary>
     ''' Delivers a file to an S3 bucket. The endpoint is the bucket's address, path style
     ''' (https://host/bucket/folder, or s3://bucket/folder for AWS itself); the partner id and

@@ -1,4 +1,4 @@
-Namespace Global.Brinofen.BusinessObjects
+Namespace Global.Brinofen.BusinessObjects.BaseSystem.Forms
 
     Public Class EntityDateFormStructuredDataList
         Inherits List(Of EntityDateFormStructuredData)

@@ -1,0 +1,7 @@
+Namespace Global.Brinofen.BusinessObjects
+
+    Public Class BusinessUserList
+        Inherits List(Of BusinessUser)
+    End Class
+
+End Namespace
