@@ -194,7 +194,7 @@ Public Class ImportService
     ''' <returns>ImportRecordResult.</returns>
     ''' <remarks>Normal internal process calls must pass in the ProcessLog</remarks>
     Public Overloads Shared Function ImportRecord(provider As IImportProvider, ByVal record As IImportable,
-                                                  ByVal args As DataImports.ImportRecordArgs,
+                                                  ByVal args As BusinessObjects.DataImports.ImportRecordArgs,
                                                   Optional ByVal auditLogFilePath As String = "",
                                                   Optional ByVal trackSuccessfulImports As Boolean = True) As ImportRecordResult
 

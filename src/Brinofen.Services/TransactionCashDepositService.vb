@@ -94,7 +94,7 @@ Public Class TransactionCashDepositService
     ''' Saves the deposit. With an originator the changes against the stored row (and the old
     ''' count lists, when given) are audited. Returns the rows updated.
     ''' </summary>
-    Public Shared Function UpdateCashDeposit(ByVal deposit As TransactionCashDeposit, ByVal transaction As SqlTransaction, Optional ByVal actionOriginator As IAuditActionOriginator = Nothing,
+    Public Shared Function UpdateCashDeposit(ByVal deposit As TransactionCashDeposit, ByVal transaction As SqlTransaction, Optional ByVal actionOriginator As Interfaces.IAuditActionOriginator = Nothing,
                                              Optional ByVal oldCashCountDetails As CashCountDetailList = Nothing, Optional ByVal oldFloatCountDetails As CashCountDetailList = Nothing,
                                              Optional ByVal oldControlInfos As TransactionControlInfoList = Nothing) As Integer
         Dim oldDeposit = If(actionOriginator Is Nothing, Nothing, GetDepositById(deposit.TransactionCashDepositID, transaction))

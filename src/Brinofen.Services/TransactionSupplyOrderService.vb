@@ -94,7 +94,7 @@ Public Class TransactionSupplyOrderService
     ''' templateId, marking them received by authorizedBy with the given auto status.
     ''' </summary>
     Public Shared Sub AutoReceive(ByVal templateId As Long, ByVal entityId As Long, ByVal applyDate As ApplyDateHolder, ByVal authorizedBy As String, ByVal receiveDate As Date,
-                                  ByVal inventoryItemList As List(Of IInventoryItem), ByVal supplyOrderAutoStatus As SupplyOrderAutoStatus, ByVal transaction As SqlTransaction)
+                                  ByVal inventoryItemList As List(Of IInventoryItem), ByVal supplyOrderAutoStatus As Brinofen.Ordering.BusinessObjects.SupplyOrderAutoStatus, ByVal transaction As SqlTransaction)
         For Each order As TransactionSupplyOrder In ListBySalesOrderID(templateId, transaction)
             If order.EntityID = entityId AndAlso order.sStatus = "Open" Then
                 TransactionSupplyOrderData.qryMMSTransactionSupplyOrder_Receive(order.iTransaction_num, authorizedBy, applyDate.ApplyDate, receiveDate, CInt(supplyOrderAutoStatus), transaction)

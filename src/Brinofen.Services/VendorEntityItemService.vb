@@ -49,11 +49,11 @@ Public Class VendorEntityItemService
     End Function
 
     ''' <summary>The vendor's items for the store with their status at the store's time; override lets the user see locally overridden lines as changeable.</summary>
-    Public Shared Function ListEntityItemStatus(ByVal vendorId As Long, ByVal entityId As Long, ByVal entityTime As Date, ByVal userHasOverridePermission As Boolean) As ProductManager.VendorEntityItemStatusList
-        Dim list As New ProductManager.VendorEntityItemStatusList
+    Public Shared Function ListEntityItemStatus(ByVal vendorId As Long, ByVal entityId As Long, ByVal entityTime As Date, ByVal userHasOverridePermission As Boolean) As BusinessObjects.ProductManager.VendorEntityItemStatusList
+        Dim list As New BusinessObjects.ProductManager.VendorEntityItemStatusList
         Using reader As IDataReader = VendorEntityItemData.qryMMSVendorEntityItem_ListEntityItemStatus_Reader(vendorId, entityId, entityTime, userHasOverridePermission)
             While reader.Read()
-                list.Add(New ProductManager.VendorEntityItemStatus(reader))
+                list.Add(New BusinessObjects.ProductManager.VendorEntityItemStatus(reader))
             End While
         End Using
         Return list

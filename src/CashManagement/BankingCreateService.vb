@@ -270,7 +270,7 @@ Public Class BankingCreateService
 #Region " Create Interfaces "
 
 	Public Function CreateBanking(ByVal entityId As Long, ByVal bankingDate As DateTime, ByVal periodNo As Integer, _
-								 ByVal fiscalYear As String, ByVal bankingType As BankingType, ByVal useBusinessDayLogic As Boolean) As Banking Implements Interfaces.CashManagement.IBankingCreateService.CreateBanking
+								 ByVal fiscalYear As String, ByVal bankingType As BankingService.BankingType, ByVal useBusinessDayLogic As Boolean) As Banking Implements Interfaces.CashManagement.IBankingCreateService.CreateBanking
         ' The banking type enum value is used directly as the banking type id, so ids 1 and 2 in
         ' validation are enum values.
         Dim bankingTypeId As Long = CInt(bankingType)

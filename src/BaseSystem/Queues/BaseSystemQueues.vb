@@ -456,7 +456,7 @@ Namespace BaseSystem.Queues
         ''' This starts at 1 and has no setter, so QueueNumber always returns 1 in this class.
         ''' </summary>
         Private _queueNumber As Integer = 1
-        Private _notificationType As AutoNotification.AutoNotificationType
+        Private _notificationType As Brinofen.BusinessObjects.AutoNotification.AutoNotificationType
         Private _subject As String
         Private _description As String
         Private _userId As Long
@@ -606,7 +606,7 @@ Namespace BaseSystem.Queues
         ''' Transaction id is left at 0 and database name at "Unknown".
         ''' </summary>
         Public Sub New(ByVal entityID As Integer, ByVal polledDate As DateTime, _
-                        ByVal notificationType As AutoNotification.AutoNotificationType, _
+                        ByVal notificationType As Brinofen.BusinessObjects.AutoNotification.AutoNotificationType, _
                         ByVal subject As String, ByVal description As String, ByVal userId As Long)
             _entityId = entityID
             _subject = subject

@@ -13,7 +13,7 @@ Namespace Global.Brinofen.BusinessObjects.CashManagement
         Public Property Comments As String
         Public Property ClerkIDName As String
         Public Property ClerkID As Long
-        Public Property PettyCashTypeID As PettyCashType
+        Public Property PettyCashTypeID As Brinofen.Services.PettyCashType
         Public Property TotalAmount As Decimal
         Public Property Taxable As Boolean
         Public Property TransactioncashDepositId As Long
@@ -44,7 +44,7 @@ Namespace Global.Brinofen.BusinessObjects.CashManagement
             Comments = MxDataUtility.TryGetValueFromReader(Of String)(reader, "Comments", Nothing)
             ClerkIDName = MxDataUtility.TryGetValueFromReader(Of String)(reader, "ClerkIDName", Nothing)
             ClerkID = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "ClerkID", Nothing)
-            PettyCashTypeID = CType(MxDataUtility.TryGetValueFromReader(Of Integer)(reader, "PettyCashTypeID", Nothing), PettyCashType)
+            PettyCashTypeID = CType(MxDataUtility.TryGetValueFromReader(Of Integer)(reader, "PettyCashTypeID", Nothing), Brinofen.Services.PettyCashType)
             TotalAmount = MxDataUtility.TryGetValueFromReader(Of Decimal)(reader, "TotalAmount", Nothing)
             Taxable = MxDataUtility.TryGetValueFromReader(Of Boolean)(reader, "Taxable", Nothing)
             TransactioncashDepositId = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "TransactioncashDepositId", Nothing)

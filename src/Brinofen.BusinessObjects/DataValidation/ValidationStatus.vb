@@ -1,0 +1,9 @@
+Namespace Global.Brinofen.BusinessObjects.DataValidation
+
+    ''' <summary>The outcome recorded on a validation once its checksums are compared.</summary>
+    Public Enum ValidationStatus
+        QUAREBEXCheckSumSuccess
+        QUAREBEXCheckSumFailed
+    End Enum
+
+End Namespace
