@@ -4,6 +4,9 @@ Namespace Global.Brinofen.BusinessObjects
     Public Class CustomIDMappedSalesItemCategoryImport
         Inherits ImportRecordBase
 
+        Public Property ExternalLinkID As String
+        Public Property ImportMapSourceSystemID As Long
+        Public Property ImportEntityID As Long
         Public Property PosDepartmentCode As String
         Public Property ItemSalesCategory As String
         Public Property Description As String
@@ -15,6 +18,7 @@ Namespace Global.Brinofen.BusinessObjects
 
         Public Sub New(ByVal values As IDictionary)
             MyBase.New(values)
+            ExternalLinkID = Field(Of String)("ExternalLinkID")
             PosDepartmentCode = Field(Of String)("PosDepartmentCode")
             ItemSalesCategory = Field(Of String)("ItemSalesCategory")
             Description = Field(Of String)("Description")

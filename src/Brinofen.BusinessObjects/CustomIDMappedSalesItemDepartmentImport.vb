@@ -4,6 +4,9 @@ Namespace Global.Brinofen.BusinessObjects
     Public Class CustomIDMappedSalesItemDepartmentImport
         Inherits ImportRecordBase
 
+        Public Property ExternalLinkID As String
+        Public Property ImportMapSourceSystemID As Long
+        Public Property ImportEntityID As Long
         Public Property SalesItemDept As String
         Public Property Description As String
         Public Property ApplyGST As Boolean
@@ -13,6 +16,7 @@ Namespace Global.Brinofen.BusinessObjects
 
         Public Sub New(ByVal values As IDictionary)
             MyBase.New(values)
+            ExternalLinkID = Field(Of String)("ExternalLinkID")
             SalesItemDept = Field(Of String)("SalesItemDept")
             Description = Field(Of String)("Description")
             ApplyGST = Field(Of Boolean)("ApplyGST")

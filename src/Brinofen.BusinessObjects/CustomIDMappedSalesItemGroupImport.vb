@@ -4,12 +4,16 @@ Namespace Global.Brinofen.BusinessObjects
     Public Class CustomIDMappedSalesItemGroupImport
         Inherits ImportRecordBase
 
+        Public Property ExternalLinkID As String
+        Public Property ImportMapSourceSystemID As Long
+        Public Property ImportEntityID As Long
         Public Property SalesItemGroup As String
         Public Property Description As String
         Public Property SalesItemGroupID As Long
 
         Public Sub New(ByVal values As IDictionary)
             MyBase.New(values)
+            ExternalLinkID = Field(Of String)("ExternalLinkID")
             SalesItemGroup = Field(Of String)("SalesItemGroup")
             Description = Field(Of String)("Description")
         End Sub

@@ -5,6 +5,9 @@ Namespace Global.Brinofen.BusinessObjects
         Inherits ImportRecordBase
 
         Public Property ExternalLinkID As String
+        Public Property ItemCode As String
+        Public Property Description As String
+        Public Property SalesUnitPrice As Decimal
         Public Property StoreNumber As String
         Public Property GroupExternalLinkID As String
         Public Property DepartmentExternalLinkID As String
@@ -22,6 +25,9 @@ Namespace Global.Brinofen.BusinessObjects
         Public Sub New(ByVal values As IDictionary)
             MyBase.New(values)
             ExternalLinkID = Field(Of String)("ExternalLinkID")
+            ItemCode = Field(Of String)("ItemCode")
+            Description = Field(Of String)("Description")
+            SalesUnitPrice = Field(Of Decimal)("SalesUnitPrice")
             StoreNumber = Field(Of String)("StoreNumber")
             GroupExternalLinkID = Field(Of String)("GroupExternalLinkID")
             DepartmentExternalLinkID = Field(Of String)("DepartmentExternalLinkID")

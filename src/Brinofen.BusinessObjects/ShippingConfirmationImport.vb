@@ -21,6 +21,9 @@ Namespace Global.Brinofen.BusinessObjects
             RawDeliveryTime = Field(Of String)("RawDeliveryTime")
             RawDeliveryDate = Field(Of String)("RawDeliveryDate")
             InvoiceNumber = Field(Of String)("InvoiceNumber")
+            For Each line As Dictionary(Of String, Object) In Records("MultiItemList")
+                If line.ContainsKey("VendorItemCode") Then MultiItemList.Add(New ShippingConfirmationImportItem With {.VendorItemCode = CStr(line("VendorItemCode"))})
+            Next
         End Sub
 
     End Class

@@ -1,0 +1,22 @@
+Imports Brinofen.BusinessObjects
+Imports Brinofen.Services.BaseSystem.Characteristics
+Imports RENVATEC.Utilities
+
+''' <summary>Gives the store exactly the characteristic values of the record.</summary>
+Public Class EntityCharacteristicImportProvider
+    Inherits ImportProviderBase
+
+    Private _taskController As ITaskController
+
+    Public Sub New(ByVal logLevel As ImportService.ImportLoggingLevel, ByVal taskController As ITaskController)
+        Me.LogLevel = logLevel
+        _taskController = taskController
+    End Sub
+
+    Public Overrides Sub Import(ByVal importRecord As IImportable)
+        Dim record As EntityCharacteristicImport = DirectCast(importRecord, EntityCharacteristicImport)
+        CharacteristicService.UpdateEntityCharacteristics(record.EntityID, CharacteristicImportHelper.CharacteristicValueIDs(record.Characteristics, New List(Of String)))
+        Dim message As String = String.Format("Import Record #{0}: Characteristics of store {1} set", record.RecordNumber, record.StoreNumber)
+        ImportService.LogEvent(message, "", ImportService.ImportEvent.LogEvent, ProcessLog, LogLevel, _taskController, New AuditDataImport(0, MasterAudit.AuditID, importRecord.RecordNumber, ImportService.DataImportType.Import, ImportService.DataImportEventType.SuccessEvent, ImportService.ImportOperation.Update, message), AuditLog, ImportService.ImportLoggingLevel.Verbose)
+    End Sub
+End Class

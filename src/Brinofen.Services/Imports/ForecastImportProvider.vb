@@ -1,0 +1,38 @@
+Imports Brinofen.BusinessObjects
+Imports RENVATEC.Utilities
+
+''' <summary>Saves the store's imported forecast for the day with its interval, sales item and inventory item details, replacing any earlier import of that day.</summary>
+Public Class ForecastImportProvider
+    Inherits ImportProviderBase
+
+    Private _taskController As ITaskController
+
+    Public Sub New(ByVal logLevel As ImportService.ImportLoggingLevel, ByVal taskController As ITaskController)
+        Me.LogLevel = logLevel
+        _taskController = taskController
+    End Sub
+
+    Public Overrides Sub Import(ByVal importRecord As IImportable)
+        Dim record As ForecastImport = DirectCast(importRecord, ForecastImport)
+        Dim entityID As Long = EntityService.GetEntityIDByStoreNumber(record.StoreNumber)
+        Dim transaction As System.Data.SqlClient.SqlTransaction = Data.DataUtility.BeginTransaction("", System.Data.IsolationLevel.ReadCommitted)
+        Try
+            ForecastData.qryRENVATECForecastImport_Insert(entityID, record, transaction)
+            For Each metric As MetricDetailImport In record.MetricDetails
+                ForecastData.qryRENVATECForecastImportMetricDetail_Insert(entityID, record.BusinessDay, metric, transaction)
+            Next
+            For Each salesItem As SalesItemDetailImport In record.SalesItemDetails
+                ForecastData.qryRENVATECForecastImportSalesItemDetail_Insert(entityID, record.BusinessDay, salesItem, transaction)
+            Next
+            For Each inventoryItem As InventoryItemDetailImport In record.InventoryItemDetails
+                ForecastData.qryRENVATECForecastImportInventoryItemDetail_Insert(entityID, record.BusinessDay, inventoryItem, transaction)
+            Next
+            Data.DataUtility.CommitTransaction(transaction)
+        Catch
+            Data.DataUtility.RollbackTransaction(transaction)
+            Throw
+        End Try
+        Dim message As String = String.Format("Import Record #{0}: Forecast of store {1} for {2} saved", record.RecordNumber, record.StoreNumber, record.BusinessDay)
+        ImportService.LogEvent(message, "", ImportService.ImportEvent.LogEvent, ProcessLog, LogLevel, _taskController, New AuditDataImport(0, MasterAudit.AuditID, importRecord.RecordNumber, ImportService.DataImportType.Import, ImportService.DataImportEventType.SuccessEvent, ImportService.ImportOperation.Add, message), AuditLog, ImportService.ImportLoggingLevel.Verbose)
+    End Sub
+End Class
