@@ -12,11 +12,11 @@ Friend Class CharacteristicImportHelper
                 errors.Add(String.Format("Characteristic '{0}' does not exist", pair.Key))
                 Continue For
             End If
-            Dim value = CharacteristicService.GetCharacteristicValues(CInt(characteristicID), Nothing).FirstOrDefault(Function(v) String.Equals(v.Value, pair.Value, StringComparison.OrdinalIgnoreCase))
+            Dim value As DataRow = CharacteristicService.GetCharacteristicValues(CInt(characteristicID), Nothing).Rows.Cast(Of DataRow)().FirstOrDefault(Function(r) String.Equals(CStr(r("CharacteristicValue")), pair.Value, StringComparison.OrdinalIgnoreCase))
             If value Is Nothing Then
                 errors.Add(String.Format("'{0}' is not a value of characteristic '{1}'", pair.Value, pair.Key))
             Else
-                ids.Add(value.CharacteristicValueID)
+                ids.Add(CInt(value("CharacteristicValueID")))
             End If
         Next
         Return ids

@@ -50,8 +50,9 @@ Public Class EntityImportMapProvider
         Dim record As EntityImport = DirectCast(importRecord, EntityImport)
         record.EntityID = EntityService.GetEntityIDByStoreNumber(record.StoreNumber)
         If Not String.IsNullOrEmpty(record.OwnerStoreNumber) Then record.OwnerEntityID = EntityService.GetEntityIDByStoreNumber(record.OwnerStoreNumber)
-        Dim entityType As EntityType = EntityTypeService.GetEntityTypeByName(record.EntityType)
-        If entityType IsNot Nothing Then record.EntityTypeID = entityType.EntityTypeID
+        Dim entityType As EntityType
+        record.EntityTypeID = -1
+        If [Enum].TryParse(record.EntityType, True, entityType) Then record.EntityTypeID = CLng(entityType)
         Dim zone As Zone = ZoneService.GetZoneByName(record.Zone)
         If zone IsNot Nothing Then record.ZoneID = zone.ZoneID
     End Sub

@@ -9,7 +9,7 @@ Public Class EntityImportValidator
         Dim errors As New List(Of String)
         If String.IsNullOrEmpty(record.StoreNumber) Then errors.Add(String.Format("The store number is required"))
         If String.IsNullOrEmpty(record.Entity) Then errors.Add(String.Format("The store name is required"))
-        If record.EntityTypeID <= 0 Then errors.Add(String.Format("Entity type '{0}' does not exist", record.EntityType))
+        If record.EntityTypeID < 0 Then errors.Add(String.Format("Entity type '{0}' does not exist", record.EntityType))
         If Not String.IsNullOrEmpty(record.OwnerStoreNumber) AndAlso record.OwnerEntityID <= 0 Then errors.Add(String.Format("Owner store '{0}' does not exist", record.OwnerStoreNumber))
         If Not String.IsNullOrEmpty(record.Zone) AndAlso record.ZoneID <= 0 Then errors.Add(String.Format("Zone '{0}' does not exist", record.Zone))
         For Each text As String In errors

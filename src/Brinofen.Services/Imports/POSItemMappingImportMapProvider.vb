@@ -45,7 +45,7 @@ Public Class POSItemMappingImportMapProvider
         record.EntityID = EntityService.GetEntityIDByStoreNumber(record.StoreNumber)
         Dim pollPos As PollPos = PollPOSService.GetPollPOSByEntityID(record.EntityID, Nothing)
         If pollPos IsNot Nothing Then record.PollPOSID = pollPos.PollPOSID
-        Dim salesItem As SalesItem = SalesItemService.GetBySalesItemCode(record.ItemCode)
+        Dim salesItem As SalesItem = SalesItemService.GetBySalesItemCode(record.ItemCode, Nothing)
         If salesItem IsNot Nothing Then record.SalesItemID = salesItem.SalesItemID
     End Sub
 End Class
