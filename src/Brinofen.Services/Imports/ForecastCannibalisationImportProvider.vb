@@ -15,8 +15,8 @@ Public Class ForecastCannibalisationImportProvider
 
     Public Overrides Sub Import(ByVal importRecord As IImportable)
         Dim record As ForecastCannibalisationImport = DirectCast(importRecord, ForecastCannibalisationImport)
-        Dim message As New ForecastAdjustmentMessage(ForecastMessage.ForecastAction.InsertIntroduceItemImpactFromImport, record, record.ActualMirrorStartDate.Value)
-        message.Send()
+        Dim queueMessage As New ForecastAdjustmentMessage(ForecastMessage.ForecastAction.InsertIntroduceItemImpactFromImport, record, AdjustmentImportHelper.ExtractDate(record.MirrorStartDate).Value)
+        queueMessage.Send()
         Dim message As String = String.Format("Import Record #{0}: Promotion {1} cannibalises {2} by {3}", record.RecordNumber, record.PromotionName, record.CannibalisedSalesItem, record.AdjustmentPercentage)
         ImportService.LogEvent(message, "", ImportService.ImportEvent.LogEvent, ProcessLog, LogLevel, _taskController, New AuditDataImport(0, MasterAudit.AuditID, importRecord.RecordNumber, ImportService.DataImportType.Import, ImportService.DataImportEventType.SuccessEvent, ImportService.ImportOperation.Add, message), AuditLog, ImportService.ImportLoggingLevel.Verbose)
     End Sub

@@ -9,9 +9,9 @@ Public Class ForecastCannibalisationImportValidator
         Dim record As ForecastCannibalisationImport = DirectCast(target, ForecastCannibalisationImport)
         Dim errors As New List(Of String)
         If String.IsNullOrEmpty(record.PromotionName) Then errors.Add(String.Format("The promotion name is required"))
-        If Not record.CannibalisedSalesItemID.HasValue Then errors.Add(String.Format("Sales item '{0}' does not exist", record.CannibalisedSalesItem))
-        If Not record.ActualAdjustmentPercentage.HasValue Then errors.Add(String.Format("'{0}' is not a valid percentage", record.AdjustmentPercentage))
-        If Not record.ActualMirrorStartDate.HasValue Then errors.Add(String.Format("'{0}' is not a valid mirror start date", record.MirrorStartDate))
+        If Not AdjustmentImportHelper.FindSalesItemId(record.CannibalisedSalesItem).HasValue Then errors.Add(String.Format("Sales item '{0}' does not exist", record.CannibalisedSalesItem))
+        If Not AdjustmentImportHelper.ExtractPercentage(record.AdjustmentPercentage).HasValue Then errors.Add(String.Format("'{0}' is not a valid percentage", record.AdjustmentPercentage))
+        If Not AdjustmentImportHelper.ExtractDate(record.MirrorStartDate).HasValue Then errors.Add(String.Format("'{0}' is not a valid mirror start date", record.MirrorStartDate))
         If Not String.IsNullOrEmpty(record.MirrorEndDate) AndAlso Not AdjustmentImportHelper.ExtractDate(record.MirrorEndDate).HasValue Then errors.Add(String.Format("'{0}' is not a valid mirror end date", record.MirrorEndDate))
         For Each text As String In errors
             record.ValidationErrors.Add(New MxEvent(MxEvent.EventType.Error, String.Format("Import Record #{0}: {1}", record.RecordNumber, text)))

@@ -1,7 +1,7 @@
 Imports Brinofen.BusinessObjects
 Imports RENVATEC.Utilities
 
-''' <summary>Applies the vendor's shipping confirmation (invoice number and delivery time) to the purchase order.</summary>
+''' <summary>Applies the vendor's shipping confirmation (its invoice number) to the purchase order.</summary>
 Public Class ShippingConfirmationImportProvider
     Inherits ImportProviderBase
 
@@ -16,7 +16,6 @@ Public Class ShippingConfirmationImportProvider
         Dim record As ShippingConfirmationImport = DirectCast(importRecord, ShippingConfirmationImport)
         Dim order As SimpleOrder = OrderService.GetSimpleOrder(record.PurchaseOrderNumber)
         order.InvoiceNumber = record.InvoiceNumber
-        If Not String.IsNullOrEmpty(record.RawDeliveryDate) Then order.DeliveryDate = Date.Parse(String.Format("{0} {1}", record.RawDeliveryDate, record.RawDeliveryTime))
         TransactionSupplyOrderService.ProcessShippingConfirmation(order, True)
         Dim message As String = String.Format("Import Record #{0}: Shipping confirmed for order {1}, invoice {2}", record.RecordNumber, record.PurchaseOrderNumber, record.InvoiceNumber)
         ImportService.LogEvent(message, "", ImportService.ImportEvent.LogEvent, ProcessLog, LogLevel, _taskController, New AuditDataImport(0, MasterAudit.AuditID, importRecord.RecordNumber, ImportService.DataImportType.Import, ImportService.DataImportEventType.SuccessEvent, ImportService.ImportOperation.Update, message), AuditLog, ImportService.ImportLoggingLevel.Verbose)

@@ -1,6 +1,6 @@
 Imports Brinofen.BusinessObjects
 
-''' <summary>Vendor pricing file: VendorCode, VendorItemCode, ItemCode, Zone, PurchaseUOM, InventoryUOM, EffectiveFrom.</summary>
+''' <summary>Vendor pricing file: VendorCode, VendorItemCode, ItemCode, Zone, PurchaseUOM, InventoryUOM, EffectiveFrom; the vendor, zone stores, item and vendor items are looked up for the validator and provider.</summary>
 Public Class VendorPricingImportMapProvider
     Inherits ImportMapBaseProvider
 
@@ -47,6 +47,26 @@ Public Class VendorPricingImportMapProvider
     End Function
 
     Public Overrides Function CreateRecord(ByVal dictionary As System.Collections.IDictionary) As IImportable
-        Return New VendorPricingImport(dictionary)
+        Dim record As New VendorPricingImport(dictionary)
+        PopulateRecordInternals(record)
+        Return record
     End Function
+
+    Public Overrides Sub PopulateRecordInternals(ByVal importRecord As IImportable)
+        Dim record As VendorPricingImport = DirectCast(importRecord, VendorPricingImport)
+        record.LogDescription = String.Format("{0} {1} {2} {3}", record.VendorCode, record.VendorItemCode, record.ItemCode, record.Zone)
+        record.Vendors = VendorService.GetByVendorCode(record.VendorCode)
+        Dim zone As Zone = ZoneService.GetZoneByName(record.Zone)
+        If zone IsNot Nothing Then record.Entities = EntityZoneService.ListEntityByZoneID(zone.ZoneId).ToList()
+        record.Item = ItemService.GetByItemCode_Reader(record.ItemCode)
+        If record.Vendors.Count = 0 OrElse record.Item Is Nothing Then Return
+        Dim vendorID As Long = record.Vendors(0).VendorID
+        record.VendorItem = VendorItemService.GetVendorItemByVendorIDItemIDVendorCode(vendorID, record.Item.ItemID, record.VendorItemCode)
+        For Each entityZone As EntityZone In record.Entities
+            Dim vendorEntityItems As New VendorEntityItemList
+            Dim vendorEntityItem As VendorEntityItem = VendorEntityItemService.GetVendorEntityItemByVendorIDEntityIDVendorCode(vendorID, entityZone.EntityID, record.VendorItemCode)
+            If vendorEntityItem IsNot Nothing Then vendorEntityItems.Add(vendorEntityItem)
+            record.VendorEntityItemCollection(record.GetVendorEntityItemKey(vendorID, entityZone.EntityID, record.VendorItemCode)) = vendorEntityItems
+        Next
+    End Sub
 End Class
