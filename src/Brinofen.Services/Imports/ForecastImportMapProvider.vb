@@ -49,7 +49,7 @@ Public Class ForecastImportMapProvider
     End Sub
 
     Public Overrides Function CreateEmptyRecord() As IImportable
-        Return New ForecastImport(ForecastImport.Empty)
+        Return New ForecastImport()
     End Function
 
     Public Overrides Function CreateRecord(ByVal dictionary As System.Collections.IDictionary) As IImportable

@@ -61,7 +61,8 @@ Public Class ShippingConfirmationImportMapProvider
             Dim order As TransactionSupplyOrder = TransactionSupplyOrderService.GetSupplyOrder(record.PurchaseOrderNumber)
             If order IsNot Nothing Then
                 If record.EntityID <= 0 Then record.EntityID = order.EntityID
-                If record.VendorID <= 0 Then record.VendorID = order.VendorID
+                Dim vendor As Vendor = If(record.VendorID > 0, Nothing, VendorService.GetVendorByVendorCode(order.sVendor_cd))
+                If vendor IsNot Nothing Then record.VendorID = vendor.VendorID
             End If
         End If
         For Each item As ShippingConfirmationImportItem In record.MultiItemList
