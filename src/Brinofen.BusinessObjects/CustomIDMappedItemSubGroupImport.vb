@@ -7,9 +7,7 @@ Namespace Global.Brinofen.BusinessObjects
         Public Property ExternalLinkID As String
         Public Property Name As String
         Public Property Description As String
-        Public Property GroupExternalLinkID As String
         Public Property ItemSubGroupID As Long
-        Public Property ItemGroupID As Long
         Public Property ImportMapSourceSystemID As Long
         Public Property ImportEntityID As Long
 
@@ -18,7 +16,6 @@ Namespace Global.Brinofen.BusinessObjects
             ExternalLinkID = Field(Of String)("ExternalLinkID")
             Name = Field(Of String)("Name")
             Description = Field(Of String)("Description")
-            GroupExternalLinkID = Field(Of String)("GroupExternalLinkID")
         End Sub
 
     End Class

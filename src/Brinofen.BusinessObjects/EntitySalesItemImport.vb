@@ -15,6 +15,7 @@ Namespace Global.Brinofen.BusinessObjects
         Public Property IsTaxable As Boolean
         Public Property Waste As String
         Public Property IsWaste As Boolean
+        Public Property UnitSellingPrice As Decimal
         Public Sub New(ByVal values As IDictionary)
             MyBase.New(values)
             ItemCode = Field(Of String)("ItemCode")
@@ -22,6 +23,8 @@ Namespace Global.Brinofen.BusinessObjects
             Zone = Field(Of String)("Zone")
             Status = Field(Of String)("Status")
             Taxable = Field(Of String)("Taxable")
+            Waste = Field(Of String)("Waste")
+            UnitSellingPrice = Field(Of Decimal)("UnitSellingPrice")
         End Sub
 
     End Class

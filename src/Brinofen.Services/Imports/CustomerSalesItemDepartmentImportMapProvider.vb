@@ -9,10 +9,6 @@ Public Class CustomerSalesItemDepartmentImportMapProvider
         MappingDetails = mappings
     End Sub
 
-    Public Sub New()
-        MyBase.New()
-    End Sub
-
     Public Overrides Sub InitialisePositionMapping(ByVal mapping As Dictionary(Of String, Integer))
         mapping.Clear()
         mapping.Add("ExternalLinkID", 0)

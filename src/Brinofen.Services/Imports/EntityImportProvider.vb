@@ -21,7 +21,7 @@ Public Class EntityImportProvider
             record.EntityID = CLng(EntityData.qryMMSEntity_InsertFromImport_Scalar(record.StoreNumber, record.Entity, record.EntityTypeID, record.OwnerEntityID, Nothing, 0, False))
             operation = "added"
         End If
-        If record.ZoneID > 0 Then EntityZoneData.qryMMSEntityZone_InsertIfNotExists(record.EntityID, record.ZoneID, Nothing, 0, False)
+        If record.ZoneID > 0 Then EntityZoneService.InsertUpdateEntityZone(record.EntityID, record.ZoneID)
         EntityService.RemoveEntityFromCache(record.EntityID)
         Dim message As String = String.Format("Import Record #{0}: Store {1} {2} {3}", record.RecordNumber, record.StoreNumber, record.Entity, operation)
         ImportService.LogEvent(message, "", ImportService.ImportEvent.LogEvent, ProcessLog, LogLevel, _taskController, New AuditDataImport(0, MasterAudit.AuditID, importRecord.RecordNumber, ImportService.DataImportType.Import, ImportService.DataImportEventType.SuccessEvent, ImportService.ImportOperation.Add, message), AuditLog, ImportService.ImportLoggingLevel.Verbose)

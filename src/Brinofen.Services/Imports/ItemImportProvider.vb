@@ -25,6 +25,7 @@ Public Class ItemImportProvider
             ItemService.Update(item)
         Else
             ItemService.Insert(item)
+            item.ItemID = ItemService.GetItemIDByItemCode(item.ItemCode)
             ImportMapSourceItemService.Insert(New CustomIDMappedImportMapSourceItem With {.ImportMapSourceID = record.ImportMapSourceSystemID, .ImportEntityID = record.ImportEntityID, .SourceItemID = record.ExternalLinkID, .ItemID = item.ItemID})
             operation = "added"
         End If

@@ -1,6 +1,6 @@
 Imports Brinofen.BusinessObjects
 
-''' <summary>Customer inventory item sub group file: ExternalLinkID, Name, Description, GroupExternalLinkID (its group's source ID).</summary>
+''' <summary>Customer inventory item sub group file: ExternalLinkID, Name, Description.</summary>
 Public Class ItemSubGroupImportMapProvider
     Inherits ImportMapBaseProvider
 
@@ -9,16 +9,11 @@ Public Class ItemSubGroupImportMapProvider
         MappingDetails = mappings
     End Sub
 
-    Public Sub New()
-        MyBase.New()
-    End Sub
-
     Public Overrides Sub InitialisePositionMapping(ByVal mapping As Dictionary(Of String, Integer))
         mapping.Clear()
         mapping.Add("ExternalLinkID", 0)
         mapping.Add("Name", 1)
         mapping.Add("Description", 2)
-        mapping.Add("GroupExternalLinkID", 3)
     End Sub
 
     Public Overrides Sub InitialiseActionItemMapping(ByVal mapping As Dictionary(Of String, String))
@@ -26,7 +21,6 @@ Public Class ItemSubGroupImportMapProvider
         mapping.Add("ExternalLinkID", "ExternalLinkID")
         mapping.Add("Name", "Name")
         mapping.Add("Description", "Description")
-        mapping.Add("GroupExternalLinkID", "GroupExternalLinkID")
     End Sub
 
     Public Overrides Sub InitialiseXmlMapping(ByRef mapping As System.Xml.XmlDocument)
@@ -36,7 +30,6 @@ Public Class ItemSubGroupImportMapProvider
             .Append("   <ExternalLinkID MapsTo=""ExternalLinkID"" NodeType=""Element"" ElementType=""Simple"" DataType=""String"" />")
             .Append("   <Name MapsTo=""Name"" NodeType=""Element"" ElementType=""Simple"" DataType=""String"" />")
             .Append("   <Description MapsTo=""Description"" NodeType=""Element"" ElementType=""Simple"" DataType=""String"" />")
-            .Append("   <GroupExternalLinkID MapsTo=""GroupExternalLinkID"" NodeType=""Element"" ElementType=""Simple"" DataType=""String"" />")
             .Append("</ItemSubGroup>")
         End With
         mapping.LoadXml(xmlmapping.ToString())
@@ -58,7 +51,5 @@ Public Class ItemSubGroupImportMapProvider
         record.ImportEntityID = MappingDetails.ImportEntityID
         Dim mapping As CustomIDMappedImportMapSourceItemSubGroup = ImportMapSourceItemSubGroupService.GetBySourceIDImportEntityID(record.ImportMapSourceSystemID, record.ImportEntityID).FirstOrDefault(Function(m) m.SourceItemSubGroupID = record.ExternalLinkID)
         If mapping IsNot Nothing Then record.ItemSubGroupID = mapping.ItemSubGroupID
-        Dim groupMapping As CustomIDMappedImportMapSourceItemGroup = ImportMapSourceItemGroupService.GetBySourceIDImportEntityID(record.ImportMapSourceSystemID, record.ImportEntityID).FirstOrDefault(Function(m) m.SourceItemGroupID = record.GroupExternalLinkID)
-        If groupMapping IsNot Nothing Then record.ItemGroupID = groupMapping.ItemGroupID
     End Sub
 End Class

@@ -14,12 +14,13 @@ Public Class ItemSubGroupImportProvider
 
     Public Overrides Sub Import(ByVal importRecord As IImportable)
         Dim record As CustomIDMappedItemSubGroupImport = DirectCast(importRecord, CustomIDMappedItemSubGroupImport)
-        Dim subGroup As New ItemSubGroup With {.ItemSubGroupID = record.ItemSubGroupID, .ItemSubGroup = record.Name, .Description = record.Description, .ItemGroupID = record.ItemGroupID}
+        Dim subGroup As New ItemSubGroup With {.ItemSubGroupID = record.ItemSubGroupID, .ItemSubGroup = record.Name, .Description = record.Description}
         Dim operation As String = "updated"
         If record.ItemSubGroupID > 0 Then
             ItemSubGroupService.Update(subGroup)
         Else
             ItemSubGroupService.Insert(subGroup)
+            subGroup.ItemSubGroupID = ItemSubGroupService.GetItemSubGroupByItemSubGroup(record.Name).ItemSubGroupID
             ImportMapSourceItemSubGroupService.Insert(New CustomIDMappedImportMapSourceItemSubGroup With {.ImportMapSourceID = record.ImportMapSourceSystemID, .ImportEntityID = record.ImportEntityID, .SourceItemSubGroupID = record.ExternalLinkID, .ItemSubGroupID = subGroup.ItemSubGroupID})
             operation = "added"
         End If

@@ -1,6 +1,6 @@
 Imports Brinofen.BusinessObjects
 
-''' <summary>A sub group needs a mapped group and a name no other sub group has.</summary>
+''' <summary>A sub group needs a name no other sub group has.</summary>
 Public Class ItemSubGroupImportValidator
     Inherits ValidatorBase
 
@@ -8,7 +8,6 @@ Public Class ItemSubGroupImportValidator
         Dim record As CustomIDMappedItemSubGroupImport = DirectCast(target, CustomIDMappedItemSubGroupImport)
         Dim errors As New List(Of String)
         If String.IsNullOrEmpty(record.Name) Then errors.Add(String.Format("The sub group name is required"))
-        If record.ItemGroupID <= 0 Then errors.Add(String.Format("Item group '{0}' is not mapped", record.GroupExternalLinkID))
         If Not String.IsNullOrEmpty(record.Name) AndAlso ItemSubGroupService.CheckItemSubGroupExists(record.Name, record.ItemSubGroupID) Then errors.Add(String.Format("Item Sub Group '{0}' already exists", record.Name))
         For Each text As String In errors
             record.ValidationErrors.Add(New MxEvent(MxEvent.EventType.Error, String.Format("Import Record #{0}: {1}", record.RecordNumber, text)))
