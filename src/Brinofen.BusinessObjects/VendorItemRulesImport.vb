@@ -1,27 +1,29 @@
 Namespace Global.Brinofen.BusinessObjects
 
-    ''' <summary>The ordering rules of a vendor item at a store.</summary>
+    ''' <summary>An order guide rule of a vendor item: included in or excluded from the order guide of a store or of a zone's stores, from a start to an end date.</summary>
     Public Class VendorItemRulesImport
         Inherits ImportRecordBase
 
         Public Property VendorCode As String
         Public Property VendorItemCode As String
         Public Property StoreNumber As String
-        Public Property MinOrderQty As Decimal
-        Public Property MaxOrderQty As Decimal
-        Public Property RestrictedOrder As Integer
+        Public Property Zone As String
+        Public Property Excluded As Boolean
+        Public Property StartDate As Date
+        Public Property EndDate As Date
         Public Property VendorID As Long
         Public Property EntityID As Long
-        Public Property VendorEntityItemID As Long
+        Public Property ZoneID As Long
 
         Public Sub New(ByVal values As IDictionary)
             MyBase.New(values)
             VendorCode = Field(Of String)("VendorCode")
             VendorItemCode = Field(Of String)("VendorItemCode")
             StoreNumber = Field(Of String)("StoreNumber")
-            MinOrderQty = Field(Of Decimal)("MinOrderQty")
-            MaxOrderQty = Field(Of Decimal)("MaxOrderQty")
-            RestrictedOrder = Field(Of Integer)("RestrictedOrder")
+            Zone = Field(Of String)("Zone")
+            Excluded = Field(Of Boolean)("Excluded")
+            StartDate = Field(Of Date)("StartDate")
+            EndDate = Field(Of Date)("EndDate")
         End Sub
 
     End Class

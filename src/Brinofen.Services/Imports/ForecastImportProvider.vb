@@ -1,4 +1,5 @@
 Imports Brinofen.BusinessObjects
+Imports Brinofen.Data
 Imports RENVATEC.Utilities
 
 ''' <summary>Saves the store's imported forecast for the day with its interval, sales item and inventory item details, replacing any earlier import of that day.</summary>
@@ -17,15 +18,15 @@ Public Class ForecastImportProvider
         Dim entityID As Long = EntityService.GetEntityIDByStoreNumber(record.StoreNumber)
         Dim transaction As System.Data.SqlClient.SqlTransaction = Data.DataUtility.BeginTransaction("", System.Data.IsolationLevel.ReadCommitted)
         Try
-            ForecastData.qryRENVATECForecastImport_Insert(entityID, record, transaction)
+            ForecastingData.qryMMSForecastImport_Insert(entityID, record, transaction)
             For Each metric As MetricDetailImport In record.MetricDetails
-                ForecastData.qryRENVATECForecastImportMetricDetail_Insert(entityID, record.BusinessDay, metric, transaction)
+                ForecastingData.qryMMSForecastImportMetricDetail_Insert(entityID, record.BusinessDay, metric, transaction)
             Next
             For Each salesItem As SalesItemDetailImport In record.SalesItemDetails
-                ForecastData.qryRENVATECForecastImportSalesItemDetail_Insert(entityID, record.BusinessDay, salesItem, transaction)
+                ForecastingData.qryMMSForecastImportSalesItemDetail_Insert(entityID, record.BusinessDay, salesItem, transaction)
             Next
             For Each inventoryItem As InventoryItemDetailImport In record.InventoryItemDetails
-                ForecastData.qryRENVATECForecastImportInventoryItemDetail_Insert(entityID, record.BusinessDay, inventoryItem, transaction)
+                ForecastingData.qryMMSForecastImportInventoryItemDetail_Insert(entityID, record.BusinessDay, inventoryItem, transaction)
             Next
             Data.DataUtility.CommitTransaction(transaction)
         Catch

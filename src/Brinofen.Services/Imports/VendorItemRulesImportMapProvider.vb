@@ -1,6 +1,6 @@
 Imports Brinofen.BusinessObjects
 
-''' <summary>Vendor item rules file: VendorCode, VendorItemCode, StoreNumber, MinOrderQty, MaxOrderQty, RestrictedOrder.</summary>
+''' <summary>Vendor item rules file: VendorCode, VendorItemCode, StoreNumber or Zone (one of the two), Excluded, StartDate, EndDate.</summary>
 Public Class VendorItemRulesImportMapProvider
     Inherits ImportMapBaseProvider
 
@@ -9,9 +9,10 @@ Public Class VendorItemRulesImportMapProvider
         mapping.Add("VendorCode", 0)
         mapping.Add("VendorItemCode", 1)
         mapping.Add("StoreNumber", 2)
-        mapping.Add("MinOrderQty", 3)
-        mapping.Add("MaxOrderQty", 4)
-        mapping.Add("RestrictedOrder", 5)
+        mapping.Add("Zone", 3)
+        mapping.Add("Excluded", 4)
+        mapping.Add("StartDate", 5)
+        mapping.Add("EndDate", 6)
     End Sub
 
     Public Overrides Sub InitialiseActionItemMapping(ByVal mapping As Dictionary(Of String, String))
@@ -19,9 +20,10 @@ Public Class VendorItemRulesImportMapProvider
         mapping.Add("VendorCode", "VendorCode")
         mapping.Add("VendorItemCode", "VendorItemCode")
         mapping.Add("StoreNumber", "StoreNumber")
-        mapping.Add("MinOrderQty", "MinOrderQty")
-        mapping.Add("MaxOrderQty", "MaxOrderQty")
-        mapping.Add("RestrictedOrder", "RestrictedOrder")
+        mapping.Add("Zone", "Zone")
+        mapping.Add("Excluded", "Excluded")
+        mapping.Add("StartDate", "StartDate")
+        mapping.Add("EndDate", "EndDate")
     End Sub
 
     Public Overrides Sub InitialiseXmlMapping(ByRef mapping As System.Xml.XmlDocument)
@@ -31,9 +33,10 @@ Public Class VendorItemRulesImportMapProvider
             .Append("   <VendorCode MapsTo=""VendorCode"" NodeType=""Element"" ElementType=""Simple"" DataType=""String"" />")
             .Append("   <VendorItemCode MapsTo=""VendorItemCode"" NodeType=""Element"" ElementType=""Simple"" DataType=""String"" />")
             .Append("   <StoreNumber MapsTo=""StoreNumber"" NodeType=""Element"" ElementType=""Simple"" DataType=""String"" />")
-            .Append("   <MinOrderQty MapsTo=""MinOrderQty"" NodeType=""Element"" ElementType=""Simple"" DataType=""Decimal"" />")
-            .Append("   <MaxOrderQty MapsTo=""MaxOrderQty"" NodeType=""Element"" ElementType=""Simple"" DataType=""Decimal"" />")
-            .Append("   <RestrictedOrder MapsTo=""RestrictedOrder"" NodeType=""Element"" ElementType=""Simple"" DataType=""Integer"" />")
+            .Append("   <Zone MapsTo=""Zone"" NodeType=""Element"" ElementType=""Simple"" DataType=""String"" />")
+            .Append("   <Excluded MapsTo=""Excluded"" NodeType=""Element"" ElementType=""Simple"" DataType=""Boolean"" />")
+            .Append("   <StartDate MapsTo=""StartDate"" NodeType=""Element"" ElementType=""Simple"" DataType=""DateTime"" />")
+            .Append("   <EndDate MapsTo=""EndDate"" NodeType=""Element"" ElementType=""Simple"" DataType=""DateTime"" />")
             .Append("</VendorItemRules>")
         End With
         mapping.LoadXml(xmlmapping.ToString())
@@ -51,11 +54,12 @@ Public Class VendorItemRulesImportMapProvider
 
     Public Overrides Sub PopulateRecordInternals(ByVal importRecord As IImportable)
         Dim record As VendorItemRulesImport = DirectCast(importRecord, VendorItemRulesImport)
-        record.EntityID = EntityService.GetEntityIDByStoreNumber(record.StoreNumber)
         Dim vendor As Vendor = VendorService.GetVendorByVendorCode(record.VendorCode)
-        If vendor Is Nothing Then Return
-        record.VendorID = vendor.VendorID
-        Dim vendorEntityItem As VendorEntityItem = VendorEntityItemService.GetVendorEntityItemByVendorIDEntityIDVendorCode(record.VendorID, record.EntityID, record.VendorItemCode, Nothing)
-        If vendorEntityItem IsNot Nothing Then record.VendorEntityItemID = vendorEntityItem.VendorEntityItemID
+        If vendor IsNot Nothing Then record.VendorID = vendor.VendorID
+        If Not String.IsNullOrEmpty(record.StoreNumber) Then record.EntityID = EntityService.GetEntityIDByStoreNumber(record.StoreNumber)
+        If Not String.IsNullOrEmpty(record.Zone) Then
+            Dim zone As Zone = ZoneService.GetZoneByName(record.Zone)
+            If zone IsNot Nothing Then record.ZoneID = zone.ZoneId
+        End If
     End Sub
 End Class
