@@ -47,8 +47,9 @@ Namespace Global.Brinofen.Data
 
         Public Shared Function qryRENVATECLocalisation_GetCultureIDByTitle_Scalar(
             ByVal title As String,
-            Optional ByVal transaction As SqlTransaction = Nothing) As Object
-            Return DataUtility.ExecuteScalar("qryRENVATECLocalisation_GetCultureIDByTitle", {New SqlParameter("@title", title)}, Nothing, transaction)
+            Optional ByVal transaction As SqlTransaction = Nothing) As Long?
+            Dim value As Object = DataUtility.ExecuteScalar("qryRENVATECLocalisation_GetCultureIDByTitle", {New SqlParameter("@title", title)}, Nothing, transaction)
+            Return If(value Is Nothing OrElse IsDBNull(value), Nothing, CType(CLng(value), Long?))
         End Function
 
         Public Shared Function qryRENVATECLocalisation_GetCultureLocalisationValues(
@@ -199,14 +200,14 @@ Namespace Global.Brinofen.Data
             ByVal region As String,
             ByVal shortDateFormat As String,
             ByVal longDateFormat As String,
-            Optional ByVal transaction As SqlTransaction = Nothing) As Boolean
-            Return CBool(DataUtility.ExecuteScalar("qryRENVATECLocalisation_InsertCustom", {
+            Optional ByVal transaction As SqlTransaction = Nothing) As Integer
+            Return DataUtility.ExecuteNonQuery("qryRENVATECLocalisation_InsertCustom", {
                 New SqlParameter("@langName", langName),
                 New SqlParameter("@langDescription", langDescription),
                 New SqlParameter("@parent", parent),
                 New SqlParameter("@region", region),
                 New SqlParameter("@shortDateFormat", shortDateFormat),
-                New SqlParameter("@longDateFormat", longDateFormat)}, Nothing, transaction))
+                New SqlParameter("@longDateFormat", longDateFormat)}, Nothing, transaction)
         End Function
 
         Public Shared Function qryRENVATECLocalisation_IsCustom(

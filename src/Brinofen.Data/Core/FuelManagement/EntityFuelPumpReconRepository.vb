@@ -36,15 +36,15 @@ Namespace Global.Brinofen.Data.Core.FuelManagement
         Public Shared Function GetCountofAuthorised_Scalar(
             ByVal entityID As Long,
             ByVal businessDay As Date,
-            Optional ByVal transaction As SqlTransaction = Nothing) As Object
-            Return DataUtility.ExecuteScalar("GetCountofAuthorised", {New SqlParameter("@entityID", entityID), New SqlParameter("@businessDay", businessDay)}, Nothing, transaction)
+            Optional ByVal transaction As SqlTransaction = Nothing) As Integer
+            Return CInt(DataUtility.ExecuteScalar("GetCountofAuthorised", {New SqlParameter("@entityID", entityID), New SqlParameter("@businessDay", businessDay)}, Nothing, transaction))
         End Function
 
         Public Shared Function GetCountofUnauthorised_Scalar(
             ByVal entityID As Long,
             ByVal businessDay As Date,
-            Optional ByVal transaction As SqlTransaction = Nothing) As Object
-            Return DataUtility.ExecuteScalar("GetCountofUnauthorised", {New SqlParameter("@entityID", entityID), New SqlParameter("@businessDay", businessDay)}, Nothing, transaction)
+            Optional ByVal transaction As SqlTransaction = Nothing) As Integer
+            Return CInt(DataUtility.ExecuteScalar("GetCountofUnauthorised", {New SqlParameter("@entityID", entityID), New SqlParameter("@businessDay", businessDay)}, Nothing, transaction))
         End Function
 
         Public Shared Function GetPumpRecon_Reader(
@@ -62,8 +62,8 @@ Namespace Global.Brinofen.Data.Core.FuelManagement
             ByVal entityID As Long,
             ByVal businessDay As Date,
             ByVal limit As Decimal,
-            Optional ByVal transaction As SqlTransaction = Nothing) As Boolean
-            Return CBool(DataUtility.ExecuteScalar("GetVarianceOverLimitCount", {
+            Optional ByVal transaction As SqlTransaction = Nothing) As Integer
+            Return CInt(DataUtility.ExecuteScalar("GetVarianceOverLimitCount", {
                 New SqlParameter("@entityID", entityID),
                 New SqlParameter("@businessDay", businessDay),
                 New SqlParameter("@limit", limit)}, Nothing, transaction))
