@@ -160,7 +160,7 @@ Public Class StandardLinkedSalesItem
 			PeriodCloseService.PeriodCloseException(_entityID, _transactionDate, Nothing)
 			' Waste and sampling rows differ only in the WasteType description stored. Both
 			' use the full sale quantity and the linked item's cost.
-			Return TransactionWasteService.InsertSalesItem(salesItemID, _entityID, _period, _qty, _transactionDate, _linkedItem.Cost, systemTransactionID, EnumUtils(Of WasteType).GetDescription(WasteType.Simple), source, _businessDay, transaction)
+			Return TransactionWasteService.InsertSalesItem(salesItemID, _entityID, _period, _qty, _transactionDate, _linkedItem.Cost, systemTransactionID, EnumUtils(Of WasteType).GetDescription(WasteType.SalesItemWaste), source, _businessDay, transaction)
 		Else
 			Return 0
 		End If
@@ -169,7 +169,7 @@ Public Class StandardLinkedSalesItem
 	Public Function InsertSalesSampling(source As String, Optional systemTransactionID As Int64 = Long.MinValue, Optional transaction As SqlTransaction = Nothing) As Int64 Implements ISalesItem.InsertSalesSampling
 		If _linkedItem IsNot Nothing Then
 			PeriodCloseService.PeriodCloseException(_entityID, _transactionDate, Nothing)
-			Return TransactionWasteService.InsertSalesItem(salesItemID, _entityID, _period, _qty, _transactionDate, _linkedItem.Cost, systemTransactionID, EnumUtils(Of WasteType).GetDescription(WasteType.Sampling), source, _businessDay, transaction)
+			Return TransactionWasteService.InsertSalesItem(salesItemID, _entityID, _period, _qty, _transactionDate, _linkedItem.Cost, systemTransactionID, EnumUtils(Of WasteType).GetDescription(WasteType.SalesItemSampling), source, _businessDay, transaction)
 		Else
 			Return 0
 		End If

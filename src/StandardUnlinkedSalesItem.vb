@@ -107,12 +107,12 @@ Public Class StandardUnlinkedSalesItem : Implements ISalesItem
 		' Unlike the linked item, this always writes the waste row, using the cost fixed at
 		' construction.
 		PeriodCloseService.PeriodCloseException(_entityID, _transactionDate, Nothing)
-		Return TransactionWasteService.InsertSalesItem(salesItemID, _entityID, _period, _qty, _transactionDate, _salesCost, systemTransactionID, EnumUtils(Of WasteType).GetDescription(WasteType.Simple), source, _businessDay, transaction)
+		Return TransactionWasteService.InsertSalesItem(salesItemID, _entityID, _period, _qty, _transactionDate, _salesCost, systemTransactionID, EnumUtils(Of WasteType).GetDescription(WasteType.SalesItemWaste), source, _businessDay, transaction)
 	End Function
 
 	Public Function InsertSalesSampling(source As String, Optional systemTransactionID As Int64 = Long.MinValue, Optional transaction As SqlTransaction = Nothing) As Int64 Implements ISalesItem.InsertSalesSampling
 		PeriodCloseService.PeriodCloseException(_entityID, _transactionDate, Nothing)
-		Return TransactionWasteService.InsertSalesItem(salesItemID, _entityID, _period, _qty, _transactionDate, _salesCost, systemTransactionID, EnumUtils(Of WasteType).GetDescription(WasteType.Sampling), source, _businessDay, transaction)
+		Return TransactionWasteService.InsertSalesItem(salesItemID, _entityID, _period, _qty, _transactionDate, _salesCost, systemTransactionID, EnumUtils(Of WasteType).GetDescription(WasteType.SalesItemSampling), source, _businessDay, transaction)
 	End Function
 
 	Public Function InsertSalesWasteCost(transactionWasteID As Int64, Optional transaction As SqlTransaction = Nothing) As Integer Implements ISalesItem.InsertSalesWasteCost

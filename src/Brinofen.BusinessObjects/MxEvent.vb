@@ -10,6 +10,7 @@ Namespace Global.Brinofen.BusinessObjects
             Warning
             Validation
             [Error]
+            ErrorType = [Error]
             Failure
         End Enum
 

@@ -5,19 +5,19 @@ Namespace Global.Brinofen.BusinessObjects
     Public Class ReferenceData
 
         Public Property Value As Long
-        Public Property Text As String
+        Public Property Name As String
 
         Public Sub New()
         End Sub
 
-        Public Sub New(ByVal value As Long, ByVal text As String)
+        Public Sub New(ByVal value As Long, ByVal name As String)
             Me.Value = value
-            Me.Text = text
+            Me.Name = name
         End Sub
 
         Public Sub New(ByVal reader As IDataReader, Optional ByVal includeLinkedObjectData As Boolean = False)
             Value = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "Value", Nothing)
-            Text = MxDataUtility.TryGetValueFromReader(Of String)(reader, "Text", Nothing)
+            Name = MxDataUtility.TryGetValueFromReader(Of String)(reader, "Name", Nothing)
         End Sub
 
     End Class

@@ -2,7 +2,7 @@ Namespace Global.Brinofen.BusinessObjects
 
     Public Class SimpleOrder
 
-        Public Property NOT_SAVED As Boolean
+        Public Const NOT_SAVED As Short = 0
 
         Public Sub New()
         End Sub

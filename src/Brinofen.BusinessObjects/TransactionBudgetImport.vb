@@ -4,7 +4,7 @@ Namespace Global.Brinofen.BusinessObjects
         Inherits ImportRecordBase
 
         Public Property StoreNumber As String
-        Public Property Entity As String
+        Public Property Entity As Entity
         Public Property BudgetDate As DateTime
         Public Property BudgetValue As Decimal
         Public Property Forecast As Decimal

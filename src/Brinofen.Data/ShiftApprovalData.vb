@@ -58,7 +58,7 @@ Namespace Global.Brinofen.Data
             ByVal status As Integer,
             ByVal authorised As Boolean,
             ByVal authorisedByUserID As Long,
-            ByVal updateAuthorise As DateTime,
+            ByVal updateAuthorise As Boolean,
             Optional ByVal transaction As SqlTransaction = Nothing) As Integer
             Return DataUtility.ExecuteNonQuery("qryRENVATECShiftApproval_Update", {
                 New SqlParameter("@shiftApprovalID", shiftApprovalID),

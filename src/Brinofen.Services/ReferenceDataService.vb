@@ -58,7 +58,7 @@ Public Class ReferenceDataService
 
     Private Shared Function NameFor(ByVal list As ReferenceDataList, ByVal value As Long) As String
         Dim item As ReferenceData = list.FirstOrDefault(Function(i) CLng(i.Value) = value)
-        Return If(item Is Nothing, String.Empty, item.Text)
+        Return If(item Is Nothing, String.Empty, item.Name)
     End Function
 
     Public Shared Function GetNationalities() As ReferenceDataList
@@ -92,14 +92,14 @@ Public Class ReferenceDataService
     ''' <summary>The ID of the adjustment reason with the name (any case); zero when there is none.</summary>
     Public Shared Function GetAdjustmentReasonID(ByVal reason As String) As Long
         Dim list = GetReferenceData(Function() Load(ReferenceDataData.qryMMSReferenceData_ListAdjustmentReasons_Reader()), ReferenceCacheKey.AdjustmentReason, False)
-        Dim item As ReferenceData = list.FirstOrDefault(Function(i) String.Equals(i.Text, reason, StringComparison.OrdinalIgnoreCase))
+        Dim item As ReferenceData = list.FirstOrDefault(Function(i) String.Equals(i.Name, reason, StringComparison.OrdinalIgnoreCase))
         Return If(item Is Nothing, 0L, CLng(item.Value))
     End Function
 
     ''' <summary>How customers heard about the scheme, by ID.</summary>
     Public Shared Function GetHowHeardAbout() As Dictionary(Of Integer, String)
         Dim list = GetReferenceData(Function() Load(ReferenceDataData.qryMMSReferenceData_ListHowHeardAbout_Reader()), ReferenceCacheKey.HowHeardAbout, False)
-        Return list.ToDictionary(Function(i) CInt(i.Value), Function(i) i.Text)
+        Return list.ToDictionary(Function(i) CInt(i.Value), Function(i) i.Name)
     End Function
 
 End Class

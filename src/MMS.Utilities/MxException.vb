@@ -7,6 +7,10 @@ Namespace Global.MMS.Utilities
         Public Sub New(ByVal message As String)
             MyBase.New(message)
         End Sub
+
+        Public Sub New(ByVal message As String, ByVal innerException As Exception)
+            MyBase.New(message, innerException)
+        End Sub
     End Class
 
 End Namespace
