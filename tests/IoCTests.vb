@@ -5,13 +5,13 @@ Public Class IoCTests
 
     <Fact>
     Public Sub PluggableWrapperResolvesByItsInterface()
-        Assert.IsType(Of ItemGroupServiceWrapper)(IoC.Resolve(Of IItemGroupService)())
+        Assert.IsType(Of InventoryReportDataServiceWrapper)(IoC.Resolve(Of IInventoryReportDataService)())
     End Sub
 
     <Fact>
     Public Sub PluggableWrapperResolvesByItsPluggableNameAndAnUnknownNameByNothing()
-        Assert.IsType(Of ItemGroupServiceWrapper)(IoC.ResolveByName(Of IItemGroupService)("IItemGroupService"))
-        Assert.Null(IoC.ResolveByName(Of IItemGroupService)("ItemGroupService"))
+        Assert.IsType(Of InventoryReportDataServiceWrapper)(IoC.ResolveByName(Of IInventoryReportDataService)("IInventoryReportDataService"))
+        Assert.Null(IoC.ResolveByName(Of IInventoryReportDataService)("InventoryReportDataService"))
     End Sub
 
 End Class
