@@ -1,9 +1,18 @@
+Imports Brinofen.BusinessObjects
 Imports Brinofen.Common
+Imports Brinofen.Data
 Imports Brinofen.Services.Interfaces
 
 ' Jobs of the program from its start: each resolves or calls a service, which runs its data class's
 ' procedure through the SQL Server stand-in on MariaDB (db/); rows are seeded here.
 Public Class JobTests
+
+    Private Shared Sub Seed(ByVal sql As String)
+        Using connection = DataUtility.CreateSqlConnection()
+            connection.Open()
+            DataUtility.CreateCommand(sql, connection, Nothing, 0, CommandType.Text).ExecuteNonQuery()
+        End Using
+    End Sub
 
     <Fact>
     Public Sub CurrencyInsertedIsFoundByCodeAndById()
@@ -11,6 +20,55 @@ Public Class JobTests
         Dim currencies = IoC.Resolve(Of ICurrencyService)()
         Dim info = currencies.GetByCurrencyId(currencies.GetCurrencyId("SEK"))
         Assert.Equal({"SEK", "kr"}, {info.CurrencyCode, info.Symbol})
+    End Sub
+
+    <Fact>
+    Public Sub ConfigurationSettingIsTheFirstOfItsNameAndKey()
+        Seed("DELETE FROM AppSettings WHERE SettingName = 'Mail'; INSERT INTO AppSettings (SettingName, SettingKey, SettingValue) VALUES ('Other', 'Host', 'other'), ('Mail', 'Port', '25'), ('Mail', 'Host', 'first'), ('Mail', 'Host', 'second')")
+        Assert.Equal("first", AppSettingsService.GetAppSettingBySettingNameAndKey("Mail", "Host"))
+    End Sub
+
+    <Fact>
+    Public Sub EntitySiteNameComesFromItsSkin()
+        Seed("REPLACE INTO Skin VALUES (3, 'Harbour Foods', 'HF'); REPLACE INTO Entity VALUES (41, 3)")
+        Assert.Equal("Harbour Foods", SiteIdentityService.GetSiteName(41))
+    End Sub
+
+    <Fact>
+    Public Sub CalendarImportTakesOnlyWeeksAfterTheStoredOnes()
+        Seed("DELETE FROM PeriodDetail")
+        Assert.Equal(1, BusinessCalendarService.BusinessCalendarWeek_Insert("2026", 50, #12/7/2026#, #12/13/2026#, "Week 50", 4, "December", 12, 100))
+        Dim week = Function(no As Integer, start As Date) New BusinessCalendarImport(New Hashtable From {{"FiscalYear", "2026"}, {"WeekPeriodNo", no}, {"WeekStartDate", start}, {"WeekEndDate", start.AddDays(6)}, {"Sequence", no + 50}})
+        Dim again = week(50, #12/7/2026#)
+        Assert.False(New BusinessCalendarImportValidator().Validate(again))
+        Assert.Equal(4, again.ValidationErrors.Count)
+        Assert.True(New BusinessCalendarImportValidator().Validate(week(51, #12/14/2026#)))
+    End Sub
+
+    <Fact>
+    Public Sub UserGetsAccessToEachEntityOfTheList()
+        Seed("DELETE FROM EntityUser WHERE UserID = 77")
+        Assert.Equal(2, EntityUserService.AddEntityUserList("41,42", 77, False))
+        Assert.Equal({41L, 42L}, EntityUserService.GetEntityUsers_ByUserID(77).Select(Function(u) u.EntityID))
+    End Sub
+
+    <Fact>
+    Public Sub PackSizeIsAddedAndRenamed()
+        Seed("DELETE FROM SalesItemPackSize")
+        Assert.Equal(1, Inventory.InventoryItems.PackSizeService.InsertSalesItemPackSize("6x1L", "Six litres"))
+        Dim id = Inventory.InventoryItems.PackSizeService.GetAllSalesItemPackSize().Tables(0).Rows(0)("SalesItemPackSizeID")
+        Assert.Equal(1, Inventory.InventoryItems.PackSizeService.UpdateSalesItemPackSize(id, "6x1L", "Six bottles"))
+        Assert.Equal("Six bottles", Inventory.InventoryItems.PackSizeService.GetAllSalesItemPackSize().Tables(0).Rows(0)("Description"))
+    End Sub
+
+    <Fact>
+    Public Sub CashDepositsAreListedByTheirWeek()
+        Seed("DELETE FROM TransactionControlInfo WHERE EntityID = 41; DELETE FROM PeriodDetail WHERE sFiscalyear = '2027'; INSERT INTO PeriodDetail (sFiscalyear, PeriodNo, iPeriodBegin_dt, iPeriodEnd_dt) VALUES ('2027', 2, '2027-01-04', '2027-01-10')")
+        Assert.Equal(1, CashDepositsService.Insert(41, #1/10/2027 6:30:00 PM#, 250.5, "Ann"))
+        CashDepositsService.Insert(41, #1/11/2027#, 80, "Ann")
+        Dim rows = CashDepositsService.ListAllByWeek(41, "2027", 2).Tables(0).Rows
+        Assert.Equal(1, rows.Count)
+        Assert.Equal({250.5D, "Ann"}, {rows(0)("ControlInfoAmount"), rows(0)("ClerkName")})
     End Sub
 
 End Class

@@ -1,0 +1,2 @@
+CREATE PROCEDURE SalesItemPackSize_ListAll()
+SELECT * FROM SalesItemPackSize ORDER BY SalesItemPackSize;

@@ -1,0 +1,2 @@
+CREATE PROCEDURE qryMMSEntityUsers_ListByUserID(IN userID BIGINT)
+SELECT * FROM EntityUser WHERE EntityUser.UserID = userID ORDER BY EntityUser.EntityID;

@@ -1,0 +1,2 @@
+CREATE PROCEDURE qryRENVATECSkin_GetBySkinID(IN skinId SMALLINT)
+SELECT * FROM Skin WHERE Skin.SkinID = skinId;

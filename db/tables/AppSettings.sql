@@ -1,0 +1,6 @@
+CREATE TABLE AppSettings (
+  AppSettingsID BIGINT AUTO_INCREMENT PRIMARY KEY,
+  SettingName VARCHAR(100) NOT NULL,
+  SettingKey VARCHAR(100) NOT NULL,
+  SettingValue TEXT
+);

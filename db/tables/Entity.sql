@@ -1,0 +1,4 @@
+CREATE TABLE Entity (
+  EntityID BIGINT PRIMARY KEY,
+  SkinID SMALLINT
+);

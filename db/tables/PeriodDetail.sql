@@ -1,0 +1,12 @@
+CREATE TABLE PeriodDetail (
+  PeriodDetailID BIGINT AUTO_INCREMENT PRIMARY KEY,
+  sFiscalyear VARCHAR(10) NOT NULL,
+  PeriodNo INT NOT NULL,
+  PeriodName VARCHAR(50),
+  iPeriodBegin_dt DATETIME NOT NULL,
+  iPeriodEnd_dt DATETIME NOT NULL,
+  QuarterNo INT,
+  MonthPeriodName VARCHAR(50),
+  MonthPeriodNo INT,
+  SequenceCode INT
+);

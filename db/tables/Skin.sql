@@ -1,0 +1,5 @@
+CREATE TABLE Skin (
+  SkinID SMALLINT PRIMARY KEY,
+  SiteName VARCHAR(100),
+  SiteShortName VARCHAR(50)
+);

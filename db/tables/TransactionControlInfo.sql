@@ -1,0 +1,7 @@
+CREATE TABLE TransactionControlInfo (
+  TransactionControlInfoID BIGINT AUTO_INCREMENT PRIMARY KEY,
+  EntityID BIGINT NOT NULL,
+  TransactionDate DATETIME NOT NULL,
+  ControlInfoAmount DECIMAL(19,4) NOT NULL,
+  ClerkName VARCHAR(50)
+);
