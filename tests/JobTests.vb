@@ -1,6 +1,8 @@
 Imports Brinofen.BusinessObjects
 Imports Brinofen.Common
 Imports Brinofen.Data
+Imports Brinofen.MessageQueuing.Interfaces
+Imports Brinofen.Services.BaseSystem.Queues
 Imports Brinofen.Services.Interfaces
 
 ' Jobs of the program from its start: each resolves or calls a service, which runs its data class's
@@ -69,6 +71,25 @@ Public Class JobTests
         Dim rows = CashDepositsService.ListAllByWeek(41, "2027", 2).Tables(0).Rows
         Assert.Equal(1, rows.Count)
         Assert.Equal({250.5D, "Ann"}, {rows(0)("ControlInfoAmount"), rows(0)("ClerkName")})
+    End Sub
+
+    <Fact>
+    Public Sub CustomisationOfTheEntityComesBeforeTheOneForAll()
+        Seed("REPLACE INTO Customisation VALUES (1, 0, 1), (1, 41, 2)")
+        Assert.Equal({2L, 1L}, {CustomisationService.GetCustomisation(MxCustomisation.CustomisationFunction.ClubToHO_PettyCashCollected_Update_HOClerkAuth, 41),
+                                CustomisationService.GetCustomisation(MxCustomisation.CustomisationFunction.ClubToHO_PettyCashCollected_Update_HOClerkAuth, 42)})
+    End Sub
+
+    <Fact>
+    Public Sub RejectedForecastMessageMailsTheEntitysNotification()
+        Dim mails As String = "/tmp/brinofen-services/mail" ' stubs/Smtp's MailDirectory
+        Array.ForEach(IO.Directory.GetFiles(mails), AddressOf IO.File.Delete)
+        Seed("DELETE FROM AutoNotification; INSERT INTO AutoNotification (NoticeType, EntityID, EmailAddress, Subject, Body) VALUES (18, 41, 'store41@example.com', 'Store: [SystemGeneratedSubject]', NULL), (18, 42, 'store42@example.com', NULL, NULL)")
+        Dim rejected As New ForecastAPIRejected With {.StoreNumber = "41", .ApplyDate = #12/14/2026#, .RejectionMessage = "the week is closed", .EntityId = 41}
+        Assert.Equal(ActionResult.Success, New ForecastAPIRejectedMessage(rejected).PerformAction(Nothing, Nothing))
+        Dim mail As String = IO.File.ReadAllText(IO.Directory.GetFiles(mails).Single())
+        Assert.Contains("store41@example.com", mail)
+        Assert.Contains("Store: Forecast Import Request Error", mail)
     End Sub
 
 End Class
