@@ -9,12 +9,12 @@ Imports Brinofen.Services.Interfaces
 ' procedure through the SQL Server stand-in on MariaDB (db/); rows are seeded here.
 Public Class JobTests
 
-    Private Shared Sub Seed(ByVal sql As String)
+    Private Shared Function Sql(ByVal text As String) As Object
         Using connection = DataUtility.CreateSqlConnection()
             connection.Open()
-            DataUtility.CreateCommand(sql, connection, Nothing, 0, CommandType.Text).ExecuteNonQuery()
+            Return DataUtility.CreateCommand(text, connection, Nothing, 0, CommandType.Text).ExecuteScalar()
         End Using
-    End Sub
+    End Function
 
     <Fact>
     Public Sub CurrencyInsertedIsFoundByCodeAndById()
@@ -26,19 +26,19 @@ Public Class JobTests
 
     <Fact>
     Public Sub ConfigurationSettingIsTheFirstOfItsNameAndKey()
-        Seed("DELETE FROM AppSettings WHERE SettingName = 'Mail'; INSERT INTO AppSettings (SettingName, SettingKey, SettingValue) VALUES ('Other', 'Host', 'other'), ('Mail', 'Port', '25'), ('Mail', 'Host', 'first'), ('Mail', 'Host', 'second')")
+        Sql("DELETE FROM AppSettings WHERE SettingName = 'Mail'; INSERT INTO AppSettings (SettingName, SettingKey, SettingValue) VALUES ('Other', 'Host', 'other'), ('Mail', 'Port', '25'), ('Mail', 'Host', 'first'), ('Mail', 'Host', 'second')")
         Assert.Equal("first", AppSettingsService.GetAppSettingBySettingNameAndKey("Mail", "Host"))
     End Sub
 
     <Fact>
     Public Sub EntitySiteNameComesFromItsSkin()
-        Seed("REPLACE INTO Skin VALUES (3, 'Harbour Foods', 'HF'); REPLACE INTO Entity VALUES (41, 3)")
+        Sql("REPLACE INTO Skin VALUES (3, 'Harbour Foods', 'HF'); REPLACE INTO Entity VALUES (41, 3)")
         Assert.Equal("Harbour Foods", SiteIdentityService.GetSiteName(41))
     End Sub
 
     <Fact>
     Public Sub CalendarImportTakesOnlyWeeksAfterTheStoredOnes()
-        Seed("DELETE FROM PeriodDetail")
+        Sql("DELETE FROM PeriodDetail")
         Assert.Equal(1, BusinessCalendarService.BusinessCalendarWeek_Insert("2026", 50, #12/7/2026#, #12/13/2026#, "Week 50", 4, "December", 12, 100))
         Dim week = Function(no As Integer, start As Date) New BusinessCalendarImport(New Hashtable From {{"FiscalYear", "2026"}, {"WeekPeriodNo", no}, {"WeekStartDate", start}, {"WeekEndDate", start.AddDays(6)}, {"Sequence", no + 50}})
         Dim again = week(50, #12/7/2026#)
@@ -49,14 +49,14 @@ Public Class JobTests
 
     <Fact>
     Public Sub UserGetsAccessToEachEntityOfTheList()
-        Seed("DELETE FROM EntityUser WHERE UserID = 77")
+        Sql("DELETE FROM EntityUser WHERE UserID = 77")
         Assert.Equal(2, EntityUserService.AddEntityUserList("41,42", 77, False))
         Assert.Equal({41L, 42L}, EntityUserService.GetEntityUsers_ByUserID(77).Select(Function(u) u.EntityID))
     End Sub
 
     <Fact>
     Public Sub PackSizeIsAddedAndRenamed()
-        Seed("DELETE FROM SalesItemPackSize")
+        Sql("DELETE FROM SalesItemPackSize")
         Assert.Equal(1, Inventory.InventoryItems.PackSizeService.InsertSalesItemPackSize("6x1L", "Six litres"))
         Dim id = Inventory.InventoryItems.PackSizeService.GetAllSalesItemPackSize().Tables(0).Rows(0)("SalesItemPackSizeID")
         Assert.Equal(1, Inventory.InventoryItems.PackSizeService.UpdateSalesItemPackSize(id, "6x1L", "Six bottles"))
@@ -65,7 +65,7 @@ Public Class JobTests
 
     <Fact>
     Public Sub CashDepositsAreListedByTheirWeek()
-        Seed("DELETE FROM TransactionControlInfo WHERE EntityID = 41; DELETE FROM PeriodDetail WHERE sFiscalyear = '2027'; INSERT INTO PeriodDetail (sFiscalyear, PeriodNo, iPeriodBegin_dt, iPeriodEnd_dt) VALUES ('2027', 2, '2027-01-04', '2027-01-10')")
+        Sql("DELETE FROM TransactionControlInfo WHERE EntityID = 41; DELETE FROM PeriodDetail WHERE sFiscalyear = '2027'; INSERT INTO PeriodDetail (sFiscalyear, PeriodNo, iPeriodBegin_dt, iPeriodEnd_dt) VALUES ('2027', 2, '2027-01-04', '2027-01-10')")
         Assert.Equal(1, CashDepositsService.Insert(41, #1/10/2027 6:30:00 PM#, 250.5, "Ann"))
         CashDepositsService.Insert(41, #1/11/2027#, 80, "Ann")
         Dim rows = CashDepositsService.ListAllByWeek(41, "2027", 2).Tables(0).Rows
@@ -75,7 +75,7 @@ Public Class JobTests
 
     <Fact>
     Public Sub CustomisationOfTheEntityComesBeforeTheOneForAll()
-        Seed("REPLACE INTO Customisation VALUES (1, 0, 1), (1, 41, 2)")
+        Sql("REPLACE INTO Customisation VALUES (1, 0, 1), (1, 41, 2)")
         Assert.Equal({2L, 1L}, {CustomisationService.GetCustomisation(MxCustomisation.CustomisationFunction.ClubToHO_PettyCashCollected_Update_HOClerkAuth, 41),
                                 CustomisationService.GetCustomisation(MxCustomisation.CustomisationFunction.ClubToHO_PettyCashCollected_Update_HOClerkAuth, 42)})
     End Sub
@@ -84,12 +84,37 @@ Public Class JobTests
     Public Sub RejectedForecastMessageMailsTheEntitysNotification()
         Dim mails As String = "/tmp/brinofen-services/mail" ' stubs/Smtp's MailDirectory
         Array.ForEach(IO.Directory.GetFiles(mails), AddressOf IO.File.Delete)
-        Seed("DELETE FROM AutoNotification; INSERT INTO AutoNotification (NoticeType, EntityID, EmailAddress, Subject, Body) VALUES (18, 41, 'store41@example.com', 'Store: [SystemGeneratedSubject]', NULL), (18, 42, 'store42@example.com', NULL, NULL)")
+        Sql("DELETE FROM AutoNotification; INSERT INTO AutoNotification (NoticeType, EntityID, EmailAddress, Subject, Body) VALUES (18, 41, 'store41@example.com', 'Store: [SystemGeneratedSubject]', NULL), (18, 42, 'store42@example.com', NULL, NULL)")
         Dim rejected As New ForecastAPIRejected With {.StoreNumber = "41", .ApplyDate = #12/14/2026#, .RejectionMessage = "the week is closed", .EntityId = 41}
         Assert.Equal(ActionResult.Success, New ForecastAPIRejectedMessage(rejected).PerformAction(Nothing, Nothing))
         Dim mail As String = IO.File.ReadAllText(IO.Directory.GetFiles(mails).Single())
         Assert.Contains("store41@example.com", mail)
         Assert.Contains("Store: Forecast Import Request Error", mail)
+    End Sub
+
+    <Fact>
+    Public Sub BusinessDayOpenedIsFoundByItsDayNumber()
+        Sql("DELETE FROM POSDay WHERE EntityID = 41")
+        Dim id As Long = POSDayService.InsertBusinessDay("POS", 41, #12/14/2026 6:00:00 AM#, #12/15/2026 5:59:00 AM#, #12/14/2026#, 348)
+        Assert.Equal(id, POSDayService.GetByCurrentDay(41, 348)("POSDayID"))
+        Assert.Equal(#12/14/2026 6:00:00 AM#, POSDayService.GetOpenDateFromCurrentDay(41, 348))
+    End Sub
+
+    <Fact>
+    Public Sub UserEventIsStampedInUtcInTheCallersTransaction()
+        Sql("DELETE FROM UserEvent WHERE UserID = 77")
+        Dim transaction = DataUtility.BeginTransaction()
+        Assert.Equal(1, Labour.UserEventService.InsertUserEvent(New Global.Brinofen.BusinessObjects.Labour.UserEvent With {.UserID = 77, .EventDateTime = #1/1/2000#, .ByUserFullName = "Ann Admin"}, transaction))
+        DataUtility.CommitTransaction(transaction)
+        Dim stamped As Date = Sql("SELECT EventDateTime FROM UserEvent WHERE UserID = 77 AND ByUserFullName = 'Ann Admin'")
+        Assert.InRange(stamped, Date.UtcNow.AddMinutes(-1), Date.UtcNow.AddMinutes(1))
+    End Sub
+
+    <Fact>
+    Public Sub ImportedRoleResolvesByIdAndByNameThroughIoC()
+        Sql("REPLACE INTO LabourRole VALUES (5, 'Cook')")
+        Dim roles = IoC.Resolve(Of Interfaces.Labour.IRoleMaintenanceService)()
+        Assert.Equal({5, 5, Nothing}, {roles.GetRoleIdById(5), roles.GetRoleIdByName("Cook"), roles.GetRoleIdByName("Juggler")})
     End Sub
 
 End Class

@@ -1,0 +1,4 @@
+CREATE TABLE LabourRole (
+  RoleID INT PRIMARY KEY,
+  RoleName VARCHAR(50) NOT NULL
+);
