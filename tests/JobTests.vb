@@ -117,4 +117,16 @@ Public Class JobTests
         Assert.Equal({5, 5, Nothing}, {roles.GetRoleIdById(5), roles.GetRoleIdByName("Cook"), roles.GetRoleIdByName("Juggler")})
     End Sub
 
+    <Fact>
+    Public Sub PosChargeToAnUnknownCardCreatesItsCustomerOnce()
+        Sql("DELETE FROM TransactionCustomerCharge WHERE EntityID = 41; DELETE FROM RewardsCustomerCards WHERE CardNumber = '6001'")
+        Dim transaction = DataUtility.BeginTransaction()
+        For Each summaryId In {900, 901}
+            Assert.Equal(1, TransactionCustomerChargeService.InsertFromPOS(41, #12/14/2026#, 1, 10D, 1.5D, 11.5D, 0D, summaryId, "6001", "1234", 0D, transaction))
+        Next
+        DataUtility.CommitTransaction(transaction)
+        Assert.Equal("2 charges, 1 customer", Sql("SELECT CONCAT(COUNT(*), ' charges, ', COUNT(DISTINCT CustomerInformationID), ' customer') FROM TransactionCustomerCharge WHERE EntityID = 41"))
+        Assert.Equal("1234", RewardsCustomerCardsService.GetRewardsCustomerCardsByCardNumber("6001").PINCode)
+    End Sub
+
 End Class

@@ -1,0 +1,3 @@
+CREATE PROCEDURE qryRENVATECTransactionCustomerCharge_Insert(IN transactionDate DATETIME, IN taxCodeID SMALLINT, IN salesExclGST DECIMAL(19,4), IN gstAmount DECIMAL(19,4), IN totalAmount DECIMAL(19,4), IN discount DECIMAL(19,4), IN customerInformationID BIGINT, IN entityID BIGINT, IN transactionSummaryID BIGINT, IN voucher DECIMAL(19,4))
+INSERT INTO TransactionCustomerCharge (TransactionDate, TaxCodeID, SalesExclGST, GSTAmount, TotalAmount, Discount, CustomerInformationID, EntityID, TransactionSummaryID, Voucher)
+VALUES (transactionDate, taxCodeID, salesExclGST, gstAmount, totalAmount, discount, customerInformationID, entityID, transactionSummaryID, voucher);

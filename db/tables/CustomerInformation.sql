@@ -1,0 +1,4 @@
+CREATE TABLE CustomerInformation (
+  CustomerInformationID BIGINT AUTO_INCREMENT PRIMARY KEY,
+  EntityID BIGINT NOT NULL
+);
