@@ -37,6 +37,7 @@ Namespace Global.Brinofen.BusinessObjects.InventoryMovement
         Public Property NewItemForCountLocation As Boolean
         Public Property YieldCorrectionFactor As Decimal
         Public Property InventoryUnitCost As Decimal
+        Public Property AverageCost As Decimal
         Public Property UPTAutoCalc As String
         Public Property UPTImported As Boolean
         Public Property StandardCost As Decimal
@@ -87,6 +88,7 @@ Namespace Global.Brinofen.BusinessObjects.InventoryMovement
             NewItemForCountLocation = MxDataUtility.TryGetValueFromRow(Of Boolean)(row, "NewItemForCountLocation", Nothing)
             YieldCorrectionFactor = MxDataUtility.TryGetValueFromRow(Of Decimal)(row, "YieldCorrectionFactor", Nothing)
             InventoryUnitCost = MxDataUtility.TryGetValueFromRow(Of Decimal)(row, "InventoryUnitCost", Nothing)
+            AverageCost = MxDataUtility.TryGetValueFromRow(Of Decimal)(row, "AverageCost", Nothing)
             UPTAutoCalc = MxDataUtility.TryGetValueFromRow(Of String)(row, "UPTAutoCalc", Nothing)
             UPTImported = MxDataUtility.TryGetValueFromRow(Of Boolean)(row, "UPTImported", Nothing)
             StandardCost = MxDataUtility.TryGetValueFromRow(Of Decimal)(row, "StandardCost", Nothing)
@@ -136,6 +138,7 @@ Namespace Global.Brinofen.BusinessObjects.InventoryMovement
             NewItemForCountLocation = MxDataUtility.TryGetValueFromReader(Of Boolean)(reader, "NewItemForCountLocation", Nothing)
             YieldCorrectionFactor = MxDataUtility.TryGetValueFromReader(Of Decimal)(reader, "YieldCorrectionFactor", Nothing)
             InventoryUnitCost = MxDataUtility.TryGetValueFromReader(Of Decimal)(reader, "InventoryUnitCost", Nothing)
+            AverageCost = MxDataUtility.TryGetValueFromReader(Of Decimal)(reader, "AverageCost", Nothing)
             UPTAutoCalc = MxDataUtility.TryGetValueFromReader(Of String)(reader, "UPTAutoCalc", Nothing)
             UPTImported = MxDataUtility.TryGetValueFromReader(Of Boolean)(reader, "UPTImported", Nothing)
             StandardCost = MxDataUtility.TryGetValueFromReader(Of Decimal)(reader, "StandardCost", Nothing)
