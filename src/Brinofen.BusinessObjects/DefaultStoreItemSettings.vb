@@ -7,7 +7,7 @@ Namespace Global.Brinofen.BusinessObjects
         Public Property TaxableFlag As Short
         Public Property PurchaseUnit As String
         Public Property StocktakeUnit1 As String
-        Public Property ReportingUnitID As Long
+        Public Property ReportingUnitID As Short
         Public Property ItemID As Long
         Public Property InventoryUnitCost As Decimal
         Public Property EasyOrderFlag As Boolean
@@ -22,7 +22,7 @@ Namespace Global.Brinofen.BusinessObjects
         Public Property UpdateEntityItem As String
         Public Property AutoStockCount As Boolean
         Public Property ZeroLineOnDeliveryFlag As Boolean
-        Public Property ReceiveUnitID As Long
+        Public Property ReceiveUnitID As Short
         Public Property TaxCodeID As Long
         Public Property TaxEffectiveFrom As String
         Public Property TaxDiscontinueFrom As String
@@ -31,7 +31,7 @@ Namespace Global.Brinofen.BusinessObjects
         Public Property DisableCountStkUnit2 As String
         Public Property DisableCountStkInvUnit As String
         Public Property DisableCountStkUnit4 As String
-        Public Property CanSample As Boolean
+        Public Property CanSample As Boolean?
         Public Property UPTAutoCalc As String
         Public Property SafetyStockAutoCalc As String
         Public Property IsSuggestedItem As Boolean
@@ -47,7 +47,7 @@ Namespace Global.Brinofen.BusinessObjects
             TaxableFlag = MxDataUtility.TryGetValueFromReader(Of Short)(reader, "TaxableFlag", Nothing)
             PurchaseUnit = MxDataUtility.TryGetValueFromReader(Of String)(reader, "PurchaseUnit", Nothing)
             StocktakeUnit1 = MxDataUtility.TryGetValueFromReader(Of String)(reader, "StocktakeUnit1", Nothing)
-            ReportingUnitID = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "ReportingUnitID", Nothing)
+            ReportingUnitID = MxDataUtility.TryGetValueFromReader(Of Short)(reader, "ReportingUnitID", Nothing)
             ItemID = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "ItemID", Nothing)
             InventoryUnitCost = MxDataUtility.TryGetValueFromReader(Of Decimal)(reader, "InventoryUnitCost", Nothing)
             EasyOrderFlag = MxDataUtility.TryGetValueFromReader(Of Boolean)(reader, "EasyOrderFlag", Nothing)
@@ -62,7 +62,7 @@ Namespace Global.Brinofen.BusinessObjects
             UpdateEntityItem = MxDataUtility.TryGetValueFromReader(Of String)(reader, "UpdateEntityItem", Nothing)
             AutoStockCount = MxDataUtility.TryGetValueFromReader(Of Boolean)(reader, "AutoStockCount", Nothing)
             ZeroLineOnDeliveryFlag = MxDataUtility.TryGetValueFromReader(Of Boolean)(reader, "ZeroLineOnDeliveryFlag", Nothing)
-            ReceiveUnitID = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "ReceiveUnitID", Nothing)
+            ReceiveUnitID = MxDataUtility.TryGetValueFromReader(Of Short)(reader, "ReceiveUnitID", Nothing)
             TaxCodeID = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "TaxCodeID", Nothing)
             TaxEffectiveFrom = MxDataUtility.TryGetValueFromReader(Of String)(reader, "TaxEffectiveFrom", Nothing)
             TaxDiscontinueFrom = MxDataUtility.TryGetValueFromReader(Of String)(reader, "TaxDiscontinueFrom", Nothing)
@@ -71,7 +71,7 @@ Namespace Global.Brinofen.BusinessObjects
             DisableCountStkUnit2 = MxDataUtility.TryGetValueFromReader(Of String)(reader, "DisableCountStkUnit2", Nothing)
             DisableCountStkInvUnit = MxDataUtility.TryGetValueFromReader(Of String)(reader, "DisableCountStkInvUnit", Nothing)
             DisableCountStkUnit4 = MxDataUtility.TryGetValueFromReader(Of String)(reader, "DisableCountStkUnit4", Nothing)
-            CanSample = MxDataUtility.TryGetValueFromReader(Of Boolean)(reader, "CanSample", Nothing)
+            CanSample = MxDataUtility.TryGetValueFromReader(Of Boolean?)(reader, "CanSample", Nothing)
             UPTAutoCalc = MxDataUtility.TryGetValueFromReader(Of String)(reader, "UPTAutoCalc", Nothing)
             SafetyStockAutoCalc = MxDataUtility.TryGetValueFromReader(Of String)(reader, "SafetyStockAutoCalc", Nothing)
             IsSuggestedItem = MxDataUtility.TryGetValueFromReader(Of Boolean)(reader, "IsSuggestedItem", Nothing)

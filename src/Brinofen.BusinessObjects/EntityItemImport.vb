@@ -4,33 +4,33 @@ Namespace Global.Brinofen.BusinessObjects
         Inherits ImportRecordBase
 
         Public Property StoreNumber As String
-        Public Property EntityID As Long
+        Public Property EntityID As Long?
         Public Property Zone As String
-        Public Property ZoneID As Long
+        Public Property ZoneID As Long?
         Public Property ItemCode As String
-        Public Property ItemID As Long
+        Public Property ItemID As Long?
         Public Property InventoryUnit As String
         Public Property OrderCategory As String
-        Public Property OrderCategoryID As Long
+        Public Property OrderCategoryID As Long?
         Public Property StockTakeOuter As String
-        Public Property StockTakeOuterID As Long
+        Public Property StockTakeOuterID As Short?
         Public Property StockTakeInner As String
-        Public Property StockTakeInnerID As Long
+        Public Property StockTakeInnerID As Short?
         Public Property StockTakeUnit4 As String
-        Public Property StockTakeUnit4ID As Long
+        Public Property StockTakeUnit4ID As Short?
         Public Property ReportingUnit As String
-        Public Property ReportingUnitID As Long
+        Public Property ReportingUnitID As Short?
         Public Property ForecastSimilarToItemCode As String
-        Public Property ForecastSimilarToItemID As Long
+        Public Property ForecastSimilarToItemID As Long?
         Public Property ForecastSimilarToItemCodeActive As Boolean
         Public Property DefaultVendorCode As String
-        Public Property DefaultVendorID As Long
+        Public Property DefaultVendorID As Long?
         Public Property DiscontinueDate As DateTime
         Public Property ReceiveUnit As String
-        Public Property ReceiveUnitID As Long
+        Public Property ReceiveUnitID As Short?
         Public Property YieldCorrectionFactor As Decimal
         Public Property Status As String
-        Public Property InventoryUnitCost As Decimal
+        Public Property InventoryUnitCost As Decimal?
         Public Property UptQuantity As Decimal
         Public Property DefaultCost As Decimal
         Public Property Transferable As String
@@ -53,7 +53,7 @@ Namespace Global.Brinofen.BusinessObjects
         Public Property IntroductionDate As DateTime
         Public Property SafetyStockValue As Decimal
         Public Property SafetyStockType As String
-        Public Property DatabaseRecordAction As String
+        Public Property DatabaseRecordAction As DatabaseActionResultType
         Public Property Sampling As String
         Public Sub New(ByVal values As IDictionary)
             MyBase.New(values)
@@ -71,7 +71,7 @@ Namespace Global.Brinofen.BusinessObjects
             ReceiveUnit = Field(Of String)("ReceiveUnit")
             YieldCorrectionFactor = Field(Of Decimal)("YieldCorrectionFactor")
             Status = Field(Of String)("Status")
-            InventoryUnitCost = Field(Of Decimal)("InventoryUnitCost")
+            InventoryUnitCost = Field(Of Decimal?)("InventoryUnitCost")
             UptQuantity = Field(Of Decimal)("UptQuantity")
             DefaultCost = Field(Of Decimal)("DefaultCost")
             Transferable = Field(Of String)("Transferable")

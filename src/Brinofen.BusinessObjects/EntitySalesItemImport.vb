@@ -8,13 +8,14 @@ Namespace Global.Brinofen.BusinessObjects
         Public Property StoreNumber As String
         Public Property EntityID As Long
         Public Property Zone As String
-        Public Property ZoneID As Integer
+        Public Property ZoneID As Long
         Public Property Status As String
-        Public Property InUse As Integer
+        Public Property InUse As String
         Public Property Taxable As String
-        Public Property IsTaxable As Integer
+        Public Property IsTaxable As Boolean
         Public Property Waste As String
-        Public Property IsWaste As Integer
+        Public Property IsWaste As Boolean
+        Public Property UnitSellingPrice As Decimal
         Public Sub New(ByVal values As IDictionary)
             MyBase.New(values)
             ItemCode = Field(Of String)("ItemCode")
@@ -23,6 +24,7 @@ Namespace Global.Brinofen.BusinessObjects
             Status = Field(Of String)("Status")
             Taxable = Field(Of String)("Taxable")
             Waste = Field(Of String)("Waste")
+            UnitSellingPrice = Field(Of Decimal)("UnitSellingPrice")
         End Sub
 
     End Class

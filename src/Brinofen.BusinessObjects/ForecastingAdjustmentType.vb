@@ -1,5 +1,6 @@
 Namespace Global.Brinofen.BusinessObjects
 
+    ''' <summary>A special event's scaling of a store's forecast over a time range.</summary>
     Public Class ForecastingAdjustmentType
 
         Public Property EntityID As Long

@@ -4,7 +4,7 @@ Namespace Global.Brinofen.BusinessObjects
         Inherits ImportRecordBase
 
         Public Property CardNumber As String
-        Public Property CustomerInformationID As Long
+        Public Property CustomerInformationID As Long?
         Public Property DateIssued As String
         Public Property WebOrderID As String
         Public Property PINCode As String

@@ -8,14 +8,14 @@ Namespace Global.Brinofen.BusinessObjects
         Public Property ItemType As String
         Public Property BomType As String
         Public Property GroupID As Long
-        Public Property SubGroupID As Long
-        Public Property ItemClassID As Long
+        Public Property SubGroupID As Long?
+        Public Property ItemClassID As Long?
         Public Property AccountClass As String
-        Public Property OrderClassID As Long
-        Public Property OrderCategoryID As Long
-        Public Property SalesCategoryID As Long
-        Public Property RoyaltyGroupID As Long
-        Public Property StockTakeGroupID As Long
+        Public Property OrderClassID As Long?
+        Public Property OrderCategoryID As Long?
+        Public Property SalesCategoryID As Long?
+        Public Property RoyaltyGroupID As Long?
+        Public Property StockTakeGroupID As Long?
         Public Property BarCode As String
         Public Property MultiOrderItem As String
         Public Property EasyOrderItem As String
@@ -42,13 +42,13 @@ Namespace Global.Brinofen.BusinessObjects
         Public Property BOMQty As Decimal
         Public Property ExpiryTimeDays As Integer
         Public Property ExpiryTimeHours As Decimal
-        Public Property BrandID As Long
+        Public Property BrandID As Long?
         Public Property IsSuggestedItem As String
         Public Property Status As String
         Public Property InsertMissingProductCostClassifications As String
         Public Property ProductCostClassificationDescription As String
         Public Property InventoryUnitSame As Boolean
-        Public Property ItemID As Long
+        Public Property ItemID As Long?
         Public Property Group As String
         Public Property SubGroup As String
         Public Property ItemClass As String
@@ -63,7 +63,7 @@ Namespace Global.Brinofen.BusinessObjects
         Public Property StockTakeInnerExist As Boolean
         Public Property StockTakeUnit4Exist As Boolean
         Public Property ReportingUnit As String
-        Public Property ReportingUnitID As Long
+        Public Property ReportingUnitID As Short
         Public Property StockTakeOuterDiffenentToInventoryUnit As Boolean
         Public Property StockTakeUnit4DiffenentToInventoryUnit As Boolean
         Public Property VendorCode As String

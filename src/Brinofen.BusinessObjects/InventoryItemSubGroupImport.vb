@@ -6,7 +6,7 @@ Namespace Global.Brinofen.BusinessObjects
         Public Property Description As String
         Public Property ItemSubGroupCode As String
         Public Property ItemGroupCode As String
-        Public Property ItemGroupID As Long
+        Public Property ItemGroupID As Long?
         Public Sub New(ByVal values As IDictionary)
             MyBase.New(values)
             Description = Field(Of String)("Description")

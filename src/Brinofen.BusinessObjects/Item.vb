@@ -64,14 +64,14 @@ Namespace Global.Brinofen.BusinessObjects
         Public Property Description2 As String
         Public Property PurchasesItemDeptID As Long
         Public Property BrandID As Long
-        Public Property PreparationUnitID As Long
+        Public Property PreparationUnitID As Short
         Public Property PreparationGroupID As Long
         Public Property PreparationThawGroupID As Long
         Public Property GenericItem As String
         Public Property ReplacementItem As String
         Public Property OuterBarcode As String
-        Public Property ProductionUnitID As Long
-        Public Property YieldUnitID As Long
+        Public Property ProductionUnitID As Short
+        Public Property YieldUnitID As Short
         Public Property YieldQty As Decimal
         Public Property BOMQty As Decimal
         Public Property LowVariance As Decimal
@@ -149,14 +149,14 @@ Namespace Global.Brinofen.BusinessObjects
             Description2 = MxDataUtility.TryGetValueFromReader(Of String)(reader, "Description2", Nothing)
             PurchasesItemDeptID = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "PurchasesItemDeptID", Nothing)
             BrandID = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "BrandID", Nothing)
-            PreparationUnitID = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "PreparationUnitID", Nothing)
+            PreparationUnitID = MxDataUtility.TryGetValueFromReader(Of Short)(reader, "PreparationUnitID", Nothing)
             PreparationGroupID = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "PreparationGroupID", Nothing)
             PreparationThawGroupID = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "PreparationThawGroupID", Nothing)
             GenericItem = MxDataUtility.TryGetValueFromReader(Of String)(reader, "GenericItem", Nothing)
             ReplacementItem = MxDataUtility.TryGetValueFromReader(Of String)(reader, "ReplacementItem", Nothing)
             OuterBarcode = MxDataUtility.TryGetValueFromReader(Of String)(reader, "OuterBarcode", Nothing)
-            ProductionUnitID = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "ProductionUnitID", Nothing)
-            YieldUnitID = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "YieldUnitID", Nothing)
+            ProductionUnitID = MxDataUtility.TryGetValueFromReader(Of Short)(reader, "ProductionUnitID", Nothing)
+            YieldUnitID = MxDataUtility.TryGetValueFromReader(Of Short)(reader, "YieldUnitID", Nothing)
             YieldQty = MxDataUtility.TryGetValueFromReader(Of Decimal)(reader, "YieldQty", Nothing)
             BOMQty = MxDataUtility.TryGetValueFromReader(Of Decimal)(reader, "BOMQty", Nothing)
             LowVariance = MxDataUtility.TryGetValueFromReader(Of Decimal)(reader, "LowVariance", Nothing)

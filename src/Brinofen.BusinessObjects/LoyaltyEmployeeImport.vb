@@ -6,10 +6,10 @@ Namespace Global.Brinofen.BusinessObjects
         Public Property EmployeeNumber As String
         Public Property EntityId As Long
         Public Property CardNumber As String
-        Public Property CustomerInformationID As Long
+        Public Property CustomerInformationID As Long?
         Public Property EmploymentStatus As String
-        Public Property ActualCardStatus As String
-        Public Property ActualCardStatusReason As String
+        Public Property ActualCardStatus As RewardsCustomerCards.CustomerCardStatus
+        Public Property ActualCardStatusReason As RewardsCustomerCards.CustomerCardStatusReason
         Public Property CardComment As String
         Public Sub New(ByVal values As IDictionary)
             MyBase.New(values)

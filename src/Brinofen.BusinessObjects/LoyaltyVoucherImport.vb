@@ -4,8 +4,8 @@ Namespace Global.Brinofen.BusinessObjects
         Inherits ImportRecordBase
 
         Public Property Value As Decimal
-        Public Property CustomerInformationID As Long
-        Public Property LoyaltySchemeID As Long
+        Public Property CustomerInformationID As Long?
+        Public Property LoyaltySchemeID As Long?
         Public Property VoucherValue As Decimal
         Public Property DateIssued As String
         Public Property DateExpires As String
@@ -14,8 +14,8 @@ Namespace Global.Brinofen.BusinessObjects
         Public Sub New(ByVal values As IDictionary)
             MyBase.New(values)
             Value = Field(Of Decimal)("Value")
-            CustomerInformationID = Field(Of Long)("CustomerInformationID")
-            LoyaltySchemeID = Field(Of Long)("LoyaltySchemeID")
+            CustomerInformationID = Field(Of Long?)("CustomerInformationID")
+            LoyaltySchemeID = Field(Of Long?)("LoyaltySchemeID")
             VoucherValue = Field(Of Decimal)("VoucherValue")
             DateIssued = Field(Of String)("DateIssued")
             DateExpires = Field(Of String)("DateExpires")

@@ -4,13 +4,13 @@ Namespace Global.Brinofen.BusinessObjects.FuelManagement
 
     Public Class EntityFuelPumpRecon
 
-        Public Property Status As String
+        Public Property Status As Boolean
 
         Public Sub New()
         End Sub
 
         Public Sub New(ByVal reader As IDataReader)
-            Status = MxDataUtility.TryGetValueFromReader(Of String)(reader, "Status", Nothing)
+            Status = MxDataUtility.TryGetValueFromReader(Of Boolean)(reader, "Status", False)
         End Sub
 
     End Class

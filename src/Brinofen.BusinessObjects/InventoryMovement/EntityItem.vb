@@ -13,7 +13,7 @@ Namespace Global.Brinofen.BusinessObjects.InventoryMovement
         Public Property DistributorID As Long
         Public Property InventoryUnit As String
         Public Property UPTQty As Double
-        Public Property SafetyStockAutoCalc As String
+        Public Property SafetyStockAutoCalc As Boolean
         Public Property ItemID As Long
         Public Property PurchaseUnit As String
         Public Property StockTakeUnit1 As String
@@ -21,37 +21,37 @@ Namespace Global.Brinofen.BusinessObjects.InventoryMovement
         Public Property ReportingUnit As String
         Public Property ReportingUnitID As Short
         Public Property SafetyStockNumber As Decimal
-        Public Property SafetyStockUnit As EntityItemSafetyStock
+        Public Property SafetyStockUnit As Integer
         Public Property StocktakeUnit2ID As Short
-        Public Property InUse As String
+        Public Property InUse As Boolean
         Public Property EntityID As Long
-        Public Property PerformStockCount As String
+        Public Property PerformStockCount As Boolean
         Public Property CountTypeDefault As Long
         Public Property CountTypeSpecific As Long
         Public Property DisableCountStkInvUnit As String
         Public Property DisableCountStkUnit2 As String
         Public Property DisableCountStkUnit1 As String
         Public Property DisableCountStkUnit4 As String
-        Public Property Waste As String
-        Public Property StocktakeUnit4ID As Long
+        Public Property Waste As Boolean
+        Public Property StocktakeUnit4ID As Short
         Public Property NewItemForCountLocation As Boolean
         Public Property YieldCorrectionFactor As Decimal
         Public Property InventoryUnitCost As Decimal
         Public Property AverageCost As Decimal
-        Public Property UPTAutoCalc As String
+        Public Property UPTAutoCalc As Boolean
         Public Property UPTImported As Boolean
         Public Property StandardCost As Decimal
         Public Property OrderCategoryID As Long
-        Public Property Transferable As String
+        Public Property Transferable As Boolean
         Public Property EasyOrderFlag As Boolean
-        Public Property MinLevel_qty As Decimal
-        Public Property MaxLevel_qty As Decimal
-        Public Property ReorderLevel_qty As Decimal
+        Public Property MinLevel_qty As Double
+        Public Property MaxLevel_qty As Double
+        Public Property ReorderLevel_qty As Double
         Public Property ForecastSimilarItemID As Long
         Public Property IntroductionDate As DateTime
-        Public Property DiscontinueDate As DateTime
-        Public Property LastVendor As String
-        Public Property ReceiveUnitID As Long
+        Public Property DiscontinueDate As DateTime?
+        Public Property LastVendor As Long
+        Public Property ReceiveUnitID As Short
         Public Property CanSample As Boolean
         Public Property TaxCodeID As Long
         Public Property AutoOrderTypeID As Long
@@ -63,7 +63,7 @@ Namespace Global.Brinofen.BusinessObjects.InventoryMovement
             InventoryUnit = MxDataUtility.TryGetValueFromRow(Of String)(row, "InventoryUnit", Nothing)
             DisplayUnit = MxDataUtility.TryGetValueFromRow(Of String)(row, "DisplayUnit", Nothing)
             UPTQty = MxDataUtility.TryGetValueFromRow(Of Double)(row, "UPTQty", Nothing)
-            SafetyStockAutoCalc = MxDataUtility.TryGetValueFromRow(Of String)(row, "SafetyStockAutoCalc", Nothing)
+            SafetyStockAutoCalc = MxDataUtility.TryGetValueFromRow(Of Boolean)(row, "SafetyStockAutoCalc", Nothing)
             ItemID = MxDataUtility.TryGetValueFromRow(Of Long)(row, "ItemID", Nothing)
             UnitsToDisplay = MxDataUtility.TryGetValueFromRow(Of Integer)(row, "UnitsToDisplay", Nothing)
             PurchaseUnit = MxDataUtility.TryGetValueFromRow(Of String)(row, "PurchaseUnit", Nothing)
@@ -71,38 +71,38 @@ Namespace Global.Brinofen.BusinessObjects.InventoryMovement
             StocktakeUnit1ID = MxDataUtility.TryGetValueFromRow(Of Short)(row, "StocktakeUnit1ID", Nothing)
             ReportingUnit = MxDataUtility.TryGetValueFromRow(Of String)(row, "ReportingUnit", Nothing)
             ReportingUnitID = MxDataUtility.TryGetValueFromRow(Of Short)(row, "ReportingUnitID", Nothing)
-            SafetyStockNumber = MxDataUtility.TryGetValueFromRow(Of String)(row, "SafetyStockNumber", Nothing)
-            SafetyStockUnit = MxDataUtility.TryGetValueFromRow(Of String)(row, "SafetyStockUnit", Nothing)
+            SafetyStockNumber = MxDataUtility.TryGetValueFromRow(Of Decimal)(row, "SafetyStockNumber", Nothing)
+            SafetyStockUnit = MxDataUtility.TryGetValueFromRow(Of Integer)(row, "SafetyStockUnit", Nothing)
             StocktakeUnit2ID = MxDataUtility.TryGetValueFromRow(Of Short)(row, "StocktakeUnit2ID", Nothing)
-            InUse = MxDataUtility.TryGetValueFromRow(Of String)(row, "InUse", Nothing)
+            InUse = MxDataUtility.TryGetValueFromRow(Of Boolean)(row, "InUse", Nothing)
             EntityID = MxDataUtility.TryGetValueFromRow(Of Long)(row, "EntityID", Nothing)
-            PerformStockCount = MxDataUtility.TryGetValueFromRow(Of String)(row, "PerformStockCount", Nothing)
+            PerformStockCount = MxDataUtility.TryGetValueFromRow(Of Boolean)(row, "PerformStockCount", Nothing)
             CountTypeDefault = MxDataUtility.TryGetValueFromRow(Of Long)(row, "CountTypeDefault", Nothing)
             CountTypeSpecific = MxDataUtility.TryGetValueFromRow(Of Long)(row, "CountTypeSpecific", Nothing)
             DisableCountStkInvUnit = MxDataUtility.TryGetValueFromRow(Of String)(row, "DisableCountStkInvUnit", Nothing)
             DisableCountStkUnit2 = MxDataUtility.TryGetValueFromRow(Of String)(row, "DisableCountStkUnit2", Nothing)
             DisableCountStkUnit1 = MxDataUtility.TryGetValueFromRow(Of String)(row, "DisableCountStkUnit1", Nothing)
             DisableCountStkUnit4 = MxDataUtility.TryGetValueFromRow(Of String)(row, "DisableCountStkUnit4", Nothing)
-            Waste = MxDataUtility.TryGetValueFromRow(Of String)(row, "Waste", Nothing)
-            StocktakeUnit4ID = MxDataUtility.TryGetValueFromRow(Of Long)(row, "StocktakeUnit4ID", Nothing)
+            Waste = MxDataUtility.TryGetValueFromRow(Of Boolean)(row, "Waste", Nothing)
+            StocktakeUnit4ID = MxDataUtility.TryGetValueFromRow(Of Short)(row, "StocktakeUnit4ID", Nothing)
             NewItemForCountLocation = MxDataUtility.TryGetValueFromRow(Of Boolean)(row, "NewItemForCountLocation", Nothing)
             YieldCorrectionFactor = MxDataUtility.TryGetValueFromRow(Of Decimal)(row, "YieldCorrectionFactor", Nothing)
             InventoryUnitCost = MxDataUtility.TryGetValueFromRow(Of Decimal)(row, "InventoryUnitCost", Nothing)
             AverageCost = MxDataUtility.TryGetValueFromRow(Of Decimal)(row, "AverageCost", Nothing)
-            UPTAutoCalc = MxDataUtility.TryGetValueFromRow(Of String)(row, "UPTAutoCalc", Nothing)
+            UPTAutoCalc = MxDataUtility.TryGetValueFromRow(Of Boolean)(row, "UPTAutoCalc", Nothing)
             UPTImported = MxDataUtility.TryGetValueFromRow(Of Boolean)(row, "UPTImported", Nothing)
             StandardCost = MxDataUtility.TryGetValueFromRow(Of Decimal)(row, "StandardCost", Nothing)
             OrderCategoryID = MxDataUtility.TryGetValueFromRow(Of Long)(row, "OrderCategoryID", Nothing)
-            Transferable = MxDataUtility.TryGetValueFromRow(Of String)(row, "Transferable", Nothing)
+            Transferable = MxDataUtility.TryGetValueFromRow(Of Boolean)(row, "Transferable", Nothing)
             EasyOrderFlag = MxDataUtility.TryGetValueFromRow(Of Boolean)(row, "EasyOrderFlag", Nothing)
-            MinLevel_qty = MxDataUtility.TryGetValueFromRow(Of Decimal)(row, "MinLevel_qty", Nothing)
-            MaxLevel_qty = MxDataUtility.TryGetValueFromRow(Of Decimal)(row, "MaxLevel_qty", Nothing)
-            ReorderLevel_qty = MxDataUtility.TryGetValueFromRow(Of Decimal)(row, "ReorderLevel_qty", Nothing)
+            MinLevel_qty = MxDataUtility.TryGetValueFromRow(Of Double)(row, "MinLevel_qty", Nothing)
+            MaxLevel_qty = MxDataUtility.TryGetValueFromRow(Of Double)(row, "MaxLevel_qty", Nothing)
+            ReorderLevel_qty = MxDataUtility.TryGetValueFromRow(Of Double)(row, "ReorderLevel_qty", Nothing)
             ForecastSimilarItemID = MxDataUtility.TryGetValueFromRow(Of Long)(row, "ForecastSimilarItemID", Nothing)
             IntroductionDate = MxDataUtility.TryGetValueFromRow(Of DateTime)(row, "IntroductionDate", Nothing)
-            DiscontinueDate = MxDataUtility.TryGetValueFromRow(Of DateTime)(row, "DiscontinueDate", Nothing)
-            LastVendor = MxDataUtility.TryGetValueFromRow(Of String)(row, "LastVendor", Nothing)
-            ReceiveUnitID = MxDataUtility.TryGetValueFromRow(Of Long)(row, "ReceiveUnitID", Nothing)
+            DiscontinueDate = MxDataUtility.TryGetValueFromRow(Of DateTime?)(row, "DiscontinueDate", Nothing)
+            LastVendor = MxDataUtility.TryGetValueFromRow(Of Long)(row, "LastVendor", Nothing)
+            ReceiveUnitID = MxDataUtility.TryGetValueFromRow(Of Short)(row, "ReceiveUnitID", Nothing)
             CanSample = MxDataUtility.TryGetValueFromRow(Of Boolean)(row, "CanSample", Nothing)
             TaxCodeID = MxDataUtility.TryGetValueFromRow(Of Long)(row, "TaxCodeID", Nothing)
             AutoOrderTypeID = MxDataUtility.TryGetValueFromRow(Of Long)(row, "AutoOrderTypeID", Nothing)
@@ -113,7 +113,7 @@ Namespace Global.Brinofen.BusinessObjects.InventoryMovement
             InventoryUnit = MxDataUtility.TryGetValueFromReader(Of String)(reader, "InventoryUnit", Nothing)
             DisplayUnit = MxDataUtility.TryGetValueFromReader(Of String)(reader, "DisplayUnit", Nothing)
             UPTQty = MxDataUtility.TryGetValueFromReader(Of Double)(reader, "UPTQty", Nothing)
-            SafetyStockAutoCalc = MxDataUtility.TryGetValueFromReader(Of String)(reader, "SafetyStockAutoCalc", Nothing)
+            SafetyStockAutoCalc = MxDataUtility.TryGetValueFromReader(Of Boolean)(reader, "SafetyStockAutoCalc", Nothing)
             ItemID = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "ItemID", Nothing)
             UnitsToDisplay = MxDataUtility.TryGetValueFromReader(Of Integer)(reader, "UnitsToDisplay", Nothing)
             PurchaseUnit = MxDataUtility.TryGetValueFromReader(Of String)(reader, "PurchaseUnit", Nothing)
@@ -121,38 +121,38 @@ Namespace Global.Brinofen.BusinessObjects.InventoryMovement
             StocktakeUnit1ID = MxDataUtility.TryGetValueFromReader(Of Short)(reader, "StocktakeUnit1ID", Nothing)
             ReportingUnit = MxDataUtility.TryGetValueFromReader(Of String)(reader, "ReportingUnit", Nothing)
             ReportingUnitID = MxDataUtility.TryGetValueFromReader(Of Short)(reader, "ReportingUnitID", Nothing)
-            SafetyStockNumber = MxDataUtility.TryGetValueFromReader(Of String)(reader, "SafetyStockNumber", Nothing)
-            SafetyStockUnit = MxDataUtility.TryGetValueFromReader(Of String)(reader, "SafetyStockUnit", Nothing)
+            SafetyStockNumber = MxDataUtility.TryGetValueFromReader(Of Decimal)(reader, "SafetyStockNumber", Nothing)
+            SafetyStockUnit = MxDataUtility.TryGetValueFromReader(Of Integer)(reader, "SafetyStockUnit", Nothing)
             StocktakeUnit2ID = MxDataUtility.TryGetValueFromReader(Of Short)(reader, "StocktakeUnit2ID", Nothing)
-            InUse = MxDataUtility.TryGetValueFromReader(Of String)(reader, "InUse", Nothing)
+            InUse = MxDataUtility.TryGetValueFromReader(Of Boolean)(reader, "InUse", Nothing)
             EntityID = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "EntityID", Nothing)
-            PerformStockCount = MxDataUtility.TryGetValueFromReader(Of String)(reader, "PerformStockCount", Nothing)
+            PerformStockCount = MxDataUtility.TryGetValueFromReader(Of Boolean)(reader, "PerformStockCount", Nothing)
             CountTypeDefault = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "CountTypeDefault", Nothing)
             CountTypeSpecific = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "CountTypeSpecific", Nothing)
             DisableCountStkInvUnit = MxDataUtility.TryGetValueFromReader(Of String)(reader, "DisableCountStkInvUnit", Nothing)
             DisableCountStkUnit2 = MxDataUtility.TryGetValueFromReader(Of String)(reader, "DisableCountStkUnit2", Nothing)
             DisableCountStkUnit1 = MxDataUtility.TryGetValueFromReader(Of String)(reader, "DisableCountStkUnit1", Nothing)
             DisableCountStkUnit4 = MxDataUtility.TryGetValueFromReader(Of String)(reader, "DisableCountStkUnit4", Nothing)
-            Waste = MxDataUtility.TryGetValueFromReader(Of String)(reader, "Waste", Nothing)
-            StocktakeUnit4ID = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "StocktakeUnit4ID", Nothing)
+            Waste = MxDataUtility.TryGetValueFromReader(Of Boolean)(reader, "Waste", Nothing)
+            StocktakeUnit4ID = MxDataUtility.TryGetValueFromReader(Of Short)(reader, "StocktakeUnit4ID", Nothing)
             NewItemForCountLocation = MxDataUtility.TryGetValueFromReader(Of Boolean)(reader, "NewItemForCountLocation", Nothing)
             YieldCorrectionFactor = MxDataUtility.TryGetValueFromReader(Of Decimal)(reader, "YieldCorrectionFactor", Nothing)
             InventoryUnitCost = MxDataUtility.TryGetValueFromReader(Of Decimal)(reader, "InventoryUnitCost", Nothing)
             AverageCost = MxDataUtility.TryGetValueFromReader(Of Decimal)(reader, "AverageCost", Nothing)
-            UPTAutoCalc = MxDataUtility.TryGetValueFromReader(Of String)(reader, "UPTAutoCalc", Nothing)
+            UPTAutoCalc = MxDataUtility.TryGetValueFromReader(Of Boolean)(reader, "UPTAutoCalc", Nothing)
             UPTImported = MxDataUtility.TryGetValueFromReader(Of Boolean)(reader, "UPTImported", Nothing)
             StandardCost = MxDataUtility.TryGetValueFromReader(Of Decimal)(reader, "StandardCost", Nothing)
             OrderCategoryID = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "OrderCategoryID", Nothing)
-            Transferable = MxDataUtility.TryGetValueFromReader(Of String)(reader, "Transferable", Nothing)
+            Transferable = MxDataUtility.TryGetValueFromReader(Of Boolean)(reader, "Transferable", Nothing)
             EasyOrderFlag = MxDataUtility.TryGetValueFromReader(Of Boolean)(reader, "EasyOrderFlag", Nothing)
-            MinLevel_qty = MxDataUtility.TryGetValueFromReader(Of Decimal)(reader, "MinLevel_qty", Nothing)
-            MaxLevel_qty = MxDataUtility.TryGetValueFromReader(Of Decimal)(reader, "MaxLevel_qty", Nothing)
-            ReorderLevel_qty = MxDataUtility.TryGetValueFromReader(Of Decimal)(reader, "ReorderLevel_qty", Nothing)
+            MinLevel_qty = MxDataUtility.TryGetValueFromReader(Of Double)(reader, "MinLevel_qty", Nothing)
+            MaxLevel_qty = MxDataUtility.TryGetValueFromReader(Of Double)(reader, "MaxLevel_qty", Nothing)
+            ReorderLevel_qty = MxDataUtility.TryGetValueFromReader(Of Double)(reader, "ReorderLevel_qty", Nothing)
             ForecastSimilarItemID = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "ForecastSimilarItemID", Nothing)
             IntroductionDate = MxDataUtility.TryGetValueFromReader(Of DateTime)(reader, "IntroductionDate", Nothing)
-            DiscontinueDate = MxDataUtility.TryGetValueFromReader(Of DateTime)(reader, "DiscontinueDate", Nothing)
-            LastVendor = MxDataUtility.TryGetValueFromReader(Of String)(reader, "LastVendor", Nothing)
-            ReceiveUnitID = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "ReceiveUnitID", Nothing)
+            DiscontinueDate = MxDataUtility.TryGetValueFromReader(Of DateTime?)(reader, "DiscontinueDate", Nothing)
+            LastVendor = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "LastVendor", Nothing)
+            ReceiveUnitID = MxDataUtility.TryGetValueFromReader(Of Short)(reader, "ReceiveUnitID", Nothing)
             CanSample = MxDataUtility.TryGetValueFromReader(Of Boolean)(reader, "CanSample", Nothing)
             TaxCodeID = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "TaxCodeID", Nothing)
             AutoOrderTypeID = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "AutoOrderTypeID", Nothing)

@@ -17,12 +17,12 @@ Namespace Global.Brinofen.BusinessObjects.Projections
         Public Property ActualAdjustmentPercentage As Decimal
         Public Property AdjustmentName As String
         Public Property BaseEntityID As Long
-        Public Property ActualAdjustmentStartDate As DateTime
-        Public Property ActualAdjustmentEndDate As DateTime
+        Public Property ActualAdjustmentStartDate As DateTime?
+        Public Property ActualAdjustmentEndDate As DateTime?
         Public Property PromotionSalesItemID As Long
         Public Property ReverseOut As String
         Public Property LimitedTimeOffer As String
-        Public Property PromotionMirrorItemID As Long
+        Public Property PromotionMirrorItemID As Long?
         Public Property ActualMirrorStartDate As DateTime
         Public Property ActualMirrorEndDate As DateTime
         Public Property AdjustmentType As String
@@ -35,7 +35,7 @@ Namespace Global.Brinofen.BusinessObjects.Projections
         Public Property MirrorStartDate As String
         Public Property MirrorEndDate As String
         Public Property BaseStoreNumber As String
-        Public Property ZoneID As Long
+        Public Property ZoneID As Long?
         Public Sub New(ByVal values As IDictionary)
             MyBase.New(values)
             [Date] = Field(Of DateTime)("Date")
@@ -43,10 +43,10 @@ Namespace Global.Brinofen.BusinessObjects.Projections
             ActualAdjustmentPercentage = Field(Of Decimal)("ActualAdjustmentPercentage")
             AdjustmentName = Field(Of String)("AdjustmentName")
             BaseEntityID = Field(Of Long)("BaseEntityID")
-            ActualAdjustmentStartDate = Field(Of DateTime)("ActualAdjustmentStartDate")
-            ActualAdjustmentEndDate = Field(Of DateTime)("ActualAdjustmentEndDate")
+            ActualAdjustmentStartDate = Field(Of DateTime?)("ActualAdjustmentStartDate")
+            ActualAdjustmentEndDate = Field(Of DateTime?)("ActualAdjustmentEndDate")
             PromotionSalesItemID = Field(Of Long)("PromotionSalesItemID")
-            PromotionMirrorItemID = Field(Of Long)("PromotionMirrorItemID")
+            PromotionMirrorItemID = Field(Of Long?)("PromotionMirrorItemID")
             ActualMirrorStartDate = Field(Of DateTime)("ActualMirrorStartDate")
             ActualMirrorEndDate = Field(Of DateTime)("ActualMirrorEndDate")
             AdjustmentType = Field(Of String)("AdjustmentType")
