@@ -1,15 +1,17 @@
 Namespace Global.Brinofen.BusinessObjects
 
+    ''' <summary>The category of a data assurance check.</summary>
     Public Enum DaCategoryEnum
-        GapTargetDa = 0
-        GapActualDa = 1
-        PartialOrderReceiveDa = 2
-        Ordering = 3
-        Transaction = 4
-        PackagingCostPercent = 5
-        Crucial = 6
-        StockCountVarianceDa = 7
-        FoodCostDa = 8
+        Crucial
+        Transaction
+        Ordering
+        FoodCostDa
+        GapTargetDa
+        GapActualDa
+        ZeroToleranceFoodCostGap
+        PackagingCostPercent
+        PartialOrderReceiveDa
+        StockCountVarianceDa
     End Enum
 
 End Namespace

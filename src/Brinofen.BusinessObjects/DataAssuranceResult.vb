@@ -37,6 +37,10 @@ Namespace Global.Brinofen.BusinessObjects
             Me.IsSuspended = isSuspended
         End Sub
 
+        Public Sub AddActionItem(ByVal actionItem As DataAssuranceActionItem)
+            Me.ActionItem = actionItem
+        End Sub
+
     End Class
 
 End Namespace

@@ -10,13 +10,17 @@ Namespace Global.Brinofen.BusinessObjects
         Public Property Zone As String
         Public Property ZoneID As Long
         Public Property CostType As String
-        Public Property CostTypeEnum As String
+        Public Property CostTypeEnum As EntitySalesItemCostType
+        Public Property CostDate As DateTime
+        Public Property SalesCost As Decimal
         Public Sub New(ByVal values As IDictionary)
             MyBase.New(values)
             ItemCode = Field(Of String)("ItemCode")
             StoreNumber = Field(Of String)("StoreNumber")
             Zone = Field(Of String)("Zone")
             CostType = Field(Of String)("CostType")
+            CostDate = Field(Of DateTime)("CostDate")
+            SalesCost = Field(Of Decimal)("SalesCost")
         End Sub
 
     End Class
