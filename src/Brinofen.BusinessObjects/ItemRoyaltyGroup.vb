@@ -10,7 +10,7 @@ Namespace Global.Brinofen.BusinessObjects
         Public Sub New()
         End Sub
 
-        Public Sub New(ByVal reader As IDataReader)
+        Public Sub New(ByVal reader As IDataReader, Optional ByVal includeLinkedObjectData As Boolean = False)
             ItemRoyaltyGroup = MxDataUtility.TryGetValueFromReader(Of String)(reader, "ItemRoyaltyGroup", Nothing)
             ItemRoyaltyGroupID = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "ItemRoyaltyGroupID", Nothing)
         End Sub

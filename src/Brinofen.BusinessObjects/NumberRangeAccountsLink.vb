@@ -12,7 +12,7 @@ Namespace Global.Brinofen.BusinessObjects
         Public Sub New()
         End Sub
 
-        Public Sub New(ByVal reader As IDataReader)
+        Public Sub New(ByVal reader As IDataReader, Optional ByVal includeLinkedObjectData As Boolean = False)
             NumberRangeID = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "NumberRangeID", Nothing)
             AccountsLinkID = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "AccountsLinkID", Nothing)
             LowerLimit = MxDataUtility.TryGetValueFromReader(Of String)(reader, "LowerLimit", Nothing)
