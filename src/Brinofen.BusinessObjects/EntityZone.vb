@@ -4,7 +4,7 @@ Namespace Global.Brinofen.BusinessObjects
 
     Public Class EntityZone
 
-        Public Property ZoneID As Long
+        Public Property ZoneID As Integer
         Public Property EntityID As Long
         Public Property Entity As String
         Public Property StoreNumber As String
@@ -13,7 +13,7 @@ Namespace Global.Brinofen.BusinessObjects
         End Sub
 
         Public Sub New(ByVal reader As IDataReader, Optional ByVal includeLinkedObjectData As Boolean = False)
-            ZoneID = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "ZoneID", Nothing)
+            ZoneID = MxDataUtility.TryGetValueFromReader(Of Integer)(reader, "ZoneID", Nothing)
             EntityID = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "EntityID", Nothing)
             Entity = MxDataUtility.TryGetValueFromReader(Of String)(reader, "Entity", Nothing)
             StoreNumber = MxDataUtility.TryGetValueFromReader(Of String)(reader, "StoreNumber", Nothing)

@@ -1,9 +1,10 @@
 Namespace Global.Brinofen.Inventory.BusinessObjects
 
+    ''' <summary>The product cost classification an inventory item is given.</summary>
     Public Class InventoryItemProductCostClassification
 
-        Public Property InventoryItem As String
-        Public Property ProductCostClassification As String
+        Public Property InventoryItem As Object
+        Public Property ProductCostClassification As ProductCostClassification
 
     End Class
 
