@@ -1,11 +1,8 @@
 Namespace Global.Brinofen.Forecasting.BusinessObjects
 
-    Public Class ForecastFilterFunction
-
-        Public Shared Property Average As String
-        Public Property HasValue As Boolean
-        Public Property Value As Decimal
-
-    End Class
+    ''' <summary>How the forecast values of several days are combined; callers pass it as a nullable value.</summary>
+    Public Enum ForecastFilterFunction
+        Average
+    End Enum
 
 End Namespace
