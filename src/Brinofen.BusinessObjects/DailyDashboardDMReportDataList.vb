@@ -7,10 +7,10 @@ Namespace Global.Brinofen.BusinessObjects
         Public Sub New()
         End Sub
 
-        Public Sub New(ByVal reader As IDataReader)
-            While reader.Read()
-                Add(New DailyDashboardDMReportData(reader))
-            End While
+        Public Sub New(ByVal table As DataTable)
+            For Each row As DataRow In table.Rows
+                Add(New DailyDashboardDMReportData(row))
+            Next
         End Sub
 
     End Class
