@@ -668,7 +668,7 @@ Public Class ActionItemService
                                                           actionItem.ActionTypeID), zoneID, entityID, actionItem.Title,
                                                       actionItem.Description, actionItem.Pattern.StartDate,
                                                       actionItem.Pattern.Occurences,
-                                                      actionItem.Pattern.Frequency), Nothing), Nothing), False, Nothing)
+                                                      actionItem.Pattern.Frequency), transaction:=Nothing), Nothing), False, Nothing)
     End Sub
 
     Public Shared Sub AuditCalendarAction(typeOfAudit As AuditItem.AuditEvent,
@@ -687,7 +687,7 @@ Public Class ActionItemService
                                                       EnumUtils(Of ActionItem.ActionType).GetDescription(
                                                           actionItemInstance.ActionItem.ActionTypeID), zoneID, entityID,
                                                       actionItemInstance.Title, actionItemInstance.Description,
-                                                      actionItemInstance.ActionItemDate), Nothing), Nothing), False, Nothing)
+                                                      actionItemInstance.ActionItemDate), transaction:=Nothing), Nothing), False, Nothing)
     End Sub
 
     ''' <summary>

@@ -50,7 +50,7 @@ Public Class AnnualPartitionMaintenanceService
                                                             BusinessObjects.AuditItem.AuditEvent.TablePartitionMaintenanceTask,
                                                             "Table Partition Maintenance",
                                                             String.Format("{0} Table: {1}, Add Future Partitions Script: {2}, Drop old Partitions Script: {3}", message, tableInfo.TableName, tableInfo.UpdatePartitionScript, tableInfo.PurgePartitionScript),
-                                                            Nothing), Nothing), False, Nothing)
+                                                            transaction:=Nothing), Nothing), False, Nothing)
     End Sub
 
 #End Region

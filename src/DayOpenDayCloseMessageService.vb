@@ -103,7 +103,7 @@ Public Class DayOpenDayCloseMessageService
     End Sub
 
     Private Shared Sub AuditLog(ByVal message As String)
-        AuditService.Audit(New AuditableItem(AuditService.GetStandardAuditItem(BusinessObjects.AuditItem.AuditCategory.Log, BusinessObjects.AuditItem.AuditEvent.Auto_Send_Message, "DayOpen DayClose messages", message, Nothing), Nothing), False, Nothing)
+        AuditService.Audit(New AuditableItem(AuditService.GetStandardAuditItem(BusinessObjects.AuditItem.AuditCategory.Log, BusinessObjects.AuditItem.AuditEvent.Auto_Send_Message, "DayOpen DayClose messages", message, transaction:=Nothing), Nothing), False, Nothing)
     End Sub
 
     ''' <summary>

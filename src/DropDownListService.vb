@@ -112,7 +112,7 @@ Public Class DropDownListService
         Dim result As DataSet = ListByListID(listID)
         ' Translation follows the calling thread's UI culture, so two requests for the same
         ' list can get different localised text.
-        LocalisationService.AddTranslationToTable(result, "ListItem", LocalisationService.LocalisationType.DropDownListTranslation, "ListID", Nothing, "DropDownListID", "LocalisedListItem", System.Threading.Thread.CurrentThread.CurrentUICulture.Name)
+        LocalisationService.AddTranslationToTable(result, "ListItem", LocalisationService.LocalisationType.DropDownListTranslation, "ListID", Nothing, "DropDownListID", "LocalisedListItem", System.Threading.Thread.CurrentThread.CurrentUICulture.Name, False)
         Return result
     End Function
     Public Overloads Shared Function ListByListID(ByVal listID As ListType) As DataSet
@@ -124,7 +124,7 @@ Public Class DropDownListService
             _cache = New ThreadSafeDictionary(Of ListType, DataSet)()
             ' Absolute expiry one hour from creation, with no sliding window, so even a busy
             ' list is reloaded hourly.
-            ServiceCache.AddListData(_cache, Nothing, DateTime.Now.AddHours(1), Cache.NoSlidingExpiration)
+            ServiceCache.InsertListData(_cache, Nothing, DateTime.Now.AddHours(1), Cache.NoSlidingExpiration)
         End If
 
 

@@ -222,7 +222,7 @@ Public Class EmployeeImportValidator
         Get
             ' Only a customisation value of exactly 1 enables it. It is read again on every
             ' access.
-            Return Me.CustomisationService.GetCustomisation(MxCustomisation.CustomisationFunction.Employee_CanUpdatePrimaryStore, 0L, Nothing) = 1L
+            Return CustomisationService.GetCustomisation(MxCustomisation.CustomisationFunction.Employee_CanUpdatePrimaryStore, 0L, Nothing) = 1L
         End Get
     End Property
 

@@ -27,7 +27,7 @@ Namespace Global.Brinofen.BusinessObjects
         Public Property MiddleName As String
         Public Property Mobile As String
         Public Property ModuleCode As String
-        Public Property Permission As String
+        Public Property Permission As Permission
         Public Property PostCode As String
         Public Property Rank As String
         Public Property RoleCode As String
@@ -68,7 +68,6 @@ Namespace Global.Brinofen.BusinessObjects
             MiddleName = ReadField(record, "MiddleName")
             Mobile = ReadField(record, "Mobile")
             ModuleCode = ReadField(record, "ModuleCode")
-            Permission = ReadField(record, "Permission")
             PostCode = ReadField(record, "PostCode")
             Rank = ReadField(record, "Rank")
             RoleCode = ReadField(record, "RoleCode")

@@ -4,9 +4,9 @@ Namespace Global.Brinofen.BusinessObjects
         Inherits ImportRecordBase
 
         Public Property StoreNumber As String
-        Public Property EntityID As Long
+        Public Property EntityID As Long?
         Public Property Zone As String
-        Public Property ZoneID As Long
+        Public Property ZoneID As Long?
         Public Property ItemCode As String
         Public Property ItemID As Long
         Public Property InventoryUnit As String

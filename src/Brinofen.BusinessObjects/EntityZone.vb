@@ -4,7 +4,7 @@ Namespace Global.Brinofen.BusinessObjects
 
     Public Class EntityZone
 
-        Public Property ZoneID As Long
+        Public Property ZoneID As Integer
         Public Property EntityID As Long
         Public Property Entity As String
 

@@ -6,7 +6,7 @@ Namespace Global.Brinofen.BusinessObjects
 
         Public Property AccSystemID As Long
         Public Property PettyCashTypeID As Long
-        Public Property PettyCashSubTypeID As Long
+        Public Property PettyCashSubTypeID As Long?
         Public Property AccountNumber As String
         Public Property AccountName As String
         Public Property AccountNumberAdditional As String
@@ -19,7 +19,7 @@ Namespace Global.Brinofen.BusinessObjects
         Public Sub New(ByVal reader As IDataReader)
             AccSystemID = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "AccSystemID", Nothing)
             PettyCashTypeID = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "PettyCashTypeID", Nothing)
-            PettyCashSubTypeID = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "PettyCashSubTypeID", Nothing)
+            PettyCashSubTypeID = MxDataUtility.TryGetValueFromReader(Of Long?)(reader, "PettyCashSubTypeID", Nothing)
             AccountNumber = MxDataUtility.TryGetValueFromReader(Of String)(reader, "AccountNumber", Nothing)
             AccountName = MxDataUtility.TryGetValueFromReader(Of String)(reader, "AccountName", Nothing)
             AccountNumberAdditional = MxDataUtility.TryGetValueFromReader(Of String)(reader, "AccountNumberAdditional", Nothing)

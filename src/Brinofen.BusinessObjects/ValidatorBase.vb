@@ -7,6 +7,15 @@ Namespace Global.Brinofen.BusinessObjects
 
         Public MustOverride Function Validate(ByVal target As IValidatable) As Boolean Implements IValidator.Validate
 
+        ''' <summary>True when the import gave the field this directive ("{Name}" or "Name"; an XML element may give several).</summary>
+        Public Function CheckFieldDirective(ByVal fieldName As String, ByVal directive As String) As Boolean
+            If Not ValidationDirective.Contains(fieldName) Then Return False
+            Dim rule As ValidationDirective = ValidationDirective(fieldName)
+            Dim given As New List(Of String) From {rule.Directive}
+            If rule.DirectiveList IsNot Nothing Then given.AddRange(rule.DirectiveList)
+            Return given.Any(Function(d) d IsNot Nothing AndAlso String.Equals(d.Trim("{"c, "}"c), directive.Trim("{"c, "}"c), StringComparison.OrdinalIgnoreCase))
+        End Function
+
     End Class
 
 End Namespace

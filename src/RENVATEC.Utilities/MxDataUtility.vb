@@ -63,7 +63,7 @@ Namespace Global.RENVATEC.Utilities
         Private Shared Function ValueOf(Of T)(ByVal value As Object, ByVal defaultValue As T) As T
             If value Is Nothing OrElse IsDBNull(value) Then Return defaultValue
             If TypeOf value Is T Then Return DirectCast(value, T)
-            Return DirectCast(Convert.ChangeType(value, GetType(T), CultureInfo.InvariantCulture), T)
+            Return DirectCast(Convert.ChangeType(value, If(Nullable.GetUnderlyingType(GetType(T)), GetType(T)), CultureInfo.InvariantCulture), T)
         End Function
 
     End Class
