@@ -113,11 +113,11 @@ Public Class EntityLocationItemService
       'audit
       Dim extendedDetails As String = String.Format("Entity Location Item Deleted. EntityId is {0}, EntityLocationItemId is {1}", entityID, entityLocationItemID)
       ' The audit entry is written even when no row was deleted.
-      Audit(New AuditableItem(GetStandardAuditItem(AuditItem.AuditCategory.Location,
+      AuditService.Audit(New AuditableItem(AuditService.GetStandardAuditItem(AuditItem.AuditCategory.Location,
                                 AuditItem.AuditEvent.EntitylocationDeleted,
                                 "Entity Location Item Deleted",
                                 extendedDetails,
-                                Nothing
+                                transaction:=Nothing
                                 ), Nothing), False, Nothing)
       ' The deleted row count is assigned only after the audit succeeds. If the audit throws and
       ' the policy swallows it, 0 is returned even though rows were removed.
@@ -139,11 +139,11 @@ Public Class EntityLocationItemService
 
       'audit
       Dim extendedDetails As String = String.Format("Entity Location Item Deleted. EntityId is {0}, EntityLocationItemId is {1}", entityLocation.EntityID.ToString, entityLocation.EntityLocationID)
-      Audit(New AuditableItem(GetStandardAuditItem(AuditItem.AuditCategory.Location,
+      AuditService.Audit(New AuditableItem(AuditService.GetStandardAuditItem(AuditItem.AuditCategory.Location,
                                 AuditItem.AuditEvent.EntitylocationDeleted,
                                 "Entity Location Item Deleted",
                                 extendedDetails,
-                                Nothing
+                                transaction:=Nothing
                                 ), Nothing), False, Nothing)
       result = rowsDeleted
     Catch ex As Exception

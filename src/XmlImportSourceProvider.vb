@@ -960,6 +960,7 @@ Public Class XmlImportSourceProvider
         <EnumDescription("Inline")> Inline = 0
         <EnumDescription("File")> File = 1
         <EnumDescription("String")> [String] = 2
+        <EnumDescription("Undefined")> Undefined = 3
     End Enum
 
     Public Enum XmlSourceType As Byte

@@ -16,13 +16,14 @@ Namespace Global.Brinofen.BusinessObjects
         End Sub
 
         Public Sub New(ByVal auditCashDepositID As Long, ByVal auditID As Long, ByVal auditDetails As String, ByVal auditField As String,
-                       ByVal oldValue As String, ByVal newValue As String)
+                       ByVal oldValue As String, ByVal newValue As String, ByVal transactionCashDepositID As Long)
             Me.AuditCashDepositID = auditCashDepositID
             Me.AuditID = auditID
             Me.AuditDetails = auditDetails
             Me.AuditField = auditField
             Me.OldValue = oldValue
             Me.NewValue = newValue
+            Me.TransactionCashDepositID = transactionCashDepositID
         End Sub
 
     End Class
