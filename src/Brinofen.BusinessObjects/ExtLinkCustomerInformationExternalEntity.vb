@@ -1,4 +1,4 @@
-Namespace Global.Brinofen.BusinessObjects
+Namespace Global.Brinofen.External.BusinessObjects
 
     Public Class ExtLinkCustomerInformationExternalEntity
 
