@@ -526,7 +526,7 @@ Public Class CachedReportService
             ' Sync builds before returning. Async and Queued return while entries may still be
             ' Pending or Queued.
             Case CreateReportMethod.Sync
-                reportCreator.CreateAllReports(reportProviderList, hide:=hide, transaction:=Nothing)
+                reportCreator.CreateAllReports(reportProviderList, hide:=hide)
             Case CreateReportMethod.Queued
 
                 reportCreator.CreateReportsQueued(reportProviderList, processId, user, hide)
@@ -735,7 +735,7 @@ Public Class CachedReportService
 
         'Delegates assume that ProcessId is the only ProcessId connected to this list of Reports
         'Need to ensure that the CachedReports being created are linked to the ProcessId from the Service Call 
-        reportCreator.CreateAllReports(lstReporProvider, hide:=hide, transaction:=Nothing)
+        reportCreator.CreateAllReports(lstReporProvider, hide:=hide)
 
         ' Always returns True. Creation failures are recorded on the entries instead.
         Return True

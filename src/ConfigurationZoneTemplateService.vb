@@ -105,7 +105,7 @@ Public Class ConfigurationZoneTemplateService
 			Else
 				auditItemDetail = String.Format("Failed to Insert ZoneID {0} to TemplateID {1}", zoneID, configurationTemplateID)
 			End If
-			AuditService.Audit(New AuditableItem(AuditService.GetStandardAuditItem(AuditItem.AuditCategory.Setup, AuditItem.AuditEvent.Configuration_ConfigurationZoneTemplate_Insert, auditItemName, auditItemDetail, zoneID))))
+			AuditService.Audit(New AuditableItem(AuditService.GetStandardAuditItem(AuditItem.AuditCategory.Setup, AuditItem.AuditEvent.Configuration_ConfigurationZoneTemplate_Insert, auditItemName, auditItemDetail, zoneID)))
 		End Try
 		Return result
 
@@ -136,7 +136,7 @@ Public Class ConfigurationZoneTemplateService
 			Else
 				auditItemDetail = String.Format("Failed to Delete Configuration Zone Template {0}", configurationZoneTemplateID)
 			End If
-			AuditService.Audit(New AuditableItem(AuditService.GetStandardAuditItem(AuditItem.AuditCategory.Setup, AuditItem.AuditEvent.Configuration_ConfigurationZoneTemplate_Delete, auditItemName, auditItemDetail))))
+			AuditService.Audit(New AuditableItem(AuditService.GetStandardAuditItem(AuditItem.AuditCategory.Setup, AuditItem.AuditEvent.Configuration_ConfigurationZoneTemplate_Delete, auditItemName, auditItemDetail)))
 		Catch ex As Exception
 			If ExceptionPolicy.HandleException(ex, "Service Policy") Then Throw
 		End Try
@@ -159,7 +159,7 @@ Public Class ConfigurationZoneTemplateService
 			Else
 				auditItemDetail = String.Format("Failed to Delete Configuration Zone Template by ZoneID {0} and TemplateID {1}", zoneID, configurationTemplateID)
 			End If
-			AuditService.Audit(New AuditableItem(AuditService.GetStandardAuditItem(AuditItem.AuditCategory.Setup, AuditItem.AuditEvent.Configuration_ConfigurationZoneTemplate_Delete, auditItemName, auditItemDetail, CInt(zoneID)))))
+			AuditService.Audit(New AuditableItem(AuditService.GetStandardAuditItem(AuditItem.AuditCategory.Setup, AuditItem.AuditEvent.Configuration_ConfigurationZoneTemplate_Delete, auditItemName, auditItemDetail, CInt(zoneID))))
 		Catch ex As Exception
 			If ExceptionPolicy.HandleException(ex, "Service Policy") Then Throw
 		End Try

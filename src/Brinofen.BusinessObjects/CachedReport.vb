@@ -45,7 +45,7 @@ Namespace Global.Brinofen.BusinessObjects
         Public Property LastDownloadUserID As Long = Long.MinValue
         Public Property LastDownloadUserName As String
         Public Property LastDownloadDate As Date
-        Public Property ProcessID As Long
+        Public Property ProcessID As Guid
         Public Property StableDate As Date
         Public Property DownloadFileName As String
         Public Property XsltQueueExportId As Long?
@@ -57,7 +57,7 @@ Namespace Global.Brinofen.BusinessObjects
                        ByVal outputFile As String, ByVal generatedOn As Date, ByVal countUsed As Integer, ByVal title As String,
                        ByVal reportType As CachedReportType, ByVal userID As Long, ByVal userName As String,
                        ByVal reportStatus As CachedReportStatus, ByVal lastDownloadUserID As Long, ByVal lastDownloadUserName As String,
-                       ByVal lastDownloadDate As Date, ByVal processID As Long, ByVal stableDate As Date, ByVal downloadFileName As String,
+                       ByVal lastDownloadDate As Date, ByVal processID As Guid, ByVal stableDate As Date, ByVal downloadFileName As String,
                        ByVal xsltQueueExportId As Long?, ByVal importType As Long?, ByVal providerType As ProviderType)
             Me.CachedReportID = cachedReportId
             Me.ReportFile = reportFile

@@ -1,7 +1,0 @@
-Namespace Global.Brinofen.BusinessObjects
-
-    Public Enum PerformanceAction
-        Increment = 0
-    End Enum
-
-End Namespace
