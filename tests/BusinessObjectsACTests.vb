@@ -5,7 +5,7 @@ Public Class BusinessObjectsACTests
     <Fact>
     Public Sub HiddenReportKeepsItsStatusAndReportsHidden()
         Dim report As New CachedReport(0, "r", "", 0, "", Date.UtcNow, 1, "", CachedReport.CachedReportType.Export, 1, "", CachedReport.CombineStatus(CachedReport.CachedReportStatus.Pending, True),
-                                       Long.MinValue, Nothing, Date.MinValue, 0, Date.MinValue, "", Nothing, Nothing, Nothing)
+                                       Long.MinValue, Nothing, Date.MinValue, Guid.Empty, Date.MinValue, "", Nothing, Nothing, Nothing)
         Assert.True(report.IsHidden)
         Assert.True(report.IsPending)
         report.ReportStatus = CachedReport.CombineStatus(CachedReport.CachedReportStatus.Ready, False)
