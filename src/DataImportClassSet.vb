@@ -261,9 +261,9 @@ Public Class DataImportClassSet
 				Me._importProvider = New InventoryItemSubGroupImportProvider(logLevel, taskController)
 				Me._validator = New InventoryItemSubGroupImportValidator()
 			Case ImportService.ImportType.StoreCalendar
-				Me._importMapProvider = New StoreCalendar.StoreCalendarImportMapProvider()
-				Me._importProvider = New StoreCalendar.StoreCalendarImportProvider(logLevel, taskController)
-				Me._validator = New StoreCalendar.StoreCalendarImportProviderValidator()
+				Me._importMapProvider = New StoreCalendarImportMapProvider()
+				Me._importProvider = New StoreCalendarImportProvider(logLevel, taskController)
+				Me._validator = New StoreCalendarImportProviderValidator()
 			Case ImportService.ImportType.LoyaltyEmployee
 				Me._importMapProvider = New LoyaltyEmployeeMapProvider()
 				Me._importProvider = New LoyaltyEmployeeImportProvider(logLevel, taskController)
