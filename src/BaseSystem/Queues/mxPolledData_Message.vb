@@ -155,6 +155,7 @@ Namespace BaseSystem.Queues
 			End Try
 		End Sub
 
+		<System.Xml.Serialization.XmlIgnore()>
 		Public ReadOnly Property DataSource As System.Collections.IList
 
 			Get
