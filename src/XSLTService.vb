@@ -612,7 +612,7 @@ Public Class XSLTService
             returnList = serviceMethod.Invoke(Nothing, parameterList.ToArray())
         Else
             'Instance method: resolve an instance and call it: 
-            Dim classInstance As Object = GetObjectFromType(serviceMethod.DeclaringType)
+            Dim classInstance As Object = IoC.GetObjectFromType(serviceMethod.DeclaringType)
             ' Invoke copies ByRef results back into the array it is given, which is why this
             ' same [paramArray] is read afterwards.
             returnList = serviceMethod.Invoke(classInstance, [paramArray])

@@ -1,0 +1,2 @@
+CREATE PROCEDURE qryMMSXSLTManagerDetails_ListAllByXSLTManagerID(IN xsltManagerId BIGINT)
+SELECT XSLTManagerDetails.XSLTManagerDetailsID, XSLTManagerDetails.Name, XSLTManagerDetails.Type, XSLTManagerDetails.TestValue FROM XSLTManagerDetails WHERE XSLTManagerDetails.XSLTManagerID = xsltManagerId ORDER BY XSLTManagerDetails.XSLTManagerDetailsID;

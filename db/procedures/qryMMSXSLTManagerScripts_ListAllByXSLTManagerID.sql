@@ -1,0 +1,2 @@
+CREATE PROCEDURE qryMMSXSLTManagerScripts_ListAllByXSLTManagerID(IN xsltManagerId BIGINT)
+SELECT XSLTManagerScripts.XSLTManagerScriptID, XSLTManagerScripts.XSLTManagerID, XSLTManagerScripts.Script, XSLTManagerScripts.HeaderText FROM XSLTManagerScripts WHERE XSLTManagerScripts.XSLTManagerID = xsltManagerId ORDER BY XSLTManagerScripts.XSLTManagerScriptID;

@@ -1,0 +1,2 @@
+CREATE PROCEDURE qryMMSXSLTManager_ListByXSLTManagerID(IN xsltManagerId BIGINT)
+SELECT XSLTManager.XSLTManagerID, XSLTManager.Name, XSLTManager.Description, XSLTManager.FileName, XSLTManager.StoredProcedure, XSLTManager.ServiceMethod, XSLTManager.LimitPerFile FROM XSLTManager WHERE XSLTManager.XSLTManagerID = xsltManagerId;

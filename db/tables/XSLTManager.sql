@@ -1,0 +1,17 @@
+CREATE TABLE XSLTManager (
+  XSLTManagerID BIGINT AUTO_INCREMENT PRIMARY KEY,
+  Name VARCHAR(100) NOT NULL,
+  Description VARCHAR(255),
+  StoredProcedure VARCHAR(128),
+  UserAccess BOOLEAN NOT NULL DEFAULT 0,
+  Instructions TEXT,
+  FileName VARCHAR(255),
+  Frequency VARCHAR(50),
+  Active BOOLEAN NOT NULL DEFAULT 1,
+  BusinessCalendar BOOLEAN NOT NULL DEFAULT 0,
+  CheckExportStatus BOOLEAN NOT NULL DEFAULT 0,
+  ServiceMethod VARCHAR(255),
+  PeriodEndDateInFilename BOOLEAN NOT NULL DEFAULT 0,
+  LimitPerFile INT NOT NULL DEFAULT 0,
+  HighWatermark BIGINT
+);
