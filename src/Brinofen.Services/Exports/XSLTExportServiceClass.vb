@@ -71,6 +71,8 @@ Public Class XSLTExportServiceClass
             parameters.Add(ParameterType.exportStartDate, _fileDate.Date)
             parameters.Add(ParameterType.exportEndDate, _fileDate)
             parameters.Add(ParameterType.StoreNumber, storeNumber)
+            ' The provider reads every detail's type from these, ExportDefinition too, whose value is the detail's own.
+            parameters.Add(ParameterType.ExportDefinition, Nothing)
 
             If _exportList IsNot Nothing Then
                 Dim fileName As String = XSLTService.ResolveFileName(manager.FileName, storeNumber, entityID, _fileDate, parameters)
