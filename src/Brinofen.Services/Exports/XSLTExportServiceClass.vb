@@ -13,7 +13,6 @@ Public Class XSLTExportServiceClass
     Private ReadOnly _exportManagerList As List(Of Long)
     Private ReadOnly _exportEntities As List(Of Long)
     Private ReadOnly _exportToServer As Boolean
-    Private ReadOnly _queueExport As XSLTQueueExport
     Private ReadOnly _exportManagerOverrideList As XSLTManagerList
     Private ReadOnly _exportList As IList
     Private ReadOnly _fileDate As Date = Now
@@ -23,7 +22,6 @@ Public Class XSLTExportServiceClass
         _exportManagerList = exportManagerList
         _exportEntities = exportEntities
         _exportToServer = exportToServer
-        _queueExport = queueExport
         _exportManagerOverrideList = exportManagerOverrideList
         ' A queued export runs for its own entity at its own time.
         If queueExport IsNot Nothing Then
