@@ -769,10 +769,6 @@ Public Class ImportService
         <EnumDescription("LogEvent")> LogEvent = 1
         <EnumDescription("Error")> ErrorEvent = 2
         <EnumDescription("Warning")> WarningEvent = 3
-        ' The names the import providers pass, as the three kinds above.
-        Information = LogEvent : Info = LogEvent : Inf = LogEvent : InfoSuccess = LogEvent : Success = LogEvent : Update = LogEvent : UserUpdate = LogEvent
-        Import = LogEvent : ImportStart = LogEvent : StatusChanged = LogEvent : DataItemInserted = LogEvent : DataImportedToDB = LogEvent
-        [Error] = ErrorEvent : ImportError = ErrorEvent : Exception = ErrorEvent
     End Enum
 
     Public Enum DataImportType As Byte
@@ -954,9 +950,6 @@ Public Class ImportService
         <EnumDescription("Basic")> Basic = 1
         <EnumDescription("Moderate")> Moderate = 2
         <EnumDescription("Verbose")> Verbose = 3
-        ' The names the import providers pass, as the levels above.
-        [Error] = Basic : Info = Basic : Info_Success = Basic : Normal = Basic
-        Detailed = Moderate : DETAIL = Moderate : Extended = Verbose : Debug = Verbose : Debug2 = Verbose : Debug3 = Verbose
     End Enum
 
     ''' <summary>

@@ -5,7 +5,7 @@ Namespace Global.Brinofen.BusinessObjects
     Public Class Entity
 
         Public Property Entity As String
-        Public Property CalendarID As Integer?
+        Public Property CalendarID As Long?
         Public Property EntityID As Long
         Public Property StoreNumber As String
         Public Property EntityTypeID As Long
@@ -16,7 +16,7 @@ Namespace Global.Brinofen.BusinessObjects
 
         Public Sub New(ByVal reader As IDataReader)
             Entity = MxDataUtility.TryGetValueFromReader(Of String)(reader, "Entity", Nothing)
-            CalendarID = MxDataUtility.TryGetValueFromReader(Of Integer?)(reader, "CalendarID", Nothing)
+            CalendarID = MxDataUtility.TryGetValueFromReader(Of Long?)(reader, "CalendarID", Nothing)
             EntityID = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "EntityID", Nothing)
             StoreNumber = MxDataUtility.TryGetValueFromReader(Of String)(reader, "StoreNumber", Nothing)
             EntityTypeID = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "EntityTypeID", Nothing)
@@ -25,7 +25,7 @@ Namespace Global.Brinofen.BusinessObjects
 
         Public Sub New(ByVal row As DataRow)
             Entity = MxDataUtility.TryGetValueFromRow(Of String)(row, "Entity", Nothing)
-            CalendarID = MxDataUtility.TryGetValueFromRow(Of Integer?)(row, "CalendarID", Nothing)
+            CalendarID = MxDataUtility.TryGetValueFromRow(Of Long?)(row, "CalendarID", Nothing)
             EntityID = MxDataUtility.TryGetValueFromRow(Of Long)(row, "EntityID", Nothing)
             StoreNumber = MxDataUtility.TryGetValueFromRow(Of String)(row, "StoreNumber", Nothing)
             EntityTypeID = MxDataUtility.TryGetValueFromRow(Of Long)(row, "EntityTypeID", Nothing)

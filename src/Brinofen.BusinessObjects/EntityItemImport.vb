@@ -6,7 +6,7 @@ Namespace Global.Brinofen.BusinessObjects
         Public Property StoreNumber As String
         Public Property EntityID As Long?
         Public Property Zone As String
-        Public Property ZoneID As Long?
+        Public Property ZoneID As Integer?
         Public Property ItemCode As String
         Public Property ItemID As Long
         Public Property InventoryUnit As String

@@ -1,5 +1,6 @@
 Namespace Global.Brinofen.External.BusinessObjects
 
+    ''' <summary>Links a customer information record to the entity of an external system.</summary>
     Public Class ExtLinkCustomerInformationExternalEntity
 
         Public Property ExternalEntityID As Integer
