@@ -194,7 +194,7 @@ Public Class ImportService
     ''' <returns>ImportRecordResult.</returns>
     ''' <remarks>Normal internal process calls must pass in the ProcessLog</remarks>
     Public Overloads Shared Function ImportRecord(provider As IImportProvider, ByVal record As IImportable,
-                                                  ByVal args As DataImports.ImportRecordArgs,
+                                                  ByVal args As BusinessObjects.DataImports.ImportRecordArgs,
                                                   Optional ByVal auditLogFilePath As String = "",
                                                   Optional ByVal trackSuccessfulImports As Boolean = True) As ImportRecordResult
 
@@ -769,6 +769,22 @@ Public Class ImportService
         <EnumDescription("LogEvent")> LogEvent = 1
         <EnumDescription("Error")> ErrorEvent = 2
         <EnumDescription("Warning")> WarningEvent = 3
+        ' The names the import providers log under, each one of the three kinds above.
+        Info = LogEvent
+        Inf = LogEvent
+        Information = LogEvent
+        InfoSuccess = LogEvent
+        Success = LogEvent
+        Import = LogEvent
+        ImportStart = LogEvent
+        DataImportedToDB = LogEvent
+        DataItemInserted = LogEvent
+        Update = LogEvent
+        UserUpdate = LogEvent
+        StatusChanged = LogEvent
+        [Error] = ErrorEvent
+        ImportError = ErrorEvent
+        Exception = ErrorEvent
     End Enum
 
     Public Enum DataImportType As Byte
@@ -950,6 +966,17 @@ Public Class ImportService
         <EnumDescription("Basic")> Basic = 1
         <EnumDescription("Moderate")> Moderate = 2
         <EnumDescription("Verbose")> Verbose = 3
+        ' The names the import providers give their messages' levels.
+        Normal = Basic
+        Info = Basic
+        Info_Success = Basic
+        [Error] = Basic
+        Detailed = Moderate
+        Detail = Moderate
+        Extended = Moderate
+        Debug = Verbose
+        Debug2 = Verbose
+        Debug3 = Verbose
     End Enum
 
     ''' <summary>

@@ -26,7 +26,7 @@ Namespace Global.Brinofen.BusinessObjects
         Public Property CSVFileSource As String
         Public Property Header As String
         Public Property DelimitedDelimiter As String
-        Public Property DataImportXSLTList As String
+        Public Property DataImportXSLTList As List(Of DataImportXSLT)
         Public Property DelimitedIncludesHeader As String
         Public Property AuditLogFolder As String
         Public Property AuditLogFileName As String

@@ -2,6 +2,7 @@ Imports MMS.Utilities
 
 Namespace Global.Brinofen.BusinessObjects
 
+    <Serializable()>
     Public Class Entity
 
         Public Property Entity As String
