@@ -264,7 +264,7 @@ Public Class UnitService
             ' 60-minute expiry, and entries are added to it afterwards.
             If conversions Is Nothing Then
                 conversions = New Common.ThreadSafeDictionary(Of String, Double?)
-                ServiceCache.InsertUnitOfMeasureConversions(conversions, Nothing, DateTime.UtcNow.AddMinutes(60))
+                ServiceCache.InsertUnitOfMeasureConversions(conversions, Nothing, DateTime.UtcNow.AddMinutes(60), System.Web.Caching.Cache.NoSlidingExpiration)
             End If
             If Not conversions.TryGetValue(key, value) Then
                 ' The query result is stored even when it is Nothing. A missing conversion is then
@@ -304,7 +304,7 @@ Public Class UnitService
                 End If
             Next
             ' Reinserting restarts the one-hour expiry for the whole dictionary.
-            ServiceCache.InsertUnitOfMeasureConversions(cache, Nothing, DateTime.UtcNow.AddHours(1))
+            ServiceCache.InsertUnitOfMeasureConversions(cache, Nothing, DateTime.UtcNow.AddHours(1), System.Web.Caching.Cache.NoSlidingExpiration)
         End If
     End Sub
 

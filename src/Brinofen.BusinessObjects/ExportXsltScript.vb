@@ -1,9 +1,8 @@
 Namespace Global.Brinofen.BusinessObjects
 
+    ''' <summary>A script of an export's XSLT pipeline.</summary>
     Public Class ExportXsltScript
-
-        Public Property Id As Long
-        Public Property XmlReader As String
+        Inherits XsltScript
 
     End Class
 

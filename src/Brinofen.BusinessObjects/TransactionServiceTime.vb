@@ -12,7 +12,7 @@ Namespace Global.Brinofen.BusinessObjects
         Public Property TransactionSummaryID As Long
         Public Property ClerkID As Long
         Public Property ClerkName As String
-        Public Property DeviceID As Long
+        Public Property DeviceID As Long?
         Public Property EntityID As Long
         Public Property TransactionServiceTimeID As Long
 
@@ -28,7 +28,7 @@ Namespace Global.Brinofen.BusinessObjects
             TransactionSummaryID = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "TransactionSummaryID", Nothing)
             ClerkID = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "ClerkID", Nothing)
             ClerkName = MxDataUtility.TryGetValueFromReader(Of String)(reader, "ClerkName", Nothing)
-            DeviceID = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "DeviceID", Nothing)
+            DeviceID = MxDataUtility.TryGetValueFromReader(Of Long?)(reader, "DeviceID", Nothing)
             EntityID = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "EntityID", Nothing)
             TransactionServiceTimeID = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "TransactionServiceTimeID", Nothing)
         End Sub
@@ -42,7 +42,7 @@ Namespace Global.Brinofen.BusinessObjects
             TransactionSummaryID = MxDataUtility.TryGetValueFromRow(Of Long)(row, "TransactionSummaryID", Nothing)
             ClerkID = MxDataUtility.TryGetValueFromRow(Of Long)(row, "ClerkID", Nothing)
             ClerkName = MxDataUtility.TryGetValueFromRow(Of String)(row, "ClerkName", Nothing)
-            DeviceID = MxDataUtility.TryGetValueFromRow(Of Long)(row, "DeviceID", Nothing)
+            DeviceID = MxDataUtility.TryGetValueFromRow(Of Long?)(row, "DeviceID", Nothing)
             EntityID = MxDataUtility.TryGetValueFromRow(Of Long)(row, "EntityID", Nothing)
             TransactionServiceTimeID = MxDataUtility.TryGetValueFromRow(Of Long)(row, "TransactionServiceTimeID", Nothing)
         End Sub

@@ -1,7 +1,7 @@
 Namespace Global.Brinofen.BusinessObjects
 
     ''' <summary>An XSLT script to compile; cached transforms are keyed by the script's kind and id.</summary>
-    Public MustInherit Class XsltScript
+    Public Class XsltScript
 
         Public Property Id As Integer
         Public Property XmlReader As Xml.XmlReader

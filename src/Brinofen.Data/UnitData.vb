@@ -20,8 +20,9 @@ Namespace Global.Brinofen.Data
         Public Shared Function qryRENVATECUnit_GetConversion_Scalar(
             ByVal fromUnit As String,
             ByVal toUnit As String,
-            Optional ByVal transaction As SqlTransaction = Nothing) As Object
-            Return DataUtility.ExecuteScalar("qryRENVATECUnit_GetConversion", {New SqlParameter("@fromUnit", fromUnit), New SqlParameter("@toUnit", toUnit)}, Nothing, transaction)
+            Optional ByVal transaction As SqlTransaction = Nothing) As Double?
+            Dim rate = DataUtility.ExecuteScalar("qryRENVATECUnit_GetConversion", {New SqlParameter("@fromUnit", fromUnit), New SqlParameter("@toUnit", toUnit)}, Nothing, transaction)
+            Return If(rate Is Nothing, Nothing, CType(Convert.ToDouble(rate), Double?))
         End Function
 
         Public Shared Function qryRENVATECUnit_Insert(

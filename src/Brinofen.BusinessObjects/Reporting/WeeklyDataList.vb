@@ -5,6 +5,10 @@ Namespace Global.Brinofen.BusinessObjects.Reporting
         Public Property FiscalYear As Integer
         Public Property EntityID As Long
         Public Property PeriodNo As Integer
+        Public Property StockTakeGroup As String
+        Public Property OpeningCost As Decimal
+        Public Property PurchaseCost As Decimal
+        Public Property ClosingCost As Decimal
 
         Public Sub New()
         End Sub

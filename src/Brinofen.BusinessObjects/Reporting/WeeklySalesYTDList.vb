@@ -20,8 +20,22 @@ Namespace Global.Brinofen.BusinessObjects.Reporting
         Public Property BeverageCost As Decimal
         Public Property CateringCost As Decimal
         Public Property COGSSales As Decimal
+        Public Property WeekNumber As String
 
         Public Sub New()
+        End Sub
+
+        ''' <summary>A row of the cube's trend sheet: the store, its "year-period" week and its sales figures.</summary>
+        Public Sub New(ByVal row As DataRow)
+            EntityID = RENVATEC.Utilities.MxDataUtility.TryGetValueFromRow(Of Long)(row, "EntityID")
+            WeekNumber = RENVATEC.Utilities.MxDataUtility.TryGetValueFromRow(row, "WeekNumber", String.Empty)
+            AdjustedSales = RENVATEC.Utilities.MxDataUtility.TryGetValueFromRow(Of Decimal)(row, "AdjustedSales")
+            PreviousYearAdjustedSales = RENVATEC.Utilities.MxDataUtility.TryGetValueFromRow(Of Decimal)(row, "PreviousYearAdjustedSales")
+            RoyaltySales = RENVATEC.Utilities.MxDataUtility.TryGetValueFromRow(Of Decimal)(row, "RoyaltySales")
+            PreviousYearRoyaltySales = RENVATEC.Utilities.MxDataUtility.TryGetValueFromRow(Of Decimal)(row, "PreviousYearRoyaltySales")
+            CashOverUnderYTD = RENVATEC.Utilities.MxDataUtility.TryGetValueFromRow(Of Decimal)(row, "CashOverUnderYTD")
+            LaborCostYTD = RENVATEC.Utilities.MxDataUtility.TryGetValueFromRow(Of Decimal)(row, "LaborCostYTD")
+            Prev_LaborCost = RENVATEC.Utilities.MxDataUtility.TryGetValueFromRow(Of Decimal)(row, "Prev_LaborCost")
         End Sub
 
     End Class
