@@ -223,7 +223,7 @@ Partial Public Class ServiceCache
     ''' With no specificKey the message carries multiKey. With one, multiKey is not sent. The
     ''' queue defaults to the local one and messages go at highest priority.
     ''' </summary>
-    Private Shared Sub SendClearCacheMessageToServerManager(ByVal key As String, ByVal multiKey As Boolean, Optional ByVal specificKey As String = Nothing, Optional ByVal queueType As MxQueueType = MxQueueType.Local)
+    Private Shared Sub SendClearCacheMessageToServerManager(ByVal key As String, Optional ByVal multiKey As Boolean = False, Optional ByVal specificKey As String = Nothing, Optional ByVal queueType As MxQueueType = MxQueueType.Local)
 
         Dim cacheControlQueue As New MxMessageQueue(Of mxPolledData_Message)(queueType, 1)
         Dim message As mxPolledData_Control_Message

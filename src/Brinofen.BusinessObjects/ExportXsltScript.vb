@@ -1,6 +1,6 @@
 Namespace Global.Brinofen.BusinessObjects
 
-    ''' <summary>A script of an export's XSLT pipeline.</summary>
+    ''' <summary>The XSLT script of an export; cached apart from the other kinds by its type name and id.</summary>
     Public Class ExportXsltScript
         Inherits XsltScript
 
