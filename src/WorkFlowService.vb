@@ -480,7 +480,7 @@ Public Class WorkflowService
             Dim first As Boolean = True
             Dim sb As New System.Text.StringBuilder
 
-            For Each day In daysOfWeek
+            For Each day As Integer In daysOfWeek
                 ' The first element gets no leading separator, so the text never starts or
                 ' ends with "#".
                 sb.AppendFormat("{0}{1}", IIf(first, String.Empty, "#"), day)

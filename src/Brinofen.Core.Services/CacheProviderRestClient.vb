@@ -33,5 +33,12 @@ Namespace Global.Brinofen.Core.Services
             End Using
         End Sub
 
+        ''' <summary>Deletes the keys of one section of the shared cache (DELETE {base}/sections/{section}/keys); fails on an error status.</summary>
+        Public Sub DeleteAllKeysBySection(ByVal section As Brinofen.Core.BusinessObjects.Enums.CacheSection)
+            Using client As New HttpClient()
+                client.DeleteAsync($"{BaseAddress}/sections/{section}/keys").Result.EnsureSuccessStatusCode()
+            End Using
+        End Sub
+
     End Class
 End Namespace
