@@ -197,7 +197,7 @@ Public Class ReIntroduceDiscontinuedItemsService
                                                            BusinessObjects.AuditItem.AuditEvent.SystemBatchSuccessful,
                                                            "ReIntroduce Discontinued Items",
                                                            message,
-                                                           Nothing), Nothing), False, Nothing)
+                                                           transaction:=Nothing), Nothing), False, Nothing)
     End Sub
 
 #End Region

@@ -61,7 +61,7 @@ Public Class ScheduledOrderCreationService
                 ' which is false, so processing goes on.
                 Dim eventCode = AuditItem.AuditEvent.ScheduledOrderNotCreated
                 Dim description As String = String.Format("Scheduled order received but not created - cutoff time is still too far in the future. EntityID: {0}, ActionItemDate: {1}, OrderCutoff (mins): {2}, Current Store Time: {3} LookForward (mins): {4}, ActionItemInstanceID: {5}", scheduledOrderTracker.EntityID, scheduledOrderTracker.OrderItemInstance.ActionItemDate.Date, scheduledOrderTracker.OrderCutoffMinutes, entityTime, cutOffTime, scheduledOrderTracker.OrderItemInstance.ActionItemInstanceID)
-                Dim auditEntry = AuditService.GetStandardAuditItem(AuditItem.AuditCategory.Task, eventCode, RENVATEC.Utilities.EnumUtils(Of AuditItem.AuditEvent).GetDescription(eventCode), description, Nothing)
+                Dim auditEntry = AuditService.GetStandardAuditItem(AuditItem.AuditCategory.Task, eventCode, RENVATEC.Utilities.EnumUtils(Of AuditItem.AuditEvent).GetDescription(eventCode), description, transaction:=Nothing)
                 auditEntry.EventEntityID = Convert.ToInt32(scheduledOrderTracker.EntityID)
                 auditEntry.EventEntity = entity.Entity
                 auditEntry.EventEntityLocalDateTime = entityTime
@@ -89,7 +89,7 @@ Public Class ScheduledOrderCreationService
 
                     Dim eventCode = AuditItem.AuditEvent.ScheduledOrderNotCreated
                     Dim description As String = String.Format("Scheduled order received but not created - recent order already placed for this vendor ({0}.) Most recent order Creation Date: {1}, Current Store Time: {2}, Threshold (hrs): {3}, ActionItemInstanceID: {4}: This Action Item Instance status is changing to Placed and Assigning Supply Order Id as: {5}", supplyOrder.sVendor_nm, supplyOrder.iEntry_dt, entityTime, recentCutoff, scheduledOrderTracker.OrderItemInstance.ActionItemInstanceID, supplyOrder.iTransaction_num)
-                    Dim auditEntry = AuditService.GetStandardAuditItem(AuditItem.AuditCategory.Task, eventCode, RENVATEC.Utilities.EnumUtils(Of AuditItem.AuditEvent).GetDescription(eventCode), description, Nothing)
+                    Dim auditEntry = AuditService.GetStandardAuditItem(AuditItem.AuditCategory.Task, eventCode, RENVATEC.Utilities.EnumUtils(Of AuditItem.AuditEvent).GetDescription(eventCode), description, transaction:=Nothing)
                     auditEntry.EventEntityID = Convert.ToInt32(scheduledOrderTracker.EntityID)
                     auditEntry.EventEntity = entity.Entity
                     auditEntry.EventEntityLocalDateTime = entityTime
@@ -126,7 +126,7 @@ Public Class ScheduledOrderCreationService
                     orderId = _orderService.CreateSalesOrderFromOrderActionItem(actionItemInstance.EntityID, currentTime.Date, actionItemInstance.ActionItemID, actionItemInstance.ActionItemInstanceID)
                     Dim eventCode = AuditItem.AuditEvent.SalesOrderCreated
                     Dim description As String = String.Format("Sales Order created from Schedule. SalesOrderId: {0}, EntityID: {1}, ActionItemID: {2}, ActionItemInstanceID: {3}", orderId, scheduledOrderTracker.OrderItemInstance.EntityID, scheduledOrderTracker.OrderItemInstance.ActionItemID, scheduledOrderTracker.OrderItemInstance.ActionItemInstanceID)
-                    Dim auditEntry = AuditService.GetStandardAuditItem(AuditItem.AuditCategory.Task, eventCode, RENVATEC.Utilities.EnumUtils(Of AuditItem.AuditEvent).GetDescription(eventCode), description, Nothing)
+                    Dim auditEntry = AuditService.GetStandardAuditItem(AuditItem.AuditCategory.Task, eventCode, RENVATEC.Utilities.EnumUtils(Of AuditItem.AuditEvent).GetDescription(eventCode), description, transaction:=Nothing)
                     auditEntry.EventEntityID = Convert.ToInt32(scheduledOrderTracker.EntityID)
                     auditEntry.EventEntity = entity.Entity
                     auditEntry.EventEntityLocalDateTime = entityTime

@@ -599,7 +599,7 @@ Partial Public Class ServiceCache
 	''' Cached items can and should be persisted.
 	''' Cached items can also be set to automatically expire based on a number of parameters.
 	''' </summary>
-	Public Shared Function AddMxDay(value As MxDay, Optional dependencies As CacheDependency = Nothing, Optional absoluteExpiration As DateTime = #12/31/9999 11:59:59 PM#, Optional slidingExpiration As TimeSpan = Nothing, Optional priority As CacheItemPriority = CacheItemPriority.Default, Optional onRemoveCallback As CacheItemRemovedCallback = Nothing, Optional extra As String = "") As MxDay
+	Public Shared Function AddMxDay(value As MxDay, dependencies As CacheDependency, absoluteExpiration As DateTime, slidingExpiration As TimeSpan, priority As CacheItemPriority, onRemoveCallback As CacheItemRemovedCallback, Optional extra As String = "") As MxDay
 		' MxDay is stored for each extra and can be cleared all at once with RemoveMxDayMulti.
 		Return Add(Of MxDay)(MakeCacheKey(CacheKeys.MxDay, extra), value, dependencies, absoluteExpiration, slidingExpiration, priority, onRemoveCallback)
 	End Function

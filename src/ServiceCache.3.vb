@@ -273,7 +273,7 @@ Partial Public Class ServiceCache
 	'''            resolve threading issues in admin.
 	''' </history>
 	''' ----------------------------------------------------------------------------
-	Public Shared Function AddListData(ByVal value As ThreadSafeDictionary(Of DropDownListService.ListType, DataSet), Optional ByVal dependencies As CacheDependency = Nothing, Optional ByVal absoluteExpiration As DateTime = #12/31/9999 11:59:59 PM#, Optional ByVal slidingExpiration As TimeSpan = Nothing, Optional ByVal priority As CacheItemPriority = CacheItemPriority.Default, Optional ByVal onRemoveCallback As CacheItemRemovedCallback = Nothing, Optional ByVal extra As String = "") As ThreadSafeDictionary(Of DropDownListService.ListType, DataSet)
+	Public Shared Function AddListData(ByVal value As ThreadSafeDictionary(Of DropDownListService.ListType, DataSet), ByVal dependencies As CacheDependency, ByVal absoluteExpiration As DateTime, ByVal slidingExpiration As TimeSpan, ByVal priority As CacheItemPriority, ByVal onRemoveCallback As CacheItemRemovedCallback, Optional ByVal extra As String = "") As ThreadSafeDictionary(Of DropDownListService.ListType, DataSet)
 		' This shares its key with GetListData, RemoveListData and the InsertListData overloads
 		' for a matching extra.
 		Return Add(

@@ -422,7 +422,7 @@ Public Class ZoneService
 
     Private Shared Sub Audit(ByVal auditEvent As AuditItem.AuditEvent, ByVal title As String, ByVal message As String)
 
-        AuditService.Audit(New AuditableItem(AuditService.GetStandardAuditItem(AuditItem.AuditCategory.Management, auditEvent, title, message, Nothing), Nothing), False, Nothing)
+        AuditService.Audit(New AuditableItem(AuditService.GetStandardAuditItem(AuditItem.AuditCategory.Management, auditEvent, title, message, transaction:=Nothing), Nothing), False, Nothing)
 
     End Sub
 
