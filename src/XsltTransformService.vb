@@ -38,7 +38,7 @@ Public Class XsltTransformService
 
         Dim xmlNodeReader As New XmlNodeReader(xmlNode)
         Dim readerSetting As New XmlReaderSettings()
-        Dim xmlReader = XmlReader.Create(xmlNodeReader, readerSetting)
+        Dim xmlReader As XmlReader = XmlReader.Create(xmlNodeReader, readerSetting)
 
         Dim resultDoc As New MemoryStream
 

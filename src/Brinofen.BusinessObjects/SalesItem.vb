@@ -8,6 +8,7 @@ Namespace Global.Brinofen.BusinessObjects
             Combo = 0
             Standard = 1
             Sales = 2
+            Package = 3
         End Enum
 
         Public Enum LinkedItemType

@@ -48,4 +48,23 @@ Public Class TransactionSummaryService
     Public Sub DataCorrection(ByVal dataCorrection As TransactionDataCorrection) Implements Interfaces.ITransactionSummaryService.DataCorrection
         TransactionSummaryData.qryMMSTransactionSummary_DataCorrection(dataCorrection)
     End Sub
+
+    ''' <summary>The store's tax-exempt transactions between the dates, one summary (with its customer) each.</summary>
+    Public Shared Function GetTaxExemptTransactions(ByVal entityID As Long, ByVal startDate As Date, ByVal endDate As Date) As TransactionSummaryList
+        Using reader As IDataReader = TransactionSummaryData.qryMMSTransactionSummary_ListTaxExempt_Reader(entityID, startDate, endDate)
+            Return Data.RepositoryMapper.ReadList(Of TransactionSummaryList)(reader)
+        End Using
+    End Function
+
+    ''' <summary>The POS transaction numbers polled for the store's business day.</summary>
+    Public Shared Function GetPosTransactionIds(ByVal entityID As Long, ByVal businessDay As Date) As List(Of Long)
+        Using reader As IDataReader = TransactionSummaryData.qryMMSTransactionSummary_ListPosTransactionIDs_Reader(entityID, businessDay)
+            Return Data.RepositoryMapper.ReadList(Of List(Of Long))(reader)
+        End Using
+    End Function
+
+    ''' <summary>Saves an imported sales adjustment: the new row's id, -2 when it is already there, 0 or less when it is not saved.</summary>
+    Public Shared Function InsertImportAdjustment(ByVal adjustment As SalesAdjustmentImport) As Integer
+        Return CInt(TransactionSummaryData.qryMMSTransactionSummary_InsertImportAdjustment_Scalar(adjustment))
+    End Function
 End Class
