@@ -8,6 +8,11 @@ Namespace Global.Brinofen.BusinessObjects
         Public Property UserName As String
         Public Property FirstName As String
         Public Property LastName As String
+        Public ReadOnly Property FirstandLastName As String
+            Get
+                Return $"{FirstName} {LastName}"
+            End Get
+        End Property
         Public Property FullName As String
         Public Property DisplayName As String
         Public Property EntityID As Long

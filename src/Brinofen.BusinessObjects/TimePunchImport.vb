@@ -16,6 +16,10 @@ Namespace Global.Brinofen.BusinessObjects
         Public Property RoleName As String
         Public Property PayRate As Decimal
         Public Property Source As String
+        Public Property EntityId As Long
+        Public Property EmployeeId As Long
+        Public Property LaborJobTypeId As Integer
+        Public Property LaborRoleId As Integer
 
         Public Sub New(ByVal values As IDictionary)
             MyBase.New(values)
