@@ -3,6 +3,7 @@ Imports MMS.Utilities
 Namespace Global.Brinofen.BusinessObjects
 
     Public Class TransactionTransferDetail
+        Inherits UOMConvertibleBase
 
         Public Property TransactionTransferID As Long
         Public Property ItemID As Long
@@ -31,6 +32,17 @@ Namespace Global.Brinofen.BusinessObjects
             TransferQty2 = MxDataUtility.TryGetValueFromReader(Of Decimal)(reader, "TransferQty2", Nothing)
             TransferQty3 = MxDataUtility.TryGetValueFromReader(Of Decimal)(reader, "TransferQty3", Nothing)
             TransferUnitCost = MxDataUtility.TryGetValueFromReader(Of Decimal)(reader, "TransferUnitCost", Nothing)
+            BaseUnit = MxDataUtility.TryGetValueFromReader(Of String)(reader, "InventoryUnit", Nothing)
+            DisplayUnit = MxDataUtility.TryGetValueFromReader(Of String)(reader, "DisplayUnit", Nothing)
+        End Sub
+
+        ''' <summary>The transferred quantity, kept in the item's inventory unit, in display units rounded to UnitsToDisplay decimals.</summary>
+        Public Overrides Sub ConvertToDisplayUnits()
+            TransferQty = Math.Round(TransferQty * CDec(ConversionRate), UnitsToDisplay)
+        End Sub
+
+        Public Overrides Sub ConvertToBaseUnits()
+            TransferQty = TransferQty / CDec(ConversionRate)
         End Sub
 
     End Class
