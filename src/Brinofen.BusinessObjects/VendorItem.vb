@@ -40,7 +40,7 @@ Namespace Global.Brinofen.BusinessObjects
         Public Property UpdateEntityPrice As Boolean
         Public Property UpdateEntityUnit As Boolean
         Public Property ReplacedVendorItemCode As String
-        Public Property UpdateVendorEntityItem_DiscontinueDate As DateTime
+        Public Property UpdateVendorEntityItem_DiscontinueDate As Boolean
         Public Property UpdateVendorEntityItem_SetCostToLastPurchasePrice As Boolean
         Public Property UpdateVendorEntityItem_ReplacedVendorItemCode As Boolean
         Public Property AddUOMMapping_PurchaseUnit As Boolean
@@ -85,7 +85,7 @@ Namespace Global.Brinofen.BusinessObjects
             UpdateEntityPrice = MxDataUtility.TryGetValueFromReader(Of Boolean)(reader, "UpdateEntityPrice", Nothing)
             UpdateEntityUnit = MxDataUtility.TryGetValueFromReader(Of Boolean)(reader, "UpdateEntityUnit", Nothing)
             ReplacedVendorItemCode = MxDataUtility.TryGetValueFromReader(Of String)(reader, "ReplacedVendorItemCode", Nothing)
-            UpdateVendorEntityItem_DiscontinueDate = MxDataUtility.TryGetValueFromReader(Of DateTime)(reader, "UpdateVendorEntityItem_DiscontinueDate", Nothing)
+            UpdateVendorEntityItem_DiscontinueDate = MxDataUtility.TryGetValueFromReader(Of Boolean)(reader, "UpdateVendorEntityItem_DiscontinueDate", Nothing)
             UpdateVendorEntityItem_SetCostToLastPurchasePrice = MxDataUtility.TryGetValueFromReader(Of Boolean)(reader, "UpdateVendorEntityItem_SetCostToLastPurchasePrice", Nothing)
             UpdateVendorEntityItem_ReplacedVendorItemCode = MxDataUtility.TryGetValueFromReader(Of Boolean)(reader, "UpdateVendorEntityItem_ReplacedVendorItemCode", Nothing)
             AddUOMMapping_PurchaseUnit = MxDataUtility.TryGetValueFromReader(Of Boolean)(reader, "AddUOMMapping_PurchaseUnit", Nothing)

@@ -21,7 +21,7 @@ Namespace Global.Brinofen.BusinessObjects
         Public Property UpdateEntityItem_PurchaseUnit As Boolean
         Public Property UpdateEntityItem_StockTakeInner As Boolean
         Public Property UpdateFromItem_PurchaseUnit As Boolean
-        Public Property UpdateVendorEntityItem_DiscontinueDate As DateTime
+        Public Property UpdateVendorEntityItem_DiscontinueDate As Boolean
         Public Property UpdateVendorEntityItem_PerformStockCount As Boolean
         Public Property UpdateVendorEntityItem_PurchaseUnit As Boolean
         Public Property UpdateVendorEntityItem_ReplacedVendorItemCode As Boolean
