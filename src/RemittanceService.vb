@@ -125,7 +125,7 @@ Public Class RemittanceService
         Dim tefsc As New TransactionEntityFeeSummaryCollection
         ' The entity IDs are joined into one comma-separated list, such as "12,15,40", so all the
         ' fees are fetched in one call.
-        For Each ef In EntityFeeService.GetEntityFeeListByEntityList(String.Join(",", (From x As EntityRemittance In unauthorisedList Select x.EntityID.ToString()).ToArray()))
+        For Each ef In EntityFeeService.GetEntityFeeListByEntityList(String.Join(",", (From x As EntityRemittance In unauthorisedList Select id = x.EntityID.ToString()).ToArray()))
             Dim tefs As TransactionEntityFeeSummary = GetEntityFeeSummary(ef, period.StartDate, period.EndDate)
             tefs.EntityId = ef.EntityID
             tefsc.Add(tefs)
