@@ -190,6 +190,21 @@ Namespace Global.Brinofen.Data
                 New SqlParameter("@entityTypeID", entityTypeID)}, tableName, connection, transaction)
         End Function
 
+        Public Shared Function qryMMSEntity_InsertFromImport_Scalar(
+            ByVal storeNumber As String,
+            ByVal entity As String,
+            ByVal entityTypeID As Long,
+            ByVal ownerEntityID As Long,
+            Optional ByVal transaction As SqlTransaction = Nothing,
+            Optional ByVal timeout As Integer = 0,
+            Optional ByVal flag As Boolean = False) As Object
+            Return DataUtility.ExecuteScalar("qryMMSEntity_InsertFromImport", {
+                New SqlParameter("@storeNumber", storeNumber),
+                New SqlParameter("@entity", entity),
+                New SqlParameter("@entityTypeID", entityTypeID),
+                New SqlParameter("@ownerEntityID", ownerEntityID)}, Nothing, transaction, timeout)
+        End Function
+
         Public Shared Function qryMMSEntity_ListAllStores_Reader(Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader
             Return DataUtility.ExecuteReader("qryMMSEntity_ListAllStores", New SqlParameter() {}, Nothing, transaction)
         End Function
@@ -256,6 +271,21 @@ Namespace Global.Brinofen.Data
 
         Public Shared Function qryMMSEntity_ListOpenStores_Reader(Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader
             Return DataUtility.ExecuteReader("qryMMSEntity_ListOpenStores", New SqlParameter() {}, Nothing, transaction)
+        End Function
+
+        Public Shared Function qryMMSEntity_UpdateFromImport(
+            ByVal entityID As Long,
+            ByVal entity As String,
+            ByVal entityTypeID As Long,
+            ByVal ownerEntityID As Long,
+            Optional ByVal transaction As SqlTransaction = Nothing,
+            Optional ByVal timeout As Integer = 0,
+            Optional ByVal flag As Boolean = False) As Integer
+            Return DataUtility.ExecuteNonQuery("qryMMSEntity_UpdateFromImport", {
+                New SqlParameter("@entityID", entityID),
+                New SqlParameter("@entity", entity),
+                New SqlParameter("@entityTypeID", entityTypeID),
+                New SqlParameter("@ownerEntityID", ownerEntityID)}, Nothing, transaction, timeout)
         End Function
 
         Public Shared Function qryMMSEntity_UpdatePartnerID(

@@ -217,6 +217,23 @@ Namespace Global.Brinofen.Data
                 New SqlParameter("@salesUnitPrice", salesUnitPrice)}, Nothing, transaction, timeout)
         End Function
 
+        Public Shared Function qryRENVATECEntitySalesItemCost_InsertUpdate(
+            ByVal entityID As Long,
+            ByVal salesItemID As Long,
+            ByVal costDate As Date,
+            ByVal costType As Integer,
+            ByVal salesCost As Decimal,
+            Optional ByVal transaction As SqlTransaction = Nothing,
+            Optional ByVal timeout As Integer = 0,
+            Optional ByVal flag As Boolean = False) As Integer
+            Return DataUtility.ExecuteNonQuery("qryRENVATECEntitySalesItemCost_InsertUpdate", {
+                New SqlParameter("@entityID", entityID),
+                New SqlParameter("@salesItemID", salesItemID),
+                New SqlParameter("@costDate", costDate),
+                New SqlParameter("@costType", costType),
+                New SqlParameter("@salesCost", salesCost)}, Nothing, transaction, timeout)
+        End Function
+
         Public Shared Function qryRENVATECEntitySalesItemTaxCode_AddTaxCode(
             ByVal entityID As Integer,
             ByVal taxCodeID As String,

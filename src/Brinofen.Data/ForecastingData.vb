@@ -4,6 +4,37 @@ Namespace Global.Brinofen.Data
 
     Public Class ForecastingData
 
+        Public Shared Function qryMMSForecastImport_Insert(
+            ByVal entityID As Long,
+            ByVal forecastImport As Object,
+            Optional ByVal transaction As SqlTransaction = Nothing) As Integer
+            Return DataUtility.ExecuteNonQuery("qryMMSForecastImport_Insert", RepositoryMapper.Parameters("entityID,forecastImport", entityID, forecastImport), Nothing, transaction)
+        End Function
+
+        Public Shared Function qryMMSForecastImportInventoryItemDetail_Insert(
+            ByVal entityID As Long,
+            ByVal businessDay As Date,
+            ByVal inventoryItemDetail As Object,
+            Optional ByVal transaction As SqlTransaction = Nothing) As Integer
+            Return DataUtility.ExecuteNonQuery("qryMMSForecastImportInventoryItemDetail_Insert", RepositoryMapper.Parameters("entityID,businessDay,inventoryItemDetail", entityID, businessDay, inventoryItemDetail), Nothing, transaction)
+        End Function
+
+        Public Shared Function qryMMSForecastImportMetricDetail_Insert(
+            ByVal entityID As Long,
+            ByVal businessDay As Date,
+            ByVal metricDetail As Object,
+            Optional ByVal transaction As SqlTransaction = Nothing) As Integer
+            Return DataUtility.ExecuteNonQuery("qryMMSForecastImportMetricDetail_Insert", RepositoryMapper.Parameters("entityID,businessDay,metricDetail", entityID, businessDay, metricDetail), Nothing, transaction)
+        End Function
+
+        Public Shared Function qryMMSForecastImportSalesItemDetail_Insert(
+            ByVal entityID As Long,
+            ByVal businessDay As Date,
+            ByVal salesItemDetail As Object,
+            Optional ByVal transaction As SqlTransaction = Nothing) As Integer
+            Return DataUtility.ExecuteNonQuery("qryMMSForecastImportSalesItemDetail_Insert", RepositoryMapper.Parameters("entityID,businessDay,salesItemDetail", entityID, businessDay, salesItemDetail), Nothing, transaction)
+        End Function
+
         Public Shared Function qryMMSForecastModuleSetting_GetByEntityIDModuleID_Reader(
             ByVal entityId As Long,
             ByVal moduleId As Integer,

@@ -61,6 +61,19 @@ Namespace Global.Brinofen.Data
         Public Shared Function qryRENVATECPollPOS_ListAll_Reader(Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader
             Return DataUtility.ExecuteReader("qryRENVATECPollPOS_ListAll", New SqlParameter() {}, Nothing, transaction)
         End Function
+
+        Public Shared Function qryRENVATECPollPOSItemMapping_Insert(
+            ByVal pollPOSID As Long,
+            ByVal pollCode As String,
+            ByVal salesItemID As Long,
+            Optional ByVal transaction As SqlTransaction = Nothing,
+            Optional ByVal timeout As Integer = 0,
+            Optional ByVal flag As Boolean = False) As Integer
+            Return DataUtility.ExecuteNonQuery("qryRENVATECPollPOSItemMapping_Insert", {
+                New SqlParameter("@pollPOSID", pollPOSID),
+                New SqlParameter("@pollCode", pollCode),
+                New SqlParameter("@salesItemID", salesItemID)}, Nothing, transaction, timeout)
+        End Function
     End Class
 
 End Namespace

@@ -111,6 +111,29 @@ Namespace Global.Brinofen.Data
             Return result
         End Function
 
+        Public Function qryRENVATECTransactionStockAdjust_InsertFromImport(
+            ByVal entityID As Long,
+            ByVal itemID As Long,
+            ByVal adjustmentDate As Date,
+            ByVal adjustmentType As String,
+            ByVal reason As String,
+            ByVal quantity As Double,
+            ByVal unit As String,
+            ByVal userName As String,
+            Optional ByVal transaction As SqlTransaction = Nothing,
+            Optional ByVal timeout As Integer = 0,
+            Optional ByVal flag As Boolean = False) As Integer
+            Return DataUtility.ExecuteNonQuery("qryRENVATECTransactionStockAdjust_InsertFromImport", {
+                New SqlParameter("@entityID", entityID),
+                New SqlParameter("@itemID", itemID),
+                New SqlParameter("@adjustmentDate", adjustmentDate),
+                New SqlParameter("@adjustmentType", adjustmentType),
+                New SqlParameter("@reason", reason),
+                New SqlParameter("@quantity", quantity),
+                New SqlParameter("@unit", unit),
+                New SqlParameter("@userName", userName)}, Nothing, transaction, timeout)
+        End Function
+
         Public Function qryRENVATECTransactionStockAdjust_WeeklyTotalWasteAmtByAccInventoryGroup_CFG_Reader(
             ByVal entityID As Long,
             ByVal fiscalYear As String,

@@ -87,6 +87,22 @@ Namespace Global.Brinofen.Data
                 New SqlParameter("@vendorID", vendorID)}, Nothing, transaction)
         End Function
 
+        Public Shared Function qryMMSTransactionTransferDetail_Insert(
+            ByVal transactionTransferID As Long,
+            ByVal itemID As Long,
+            ByVal transferQty As Double,
+            ByVal transferCost As Decimal,
+            ByVal transferUnit1 As String,
+            ByVal transferUnit2 As String,
+            ByVal transferUnit3 As String,
+            ByVal transferQty1 As Double,
+            ByVal transferQty2 As Double,
+            ByVal transferQty3 As Double,
+            ByVal transferUnitCost As Decimal,
+            Optional ByVal transaction As SqlTransaction = Nothing) As Integer
+            Return qryMMSTransactionTransferDetail_Insert(transactionTransferID, itemID, transferQty, transferCost, transferUnit1, transferUnit2, transferUnit3, transferQty1, transferQty2, transferQty3, transferUnitCost, Nothing, Nothing, Long.MinValue, transaction)
+        End Function
+
         Public Shared Function qryMMSTransactionTransferDetail_ListByTransactionTransferID(
             ByVal id As Long,
             Optional ByVal tableName As String = "table0",

@@ -53,6 +53,29 @@ Namespace Global.Brinofen.Data
             Return DataUtility.ExecuteReader("qryMMSUser_GetEmployeeByEmployeeID", {New SqlParameter("@employeeID", employeeID)}, Nothing, transaction)
         End Function
 
+        Public Shared Function qryMMSUser_InsertFromImport_Scalar(
+            ByVal entityID As Long,
+            ByVal employeeNumber As String,
+            ByVal userName As String,
+            ByVal password As String,
+            ByVal firstName As String,
+            ByVal lastName As String,
+            ByVal countryID As Long,
+            ByVal posID As Long,
+            Optional ByVal transaction As SqlTransaction = Nothing,
+            Optional ByVal timeout As Integer = 0,
+            Optional ByVal flag As Boolean = False) As Object
+            Return DataUtility.ExecuteScalar("qryMMSUser_InsertFromImport", {
+                New SqlParameter("@entityID", entityID),
+                New SqlParameter("@employeeNumber", employeeNumber),
+                New SqlParameter("@userName", userName),
+                New SqlParameter("@password", password),
+                New SqlParameter("@firstName", firstName),
+                New SqlParameter("@lastName", lastName),
+                New SqlParameter("@countryID", countryID),
+                New SqlParameter("@posID", posID)}, Nothing, transaction, timeout)
+        End Function
+
         Public Shared Function qryMMSUser_ListAllByEntityID_Reader(
             ByVal entityID As Long,
             Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader
@@ -63,6 +86,27 @@ Namespace Global.Brinofen.Data
             ByVal entityID As Long,
             Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader
             Return DataUtility.ExecuteReader("qryMMSUser_ListByEntityID", {New SqlParameter("@entityID", entityID)}, Nothing, transaction)
+        End Function
+
+        Public Shared Function qryMMSUser_UpdateFromImport(
+            ByVal userID As Long,
+            ByVal entityID As Long,
+            ByVal employeeNumber As String,
+            ByVal firstName As String,
+            ByVal lastName As String,
+            ByVal countryID As Long,
+            ByVal posID As Long,
+            Optional ByVal transaction As SqlTransaction = Nothing,
+            Optional ByVal timeout As Integer = 0,
+            Optional ByVal flag As Boolean = False) As Integer
+            Return DataUtility.ExecuteNonQuery("qryMMSUser_UpdateFromImport", {
+                New SqlParameter("@userID", userID),
+                New SqlParameter("@entityID", entityID),
+                New SqlParameter("@employeeNumber", employeeNumber),
+                New SqlParameter("@firstName", firstName),
+                New SqlParameter("@lastName", lastName),
+                New SqlParameter("@countryID", countryID),
+                New SqlParameter("@posID", posID)}, Nothing, transaction, timeout)
         End Function
     End Class
 

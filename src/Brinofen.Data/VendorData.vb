@@ -242,6 +242,44 @@ Namespace Global.Brinofen.Data
         Public Function qryMMSVendorTemplate_ListAll_Reader(Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader
             Return DataUtility.ExecuteReader("qryMMSVendorTemplate_ListAll", New SqlParameter() {}, Nothing, transaction)
         End Function
+
+        Public Function qryRENVATECVendorItemEntityRule_Insert(
+            ByVal vendorID As Long,
+            ByVal vendorItemCode As String,
+            ByVal entityID As Long,
+            ByVal excluded As Boolean,
+            ByVal startDate As Date,
+            ByVal endDate As Date,
+            Optional ByVal transaction As SqlTransaction = Nothing,
+            Optional ByVal timeout As Integer = 0,
+            Optional ByVal flag As Boolean = False) As Integer
+            Return DataUtility.ExecuteNonQuery("qryRENVATECVendorItemEntityRule_Insert", {
+                New SqlParameter("@vendorID", vendorID),
+                New SqlParameter("@vendorItemCode", vendorItemCode),
+                New SqlParameter("@entityID", entityID),
+                New SqlParameter("@excluded", excluded),
+                New SqlParameter("@startDate", startDate),
+                New SqlParameter("@endDate", endDate)}, Nothing, transaction, timeout)
+        End Function
+
+        Public Function qryRENVATECVendorItemZoneRule_Insert(
+            ByVal vendorID As Long,
+            ByVal vendorItemCode As String,
+            ByVal zoneID As Long,
+            ByVal excluded As Boolean,
+            ByVal startDate As Date,
+            ByVal endDate As Date,
+            Optional ByVal transaction As SqlTransaction = Nothing,
+            Optional ByVal timeout As Integer = 0,
+            Optional ByVal flag As Boolean = False) As Integer
+            Return DataUtility.ExecuteNonQuery("qryRENVATECVendorItemZoneRule_Insert", {
+                New SqlParameter("@vendorID", vendorID),
+                New SqlParameter("@vendorItemCode", vendorItemCode),
+                New SqlParameter("@zoneID", zoneID),
+                New SqlParameter("@excluded", excluded),
+                New SqlParameter("@startDate", startDate),
+                New SqlParameter("@endDate", endDate)}, Nothing, transaction, timeout)
+        End Function
     End Module
 
 End Namespace

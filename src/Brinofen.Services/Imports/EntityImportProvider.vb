@@ -1,4 +1,5 @@
 Imports Brinofen.BusinessObjects
+Imports Brinofen.Data
 Imports RENVATEC.Utilities
 
 ''' <summary>Updates the store of the record's number, or inserts it, and puts it in its zone.</summary>

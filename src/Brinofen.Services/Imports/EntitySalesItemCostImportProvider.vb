@@ -1,4 +1,5 @@
 Imports Brinofen.BusinessObjects
+Imports Brinofen.Data
 Imports RENVATEC.Utilities
 
 ''' <summary>Writes the sales item's cost of the type for the day, at the store or at every store of the zone.</summary>

@@ -1,4 +1,5 @@
 Imports Brinofen.BusinessObjects
+Imports Brinofen.Data
 Imports RENVATEC.Utilities
 
 ''' <summary>Writes the adjustment of the item's stock at the store with its reason.</summary>

@@ -1,4 +1,5 @@
 Imports Brinofen.BusinessObjects
+Imports Brinofen.Data
 Imports RENVATEC.Utilities
 
 ''' <summary>Links the store POS's item code to the sales item.</summary>

@@ -18,6 +18,31 @@ Namespace Global.Brinofen.Data.Core.DataValidation
                 New SqlParameter("@x_Read", x_Read),
                 New SqlParameter("@active", active)}, Nothing, transaction)
         End Function
+        Public Shared Function qryMMSValidation_ListAllReadyToRun_Reader(
+            ByVal entityID As Long,
+            ByVal businessDay As Date,
+            ByVal validationType As Integer,
+            Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader
+            Return DataUtility.ExecuteReader("qryMMSValidation_ListAllReadyToRun", {
+                New SqlParameter("@entityID", entityID),
+                New SqlParameter("@businessDay", businessDay),
+                New SqlParameter("@validationType", validationType)}, Nothing, transaction)
+        End Function
+
+        Public Shared Function qryMMSValidation_UpdateStatus(
+            ByVal validationID As Long,
+            ByVal status As Integer,
+            ByVal notes As String,
+            ByVal userID As Long,
+            ByVal updateDate As Date,
+            Optional ByVal transaction As SqlTransaction = Nothing) As Integer
+            Return DataUtility.ExecuteNonQuery("qryMMSValidation_UpdateStatus", {
+                New SqlParameter("@validationID", validationID),
+                New SqlParameter("@status", status),
+                New SqlParameter("@notes", notes),
+                New SqlParameter("@userID", userID),
+                New SqlParameter("@updateDate", updateDate)}, Nothing, transaction)
+        End Function
     End Class
 
 End Namespace
