@@ -20,12 +20,12 @@ Namespace Global.Brinofen.Data
             ByVal periodNo As Integer,
             ByVal transactioncashDepositId As Long,
             ByVal supplier As String,
-            ByVal gst As Integer,
+            ByVal gst As Decimal,
             ByVal totalAmount As Decimal,
             ByVal comments As String,
-            ByVal glAccountNumber As Integer,
+            ByVal glAccountNumber As String,
             ByVal transactiondate As DateTime,
-            ByVal invoiceNumber As Integer,
+            ByVal invoiceNumber As String,
             ByVal linkType As Integer,
             ByVal linkId As Long,
             ByVal taxable As Boolean,
@@ -35,7 +35,7 @@ Namespace Global.Brinofen.Data
             ByVal pettyCashTypeID As Integer,
             ByVal pettyCashSubTypeID As Long,
             ByVal shiftNumber As Integer,
-            ByVal businessDay As Integer,
+            ByVal businessDay As DateTime,
             ByVal transactionpettyCashId As Long,
             Optional ByVal transaction As SqlTransaction = Nothing) As Integer
             Return DataUtility.ExecuteNonQuery("qryMMSPettyCash_Insert", {
@@ -97,18 +97,18 @@ Namespace Global.Brinofen.Data
 
         Public Shared Function qryMMSPettyCash_UpdateWithClerkIDName(
             ByVal transactionpettyCashId As Long,
-            ByVal glAccountNumber As Integer,
+            ByVal glAccountNumber As String,
             ByVal transactiondate As DateTime,
-            ByVal invoiceNumber As Integer,
+            ByVal invoiceNumber As String,
             ByVal totalAmount As Decimal,
             ByVal taxable As Boolean,
-            ByVal gst As Integer,
+            ByVal gst As Decimal,
             ByVal comments As String,
             ByVal clerkIDName As String,
             ByVal clerkID As Long,
             ByVal pettyCashTypeID As Integer,
             ByVal shiftNumber As Integer,
-            ByVal businessDay As Integer,
+            ByVal businessDay As DateTime,
             ByVal transactioncashDepositId As Long,
             Optional ByVal transaction As SqlTransaction = Nothing) As Integer
             Return DataUtility.ExecuteNonQuery("qryMMSPettyCash_UpdateWithClerkIDName", {
@@ -130,12 +130,12 @@ Namespace Global.Brinofen.Data
 
         Public Shared Function qryMMSPettyCash_UpdateWithRegisterID(
             ByVal transactionpettyCashId As Long,
-            ByVal glAccountNumber As Integer,
+            ByVal glAccountNumber As String,
             ByVal transactiondate As DateTime,
-            ByVal invoiceNumber As Integer,
+            ByVal invoiceNumber As String,
             ByVal totalAmount As Decimal,
             ByVal taxable As Boolean,
-            ByVal gst As Integer,
+            ByVal gst As Decimal,
             ByVal comments As String,
             ByVal registerId As Long,
             ByVal pettyCashTypeID As Integer,

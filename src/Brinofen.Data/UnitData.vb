@@ -20,8 +20,9 @@ Namespace Global.Brinofen.Data
         Public Shared Function qryRENVATECUnit_GetConversion_Scalar(
             ByVal fromUnit As String,
             ByVal toUnit As String,
-            Optional ByVal transaction As SqlTransaction = Nothing) As Object
-            Return DataUtility.ExecuteScalar("qryRENVATECUnit_GetConversion", {New SqlParameter("@fromUnit", fromUnit), New SqlParameter("@toUnit", toUnit)}, Nothing, transaction)
+            Optional ByVal transaction As SqlTransaction = Nothing) As Double?
+            Dim value As Object = DataUtility.ExecuteScalar("qryRENVATECUnit_GetConversion", {New SqlParameter("@fromUnit", fromUnit), New SqlParameter("@toUnit", toUnit)}, Nothing, transaction)
+            Return If(value Is Nothing OrElse IsDBNull(value), Nothing, CType(CDbl(value), Double?))
         End Function
 
         Public Shared Function qryRENVATECUnit_Insert(
