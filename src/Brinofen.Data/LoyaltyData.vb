@@ -6,7 +6,7 @@ Namespace Global.Brinofen.Data
 
         Public Shared Function qryRENVATECLoyaltyBatchActivation_ActivateCard(
             ByVal loyaltyBatchActivationID As Object,
-            ByVal cardNumber As Integer,
+            ByVal cardNumber As String,
             ByVal entityId As Integer,
             ByVal tenantId As Object,
             Optional ByVal transaction As SqlTransaction = Nothing) As Integer
@@ -68,7 +68,7 @@ Namespace Global.Brinofen.Data
         End Function
 
         Public Shared Function qryRENVATECRewardsCustomerCards_SetStatus(
-            ByVal cardNumber As Integer,
+            ByVal cardNumber As String,
             ByVal status As Integer,
             ByVal reason As Integer,
             ByVal tenantId As Object,

@@ -76,7 +76,7 @@ Namespace Global.Brinofen.Data
         Public Shared Function qryRENVATECTransactionCheque_Update(
             ByVal transactionChequeID As Long,
             ByVal bank As String,
-            ByVal chequeNumber As Integer,
+            ByVal chequeNumber As String,
             ByVal totalAmount As Decimal,
             ByVal comments As String,
             Optional ByVal transaction As SqlTransaction = Nothing,
