@@ -219,12 +219,15 @@ Namespace Global.Brinofen.Data
         Public Shared Function qryMMSBanking_GetLastAuthorisedBankingTypeIDForDay(
             ByVal entityID As Long,
             ByVal selectedDate As Date,
-            ByVal lastAuthorisedBankingTypeID As Byte,
+            ByRef lastAuthorisedBankingTypeID As Byte,
             Optional ByVal transaction As SqlTransaction = Nothing) As Integer
-            Return DataUtility.ExecuteNonQuery("qryMMSBanking_GetLastAuthorisedBankingTypeIDForDay", {
+            Dim lastAuthorisedBankingTypeIDParameter As New SqlParameter("@lastAuthorisedBankingTypeID", lastAuthorisedBankingTypeID) With {.Direction = ParameterDirection.Output}
+            Dim result As Integer = DataUtility.ExecuteNonQuery("qryMMSBanking_GetLastAuthorisedBankingTypeIDForDay", {
                 New SqlParameter("@entityID", entityID),
                 New SqlParameter("@selectedDate", selectedDate),
-                New SqlParameter("@lastAuthorisedBankingTypeID", lastAuthorisedBankingTypeID)}, Nothing, transaction)
+                lastAuthorisedBankingTypeIDParameter}, Nothing, transaction)
+            lastAuthorisedBankingTypeID = If(IsDBNull(lastAuthorisedBankingTypeIDParameter.Value), Nothing, lastAuthorisedBankingTypeIDParameter.Value)
+            Return result
         End Function
 
         Public Shared Function qryMMSBanking_GetStoreChangeFund(

@@ -28,9 +28,10 @@ Namespace Global.Brinofen.Data
             ByVal witnessUserID As Long,
             ByVal depositWitnessName As String,
             ByVal isSmartSafe As Boolean,
-            ByVal bankingDepositID As Long,
+            ByRef bankingDepositID As Long,
             Optional ByVal transaction As SqlTransaction = Nothing) As Integer
-            Return DataUtility.ExecuteNonQuery("qryMMSBankingDeposit_Insert", {
+            Dim bankingDepositIDParameter As New SqlParameter("@bankingDepositID", bankingDepositID) With {.Direction = ParameterDirection.Output}
+            Dim result As Integer = DataUtility.ExecuteNonQuery("qryMMSBankingDeposit_Insert", {
                 New SqlParameter("@bankingID", bankingID),
                 New SqlParameter("@transactionDate", transactionDate),
                 New SqlParameter("@bagNo", bagNo),
@@ -44,7 +45,9 @@ Namespace Global.Brinofen.Data
                 New SqlParameter("@witnessUserID", witnessUserID),
                 New SqlParameter("@depositWitnessName", depositWitnessName),
                 New SqlParameter("@isSmartSafe", isSmartSafe),
-                New SqlParameter("@bankingDepositID", bankingDepositID)}, Nothing, transaction)
+                bankingDepositIDParameter}, Nothing, transaction)
+            bankingDepositID = If(IsDBNull(bankingDepositIDParameter.Value), Nothing, bankingDepositIDParameter.Value)
+            Return result
         End Function
 
         Public Shared Function qryMMSBankingDeposit_InsertFull(

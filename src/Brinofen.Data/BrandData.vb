@@ -32,9 +32,12 @@ Namespace Global.Brinofen.Data
 
         Public Shared Function qryMMSBrand_InsertBrand(
             ByVal brand As String,
-            ByVal brandID As Integer,
+            ByRef brandID As Integer,
             Optional ByVal transaction As SqlTransaction = Nothing) As Object
-            Return DataUtility.ExecuteScalar("qryMMSBrand_InsertBrand", {New SqlParameter("@brand", brand), New SqlParameter("@brandID", brandID)}, Nothing, transaction)
+            Dim brandIDParameter As New SqlParameter("@brandID", brandID) With {.Direction = ParameterDirection.Output}
+            Dim result As Object = DataUtility.ExecuteScalar("qryMMSBrand_InsertBrand", {New SqlParameter("@brand", brand), brandIDParameter}, Nothing, transaction)
+            brandID = If(IsDBNull(brandIDParameter.Value), Nothing, brandIDParameter.Value)
+            Return result
         End Function
 
         Public Shared Function qryMMSBrand_UpdateBrand(

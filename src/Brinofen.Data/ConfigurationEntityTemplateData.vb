@@ -26,14 +26,17 @@ Namespace Global.Brinofen.Data
         Public Shared Function qryRENVATECConfigurationEntityTemplate_Insert(
             ByVal entityID As Long,
             ByVal configurationTemplateID As Integer,
-            ByVal configurationEntityTemplateID As Integer,
+            ByRef configurationEntityTemplateID As Integer,
             Optional ByVal transaction As SqlTransaction = Nothing,
             Optional ByVal timeout As Integer = 0,
             Optional ByVal flag As Boolean = False) As Integer
-            Return DataUtility.ExecuteNonQuery("qryRENVATECConfigurationEntityTemplate_Insert", {
+            Dim configurationEntityTemplateIDParameter As New SqlParameter("@configurationEntityTemplateID", configurationEntityTemplateID) With {.Direction = ParameterDirection.Output}
+            Dim result As Integer = DataUtility.ExecuteNonQuery("qryRENVATECConfigurationEntityTemplate_Insert", {
                 New SqlParameter("@entityID", entityID),
                 New SqlParameter("@configurationTemplateID", configurationTemplateID),
-                New SqlParameter("@configurationEntityTemplateID", configurationEntityTemplateID)}, Nothing, transaction, timeout)
+                configurationEntityTemplateIDParameter}, Nothing, transaction, timeout)
+            configurationEntityTemplateID = If(IsDBNull(configurationEntityTemplateIDParameter.Value), Nothing, configurationEntityTemplateIDParameter.Value)
+            Return result
         End Function
 
         Public Shared Function qryRENVATECConfigurationEntityTemplate_ListSettingValuesByConfigurationSettingID_Reader(

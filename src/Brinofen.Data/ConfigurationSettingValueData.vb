@@ -22,15 +22,18 @@ Namespace Global.Brinofen.Data
             ByVal configurationSettingID As Integer,
             ByVal configurationTemplateID As Integer,
             ByVal value As String,
-            ByVal configurationSettingValueID As Integer,
+            ByRef configurationSettingValueID As Integer,
             Optional ByVal transaction As SqlTransaction = Nothing,
             Optional ByVal timeout As Integer = 0,
             Optional ByVal flag As Boolean = False) As Integer
-            Return DataUtility.ExecuteNonQuery("qryRENVATECConfigurationSettingValue_Insert", {
+            Dim configurationSettingValueIDParameter As New SqlParameter("@configurationSettingValueID", configurationSettingValueID) With {.Direction = ParameterDirection.Output}
+            Dim result As Integer = DataUtility.ExecuteNonQuery("qryRENVATECConfigurationSettingValue_Insert", {
                 New SqlParameter("@configurationSettingID", configurationSettingID),
                 New SqlParameter("@configurationTemplateID", configurationTemplateID),
                 New SqlParameter("@value", value),
-                New SqlParameter("@configurationSettingValueID", configurationSettingValueID)}, Nothing, transaction, timeout)
+                configurationSettingValueIDParameter}, Nothing, transaction, timeout)
+            configurationSettingValueID = If(IsDBNull(configurationSettingValueIDParameter.Value), Nothing, configurationSettingValueIDParameter.Value)
+            Return result
         End Function
 
         Public Shared Function qryRENVATECConfigurationSettingValue_ListByEntityID_Reader(

@@ -6,13 +6,16 @@ Namespace Global.Brinofen.Data
 
         Public Shared Function qryRENVATECConfigurationTemplate_Insert(
             ByVal name As String,
-            ByVal configurationTemplateID As Integer,
+            ByRef configurationTemplateID As Integer,
             Optional ByVal transaction As SqlTransaction = Nothing,
             Optional ByVal timeout As Integer = 0,
             Optional ByVal flag As Boolean = False) As Integer
-            Return DataUtility.ExecuteNonQuery("qryRENVATECConfigurationTemplate_Insert", {
+            Dim configurationTemplateIDParameter As New SqlParameter("@configurationTemplateID", configurationTemplateID) With {.Direction = ParameterDirection.Output}
+            Dim result As Integer = DataUtility.ExecuteNonQuery("qryRENVATECConfigurationTemplate_Insert", {
                 New SqlParameter("@name", name),
-                New SqlParameter("@configurationTemplateID", configurationTemplateID)}, Nothing, transaction, timeout)
+                configurationTemplateIDParameter}, Nothing, transaction, timeout)
+            configurationTemplateID = If(IsDBNull(configurationTemplateIDParameter.Value), Nothing, configurationTemplateIDParameter.Value)
+            Return result
         End Function
 
         Public Shared Function qryRENVATECConfigurationTemplate_SelectAll_Reader(

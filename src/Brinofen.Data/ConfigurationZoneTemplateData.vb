@@ -22,12 +22,15 @@ Namespace Global.Brinofen.Data
         Public Shared Function qryRENVATECConfigurationZoneTemplate_Insert(
             ByVal zoneID As Long,
             ByVal configurationTemplateID As Integer,
-            ByVal configurationZoneTemplateID As Integer,
+            ByRef configurationZoneTemplateID As Integer,
             Optional ByVal transaction As SqlTransaction = Nothing) As Integer
-            Return DataUtility.ExecuteNonQuery("qryRENVATECConfigurationZoneTemplate_Insert", {
+            Dim configurationZoneTemplateIDParameter As New SqlParameter("@configurationZoneTemplateID", configurationZoneTemplateID) With {.Direction = ParameterDirection.Output}
+            Dim result As Integer = DataUtility.ExecuteNonQuery("qryRENVATECConfigurationZoneTemplate_Insert", {
                 New SqlParameter("@zoneID", zoneID),
                 New SqlParameter("@configurationTemplateID", configurationTemplateID),
-                New SqlParameter("@configurationZoneTemplateID", configurationZoneTemplateID)}, Nothing, transaction)
+                configurationZoneTemplateIDParameter}, Nothing, transaction)
+            configurationZoneTemplateID = If(IsDBNull(configurationZoneTemplateIDParameter.Value), Nothing, configurationZoneTemplateIDParameter.Value)
+            Return result
         End Function
 
         Public Shared Function qryRENVATECConfigurationZoneTemplate_SelectAll_Reader(

@@ -25,14 +25,17 @@ Namespace Global.Brinofen.Data
             ByVal jobId As Long,
             ByVal payRate As Decimal,
             ByVal isPrimary As Boolean,
-            ByVal newJobId As Integer,
+            ByRef newJobId As Integer,
             Optional ByVal transaction As SqlTransaction = Nothing) As Integer
-            Return DataUtility.ExecuteNonQuery("qryMMSEmployee_LabourJob_Insert", {
+            Dim newJobIdParameter As New SqlParameter("@newJobId", newJobId) With {.Direction = ParameterDirection.Output}
+            Dim result As Integer = DataUtility.ExecuteNonQuery("qryMMSEmployee_LabourJob_Insert", {
                 New SqlParameter("@systemEmployeeId", systemEmployeeId),
                 New SqlParameter("@jobId", jobId),
                 New SqlParameter("@payRate", payRate),
                 New SqlParameter("@isPrimary", isPrimary),
-                New SqlParameter("@newJobId", newJobId)}, Nothing, transaction)
+                newJobIdParameter}, Nothing, transaction)
+            newJobId = If(IsDBNull(newJobIdParameter.Value), Nothing, newJobIdParameter.Value)
+            Return result
         End Function
 
         Public Function qryMMSEmployee_RemoveSecurityGroups(

@@ -15,13 +15,16 @@ Namespace Global.Brinofen.Data
             ByVal userID As Long,
             ByVal fullName As String,
             ByVal status As Byte,
-            ByVal exportLogID As Integer,
+            ByRef exportLogID As Integer,
             Optional ByVal transaction As SqlTransaction = Nothing) As Integer
-            Return DataUtility.ExecuteNonQuery("qryMMSExportLog_Insert", {
+            Dim exportLogIDParameter As New SqlParameter("@exportLogID", exportLogID) With {.Direction = ParameterDirection.Output}
+            Dim result As Integer = DataUtility.ExecuteNonQuery("qryMMSExportLog_Insert", {
                 New SqlParameter("@userID", userID),
                 New SqlParameter("@fullName", fullName),
                 New SqlParameter("@status", status),
-                New SqlParameter("@exportLogID", exportLogID)}, Nothing, transaction)
+                exportLogIDParameter}, Nothing, transaction)
+            exportLogID = If(IsDBNull(exportLogIDParameter.Value), Nothing, exportLogIDParameter.Value)
+            Return result
         End Function
 
         Public Shared Function qryMMSExportLog_UpdateAllStatusByStatus(

@@ -38,16 +38,19 @@ Namespace Global.Brinofen.Data
             ByVal controlInfoID As Long,
             ByVal pettyCashTypeID As Integer,
             ByVal cashDepositFinancialTypeID As Short,
-            ByVal financialGroupMemberID As Short,
+            ByRef financialGroupMemberID As Short,
             Optional ByVal transaction As SqlTransaction = Nothing) As Integer
-            Return DataUtility.ExecuteNonQuery("qryMMSFinancialGroupMember_Insert", {
+            Dim financialGroupMemberIDParameter As New SqlParameter("@financialGroupMemberID", financialGroupMemberID) With {.Direction = ParameterDirection.Output}
+            Dim result As Integer = DataUtility.ExecuteNonQuery("qryMMSFinancialGroupMember_Insert", {
                 New SqlParameter("@financialGroupID", financialGroupID),
                 New SqlParameter("@calculationOptionEnum", calculationOptionEnum),
                 New SqlParameter("@paymentTypeID", paymentTypeID),
                 New SqlParameter("@controlInfoID", controlInfoID),
                 New SqlParameter("@pettyCashTypeID", pettyCashTypeID),
                 New SqlParameter("@cashDepositFinancialTypeID", cashDepositFinancialTypeID),
-                New SqlParameter("@financialGroupMemberID", financialGroupMemberID)}, Nothing, transaction)
+                financialGroupMemberIDParameter}, Nothing, transaction)
+            financialGroupMemberID = If(IsDBNull(financialGroupMemberIDParameter.Value), Nothing, financialGroupMemberIDParameter.Value)
+            Return result
         End Function
 
         Public Shared Function qryMMSFinancialGroupMember_ListByFinancialGroup_Reader(
@@ -125,11 +128,14 @@ Namespace Global.Brinofen.Data
 
         Public Shared Function qryMMSFinancialGroups_InsertFinancialGroup(
             ByVal description As String,
-            ByVal financialGroupID As Short,
+            ByRef financialGroupID As Short,
             Optional ByVal transaction As SqlTransaction = Nothing) As Integer
-            Return DataUtility.ExecuteNonQuery("qryMMSFinancialGroups_InsertFinancialGroup", {
+            Dim financialGroupIDParameter As New SqlParameter("@financialGroupID", financialGroupID) With {.Direction = ParameterDirection.Output}
+            Dim result As Integer = DataUtility.ExecuteNonQuery("qryMMSFinancialGroups_InsertFinancialGroup", {
                 New SqlParameter("@description", description),
-                New SqlParameter("@financialGroupID", financialGroupID)}, Nothing, transaction)
+                financialGroupIDParameter}, Nothing, transaction)
+            financialGroupID = If(IsDBNull(financialGroupIDParameter.Value), Nothing, financialGroupIDParameter.Value)
+            Return result
         End Function
 
         Public Shared Function qryMMSFinancialGroups_ListExistingFinancialGroups_Reader(
@@ -226,9 +232,10 @@ Namespace Global.Brinofen.Data
             ByVal status As Byte,
             ByVal functionEnum As Byte,
             ByVal zoneID As Integer,
-            ByVal financialTypeMemberID As Short,
+            ByRef financialTypeMemberID As Short,
             Optional ByVal transaction As SqlTransaction = Nothing) As Integer
-            Return DataUtility.ExecuteNonQuery("qryMMSFinancialTypeMember_Insert", {
+            Dim financialTypeMemberIDParameter As New SqlParameter("@financialTypeMemberID", financialTypeMemberID) With {.Direction = ParameterDirection.Output}
+            Dim result As Integer = DataUtility.ExecuteNonQuery("qryMMSFinancialTypeMember_Insert", {
                 New SqlParameter("@financialTypeID", financialTypeID),
                 New SqlParameter("@financialGroupID", financialGroupID),
                 New SqlParameter("@operationEnum", operationEnum),
@@ -237,7 +244,9 @@ Namespace Global.Brinofen.Data
                 New SqlParameter("@status", status),
                 New SqlParameter("@functionEnum", functionEnum),
                 New SqlParameter("@zoneID", zoneID),
-                New SqlParameter("@financialTypeMemberID", financialTypeMemberID)}, Nothing, transaction)
+                financialTypeMemberIDParameter}, Nothing, transaction)
+            financialTypeMemberID = If(IsDBNull(financialTypeMemberIDParameter.Value), Nothing, financialTypeMemberIDParameter.Value)
+            Return result
         End Function
 
         Public Shared Function qryMMSFinancialTypeMember_Update(

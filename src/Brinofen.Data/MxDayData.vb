@@ -37,14 +37,19 @@ Namespace Global.Brinofen.Data
         Public Shared Function qryMMSMXDay_GetForCalendarDay(
             ByVal entityID As Long,
             ByVal startCalendarDay As DateTime,
-            ByVal startTime As DateTime,
-            ByVal endTime As DateTime,
+            ByRef startTime As DateTime,
+            ByRef endTime As DateTime,
             Optional ByVal transaction As SqlTransaction = Nothing) As Integer
-            Return DataUtility.ExecuteNonQuery("qryMMSMXDay_GetForCalendarDay", {
+            Dim startTimeParameter As New SqlParameter("@startTime", startTime) With {.Direction = ParameterDirection.Output}
+            Dim endTimeParameter As New SqlParameter("@endTime", endTime) With {.Direction = ParameterDirection.Output}
+            Dim result As Integer = DataUtility.ExecuteNonQuery("qryMMSMXDay_GetForCalendarDay", {
                 New SqlParameter("@entityID", entityID),
                 New SqlParameter("@startCalendarDay", startCalendarDay),
-                New SqlParameter("@startTime", startTime),
-                New SqlParameter("@endTime", endTime)}, Nothing, transaction)
+                startTimeParameter,
+                endTimeParameter}, Nothing, transaction)
+            startTime = If(IsDBNull(startTimeParameter.Value), Nothing, startTimeParameter.Value)
+            endTime = If(IsDBNull(endTimeParameter.Value), Nothing, endTimeParameter.Value)
+            Return result
         End Function
 
         Public Shared Function qryMMSMXDay_GetForCalendarDay_ReturnDay_Reader(
@@ -58,15 +63,20 @@ Namespace Global.Brinofen.Data
             ByVal entityID As Long,
             ByVal startCalendarDay As DateTime,
             ByVal endCalendarDay As DateTime,
-            ByVal startTime As DateTime,
-            ByVal endTime As DateTime,
+            ByRef startTime As DateTime,
+            ByRef endTime As DateTime,
             Optional ByVal transaction As SqlTransaction = Nothing) As Integer
-            Return DataUtility.ExecuteNonQuery("qryMMSMXDay_GetForCalendarDayRange", {
+            Dim startTimeParameter As New SqlParameter("@startTime", startTime) With {.Direction = ParameterDirection.Output}
+            Dim endTimeParameter As New SqlParameter("@endTime", endTime) With {.Direction = ParameterDirection.Output}
+            Dim result As Integer = DataUtility.ExecuteNonQuery("qryMMSMXDay_GetForCalendarDayRange", {
                 New SqlParameter("@entityID", entityID),
                 New SqlParameter("@startCalendarDay", startCalendarDay),
                 New SqlParameter("@endCalendarDay", endCalendarDay),
-                New SqlParameter("@startTime", startTime),
-                New SqlParameter("@endTime", endTime)}, Nothing, transaction)
+                startTimeParameter,
+                endTimeParameter}, Nothing, transaction)
+            startTime = If(IsDBNull(startTimeParameter.Value), Nothing, startTimeParameter.Value)
+            endTime = If(IsDBNull(endTimeParameter.Value), Nothing, endTimeParameter.Value)
+            Return result
         End Function
 
         Public Shared Function qryMMSMXDay_GetForTradingDate_Reader(
@@ -83,12 +93,15 @@ Namespace Global.Brinofen.Data
         Public Shared Function qryMMSMXDay_GetIDForCalendarDay(
             ByVal entityID As Long,
             ByVal calendarDay As DateTime,
-            ByVal mxDayID As Long,
+            ByRef mxDayID As Long,
             Optional ByVal transaction As SqlTransaction = Nothing) As Integer
-            Return DataUtility.ExecuteNonQuery("qryMMSMXDay_GetIDForCalendarDay", {
+            Dim mxDayIDParameter As New SqlParameter("@mxDayID", mxDayID) With {.Direction = ParameterDirection.Output}
+            Dim result As Integer = DataUtility.ExecuteNonQuery("qryMMSMXDay_GetIDForCalendarDay", {
                 New SqlParameter("@entityID", entityID),
                 New SqlParameter("@calendarDay", calendarDay),
-                New SqlParameter("@mxDayID", mxDayID)}, Nothing, transaction)
+                mxDayIDParameter}, Nothing, transaction)
+            mxDayID = If(IsDBNull(mxDayIDParameter.Value), Nothing, mxDayIDParameter.Value)
+            Return result
         End Function
 
         Public Shared Function qryMMSMXDay_GetLastMxDayByEntity_Reader(
@@ -198,16 +211,21 @@ Namespace Global.Brinofen.Data
         Public Shared Function qryMMSMXDay_ListByCalendarDay(
             ByVal entityID As Long,
             ByVal calendarDay As DateTime,
-            ByVal periodOpen As DateTime,
-            ByVal periodClose As DateTime,
+            ByRef periodOpen As DateTime,
+            ByRef periodClose As DateTime,
             Optional ByVal tableName As String = "table0",
             Optional ByVal connection As SqlConnection = Nothing,
             Optional ByVal transaction As SqlTransaction = Nothing) As DataSet
-            Return DataUtility.ExecuteDataSet("qryMMSMXDay_ListByCalendarDay", {
+            Dim periodOpenParameter As New SqlParameter("@periodOpen", periodOpen) With {.Direction = ParameterDirection.Output}
+            Dim periodCloseParameter As New SqlParameter("@periodClose", periodClose) With {.Direction = ParameterDirection.Output}
+            Dim result As DataSet = DataUtility.ExecuteDataSet("qryMMSMXDay_ListByCalendarDay", {
                 New SqlParameter("@entityID", entityID),
                 New SqlParameter("@calendarDay", calendarDay),
-                New SqlParameter("@periodOpen", periodOpen),
-                New SqlParameter("@periodClose", periodClose)}, tableName, connection, transaction)
+                periodOpenParameter,
+                periodCloseParameter}, tableName, connection, transaction)
+            periodOpen = If(IsDBNull(periodOpenParameter.Value), Nothing, periodOpenParameter.Value)
+            periodClose = If(IsDBNull(periodCloseParameter.Value), Nothing, periodCloseParameter.Value)
+            Return result
         End Function
 
         Public Shared Function qryMMSMXDay_ListByEntityAndTime(

@@ -25,12 +25,15 @@ Namespace Global.Brinofen.Data
         Public Shared Function qryMMSOrderCategory_InsertUpdate(
             ByVal orderCategory As String,
             ByVal positionAfterOrderCategoryID As Integer,
-            ByVal orderCategoryID As Integer,
+            ByRef orderCategoryID As Integer,
             Optional ByVal transaction As SqlTransaction = Nothing) As Integer
-            Return DataUtility.ExecuteNonQuery("qryMMSOrderCategory_InsertUpdate", {
+            Dim orderCategoryIDParameter As New SqlParameter("@orderCategoryID", orderCategoryID) With {.Direction = ParameterDirection.Output}
+            Dim result As Integer = DataUtility.ExecuteNonQuery("qryMMSOrderCategory_InsertUpdate", {
                 New SqlParameter("@orderCategory", orderCategory),
                 New SqlParameter("@positionAfterOrderCategoryID", positionAfterOrderCategoryID),
-                New SqlParameter("@orderCategoryID", orderCategoryID)}, Nothing, transaction)
+                orderCategoryIDParameter}, Nothing, transaction)
+            orderCategoryID = If(IsDBNull(orderCategoryIDParameter.Value), Nothing, orderCategoryIDParameter.Value)
+            Return result
         End Function
 
         Public Shared Function qryMMSOrderCategory_ListAll(

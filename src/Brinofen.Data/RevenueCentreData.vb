@@ -30,13 +30,16 @@ Namespace Global.Brinofen.Data
             ByVal revenueCentre As String,
             ByVal isDefault As Boolean,
             ByVal excludeFromTransactionCount As Boolean,
-            ByVal revenueCentreID As Byte,
+            ByRef revenueCentreID As Byte,
             Optional ByVal transaction As SqlTransaction = Nothing) As Integer
-            Return DataUtility.ExecuteNonQuery("qryRENVATECRevenueCentre_Insert", {
+            Dim revenueCentreIDParameter As New SqlParameter("@revenueCentreID", revenueCentreID) With {.Direction = ParameterDirection.Output}
+            Dim result As Integer = DataUtility.ExecuteNonQuery("qryRENVATECRevenueCentre_Insert", {
                 New SqlParameter("@revenueCentre", revenueCentre),
                 New SqlParameter("@isDefault", isDefault),
                 New SqlParameter("@excludeFromTransactionCount", excludeFromTransactionCount),
-                New SqlParameter("@revenueCentreID", revenueCentreID)}, Nothing, transaction)
+                revenueCentreIDParameter}, Nothing, transaction)
+            revenueCentreID = If(IsDBNull(revenueCentreIDParameter.Value), Nothing, revenueCentreIDParameter.Value)
+            Return result
         End Function
 
         Public Shared Function qryRENVATECRevenueCentre_ListAll_Reader(Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader

@@ -8,15 +8,18 @@ Namespace Global.Brinofen.Data
             ByVal salesitemID As Long,
             ByVal zoneIDFilter As Integer,
             ByVal serviceTypeIDFilter As Integer,
-            ByVal maxID As Integer,
+            ByRef maxID As Integer,
             Optional ByVal tableName As String = "table0",
             Optional ByVal connection As SqlConnection = Nothing,
             Optional ByVal transaction As SqlTransaction = Nothing) As DataSet
-            Return DataUtility.ExecuteDataSet("qryMMSalesItem_RecipeTreeView", {
+            Dim maxIDParameter As New SqlParameter("@maxID", maxID) With {.Direction = ParameterDirection.Output}
+            Dim result As DataSet = DataUtility.ExecuteDataSet("qryMMSalesItem_RecipeTreeView", {
                 New SqlParameter("@salesitemID", salesitemID),
                 New SqlParameter("@zoneIDFilter", zoneIDFilter),
                 New SqlParameter("@serviceTypeIDFilter", serviceTypeIDFilter),
-                New SqlParameter("@maxID", maxID)}, tableName, connection, transaction)
+                maxIDParameter}, tableName, connection, transaction)
+            maxID = If(IsDBNull(maxIDParameter.Value), Nothing, maxIDParameter.Value)
+            Return result
         End Function
 
         Public Shared Function qryMMSalesItem_RecipeTreeViewByEntityID(
@@ -24,16 +27,19 @@ Namespace Global.Brinofen.Data
             ByVal entityID As Long,
             ByVal zoneIDFilter As Integer,
             ByVal serviceTypeIDFilter As Integer,
-            ByVal maxID As Integer,
+            ByRef maxID As Integer,
             Optional ByVal tableName As String = "table0",
             Optional ByVal connection As SqlConnection = Nothing,
             Optional ByVal transaction As SqlTransaction = Nothing) As DataSet
-            Return DataUtility.ExecuteDataSet("qryMMSalesItem_RecipeTreeViewByEntityID", {
+            Dim maxIDParameter As New SqlParameter("@maxID", maxID) With {.Direction = ParameterDirection.Output}
+            Dim result As DataSet = DataUtility.ExecuteDataSet("qryMMSalesItem_RecipeTreeViewByEntityID", {
                 New SqlParameter("@salesitemID", salesitemID),
                 New SqlParameter("@entityID", entityID),
                 New SqlParameter("@zoneIDFilter", zoneIDFilter),
                 New SqlParameter("@serviceTypeIDFilter", serviceTypeIDFilter),
-                New SqlParameter("@maxID", maxID)}, tableName, connection, transaction)
+                maxIDParameter}, tableName, connection, transaction)
+            maxID = If(IsDBNull(maxIDParameter.Value), Nothing, maxIDParameter.Value)
+            Return result
         End Function
 
         Public Shared Function qryRENVATECItem_BomTreeView(

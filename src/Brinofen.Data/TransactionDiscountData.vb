@@ -18,9 +18,10 @@ Namespace Global.Brinofen.Data
             ByVal sequenceNo As Nullable(Of Integer),
             ByVal transactionSalesItemID As Nullable(Of Long),
             ByVal comment As String,
-            ByVal transactionDiscountID As Nullable(Of Long),
+            ByRef transactionDiscountID As Nullable(Of Long),
             Optional ByVal transaction As SqlTransaction = Nothing) As Integer
-            Return DataUtility.ExecuteNonQuery("qryRENVATECTransactionDiscount_Insert", {
+            Dim transactionDiscountIDParameter As New SqlParameter("@transactionDiscountID", transactionDiscountID) With {.Direction = ParameterDirection.Output}
+            Dim result As Integer = DataUtility.ExecuteNonQuery("qryRENVATECTransactionDiscount_Insert", {
                 New SqlParameter("@transactionSummaryID", transactionSummaryID),
                 New SqlParameter("@discountTypeID", discountTypeID),
                 New SqlParameter("@amount", amount),
@@ -28,7 +29,9 @@ Namespace Global.Brinofen.Data
                 New SqlParameter("@sequenceNo", sequenceNo),
                 New SqlParameter("@transactionSalesItemID", transactionSalesItemID),
                 New SqlParameter("@comment", comment),
-                New SqlParameter("@transactionDiscountID", transactionDiscountID)}, Nothing, transaction)
+                transactionDiscountIDParameter}, Nothing, transaction)
+            transactionDiscountID = If(IsDBNull(transactionDiscountIDParameter.Value), Nothing, transactionDiscountIDParameter.Value)
+            Return result
         End Function
 
         Public Shared Function qryRENVATECTransactionDiscount_InsertAndReturn_Reader(

@@ -16,15 +16,18 @@ Namespace Global.Brinofen.Data
             ByVal amount As Decimal,
             ByVal quantity As Double,
             ByVal sequenceNo As Nullable(Of Integer),
-            ByVal transactionPaymentID As Nullable(Of Long),
+            ByRef transactionPaymentID As Nullable(Of Long),
             Optional ByVal transaction As SqlTransaction = Nothing) As Integer
-            Return DataUtility.ExecuteNonQuery("qryRENVATECTransactionPayment_Insert", {
+            Dim transactionPaymentIDParameter As New SqlParameter("@transactionPaymentID", transactionPaymentID) With {.Direction = ParameterDirection.Output}
+            Dim result As Integer = DataUtility.ExecuteNonQuery("qryRENVATECTransactionPayment_Insert", {
                 New SqlParameter("@transactionSummaryID", transactionSummaryID),
                 New SqlParameter("@paymentTypeID", paymentTypeID),
                 New SqlParameter("@amount", amount),
                 New SqlParameter("@quantity", quantity),
                 New SqlParameter("@sequenceNo", sequenceNo),
-                New SqlParameter("@transactionPaymentID", transactionPaymentID)}, Nothing, transaction)
+                transactionPaymentIDParameter}, Nothing, transaction)
+            transactionPaymentID = If(IsDBNull(transactionPaymentIDParameter.Value), Nothing, transactionPaymentIDParameter.Value)
+            Return result
         End Function
 
         Public Shared Function qryRENVATECTransactionPayment_InsertAndReturn_Reader(

@@ -17,16 +17,19 @@ Namespace Global.Brinofen.Data
             ByVal quantity As Double,
             ByVal sequenceNo As Nullable(Of Integer),
             ByVal transactionSalesItemID As Nullable(Of Long),
-            ByVal transactionPromoID As Nullable(Of Long),
+            ByRef transactionPromoID As Nullable(Of Long),
             Optional ByVal transaction As SqlTransaction = Nothing) As Integer
-            Return DataUtility.ExecuteNonQuery("qryRENVATECTransactionPromo_Insert", {
+            Dim transactionPromoIDParameter As New SqlParameter("@transactionPromoID", transactionPromoID) With {.Direction = ParameterDirection.Output}
+            Dim result As Integer = DataUtility.ExecuteNonQuery("qryRENVATECTransactionPromo_Insert", {
                 New SqlParameter("@transactionSummaryID", transactionSummaryID),
                 New SqlParameter("@promoTypeID", promoTypeID),
                 New SqlParameter("@amount", amount),
                 New SqlParameter("@quantity", quantity),
                 New SqlParameter("@sequenceNo", sequenceNo),
                 New SqlParameter("@transactionSalesItemID", transactionSalesItemID),
-                New SqlParameter("@transactionPromoID", transactionPromoID)}, Nothing, transaction)
+                transactionPromoIDParameter}, Nothing, transaction)
+            transactionPromoID = If(IsDBNull(transactionPromoIDParameter.Value), Nothing, transactionPromoIDParameter.Value)
+            Return result
         End Function
 
         Public Shared Function qryRENVATECTransactionPromo_InsertAndReturn_Reader(

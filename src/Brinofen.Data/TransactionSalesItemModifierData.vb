@@ -15,11 +15,14 @@ Namespace Global.Brinofen.Data
 
         Public Shared Function qryMMSTransactionSalesItemModifier_IsChild(
             ByVal transactionSalesItemID As Long,
-            ByVal parentID As Long,
+            ByRef parentID As Long,
             Optional ByVal transaction As SqlTransaction = Nothing) As Integer
-            Return DataUtility.ExecuteNonQuery("qryMMSTransactionSalesItemModifier_IsChild", {
+            Dim parentIDParameter As New SqlParameter("@parentID", parentID) With {.Direction = ParameterDirection.Output}
+            Dim result As Integer = DataUtility.ExecuteNonQuery("qryMMSTransactionSalesItemModifier_IsChild", {
                 New SqlParameter("@transactionSalesItemID", transactionSalesItemID),
-                New SqlParameter("@parentID", parentID)}, Nothing, transaction)
+                parentIDParameter}, Nothing, transaction)
+            parentID = If(IsDBNull(parentIDParameter.Value), Nothing, parentIDParameter.Value)
+            Return result
         End Function
 
         Public Shared Function qryMMSTransactionSalesItemModifier_IsParent_Scalar(

@@ -90,9 +90,10 @@ Namespace Global.Brinofen.Data
             ByVal orderClassID As Integer,
             ByVal invoiceNo As String,
             ByVal createdBy As String,
-            ByVal id As Long,
+            ByRef id As Long,
             Optional ByVal transaction As SqlTransaction = Nothing) As Integer
-            Return DataUtility.ExecuteNonQuery("qryMMSTransactionSalesOrder_InsertNew", {
+            Dim idParameter As New SqlParameter("@id", id) With {.Direction = ParameterDirection.Output}
+            Dim result As Integer = DataUtility.ExecuteNonQuery("qryMMSTransactionSalesOrder_InsertNew", {
                 New SqlParameter("@entityID", entityID),
                 New SqlParameter("@vendorID", vendorID),
                 New SqlParameter("@vendorName", vendorName),
@@ -101,7 +102,9 @@ Namespace Global.Brinofen.Data
                 New SqlParameter("@orderClassID", orderClassID),
                 New SqlParameter("@invoiceNo", invoiceNo),
                 New SqlParameter("@createdBy", createdBy),
-                New SqlParameter("@id", id)}, Nothing, transaction)
+                idParameter}, Nothing, transaction)
+            id = If(IsDBNull(idParameter.Value), Nothing, idParameter.Value)
+            Return result
         End Function
 
         Public Shared Function qryMMSTransactionSalesOrder_ListByEntityIDStatusForDDL_Reader(

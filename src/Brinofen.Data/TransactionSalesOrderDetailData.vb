@@ -36,14 +36,17 @@ Namespace Global.Brinofen.Data
             ByVal itemID As Long,
             ByVal startDate As Date,
             ByVal endDate As Date,
-            ByVal quantity As Double,
+            ByRef quantity As Double,
             Optional ByVal transaction As SqlTransaction = Nothing) As Integer
-            Return DataUtility.ExecuteNonQuery("qryMMSTransactionSalesOrderDetail_GetBackOrderForItem", {
+            Dim quantityParameter As New SqlParameter("@quantity", quantity) With {.Direction = ParameterDirection.Output}
+            Dim result As Integer = DataUtility.ExecuteNonQuery("qryMMSTransactionSalesOrderDetail_GetBackOrderForItem", {
                 New SqlParameter("@entityID", entityID),
                 New SqlParameter("@itemID", itemID),
                 New SqlParameter("@startDate", startDate),
                 New SqlParameter("@endDate", endDate),
-                New SqlParameter("@quantity", quantity)}, Nothing, transaction)
+                quantityParameter}, Nothing, transaction)
+            quantity = If(IsDBNull(quantityParameter.Value), Nothing, quantityParameter.Value)
+            Return result
         End Function
 
         Public Shared Function qryMMSTransactionSalesOrderDetail_GetTotalOrderQty_Scalar(

@@ -46,14 +46,19 @@ Namespace Global.Brinofen.Data
         Public Shared Function qryMMSTransactionStockCountLocation_CheckExists(
             ByVal lEntityID As Long,
             ByVal applyDate As Date,
-            ByVal lID As Long,
-            ByVal sExistingCountType As String,
+            ByRef lID As Long,
+            ByRef sExistingCountType As String,
             Optional ByVal transaction As SqlTransaction = Nothing) As Integer
-            Return DataUtility.ExecuteNonQuery("qryMMSTransactionStockCountLocation_CheckExists", {
+            Dim lIDParameter As New SqlParameter("@lID", lID) With {.Direction = ParameterDirection.Output}
+            Dim sExistingCountTypeParameter As New SqlParameter("@sExistingCountType", sExistingCountType) With {.Direction = ParameterDirection.Output, .Size = -1}
+            Dim result As Integer = DataUtility.ExecuteNonQuery("qryMMSTransactionStockCountLocation_CheckExists", {
                 New SqlParameter("@lEntityID", lEntityID),
                 New SqlParameter("@applyDate", applyDate),
-                New SqlParameter("@lID", lID),
-                New SqlParameter("@sExistingCountType", sExistingCountType)}, Nothing, transaction)
+                lIDParameter,
+                sExistingCountTypeParameter}, Nothing, transaction)
+            lID = If(IsDBNull(lIDParameter.Value), Nothing, lIDParameter.Value)
+            sExistingCountType = If(IsDBNull(sExistingCountTypeParameter.Value), Nothing, sExistingCountTypeParameter.Value)
+            Return result
         End Function
 
         Public Shared Function qryMMSTransactionStockCountLocation_CheckExists_MonthlyCountExistForApplicablePeriod_Scalar(
@@ -73,18 +78,21 @@ Namespace Global.Brinofen.Data
         Public Shared Function qryMMSTransactionStockCountLocation_CheckExistsByDate(
             ByVal entityID As Long,
             ByVal applyDate As Date,
-            ByVal transactionStockCountLocationID As Long,
+            ByRef transactionStockCountLocationID As Long,
             ByVal transactionValue As Object,
             ByVal value5 As Object,
             ByVal value6 As Boolean,
             Optional ByVal transaction As SqlTransaction = Nothing) As Object
-            Return DataUtility.ExecuteScalar("qryMMSTransactionStockCountLocation_CheckExistsByDate", {
+            Dim transactionStockCountLocationIDParameter As New SqlParameter("@transactionStockCountLocationID", transactionStockCountLocationID) With {.Direction = ParameterDirection.Output}
+            Dim result As Object = DataUtility.ExecuteScalar("qryMMSTransactionStockCountLocation_CheckExistsByDate", {
                 New SqlParameter("@entityID", entityID),
                 New SqlParameter("@applyDate", applyDate),
-                New SqlParameter("@transactionStockCountLocationID", transactionStockCountLocationID),
+                transactionStockCountLocationIDParameter,
                 New SqlParameter("@transactionValue", transactionValue),
                 New SqlParameter("@value5", value5),
                 New SqlParameter("@value6", value6)}, Nothing, transaction)
+            transactionStockCountLocationID = If(IsDBNull(transactionStockCountLocationIDParameter.Value), Nothing, transactionStockCountLocationIDParameter.Value)
+            Return result
         End Function
 
         Public Shared Function qryMMSTransactionStockCountLocation_CheckReadyToApply(

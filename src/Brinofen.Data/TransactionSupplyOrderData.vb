@@ -177,11 +177,12 @@ Namespace Global.Brinofen.Data
             ByVal recostRequired As Boolean,
             ByVal addedOnReceive As Boolean,
             ByVal iVRate As Double,
-            ByVal transactionSupplyOrderDetailID As Long,
+            ByRef transactionSupplyOrderDetailID As Long,
             Optional ByVal transaction As SqlTransaction = Nothing,
             Optional ByVal timeout As Integer = 0,
             Optional ByVal flag As Boolean = False) As Integer
-            Return DataUtility.ExecuteNonQuery("qryMMSTransactionSupplyOrderDetail_InsertNew", {
+            Dim transactionSupplyOrderDetailIDParameter As New SqlParameter("@transactionSupplyOrderDetailID", transactionSupplyOrderDetailID) With {.Direction = ParameterDirection.Output}
+            Dim result As Integer = DataUtility.ExecuteNonQuery("qryMMSTransactionSupplyOrderDetail_InsertNew", {
                 New SqlParameter("@iTransaction_num", iTransaction_num),
                 New SqlParameter("@itemID", itemID),
                 New SqlParameter("@fOrdered_qty", fOrdered_qty),
@@ -199,7 +200,9 @@ Namespace Global.Brinofen.Data
                 New SqlParameter("@recostRequired", recostRequired),
                 New SqlParameter("@addedOnReceive", addedOnReceive),
                 New SqlParameter("@iVRate", iVRate),
-                New SqlParameter("@transactionSupplyOrderDetailID", transactionSupplyOrderDetailID)}, Nothing, transaction, timeout)
+                transactionSupplyOrderDetailIDParameter}, Nothing, transaction, timeout)
+            transactionSupplyOrderDetailID = If(IsDBNull(transactionSupplyOrderDetailIDParameter.Value), Nothing, transactionSupplyOrderDetailIDParameter.Value)
+            Return result
         End Function
 
         Public Shared Function qryMMSTransactionSupplyOrderDetail_InsertOnceOffNew(

@@ -15,12 +15,15 @@ Namespace Global.Brinofen.Data
         Public Shared Function qryMMSUnitOfMeasure_Insert(
             ByVal name As String,
             ByVal desc As String,
-            ByVal unitOfMeasureId As Short,
+            ByRef unitOfMeasureId As Short,
             Optional ByVal transaction As SqlTransaction = Nothing) As Integer
-            Return DataUtility.ExecuteNonQuery("qryMMSUnitOfMeasure_Insert", {
+            Dim unitOfMeasureIdParameter As New SqlParameter("@unitOfMeasureId", unitOfMeasureId) With {.Direction = ParameterDirection.Output}
+            Dim result As Integer = DataUtility.ExecuteNonQuery("qryMMSUnitOfMeasure_Insert", {
                 New SqlParameter("@name", name),
                 New SqlParameter("@desc", desc),
-                New SqlParameter("@unitOfMeasureId", unitOfMeasureId)}, Nothing, transaction)
+                unitOfMeasureIdParameter}, Nothing, transaction)
+            unitOfMeasureId = If(IsDBNull(unitOfMeasureIdParameter.Value), Nothing, unitOfMeasureIdParameter.Value)
+            Return result
         End Function
 
         Public Shared Function qryMMSUnitOfMeasure_LoadAll(

@@ -246,14 +246,17 @@ Namespace Global.Brinofen.Data
         Public Shared Function qryRENVATECZone_InsertExistingType(
             ByVal zone As String,
             ByVal zoneTypeID As Integer,
-            ByVal zoneID As Integer,
+            ByRef zoneID As Integer,
             ByVal shortName As String,
             Optional ByVal transaction As SqlTransaction = Nothing) As Integer
-            Return DataUtility.ExecuteNonQuery("qryRENVATECZone_InsertExistingType", {
+            Dim zoneIDParameter As New SqlParameter("@zoneID", zoneID) With {.Direction = ParameterDirection.Output}
+            Dim result As Integer = DataUtility.ExecuteNonQuery("qryRENVATECZone_InsertExistingType", {
                 New SqlParameter("@zone", zone),
                 New SqlParameter("@zoneTypeID", zoneTypeID),
-                New SqlParameter("@zoneID", zoneID),
+                zoneIDParameter,
                 New SqlParameter("@shortName", shortName)}, Nothing, transaction)
+            zoneID = If(IsDBNull(zoneIDParameter.Value), Nothing, zoneIDParameter.Value)
+            Return result
         End Function
 
         Public Shared Function qryRENVATECZone_SelectAll_Reader(Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader

@@ -8,7 +8,7 @@ Namespace Global.Brinofen.Data.BaseSystem.ServerManager
             ByVal machineName As Object,
             ByVal startingUp As Boolean,
             ByVal instanceNo As Short,
-            ByVal tokenHolder As String,
+            ByRef tokenHolder As String,
             ByRef readToken As Boolean,
             ByRef seniorServerName As String,
             Optional ByVal transaction As SqlTransaction = Nothing,
@@ -16,15 +16,17 @@ Namespace Global.Brinofen.Data.BaseSystem.ServerManager
             Optional ByVal flag As Boolean = False) As Integer
             Dim readTokenParameter As New SqlParameter("@readToken", readToken) With {.Direction = ParameterDirection.Output}
             Dim seniorServerNameParameter As New SqlParameter("@seniorServerName", seniorServerName) With {.Direction = ParameterDirection.Output, .Size = -1}
+            Dim tokenHolderParameter As New SqlParameter("@tokenHolder", tokenHolder) With {.Direction = ParameterDirection.Output, .Size = -1}
             Dim result As Integer = DataUtility.ExecuteNonQuery("qryMMSServerManager_GetToken", {
                 New SqlParameter("@machineName", machineName),
                 New SqlParameter("@startingUp", startingUp),
                 New SqlParameter("@instanceNo", instanceNo),
-                New SqlParameter("@tokenHolder", tokenHolder),
+                tokenHolderParameter,
                 readTokenParameter,
                 seniorServerNameParameter}, Nothing, transaction, timeout)
             readToken = If(IsDBNull(readTokenParameter.Value), Nothing, readTokenParameter.Value)
             seniorServerName = If(IsDBNull(seniorServerNameParameter.Value), Nothing, seniorServerNameParameter.Value)
+            tokenHolder = If(IsDBNull(tokenHolderParameter.Value), Nothing, tokenHolderParameter.Value)
             Return result
         End Function
 
