@@ -12,7 +12,18 @@ Namespace Global.Brinofen.BusinessObjects
 
     ''' <summary>The logging level of an import audit line.</summary>
     Public Enum ImportLogLevel As Integer
+        Basic = 1 ' as ImportService.ImportLoggingLevel.Basic
+    End Enum
+
+    ''' <summary>
+    ''' An import's logging level by the numbers of ImportService.ImportLoggingLevel (the task
+    ''' client sets a record's LogLevel from it).
+    ''' </summary>
+    Public Enum ImportLevel As Byte
+        Silent = 0
         Basic = 1
+        Moderate = 2
+        Verbose = 3
     End Enum
 
     ''' <summary>What an import did with a record (as AuditImportActionTypes).</summary>
