@@ -19,21 +19,21 @@ Namespace Global.Brinofen.BusinessObjects
         Public Property Waste As String
         Public Property Transferable As String
         Public Property OrderCategoryID As Long
-        Public Property UpdateEntityItem As String
+        Public Property UpdateEntityItem As Boolean
         Public Property AutoStockCount As Boolean
         Public Property ZeroLineOnDeliveryFlag As Boolean
         Public Property ReceiveUnitID As Short
         Public Property TaxCodeID As Long
-        Public Property TaxEffectiveFrom As String
-        Public Property TaxDiscontinueFrom As String
-        Public Property ZeroCostItem As String
-        Public Property DisableCountStkUnit1 As String
-        Public Property DisableCountStkUnit2 As String
-        Public Property DisableCountStkInvUnit As String
-        Public Property DisableCountStkUnit4 As String
+        Public Property TaxEffectiveFrom As Date
+        Public Property TaxDiscontinueFrom As Date
+        Public Property ZeroCostItem As Boolean
+        Public Property DisableCountStkUnit1 As Boolean?
+        Public Property DisableCountStkUnit2 As Boolean?
+        Public Property DisableCountStkInvUnit As Boolean?
+        Public Property DisableCountStkUnit4 As Boolean?
         Public Property CanSample As Boolean?
-        Public Property UPTAutoCalc As String
-        Public Property SafetyStockAutoCalc As String
+        Public Property UPTAutoCalc As Boolean?
+        Public Property SafetyStockAutoCalc As Boolean?
         Public Property IsSuggestedItem As Boolean
         Public Property IsKeyItem As Boolean
         Public Property ProcessingTime As DateTime
@@ -59,21 +59,21 @@ Namespace Global.Brinofen.BusinessObjects
             Waste = MxDataUtility.TryGetValueFromReader(Of String)(reader, "Waste", Nothing)
             Transferable = MxDataUtility.TryGetValueFromReader(Of String)(reader, "Transferable", Nothing)
             OrderCategoryID = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "OrderCategoryID", Nothing)
-            UpdateEntityItem = MxDataUtility.TryGetValueFromReader(Of String)(reader, "UpdateEntityItem", Nothing)
+            UpdateEntityItem = MxDataUtility.TryGetValueFromReader(Of Boolean)(reader, "UpdateEntityItem", Nothing)
             AutoStockCount = MxDataUtility.TryGetValueFromReader(Of Boolean)(reader, "AutoStockCount", Nothing)
             ZeroLineOnDeliveryFlag = MxDataUtility.TryGetValueFromReader(Of Boolean)(reader, "ZeroLineOnDeliveryFlag", Nothing)
             ReceiveUnitID = MxDataUtility.TryGetValueFromReader(Of Short)(reader, "ReceiveUnitID", Nothing)
             TaxCodeID = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "TaxCodeID", Nothing)
-            TaxEffectiveFrom = MxDataUtility.TryGetValueFromReader(Of String)(reader, "TaxEffectiveFrom", Nothing)
-            TaxDiscontinueFrom = MxDataUtility.TryGetValueFromReader(Of String)(reader, "TaxDiscontinueFrom", Nothing)
-            ZeroCostItem = MxDataUtility.TryGetValueFromReader(Of String)(reader, "ZeroCostItem", Nothing)
-            DisableCountStkUnit1 = MxDataUtility.TryGetValueFromReader(Of String)(reader, "DisableCountStkUnit1", Nothing)
-            DisableCountStkUnit2 = MxDataUtility.TryGetValueFromReader(Of String)(reader, "DisableCountStkUnit2", Nothing)
-            DisableCountStkInvUnit = MxDataUtility.TryGetValueFromReader(Of String)(reader, "DisableCountStkInvUnit", Nothing)
-            DisableCountStkUnit4 = MxDataUtility.TryGetValueFromReader(Of String)(reader, "DisableCountStkUnit4", Nothing)
+            TaxEffectiveFrom = MxDataUtility.TryGetValueFromReader(Of Date)(reader, "TaxEffectiveFrom", Nothing)
+            TaxDiscontinueFrom = MxDataUtility.TryGetValueFromReader(Of Date)(reader, "TaxDiscontinueFrom", Nothing)
+            ZeroCostItem = MxDataUtility.TryGetValueFromReader(Of Boolean)(reader, "ZeroCostItem", Nothing)
+            DisableCountStkUnit1 = MxDataUtility.TryGetValueFromReader(Of Boolean?)(reader, "DisableCountStkUnit1", Nothing)
+            DisableCountStkUnit2 = MxDataUtility.TryGetValueFromReader(Of Boolean?)(reader, "DisableCountStkUnit2", Nothing)
+            DisableCountStkInvUnit = MxDataUtility.TryGetValueFromReader(Of Boolean?)(reader, "DisableCountStkInvUnit", Nothing)
+            DisableCountStkUnit4 = MxDataUtility.TryGetValueFromReader(Of Boolean?)(reader, "DisableCountStkUnit4", Nothing)
             CanSample = MxDataUtility.TryGetValueFromReader(Of Boolean?)(reader, "CanSample", Nothing)
-            UPTAutoCalc = MxDataUtility.TryGetValueFromReader(Of String)(reader, "UPTAutoCalc", Nothing)
-            SafetyStockAutoCalc = MxDataUtility.TryGetValueFromReader(Of String)(reader, "SafetyStockAutoCalc", Nothing)
+            UPTAutoCalc = MxDataUtility.TryGetValueFromReader(Of Boolean?)(reader, "UPTAutoCalc", Nothing)
+            SafetyStockAutoCalc = MxDataUtility.TryGetValueFromReader(Of Boolean?)(reader, "SafetyStockAutoCalc", Nothing)
             IsSuggestedItem = MxDataUtility.TryGetValueFromReader(Of Boolean)(reader, "IsSuggestedItem", Nothing)
             IsKeyItem = MxDataUtility.TryGetValueFromReader(Of Boolean)(reader, "IsKeyItem", Nothing)
             ProcessingTime = MxDataUtility.TryGetValueFromReader(Of DateTime)(reader, "ProcessingTime", Nothing)

@@ -28,10 +28,10 @@ Namespace Global.Brinofen.BusinessObjects
         Public Property PerformStockCount As Boolean
         Public Property CountTypeDefault As Long
         Public Property CountTypeSpecific As Long
-        Public Property DisableCountStkInvUnit As String
-        Public Property DisableCountStkUnit2 As String
-        Public Property DisableCountStkUnit1 As String
-        Public Property DisableCountStkUnit4 As String
+        Public Property DisableCountStkInvUnit As Boolean?
+        Public Property DisableCountStkUnit2 As Boolean?
+        Public Property DisableCountStkUnit1 As Boolean?
+        Public Property DisableCountStkUnit4 As Boolean?
         Public Property Waste As Boolean
         Public Property StocktakeUnit4ID As Short
         Public Property NewItemForCountLocation As Boolean
@@ -79,10 +79,10 @@ Namespace Global.Brinofen.BusinessObjects
             PerformStockCount = MxDataUtility.TryGetValueFromRow(Of Boolean)(row, "PerformStockCount", Nothing)
             CountTypeDefault = MxDataUtility.TryGetValueFromRow(Of Long)(row, "CountTypeDefault", Nothing)
             CountTypeSpecific = MxDataUtility.TryGetValueFromRow(Of Long)(row, "CountTypeSpecific", Nothing)
-            DisableCountStkInvUnit = MxDataUtility.TryGetValueFromRow(Of String)(row, "DisableCountStkInvUnit", Nothing)
-            DisableCountStkUnit2 = MxDataUtility.TryGetValueFromRow(Of String)(row, "DisableCountStkUnit2", Nothing)
-            DisableCountStkUnit1 = MxDataUtility.TryGetValueFromRow(Of String)(row, "DisableCountStkUnit1", Nothing)
-            DisableCountStkUnit4 = MxDataUtility.TryGetValueFromRow(Of String)(row, "DisableCountStkUnit4", Nothing)
+            DisableCountStkInvUnit = MxDataUtility.TryGetValueFromRow(Of Boolean?)(row, "DisableCountStkInvUnit", Nothing)
+            DisableCountStkUnit2 = MxDataUtility.TryGetValueFromRow(Of Boolean?)(row, "DisableCountStkUnit2", Nothing)
+            DisableCountStkUnit1 = MxDataUtility.TryGetValueFromRow(Of Boolean?)(row, "DisableCountStkUnit1", Nothing)
+            DisableCountStkUnit4 = MxDataUtility.TryGetValueFromRow(Of Boolean?)(row, "DisableCountStkUnit4", Nothing)
             Waste = MxDataUtility.TryGetValueFromRow(Of Boolean)(row, "Waste", Nothing)
             StocktakeUnit4ID = MxDataUtility.TryGetValueFromRow(Of Short)(row, "StocktakeUnit4ID", Nothing)
             NewItemForCountLocation = MxDataUtility.TryGetValueFromRow(Of Boolean)(row, "NewItemForCountLocation", Nothing)
@@ -129,10 +129,10 @@ Namespace Global.Brinofen.BusinessObjects
             PerformStockCount = MxDataUtility.TryGetValueFromReader(Of Boolean)(reader, "PerformStockCount", Nothing)
             CountTypeDefault = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "CountTypeDefault", Nothing)
             CountTypeSpecific = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "CountTypeSpecific", Nothing)
-            DisableCountStkInvUnit = MxDataUtility.TryGetValueFromReader(Of String)(reader, "DisableCountStkInvUnit", Nothing)
-            DisableCountStkUnit2 = MxDataUtility.TryGetValueFromReader(Of String)(reader, "DisableCountStkUnit2", Nothing)
-            DisableCountStkUnit1 = MxDataUtility.TryGetValueFromReader(Of String)(reader, "DisableCountStkUnit1", Nothing)
-            DisableCountStkUnit4 = MxDataUtility.TryGetValueFromReader(Of String)(reader, "DisableCountStkUnit4", Nothing)
+            DisableCountStkInvUnit = MxDataUtility.TryGetValueFromReader(Of Boolean?)(reader, "DisableCountStkInvUnit", Nothing)
+            DisableCountStkUnit2 = MxDataUtility.TryGetValueFromReader(Of Boolean?)(reader, "DisableCountStkUnit2", Nothing)
+            DisableCountStkUnit1 = MxDataUtility.TryGetValueFromReader(Of Boolean?)(reader, "DisableCountStkUnit1", Nothing)
+            DisableCountStkUnit4 = MxDataUtility.TryGetValueFromReader(Of Boolean?)(reader, "DisableCountStkUnit4", Nothing)
             Waste = MxDataUtility.TryGetValueFromReader(Of Boolean)(reader, "Waste", Nothing)
             StocktakeUnit4ID = MxDataUtility.TryGetValueFromReader(Of Short)(reader, "StocktakeUnit4ID", Nothing)
             NewItemForCountLocation = MxDataUtility.TryGetValueFromReader(Of Boolean)(reader, "NewItemForCountLocation", Nothing)

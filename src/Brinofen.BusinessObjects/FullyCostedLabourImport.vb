@@ -4,7 +4,7 @@ Namespace Global.Brinofen.BusinessObjects
         Inherits ImportRecordBase
 
         Public Property EntityID As Long
-        Public Property TradingDay As String
+        Public Property TradingDay As Date?
         Public Property EmployeeID As Long
         Public Property JobID As Long
         Public Property ActualCost As Decimal
@@ -13,7 +13,7 @@ Namespace Global.Brinofen.BusinessObjects
         Public Property Job As String
         Public Sub New(ByVal values As IDictionary)
             MyBase.New(values)
-            TradingDay = Field(Of String)("TradingDay")
+            TradingDay = Field(Of Date?)("TradingDay")
             ActualCost = Field(Of Decimal)("ActualCost")
             StoreNumber = Field(Of String)("StoreNumber")
             EmployeeNumber = Field(Of String)("EmployeeNumber")

@@ -5,7 +5,7 @@ Namespace Global.Brinofen.BusinessObjects
 
         Public Property CardNumber As String
         Public Property CustomerInformationID As Long?
-        Public Property DateIssued As String
+        Public Property DateIssued As Date
         Public Property WebOrderID As String
         Public Property PINCode As String
         Public Sub New(ByVal values As IDictionary)

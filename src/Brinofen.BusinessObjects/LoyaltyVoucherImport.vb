@@ -7,8 +7,8 @@ Namespace Global.Brinofen.BusinessObjects
         Public Property CustomerInformationID As Long?
         Public Property LoyaltySchemeID As Long?
         Public Property VoucherValue As Decimal
-        Public Property DateIssued As String
-        Public Property DateExpires As String
+        Public Property DateIssued As Date
+        Public Property DateExpires As Date
         Public Property LoyaltyScheme As String
         Public Property CardNumber As String
         Public Sub New(ByVal values As IDictionary)
@@ -17,8 +17,8 @@ Namespace Global.Brinofen.BusinessObjects
             CustomerInformationID = Field(Of Long?)("CustomerInformationID")
             LoyaltySchemeID = Field(Of Long?)("LoyaltySchemeID")
             VoucherValue = Field(Of Decimal)("VoucherValue")
-            DateIssued = Field(Of String)("DateIssued")
-            DateExpires = Field(Of String)("DateExpires")
+            DateIssued = Field(Of Date)("DateIssued")
+            DateExpires = Field(Of Date)("DateExpires")
             LoyaltyScheme = Field(Of String)("LoyaltyScheme")
             CardNumber = Field(Of String)("CardNumber")
         End Sub

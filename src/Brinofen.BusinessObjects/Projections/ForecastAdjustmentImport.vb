@@ -16,7 +16,7 @@ Namespace Global.Brinofen.BusinessObjects.Projections
         Public Property AdjustmentReason As String
         Public Property ActualAdjustmentPercentage As Decimal
         Public Property AdjustmentName As String
-        Public Property BaseEntityID As Long
+        Public Property BaseEntityID As Long?
         Public Property ActualAdjustmentStartDate As DateTime?
         Public Property ActualAdjustmentEndDate As DateTime?
         Public Property PromotionSalesItemID As Long
@@ -42,7 +42,7 @@ Namespace Global.Brinofen.BusinessObjects.Projections
             AdjustmentReason = Field(Of String)("AdjustmentReason")
             ActualAdjustmentPercentage = Field(Of Decimal)("ActualAdjustmentPercentage")
             AdjustmentName = Field(Of String)("AdjustmentName")
-            BaseEntityID = Field(Of Long)("BaseEntityID")
+            BaseEntityID = Field(Of Long?)("BaseEntityID")
             ActualAdjustmentStartDate = Field(Of DateTime?)("ActualAdjustmentStartDate")
             ActualAdjustmentEndDate = Field(Of DateTime?)("ActualAdjustmentEndDate")
             PromotionSalesItemID = Field(Of Long)("PromotionSalesItemID")
