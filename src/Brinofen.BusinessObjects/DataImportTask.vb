@@ -12,7 +12,7 @@ Namespace Global.Brinofen.BusinessObjects
         Public Property TaskName As String
         Public Property ImportType As Global.Brinofen.Services.ImportService.ImportType
         Public Property ImportSourceType As Integer
-        Public Property AuditLogLevel As Integer
+        Public Property AuditLogLevel As Global.Brinofen.Services.ImportService.ImportLoggingLevel
         Public Property ImportMapSourceSystemID As Long
         Public Property ImportEntityID As Long
         Public Property ImportMapEmployee As Boolean
@@ -46,7 +46,7 @@ Namespace Global.Brinofen.BusinessObjects
             TaskName = MxDataUtility.TryGetValueFromReader(Of String)(reader, "TaskName", Nothing)
             ImportType = CType(MxDataUtility.TryGetValueFromReader(Of Integer)(reader, "ImportType", Nothing), Global.Brinofen.Services.ImportService.ImportType)
             ImportSourceType = MxDataUtility.TryGetValueFromReader(Of Integer)(reader, "ImportSourceType", Nothing)
-            AuditLogLevel = MxDataUtility.TryGetValueFromReader(Of Integer)(reader, "AuditLogLevel", Nothing)
+            AuditLogLevel = CType(MxDataUtility.TryGetValueFromReader(Of Integer)(reader, "AuditLogLevel", Nothing), Global.Brinofen.Services.ImportService.ImportLoggingLevel)
             ImportMapSourceSystemID = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "ImportMapSourceSystemID", Nothing)
             ImportEntityID = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "ImportEntityID", Nothing)
             ImportMapEmployee = MxDataUtility.TryGetValueFromReader(Of Boolean)(reader, "ImportMapEmployee", Nothing)

@@ -10,14 +10,14 @@ Namespace Global.Brinofen.BusinessObjects
         Public Property ReportingUnitID As Short
         Public Property ItemID As Long
         Public Property InventoryUnitCost As Decimal
-        Public Property EasyOrderFlag As Boolean
+        Public Property EasyOrderFlag As Byte
         Public Property StocktakeUnit2 As String
         Public Property StocktakeUnit4 As String
-        Public Property CountType As String
-        Public Property InUse As String
-        Public Property PerformStockCount As Boolean
-        Public Property Waste As String
-        Public Property Transferable As String
+        Public Property CountType As Long
+        Public Property InUse As Boolean
+        Public Property PerformStockCount As Byte
+        Public Property Waste As Byte
+        Public Property Transferable As Byte
         Public Property OrderCategoryID As Long
         Public Property UpdateEntityItem As Boolean
         Public Property AutoStockCount As Boolean
@@ -50,14 +50,14 @@ Namespace Global.Brinofen.BusinessObjects
             ReportingUnitID = MxDataUtility.TryGetValueFromReader(Of Short)(reader, "ReportingUnitID", Nothing)
             ItemID = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "ItemID", Nothing)
             InventoryUnitCost = MxDataUtility.TryGetValueFromReader(Of Decimal)(reader, "InventoryUnitCost", Nothing)
-            EasyOrderFlag = MxDataUtility.TryGetValueFromReader(Of Boolean)(reader, "EasyOrderFlag", Nothing)
+            EasyOrderFlag = MxDataUtility.TryGetValueFromReader(Of Byte)(reader, "EasyOrderFlag", Nothing)
             StocktakeUnit2 = MxDataUtility.TryGetValueFromReader(Of String)(reader, "StocktakeUnit2", Nothing)
             StocktakeUnit4 = MxDataUtility.TryGetValueFromReader(Of String)(reader, "StocktakeUnit4", Nothing)
-            CountType = MxDataUtility.TryGetValueFromReader(Of String)(reader, "CountType", Nothing)
-            InUse = MxDataUtility.TryGetValueFromReader(Of String)(reader, "InUse", Nothing)
-            PerformStockCount = MxDataUtility.TryGetValueFromReader(Of Boolean)(reader, "PerformStockCount", Nothing)
-            Waste = MxDataUtility.TryGetValueFromReader(Of String)(reader, "Waste", Nothing)
-            Transferable = MxDataUtility.TryGetValueFromReader(Of String)(reader, "Transferable", Nothing)
+            CountType = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "CountType", Nothing)
+            InUse = MxDataUtility.TryGetValueFromReader(Of Boolean)(reader, "InUse", Nothing)
+            PerformStockCount = MxDataUtility.TryGetValueFromReader(Of Byte)(reader, "PerformStockCount", Nothing)
+            Waste = MxDataUtility.TryGetValueFromReader(Of Byte)(reader, "Waste", Nothing)
+            Transferable = MxDataUtility.TryGetValueFromReader(Of Byte)(reader, "Transferable", Nothing)
             OrderCategoryID = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "OrderCategoryID", Nothing)
             UpdateEntityItem = MxDataUtility.TryGetValueFromReader(Of Boolean)(reader, "UpdateEntityItem", Nothing)
             AutoStockCount = MxDataUtility.TryGetValueFromReader(Of Boolean)(reader, "AutoStockCount", Nothing)

@@ -19,7 +19,7 @@ Namespace Global.Brinofen.BusinessObjects
         Public Property StockTakeUnit1 As String
         Public Property StocktakeUnit1ID As Short
         Public Property ReportingUnit As String
-        Public Property ReportingUnitID As Short
+        Public Property ReportingUnitID As Short?
         Public Property SafetyStockNumber As Decimal
         Public Property SafetyStockUnit As Integer
         Public Property StocktakeUnit2ID As Short
@@ -70,7 +70,7 @@ Namespace Global.Brinofen.BusinessObjects
             StockTakeUnit1 = MxDataUtility.TryGetValueFromRow(Of String)(row, "StockTakeUnit1", Nothing)
             StocktakeUnit1ID = MxDataUtility.TryGetValueFromRow(Of Short)(row, "StocktakeUnit1ID", Nothing)
             ReportingUnit = MxDataUtility.TryGetValueFromRow(Of String)(row, "ReportingUnit", Nothing)
-            ReportingUnitID = MxDataUtility.TryGetValueFromRow(Of Short)(row, "ReportingUnitID", Nothing)
+            ReportingUnitID = MxDataUtility.TryGetValueFromRow(Of Short?)(row, "ReportingUnitID", Nothing)
             SafetyStockNumber = MxDataUtility.TryGetValueFromRow(Of Decimal)(row, "SafetyStockNumber", Nothing)
             SafetyStockUnit = MxDataUtility.TryGetValueFromRow(Of Integer)(row, "SafetyStockUnit", Nothing)
             StocktakeUnit2ID = MxDataUtility.TryGetValueFromRow(Of Short)(row, "StocktakeUnit2ID", Nothing)
@@ -120,7 +120,7 @@ Namespace Global.Brinofen.BusinessObjects
             StockTakeUnit1 = MxDataUtility.TryGetValueFromReader(Of String)(reader, "StockTakeUnit1", Nothing)
             StocktakeUnit1ID = MxDataUtility.TryGetValueFromReader(Of Short)(reader, "StocktakeUnit1ID", Nothing)
             ReportingUnit = MxDataUtility.TryGetValueFromReader(Of String)(reader, "ReportingUnit", Nothing)
-            ReportingUnitID = MxDataUtility.TryGetValueFromReader(Of Short)(reader, "ReportingUnitID", Nothing)
+            ReportingUnitID = MxDataUtility.TryGetValueFromReader(Of Short?)(reader, "ReportingUnitID", Nothing)
             SafetyStockNumber = MxDataUtility.TryGetValueFromReader(Of Decimal)(reader, "SafetyStockNumber", Nothing)
             SafetyStockUnit = MxDataUtility.TryGetValueFromReader(Of Integer)(reader, "SafetyStockUnit", Nothing)
             StocktakeUnit2ID = MxDataUtility.TryGetValueFromReader(Of Short)(reader, "StocktakeUnit2ID", Nothing)

@@ -5,7 +5,7 @@ Namespace Global.Brinofen.BusinessObjects
     Public Class Item
 
         Public Property InventoryUnit As String
-        Public Property TaxableFlag As Boolean
+        Public Property TaxableFlag As Byte
         Public Property ItemType As String
         Public Property StocktakeUnit2 As String
         Public Property StocktakeUnit4 As String
@@ -24,13 +24,13 @@ Namespace Global.Brinofen.BusinessObjects
         Public Property ItemClassID As Long
         Public Property SalesUnit As String
         Public Property InventoryUnitCost As Decimal
-        Public Property PerformStockTake As Boolean
+        Public Property PerformStockTake As Byte
         Public Property PerformStockTakeAnalysis As Boolean
         Public Property PerformSalesAnalysis As Boolean
         Public Property ItemSalesCategoryID As Long
         Public Property SubCategoryID As Long
         Public Property BaseUnit As String
-        Public Property PerformForecast As Boolean
+        Public Property PerformForecast As Byte
         Public Property ForecastUnit As String
         Public Property ClassCode As String
         Public Property TrackSalesFlag As Boolean
@@ -42,7 +42,7 @@ Namespace Global.Brinofen.BusinessObjects
         Public Property LastPurchaseRetrunDate As DateTime
         Public Property LastVendor As String
         Public Property ManufacturerID As Long
-        Public Property EasyOrderFlag As Boolean
+        Public Property EasyOrderFlag As Byte
         Public Property ItemRoyaltyGroupID As Long
         Public Property SubGroupID As Long
         Public Property StocktakeUnit1 As String
@@ -53,10 +53,10 @@ Namespace Global.Brinofen.BusinessObjects
         Public Property IncludeInYield As Boolean
         Public Property LastPriceChange As String
         Public Property LastPriceChangeUpdatedBy As String
-        Public Property CountType As String
+        Public Property CountType As Long
         Public Property OtherID As Long
         Public Property OrderClassID As Long
-        Public Property MultiOrder As Boolean
+        Public Property MultiOrder As Byte
         Public Property ExpiryTime As DateTime
         Public Property OrderCategoryID As Long
         Public Property LocalOrderItem As String
@@ -76,7 +76,7 @@ Namespace Global.Brinofen.BusinessObjects
         Public Property BOMQty As Decimal
         Public Property LowVariance As Decimal
         Public Property HighVariance As Decimal
-        Public Property UPTDepletionItem As String
+        Public Property UPTDepletionItem As Byte
         Public Property PullFromStockroom As String
         Public Property IngredientTypeID As Long
         Public Property NewItemComment As String
@@ -90,7 +90,7 @@ Namespace Global.Brinofen.BusinessObjects
 
         Public Sub New(ByVal reader As IDataReader)
             InventoryUnit = MxDataUtility.TryGetValueFromReader(Of String)(reader, "InventoryUnit", Nothing)
-            TaxableFlag = MxDataUtility.TryGetValueFromReader(Of Boolean)(reader, "TaxableFlag", Nothing)
+            TaxableFlag = MxDataUtility.TryGetValueFromReader(Of Byte)(reader, "TaxableFlag", Nothing)
             ItemType = MxDataUtility.TryGetValueFromReader(Of String)(reader, "ItemType", Nothing)
             StocktakeUnit2 = MxDataUtility.TryGetValueFromReader(Of String)(reader, "StocktakeUnit2", Nothing)
             StocktakeUnit4 = MxDataUtility.TryGetValueFromReader(Of String)(reader, "StocktakeUnit4", Nothing)
@@ -109,13 +109,13 @@ Namespace Global.Brinofen.BusinessObjects
             ItemClassID = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "ItemClassID", Nothing)
             SalesUnit = MxDataUtility.TryGetValueFromReader(Of String)(reader, "SalesUnit", Nothing)
             InventoryUnitCost = MxDataUtility.TryGetValueFromReader(Of Decimal)(reader, "InventoryUnitCost", Nothing)
-            PerformStockTake = MxDataUtility.TryGetValueFromReader(Of Boolean)(reader, "PerformStockTake", Nothing)
+            PerformStockTake = MxDataUtility.TryGetValueFromReader(Of Byte)(reader, "PerformStockTake", Nothing)
             PerformStockTakeAnalysis = MxDataUtility.TryGetValueFromReader(Of Boolean)(reader, "PerformStockTakeAnalysis", Nothing)
             PerformSalesAnalysis = MxDataUtility.TryGetValueFromReader(Of Boolean)(reader, "PerformSalesAnalysis", Nothing)
             ItemSalesCategoryID = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "ItemSalesCategoryID", Nothing)
             SubCategoryID = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "SubCategoryID", Nothing)
             BaseUnit = MxDataUtility.TryGetValueFromReader(Of String)(reader, "BaseUnit", Nothing)
-            PerformForecast = MxDataUtility.TryGetValueFromReader(Of Boolean)(reader, "PerformForecast", Nothing)
+            PerformForecast = MxDataUtility.TryGetValueFromReader(Of Byte)(reader, "PerformForecast", Nothing)
             ForecastUnit = MxDataUtility.TryGetValueFromReader(Of String)(reader, "ForecastUnit", Nothing)
             ClassCode = MxDataUtility.TryGetValueFromReader(Of String)(reader, "ClassCode", Nothing)
             TrackSalesFlag = MxDataUtility.TryGetValueFromReader(Of Boolean)(reader, "TrackSalesFlag", Nothing)
@@ -127,7 +127,7 @@ Namespace Global.Brinofen.BusinessObjects
             LastPurchaseRetrunDate = MxDataUtility.TryGetValueFromReader(Of DateTime)(reader, "LastPurchaseRetrunDate", Nothing)
             LastVendor = MxDataUtility.TryGetValueFromReader(Of String)(reader, "LastVendor", Nothing)
             ManufacturerID = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "ManufacturerID", Nothing)
-            EasyOrderFlag = MxDataUtility.TryGetValueFromReader(Of Boolean)(reader, "EasyOrderFlag", Nothing)
+            EasyOrderFlag = MxDataUtility.TryGetValueFromReader(Of Byte)(reader, "EasyOrderFlag", Nothing)
             ItemRoyaltyGroupID = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "ItemRoyaltyGroupID", Nothing)
             SubGroupID = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "SubGroupID", Nothing)
             StocktakeUnit1 = MxDataUtility.TryGetValueFromReader(Of String)(reader, "StocktakeUnit1", Nothing)
@@ -138,10 +138,10 @@ Namespace Global.Brinofen.BusinessObjects
             IncludeInYield = MxDataUtility.TryGetValueFromReader(Of Boolean)(reader, "IncludeInYield", Nothing)
             LastPriceChange = MxDataUtility.TryGetValueFromReader(Of String)(reader, "LastPriceChange", Nothing)
             LastPriceChangeUpdatedBy = MxDataUtility.TryGetValueFromReader(Of String)(reader, "LastPriceChangeUpdatedBy", Nothing)
-            CountType = MxDataUtility.TryGetValueFromReader(Of String)(reader, "CountType", Nothing)
+            CountType = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "CountType", Nothing)
             OtherID = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "OtherID", Nothing)
             OrderClassID = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "OrderClassID", Nothing)
-            MultiOrder = MxDataUtility.TryGetValueFromReader(Of Boolean)(reader, "MultiOrder", Nothing)
+            MultiOrder = MxDataUtility.TryGetValueFromReader(Of Byte)(reader, "MultiOrder", Nothing)
             ExpiryTime = MxDataUtility.TryGetValueFromReader(Of DateTime)(reader, "ExpiryTime", Nothing)
             OrderCategoryID = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "OrderCategoryID", Nothing)
             LocalOrderItem = MxDataUtility.TryGetValueFromReader(Of String)(reader, "LocalOrderItem", Nothing)
@@ -161,7 +161,7 @@ Namespace Global.Brinofen.BusinessObjects
             BOMQty = MxDataUtility.TryGetValueFromReader(Of Decimal)(reader, "BOMQty", Nothing)
             LowVariance = MxDataUtility.TryGetValueFromReader(Of Decimal)(reader, "LowVariance", Nothing)
             HighVariance = MxDataUtility.TryGetValueFromReader(Of Decimal)(reader, "HighVariance", Nothing)
-            UPTDepletionItem = MxDataUtility.TryGetValueFromReader(Of String)(reader, "UPTDepletionItem", Nothing)
+            UPTDepletionItem = MxDataUtility.TryGetValueFromReader(Of Byte)(reader, "UPTDepletionItem", Nothing)
             PullFromStockroom = MxDataUtility.TryGetValueFromReader(Of String)(reader, "PullFromStockroom", Nothing)
             IngredientTypeID = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "IngredientTypeID", Nothing)
             NewItemComment = MxDataUtility.TryGetValueFromReader(Of String)(reader, "NewItemComment", Nothing)
