@@ -1,3 +1,5 @@
+Imports MMS.Utilities
+
 Namespace Global.Brinofen.BusinessObjects
 
     Public Class EnterpriseOrderDetail
@@ -5,6 +7,15 @@ Namespace Global.Brinofen.BusinessObjects
         Public Property Quantity As Decimal
         Public Property EntityID As Long
         Public Property ItemID As Long
+
+        Public Sub New()
+        End Sub
+
+        Public Sub New(ByVal reader As IDataReader)
+            Quantity = MxDataUtility.TryGetValueFromReader(Of Decimal)(reader, "Quantity", Nothing)
+            EntityID = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "EntityID", Nothing)
+            ItemID = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "ItemID", Nothing)
+        End Sub
 
     End Class
 

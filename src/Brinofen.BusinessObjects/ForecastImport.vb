@@ -21,6 +21,20 @@ Namespace Global.Brinofen.BusinessObjects
             MyBase.New(Empty)
         End Sub
 
+        ''' <summary>A record from one imported row's values, by column name.</summary>
+        Public Sub New(ByVal values As IDictionary)
+            MyBase.New(values)
+            StoreNumber = Field(Of String)("StoreNumber")
+            BusinessDay = Field(Of DateTime)("BusinessDay")
+            GenerationDate = Field(Of DateTime)("GenerationDate")
+            Sales = Field(Of Decimal)("Sales")
+            TransactionCount = Field(Of Integer)("TransactionCount")
+            LastYearSales = Field(Of Decimal)("LastYearSales")
+            LastYearTransactionCount = Field(Of Integer)("LastYearTransactionCount")
+            [ReadOnly] = Field(Of Boolean)("ReadOnly")
+            ForecastBasis = Field(Of String)("ForecastBasis")
+        End Sub
+
         ''' <summary>Clears the errors of an earlier validation.</summary>
         Public Sub ResetValidation()
             ValidationErrors.Clear()

@@ -1,3 +1,5 @@
+Imports MMS.Utilities
+
 Namespace Global.Brinofen.BusinessObjects
 
     Public Class ForecastingIntroduceItem
@@ -16,6 +18,25 @@ Namespace Global.Brinofen.BusinessObjects
         Public Property CopyDateEnd As DateTime
         Public Property EntityID As Long
         Public Property EntityIDs As List(Of Long)
+
+        Public Sub New()
+        End Sub
+
+        Public Sub New(ByVal reader As IDataReader)
+            Name = MxDataUtility.TryGetValueFromReader(Of String)(reader, "Name", Nothing)
+            SalesItemID = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "SalesItemID", Nothing)
+            IntroduceDateStart = MxDataUtility.TryGetValueFromReader(Of DateTime)(reader, "IntroduceDateStart", Nothing)
+            IntroduceDateEnd = MxDataUtility.TryGetValueFromReader(Of DateTime)(reader, "IntroduceDateEnd", Nothing)
+            Scale = MxDataUtility.TryGetValueFromReader(Of Double)(reader, "Scale", Nothing)
+            CreatedByEntityID = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "CreatedByEntityID", Nothing)
+            ReverseOut = MxDataUtility.TryGetValueFromReader(Of String)(reader, "ReverseOut", Nothing)
+            LimitedTimeOffer = MxDataUtility.TryGetValueFromReader(Of String)(reader, "LimitedTimeOffer", Nothing)
+            AboveStore = MxDataUtility.TryGetValueFromReader(Of String)(reader, "AboveStore", Nothing)
+            CopySalesItemID = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "CopySalesItemID", Nothing)
+            CopyDateStart = MxDataUtility.TryGetValueFromReader(Of DateTime)(reader, "CopyDateStart", Nothing)
+            CopyDateEnd = MxDataUtility.TryGetValueFromReader(Of DateTime)(reader, "CopyDateEnd", Nothing)
+            EntityID = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "EntityID", Nothing)
+        End Sub
 
     End Class
 

@@ -1,3 +1,5 @@
+Imports MMS.Utilities
+
 Namespace Global.Brinofen.BusinessObjects.Projections
 
     <Serializable()>
@@ -12,6 +14,20 @@ Namespace Global.Brinofen.BusinessObjects.Projections
         Public Property EndDateTime As DateTime
         Public Property EntityID As Long
         Public Property EntityIds As List(Of Long)
+
+        Public Sub New()
+        End Sub
+
+        Public Sub New(ByVal reader As IDataReader)
+            Reason = MxDataUtility.TryGetValueFromReader(Of String)(reader, "Reason", Nothing)
+            Scale = MxDataUtility.TryGetValueFromReader(Of Double)(reader, "Scale", Nothing)
+            Name = MxDataUtility.TryGetValueFromReader(Of String)(reader, "Name", Nothing)
+            CreatedByEntityID = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "CreatedByEntityID", Nothing)
+            AboveStore = MxDataUtility.TryGetValueFromReader(Of String)(reader, "AboveStore", Nothing)
+            StartDateTime = MxDataUtility.TryGetValueFromReader(Of DateTime)(reader, "StartDateTime", Nothing)
+            EndDateTime = MxDataUtility.TryGetValueFromReader(Of DateTime)(reader, "EndDateTime", Nothing)
+            EntityID = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "EntityID", Nothing)
+        End Sub
 
     End Class
 
