@@ -11,6 +11,11 @@ Namespace Global.Brinofen.BusinessObjects
             Load(reader)
         End Sub
 
+        ''' <summary>The query's rows as read; the summary has no linked objects to load.</summary>
+        Public Sub New(ByVal reader As IDataReader, ByVal includeLinkedObjectData As Boolean)
+            Load(reader)
+        End Sub
+
     End Class
 
 End Namespace
