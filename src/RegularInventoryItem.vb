@@ -21,7 +21,6 @@ Public Class RegularInventoryItem
     Private inventoryUnit As String
     Private _businessDay As Date
     Private _entityItem As Brinofen.BusinessObjects.InventoryMovement.EntityItem
-    Private _itemDescription As String
     Private _componentZoneId As Int32?
     Private _componentServiceTypeId As Int32?
 
@@ -81,11 +80,8 @@ Public Class RegularInventoryItem
 
     Public ReadOnly Property ItemDescription As String
         Get
-            If _itemDescription Is Nothing Then
-                Dim item As Brinofen.BusinessObjects.InventoryMovement.Item = ItemService.GetPollingInfo(itemID)
-                _itemDescription = If(item Is Nothing, String.Empty, item.Description)
-            End If
-            Return _itemDescription
+            Dim item As Brinofen.BusinessObjects.InventoryMovement.Item = ItemService.GetPollingInfo(itemID)
+            Return If(item Is Nothing, String.Empty, item.Description)
         End Get
     End Property
 
