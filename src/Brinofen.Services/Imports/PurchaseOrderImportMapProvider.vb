@@ -1,6 +1,6 @@
 Imports Brinofen.BusinessObjects
 
-''' <summary>Purchase order file, one order line a line: StoreNumber, VendorCode, DeliveryDate, ItemCode, Quantity.</summary>
+''' <summary>Purchase order file, one order line a line: StoreNumber, VendorCode, DeliveryDate, VendorItemCode, Quantity (in the purchase unit).</summary>
 Public Class PurchaseOrderImportMapProvider
     Inherits ImportMapBaseProvider
 
@@ -9,7 +9,7 @@ Public Class PurchaseOrderImportMapProvider
         mapping.Add("StoreNumber", 0)
         mapping.Add("VendorCode", 1)
         mapping.Add("DeliveryDate", 2)
-        mapping.Add("ItemCode", 3)
+        mapping.Add("VendorItemCode", 3)
         mapping.Add("Quantity", 4)
     End Sub
 
@@ -18,7 +18,7 @@ Public Class PurchaseOrderImportMapProvider
         mapping.Add("StoreNumber", "StoreNumber")
         mapping.Add("VendorCode", "VendorCode")
         mapping.Add("DeliveryDate", "DeliveryDate")
-        mapping.Add("ItemCode", "ItemCode")
+        mapping.Add("VendorItemCode", "VendorItemCode")
         mapping.Add("Quantity", "Quantity")
     End Sub
 
@@ -29,7 +29,7 @@ Public Class PurchaseOrderImportMapProvider
             .Append("   <StoreNumber MapsTo=""StoreNumber"" NodeType=""Element"" ElementType=""Simple"" DataType=""String"" />")
             .Append("   <VendorCode MapsTo=""VendorCode"" NodeType=""Element"" ElementType=""Simple"" DataType=""String"" />")
             .Append("   <DeliveryDate MapsTo=""DeliveryDate"" NodeType=""Element"" ElementType=""Simple"" DataType=""DateTime"" />")
-            .Append("   <ItemCode MapsTo=""ItemCode"" NodeType=""Element"" ElementType=""Simple"" DataType=""String"" />")
+            .Append("   <VendorItemCode MapsTo=""VendorItemCode"" NodeType=""Element"" ElementType=""Simple"" DataType=""String"" />")
             .Append("   <Quantity MapsTo=""Quantity"" NodeType=""Element"" ElementType=""Simple"" DataType=""Double"" />")
             .Append("</PurchaseOrder>")
         End With
@@ -50,7 +50,9 @@ Public Class PurchaseOrderImportMapProvider
         Dim record As PurchaseOrderImport = DirectCast(importRecord, PurchaseOrderImport)
         record.EntityID = EntityService.GetEntityIDByStoreNumber(record.StoreNumber)
         Dim vendor As Vendor = VendorService.GetVendorByVendorCode(record.VendorCode)
-        If vendor IsNot Nothing Then record.VendorID = vendor.VendorID
-        record.ItemID = ItemService.GetItemIDByItemCode(record.ItemCode)
+        If vendor Is Nothing Then Return
+        record.VendorID = vendor.VendorID
+        Dim vendorEntityItem As VendorEntityItem = VendorEntityItemService.GetVendorEntityItemByVendorIDEntityIDVendorCode(record.VendorID, record.EntityID, record.VendorItemCode, Nothing)
+        If vendorEntityItem IsNot Nothing Then record.VendorEntityItemID = vendorEntityItem.VendorEntityItemID
     End Sub
 End Class
