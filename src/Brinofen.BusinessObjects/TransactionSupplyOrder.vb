@@ -57,6 +57,15 @@ Namespace Global.Brinofen.BusinessObjects
             End Set
         End Property
 
+        Public Property DistributionVendorAcknowledge As Integer
+            Get
+                Return MxDataUtility.TryGetValueFromDictionary(Items, "DistributionVendorAcknowledge", CType(Nothing, Integer))
+            End Get
+            Set(ByVal value As Integer)
+                Items("DistributionVendorAcknowledge") = value
+            End Set
+        End Property
+
         Public Property DistributionAuthorisedBy As String
             Get
                 Return MxDataUtility.TryGetValueFromDictionary(Items, "DistributionAuthorisedBy", CType(Nothing, String))

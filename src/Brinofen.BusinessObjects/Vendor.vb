@@ -8,6 +8,9 @@ Namespace Global.Brinofen.BusinessObjects
         Public Property LocalVendor As Boolean
         Public Property VendorName As String
         Public Property VendorNumber As String
+        Public Property OrderConfirmationProcessStartTime As String
+        Public Property OrderConfirmationProcessEndTime As String
+        Public Property OrderConfirmationProcessResponseTime As Integer
 
         Public Sub New()
         End Sub
@@ -27,6 +30,9 @@ Namespace Global.Brinofen.BusinessObjects
             LocalVendor = MxDataUtility.TryGetValueFromReader(Of Boolean)(reader, "LocalVendor", Nothing)
             VendorName = MxDataUtility.TryGetValueFromReader(Of String)(reader, "VendorName", Nothing)
             VendorNumber = MxDataUtility.TryGetValueFromReader(Of String)(reader, "VendorNumber", Nothing)
+            OrderConfirmationProcessStartTime = MxDataUtility.TryGetValueFromReader(Of String)(reader, "OrderConfirmationProcessStartTime", Nothing)
+            OrderConfirmationProcessEndTime = MxDataUtility.TryGetValueFromReader(Of String)(reader, "OrderConfirmationProcessEndTime", Nothing)
+            OrderConfirmationProcessResponseTime = MxDataUtility.TryGetValueFromReader(Of Integer)(reader, "OrderConfirmationProcessResponseTime", Nothing)
         End Sub
 
     End Class
