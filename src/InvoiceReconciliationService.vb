@@ -266,7 +266,7 @@ Public Class InvoiceReconciliationService
     ''' </summary>
     Public Shared Sub LogAuditAdjustment(adjustmentDate As DateTime, type As AuditItem.AuditEvent, auditText As String, eventEntityID As Integer)
         Dim eventDescription As String = EnumUtils(Of AuditItem.AuditEvent).GetDescription(type)
-        AuditService.Audit(New Brinofen.BusinessObjects.AuditableItem(AuditService.GetStandardAuditItem(AuditItem.AuditCategory.Invoice, type, eventDescription,
+        AuditService.Audit(New AuditableItem(AuditService.GetStandardAuditItem(AuditItem.AuditCategory.Invoice, type, eventDescription,
                                                     String.Format("{0:dd-MMM-yyyy HH:mm} {1} {2}",
                                                                   DateTime.Now, eventDescription, auditText),
                                                     eventEntityID)))

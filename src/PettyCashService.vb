@@ -543,7 +543,7 @@ Public Class PettyCashService
                 auditEvent = AuditItem.AuditEvent.PettyCashDeleted
         End Select
 
-        Return AuditService.GetStandardAuditItem(AuditableItem.AuditCategory.CashManagement, _
+        Return AuditService.GetStandardAuditItem(AuditItem.AuditCategory.CashManagement, _
                                                  auditEvent, _
                                                  title, _
                                                  message, _

@@ -53,7 +53,7 @@ Public Class PollPOSRegisterService
                 regEntities = New Hashtable
                 ' Uses absolute expiry, 15 minutes from insertion, with no sliding. Reads alone
                 ' never extend it.
-                System.Web.HttpRuntime.Cache.Insert(PollPosRegisterHashTableKey, regEntities, Nothing, DateAdd(DateInterval.Minute, 15, System.DateTime.Now), Web.Caching.Cache.NoSlidingExpiration)
+                System.Web.HttpRuntime.Cache.Insert(PollPosRegisterHashTableKey, regEntities, Nothing, DateAdd(DateInterval.Minute, 15, System.DateTime.Now), System.Web.Caching.Cache.NoSlidingExpiration)
             End If
 
             ' The key is RegisterId alone. PollPosId is used only in the database query below, so
@@ -73,7 +73,7 @@ Public Class PollPOSRegisterService
                 If regEntityId > 0 Then regEntities.Item(RegisterId) = regEntityId
                 ' Re-inserting on every miss restarts the 15 minute expiry. For example, a table
                 ' created at minute 0 with a miss at minute 10 now expires at minute 25.
-                System.Web.HttpRuntime.Cache.Insert(PollPosRegisterHashTableKey, regEntities, Nothing, DateAdd(DateInterval.Minute, 15, System.DateTime.Now), Web.Caching.Cache.NoSlidingExpiration)
+                System.Web.HttpRuntime.Cache.Insert(PollPosRegisterHashTableKey, regEntities, Nothing, DateAdd(DateInterval.Minute, 15, System.DateTime.Now), System.Web.Caching.Cache.NoSlidingExpiration)
             End If
 
         Catch ex As Exception

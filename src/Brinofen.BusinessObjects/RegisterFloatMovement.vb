@@ -4,7 +4,7 @@ Namespace Global.Brinofen.BusinessObjects
 
     Public Class RegisterFloatMovement
 
-        Public Property SyncId As Long
+        Public Property SyncId As Guid
         Public Property EntityID As Long
         Public Property RegisterFloatMovementTypeID As Long
         Public Property StoreTimeStamp As DateTime
@@ -26,7 +26,7 @@ Namespace Global.Brinofen.BusinessObjects
         End Sub
 
         Public Sub New(ByVal reader As IDataReader, Optional ByVal includeLinkedObjectData As Boolean = False)
-            SyncId = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "SyncId", Nothing)
+            SyncId = MxDataUtility.TryGetValueFromReader(Of Guid)(reader, "SyncId", Nothing)
             EntityID = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "EntityID", Nothing)
             RegisterFloatMovementTypeID = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "RegisterFloatMovementTypeID", Nothing)
             StoreTimeStamp = MxDataUtility.TryGetValueFromReader(Of DateTime)(reader, "StoreTimeStamp", Nothing)

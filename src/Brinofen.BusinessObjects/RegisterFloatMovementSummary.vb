@@ -4,7 +4,7 @@ Namespace Global.Brinofen.BusinessObjects
 
     Public Class RegisterFloatMovementSummary
 
-        Public Property SyncId As Long
+        Public Property SyncId As Guid
         Public Property EntityID As Long
         Public Property FloatNumber As Integer
         Public Property TradingDay As DateTime
@@ -20,7 +20,7 @@ Namespace Global.Brinofen.BusinessObjects
         End Sub
 
         Public Sub New(ByVal reader As IDataReader, Optional ByVal includeLinkedObjectData As Boolean = False)
-            SyncId = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "SyncId", Nothing)
+            SyncId = MxDataUtility.TryGetValueFromReader(Of Guid)(reader, "SyncId", Nothing)
             EntityID = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "EntityID", Nothing)
             FloatNumber = MxDataUtility.TryGetValueFromReader(Of Integer)(reader, "FloatNumber", Nothing)
             TradingDay = MxDataUtility.TryGetValueFromReader(Of DateTime)(reader, "TradingDay", Nothing)

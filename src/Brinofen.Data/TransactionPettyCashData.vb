@@ -35,7 +35,7 @@ Namespace Global.Brinofen.Data
             ByVal pettyCashTypeID As Integer,
             ByVal pettyCashSubTypeID As Long,
             ByVal shiftNumber As Integer,
-            ByVal businessDay As Integer,
+            ByVal businessDay As DateTime,
             ByVal transactionpettyCashId As Long,
             Optional ByVal transaction As SqlTransaction = Nothing) As Integer
             Return DataUtility.ExecuteNonQuery("qryMMSPettyCash_Insert", {
@@ -108,7 +108,7 @@ Namespace Global.Brinofen.Data
             ByVal clerkID As Long,
             ByVal pettyCashTypeID As Integer,
             ByVal shiftNumber As Integer,
-            ByVal businessDay As Integer,
+            ByVal businessDay As DateTime,
             ByVal transactioncashDepositId As Long,
             Optional ByVal transaction As SqlTransaction = Nothing) As Integer
             Return DataUtility.ExecuteNonQuery("qryMMSPettyCash_UpdateWithClerkIDName", {

@@ -38,7 +38,7 @@ Public Class MobileClientStockTransfer
         End Sub
 
         Public Overridable Function Send() As Boolean
-            Dim messageQueue As New MxMessageQueue(Of MobileClientStockAdjustment)(MxQueueType.MobileClient, 1)
+            Dim messageQueue As New MxMessageQueue(Of MobileClientStockTransfer)(MxQueueType.MobileClient, 1)
             If DatabaseName = "Unknown" Then DatabaseName = messageQueue.Database
             Return messageQueue.Send(Me, MessagePriority.Normal, MessageDescription)
         End Function
