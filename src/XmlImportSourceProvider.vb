@@ -960,6 +960,8 @@ Public Class XmlImportSourceProvider
         <EnumDescription("Inline")> Inline = 0
         <EnumDescription("File")> File = 1
         <EnumDescription("String")> [String] = 2
+        <EnumDescription("None")> None = 3
+        Undefined = None
     End Enum
 
     Public Enum XmlSourceType As Byte

@@ -56,6 +56,20 @@ Namespace Global.Brinofen.BusinessObjects
             Unknown = 0
         End Enum
 
+        ' The transfers import's names for the same codes as ImportService's DataImportType,
+        ' ImportOperation and DataImportEventType.
+        Public Enum RecordType
+            Transfer = 3
+        End Enum
+
+        Public Enum Action
+            Add = 1
+        End Enum
+
+        Public Enum Result
+            Fail = 4
+        End Enum
+
         Public Property AuditDataImportID As Long
         Public Property AuditID As Long
         Public Property RecordNumber As Integer

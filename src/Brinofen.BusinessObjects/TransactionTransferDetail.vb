@@ -16,6 +16,12 @@ Namespace Global.Brinofen.BusinessObjects
         Public Property TransferQty3 As Decimal
         Public Property TransferUnitCost As Decimal
 
+        Public Shared ReadOnly Property Empty As TransactionTransferDetail
+            Get
+                Return New TransactionTransferDetail()
+            End Get
+        End Property
+
         Public Sub New()
         End Sub
 

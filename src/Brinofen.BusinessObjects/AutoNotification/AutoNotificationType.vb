@@ -11,7 +11,7 @@ Namespace Global.Brinofen.BusinessObjects.AutoNotification
         DataImportTaskUpdatedRecord = 8
         DataImportTaskFailed = 9
         DataImportWarnings = 10
-        DataImportTaskSuccessful = 11
+        <SupportsXSLTTransformation> DataImportTaskSuccessful = 11
         DataImportTaskComplete = 12
         OrderNotConfirmed = 13
         ForecastImportSuccessful = 14
