@@ -257,7 +257,7 @@ Namespace Global.Brinofen.Data
             ByVal referenceID As Long,
             ByVal isCurrentValue As Boolean,
             ByVal registerFloatMovementSummaryID As Long,
-            ByVal syncId As Long,
+            ByVal syncId As Guid,
             ByVal registerFloatMovementID As Long,
             Optional ByVal transaction As SqlTransaction = Nothing) As Integer
             Return DataUtility.ExecuteNonQuery("qryRENVATECRegisterFloatMovement_Insert", {
@@ -300,7 +300,7 @@ Namespace Global.Brinofen.Data
         End Function
 
         Public Shared Function qryRENVATECRegisterFloatMovement_UpdateBySyncId(
-            ByVal syncId As Long,
+            ByVal syncId As Guid,
             ByVal entityID As Long,
             ByVal registerFloatMovementTypeID As Long,
             ByVal storeTimeStamp As DateTime,
@@ -348,7 +348,7 @@ Namespace Global.Brinofen.Data
             ByVal topup As Decimal,
             ByVal skim As Decimal,
             ByVal closingCount As Decimal,
-            ByVal syncId As Long,
+            ByVal syncId As Guid,
             ByVal registerFloatMovementSummaryID As Long,
             Optional ByVal transaction As SqlTransaction = Nothing) As Integer
             Return DataUtility.ExecuteNonQuery("qryRENVATECRegisterFloatMovementSummary_Insert", {
@@ -372,7 +372,7 @@ Namespace Global.Brinofen.Data
         End Function
 
         Public Shared Function qryRENVATECRegisterFloatMovementSummary_UpdateBySyncId(
-            ByVal syncId As Long,
+            ByVal syncId As Guid,
             ByVal entityID As Long,
             ByVal floatNumber As Integer,
             ByVal tradingDay As DateTime,
