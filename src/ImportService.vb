@@ -521,7 +521,7 @@ Public Class ImportService
                 itemEvent = AuditItem.AuditEvent.DataImportWarning
         End Select
 
-        Return AuditService.GetStandardAuditItem(AuditItem.AuditCategory.DataImport, itemEvent, title, message, Nothing)
+        Return AuditService.GetStandardAuditItem(AuditItem.AuditCategory.DataImport, itemEvent, title, message, transaction:=Nothing)
     End Function
 
 #End Region
@@ -769,22 +769,10 @@ Public Class ImportService
         <EnumDescription("LogEvent")> LogEvent = 1
         <EnumDescription("Error")> ErrorEvent = 2
         <EnumDescription("Warning")> WarningEvent = 3
-        ' The names the import providers log under, each one of the three kinds above.
-        Info = LogEvent
-        Inf = LogEvent
-        Information = LogEvent
-        InfoSuccess = LogEvent
-        Success = LogEvent
-        Import = LogEvent
-        ImportStart = LogEvent
-        DataImportedToDB = LogEvent
-        DataItemInserted = LogEvent
-        Update = LogEvent
-        UserUpdate = LogEvent
-        StatusChanged = LogEvent
-        [Error] = ErrorEvent
-        ImportError = ErrorEvent
-        Exception = ErrorEvent
+        ' The names the import providers pass, as the three kinds above.
+        Information = LogEvent : Info = LogEvent : Inf = LogEvent : InfoSuccess = LogEvent : Success = LogEvent : Update = LogEvent : UserUpdate = LogEvent
+        Import = LogEvent : ImportStart = LogEvent : StatusChanged = LogEvent : DataItemInserted = LogEvent : DataImportedToDB = LogEvent
+        [Error] = ErrorEvent : ImportError = ErrorEvent : Exception = ErrorEvent
     End Enum
 
     Public Enum DataImportType As Byte
@@ -966,17 +954,9 @@ Public Class ImportService
         <EnumDescription("Basic")> Basic = 1
         <EnumDescription("Moderate")> Moderate = 2
         <EnumDescription("Verbose")> Verbose = 3
-        ' The names the import providers give their messages' levels.
-        Normal = Basic
-        Info = Basic
-        Info_Success = Basic
-        [Error] = Basic
-        Detailed = Moderate
-        Detail = Moderate
-        Extended = Moderate
-        Debug = Verbose
-        Debug2 = Verbose
-        Debug3 = Verbose
+        ' The names the import providers pass, as the levels above.
+        [Error] = Basic : Info = Basic : Info_Success = Basic : Normal = Basic
+        Detailed = Moderate : DETAIL = Moderate : Extended = Verbose : Debug = Verbose : Debug2 = Verbose : Debug3 = Verbose
     End Enum
 
     ''' <summary>

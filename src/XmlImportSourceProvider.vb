@@ -960,8 +960,7 @@ Public Class XmlImportSourceProvider
         <EnumDescription("Inline")> Inline = 0
         <EnumDescription("File")> File = 1
         <EnumDescription("String")> [String] = 2
-        <EnumDescription("None")> None = 3
-        Undefined = None
+        <EnumDescription("Undefined")> Undefined = 3
     End Enum
 
     Public Enum XmlSourceType As Byte
