@@ -961,6 +961,7 @@ Public Class XmlImportSourceProvider
         <EnumDescription("File")> File = 1
         <EnumDescription("String")> [String] = 2
         <EnumDescription("Undefined")> Undefined = 3
+        None = Undefined
     End Enum
 
     Public Enum XmlSourceType As Byte

@@ -48,11 +48,11 @@ Namespace Global.Brinofen.BusinessObjects
             End Set
         End Property
 
-        Public Property iRequired_dt As DateTime?
+        Public Property iRequired_dt As DateTime
             Get
-                Return MxDataUtility.TryGetValueFromDictionary(Items, "iRequired_dt", CType(Nothing, DateTime?))
+                Return MxDataUtility.TryGetValueFromDictionary(Items, "iRequired_dt", CType(Nothing, DateTime))
             End Get
-            Set(ByVal value As DateTime?)
+            Set(ByVal value As DateTime)
                 Items("iRequired_dt") = value
             End Set
         End Property

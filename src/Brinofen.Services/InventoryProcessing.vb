@@ -38,7 +38,7 @@ Public Class InventoryProcessing
             .sSellUnit_cd = purchaseUnit, .sIVUnit_cd = item.InventoryUnit, .fConversionRate = CDec(rate.GetValueOrDefault(1)), .fInIVUnit_qty = CDec(quantity * rate.GetValueOrDefault(1)),
             .mSellUnitPrice_amt = purchasePrice, .iTaxableFlag = taxable, .AddedOnReceive = addedOnReceive}
         Dim detailId As Long
-        Dim requiredDate = If(order.iRequired_dt, Date.Today)
+        Dim requiredDate = If(order.iRequired_dt = Date.MinValue, Date.Today, order.iRequired_dt)
         If onceOff Then
             TransactionSupplyOrderDetailService.InsertOnceOffNew(vendorId, detail, requiredDate, transaction)
         Else
