@@ -64,6 +64,13 @@ Namespace Global.Brinofen.BusinessObjects
             Info = ReadField(record, "Info")
         End Sub
 
+        ''' <summary>An active shift worked as an imported labour hours record gives it: clock in to clock out, paid as worked.</summary>
+        Public Shared Function FromLabourHoursImport(ByVal record As LabourHoursImport) As AttendShift
+            Return New AttendShift With {.EntityID = record.EntityID, .EmployeeID = record.UserID, .JobID = record.JobID,
+                                         .StartTime = record.ClockIn, .EndTime = record.ClockOut,
+                                         .PayStartTime = record.ClockIn, .PayEndTime = record.ClockOut, .Active = True, .Source = "Import"}
+        End Function
+
         ''' <summary>Orders shifts by entity, then employee, then pay start time.</summary>
         Public Shared Function CompareByEntityIDEmployeeIDPayStartTime(ByVal x As AttendShift, ByVal y As AttendShift) As Integer
             Dim result As Integer = x.EntityID.CompareTo(y.EntityID)

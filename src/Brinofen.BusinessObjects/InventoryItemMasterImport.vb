@@ -63,7 +63,7 @@ Namespace Global.Brinofen.BusinessObjects
         Public Property StockTakeInnerExist As Boolean
         Public Property StockTakeUnit4Exist As Boolean
         Public Property ReportingUnit As String
-        Public Property ReportingUnitID As Short
+        Public Property ReportingUnitID As Short?
         Public Property StockTakeOuterDiffenentToInventoryUnit As Boolean
         Public Property StockTakeUnit4DiffenentToInventoryUnit As Boolean
         Public Property VendorCode As String
