@@ -7,6 +7,13 @@ Namespace Global.Brinofen.BusinessObjects
         Public Property Value As Long
         Public Property Name As String
 
+        ''' <summary>The name as display text.</summary>
+        Public ReadOnly Property Text As String
+            Get
+                Return Name
+            End Get
+        End Property
+
         Public Sub New()
         End Sub
 
