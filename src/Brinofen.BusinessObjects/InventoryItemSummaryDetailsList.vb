@@ -3,16 +3,11 @@ Namespace Global.Brinofen.BusinessObjects
     Public Class InventoryItemSummaryDetailsList
         Inherits DataTable
 
-
         Public Sub New()
         End Sub
 
-        Public Sub New(ByVal reader As IDataReader, Optional ByVal includeLinkedObjectData As Boolean = False)
-            Load(reader)
-        End Sub
-
         ''' <summary>The query's rows as read; the summary has no linked objects to load.</summary>
-        Public Sub New(ByVal reader As IDataReader, ByVal includeLinkedObjectData As Boolean)
+        Public Sub New(ByVal reader As IDataReader, Optional ByVal includeLinkedObjectData As Boolean = False)
             Load(reader)
         End Sub
 
