@@ -140,7 +140,7 @@ Public Class FullyCostedLabourImportProvider
                                                     .TradingDay, _
                                                     .EmployeeNumber, _
                                                     .Job, _
-                                                    .ActualCost), Nothing), Nothing), False, Nothing)
+                                                    .ActualCost), transaction:=Nothing), Nothing), False, Nothing)
 
         End With
     End Sub

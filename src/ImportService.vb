@@ -521,7 +521,7 @@ Public Class ImportService
                 itemEvent = AuditItem.AuditEvent.DataImportWarning
         End Select
 
-        Return AuditService.GetStandardAuditItem(AuditItem.AuditCategory.DataImport, itemEvent, title, message, Nothing)
+        Return AuditService.GetStandardAuditItem(AuditItem.AuditCategory.DataImport, itemEvent, title, message, transaction:=Nothing)
     End Function
 
 #End Region

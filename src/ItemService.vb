@@ -288,7 +288,7 @@ Public Class ItemService
                 ' through the service policy just like a database failure, after the insert call
                 ' has already returned.
                 Dim auditItemText As String = String.Format("Item Added. ItemID is {0} Item Code is{1}", .ItemID, .ItemCode)
-                AuditService.Audit(New AuditableItem(AuditService.GetStandardAuditItem(AuditItem.AuditCategory.Inventory, AuditItem.AuditEvent.EntityItemAddedInvSetup, "Entity Item added", auditItemText, Nothing), Nothing), False, Nothing)
+                AuditService.Audit(New AuditableItem(AuditService.GetStandardAuditItem(AuditItem.AuditCategory.Inventory, AuditItem.AuditEvent.EntityItemAddedInvSetup, "Entity Item added", auditItemText, transaction:=Nothing), Nothing), False, Nothing)
             End With
 
         Catch ex As Exception
@@ -1640,7 +1640,7 @@ Public Class ItemService
             ' The audit follows the save inside the same Try. If the audit fails and the policy
             ' swallows the exception, returnvalue still holds the save result.
             auditItemText = String.Format("Item settings updated. ItemID is {0}", defaultStoreItemSettings.ItemID)
-            AuditService.Audit(New AuditableItem(AuditService.GetStandardAuditItem(AuditItem.AuditCategory.Inventory, AuditItem.AuditEvent.InventorySetupChanged, "Entity Item updated", auditItemText, Nothing), Nothing), False, Nothing)
+            AuditService.Audit(New AuditableItem(AuditService.GetStandardAuditItem(AuditItem.AuditCategory.Inventory, AuditItem.AuditEvent.InventorySetupChanged, "Entity Item updated", auditItemText, transaction:=Nothing), Nothing), False, Nothing)
 
         Catch ex As Exception
 

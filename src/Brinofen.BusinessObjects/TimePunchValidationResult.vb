@@ -2,6 +2,8 @@ Namespace Global.Brinofen.BusinessObjects
 
     Public Class TimePunchValidationResult
 
+        Public Property PunchType As SimpleTimePunchType
+        Public Property Message As String
 
         Public Sub New()
         End Sub
