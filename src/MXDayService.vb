@@ -130,7 +130,7 @@ Public Class MXDayService
                         mxDay = New MxDay(oDr)
                         ' Only found days are cached, for one minute; a day with no row is queried
                         ' again on every call.
-                        ServiceCache.AddMxDay(mxDay, , DateTime.Now.AddMinutes(1), , , , key)
+                        ServiceCache.AddMxDay(mxDay, Nothing, DateTime.Now.AddMinutes(1), Nothing, System.Web.Caching.CacheItemPriority.Normal, Nothing, key)
                     End If
                 End Using
             Catch ex As Exception
