@@ -4,10 +4,16 @@ Namespace Global.Brinofen.BusinessObjects
 
     Public Class EntityMxModule
 
+        Public Enum PeriodCloseType
+            Daily = 1
+            Weekly = 2
+            Monthly = 3
+            SemiMonthly = 4
+        End Enum
+
         Public Property EntityID As Long
         Public Property MxModuleID As Long
-        Public Property CloseType As String
-        Public Property PeriodCloseType As String
+        Public Property CloseType As Integer
 
         Public Sub New()
         End Sub
@@ -15,8 +21,7 @@ Namespace Global.Brinofen.BusinessObjects
         Public Sub New(ByVal reader As IDataReader, Optional ByVal includeLinkedObjectData As Boolean = False)
             EntityID = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "EntityID", Nothing)
             MxModuleID = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "MxModuleID", Nothing)
-            CloseType = MxDataUtility.TryGetValueFromReader(Of String)(reader, "CloseType", Nothing)
-            PeriodCloseType = MxDataUtility.TryGetValueFromReader(Of String)(reader, "PeriodCloseType", Nothing)
+            CloseType = MxDataUtility.TryGetValueFromReader(Of Integer)(reader, "CloseType", Nothing)
         End Sub
 
     End Class
