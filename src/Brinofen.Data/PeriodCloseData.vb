@@ -220,7 +220,7 @@ Namespace Global.Brinofen.Data
         Public Shared Function qryMMSPeriodCloseMXModule_Update(
             ByVal entityID As Long,
             ByVal mxModuleID As Long,
-            ByVal currentOpenDay As Integer,
+            ByVal currentOpenDay As DateTime,
             ByVal status As Integer,
             ByVal utcNow As DateTime,
             Optional ByVal transaction As SqlTransaction = Nothing,
