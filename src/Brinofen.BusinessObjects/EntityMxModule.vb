@@ -4,16 +4,16 @@ Namespace Global.Brinofen.BusinessObjects
 
     Public Class EntityMxModule
 
+        Public Property EntityID As Long
+        Public Property MxModuleID As Long
+        Public Property CloseType As Integer
+
         Public Enum PeriodCloseType
             Daily = 1
             Weekly = 2
             Monthly = 3
             SemiMonthly = 4
         End Enum
-
-        Public Property EntityID As Long
-        Public Property MxModuleID As Long
-        Public Property CloseType As Integer
 
         Public Sub New()
         End Sub

@@ -50,7 +50,8 @@ Namespace Global.Brinofen.BusinessObjects
         Public Sub New()
         End Sub
 
-        Public Sub New(ByVal mXDayRuleID As Long, ByVal entityID As Long, ByVal ruleType As RuleType, ByVal startTime As DateTime, ByVal endTime As DateTime, ByVal continuous As ContinuousType, ByVal daysInAdvance As Integer, ByVal maxShiftsPerDay As Integer, ByVal calendarDayRule As CalendarDayRuleType, ByVal shiftNames As String, ByVal calendarDayOffset As Integer, ByVal populateMissingMarkers As Boolean, ByVal priorDaysToFix As Integer, ByVal markerOffset As Integer)
+        ''' <summary>The settings in the order the rule is saved in (days in advance, then shifts per day, then the calendar day rule...).</summary>
+        Public Sub New(ByVal mXDayRuleID As Long, ByVal entityID As Long, ByVal ruleType As RuleType, ByVal startTime As DateTime, ByVal endTime As DateTime, ByVal continuous As ContinuousType, ByVal daysInAdvance As Integer, ByVal maxShiftsPerDay As Integer, ByVal calendarDayRule As CalendarDayRuleType, ByVal shiftNames As String, ByVal markerType As Byte, ByVal populateMissingMarkers As Boolean, ByVal priorDaysToFix As Integer, ByVal calendarDayOffset As Integer)
             Me.MXDayRuleID = mXDayRuleID
             Me.EntityID = entityID
             Me.Type = ruleType
@@ -64,7 +65,7 @@ Namespace Global.Brinofen.BusinessObjects
             Me.PopulateMissingMarkers = populateMissingMarkers
             Me.PriorDaysToFix = priorDaysToFix
             Me.CalendarDayOffset = calendarDayOffset
-            Me.MarkerOffset = markerOffset
+            Me.MarkerType = markerType
         End Sub
 
         Public Sub New(ByVal row As DataRow)
