@@ -55,7 +55,7 @@ Public Class TransactionCashDepositServiceWrapper
             ' the stored CashOver is the figure taken at authorization. IsAuthorized and CashOver
             ' are set on the caller's object before the save runs.
             If recalculateVariance Then
-                cashDeposit.CashOver = RecalculateVariance(cashDeposit)
+                cashDeposit.CashOver = Me.RecalculateVariance(cashDeposit)
             End If
 
             ' currentUser is the originator of the save and of the audit entry. authorizingUser

@@ -59,6 +59,10 @@ Namespace Global.Brinofen.BusinessObjects
             V04 = 41
         End Enum
 
+        ''' <summary>Manager rights numbered after the Task list, as the cash-up checks use them.</summary>
+        Public Const ManagerAccess As Integer = 42
+        Public Const ManagerReleaseCashUps As Integer = 43
+
         Public Property Usage As Long() = New Long(Tab.Infrastructure_Web_Service_Configuration) {}
         Public Property GroupIds As New List(Of Long)
 

@@ -49,6 +49,11 @@ Namespace Global.Brinofen.BusinessObjects
             LinkedTotalBanking = MxDataUtility.TryGetValueFromReader(Of Decimal)(reader, "LinkedTotalBanking", Nothing)
         End Sub
 
+        ''' <summary>The banking total of a cash-up: cash, skims, float, linked banking and checks together.</summary>
+        Public Shared Function CalculateTotalBanking(ByVal cashDeposit As Decimal, ByVal skims As Decimal, ByVal cashFloat As Decimal, ByVal linkedTotalBanking As Decimal, ByVal checkDeposit As Decimal) As Decimal
+            Return cashDeposit + skims + cashFloat + linkedTotalBanking + checkDeposit
+        End Function
+
         ''' <summary>Carries this stored deposit's authorisation onto a newer copy of it, so updating from the copy keeps it.</summary>
         Public Sub UpdateStatus(ByVal deposit As TransactionCashDeposit)
             deposit.IsAuthorized = IsAuthorized

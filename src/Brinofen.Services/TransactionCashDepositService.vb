@@ -4,7 +4,6 @@ Imports Brinofen.BusinessObjects.CashManagement
 Imports Brinofen.Data
 Imports Brinofen.Common
 Imports MMS.Utilities
-Imports RENVATEC.Utilities
 
 ''' <summary>
 ''' Cash deposits (cashier, shift and store close) on the TransactionCashDeposit table.
