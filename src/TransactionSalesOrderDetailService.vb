@@ -57,7 +57,7 @@ Public Class TransactionSalesOrderDetailService
     ''' <summary>
     ''' Using a number of methods, creates the projected order and automatically selects the item.
     ''' </summary>
-    Public Shared Function ListAutoSelectOrder(ByVal entityID As Long, ByVal dayOfOrder As Date, ByVal startDate As Date, ByVal endDate As Date, ByVal vendorID As Long, ByVal tX_Num As Long, ByVal orderClassID As Integer, ByVal transaction As SqlClient.SqlTransaction) As List(Of ForecastedOrderItem)
+    Public Shared Function ListAutoSelectOrder(ByVal entityID As Long, ByVal dayOfOrder As Date, ByVal startDate As Date, ByVal endDate As Date, ByVal vendorID As Long, ByVal tX_Num As Long, ByVal orderClassID As Integer, Optional ByVal transaction As SqlClient.SqlTransaction = Nothing) As List(Of ForecastedOrderItem)
         startDate = startDate.Date
         endDate = endDate.Date
 
@@ -103,7 +103,7 @@ Public Class TransactionSalesOrderDetailService
                 ByVal vendorID As Long, _
                 ByVal tX_Num As Long, _
                 ByVal orderClassID As Integer, _
-                ByVal transaction As SqlTransaction) As List(Of ForecastedOrderItem)
+                Optional ByVal transaction As SqlTransaction = Nothing) As List(Of ForecastedOrderItem)
 
         ' All vendor items are treated as build-to items, whatever their auto order type.
         startDate = startDate.Date

@@ -39,7 +39,7 @@ Namespace Global.Brinofen.BusinessObjects
         Public Property Brand_Make As String
         Public Property Flavour_Model As String
         Public Property ItemSize As String
-        Public Property BrandID As Long
+        Public Property BrandID As Long?
 
         Public Sub New()
         End Sub
@@ -68,7 +68,7 @@ Namespace Global.Brinofen.BusinessObjects
             Brand_Make = MxDataUtility.TryGetValueFromReader(Of String)(reader, "Brand_Make", Nothing)
             Flavour_Model = MxDataUtility.TryGetValueFromReader(Of String)(reader, "Flavour_Model", Nothing)
             ItemSize = MxDataUtility.TryGetValueFromReader(Of String)(reader, "ItemSize", Nothing)
-            BrandID = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "BrandID", Nothing)
+            BrandID = MxDataUtility.TryGetValueFromReader(Of Long?)(reader, "BrandID", Nothing)
         End Sub
 
     End Class

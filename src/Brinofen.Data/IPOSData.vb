@@ -35,7 +35,7 @@ Namespace Global.Brinofen.Data
             ByVal productGroupKey As String,
             ByVal active As Boolean,
             ByVal child As String,
-            ByVal target As Decimal,
+            ByVal target As String,
             ByVal qty As Decimal,
             ByVal price As Decimal,
             ByVal cost As Decimal,

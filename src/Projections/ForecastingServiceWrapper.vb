@@ -121,7 +121,7 @@ Namespace Projections
             Return Brinofen.Services.ForecastingService.GetSalesSummaryProjectionPerDateRange(entityID, startDate, endDate, measures)
         End Function
 
-        Public Function GetSalesSummaryProjectionPerDateRange(ByVal entityID As Long, ByVal startDate As Date, ByVal endDate As Date, ByVal filterFunction As Brinofen.Forecasting.BusinessObjects.ForecastFilterFunction, Optional ByVal measures() As ForecastMeasures = Nothing) As SalesProjection Implements Brinofen.Services.Interfaces.IForecastingService.GetSalesSummaryProjectionPerDateRange
+        Public Function GetSalesSummaryProjectionPerDateRange(ByVal entityID As Long, ByVal startDate As Date, ByVal endDate As Date, ByVal filterFunction As Brinofen.Forecasting.BusinessObjects.ForecastFilterFunction, ByVal ParamArray measures() As ForecastMeasures) As SalesProjection Implements Brinofen.Services.Interfaces.IForecastingService.GetSalesSummaryProjectionPerDateRange
             Return Brinofen.Services.ForecastingService.GetSalesSummaryProjectionPerDateRange(entityID, startDate, endDate, measures)
         End Function
 
@@ -129,7 +129,7 @@ Namespace Projections
             Return Brinofen.Services.ForecastingService.GetItemProjectionsPerDateRange(entityID, startDate, endDate, simpleItems, measures)
         End Function
 
-        Public Function GetItemProjectionsPerDateRange(ByVal entityID As Long, ByVal startDate As Date, ByVal endDate As Date, ByVal simpleItems As SimpleOrderItemList, ByVal filterFunction As Brinofen.Forecasting.BusinessObjects.ForecastFilterFunction, ByVal measures() As ForecastMeasures) As SalesProjectionList Implements Brinofen.Services.Interfaces.IForecastingService.GetItemProjectionsPerDateRange
+        Public Function GetItemProjectionsPerDateRange(ByVal entityID As Long, ByVal startDate As Date, ByVal endDate As Date, ByVal simpleItems As SimpleOrderItemList, ByVal filterFunction As Brinofen.Forecasting.BusinessObjects.ForecastFilterFunction, ByVal ParamArray measures() As ForecastMeasures) As SalesProjectionList Implements Brinofen.Services.Interfaces.IForecastingService.GetItemProjectionsPerDateRange
             Return Brinofen.Services.ForecastingService.GetItemProjectionsPerDateRange(entityID, startDate, endDate, simpleItems, measures)
         End Function
 

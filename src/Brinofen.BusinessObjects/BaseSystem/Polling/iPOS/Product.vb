@@ -13,7 +13,7 @@ Namespace Global.Brinofen.BusinessObjects.BaseSystem.Polling.iPOS
         Public Property ProductGroupKey As String
         Public Property Active As Boolean
         Public Property Child As String
-        Public Property Target As Decimal?
+        Public Property Target As String
         Public Property Qty As Decimal
         Public Property Price As Decimal
         Public Property Cost As Decimal
@@ -48,7 +48,7 @@ Namespace Global.Brinofen.BusinessObjects.BaseSystem.Polling.iPOS
             ProductGroupKey = MxDataUtility.TryGetValueFromReader(Of String)(reader, "ProductGroupKey", Nothing)
             Active = MxDataUtility.TryGetValueFromReader(Of Boolean)(reader, "Active", Nothing)
             Child = MxDataUtility.TryGetValueFromReader(Of String)(reader, "Child", Nothing)
-            Target = MxDataUtility.TryGetValueFromReader(Of Decimal?)(reader, "Target", Nothing)
+            Target = MxDataUtility.TryGetValueFromReader(Of String)(reader, "Target", Nothing)
             Qty = MxDataUtility.TryGetValueFromReader(Of Decimal)(reader, "Qty", Nothing)
             Price = MxDataUtility.TryGetValueFromReader(Of Decimal)(reader, "Price", Nothing)
             Cost = MxDataUtility.TryGetValueFromReader(Of Decimal)(reader, "Cost", Nothing)
