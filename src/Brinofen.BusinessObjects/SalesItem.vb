@@ -20,7 +20,7 @@ Namespace Global.Brinofen.BusinessObjects
         Public Property SalesItemID As Long
         Public Property InventoryLink As String
         Public Property InventoryLinkID As Long
-        Public Property ItemClassID As Long
+        Public Property ItemClassID As Long?
         Public Property RecipeImportHash As String
         Public Property BaseCost As Decimal
         Public Property WastageCost As Decimal
@@ -49,7 +49,7 @@ Namespace Global.Brinofen.BusinessObjects
             SalesItemID = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "SalesItemID", Nothing)
             InventoryLink = MxDataUtility.TryGetValueFromReader(Of String)(reader, "InventoryLink", Nothing)
             InventoryLinkID = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "InventoryLinkID", Nothing)
-            ItemClassID = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "ItemClassID", Nothing)
+            ItemClassID = MxDataUtility.TryGetValueFromReader(Of Long?)(reader, "ItemClassID", Nothing)
             RecipeImportHash = MxDataUtility.TryGetValueFromReader(Of String)(reader, "RecipeImportHash", Nothing)
             BaseCost = MxDataUtility.TryGetValueFromReader(Of Decimal)(reader, "BaseCost", Nothing)
             WastageCost = MxDataUtility.TryGetValueFromReader(Of Decimal)(reader, "WastageCost", Nothing)

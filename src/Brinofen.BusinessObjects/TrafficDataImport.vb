@@ -17,6 +17,12 @@ Namespace Global.Brinofen.BusinessObjects
             TrafficCount = Field(Of Integer)("TrafficCount")
         End Sub
 
+        ''' <summary>A stored traffic row, read by column name like an import record.</summary>
+        Public Sub New(ByVal reader As IDataReader, Optional ByVal includeLinkedObjectData As Boolean = False)
+            Me.New(Enumerable.Range(0, reader.FieldCount).ToDictionary(Function(i) reader.GetName(i), Function(i) reader.GetValue(i)))
+            EntityID = Field(Of Long)("EntityID")
+        End Sub
+
     End Class
 
 End Namespace
