@@ -14,6 +14,16 @@ Namespace Global.Brinofen.BusinessObjects
         Public Property ZoneID As Integer?
         Public Property ServiceTypeID As Integer?
 
+        Public Sub New(ByVal values As Dictionary(Of String, Object))
+            Dim value As Object = Nothing
+            If values.TryGetValue("ItemCode", value) Then ItemCode = CStr(value)
+            If values.TryGetValue("RecipeUOM", value) Then RecipeUOM = CStr(value)
+            If values.TryGetValue("InventoryUnit", value) Then InventoryUnit = CStr(value)
+            If values.TryGetValue("Quantity", value) Then Quantity = CDec(value)
+            If values.TryGetValue("WastePercentage", value) Then WastePercentage = CDec(value)
+            If values.TryGetValue("Classification", value) Then Classification = CStr(value)
+        End Sub
+
     End Class
 
 End Namespace

@@ -8,6 +8,13 @@ Namespace Global.Brinofen.BusinessObjects
         Public Property RecordHash As String
         Public Property ComboItems As New List(Of ComboItemImport)
 
+        ''' <summary>Read from a recipe record's fields; ComboItems is a nested list of records.</summary>
+        Public Sub New(ByVal values As IDictionary)
+            RecordHash = TryCast(If(values.Contains("RecordHash"), values("RecordHash"), Nothing), String)
+            Dim items = TryCast(If(values.Contains("ComboItems"), values("ComboItems"), Nothing), List(Of Dictionary(Of String, Object)))
+            If items IsNot Nothing Then ComboItems.AddRange(items.Select(Function(v) New ComboItemImport(v)))
+        End Sub
+
     End Class
 
 End Namespace
