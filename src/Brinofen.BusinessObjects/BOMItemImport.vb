@@ -14,6 +14,17 @@ Namespace Global.Brinofen.BusinessObjects
         Public Property ZoneID As Integer?
         Public Property ServiceTypeID As Integer?
 
+        Public Sub New(ByVal values As Dictionary(Of String, Object))
+            ItemCode = ComboItemImport.Value(values, "ItemCode")
+            RecipeUOM = ComboItemImport.Value(values, "RecipeUOM")
+            InventoryUnit = ComboItemImport.Value(values, "InventoryUnit")
+            Quantity = CDec(If(ComboItemImport.Value(values, "Quantity"), 0))
+            WastePercentage = CDec(If(ComboItemImport.Value(values, "WastePercentage"), 0))
+            Classification = ComboItemImport.Value(values, "Classification")
+            ZoneID = ComboItemImport.IntValue(values, "ZoneID")
+            ServiceTypeID = ComboItemImport.IntValue(values, "ServiceTypeID")
+        End Sub
+
     End Class
 
 End Namespace

@@ -4,9 +4,22 @@ Namespace Global.Brinofen.BusinessObjects
     <Serializable()>
     Public Class ComboImport
 
-        Public Property RecordNumber As Integer
+        Private ReadOnly _record As RecipeImport
+
         Public Property RecordHash As String
         Public Property ComboItems As New List(Of ComboItemImport)
+
+        Public ReadOnly Property RecordNumber As Integer
+            Get
+                Return _record.RecordNumber
+            End Get
+        End Property
+
+        Public Sub New(ByVal record As RecipeImport, ByVal recordHash As String, ByVal items As List(Of Dictionary(Of String, Object)))
+            _record = record
+            Me.RecordHash = recordHash
+            ComboItems.AddRange(items.Select(Function(x) New ComboItemImport(x)))
+        End Sub
 
     End Class
 

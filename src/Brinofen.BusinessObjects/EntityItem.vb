@@ -17,7 +17,7 @@ Namespace Global.Brinofen.BusinessObjects
         Public Property ItemID As Long
         Public Property PurchaseUnit As String
         Public Property StockTakeUnit1 As String
-        Public Property StocktakeUnit1ID As Short
+        Public Property StocktakeUnit1ID As Short?
         Public Property ReportingUnit As String
         Public Property ReportingUnitID As Short?
         Public Property SafetyStockNumber As Decimal
@@ -68,7 +68,7 @@ Namespace Global.Brinofen.BusinessObjects
             UnitsToDisplay = MxDataUtility.TryGetValueFromRow(Of Integer)(row, "UnitsToDisplay", Nothing)
             PurchaseUnit = MxDataUtility.TryGetValueFromRow(Of String)(row, "PurchaseUnit", Nothing)
             StockTakeUnit1 = MxDataUtility.TryGetValueFromRow(Of String)(row, "StockTakeUnit1", Nothing)
-            StocktakeUnit1ID = MxDataUtility.TryGetValueFromRow(Of Short)(row, "StocktakeUnit1ID", Nothing)
+            StocktakeUnit1ID = MxDataUtility.TryGetValueFromRow(Of Short?)(row, "StocktakeUnit1ID", Nothing)
             ReportingUnit = MxDataUtility.TryGetValueFromRow(Of String)(row, "ReportingUnit", Nothing)
             ReportingUnitID = MxDataUtility.TryGetValueFromRow(Of Short?)(row, "ReportingUnitID", Nothing)
             SafetyStockNumber = MxDataUtility.TryGetValueFromRow(Of Decimal)(row, "SafetyStockNumber", Nothing)
@@ -118,7 +118,7 @@ Namespace Global.Brinofen.BusinessObjects
             UnitsToDisplay = MxDataUtility.TryGetValueFromReader(Of Integer)(reader, "UnitsToDisplay", Nothing)
             PurchaseUnit = MxDataUtility.TryGetValueFromReader(Of String)(reader, "PurchaseUnit", Nothing)
             StockTakeUnit1 = MxDataUtility.TryGetValueFromReader(Of String)(reader, "StockTakeUnit1", Nothing)
-            StocktakeUnit1ID = MxDataUtility.TryGetValueFromReader(Of Short)(reader, "StocktakeUnit1ID", Nothing)
+            StocktakeUnit1ID = MxDataUtility.TryGetValueFromReader(Of Short?)(reader, "StocktakeUnit1ID", Nothing)
             ReportingUnit = MxDataUtility.TryGetValueFromReader(Of String)(reader, "ReportingUnit", Nothing)
             ReportingUnitID = MxDataUtility.TryGetValueFromReader(Of Short?)(reader, "ReportingUnitID", Nothing)
             SafetyStockNumber = MxDataUtility.TryGetValueFromReader(Of Decimal)(reader, "SafetyStockNumber", Nothing)

@@ -35,9 +35,9 @@ Namespace Global.Brinofen.BusinessObjects
             RecordType = CType([Enum].Parse(GetType(RecipeRecordType), recordTypeName), RecipeRecordType)
             Select Case RecordType
                 Case RecipeRecordType.BOM
-                    BOM = New BOMImport(values)
+                    BOM = New BOMImport(Me, Field(Of String)("RecordHash"), Records("BOMItems"))
                 Case RecipeRecordType.Combo
-                    Combo = New ComboImport(values)
+                    Combo = New ComboImport(Me, Field(Of String)("RecordHash"), Records("ComboItems"))
                 Case RecipeRecordType.SalesItemLinkedItem
                     StandardLinkedItem = New StandardLinkedItemImport(Me) With {
                         .ItemCode = Field(Of String)("LinkedItemCode"), .SalesUnit = Field(Of String)("SalesUnit"), .InventoryUnit = Field(Of String)("InventoryUnit")}

@@ -20,7 +20,7 @@ Namespace Global.Brinofen.BusinessObjects
         Public Property SalesItemID As Long
         Public Property InventoryLink As String
         Public Property InventoryLinkID As Long
-        Public Property ItemClassID As Long
+        Public Property ItemClassID As Long?
         Public Property RecipeImportHash As String
         Public Property BaseCost As Decimal
         Public Property WastageCost As Decimal
@@ -39,7 +39,7 @@ Namespace Global.Brinofen.BusinessObjects
         Public Property Brand_Make As String
         Public Property Flavour_Model As String
         Public Property ItemSize As String
-        Public Property BrandID As Long
+        Public Property BrandID As Long?
 
         Public Sub New()
         End Sub
@@ -49,7 +49,7 @@ Namespace Global.Brinofen.BusinessObjects
             SalesItemID = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "SalesItemID", Nothing)
             InventoryLink = MxDataUtility.TryGetValueFromReader(Of String)(reader, "InventoryLink", Nothing)
             InventoryLinkID = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "InventoryLinkID", Nothing)
-            ItemClassID = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "ItemClassID", Nothing)
+            ItemClassID = MxDataUtility.TryGetValueFromReader(Of Long?)(reader, "ItemClassID", Nothing)
             RecipeImportHash = MxDataUtility.TryGetValueFromReader(Of String)(reader, "RecipeImportHash", Nothing)
             BaseCost = MxDataUtility.TryGetValueFromReader(Of Decimal)(reader, "BaseCost", Nothing)
             WastageCost = MxDataUtility.TryGetValueFromReader(Of Decimal)(reader, "WastageCost", Nothing)
@@ -68,7 +68,7 @@ Namespace Global.Brinofen.BusinessObjects
             Brand_Make = MxDataUtility.TryGetValueFromReader(Of String)(reader, "Brand_Make", Nothing)
             Flavour_Model = MxDataUtility.TryGetValueFromReader(Of String)(reader, "Flavour_Model", Nothing)
             ItemSize = MxDataUtility.TryGetValueFromReader(Of String)(reader, "ItemSize", Nothing)
-            BrandID = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "BrandID", Nothing)
+            BrandID = MxDataUtility.TryGetValueFromReader(Of Long?)(reader, "BrandID", Nothing)
         End Sub
 
     End Class

@@ -9,7 +9,7 @@ Namespace Global.Brinofen.BusinessObjects
         Public Property PosDepartmentCode As String
         Public Property SortCode As String
         Public Property Status As String
-        Public Property SalesItemDeptID As Long
+        Public Property SalesItemDeptID As Long?
         Public Property FromUnitName As String
         Public Property FromUnitDescription As String
         Public Property ToUnitName As String

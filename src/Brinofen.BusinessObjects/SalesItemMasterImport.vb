@@ -7,16 +7,16 @@ Namespace Global.Brinofen.BusinessObjects
         Public Property ProductCostClassificationDescription As String
         Public Property ItemType As String
         Public Property GroupName As String
-        Public Property ItemGroupID As Long
+        Public Property ItemGroupID As Long?
         Public Property DepartmentName As String
-        Public Property ItemDepartmentID As Long
+        Public Property ItemDepartmentID As Long?
         Public Property CategoryName As String
-        Public Property ItemCategoryID As Long
+        Public Property ItemCategoryID As Long?
         Public Property UomExist As Boolean
         Public Property SellingUOM As String
         Public Property SellingAmount As Decimal
         Public Property Brand As String
-        Public Property BrandID As Long
+        Public Property BrandID As Long?
         Public Property ItemCode As String
         Public Property Description As String
         Public Property UnitSellingPrice As Decimal

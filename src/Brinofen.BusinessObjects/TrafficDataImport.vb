@@ -1,3 +1,5 @@
+Imports MMS.Utilities
+
 Namespace Global.Brinofen.BusinessObjects
 
     Public Class TrafficDataImport
@@ -15,6 +17,14 @@ Namespace Global.Brinofen.BusinessObjects
             BusinessDay = Field(Of DateTime)("BusinessDay")
             ReadingMinutes = Field(Of Integer)("ReadingMinutes")
             TrafficCount = Field(Of Integer)("TrafficCount")
+        End Sub
+
+        Public Sub New(ByVal reader As IDataReader, Optional ByVal includeLinkedObjectData As Boolean = False)
+            MyBase.New(Nothing)
+            EntityID = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "EntityID", Nothing)
+            BusinessDay = MxDataUtility.TryGetValueFromReader(Of DateTime)(reader, "BusinessDay", Nothing)
+            ReadingMinutes = MxDataUtility.TryGetValueFromReader(Of Integer)(reader, "ReadingMinutes", Nothing)
+            TrafficCount = MxDataUtility.TryGetValueFromReader(Of Integer)(reader, "TrafficCount", Nothing)
         End Sub
 
     End Class

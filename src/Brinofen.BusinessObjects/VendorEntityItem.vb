@@ -2,7 +2,7 @@ Namespace Global.Brinofen.BusinessObjects
 
     Public Class VendorEntityItem
 
-        Public Property ItemID As Long?
+        Public Property ItemID As Long
         Public Property PurchaseUnit As String
         Public Property PurchasePrice As Decimal
         Public Property VendorID As Long?
@@ -14,16 +14,16 @@ Namespace Global.Brinofen.BusinessObjects
         Public Property UpdateEntityItemStockTakeInner As Boolean
         Public Property UpdateEntityItemPerformStockCount As Boolean
         Public Property EntityID As Long
-        Public Property StandardOrderQty As Decimal
+        Public Property StandardOrderQty As Double
         Public Property OrderRatio As Decimal
         Public Property PerformStockCount As Boolean
         Public Property StockCountUnit2ID As Long
         Public Property StockCountUnit2Name As String
-        Public Property UpdateWithLastPurchasePrice As Boolean
+        Public Property UpdateWithLastPurchasePrice As Byte
         Public Property MaxOrderQty As Decimal
         Public Property MinOrderQty As Decimal
-        Public Property IntroductionDate As DateTime
-        Public Property DiscontinueDate As DateTime
+        Public Property IntroductionDate As Date?
+        Public Property DiscontinueDate As Date?
         Public Property DiscontinueDateOverrideEnabled As Boolean
         Public Property RestrictedOrder As Integer
         Public Property DiscontinueDateOverridden As Boolean

@@ -1,6 +1,6 @@
 Imports Brinofen.BusinessObjects
 
-''' <summary>Recipe file: RecordType (BOM, Combo, SalesItemLinkedItem, SalesItemLinkedClass, SalesItem), ItemCode, LinkedItemCode, LinkedClassCode, SalesUnit, InventoryUnit, RecordHash, then (XML) the recipe lines.</summary>
+''' <summary>Recipe file: RecordType (BOM, Combo, SalesItemLinkedItem, SalesItemLinkedClass, SalesItem), ItemCode, LinkedItemCode, LinkedClassCode, SalesUnit, InventoryUnit, RecordHash, then (XML) the recipe lines, BOM components and combo items.</summary>
 Public Class RecipeImportMapProvider
     Inherits ImportMapBaseProvider
 
@@ -45,6 +45,22 @@ Public Class RecipeImportMapProvider
             .Append("      <Classification MapsTo=""Classification"" NodeType=""Element"" ElementType=""Simple"" DataType=""String"" />")
             .Append("      <WastePercentage MapsTo=""WastePercentage"" NodeType=""Element"" ElementType=""Simple"" DataType=""String"" />")
             .Append("   </RecipeItems>")
+            .Append("   <BOMItems MapsTo=""BOMItems"" NodeType=""Element"" ElementType=""Complex"" DataType=""List (Of BOMItemImport)"">")
+            .Append("      <ItemCode MapsTo=""ItemCode"" NodeType=""Element"" ElementType=""Simple"" DataType=""String"" />")
+            .Append("      <RecipeUOM MapsTo=""RecipeUOM"" NodeType=""Element"" ElementType=""Simple"" DataType=""String"" />")
+            .Append("      <InventoryUnit MapsTo=""InventoryUnit"" NodeType=""Element"" ElementType=""Simple"" DataType=""String"" />")
+            .Append("      <Quantity MapsTo=""Quantity"" NodeType=""Element"" ElementType=""Simple"" DataType=""String"" />")
+            .Append("      <WastePercentage MapsTo=""WastePercentage"" NodeType=""Element"" ElementType=""Simple"" DataType=""String"" />")
+            .Append("      <Classification MapsTo=""Classification"" NodeType=""Element"" ElementType=""Simple"" DataType=""String"" />")
+            .Append("      <ZoneID MapsTo=""ZoneID"" NodeType=""Element"" ElementType=""Simple"" DataType=""String"" />")
+            .Append("      <ServiceTypeID MapsTo=""ServiceTypeID"" NodeType=""Element"" ElementType=""Simple"" DataType=""String"" />")
+            .Append("   </BOMItems>")
+            .Append("   <ComboItems MapsTo=""ComboItems"" NodeType=""Element"" ElementType=""Complex"" DataType=""List (Of ComboItemImport)"">")
+            .Append("      <SalesItemCode MapsTo=""SalesItemCode"" NodeType=""Element"" ElementType=""Simple"" DataType=""String"" />")
+            .Append("      <Quantity MapsTo=""Quantity"" NodeType=""Element"" ElementType=""Simple"" DataType=""String"" />")
+            .Append("      <ZoneID MapsTo=""ZoneID"" NodeType=""Element"" ElementType=""Simple"" DataType=""String"" />")
+            .Append("      <ServiceTypeID MapsTo=""ServiceTypeID"" NodeType=""Element"" ElementType=""Simple"" DataType=""String"" />")
+            .Append("   </ComboItems>")
             .Append("</Recipe>")
         End With
         mapping.LoadXml(xmlmapping.ToString())
@@ -69,6 +85,11 @@ Public Class RecipeImportMapProvider
             Next
         Else
             record.ItemID = AdjustmentImportHelper.FindSalesItemId(record.ItemCode)
+        End If
+        If record.Combo IsNot Nothing Then
+            For Each comboItem As ComboItemImport In record.Combo.ComboItems
+                comboItem.SalesItemID = AdjustmentImportHelper.FindSalesItemId(comboItem.SalesItemCode)
+            Next
         End If
         If record.StandardLinkedItem IsNot Nothing Then record.StandardLinkedItem.ItemID = ItemService.GetItemIDByItemCode(record.StandardLinkedItem.ItemCode)
         If record.SalesItemRecipe IsNot Nothing Then
