@@ -643,6 +643,15 @@ Public Class InventoryItemMasterImportProvider
     End If
   End Function
 
+  ' Status flags that GetStatusValue and the settings give as 0 or 1, kept as Boolean? or Boolean.
+  Private Function UpdateValue(ByRef oldValue As Boolean?, ByVal newValue As Byte) As Boolean
+    Return UpdateValue(oldValue, CType(newValue <> 0, Boolean?))
+  End Function
+
+  Private Function UpdateValue(ByRef oldValue As Boolean, ByVal newValue As Byte) As Boolean
+    Return UpdateValue(oldValue, newValue <> 0)
+  End Function
+
   Private Function UpdateValue(ByRef oldValue As Byte, ByVal newValue As Byte) As Boolean
     If oldValue = newValue Then
       Return False

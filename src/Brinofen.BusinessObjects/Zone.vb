@@ -4,7 +4,7 @@ Namespace Global.Brinofen.BusinessObjects
 
     Public Class Zone
 
-        Public Property ZoneId As Long
+        Public Property ZoneId As Integer
         Public Property Zone As String
         Public Property ZoneType As String
         Public Property ZoneTypeId As Long
@@ -13,7 +13,7 @@ Namespace Global.Brinofen.BusinessObjects
         Public Sub New()
         End Sub
 
-        Public Sub New(ByVal zoneId As Long, ByVal zone As String, ByVal zoneType As String, ByVal zoneTypeId As Long, ByVal description As String)
+        Public Sub New(ByVal zoneId As Integer, ByVal zone As String, ByVal zoneType As String, ByVal zoneTypeId As Long, ByVal description As String)
             Me.ZoneId = zoneId
             Me.Zone = zone
             Me.ZoneType = zoneType
@@ -22,7 +22,7 @@ Namespace Global.Brinofen.BusinessObjects
         End Sub
 
         Public Sub New(ByVal reader As IDataReader, Optional ByVal includeLinkedObjectData As Boolean = False)
-            ZoneId = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "ZoneId", Nothing)
+            ZoneId = MxDataUtility.TryGetValueFromReader(Of Integer)(reader, "ZoneId", Nothing)
             Zone = MxDataUtility.TryGetValueFromReader(Of String)(reader, "Zone", Nothing)
             ZoneType = MxDataUtility.TryGetValueFromReader(Of String)(reader, "ZoneType", Nothing)
             ZoneTypeId = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "ZoneTypeId", Nothing)

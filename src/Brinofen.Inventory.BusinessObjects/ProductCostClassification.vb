@@ -4,6 +4,7 @@ Namespace Global.Brinofen.Inventory.BusinessObjects
 
         Public Property Name As String
         Public Property Description As String
+        Public Property SalesItemProductCostClassifications As New List(Of SalesItemProductCostClassification)
 
         Public Sub New()
         End Sub
