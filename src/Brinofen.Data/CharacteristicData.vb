@@ -67,6 +67,32 @@ Namespace Global.Brinofen.Data
             Optional ByVal transaction As SqlTransaction = Nothing) As Integer
             Return DataUtility.ExecuteNonQuery("qryRENVATECSalesItemCharacteristic_Insert", {New SqlParameter("@salesItemID", salesItemID), New SqlParameter("@characteristicValueID", characteristicValueID)}, Nothing, transaction)
         End Function
+
+        Public Shared Function qryRENVATECEntityCharacteristic_DeleteByEntityID(
+            ByVal entityID As Long,
+            Optional ByVal transaction As SqlTransaction = Nothing) As Integer
+            Return DataUtility.ExecuteNonQuery("qryRENVATECEntityCharacteristic_DeleteByEntityID", {New SqlParameter("@entityID", entityID)}, Nothing, transaction)
+        End Function
+
+        Public Shared Function qryRENVATECEntityCharacteristic_Insert(
+            ByVal entityID As Long,
+            ByVal characteristicValueID As Integer,
+            Optional ByVal transaction As SqlTransaction = Nothing) As Integer
+            Return DataUtility.ExecuteNonQuery("qryRENVATECEntityCharacteristic_Insert", {New SqlParameter("@entityID", entityID), New SqlParameter("@characteristicValueID", characteristicValueID)}, Nothing, transaction)
+        End Function
+
+        Public Shared Function qryRENVATECItemCharacteristic_DeleteByItemID(
+            ByVal itemID As Long,
+            Optional ByVal transaction As SqlTransaction = Nothing) As Integer
+            Return DataUtility.ExecuteNonQuery("qryRENVATECItemCharacteristic_DeleteByItemID", {New SqlParameter("@itemID", itemID)}, Nothing, transaction)
+        End Function
+
+        Public Shared Function qryRENVATECItemCharacteristic_Insert(
+            ByVal itemID As Long,
+            ByVal characteristicValueID As Integer,
+            Optional ByVal transaction As SqlTransaction = Nothing) As Integer
+            Return DataUtility.ExecuteNonQuery("qryRENVATECItemCharacteristic_Insert", {New SqlParameter("@itemID", itemID), New SqlParameter("@characteristicValueID", characteristicValueID)}, Nothing, transaction)
+        End Function
     End Class
 
 End Namespace

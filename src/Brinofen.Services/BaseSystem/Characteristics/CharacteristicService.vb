@@ -55,11 +55,24 @@ Namespace BaseSystem.Characteristics
 
         ''' <summary>The sales item ends up with exactly the characteristic values listed.</summary>
         Public Shared Sub UpdateSalesItemCharacteristics(ByVal salesItemID As Long, ByVal characteristicValueIDs As List(Of Integer))
+            ReplaceCharacteristics(salesItemID, characteristicValueIDs, AddressOf CharacteristicData.qryRENVATECSalesItemCharacteristic_DeleteBySalesItemID, AddressOf CharacteristicData.qryRENVATECSalesItemCharacteristic_Insert)
+        End Sub
+
+        Public Shared Sub UpdateEntityCharacteristics(ByVal entityID As Long, ByVal characteristicValueIDs As List(Of Integer))
+            ReplaceCharacteristics(entityID, characteristicValueIDs, AddressOf CharacteristicData.qryRENVATECEntityCharacteristic_DeleteByEntityID, AddressOf CharacteristicData.qryRENVATECEntityCharacteristic_Insert)
+        End Sub
+
+        Public Shared Sub UpdateItemCharacteristics(ByVal itemID As Long, ByVal characteristicValueIDs As List(Of Integer))
+            ReplaceCharacteristics(itemID, characteristicValueIDs, AddressOf CharacteristicData.qryRENVATECItemCharacteristic_DeleteByItemID, AddressOf CharacteristicData.qryRENVATECItemCharacteristic_Insert)
+        End Sub
+
+        Private Shared Sub ReplaceCharacteristics(ByVal ownerID As Long, ByVal characteristicValueIDs As List(Of Integer),
+                                                  ByVal deleteAll As Func(Of Long, SqlTransaction, Integer), ByVal insert As Func(Of Long, Integer, SqlTransaction, Integer))
             Dim transaction As SqlTransaction = DataUtility.BeginTransaction()
             Try
-                CharacteristicData.qryRENVATECSalesItemCharacteristic_DeleteBySalesItemID(salesItemID, transaction)
+                deleteAll(ownerID, transaction)
                 For Each valueID In characteristicValueIDs.Distinct()
-                    CharacteristicData.qryRENVATECSalesItemCharacteristic_Insert(salesItemID, valueID, transaction)
+                    insert(ownerID, valueID, transaction)
                 Next
                 DataUtility.CommitTransaction(transaction)
             Catch
