@@ -4,15 +4,21 @@ Namespace Global.Brinofen.BusinessObjects
     <Serializable()>
     Public Class BOMImport
 
-        Public Property RecordNumber As Integer
+        Private ReadOnly _record As RecipeImport
+
         Public Property RecordHash As String
         Public Property BOMItems As New List(Of BOMItemImport)
 
-        ''' <summary>Read from a recipe record's fields; BOMItems is a nested list of records.</summary>
-        Public Sub New(ByVal values As IDictionary)
-            RecordHash = TryCast(If(values.Contains("RecordHash"), values("RecordHash"), Nothing), String)
-            Dim items = TryCast(If(values.Contains("BOMItems"), values("BOMItems"), Nothing), List(Of Dictionary(Of String, Object)))
-            If items IsNot Nothing Then BOMItems.AddRange(items.Select(Function(v) New BOMItemImport(v)))
+        Public ReadOnly Property RecordNumber As Integer
+            Get
+                Return _record.RecordNumber
+            End Get
+        End Property
+
+        Public Sub New(ByVal record As RecipeImport, ByVal recordHash As String, ByVal items As List(Of Dictionary(Of String, Object)))
+            _record = record
+            Me.RecordHash = recordHash
+            BOMItems.AddRange(items.Select(Function(x) New BOMItemImport(x)))
         End Sub
 
     End Class

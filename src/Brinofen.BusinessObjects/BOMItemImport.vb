@@ -15,13 +15,14 @@ Namespace Global.Brinofen.BusinessObjects
         Public Property ServiceTypeID As Integer?
 
         Public Sub New(ByVal values As Dictionary(Of String, Object))
-            Dim value As Object = Nothing
-            If values.TryGetValue("ItemCode", value) Then ItemCode = CStr(value)
-            If values.TryGetValue("RecipeUOM", value) Then RecipeUOM = CStr(value)
-            If values.TryGetValue("InventoryUnit", value) Then InventoryUnit = CStr(value)
-            If values.TryGetValue("Quantity", value) Then Quantity = CDec(value)
-            If values.TryGetValue("WastePercentage", value) Then WastePercentage = CDec(value)
-            If values.TryGetValue("Classification", value) Then Classification = CStr(value)
+            ItemCode = ComboItemImport.Value(values, "ItemCode")
+            RecipeUOM = ComboItemImport.Value(values, "RecipeUOM")
+            InventoryUnit = ComboItemImport.Value(values, "InventoryUnit")
+            Quantity = CDec(If(ComboItemImport.Value(values, "Quantity"), 0))
+            WastePercentage = CDec(If(ComboItemImport.Value(values, "WastePercentage"), 0))
+            Classification = ComboItemImport.Value(values, "Classification")
+            ZoneID = ComboItemImport.IntValue(values, "ZoneID")
+            ServiceTypeID = ComboItemImport.IntValue(values, "ServiceTypeID")
         End Sub
 
     End Class

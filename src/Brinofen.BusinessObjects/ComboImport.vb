@@ -4,15 +4,21 @@ Namespace Global.Brinofen.BusinessObjects
     <Serializable()>
     Public Class ComboImport
 
-        Public Property RecordNumber As Integer
+        Private ReadOnly _record As RecipeImport
+
         Public Property RecordHash As String
         Public Property ComboItems As New List(Of ComboItemImport)
 
-        ''' <summary>Read from a recipe record's fields; ComboItems is a nested list of records.</summary>
-        Public Sub New(ByVal values As IDictionary)
-            RecordHash = TryCast(If(values.Contains("RecordHash"), values("RecordHash"), Nothing), String)
-            Dim items = TryCast(If(values.Contains("ComboItems"), values("ComboItems"), Nothing), List(Of Dictionary(Of String, Object)))
-            If items IsNot Nothing Then ComboItems.AddRange(items.Select(Function(v) New ComboItemImport(v)))
+        Public ReadOnly Property RecordNumber As Integer
+            Get
+                Return _record.RecordNumber
+            End Get
+        End Property
+
+        Public Sub New(ByVal record As RecipeImport, ByVal recordHash As String, ByVal items As List(Of Dictionary(Of String, Object)))
+            _record = record
+            Me.RecordHash = recordHash
+            ComboItems.AddRange(items.Select(Function(x) New ComboItemImport(x)))
         End Sub
 
     End Class

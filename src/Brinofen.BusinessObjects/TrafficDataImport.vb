@@ -1,3 +1,5 @@
+Imports MMS.Utilities
+
 Namespace Global.Brinofen.BusinessObjects
 
     Public Class TrafficDataImport
@@ -17,10 +19,12 @@ Namespace Global.Brinofen.BusinessObjects
             TrafficCount = Field(Of Integer)("TrafficCount")
         End Sub
 
-        ''' <summary>A stored traffic row, read by column name like an import record.</summary>
         Public Sub New(ByVal reader As IDataReader, Optional ByVal includeLinkedObjectData As Boolean = False)
-            Me.New(Enumerable.Range(0, reader.FieldCount).ToDictionary(Function(i) reader.GetName(i), Function(i) reader.GetValue(i)))
-            EntityID = Field(Of Long)("EntityID")
+            MyBase.New(Nothing)
+            EntityID = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "EntityID", Nothing)
+            BusinessDay = MxDataUtility.TryGetValueFromReader(Of DateTime)(reader, "BusinessDay", Nothing)
+            ReadingMinutes = MxDataUtility.TryGetValueFromReader(Of Integer)(reader, "ReadingMinutes", Nothing)
+            TrafficCount = MxDataUtility.TryGetValueFromReader(Of Integer)(reader, "TrafficCount", Nothing)
         End Sub
 
     End Class

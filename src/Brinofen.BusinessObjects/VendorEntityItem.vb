@@ -22,8 +22,8 @@ Namespace Global.Brinofen.BusinessObjects
         Public Property UpdateWithLastPurchasePrice As Byte
         Public Property MaxOrderQty As Decimal
         Public Property MinOrderQty As Decimal
-        Public Property IntroductionDate As DateTime?
-        Public Property DiscontinueDate As DateTime?
+        Public Property IntroductionDate As Date?
+        Public Property DiscontinueDate As Date?
         Public Property DiscontinueDateOverrideEnabled As Boolean
         Public Property RestrictedOrder As Integer
         Public Property DiscontinueDateOverridden As Boolean

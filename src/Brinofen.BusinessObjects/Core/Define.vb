@@ -1,6 +1,6 @@
 Namespace Global.Brinofen.BusinessObjects.Core
 
-    ''' <summary>Codes written into data import audit lines, numbered like ImportService's import enums.</summary>
+    ''' <summary>The enterprise order import's codes for its audit lines.</summary>
     Public NotInheritable Class Define
 
         Public Enum AuditActionType
