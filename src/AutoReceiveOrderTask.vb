@@ -44,7 +44,7 @@ Public Class AutoReceiveOrderTask
 
         Dim storeTime As DateTime = _entityService.GetLocalEntityTime(queueTask.EntityID)
 
-        Dim s As TransactionSupplyOrder = _transactionSupplyOrderService.GetById(queueTask.LongKey.Value)
+        Dim s As Ordering.BusinessObjects.Ordering.TransactionSupplyOrder = _transactionSupplyOrderService.GetById(queueTask.LongKey.Value)
 
         ' Orders already received, closed or cancelled are left as they are, so a late-running
         ' task never receives them a second time.
@@ -81,7 +81,7 @@ Public Class AutoReceiveOrderTask
 
     Public Function GetTaskExecutionTime(queueTask As TaskQueueMessage) As DateTime Implements IEventDrivenTask.GetTaskExecutionTime
 
-        Dim order As TransactionSupplyOrder = _transactionSupplyOrderService.GetById(queueTask.LongKey.Value)
+        Dim order As Ordering.BusinessObjects.Ordering.TransactionSupplyOrder = _transactionSupplyOrderService.GetById(queueTask.LongKey.Value)
 
         ' Built in store local time and then converted to server time: a required time of 09:00
         ' with a 90-minute delay gives 10:30 store time. The order must have a required date, or

@@ -4,6 +4,7 @@ Namespace Global.Brinofen.BusinessObjects
 
     Public Class TransactionSalesOrder
 
+        Public Property Id As Long
         Public Property CustomSortByField As Integer
         Public Property CustomerSortDirection As Integer
         Public Property sStatus As Integer
@@ -14,6 +15,7 @@ Namespace Global.Brinofen.BusinessObjects
         End Sub
 
         Public Sub New(ByVal reader As IDataReader, Optional ByVal includeLinkedObjectData As Boolean = False)
+            Id = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "TransactionSalesOrderID", Nothing)
             CustomSortByField = MxDataUtility.TryGetValueFromReader(Of Integer)(reader, "CustomSortByField", Nothing)
             CustomerSortDirection = MxDataUtility.TryGetValueFromReader(Of Integer)(reader, "CustomerSortDirection", Nothing)
             sStatus = MxDataUtility.TryGetValueFromReader(Of Integer)(reader, "sStatus", Nothing)

@@ -5,7 +5,7 @@ Imports Brinofen.Ordering.BusinessObjects.Ordering
 
 Namespace Global.Brinofen.Ordering.Services.Interfaces
     Public Interface ITransactionSupplyOrderService
-        Function GetById(transactionSupplyOrderId As Long) As TransactionSupplyOrder
+        Function GetById(transactionSupplyOrderId As Long) As Global.Brinofen.Ordering.BusinessObjects.Ordering.TransactionSupplyOrder
         Function CheckNonReceivedItemsExists(entityId As Long, range As DateTimeRange) As IEnumerable(Of String)
         Function CheckNonInvoicedOrdersExists(entityId As Long, range As DateTimeRange) As IEnumerable(Of String)
     End Interface

@@ -107,8 +107,9 @@ Public Class TransactionSupplyOrderService
         TransactionSupplyOrderData.qryMMSTransactionSupplyOrder_ShippingConfirmation(order.Id, order.InvoiceNumber, updateStatus)
     End Sub
 
-    Public Function GetById(ByVal transactionSupplyOrderId As Long) As TransactionSupplyOrder Implements Global.Brinofen.Ordering.Services.Interfaces.ITransactionSupplyOrderService.GetById
-        Return GetSupplyOrder(transactionSupplyOrderId)
+    Public Function GetById(ByVal transactionSupplyOrderId As Long) As Global.Brinofen.Ordering.BusinessObjects.Ordering.TransactionSupplyOrder Implements Global.Brinofen.Ordering.Services.Interfaces.ITransactionSupplyOrderService.GetById
+        Dim order = GetSupplyOrder(transactionSupplyOrderId)
+        Return If(order Is Nothing, Nothing, New Global.Brinofen.Ordering.BusinessObjects.Ordering.TransactionSupplyOrder(order))
     End Function
 
     ''' <summary>Ticket numbers of the store's orders in the range with lines still not received.</summary>
