@@ -8,6 +8,7 @@ Namespace Global.Brinofen.BusinessObjects
             End Get
         End Property
 
+        Public Property TransactionEntityFeeSummaryID As Long
         Public Property EntityId As Long?
         Public Property EntityFeeID As Long
         Public Property Title As String = String.Empty

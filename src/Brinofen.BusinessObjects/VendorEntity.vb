@@ -4,6 +4,7 @@ Namespace Global.Brinofen.BusinessObjects
 
         Public Property AutoReceiveDelayMinutes As Integer?
         Public Property OrderItemCode As String
+        Public Property AutoClearBackorders As Boolean
 
         Public Sub New()
         End Sub

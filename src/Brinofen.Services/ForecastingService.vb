@@ -28,9 +28,7 @@ Public Class ForecastingService
         projections = New SalesProjectionList
         Using reader As IDataReader = ForecastingData.qryMMSForecast_ListProjections_Reader(entityId, startDate, endDate, interval, measureList, Ids(salesItemIds), Ids(itemIds),
                                                                                             filter, byServiceType, getCurrentDayActualSales, forecastOnly, brandId)
-            While reader.Read()
-                projections.Add(New SalesProjection(reader))
-            End While
+            projections.AddRange(Data.RepositoryMapper.ReadList(Of List(Of SalesProjection))(reader))
         End Using
         If cache IsNot Nothing Then
             SyncLock cache

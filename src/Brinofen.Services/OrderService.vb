@@ -13,21 +13,21 @@ Public Class OrderService
     ''' <summary>The trackers of the orders scheduled (by their workflow tasks) to be placed on the day.</summary>
     Public Shared Function GetScheduledOrdersForDay(ByVal day As Date) As ScheduledOrderTrackerCollection
         Using reader As IDataReader = OrderData.qryMMSScheduledOrderTracker_ListForDay_Reader(day.Date)
-            Return New ScheduledOrderTrackerCollection(reader)
+            Return Data.RepositoryMapper.ReadList(Of ScheduledOrderTrackerCollection)(reader)
         End Using
     End Function
 
     ''' <summary>The delivery tasks (RENVATECActionItemInstance) that fall on the day.</summary>
     Public Shared Function GetScheduledDeliveriesForDay(ByVal day As Date) As ActionItemInstanceList
         Using reader As IDataReader = OrderData.qryRENVATECActionItemInstance_ListDeliveriesForDay_Reader(day.Date)
-            Return New ActionItemInstanceList(reader)
+            Return Data.RepositoryMapper.ReadList(Of ActionItemInstanceList)(reader)
         End Using
     End Function
 
     ''' <summary>The RENVATECTransactionSupplyOrder row as a simple order, or Nothing.</summary>
     Public Shared Function GetSimpleOrder(ByVal transactionSupplyOrderId As Long) As SimpleOrder
         Using reader As IDataReader = OrderData.qryRENVATECTransactionSupplyOrder_GetSimpleOrder_Reader(transactionSupplyOrderId)
-            Return If(reader.Read(), New SimpleOrder(reader), Nothing)
+            Return Data.RepositoryMapper.ReadObject(Of SimpleOrder)(reader)
         End Using
     End Function
 

@@ -11,9 +11,7 @@ Public Class TransactionReceiveLogService
     Public Function ListReturnForReverse(ByVal transactionSupplyOrderDetailId As Long) As IEnumerable(Of TransactionReceiveLog) Implements Global.Brinofen.Ordering.Services.Interfaces.ITransactionReceiveLogService.ListReturnForReverse
         Dim logs As New List(Of TransactionReceiveLog)
         Using reader As IDataReader = TransactionSupplyOrderData.qryMMSTransactionReceiveLog_ListReturnForReverse_Reader(transactionSupplyOrderDetailId)
-            While reader.Read()
-                logs.Add(New TransactionReceiveLog(reader))
-            End While
+            logs.AddRange(Data.RepositoryMapper.ReadList(Of List(Of TransactionReceiveLog))(reader))
         End Using
         Return logs
     End Function

@@ -8,9 +8,7 @@ Public Class ProductionService
     Public Shared Function GetByFulfillmentOrderID(ByVal transactionFulfillmentOrderId As Long, Optional ByVal transaction As SqlTransaction = Nothing) As List(Of ProductionOrder)
         Dim orders As New List(Of ProductionOrder)
         Using reader As IDataReader = ProductionData.qryMMSTransactionProductionOrder_ListByFulfillmentOrderID_Reader(transactionFulfillmentOrderId, transaction)
-            While reader.Read()
-                orders.Add(New ProductionOrder(reader))
-            End While
+            orders.AddRange(Data.RepositoryMapper.ReadList(Of List(Of ProductionOrder))(reader))
         End Using
         Return orders
     End Function

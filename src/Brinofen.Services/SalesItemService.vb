@@ -103,7 +103,7 @@ Public Class SalesItemService
 
     Public Function GetById(ByVal salesItemId As Long) As Global.Brinofen.Inventory.BusinessObjects.SalesItem Implements Global.Brinofen.Inventory.Services.Interfaces.ISalesItemService.GetById
         Using reader As IDataReader = SalesItemData.qryMMSSalesItem_GetByID_Reader(salesItemId, Nothing)
-            Return If(reader.Read(), New Global.Brinofen.Inventory.BusinessObjects.SalesItem(reader), Nothing)
+            Return Data.RepositoryMapper.ReadObject(Of Global.Brinofen.Inventory.BusinessObjects.SalesItem)(reader)
         End Using
     End Function
 

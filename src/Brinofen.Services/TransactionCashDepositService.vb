@@ -61,9 +61,7 @@ Public Class TransactionCashDepositService
     Public Shared Function ListByEntityIDTradingDayUsingType(ByVal entityId As Long, ByVal closeDate As Date, ByVal isElectronicStock As Boolean) As IList(Of TransactionCashDepositSummary)
         Dim summaries As New List(Of TransactionCashDepositSummary)
         Using reader As IDataReader = TransactionCashDepositData.qryMMSTransactionCashDeposit_ListByEntityIDTradingDayUsingType_Reader(entityId, closeDate, isElectronicStock)
-            While reader.Read()
-                summaries.Add(New TransactionCashDepositSummary(reader))
-            End While
+            summaries.AddRange(Data.RepositoryMapper.ReadList(Of List(Of TransactionCashDepositSummary))(reader))
         End Using
         Return summaries
     End Function
@@ -186,7 +184,7 @@ Public Class TransactionCashDepositService
     Private Shared Function GetShift(ByVal mxShiftId As Long, ByVal entityId As Long, ByVal transaction As SqlTransaction) As MxShift
         Dim shift = DayShiftMarkerService.GetByShiftID(mxShiftId, transaction)
         If shift Is Nothing OrElse shift.EntityID <> entityId Then
-            Throw New MxException(String.Format("Failed to find a matching shift for MxShiftId [{0}] and EntityId [{1}]", mxShiftId, entityId))
+            Throw New RENVATEC.Utilities.MxException(String.Format("Failed to find a matching shift for MxShiftId [{0}] and EntityId [{1}]", mxShiftId, entityId))
         End If
         Return shift
     End Function

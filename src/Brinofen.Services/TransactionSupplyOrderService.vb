@@ -84,7 +84,7 @@ Public Class TransactionSupplyOrderService
         Dim cancelled = TransactionSupplyOrderData.qryMMSTransactionSupplyOrder_Cancel(transactionSupplyOrderId, currentUser.FullName, transaction) > 0
         If cancelled AndAlso audit Then
             AuditService.Audit(New AuditableItem(AuditService.GetStandardAuditItem(AuditItem.AuditCategory.Ordering, AuditItem.AuditEvent.Ordering_OrderBatchCancelled, "Supply order cancelled",
-                String.Format("Supply order {0} cancelled by {1}", transactionSupplyOrderId, currentUser.FullName), CInt(order.EntityID), transaction), transaction), False, transaction)
+                String.Format("Supply order {0} cancelled by {1}", transactionSupplyOrderId, currentUser.FullName), CInt(order.EntityID), transaction), Nothing), False, transaction)
         End If
         Return cancelled
     End Function

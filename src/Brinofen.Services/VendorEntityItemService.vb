@@ -11,9 +11,7 @@ Public Class VendorEntityItemService
     Private Shared Function ToList(ByVal reader As IDataReader) As VendorEntityItemList
         Dim list As New VendorEntityItemList
         Using reader
-            While reader.Read()
-                list.Add(New VendorEntityItem(reader))
-            End While
+            list.AddRange(Data.RepositoryMapper.ReadList(Of List(Of VendorEntityItem))(reader))
         End Using
         Return list
     End Function
@@ -52,9 +50,7 @@ Public Class VendorEntityItemService
     Public Shared Function ListEntityItemStatus(ByVal vendorId As Long, ByVal entityId As Long, ByVal entityTime As Date, ByVal userHasOverridePermission As Boolean) As BusinessObjects.ProductManager.VendorEntityItemStatusList
         Dim list As New BusinessObjects.ProductManager.VendorEntityItemStatusList
         Using reader As IDataReader = VendorEntityItemData.qryMMSVendorEntityItem_ListEntityItemStatus_Reader(vendorId, entityId, entityTime, userHasOverridePermission)
-            While reader.Read()
-                list.Add(New BusinessObjects.ProductManager.VendorEntityItemStatus(reader))
-            End While
+            list.AddRange(Data.RepositoryMapper.ReadList(Of List(Of BusinessObjects.ProductManager.VendorEntityItemStatus))(reader))
         End Using
         Return list
     End Function
@@ -63,9 +59,7 @@ Public Class VendorEntityItemService
     Public Shared Function ListForForecastedOrder(ByVal entityId As Long, ByVal vendorId As Long, ByVal orderClassId As Integer, ByVal endDate As Date, Optional ByVal transaction As SqlTransaction = Nothing) As SimpleOrderItemList
         Dim list As New SimpleOrderItemList
         Using reader As IDataReader = VendorEntityItemData.qryMMSVendorEntityItem_ListForForecastedOrder_Reader(entityId, vendorId, orderClassId, endDate, transaction)
-            While reader.Read()
-                list.Add(New SimpleOrderItem(reader))
-            End While
+            list.AddRange(Data.RepositoryMapper.ReadList(Of List(Of SimpleOrderItem))(reader))
         End Using
         Return list
     End Function

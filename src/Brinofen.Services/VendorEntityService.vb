@@ -7,7 +7,7 @@ Public Class VendorEntityService
 
     Public Shared Function GetVendorEntityByVendorIdEntityId(ByVal vendorId As Long, ByVal entityId As Long, Optional ByVal transaction As SqlTransaction = Nothing) As VendorEntity
         Using reader As IDataReader = VendorEntityData.qryMMSVendorEntity_GetByVendorIDEntityID_Reader(vendorId, entityId, transaction)
-            Return If(reader.Read(), New VendorEntity(reader), Nothing)
+            Return Data.RepositoryMapper.ReadObject(Of VendorEntity)(reader)
         End Using
     End Function
 

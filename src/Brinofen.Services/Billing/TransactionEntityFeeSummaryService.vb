@@ -20,13 +20,11 @@ Public Class TransactionEntityFeeSummaryService
     Public Shared Function GetByEntityIDAndPeriod(ByVal entityId As Long, ByVal startDate As Date, ByVal endDate As Date) As TransactionEntityFeeSummaryCollection
         Dim summaries As New TransactionEntityFeeSummaryCollection
         Using reader As IDataReader = RemittanceData.qryMMSTransactionEntityFeeSummary_ListByEntityIDPeriod_Reader(entityId, startDate, endDate)
-            While reader.Read()
-                summaries.Add(New TransactionEntityFeeSummary(reader))
-            End While
+            summaries.AddRange(Data.RepositoryMapper.ReadList(Of List(Of TransactionEntityFeeSummary))(reader))
         End Using
         For Each summary As TransactionEntityFeeSummary In summaries
             Using reader As IDataReader = RemittanceData.qryMMSTransactionEntityFeeSummaryDetail_ListBySummaryID_Reader(summary.TransactionEntityFeeSummaryID)
-                summary.TransactionEntityFeeSummaryDetailList = New TransactionEntityFeeSummaryDetailList(reader)
+                summary.TransactionEntityFeeSummaryDetailList = Data.RepositoryMapper.ReadList(Of TransactionEntityFeeSummaryDetailList)(reader)
             End Using
         Next
         Return summaries
@@ -78,7 +76,7 @@ Public Class TransactionEntityPaymentSummaryService
 
     Public Shared Function GetByEntityIDAndPeriod(ByVal entityId As Long, ByVal startDate As Date, ByVal endDate As Date) As TransactionEntityPaymentSummaryCollection
         Using reader As IDataReader = RemittanceData.qryMMSTransactionEntityPaymentSummary_ListByEntityIDPeriod_Reader(entityId, startDate, endDate)
-            Return New TransactionEntityPaymentSummaryCollection(reader)
+            Return Data.RepositoryMapper.ReadList(Of TransactionEntityPaymentSummaryCollection)(reader)
         End Using
     End Function
 

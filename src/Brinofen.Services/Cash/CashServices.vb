@@ -19,7 +19,7 @@ Namespace Cash
 
         Public Function GetTransactionPettyCashReimbursableById(ByVal transactionPettyCashId As Long) As TransactionPettyCashReimbursable Implements Cash.Interfaces.ITransactionPettyCashReimbursableService.GetTransactionPettyCashReimbursableById
             Using reader As IDataReader = TransactionPettyCashData.qryMMSTransactionPettyCashReimbursable_GetByID_Reader(transactionPettyCashId)
-                Return If(reader.Read(), New TransactionPettyCashReimbursable(reader), Nothing)
+                Return Data.RepositoryMapper.ReadObject(Of TransactionPettyCashReimbursable)(reader)
             End Using
         End Function
 

@@ -68,7 +68,7 @@ Public Class ProductCostClassificationService
 
     Public Function GetByName(ByVal name As String) As ProductCostClassification Implements IProductCostClassificationService.GetByName
         Using reader As IDataReader = InventoryData.qryMMSProductCostClassification_GetByName_Reader(name)
-            Return If(reader.Read(), New ProductCostClassification(reader), Nothing)
+            Return Data.RepositoryMapper.ReadObject(Of ProductCostClassification)(reader)
         End Using
     End Function
 

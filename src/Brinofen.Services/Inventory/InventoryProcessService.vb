@@ -79,7 +79,7 @@ Public Class InventoryItemService
 
     Public Function GetById(ByVal itemId As Long) As Object Implements IInventoryItemService.GetById
         Using reader As IDataReader = InventoryData.qryMMSInventoryItem_GetByIDWithCostClassification_Reader(itemId)
-            Return If(reader.Read(), New InventoryItem(reader), Nothing)
+            Return Data.RepositoryMapper.ReadObject(Of InventoryItem)(reader)
         End Using
     End Function
 

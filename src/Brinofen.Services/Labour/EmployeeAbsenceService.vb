@@ -9,9 +9,7 @@ Namespace Labour
         Public Shared Function ListAbsenceReasons() As AbsenceReasonCollection
             Dim reasons As New AbsenceReasonCollection
             Using reader As IDataReader = LabourData.qryMMSAbsenceReason_ListAll_Reader()
-                While reader.Read()
-                    reasons.Add(New AbsenceReason(reader))
-                End While
+                reasons.AddRange(Data.RepositoryMapper.ReadList(Of List(Of AbsenceReason))(reader))
             End Using
             Return reasons
         End Function

@@ -53,7 +53,7 @@ Namespace Loyalty
 
         Public Function GetByCustomerID(ByVal customerInformationId As Long) As SchemeCustomer Implements Loyalty.Interfaces.ILoyaltyCustomerSchemeService.GetByCustomerID
             Using reader As IDataReader = LoyaltyData.qryRENVATECLoyaltySchemeCustomer_GetByCustomerID_Reader(customerInformationId)
-                Return If(reader.Read(), New SchemeCustomer(reader), Nothing)
+                Return Data.RepositoryMapper.ReadObject(Of SchemeCustomer)(reader)
             End Using
         End Function
     End Class

@@ -34,7 +34,7 @@ Namespace BaseSystem.Characteristics
 
         Public Shared Function GetCharacteristicByCharacteristicValueId(ByVal characteristicValueId As Integer) As Characteristic
             Using reader As IDataReader = CharacteristicData.qryRENVATECCharacteristic_GetByCharacteristicValueID_Reader(characteristicValueId)
-                Return If(reader.Read(), New Characteristic(reader), Nothing)
+                Return Data.RepositoryMapper.ReadObject(Of Characteristic)(reader)
             End Using
         End Function
 
