@@ -18,8 +18,8 @@ Namespace Global.Brinofen.BusinessObjects
         Public Property IsSuspended As Boolean
         Public Property IsIncluded As Boolean = True
 
-        Public Sub New(ByVal entityID As Long, ByVal range As DateTimeRange, ByVal category As DaCategoryEnum, ByVal value As Object, ByVal isSuccessful As Boolean, ByVal actionItem As DataAssuranceActionItem)
-            Me.New(entityID, range, category, value, isSuccessful, Nothing, actionItem)
+        Public Sub New(ByVal entityID As Long, ByVal range As DateTimeRange, ByVal category As DaCategoryEnum, ByVal value As Object, ByVal isSuccessful As Boolean, ByVal actionItem As Object)
+            Me.New(entityID, range, category, value, isSuccessful, Nothing, CType(actionItem, DataAssuranceActionItem))
         End Sub
 
         Public Sub New(ByVal entityID As Long, ByVal range As DateTimeRange, ByVal category As DaCategoryEnum, ByVal value As Object, ByVal isSuccessful As Boolean,

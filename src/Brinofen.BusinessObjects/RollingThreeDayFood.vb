@@ -6,7 +6,7 @@ Namespace Global.Brinofen.BusinessObjects
 
         Public Property ItemCode As String
         Public Property TradingDate As DateTime
-        Public Property TimeOut As Integer
+        Public Property TimeOut As DateTime
         Public Property PeriodNo As Integer
         Public Property Entity As String
         Public Property ProductLevel As Integer
@@ -19,7 +19,7 @@ Namespace Global.Brinofen.BusinessObjects
         Public Sub New(ByVal row As DataRow, Optional ByVal includeLinkedObjectData As Boolean = False)
             ItemCode = MxDataUtility.TryGetValueFromRow(Of String)(row, "ItemCode", Nothing)
             TradingDate = MxDataUtility.TryGetValueFromRow(Of DateTime)(row, "TradingDate", Nothing)
-            TimeOut = MxDataUtility.TryGetValueFromRow(Of Integer)(row, "TimeOut", Nothing)
+            TimeOut = MxDataUtility.TryGetValueFromRow(Of DateTime)(row, "TimeOut", Nothing)
             PeriodNo = MxDataUtility.TryGetValueFromRow(Of Integer)(row, "PeriodNo", Nothing)
             Entity = MxDataUtility.TryGetValueFromRow(Of String)(row, "Entity", Nothing)
             ProductLevel = MxDataUtility.TryGetValueFromRow(Of Integer)(row, "ProductLevel", Nothing)

@@ -398,6 +398,15 @@ Namespace Global.Brinofen.Data
                 New SqlParameter("@comments", comments)}, Nothing, transaction, timeout)
         End Function
 
+        Public Shared Function qryMMSTransactionReceiveLog_ListReceivedForReturn(
+            ByVal transactionSupplyOrderDetailId As Long,
+            ByVal entityId As Long,
+            Optional ByVal transaction As SqlTransaction = Nothing) As DataSet
+            Return DataUtility.ExecuteDataSet("qryMMSTransactionReceiveLog_ListReceivedForReturn", {
+                New SqlParameter("@transactionSupplyOrderDetailId", transactionSupplyOrderDetailId),
+                New SqlParameter("@entityId", entityId)}, "table0", Nothing, transaction)
+        End Function
+
         Public Shared Function qryMMSTransactionReceiveLog_ListReturnForReverse_Reader(
             ByVal transactionSupplyOrderDetailId As Long,
             Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader

@@ -60,6 +60,26 @@ Public Class InventoryProcessing
         End Try
     End Sub
 
+    ''' <summary>Receives an order from a mobile device: its lines as shipped, their stock posted, then the order, at the store's time. False when a line was not updated.</summary>
+    Public Shared Function MobileReceiveSupplyOrder(ByVal order As TransactionSupplyOrder, ByVal details As TransactionSupplyOrderDetailList) As Boolean
+        Dim transaction = DataUtility.BeginTransaction()
+        Try
+            For Each detail As TransactionSupplyOrderDetail In details
+                If TransactionSupplyOrderDetailService.UpdateReceive(detail.TransactionSupplyOrderDetailID, detail.mUnitPrice_amt, 0, detail.fReturned_qty, detail.fShipped_qty, Nothing, detail.sUnit_cd, transaction) < 0 Then
+                    DataUtility.RollbackTransaction(transaction)
+                    Return False
+                End If
+                InventoryData.qryMMSInventory_PostSupplyOrderDetailReceive(detail.TransactionSupplyOrderDetailID, transaction)
+            Next
+            TransactionSupplyOrderData.qryMMSTransactionSupplyOrder_Receive(order.iTransaction_num, order.DistributionAuthorisedBy, order.iApply_dt, EntityService.GetLocalEntityTime(order.EntityID), CInt(Brinofen.Ordering.BusinessObjects.SupplyOrderAutoStatus.MANUAL), transaction)
+            DataUtility.CommitTransaction(transaction)
+            Return True
+        Catch
+            DataUtility.RollbackTransaction(transaction)
+            Throw
+        End Try
+    End Function
+
     ''' <summary>Returns part of a received line to the vendor: the quantity (in the line's purchase unit) leaves stock at the price, as of applyDate.</summary>
     Public Shared Sub ProcessPurchaseReturn(ByVal entityId As Long, ByVal transactionSupplyOrderDetailId As Long, ByVal quantity As Double, ByVal price As Decimal, ByVal applyDate As Date, ByVal userName As String, Optional ByVal transaction As SqlTransaction = Nothing)
         TransactionSupplyOrderDetailService.UpdatePurchaseReturn(transactionSupplyOrderDetailId, price, quantity, transaction)

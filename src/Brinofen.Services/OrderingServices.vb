@@ -1,3 +1,4 @@
+Imports System.Data.SqlClient
 Imports Brinofen.BusinessObjects
 Imports Brinofen.BusinessObjects.AutoNotification
 Imports Brinofen.BusinessObjects.Inventory.Ordering
@@ -14,6 +15,11 @@ Public Class TransactionReceiveLogService
             logs.AddRange(Data.RepositoryMapper.ReadList(Of List(Of TransactionReceiveLog))(reader))
         End Using
         Return logs
+    End Function
+
+    ''' <summary>The receipts of the store's order line (quantity as PurchaseAmt, ApplyDate), oldest first, that a return is taken from.</summary>
+    Public Shared Function ListReceivedForReturn(ByVal transactionSupplyOrderDetailId As Long, ByVal entityId As Long, ByVal transaction As SqlTransaction) As DataSet
+        Return TransactionSupplyOrderData.qryMMSTransactionReceiveLog_ListReceivedForReturn(transactionSupplyOrderDetailId, entityId, transaction)
     End Function
 End Class
 

@@ -8,6 +8,8 @@ Namespace Global.Brinofen.BusinessObjects.Enums
         <EnumDescription("Forecast Changed")> ForecastChanged = 29
         <EnumDescription("Safety Stock Updated For All Vendors")> SafetyStockUpdatedAllVendors = 38
         <EnumDescription("Safety Stock Updated For Vendor")> SafetyStockUpdatedVendor = 39
+        <EnumDescription("Banking Closed")> BankingClosed = 40
+        <EnumDescription("Reset Daily Stock Recalculation")> ResetDailyStockRecalculation = 41
     End Enum
 
 End Namespace
