@@ -1,6 +1,6 @@
 Imports Brinofen.BusinessObjects.Enums
 
-Namespace Global.Brinofen.Shared.Contracts
+Namespace Global.Brinofen.[Shared].Contracts
 
     ''' <summary>The queue event IDs raised by the day-finalizing workflow.</summary>
     Public Class QueueingEventTypeBase
