@@ -1,3 +1,4 @@
+Imports System.Data.SqlClient
 Imports Brinofen.BusinessObjects
 Imports Brinofen.BusinessObjects.AutoNotification
 Imports Brinofen.BusinessObjects.Inventory.Ordering
@@ -11,11 +12,14 @@ Public Class TransactionReceiveLogService
     Public Function ListReturnForReverse(ByVal transactionSupplyOrderDetailId As Long) As IEnumerable(Of TransactionReceiveLog) Implements Global.Brinofen.Ordering.Services.Interfaces.ITransactionReceiveLogService.ListReturnForReverse
         Dim logs As New List(Of TransactionReceiveLog)
         Using reader As IDataReader = TransactionSupplyOrderData.qryMMSTransactionReceiveLog_ListReturnForReverse_Reader(transactionSupplyOrderDetailId)
-            While reader.Read()
-                logs.Add(New TransactionReceiveLog(reader))
-            End While
+            logs.AddRange(Data.RepositoryMapper.ReadList(Of List(Of TransactionReceiveLog))(reader))
         End Using
         Return logs
+    End Function
+
+    ''' <summary>The receipts of the store's order line (quantity as PurchaseAmt, ApplyDate), oldest first, that a return is taken from.</summary>
+    Public Shared Function ListReceivedForReturn(ByVal transactionSupplyOrderDetailId As Long, ByVal entityId As Long, ByVal transaction As SqlTransaction) As DataSet
+        Return TransactionSupplyOrderData.qryMMSTransactionReceiveLog_ListReceivedForReturn(transactionSupplyOrderDetailId, entityId, transaction)
     End Function
 End Class
 
