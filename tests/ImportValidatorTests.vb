@@ -1,7 +1,7 @@
 Imports Brinofen.BusinessObjects
 Imports Brinofen.Services
 
-Public Class BodyAETests
+Public Class ImportValidatorTests
 
     <Fact>
     Public Sub StatusColumnDirectiveMarksTheEntitySalesItemUpdate()

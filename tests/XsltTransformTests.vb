@@ -2,7 +2,7 @@ Imports System.IO
 Imports System.Text
 Imports Brinofen.Services
 
-Public Class BodyQZTests
+Public Class XsltTransformTests
 
     Private Shared Function Source() As MemoryStream
         Return New MemoryStream(Encoding.UTF8.GetBytes("<sales><store id=""7"">12.50</store></sales>"))

@@ -1,7 +1,7 @@
 Imports System.Data.SqlClient
 Imports Brinofen.Data
 
-Public Class BodyFPTests
+Public Class FuelPumpReconTests
 
     ' MariaDB syntax: the stand-in runs a batch as it comes.
     Shared Sub New()
