@@ -16,6 +16,12 @@ Namespace Global.Brinofen.BusinessObjects
             Return given.Any(Function(d) d IsNot Nothing AndAlso String.Equals(d.Trim("{"c, "}"c), directive.Trim("{"c, "}"c), StringComparison.OrdinalIgnoreCase))
         End Function
 
+        ''' <summary>Compares an item's value with the imported one as the directive says: "{IgnoreCase}" ignores case, anything else must be exact.</summary>
+        Public Function MatchStringWithDirective(ByVal existing As String, ByVal imported As String, ByVal directive As String) As Boolean
+            Dim comparison As StringComparison = If(String.Equals(If(directive, "").Trim("{"c, "}"c), "IgnoreCase", StringComparison.OrdinalIgnoreCase), StringComparison.OrdinalIgnoreCase, StringComparison.Ordinal)
+            Return String.Equals(existing, imported, comparison)
+        End Function
+
     End Class
 
 End Namespace
