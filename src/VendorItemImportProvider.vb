@@ -295,7 +295,7 @@ Public Class VendorItemImportProvider
             Else
                 ' With no stock take inner, the inner unit is UomNotSpecified.
                 ' SetPerformStockCount then returns False for a value of "A".
-                vendorItem.InnerUnitID = BusinessObjects.MxConstants.UomNotSpecified
+                vendorItem.InnerUnitID = MxConstants.UomNotSpecified
             End If
             vendorItem.MaxOrderQty = .MaxOrderQty
             vendorItem.MinOrderQty = .MinOrderQty
@@ -366,7 +366,7 @@ Public Class VendorItemImportProvider
             ' Unlike insert, the inner unit changes only when the record gives a resolved unit
             ' other than UomNotSpecified.
             If Not .StockTakeInnerID Is Nothing Then
-                If .StockTakeInnerID.Value <> BusinessObjects.MxConstants.UomNotSpecified Then
+                If .StockTakeInnerID.Value <> MxConstants.UomNotSpecified Then
                     If Not .StockTakeInnerID.Value.Equals(existingVendorItem.InnerUnitID) Then
                         existingVendorItem.InnerUnitID = .StockTakeInnerID.Value
                     End If
@@ -460,7 +460,7 @@ Public Class VendorItemImportProvider
         ElseIf performStockCount = "N" Then
             Return False
         ElseIf performStockCount = "A" Then
-            If packSize = 0 OrElse packSize = BusinessObjects.MxConstants.UomNotSpecified Then
+            If packSize = 0 OrElse packSize = MxConstants.UomNotSpecified Then
                 Return False
             End If
             Return baseUnit <> packSize

@@ -38,6 +38,8 @@ Namespace Global.RENVATEC.Utilities
         Public Const SQL_MAXDATETIME As DateTime = #12/31/9999 11:59:59 PM#
         ''' <summary>The exception policy of the service layer (the host's config file defines it).</summary>
         Public Const ServicePolicy As String = "Service Policy"
+        ''' <summary>The unit ID of a unit not given (as a missing StockTakeInnerID is stored).</summary>
+        Public Const UomNotSpecified As Short = Short.MinValue
     End Module
 
 End Namespace

@@ -1,5 +1,7 @@
 Imports Brinofen.BusinessObjects
 Imports Brinofen.BusinessObjects.Projections
+Imports Brinofen.MessageQueuing.Model
+Imports Brinofen.Services.BaseSystem.Queues
 Imports RENVATEC.Utilities
 
 ''' <summary>Queues the imported cannibalisation for the forecasting service, which saves it against the named promotion.</summary>

@@ -1,6 +1,7 @@
 Imports Brinofen.BusinessObjects
 Imports Brinofen.BusinessObjects.Projections
 Imports Brinofen.Data
+Imports Brinofen.MessageQueuing.Model
 Imports Brinofen.Services.BaseSystem.Queues
 
 Namespace Projections
