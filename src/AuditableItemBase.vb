@@ -6,6 +6,7 @@ Imports Brinofen.BusinessObjects
 ''' the details are shown on review screens.
 ''' </summary>
 Public MustInherit Class AuditableItemBase
+    Implements Brinofen.Data.Cash.Interfaces.IAuditableItemData
     Private _itemToAudit As AuditItem
 
     Public Property ItemToAudit As AuditItem

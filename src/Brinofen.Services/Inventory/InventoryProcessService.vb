@@ -79,7 +79,13 @@ Public Class InventoryItemService
 
     Public Function GetById(ByVal itemId As Long) As Object Implements IInventoryItemService.GetById
         Using reader As IDataReader = InventoryData.qryMMSInventoryItem_GetByIDWithCostClassification_Reader(itemId)
-            Return Data.RepositoryMapper.ReadObject(Of InventoryItem)(reader)
+            If Not reader.Read() Then Return Nothing
+            Dim item As New InventoryItem With {.ItemID = itemId}
+            Dim classification As String = RENVATEC.Utilities.MxDataUtility.TryGetValueFromReader(Of String)(reader, "ProductCostClassification", Nothing)
+            If Not String.IsNullOrEmpty(classification) Then
+                item.InventoryItemProductCostClassification = New InventoryItemProductCostClassification With {.InventoryItem = item, .ProductCostClassification = New ProductCostClassification With {.Name = classification}}
+            End If
+            Return item
         End Using
     End Function
 
