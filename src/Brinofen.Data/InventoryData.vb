@@ -739,11 +739,11 @@ Namespace Global.Brinofen.Data
                 New SqlParameter("@entityId", entityId)}, Nothing, transaction)
         End Function
 
-        Public Function qryMMSTransactionStockCountLocationDetail_InsertNewItemsIntoOpenCounts(
+        Public Function qryMMSTransactionStockCountLocationDetail_InsertIntoOpenCounts(
             ByVal entityIds As String,
             ByVal itemIds As String,
             Optional ByVal transaction As SqlTransaction = Nothing) As Integer
-            Return DataUtility.ExecuteNonQuery("qryMMSTransactionStockCountLocationDetail_InsertNewItemsIntoOpenCounts", {New SqlParameter("@entityIds", entityIds), New SqlParameter("@itemIds", itemIds)}, Nothing, transaction)
+            Return DataUtility.ExecuteNonQuery("qryMMSTransactionStockCountLocationDetail_InsertIntoOpenCounts", {New SqlParameter("@entityIds", entityIds), New SqlParameter("@itemIds", itemIds)}, Nothing, transaction)
         End Function
 
         Public Function qryMMSTransactionStockCount_ListVarianceExceedTolerance_Reader(

@@ -54,7 +54,7 @@ Public Class TransactionStockCountLocationDetailService
     Implements ITransactionStockCountLocationDetailService
 
     Public Sub InsertNewItemsIntoOpenCounts(ByVal entityIds As List(Of Long), ByVal itemIds As List(Of Long)) Implements ITransactionStockCountLocationDetailService.InsertNewItemsIntoOpenCounts
-        InventoryData.qryMMSTransactionStockCountLocationDetail_InsertNewItemsIntoOpenCounts(String.Join(",", entityIds), String.Join(",", itemIds))
+        InventoryData.qryMMSTransactionStockCountLocationDetail_InsertIntoOpenCounts(String.Join(",", entityIds), String.Join(",", itemIds))
     End Sub
 End Class
 

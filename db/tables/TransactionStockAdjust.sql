@@ -1,0 +1,22 @@
+CREATE TABLE IF NOT EXISTS TransactionStockAdjust (
+  TransactionStockAdjustID BIGINT AUTO_INCREMENT PRIMARY KEY,
+  EntityID BIGINT NOT NULL,
+  ItemID BIGINT NOT NULL,
+  FiscalYear VARCHAR(10),
+  StartDate DATETIME,
+  EndDate DATETIME,
+  PeriodNo INT,
+  ClerkID BIGINT,
+  ClerkName VARCHAR(100),
+  AdjustType VARCHAR(50) NOT NULL,
+  ApplyDate DATETIME NOT NULL,
+  StockAdjust_amt DECIMAL(19,4),
+  StockAdjust_qty DOUBLE,
+  StockOnHand1 DOUBLE, StockOnHand2 DOUBLE, StockOnHand3 DOUBLE, StockOnHand4 DOUBLE,
+  StockUnit1 VARCHAR(20), StockUnit2 VARCHAR(20), StockUnit3 VARCHAR(20), StockUnit4 VARCHAR(20),
+  Reason VARCHAR(255),
+  SalesItemID BIGINT,
+  BusinessDay DATETIME,
+  TransactionWasteID BIGINT,
+  Comment VARCHAR(255)
+);

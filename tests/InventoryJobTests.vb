@@ -1,0 +1,96 @@
+Imports Brinofen.Common
+Imports Brinofen.Data
+Imports Brinofen.Inventory.BusinessObjects
+Imports Brinofen.Inventory.Services.Interfaces
+
+' Inventory jobs: stock movements in the ledger, stock count processing, the stores' items.
+' Seeded rows use entity ids 500-599 and item ids 5000-5999. Under Mono, touching HttpRuntime (ServiceCache)
+' empties the test domain's configuration, so the counts here leave the item balance cache alone.
+Public Class InventoryJobTests
+
+    Private Shared Function Sql(ByVal text As String) As Object
+        Using connection = DataUtility.CreateSqlConnection()
+            connection.Open()
+            Return DataUtility.CreateCommand(text, connection, Nothing, 0, CommandType.Text).ExecuteScalar()
+        End Using
+    End Function
+
+    Private Shared Function CountVariances(ByVal itemId As Long) As Double()
+        Return Sql($"SELECT GROUP_CONCAT(Quantity ORDER BY TransactionTime) FROM InventoryTransaction WHERE EntityID = 500 AND ItemID = {itemId} AND TransactionType = 'StockCount'").ToString().Split(","c).Select(AddressOf Double.Parse).ToArray()
+    End Function
+
+    <Fact>
+    Public Sub StockCountVarianceIsTheCountLessTheOnHandAfterTheMovements()
+        Sql("DELETE FROM InventoryTransaction WHERE EntityID = 500")
+        Dim day = #12/14/2026#
+        InventoryService.StockCount(500, 5000, day.AddHours(6), day, day.AddDays(1), 0, 10, 2D, Nothing, False)
+        InventoryService.DeductSale(500, 5000, day.AddHours(12), day, day.AddDays(1), 3, 15D, 6D)
+        InventoryService.DeductWaste(500, 5000, day.AddHours(13), day, day.AddDays(1), 1, 2D)
+        InventoryService.AddProduction(500, 5000, day.AddHours(14), day, day.AddDays(1), 0.5, 1D)
+        InventoryService.StockCount(500, 5000, day.AddHours(22), day, day.AddDays(1), 0, 5, 2D, Nothing, False)
+        IoC.Resolve(Of IStockCountProcessService)().ProcessStockCountMessage(500, 5000, day, StockCountProcessType.StockCount)
+        Assert.Equal({10.0, -1.5}, CountVariances(5000))
+    End Sub
+
+    <Fact>
+    Public Sub ChangedCountIsReprocessedFromItsTimeOnly()
+        Sql("DELETE FROM InventoryTransaction WHERE EntityID = 500")
+        Dim day = #12/14/2026#
+        InventoryService.StockCount(500, 5001, day.AddHours(6), day, day.AddDays(1), 4, 4, 1D, Nothing, False)
+        InventoryService.StockCount(500, 5001, day.AddHours(8), day, day.AddDays(1), 0, 7, 1D, Nothing, False)
+        InventoryService.StockCount(500, 5001, day.AddHours(9), day, day.AddDays(1), 0, 7, 1D, Nothing, False)
+        InventoryData.qryMMSInventory_StockCountChange(500, 5001, day.AddHours(8), day, day.AddDays(1), 0, 6, 1D)
+        IoC.Resolve(Of IStockCountProcessService)().ProcessStockCountMessage(500, 5001, day.AddHours(8), StockCountProcessType.StockCountChange)
+        Assert.Equal({4.0, 2.0, 1.0}, CountVariances(5001))
+    End Sub
+
+    <Fact>
+    Public Sub WasteAdjustmentIsListedForItsBusinessDayAndType()
+        Sql("DELETE FROM TransactionStockAdjust WHERE EntityID = 500")
+        Dim day = #12/14/2026#
+        Dim add = Function(type As StockAdjustType) TransactionStockAdjustService.Insert(500, 5000, "2026", day, day.AddDays(1), 50, 1, "Ann", type, day.AddHours(10), 2D, 1, 0, 0, 0, 0, "", "", "", "", "dropped", 0, day, 0, "")
+        Dim id = add(StockAdjustType.TRX_SPOILAGE_TYPE)
+        add(StockAdjustType.TRX_INTERNAL_USE_TYPE)
+        Assert.Equal(1, StockAdjustService.GetAdjustedStock(500, day, Global.Brinofen.BusinessObjects.StockAdjustmentType.IV_SPOILAGE, True).Count)
+        Assert.Single(IoC.Resolve(Of Interfaces.ITransactionStockAdjustService)().GetTransactionStockAdjustById(id))
+    End Sub
+
+    <Fact>
+    Public Sub AppliedCountPostsItsCountedItemsAndFlagsTheVarianceOverTolerance()
+        Sql("DELETE FROM InventoryTransaction WHERE EntityID = 501; DELETE FROM TransactionStockCountLocation WHERE EntityID = 501")
+        Sql("INSERT INTO TransactionStockCountLocation (EntityID, StockCountName, StockCountTypeID, ApplyDate) VALUES (501, 'Night', 0, '2026-12-14 22:00')")
+        Dim id As Long = Sql("SELECT MAX(TransactionStockCountLocationID) FROM TransactionStockCountLocation WHERE EntityID = 501")
+        InventoryService.DeductSale(501, 5010, #12/14/2026 12:00:00 PM#, #12/14/2026#, #12/15/2026#, 3, 15D, 6D)
+        IoC.Resolve(Of ITransactionStockCountLocationDetailService)().InsertNewItemsIntoOpenCounts(New List(Of Long) From {501}, New List(Of Long) From {5010, 5011})
+        Sql($"UPDATE TransactionStockCountLocationDetail SET StockCount = 2, ReadyToApply = TRUE WHERE TransactionStockCountLocationID = {id} AND ItemID = 5010")
+        Dim skipped, complete As Integer
+        InventoryProcessing.ProcessApplyItems(New Global.Brinofen.BusinessObjects.TransactionStockCountLocation With {.TransactionStockCountLocationID = id}, skipped, complete)
+        Assert.Equal({1, 1}, {skipped, complete})
+        Assert.Equal(5.0, Sql("SELECT Quantity FROM InventoryTransaction WHERE EntityID = 501 AND TransactionType = 'StockCount'"))
+        Dim counts = IoC.Resolve(Of IInvTransactionStockCountService)()
+        Dim range As New Utils.DateTimeRange(#12/14/2026#, #12/14/2026#)
+        Assert.Equal("Night", counts.CheckVarianceExceedTolerance(501, range, 10, StockCountTypeEnum.Actual).Single().StockCountName)
+        Assert.Empty(counts.CheckVarianceExceedTolerance(501, range, 200, StockCountTypeEnum.Actual))
+    End Sub
+
+    <Fact>
+    Public Sub TransferLeavesTheSenderAndReachesTheReceiverOnlyOnceSent()
+        Sql("DELETE FROM InventoryTransaction WHERE EntityID IN (510, 511)")
+        Dim id = TransactionTransferService.Insert(510, 511, TransactionTransferService.TransferStatus.Pending, #12/14/2026#, #12/14/2026#, "", "", #12/14/2026#, #12/14/2026#, "Ann")
+        TransactionTransferService.InsertDetail(id, 5100, 4, 8D, "EA", Nothing, Nothing, 4, 0, 0, 2D)
+        Assert.False(InventoryProcessing.TransferIn(id, 511, #12/14/2026 9:00:00 AM#, "Bob", #12/14/2026 9:00:00 AM#))
+        Assert.True(InventoryProcessing.TransferOut(id, 510, #12/14/2026 8:00:00 AM#, "Ann", #12/14/2026 8:00:00 AM#, "four"))
+        Assert.True(InventoryProcessing.TransferIn(id, 511, #12/14/2026 9:00:00 AM#, "Bob", #12/14/2026 9:00:00 AM#))
+        Assert.Equal("510:-4,511:4", Sql("SELECT GROUP_CONCAT(EntityID, ':', Quantity ORDER BY EntityID) FROM InventoryTransaction WHERE ItemID = 5100"))
+    End Sub
+
+    <Fact>
+    Public Sub ClearingTheStoreCountsEachItemToZero()
+        Sql("DELETE FROM InventoryTransaction WHERE EntityID = 502")
+        InventoryService.AddProduction(502, 5020, #12/14/2026 8:00:00 AM#, #12/14/2026#, #12/15/2026#, 6, 3D)
+        InventoryService.DeductSale(502, 5021, #12/14/2026 9:00:00 AM#, #12/14/2026#, #12/15/2026#, 2, 5D, 1D)
+        InventoryProcessing.ClearOnHandValuesForAStore(502, #12/14/2026 11:00:00 PM#, 0, "Ann", "closing")
+        Assert.Equal("5020:-6,5021:2", Sql("SELECT GROUP_CONCAT(ItemID, ':', Quantity ORDER BY ItemID) FROM InventoryTransaction WHERE EntityID = 502 AND TransactionType = 'StockCount'"))
+    End Sub
+
+End Class
