@@ -93,4 +93,44 @@ Public Class InventoryJobTests
         Assert.Equal("5020:-6,5021:2", Sql("SELECT GROUP_CONCAT(ItemID, ':', Quantity ORDER BY ItemID) FROM InventoryTransaction WHERE EntityID = 502 AND TransactionType = 'StockCount'"))
     End Sub
 
+    <Fact>
+    Public Sub StoreItemCostUpdateIsReadBackAndPolled()
+        Sql("DELETE FROM EntityItem WHERE EntityID = 503")
+        Assert.Equal(1, EntityItemService.InsertEntityItem(New Global.Brinofen.BusinessObjects.EntityItem With {.EntityID = 503, .ItemID = 5030, .InventoryUnit = "EA", .InventoryUnitCost = 1.2D, .YieldCorrectionFactor = 1D, .IntroductionDate = #12/1/2026#}))
+        Assert.Equal(1, EntityItemService.UpdateInventoryUnitCost(503, 5030, 2.5, "Ann"))
+        Assert.Equal(2.5D, EntityItemService.GetByEntityIDItemID_Reader(503, 5030).InventoryUnitCost)
+        Dim polled = EntityItemService.GetPollingInfo(503, 5030)
+        Assert.Equal({"EA", 2.5D}, {polled.InventoryUnit, polled.InventoryUnitCost})
+        Assert.Null(EntityItemService.GetByEntityIDItemID_Reader(503, 5031))
+    End Sub
+
+    <Fact>
+    Public Sub ItemTakesTheCostClassificationSavedByNameAndLosesIt()
+        Sql("DELETE FROM InventoryItemProductCostClassification WHERE ItemID = 5040; DELETE FROM ProductCostClassification WHERE Name = 'Dairy 5040'")
+        Dim classifications = IoC.Resolve(Of IProductCostClassificationService)()
+        Assert.False(classifications.NameExists("Dairy 5040"))
+        classifications.Save(New ProductCostClassification With {.Name = "Dairy 5040", .Description = "Milk and cheese"})
+        Dim items = IoC.Resolve(Of IInventoryItemService)()
+        Dim item = items.GetById(5040)
+        Assert.Null(item.InventoryItemProductCostClassification)
+        item.InventoryItemProductCostClassification = New InventoryItemProductCostClassification With {.InventoryItem = item, .ProductCostClassification = classifications.GetByName("Dairy 5040")}
+        items.Save(item)
+        item = items.GetById(5040)
+        Assert.Equal("Dairy 5040", item.InventoryItemProductCostClassification.ProductCostClassification.Name)
+        item.InventoryItemProductCostClassification = Nothing
+        items.Save(item)
+        Assert.Null(items.GetById(5040).InventoryItemProductCostClassification)
+    End Sub
+
+    <Fact>
+    Public Sub ItemClassSaleAndWastePostTheirCostUnlessBothAreZero()
+        Sql("DELETE FROM TransactionItemClass WHERE EntityID = 504; DELETE FROM TransactionItemClassAdjust WHERE EntityID = 504")
+        Dim used = Function(quantity As Double) New ItemClassObject(504, 7, #12/14/2026 12:00:00 PM#, Nothing, 1, 5D, "EA", 1, 0, 54, #12/14/2026#, "KG", 2.5D, quantity)
+        used(0.4).UpdateInventory_Sale(900)
+        used(0).UpdateInventory_Sale(901)
+        used(0.2).UpdateInventory_Waste("dropped", 7, 0)
+        Assert.Equal("1.0000 900", Sql("SELECT GROUP_CONCAT(Cost, ' ', TransactionSalesItemID) FROM TransactionItemClass WHERE EntityID = 504"))
+        Assert.Equal("TRX_SPOILAGE_TYPE 0.5000", Sql("SELECT CONCAT(AdjustType, ' ', Cost) FROM TransactionItemClassAdjust WHERE EntityID = 504"))
+    End Sub
+
 End Class

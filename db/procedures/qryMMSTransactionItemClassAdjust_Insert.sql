@@ -1,0 +1,3 @@
+CREATE PROCEDURE qryMMSTransactionItemClassAdjust_Insert(IN entityId BIGINT, IN itemClassId BIGINT, IN transactionDate DATETIME, IN adjustType VARCHAR(50), IN unit VARCHAR(20), IN cost DECIMAL(19,4), IN quantity DOUBLE, IN reason VARCHAR(255), IN salesItemId BIGINT, IN transactionWasteId BIGINT, IN businessDay DATETIME)
+INSERT INTO TransactionItemClassAdjust (EntityID, ItemClassID, TransactionDate, AdjustType, Unit, Cost, Quantity, Reason, SalesItemID, TransactionWasteID, BusinessDay)
+VALUES (entityId, itemClassId, transactionDate, adjustType, unit, cost, quantity, reason, salesItemId, transactionWasteId, businessDay);

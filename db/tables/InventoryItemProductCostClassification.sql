@@ -1,0 +1,4 @@
+CREATE TABLE IF NOT EXISTS InventoryItemProductCostClassification (
+  ItemID BIGINT PRIMARY KEY,
+  ProductCostClassificationID BIGINT NOT NULL
+);

@@ -1,0 +1,5 @@
+CREATE TABLE IF NOT EXISTS ProductCostClassification (
+  ProductCostClassificationID BIGINT AUTO_INCREMENT PRIMARY KEY,
+  Name VARCHAR(100) NOT NULL UNIQUE,
+  Description VARCHAR(255)
+);
