@@ -133,4 +133,19 @@ Public Class InventoryJobTests
         Assert.Equal("TRX_SPOILAGE_TYPE 0.5000", Sql("SELECT CONCAT(AdjustType, ' ', Cost) FROM TransactionItemClassAdjust WHERE EntityID = 504"))
     End Sub
 
+    <Fact>
+    Public Sub DailyBalanceIsEachItemsOnHandAtTheDaysEndAndFollowsABackdatedSale()
+        Sql("DELETE FROM InventoryTransaction WHERE EntityID = 505; DELETE FROM DailyStockBalance WHERE EntityID = 505")
+        Dim day = #12/14/2026#
+        InventoryService.AddProduction(505, 5050, day.AddHours(8), day, day.AddDays(1), 10, 5D)
+        InventoryService.AddProduction(505, 5051, day.AddHours(9), day, day.AddDays(1), 4, 2D)
+        InventoryService.DeductSale(505, 5050, day.AddHours(34), day, day.AddDays(1), 3, 9D, 1.5D)
+        Dim processing = IoC.Resolve(Of IInventoryProcessService)()
+        processing.ProcessInventoryDailyMessage(505, day, InventoryAdjustType.EndOfDay, False)
+        processing.ProcessInventoryDailyMessage(505, day.AddDays(1), InventoryAdjustType.EndOfDay, False)
+        InventoryService.DeductSale(505, 5050, day.AddHours(20), day, day.AddDays(1), 1, 3D, 0.5D)
+        processing.ProcessInventoryMessage(505, 5050, day.AddHours(20), InventoryAdjustType.EndOfDay, True)
+        Assert.Equal("5050 14 9,5050 15 6,5051 14 4,5051 15 4", Sql("SELECT GROUP_CONCAT(ItemID, ' ', DAY(BusinessDay), ' ', ClosingQty ORDER BY ItemID, BusinessDay) FROM DailyStockBalance WHERE EntityID = 505"))
+    End Sub
+
 End Class

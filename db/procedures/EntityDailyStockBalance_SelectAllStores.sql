@@ -1,0 +1,2 @@
+CREATE PROCEDURE EntityDailyStockBalance_SelectAllStores()
+SELECT * FROM EntityDailyStockBalance ORDER BY EntityID;

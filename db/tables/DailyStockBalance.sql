@@ -1,0 +1,7 @@
+CREATE TABLE IF NOT EXISTS DailyStockBalance (
+  EntityID BIGINT NOT NULL,
+  ItemID BIGINT NOT NULL,
+  BusinessDay DATETIME NOT NULL,
+  ClosingQty DOUBLE NOT NULL,
+  PRIMARY KEY (EntityID, ItemID, BusinessDay)
+);
