@@ -2,6 +2,7 @@ CREATE TABLE AutoNotification (
   AutoNotificationID BIGINT AUTO_INCREMENT PRIMARY KEY,
   NoticeType INT NOT NULL,
   EntityID BIGINT,
+  TaskNameID INT,
   EmailAddress VARCHAR(500) NOT NULL,
   Subject VARCHAR(200),
   Body TEXT,

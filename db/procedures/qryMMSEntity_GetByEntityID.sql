@@ -1,0 +1,2 @@
+CREATE PROCEDURE qryMMSEntity_GetByEntityID(IN entityID BIGINT)
+SELECT e.EntityID, e.Entity, e.StoreNumber, e.EntityTypeID, e.OwnerEntityID, e.CalendarID, e.Status FROM Entity e WHERE e.EntityID = entityID;

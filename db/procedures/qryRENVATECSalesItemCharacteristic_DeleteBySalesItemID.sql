@@ -1,0 +1,2 @@
+CREATE PROCEDURE qryRENVATECSalesItemCharacteristic_DeleteBySalesItemID(IN salesItemID BIGINT)
+DELETE FROM SalesItemCharacteristic WHERE SalesItemCharacteristic.SalesItemID = salesItemID;

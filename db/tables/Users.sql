@@ -1,0 +1,12 @@
+CREATE TABLE Users (
+  UserID BIGINT PRIMARY KEY,
+  UserName VARCHAR(256) NOT NULL,
+  FirstName VARCHAR(100),
+  LastName VARCHAR(100),
+  DisplayName VARCHAR(200),
+  EntityID BIGINT,
+  EmployeeID BIGINT,
+  EmployeeNumber VARCHAR(50),
+  SkinId INT,
+  Culture VARCHAR(20)
+);

@@ -1,0 +1,116 @@
+Imports Brinofen.BusinessObjects
+Imports Brinofen.BusinessObjects.AutoNotification
+Imports Brinofen.Common
+Imports Brinofen.Data
+Imports Brinofen.Services.Interfaces
+
+' Jobs of the system services (entities, periods, days, users, notifications) on the db/ procedures.
+Public Class SystemJobTests
+
+    Private Shared Function Sql(ByVal text As String) As Object
+        Using connection = DataUtility.CreateSqlConnection()
+            connection.Open()
+            Return DataUtility.CreateCommand(text, connection, Nothing, 0, CommandType.Text).ExecuteScalar()
+        End Using
+    End Function
+
+    Private Shared Sub SeedFiscalYear2031()
+        Sql("DELETE FROM PeriodDetail WHERE sFiscalyear = '2031'; INSERT INTO PeriodDetail (sFiscalyear, PeriodNo, iPeriodBegin_dt, iPeriodEnd_dt, MonthPeriodNo) VALUES ('2031', 2, '2031-01-06', '2031-01-12', 1), ('2031', 1, '2030-12-30', '2031-01-05', 1), ('2031', 3, '2031-01-13', '2031-01-19', 1)")
+    End Sub
+
+    ' ConfigurationService keeps each setting in ServiceCache (HttpRuntime.Cache, which tests must not touch): this reads
+    ' the setting as its cache miss does.
+    <Fact>
+    Public Sub ConfigurationSettingOfAnEntitysTemplateOverridesTheDefault()
+        Dim setting As Integer = ConfigurationEnum.ConfigurationEmployeeNumberMaxLength
+        Sql($"DELETE FROM ConfigurationSettingValue WHERE ConfigurationTemplateID = 1000; DELETE FROM ConfigurationEntityTemplate WHERE ConfigurationTemplateID = 1000; DELETE FROM ConfigurationSetting WHERE ConfigurationEnum = {setting};
+             INSERT INTO ConfigurationSetting (ConfigurationSettingID, ConfigurationEnum, Value) VALUES (1000, {setting}, '6'); INSERT INTO ConfigurationSettingValue (ConfigurationSettingID, ConfigurationTemplateID, Value) VALUES (1000, 1000, '8');
+             INSERT INTO ConfigurationEntityTemplate (ConfigurationTemplateID, EntityID) VALUES (1000, 100)")
+        Using reader = ConfigurationSettingData.qryRENVATECConfigurationSetting_GetByEnumForCache_Reader(setting)
+            Dim cached = ConfigurationSettingCacheFactory.Create(setting, reader)
+            Assert.Equal({"8", "6"}, {cached.GetValue(100), cached.GetValue(101)})
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub WeekOfAFiscalYearGivesItsStartAndEnd()
+        SeedFiscalYear2031()
+        Dim range = IoC.Resolve(Of IPeriodDetailService)().GetStartEndByFiscalYearPeriodNo("2031", 2)
+        Assert.Equal({#1/6/2031#, #1/12/2031#}, {range.Start, range.End})
+        Assert.Null(PeriodDetailService.GetStartEndByFiscalYearPeriodNo("2031", 9))
+    End Sub
+
+    <Fact>
+    Public Sub FiscalYearSpansItsFirstToItsLastWeek()
+        SeedFiscalYear2031()
+        Dim start, [end] As Date
+        PeriodDetailService.GetMinMaxDateByFiscalYear("2031", start, [end])
+        Assert.Equal({#12/30/2030#, #1/19/2031#}, {start, [end]})
+    End Sub
+
+    <Fact>
+    Public Sub TradingTimeAfterMidnightBelongsToTheDayBefore()
+        Sql("DELETE FROM MXDay WHERE EntityID = 100; INSERT INTO MXDay (EntityID, DayOpen, DayClose, CalendarDay, DayType) VALUES (100, '2026-12-14 06:00', '2026-12-15 05:59', '2026-12-14', 0), (100, '2026-12-15 06:00', '2026-12-16 05:59', '2026-12-15', 0)")
+        Assert.Equal(#12/14/2026#, MXDayService.GetCalendarDayForTradingTime(100, #12/15/2026 2:00:00 AM#))
+        Assert.Equal(#12/15/2026#, MXDayService.GetCalendarDayForTradingTime(100, #12/15/2026 7:00:00 AM#))
+    End Sub
+
+    <Fact>
+    Public Sub TaskNotificationGoesToHeadOfficeAndToTheEntityOnly()
+        Dim mails As String = "/tmp/brinofen-services/mail" ' stubs/Smtp's MailDirectory
+        Array.ForEach(IO.Directory.GetFiles(mails), AddressOf IO.File.Delete)
+        Sql("DELETE FROM AutoNotification WHERE TaskNameID = 1000; INSERT INTO AutoNotification (NoticeType, EntityID, TaskNameID, EmailAddress, Subject) VALUES
+             (" & CInt(AutoNotificationType.ForecastImportFailed) & ", NULL, 1000, 'office@example.com', NULL), (" & CInt(AutoNotificationType.ForecastImportFailed) & ", 100, 1000, 'store100@example.com', NULL), (" & CInt(AutoNotificationType.ForecastImportFailed) & ", 101, 1000, 'store101@example.com', NULL)")
+        Assert.True(AutoNotificationService.SendAutoNotificationByNoticeTypeAndTask(AutoNotificationType.ForecastImportFailed, 1000, "Import failed", "bad file", 0, 100))
+        Dim sent = IO.Directory.GetFiles(mails).Select(AddressOf IO.File.ReadAllText).ToList()
+        Assert.Equal(2, sent.Count)
+        Assert.Contains(sent, Function(m) m.Contains("office@example.com"))
+        Assert.Contains(sent, Function(m) m.Contains("store100@example.com"))
+    End Sub
+
+    <Fact>
+    Public Sub UserIsReadByIdWithFullName()
+        Sql("REPLACE INTO Users (UserID, UserName, FirstName, LastName, EntityID, EmployeeID) VALUES (1000, 'ann', 'Ann', 'Admin', 100, 1001)")
+        Dim user = UserService.GetByUserID_Reader(1000)
+        Assert.Equal({"ann", "Ann Admin"}, {user.UserName, user.FullName})
+        Assert.Equal(1001L, user.EmployeeID)
+    End Sub
+
+    <Fact>
+    Public Sub EmployeeImportFindsTheSameNamedUserOfItsEntity()
+        Sql("REPLACE INTO Users (UserID, UserName, FirstName, LastName, EntityID) VALUES (1002, 'bo', 'Bo', 'Baker', 101)")
+        Dim users = IoC.Resolve(Of IUserDetailService)()
+        Dim import = Function(entityId As Long, userId As Long) New EmployeeImport(New Hashtable) With {.FirstName = "BO", .LastName = "baker", .EntityID = entityId, .UserID = userId}
+        Assert.Equal({True, False, False}, {users.DoesUserExistForImport(import(101, Long.MinValue)), users.DoesUserExistForImport(import(100, Long.MinValue)), users.DoesUserExistForImport(import(101, 1002))})
+    End Sub
+
+    <Fact>
+    Public Sub EntityIsReadOnTheCallersTransaction()
+        Sql("REPLACE INTO Entity (EntityID, Entity, StoreNumber, EntityTypeID, OwnerEntityID) VALUES (100, 'Harbour Street', 'S100', 2, 150)")
+        Dim transaction = DataUtility.BeginTransaction()
+        Dim entity = EntityService.GetEntityByEntityID(100, transaction, True)
+        DataUtility.CommitTransaction(transaction)
+        Assert.Equal({"Harbour Street", "S100"}, {entity.Entity, entity.StoreNumber})
+        Assert.Equal(150L, entity.OwnerEntityID)
+    End Sub
+
+    <Fact>
+    Public Sub EntitiesUnderAnAreaAreFoundAtEveryLevel()
+        Sql("REPLACE INTO Entity (EntityID, OwnerEntityID) VALUES (150, NULL), (151, 150), (152, 151), (153, 152), (154, NULL)")
+        Assert.Equal({151L, 152L, 153L}, IoC.Resolve(Of IEntityService)().GetEntitysByEntityID(151))
+    End Sub
+
+    <Fact>
+    Public Sub CurrencyLabelTakesTheSymbolsOfTheEntitysCurrency()
+        Sql("REPLACE INTO Currency (CurrencyID, CurrencyCode, Symbol, MinorSymbol) VALUES (1000, 'ISK', 'kr', 'aur'); REPLACE INTO Entity (EntityID, CurrencyID) VALUES (102, 1000)")
+        Assert.Equal("kr5 or 50aur", LocalisationService.FormatCurrencyLabel("$5 or 50_", 102L))
+    End Sub
+
+    <Fact>
+    Public Sub SalesItemCharacteristicsAreReplacedByTheNewSet()
+        Sql("DELETE FROM SalesItemCharacteristic WHERE SalesItemID = 1000; INSERT INTO SalesItemCharacteristic VALUES (1000, 1), (1000, 2)")
+        BaseSystem.Characteristics.CharacteristicService.UpdateSalesItemCharacteristics(1000, New List(Of Integer) From {3, 2, 3})
+        Assert.Equal("2,3", Sql("SELECT GROUP_CONCAT(CharacteristicValueID ORDER BY CharacteristicValueID) FROM SalesItemCharacteristic WHERE SalesItemID = 1000"))
+    End Sub
+
+End Class
