@@ -3,5 +3,12 @@ CREATE TABLE RewardsCustomerCards (
   PINCode VARCHAR(20),
   CustomerInformationID BIGINT,
   EntityID BIGINT,
-  DateIssued DATETIME
+  DateIssued DATETIME,
+  ActualStatus INT NOT NULL DEFAULT 3,
+  ActualStatusReason INT NOT NULL DEFAULT 4,
+  NewLoyaltySchemeID BIGINT,
+  ActivationDate DATETIME,
+  Comment VARCHAR(1000),
+  DateExpires DATETIME,
+  CurrencyID BIGINT
 );

@@ -72,12 +72,14 @@ Namespace Global.Brinofen.Data
             ByVal status As Integer,
             ByVal reason As Integer,
             ByVal tenantId As Object,
+            ByVal comment As String,
             Optional ByVal transaction As SqlTransaction = Nothing) As Integer
             Return DataUtility.ExecuteNonQuery("qryRENVATECRewardsCustomerCards_SetStatus", {
                 New SqlParameter("@cardNumber", cardNumber),
                 New SqlParameter("@status", status),
                 New SqlParameter("@reason", reason),
-                New SqlParameter("@tenantId", tenantId)}, Nothing, transaction)
+                New SqlParameter("@tenantId", tenantId),
+                New SqlParameter("@comment", If(comment, CObj(DBNull.Value)))}, Nothing, transaction)
         End Function
 
     End Class

@@ -25,9 +25,9 @@ Namespace Loyalty
 
         Public Property TenantId As Integer Implements Loyalty.Interfaces.ILoyaltyCardService.TenantId
 
-        ''' <summary>Sets the card's status with the reason; False when the card was not found.</summary>
+        ''' <summary>Sets the card's status with the reason, and its comment when it has one; False when the card was not found.</summary>
         Public Function SetCardStatus(ByVal card As RewardsCustomerCards, ByVal status As RewardsCustomerCards.CustomerCardStatus, ByVal reason As RewardsCustomerCards.CustomerCardStatusReason) As Boolean Implements Loyalty.Interfaces.ILoyaltyCardService.SetCardStatus
-            Return LoyaltyData.qryRENVATECRewardsCustomerCards_SetStatus(card.CardNumber, CInt(status), CInt(reason), TenantId) > 0
+            Return LoyaltyData.qryRENVATECRewardsCustomerCards_SetStatus(card.CardNumber, CInt(status), CInt(reason), TenantId, card.Comment) > 0
         End Function
 
         Public Sub SaveRewardCard(ByVal card As RewardsCustomerCards) Implements Loyalty.Interfaces.ILoyaltyCardService.SaveRewardCard
@@ -89,7 +89,7 @@ Namespace Loyalty
         Public Function GetScheme(ByVal schemeName As String) As Object Implements Loyalty.Interfaces.ISchemeService.GetScheme
             Using reader As IDataReader = LoyaltyData.qryRENVATECLoyaltyScheme_GetByName_Reader(schemeName)
                 If Not reader.Read() Then Return Nothing
-                Return New With {.SchemeId = Convert.ToInt32(reader("SchemeId")), .Name = Convert.ToString(reader("Name"))}
+                Return New With {.SchemeId = Convert.ToInt64(reader("SchemeId")), .Name = Convert.ToString(reader("Name"))}
             End Using
         End Function
     End Class

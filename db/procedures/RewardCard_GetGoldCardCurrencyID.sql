@@ -1,0 +1,2 @@
+CREATE PROCEDURE RewardCard_GetGoldCardCurrencyID(IN webOrderID VARCHAR(50))
+SELECT WebOrder.CurrencyID FROM WebOrder WHERE WebOrder.WebOrderID = webOrderID;

@@ -1,0 +1,2 @@
+CREATE PROCEDURE qryMMSCustomerInformation_GetByID(IN customerInformationId BIGINT)
+SELECT * FROM CustomerInformation WHERE CustomerInformation.CustomerInformationID = customerInformationId;

@@ -1,0 +1,2 @@
+CREATE PROCEDURE qryMMSSalesItemDept_ListAll()
+SELECT * FROM SalesItemDept ORDER BY SortCode, SalesItemDept;

@@ -1,0 +1,3 @@
+CREATE PROCEDURE qryRENVATECLoyaltySchemeCustomer_GetByCustomerID(IN customerInformationId BIGINT)
+SELECT LoyaltySchemeCustomer.CustomerInformationID, LoyaltySchemeCustomer.LoyaltySchemeID AS NewLoyaltySchemeID, LoyaltySchemeCustomer.StartDate
+FROM LoyaltySchemeCustomer WHERE LoyaltySchemeCustomer.CustomerInformationID = customerInformationId;

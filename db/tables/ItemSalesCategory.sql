@@ -1,0 +1,10 @@
+CREATE TABLE IF NOT EXISTS ItemSalesCategory (
+  ItemSalesCategoryID BIGINT AUTO_INCREMENT PRIMARY KEY,
+  PosDepartmentCode VARCHAR(50),
+  ItemSalesCategory VARCHAR(50) NOT NULL,
+  Description VARCHAR(255),
+  Status INT NOT NULL DEFAULT 1,
+  ApplyGST BOOLEAN NOT NULL DEFAULT FALSE,
+  SortCode INT,
+  SalesItemDeptID BIGINT NOT NULL
+);

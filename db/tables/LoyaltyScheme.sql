@@ -1,0 +1,4 @@
+CREATE TABLE IF NOT EXISTS LoyaltyScheme (
+  SchemeId INT PRIMARY KEY,
+  Name VARCHAR(100) NOT NULL
+);

@@ -1,0 +1,5 @@
+CREATE TABLE IF NOT EXISTS LoyaltySchemeCustomer (
+  CustomerInformationID BIGINT PRIMARY KEY,
+  LoyaltySchemeID BIGINT NOT NULL,
+  StartDate DATETIME
+);
