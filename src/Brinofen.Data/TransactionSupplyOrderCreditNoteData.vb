@@ -23,7 +23,7 @@ Namespace Global.Brinofen.Data
             Optional ByVal tableName As String = "table0",
             Optional ByVal connection As SqlConnection = Nothing,
             Optional ByVal transaction As SqlTransaction = Nothing) As DataSet
-            Return DataUtility.ExecuteDataSet("qryRENVATECTransactionSupplyOrderCreditNote_ListByTransaction_num", {New SqlParameter("@id", id)}, tableName, connection, transaction)
+            Return DataUtility.ExecuteDataSet("qryRENVATECTransactionSupplyOrderCreditNote_ListByTransactionNum", {New SqlParameter("@id", id)}, tableName, connection, transaction)
         End Function
 
         Public Shared Function qryRENVATECTransactionSupplyOrderCreditNote_SelectInvoices(

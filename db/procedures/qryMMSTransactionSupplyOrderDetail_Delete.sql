@@ -1,0 +1,2 @@
+CREATE PROCEDURE qryMMSTransactionSupplyOrderDetail_Delete(IN id BIGINT)
+DELETE FROM TransactionSupplyOrderDetail WHERE TransactionSupplyOrderDetailID = id;

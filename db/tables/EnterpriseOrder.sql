@@ -1,0 +1,11 @@
+CREATE TABLE IF NOT EXISTS EnterpriseOrder (
+  EnterpriseOrderID INT AUTO_INCREMENT PRIMARY KEY,
+  VendorID BIGINT NOT NULL,
+  OrderReference VARCHAR(100) NOT NULL,
+  IsSubmitted BOOLEAN NOT NULL DEFAULT 0,
+  IsCancelled BOOLEAN NOT NULL DEFAULT 0,
+  DeliveryDate DATETIME,
+  CutoffTime DATETIME,
+  SubmittedBy VARCHAR(100),
+  CreatedDate DATETIME NOT NULL
+);

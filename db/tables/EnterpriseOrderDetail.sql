@@ -1,0 +1,7 @@
+CREATE TABLE IF NOT EXISTS EnterpriseOrderDetail (
+  EnterpriseOrderDetailID BIGINT AUTO_INCREMENT PRIMARY KEY,
+  EnterpriseOrderID INT NOT NULL,
+  EntityID BIGINT NOT NULL,
+  ItemID BIGINT NOT NULL,
+  Quantity DECIMAL(18,4) NOT NULL DEFAULT 0
+);

@@ -1,0 +1,6 @@
+CREATE TABLE IF NOT EXISTS Promotion (
+  PromotionID BIGINT AUTO_INCREMENT PRIMARY KEY,
+  PromotionNumber INT NOT NULL,
+  PromotionGroup VARCHAR(100),
+  PromotionTitle VARCHAR(200) NOT NULL
+);

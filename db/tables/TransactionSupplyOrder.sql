@@ -1,0 +1,20 @@
+CREATE TABLE IF NOT EXISTS TransactionSupplyOrder (
+  iTransaction_num INT AUTO_INCREMENT PRIMARY KEY,
+  EntityID BIGINT NOT NULL,
+  sVendor_cd VARCHAR(50) NOT NULL,
+  iEntry_dt DATETIME NOT NULL,
+  iRequired_dt DATETIME,
+  iApply_dt DATETIME,
+  sStatus VARCHAR(20) NOT NULL DEFAULT 'Open',
+  iStatus_typ INT NOT NULL DEFAULT 0,
+  TransactionSalesOrderID BIGINT NOT NULL DEFAULT 0,
+  TransactionFulfillmentOrderID BIGINT,
+  InvoiceNumber VARCHAR(50),
+  OrderNote VARCHAR(1000),
+  EnteredBy VARCHAR(100),
+  DistributionAuthorisedBy VARCHAR(100),
+  ReceivedBy VARCHAR(100),
+  ReceiveDate DATETIME,
+  SupplyOrderAutoStatus INT,
+  CancelledBy VARCHAR(100)
+);

@@ -1,0 +1,7 @@
+CREATE TABLE IF NOT EXISTS TransactionSupplyOrderCreditNote (
+  TransactionSupplyOrderCreditNoteID BIGINT AUTO_INCREMENT PRIMARY KEY,
+  iTransaction_num BIGINT NOT NULL,
+  Reason VARCHAR(500),
+  Reference VARCHAR(100),
+  CreatedDate DATETIME NOT NULL
+);

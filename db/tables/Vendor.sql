@@ -1,0 +1,11 @@
+CREATE TABLE IF NOT EXISTS Vendor (
+  VendorID BIGINT AUTO_INCREMENT PRIMARY KEY,
+  VendorName VARCHAR(100) NOT NULL,
+  VendorNumber VARCHAR(50),
+  VendorCode VARCHAR(50),
+  LocalVendor BOOLEAN NOT NULL DEFAULT 0,
+  OnceOff BOOLEAN NOT NULL DEFAULT 0,
+  OrderConfirmationProcessStartTime VARCHAR(10),
+  OrderConfirmationProcessEndTime VARCHAR(10),
+  OrderConfirmationProcessResponseTime INT
+);

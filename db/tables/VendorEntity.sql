@@ -1,0 +1,9 @@
+CREATE TABLE IF NOT EXISTS VendorEntity (
+  VendorEntityID BIGINT AUTO_INCREMENT PRIMARY KEY,
+  VendorID BIGINT NOT NULL,
+  EntityID BIGINT NOT NULL,
+  Status INT NOT NULL DEFAULT 0,
+  AutoReceiveDelayMinutes INT,
+  OrderItemCode VARCHAR(50),
+  AutoClearBackorders BOOLEAN NOT NULL DEFAULT 0
+);

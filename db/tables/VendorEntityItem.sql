@@ -1,0 +1,18 @@
+CREATE TABLE IF NOT EXISTS VendorEntityItem (
+  VendorEntityItemID BIGINT AUTO_INCREMENT PRIMARY KEY,
+  VendorID BIGINT NOT NULL,
+  EntityID BIGINT NOT NULL,
+  ItemID BIGINT NOT NULL,
+  VendorCode VARCHAR(50),
+  VendorDescription VARCHAR(200),
+  PurchaseUnit VARCHAR(20),
+  PurchasePrice DECIMAL(19,4) NOT NULL DEFAULT 0,
+  StandardOrderQty DOUBLE NOT NULL DEFAULT 0,
+  OrderRatio DECIMAL(18,4) NOT NULL DEFAULT 0,
+  MinOrderQty DECIMAL(18,4) NOT NULL DEFAULT 0,
+  MaxOrderQty DECIMAL(18,4) NOT NULL DEFAULT 0,
+  PerformStockCount BOOLEAN NOT NULL DEFAULT 0,
+  IntroductionDate DATETIME,
+  DiscontinueDate DATETIME,
+  RestrictedOrder INT NOT NULL DEFAULT 0
+);

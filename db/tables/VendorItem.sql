@@ -1,0 +1,15 @@
+CREATE TABLE IF NOT EXISTS VendorItem (
+  VendorItemID BIGINT AUTO_INCREMENT PRIMARY KEY,
+  VendorID BIGINT NOT NULL,
+  ItemID BIGINT NOT NULL,
+  VendorCode VARCHAR(50) NOT NULL,
+  VendorDescription VARCHAR(200),
+  VendorBin VARCHAR(50),
+  VendorPrice DECIMAL(19,4) NOT NULL DEFAULT 0,
+  PurchaseUnit VARCHAR(20),
+  MinOrderQty DECIMAL(18,4) NOT NULL DEFAULT 0,
+  MaxOrderQty DECIMAL(18,4) NOT NULL DEFAULT 0,
+  RestrictedOrder BOOLEAN NOT NULL DEFAULT 0,
+  IntroductionDate DATETIME,
+  DiscontinueDate DATETIME
+);

@@ -1,0 +1,189 @@
+Imports Brinofen.BusinessObjects
+Imports Brinofen.Common
+Imports Brinofen.Common.Utils
+Imports Brinofen.Data
+Imports Brinofen.Inventory.BusinessObjects
+
+' Ordering and vendor jobs, each through the service its callers use, over db/ on the stand-in.
+Public Class OrderingJobTests
+
+    Private Shared Function Sql(ByVal text As String) As Object
+        Using connection = DataUtility.CreateSqlConnection()
+            connection.Open()
+            Return DataUtility.CreateCommand(text, connection, Nothing, 0, CommandType.Text).ExecuteScalar()
+        End Using
+    End Function
+
+    Private Shared Sub SeedOrders(ByVal values As String)
+        Sql("DELETE FROM TransactionSupplyOrderDetail WHERE iTransaction_num BETWEEN 6000 AND 6999; DELETE FROM TransactionSupplyOrder WHERE iTransaction_num BETWEEN 6000 AND 6999 OR EntityID BETWEEN 600 AND 699; " &
+            "REPLACE INTO Vendor (VendorID, VendorName) VALUES (6000, 'Dairy Co'); INSERT INTO TransactionSupplyOrder (iTransaction_num, EntityID, sVendor_cd, iEntry_dt, iApply_dt, sStatus, TransactionSalesOrderID, InvoiceNumber) VALUES " & values)
+    End Sub
+
+    <Fact>
+    Public Sub SupplyOrderCountsAsReceivedOnceReceivedOrInvoiced()
+        SeedOrders("(6001, 600, '6000', '2026-12-01', NULL, 'Received', 0, NULL), (6002, 600, '6000', '2026-12-01', NULL, 'Invoiced', 0, 'A1'), (6003, 600, '6000', '2026-12-01', NULL, 'Open', 0, NULL)")
+        Assert.Equal("Dairy Co", TransactionSupplyOrderService.GetSupplyOrder(6003).sVendor_nm)
+        Assert.Equal({True, True, False, False}, {6001L, 6002L, 6003L, 6999L}.Select(AddressOf TransactionSupplyOrderService.IsOrderReceived))
+    End Sub
+
+    <Fact>
+    Public Sub InvoiceNumberOfAnOrderIsFoundByItsVendor()
+        SeedOrders("(6011, 600, '6000', '2026-12-01', NULL, 'Received', 0, NULL)")
+        Assert.Equal(1, IoC.Resolve(Of Interfaces.ITransactionSupplyOrderService)().UpdateInvoiceNumber(6011, "INV-6011"))
+        Assert.Equal(6011, TransactionSupplyOrderService.GetByVendorIDAndInvoiceNo("6000", "INV-6011").Single().iTransaction_num)
+        Assert.Empty(TransactionSupplyOrderService.GetByVendorIDAndInvoiceNo("6001", "INV-6011"))
+    End Sub
+
+    <Fact>
+    Public Sub FulfillmentHoldOrderIsOpenedOnceAndLeavesHoldWhenApproved()
+        SeedOrders("(6021, 600, '6000', '2026-12-01', NULL, 'Open', 0, NULL)")
+        Dim transaction = DataUtility.BeginTransaction()
+        Assert.Equal(0L, TransactionSupplyOrderService.ListHold(600, "6000", transaction))
+        Dim held = TransactionSupplyOrderService.InsertHold(600, "6000", #12/20/2026#, "Ann", transaction)
+        Assert.Equal(held, TransactionSupplyOrderService.ListHold(600, "6000", transaction))
+        TransactionSupplyOrderService.FulfillmentApprove(held, "Bob", #12/19/2026#, transaction)
+        Assert.Equal(0L, TransactionSupplyOrderService.ListHold(600, "6000", transaction))
+        DataUtility.CommitTransaction(transaction)
+        Assert.Equal("Open Bob", String.Join(" ", From o In {TransactionSupplyOrderService.GetSupplyOrder(held)} Select o.sStatus & " " & o.DistributionAuthorisedBy))
+    End Sub
+
+    <Fact>
+    Public Sub DayCheckListsTheReceivedOrdersOfTheDayWithoutInvoice()
+        SeedOrders("(6031, 600, '6000', '2026-12-01', '2026-12-10 09:00', 'Received', 0, NULL), (6032, 600, '6000', '2026-12-01', '2026-12-10 10:00', 'Received', 0, 'A2'), " &
+                   "(6033, 600, '6000', '2026-12-01', '2026-12-11 10:00', 'Received', 0, NULL), (6034, 601, '6000', '2026-12-01', '2026-12-10 10:00', 'Received', 0, '')")
+        Dim orders = IoC.Resolve(Of Global.Brinofen.Ordering.Services.Interfaces.ITransactionSupplyOrderService)()
+        Assert.Equal({"6031"}, orders.CheckNonInvoicedOrdersExists(600, New DateTimeRange(#12/10/2026#, #12/10/2026 11:59:00 PM#)))
+    End Sub
+
+    <Fact>
+    Public Sub AutoReceiveReceivesInFullTheStoresOpenOrdersOfTheSalesOrder()
+        SeedOrders("(6041, 600, '6000', '2026-12-01', NULL, 'Open', 6040, NULL), (6042, 601, '6000', '2026-12-01', NULL, 'Open', 6040, NULL), (6043, 600, '6000', '2026-12-01', NULL, 'Cancelled', 6040, NULL)")
+        Sql("INSERT INTO TransactionSupplyOrderDetail (iTransaction_num, ItemID, fOrdered_qty) VALUES (6041, 6000, 4)")
+        IoC.Resolve(Of Interfaces.ITransactionSupplyOrderService)().AutoReceive(6040, 600, New ApplyDateHolder(#12/14/2026#), "Auto", #12/14/2026 9:00:00 AM#, Global.Brinofen.Ordering.BusinessObjects.SupplyOrderAutoStatus.AUTOMATIC)
+        Assert.Equal({"Received", "Open", "Cancelled"}, {6041L, 6042L, 6043L}.Select(Function(id) TransactionSupplyOrderService.GetSupplyOrder(id).sStatus))
+        Assert.Equal(4D, CDec(Sql("SELECT fShipped_qty FROM TransactionSupplyOrderDetail WHERE iTransaction_num = 6041")))
+    End Sub
+
+    <Fact>
+    Public Sub OrderLineOfTheItemIsFoundAndItsQuantityRaised()
+        SeedOrders("(6051, 600, '6000', '2026-12-01', NULL, 'Hold', 0, NULL)")
+        Sql("INSERT INTO TransactionSupplyOrderDetail (iTransaction_num, ItemID, sItem_cd, fOrdered_qty, AuthorisedOrderQty, fConversionRate, mSellUnitPrice_amt) VALUES (6051, 6001, 'V-1', 2, 2, 6, 3), (6051, 6002, 'V-2', 1, 1, 1, 1)")
+        Dim lineId = TransactionSupplyOrderDetailService.GetBySupplyOrderIDAndItem(6051, 6001, "V-1")
+        Assert.Equal(0L, TransactionSupplyOrderDetailService.GetBySupplyOrderIDAndItem(6051, 6003, "V-1"))
+        Assert.Equal(1, TransactionSupplyOrderDetailService.AddToOrderQty(lineId, 3))
+        Dim line = TransactionSupplyOrderDetailService.ListByID_Reader(lineId)
+        Assert.Equal({5D, 5D, 30D, 15D}, {line.fOrdered_qty, line.AuthorisedOrderQty, line.fInIVUnit_qty, line.mSellUnitExtended_amt})
+        Assert.Equal({6001L, 6002L}, TransactionSupplyOrderDetailService.ListByOrderID(6051).Select(Function(d) d.ItemID))
+    End Sub
+
+    <Fact>
+    Public Sub OnceOffVendorIsCreatedOnlyOnce()
+        Sql("DELETE FROM Vendor WHERE OnceOff")
+        Dim vendorId = VendorService.GetOnceOffVendor()
+        Assert.True(vendorId > 0)
+        Assert.Equal(vendorId, VendorService.GetOnceOffVendor())
+        Assert.Equal(1L, Sql("SELECT COUNT(*) FROM Vendor WHERE OnceOff"))
+    End Sub
+
+    <Fact>
+    Public Sub VendorLinkedToAStoreOnceCarriesItsReceiveSettings()
+        Sql("DELETE FROM VendorEntity WHERE EntityID BETWEEN 600 AND 699; INSERT INTO VendorEntity (VendorID, EntityID, AutoReceiveDelayMinutes, AutoClearBackorders) VALUES (6001, 601, 90, 1)")
+        Assert.False(VendorEntityService.CheckExists(6000, 600))
+        VendorEntityService.Insert(6000, 600, 0)
+        VendorEntityService.Insert(6000, 600, 0)
+        Assert.Equal(1L, Sql("SELECT COUNT(*) FROM VendorEntity WHERE VendorID = 6000 AND EntityID = 600"))
+        Assert.Equal({False, True}, {VendorEntityService.ShouldAutoClearBackorders(6000, 600), VendorEntityService.ShouldAutoClearBackorders(6001, 601)})
+        Assert.Equal(90, VendorEntityService.GetVendorEntityByVendorIdEntityId(6001, 601).AutoReceiveDelayMinutes)
+    End Sub
+
+    <Fact>
+    Public Sub StoresVendorItemIsFoundByTheVendorsCode()
+        Sql("DELETE FROM VendorEntityItem WHERE EntityID BETWEEN 600 AND 699; INSERT INTO VendorEntityItem (VendorID, EntityID, ItemID, VendorCode, PurchaseUnit, PurchasePrice) VALUES (6000, 600, 6001, 'MILK-2L', 'Crate', 12.5), (6000, 601, 6002, 'MILK-2L', 'Crate', 13), (6000, 600, 6003, 'CREAM', 'Tub', 4)")
+        Dim item = VendorEntityItemService.GetVendorEntityItemByVendorIDEntityIDVendorCode(6000, 600, "MILK-2L")
+        Assert.Equal({6001D, 12.5D}, {CDec(item.ItemID), item.PurchasePrice})
+        Assert.Null(VendorEntityItemService.GetVendorEntityItemByVendorIDEntityIDVendorCode(6001, 600, "MILK-2L"))
+    End Sub
+
+    <Fact>
+    Public Sub OrderConfirmationIsValidOnlyForAnExistingPurchaseOrder()
+        SeedOrders("(6061, 600, '6000', '2026-12-01', NULL, 'Open', 0, NULL)")
+        Assert.Equal("Dairy Co", PurchaseOrderService.SelectByOrderNumber(6061).VendorName)
+        Dim unknown As New OrderConfirmationImport(New Hashtable From {{"PurchaseOrderNumber", 6999L}})
+        Assert.False(New OrderConfirmationImportValidator().Validate(unknown))
+        Assert.Single(unknown.ValidationErrors)
+    End Sub
+
+    <Fact>
+    Public Sub ShippingConfirmationSetsTheInvoiceAndMarksTheOrderSent()
+        SeedOrders("(6071, 600, '6000', '2026-12-01', NULL, 'Open', 0, NULL)")
+        Dim order = OrderService.GetSimpleOrder(6071)
+        order.InvoiceNumber = "SHIP-6071"
+        IoC.Resolve(Of Interfaces.ITransactionSupplyOrderService)().ProcessShippingConfirmation(order)
+        Dim stored = TransactionSupplyOrderService.GetSupplyOrder(6071)
+        Assert.Equal({"SHIP-6071", CStr(TransactionSupplyOrder.SupplyOrderStatus.Sent)}, {CStr(stored.Items("InvoiceNumber")), CStr(stored.iStatus_typ)})
+    End Sub
+
+    <Fact>
+    Public Sub CreditNoteIsRaisedAgainstAReceivedOrder()
+        SeedOrders("(6081, 600, '6000', '2026-12-01', NULL, 'Received', 0, NULL)")
+        Sql("DELETE FROM TransactionSupplyOrderCreditNote WHERE iTransaction_num = 6081")
+        Dim id = TransactionSupplyOrderCreditNoteService.Insert(6081, "Damaged crate")
+        Dim rows = TransactionSupplyOrderCreditNoteService.ListByTransactionNum(6081).Tables(0).Rows
+        Assert.Equal({CObj(id), "Damaged crate"}, {rows.Cast(Of DataRow).Single()("TransactionSupplyOrderCreditNoteID"), rows(0)("Reason")})
+    End Sub
+
+    <Fact>
+    Public Sub VendorItemIsFoundByItsCodeAndByItsItem()
+        Sql("REPLACE INTO Vendor (VendorID, VendorName) VALUES (6000, 'Dairy Co'); DELETE FROM VendorItem WHERE VendorID = 6000; INSERT INTO VendorItem (VendorID, ItemID, VendorCode, VendorPrice) VALUES (6000, 6001, 'MILK-2L', 2.4)")
+        Dim item = IoC.Resolve(Of Interfaces.IVendorItemService)().ListByVendorIDVendorCode(6000, "MILK-2L")
+        Assert.Equal("Dairy Co", item.VendorName)
+        Assert.Equal(2.4D, item.VendorPrice)
+        Assert.NotNull(VendorItemService.GetVendorItemByVendorIDItemIDVendorCode(6000, 6001, "MILK-2L"))
+        Assert.Null(VendorItemService.GetVendorItemByVendorIDItemIDVendorCode(6000, 6002, "MILK-2L"))
+    End Sub
+
+    <Fact>
+    Public Sub EnterpriseOrderImportCreatesAMasterOrderWithEachStoresQuantityUnderANewReference()
+        Sql("DELETE d FROM EnterpriseOrderDetail d JOIN EnterpriseOrder e ON e.EnterpriseOrderID = d.EnterpriseOrderID WHERE e.VendorID = 6000; DELETE FROM EnterpriseOrder WHERE VendorID = 6000")
+        Dim key = Function(entityId As Long, itemId As Long) New KeyValuePair(Of Long, Long)(entityId, itemId)
+        Dim provider As New EnterpriseOrderImportProvider(ImportService.ImportLoggingLevel.Silent, Nothing) With {.MasterAudit = New AuditItem()}
+        For Each run In {1, 2}
+            provider.Import(New EnterpriseOrderImport(New Hashtable From {{"OrderDate", #12/14/2026 10:00:00 AM#}, {"DeliveryDate", #12/16/2026#}, {"CutoffTime", #12/15/2026 2:00:00 PM#}}) With {
+                .VendorID = 6000, .ItemID = New Dictionary(Of String, Long) From {{"MILK", 6001}, {"CREAM", 6002}}, .EntityID = New Dictionary(Of String, Long) From {{"S600", 600}, {"S601", 601}},
+                .EntityItemQuantity = New Dictionary(Of KeyValuePair(Of Long, Long), String) From {{key(600, 6001), "4"}, {key(600, 6002), "1"}, {key(601, 6001), "2"}, {key(601, 6002), "0"}}})
+        Next
+        Assert.Equal("EO_Imported_20261214100000_0: 600/6001=4 600/6002=1 601/6001=2 601/6002=0, EO_Imported_20261214100000_1: 600/6001=4 600/6002=1 601/6001=2 601/6002=0",
+            Sql("SELECT GROUP_CONCAT(o ORDER BY o SEPARATOR ', ') FROM (SELECT CONCAT(e.OrderReference, ':', GROUP_CONCAT(CONCAT(' ', d.EntityID, '/', d.ItemID, '=', CAST(d.Quantity AS SIGNED)) ORDER BY d.EntityID, d.ItemID SEPARATOR '')) AS o " &
+                "FROM EnterpriseOrder e JOIN EnterpriseOrderDetail d ON d.EnterpriseOrderID = e.EnterpriseOrderID WHERE e.VendorID = 6000 AND e.IsSubmitted AND e.DeliveryDate = '2026-12-16' GROUP BY e.EnterpriseOrderID) t"))
+    End Sub
+
+    <Fact>
+    Public Sub PromotionIsSavedAndItsNameAndNumberAreTakenForOthersOnly()
+        Sql("DELETE FROM Promotion WHERE PromotionNumber BETWEEN 6000 AND 6999")
+        Dim promotion As New Global.Brinofen.BusinessObjects.PromotionsManager.SimplePromotion With {.PromotionGroup = "Summer", .PromotionTitle = "Two for one 6001", .PromotionNumber = 6001}
+        Assert.Equal(1, PromotionsService.InsertPromotion(promotion))
+        promotion.PromotionID = PromotionsService.GetAllPromotions().Single(Function(p) p.PromotionNumber = 6001).PromotionID
+        promotion.PromotionTitle = "Three for two 6001"
+        Assert.Equal(1, PromotionsService.InsertPromotion(promotion))
+        Assert.Equal("Three for two 6001", PromotionsService.GetAllPromotions().Single(Function(p) p.PromotionNumber = 6001).PromotionTitle)
+        Assert.Equal({True, False, True, False}, {PromotionsService.CheckPromotionNameExists("Three for two 6001", 0), PromotionsService.CheckPromotionNameExists("Three for two 6001", promotion.PromotionID),
+                                                 PromotionsService.CheckPromotionNumberExists(6001, 0), PromotionsService.CheckPromotionNumberExists(6001, promotion.PromotionID)})
+    End Sub
+
+    <Fact>
+    Public Sub CreditReversalTakesTheLinesReturnsNewestFirst()
+        Sql("DELETE FROM TransactionReceiveLog WHERE TransactionSupplyOrderDetailID = 6090; INSERT INTO TransactionReceiveLog (TransactionSupplyOrderDetailID, EntityID, PurchaseAmt, ApplyDate) VALUES " &
+            "(6090, 600, 10, '2026-12-01'), (6090, 600, -6, '2026-12-02'), (6090, 600, -8, '2026-12-05'), (6091, 600, -1, '2026-12-06')")
+        Dim logs = IoC.Resolve(Of Global.Brinofen.Ordering.Services.Interfaces.ITransactionReceiveLogService)().ListReturnForReverse(6090)
+        Assert.Equal({-8D, -6D}, logs.Select(Function(l) l.PurchaseAmt))
+    End Sub
+
+    <Fact>
+    Public Sub OrderReportForTheEmailListsEachLineOfTheOrder()
+        SeedOrders("(6101, 600, '6000', '2026-12-01', NULL, 'Open', 0, NULL)")
+        Sql("INSERT INTO TransactionSupplyOrderDetail (iTransaction_num, ItemID, sItem_cd, sDescription, fOrdered_qty, sSellUnit_cd, mSellUnitPrice_amt) VALUES (6101, 6001, 'MILK-2L', 'Milk 2L', 3, 'Crate', 12.5)")
+        Dim report = IoC.Resolve(Of Global.Brinofen.Ordering.Services.Interfaces.IOrderHelperService)().CreateOnlingOrderReport("6101", "6000", "ann")
+        Assert.Contains("""MILK-2L"",""Milk 2L"",3", IO.File.ReadAllText(report))
+    End Sub
+
+End Class
