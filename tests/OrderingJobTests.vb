@@ -186,4 +186,20 @@ Public Class OrderingJobTests
         Assert.Contains("""MILK-2L"",""Milk 2L"",3", IO.File.ReadAllText(report))
     End Sub
 
+    <Fact>
+    Public Sub FulfillmentCentreTakesTheSuppliersOnlyLineOrTheOneLinkedToItsOwnCode()
+        Sql("DELETE FROM VendorItem WHERE VendorID = 6002; INSERT INTO VendorItem (VendorID, ItemID, VendorCode) VALUES (6002, 6001, 'C-MILK'); DELETE FROM VendorEntityItem WHERE EntityID = 602; " &
+            "INSERT INTO VendorEntityItem (VendorID, EntityID, ItemID, VendorCode) VALUES (6000, 602, 6001, 'S-MILK'), (6000, 602, 6001, 'C-MILK'), (6000, 602, 6003, 'CREAM')")
+        Dim code = Function(centreVendorId As Long, orderCode As String, itemId As Long) FulfillmentService.GetVendorEntityItem(6000, New FulfillmentCentre With {.EntityID = 602, .VendorID = centreVendorId}, orderCode, itemId)?.VendorCode
+        Assert.Equal({"C-MILK", "S-MILK", "CREAM", Nothing}, {code(6002, "S-MILK", 6001), code(6099, "S-MILK", 6001), code(6002, "X", 6003), code(6002, "X", 6004)})
+    End Sub
+
+    <Fact>
+    Public Sub VendorIsFoundByIdNumberNameAndTheirCustomerCode()
+        Sql("REPLACE INTO Vendor (VendorID, VendorName, VendorNumber, TheirCustomerCode) VALUES (6003, 'Bakery 6003', 'B-6003', 'CUST-6003')")
+        Dim vendors = IoC.Resolve(Of Interfaces.IVendorService)()
+        Assert.Equal("Bakery 6003", vendors.GetVendorByVendorID(6003).VendorName)
+        Assert.Equal({6003L, 6003L, 6003L}, {vendors.GetByVendorNumber("B-6003").Single().VendorID, vendors.GetByTheirCustomerCode("CUST-6003").VendorID, VendorService.GetVendorByName("Bakery 6003").VendorID})
+    End Sub
+
 End Class

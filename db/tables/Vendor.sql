@@ -3,6 +3,7 @@ CREATE TABLE IF NOT EXISTS Vendor (
   VendorName VARCHAR(100) NOT NULL,
   VendorNumber VARCHAR(50),
   VendorCode VARCHAR(50),
+  TheirCustomerCode VARCHAR(50),
   LocalVendor BOOLEAN NOT NULL DEFAULT 0,
   OnceOff BOOLEAN NOT NULL DEFAULT 0,
   OrderConfirmationProcessStartTime VARCHAR(10),
