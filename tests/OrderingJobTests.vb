@@ -202,4 +202,13 @@ Public Class OrderingJobTests
         Assert.Equal({6003L, 6003L, 6003L}, {vendors.GetByVendorNumber("B-6003").Single().VendorID, vendors.GetByTheirCustomerCode("CUST-6003").VendorID, VendorService.GetVendorByName("Bakery 6003").VendorID})
     End Sub
 
+    <Fact>
+    Public Sub MinAndMaxOrderQuantitiesComeFromTheStoresLastOrdersOfTheVendor()
+        SeedOrders("(6200, 603, '6000', '2026-11-01', NULL, 'Received', 0, NULL), (6201, 603, '6000', '2026-12-01', NULL, 'Received', 0, NULL), (6202, 603, '6000', '2026-12-02', NULL, 'Received', 0, NULL), (6203, 603, '6000', '2026-12-03', NULL, 'Open', 0, NULL)")
+        Sql("INSERT INTO TransactionSupplyOrderDetail (iTransaction_num, ItemID, fOrdered_qty) VALUES (6200, 6001, 100), (6201, 6001, 10), (6201, 6002, 4), (6202, 6001, 14), (6203, 6002, 6); " &
+            "DELETE FROM VendorEntityItem WHERE EntityID = 603; INSERT INTO VendorEntityItem (VendorID, EntityID, ItemID, VendorCode) VALUES (6000, 603, 6001, 'MILK'), (6000, 603, 6002, 'CREAM')")
+        VendorEntityItemService.UpdateVendorEntityItemMinMax(6203, 603, 6000, 3, 1, False)
+        Assert.Equal("MILK 10-14, CREAM 4-6", Sql("SELECT GROUP_CONCAT(CONCAT(VendorCode, ' ', ROUND(MinOrderQty), '-', ROUND(MaxOrderQty)) ORDER BY ItemID SEPARATOR ', ') FROM VendorEntityItem WHERE EntityID = 603"))
+    End Sub
+
 End Class
