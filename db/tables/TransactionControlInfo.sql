@@ -1,7 +1,8 @@
-CREATE TABLE TransactionControlInfo (
+CREATE TABLE IF NOT EXISTS TransactionControlInfo (
   TransactionControlInfoID BIGINT AUTO_INCREMENT PRIMARY KEY,
   EntityID BIGINT NOT NULL,
   TransactionDate DATETIME NOT NULL,
   ControlInfoAmount DECIMAL(19,4) NOT NULL,
-  ClerkName VARCHAR(50)
+  ClerkName VARCHAR(50),
+  ControlInfoID BIGINT
 );

@@ -13,6 +13,9 @@ Namespace Global.Brinofen.BusinessObjects
         Public Property FeeTax As Decimal
         Public Property FeeTotal As Decimal
 
+        Public Sub New()
+        End Sub
+
         Public Sub New(ByVal [date] As Date, ByVal feeApplyBase As Decimal, ByVal currentFee As Double, ByVal isInConcession As Boolean,
                        ByVal concEntityFeeID As Long, ByVal concStartDate As Date, ByVal feeNetTotal As Decimal, ByVal feeTax As Decimal, ByVal feeTotal As Decimal)
             Me.Date = [date]

@@ -122,9 +122,10 @@ Namespace Global.Brinofen.Data
             ByVal compareAmountDetail2 As Double,
             ByVal compareAmountDetail3 As Double,
             ByVal businessDay As DateTime,
-            ByVal transactionCashCountID As Long,
+            ByRef transactionCashCountID As Long,
             Optional ByVal transaction As SqlTransaction = Nothing) As Integer
-            Return DataUtility.ExecuteNonQuery("qryRENVATECTransactionCashCount_Insert", {
+            Dim idParameter As New SqlParameter("@transactionCashCountID", transactionCashCountID) With {.Direction = ParameterDirection.Output}
+            Dim result As Integer = DataUtility.ExecuteNonQuery("qryRENVATECTransactionCashCount_Insert", {
                 New SqlParameter("@entityID", entityID),
                 New SqlParameter("@total", total),
                 New SqlParameter("@amountToCompare", amountToCompare),
@@ -150,7 +151,9 @@ Namespace Global.Brinofen.Data
                 New SqlParameter("@compareAmountDetail2", compareAmountDetail2),
                 New SqlParameter("@compareAmountDetail3", compareAmountDetail3),
                 New SqlParameter("@businessDay", businessDay),
-                New SqlParameter("@transactionCashCountID", transactionCashCountID)}, Nothing, transaction)
+                idParameter}, Nothing, transaction)
+            If Not IsDBNull(idParameter.Value) Then transactionCashCountID = CLng(idParameter.Value)
+            Return result
         End Function
 
         Public Shared Function qryRENVATECTransactionCashCount_IsUsed_Scalar(

@@ -1,0 +1,2 @@
+CREATE PROCEDURE qryMMSEntityFee_GetByID(IN entityFeeId BIGINT)
+SELECT f.* FROM EntityFee f WHERE f.EntityFeeId = entityFeeId;

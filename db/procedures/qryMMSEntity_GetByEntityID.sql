@@ -1,0 +1,2 @@
+CREATE PROCEDURE qryMMSEntity_GetByEntityID(IN entityID BIGINT)
+SELECT e.EntityID, e.SkinID FROM Entity e WHERE e.EntityID = entityID;

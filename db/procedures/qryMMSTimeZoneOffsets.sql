@@ -1,0 +1,2 @@
+CREATE PROCEDURE qryMMSTimeZoneOffsets()
+SELECT t.EntityId, t.TimeZoneOffset FROM TimeZoneOffsets t;

@@ -1,0 +1,23 @@
+CREATE TABLE IF NOT EXISTS BankingFloatCount (
+  FloatCountID BIGINT AUTO_INCREMENT PRIMARY KEY,
+  EntityID BIGINT NOT NULL,
+  FloatDate DATETIME NOT NULL,
+  `TimeStamp` VARCHAR(30),
+  `Float` DECIMAL(19,4),
+  Total DECIMAL(19,4),
+  Variance DECIMAL(19,4),
+  FloatCountRefID BIGINT,
+  TopSafe DECIMAL(19,4),
+  TopSafeCountRefID BIGINT,
+  BottomSafe DECIMAL(19,4),
+  BottomSafeCountRefID BIGINT,
+  Skims DECIMAL(19,4),
+  FinalDrop DECIMAL(19,4),
+  Comments VARCHAR(500),
+  PettyCash DECIMAL(19,4),
+  PettyCashAuthorisedBy VARCHAR(100),
+  AuthorisedBy1 VARCHAR(100),
+  AuthorisedBy2 VARCHAR(100),
+  Authorised BOOLEAN NOT NULL DEFAULT FALSE,
+  BankingTypeID INT
+);

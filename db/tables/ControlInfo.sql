@@ -1,0 +1,4 @@
+CREATE TABLE IF NOT EXISTS ControlInfo (
+  ControlInfoID BIGINT PRIMARY KEY,
+  Description VARCHAR(100) NOT NULL
+);

@@ -1,0 +1,20 @@
+CREATE TABLE IF NOT EXISTS EntityFee (
+  EntityFeeId BIGINT AUTO_INCREMENT PRIMARY KEY,
+  EntityID BIGINT NOT NULL,
+  FeeID BIGINT NOT NULL,
+  FeeTitle VARCHAR(100),
+  FeeTypeID BIGINT,
+  Fee DECIMAL(19,4),
+  CurrentFee DECIMAL(19,4),
+  FeeApplyObjectID BIGINT,
+  FeeApplyObjectName VARCHAR(100),
+  FeeApplyObjectFormula VARCHAR(200),
+  `Date` DATETIME,
+  IsInConcession BOOLEAN NOT NULL DEFAULT FALSE,
+  ConcEntityFeeID BIGINT,
+  ConcStartDate DATETIME,
+  IsFeeTaxable BOOLEAN NOT NULL DEFAULT FALSE,
+  TaxCode SMALLINT,
+  Tax DECIMAL(19,4),
+  AccountsLinkID BIGINT
+);

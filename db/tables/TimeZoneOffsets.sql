@@ -1,0 +1,4 @@
+CREATE TABLE IF NOT EXISTS TimeZoneOffsets (
+  EntityId BIGINT PRIMARY KEY,
+  TimeZoneOffset FLOAT NOT NULL
+);

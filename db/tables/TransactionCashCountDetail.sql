@@ -1,0 +1,8 @@
+CREATE TABLE IF NOT EXISTS TransactionCashCountDetail (
+  TransactionCashCountDetailID BIGINT AUTO_INCREMENT PRIMARY KEY,
+  TransactionCashCountID BIGINT NOT NULL,
+  DenominationCode VARCHAR(20) NOT NULL,
+  Loose INT NOT NULL DEFAULT 0,
+  Rolls INT NOT NULL DEFAULT 0,
+  Total DECIMAL(19,4) NOT NULL DEFAULT 0
+);

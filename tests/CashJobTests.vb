@@ -1,0 +1,96 @@
+Imports Brinofen.BusinessObjects
+Imports Brinofen.Common
+Imports Brinofen.Data
+
+' Jobs of the cash, banking, fees, fuel and sales-summary services; seeded rows use entities 700-799.
+Public Class CashJobTests
+
+    Private Shared Function Sql(ByVal text As String) As Object
+        Using connection = DataUtility.CreateSqlConnection()
+            connection.Open()
+            Return DataUtility.CreateCommand(text, connection, Nothing, 0, CommandType.Text).ExecuteScalar()
+        End Using
+    End Function
+
+    <Fact>
+    Public Sub StoreIsNewUntilItsFirstFloatCount()
+        Sql("DELETE FROM BankingFloatCount WHERE EntityID = 701")
+        Assert.True(BankingFloatCountService.IsNewStore(701))
+        Dim count As New FloatCount With {.EntityID = 701, .FloatDate = #12/14/2026#, .TimeStamp = "06:00", .Float = "200", .Total = 195D, .Variance = -5D, .Comments = "opening", .BankingTypeID = 1}
+        Assert.Equal(1, BankingFloatCountService.InsertBankingFloatCount(count))
+        Assert.False(BankingFloatCountService.IsNewStore(701))
+    End Sub
+
+    <Fact>
+    Public Sub AuthorisedFeeSummariesAreStoredWithTheirDaysAndReadBackForThePeriod()
+        Sql("DELETE d FROM TransactionEntityFeeSummaryDetail d JOIN TransactionEntityFeeSummary s USING (TransactionEntityFeeSummaryID) WHERE s.EntityID = 702; DELETE FROM TransactionEntityFeeSummary WHERE EntityID = 702")
+        Dim remittance As New EntityRemittance With {.EntityID = 702, .StartDate = #12/7/2026#, .EndDate = #12/13/2026#}
+        Dim royalty As New TransactionEntityFeeSummary With {.EntityFeeID = 7001, .Title = "Royalty", .FeeNetTotal = 60D, .FeeTax = 6D, .FeeTotal = 66D, .PayAmount = 66D}
+        royalty.TransactionEntityFeeSummaryDetailList.Add(New TransactionEntityFeeSummaryDetail(#12/7/2026#, 1000D, 0.06, False, 0, #12/7/2026#, 60D, 6D, 66D))
+        Dim summaries As New TransactionEntityFeeSummaryCollection From {royalty, New TransactionEntityFeeSummary With {.EntityFeeID = 7002, .Title = "Marketing", .FeeTotal = 22D}}
+        Dim transaction = DataUtility.BeginTransaction()
+        TransactionEntityFeeSummaryService.SaveToDatabase(summaries, remittance, transaction)
+        DataUtility.CommitTransaction(transaction)
+        Dim stored = TransactionEntityFeeSummaryService.GetByEntityIDAndPeriod(702, #12/7/2026#, #12/13/2026#)
+        Assert.Equal({"Royalty", "Marketing"}, stored.Cast(Of TransactionEntityFeeSummary).Select(Function(s) s.Title))
+        Assert.Equal(1000D, stored(0).TransactionEntityFeeSummaryDetailList.Single().FeeApplyBase)
+        Assert.Equal(88D, TransactionEntityFeeSummaryService.CalculateFeeTotal(stored).FeeTotal)
+    End Sub
+
+    <Fact>
+    Public Sub AuthorisedPaymentLinesAreStoredAndDeletedForThePeriod()
+        Sql("DELETE FROM TransactionEntityPaymentSummary WHERE EntityID = 703")
+        Dim remittance As New EntityRemittance With {.EntityID = 703, .StartDate = #12/7/2026#, .EndDate = #12/13/2026#}
+        Dim lines As New TransactionEntityPaymentSummaryCollection From {New TransactionEntityPaymentSummary With {.AccountsLinkID = 7003, .BankAccount = "Main", .TotalDue = 150D, .PayAmount = 140D}}
+        Dim transaction = DataUtility.BeginTransaction()
+        TransactionEntityPaymentSummaryService.SaveToDatabase(lines, remittance, transaction)
+        DataUtility.CommitTransaction(transaction)
+        Assert.Equal(140D, TransactionEntityPaymentSummaryService.GetByEntityIDAndPeriod(703, #12/7/2026#, #12/13/2026#).Single().PayAmount)
+        transaction = DataUtility.BeginTransaction()
+        Assert.Equal(1, TransactionEntityPaymentSummaryService.Delete(703, #12/7/2026#, #12/13/2026#, transaction))
+        DataUtility.CommitTransaction(transaction)
+        Assert.Empty(TransactionEntityPaymentSummaryService.GetByEntityIDAndPeriod(703, #12/7/2026#, #12/13/2026#))
+    End Sub
+
+    <Fact>
+    Public Sub FeeSettingIsReadFromTheStoredOne()
+        Sql("DELETE FROM FeeSetting; INSERT INTO FeeSetting (IncludeFeesInPayment, IncludeInvoicesInPayment, PolledSalesThreshold) VALUES (TRUE, FALSE, 500)")
+        Dim setting = FeeService.GetFeeSetting()
+        Assert.Equal({True, False}, {setting.IncludeFeesInPayment, setting.IncludeInvoicesInPayment})
+        Assert.Equal(500D, setting.PolledSalesThreshold)
+    End Sub
+
+    <Fact>
+    Public Sub NetSalesKpiIsTerminalLessSubAccountOverTheRange()
+        Sql("DELETE FROM TransactionCashDetail WHERE EntityID = 704; INSERT INTO TransactionCashDetail (EntityID, TransactionDate, Terminal, SubAccount) VALUES (704, '2026-12-07', 1000, 100), (704, '2026-12-08', 500, 0), (704, '2026-12-20', 900, 0)")
+        Dim kpi = IoC.Resolve(Of Services.Cash.Interfaces.INetSalesKpi)()
+        kpi.EntityId = 704
+        Assert.Equal(1400D, kpi.GetTotal(New MMS.Utilities.DateRange(#12/7/2026#, #12/13/2026#)))
+    End Sub
+
+    <Fact>
+    Public Sub CashCountIsSavedWithItsDenominations()
+        Sql("DELETE d FROM TransactionCashCountDetail d JOIN TransactionCashCount c USING (TransactionCashCountID) WHERE c.EntityID = 707; DELETE FROM TransactionCashCount WHERE EntityID = 707")
+        Dim count As New CashCount With {.EntityID = 707, .Total = 65, .ClerkName = "Ann", .TimeStamp = #12/14/2026 10:00:00 PM#, .BusinessDay = #12/14/2026#}
+        count.Details.Add(New CashCountDetail With {.DenominationCode = "50", .Loose = 1, .Total = 50D})
+        count.Details.Add(New CashCountDetail With {.DenominationCode = "5", .Loose = 3, .Total = 15D})
+        Dim id = TransactionCashCountService.SaveCount(count, count.Details, Nothing)
+        Assert.True(id > 0)
+        Assert.Equal({"50", "5"}, TransactionCashCountDetailService.GetTransactionCashCountDetailList(id).Select(Function(d) d.DenominationCode))
+    End Sub
+
+    <Fact>
+    Public Sub ClerksDepositsOfTheDayAreListed()
+        Sql("DELETE FROM TransactionCashDeposit WHERE EntityID = 709; INSERT INTO TransactionCashDeposit (EntityID, `Type`, BusinessDay, StartDate, EndDate, ClerkName, ClerkID) VALUES " &
+            "(709, 1, '2026-12-14', '2026-12-14 06:00', '2026-12-14 14:00', 'Ann', 7011), (709, 1, '2026-12-14', '2026-12-14 14:00', '2026-12-14 22:00', 'Bob', 7012), (709, 1, '2026-12-15', '2026-12-15 06:00', '2026-12-15 14:00', 'Ann', 7011)")
+        Dim listed = IoC.Resolve(Of Interfaces.ITransactionCashDepositService)().ListByEntityIdDateClerkName(709, #12/14/2026#, "Ann", 7011)
+        Assert.Equal(#12/14/2026 6:00:00 AM#, listed.Single().StartDate)
+    End Sub
+
+    <Fact>
+    Public Sub FeesOfTheListedStoresAreRead()
+        Sql("DELETE FROM EntityFee WHERE EntityID IN (710, 711, 712); INSERT INTO EntityFee (EntityID, FeeID, FeeTitle, Fee) VALUES (710, 7021, 'Royalty', 6), (711, 7021, 'Royalty', 5), (712, 7021, 'Royalty', 4)")
+        Assert.Equal({710L, 712L}, EntityFeeService.GetEntityFeeListByEntityList("710,712").Select(Function(f) f.EntityID))
+    End Sub
+
+End Class
