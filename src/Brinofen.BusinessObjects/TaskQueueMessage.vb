@@ -12,11 +12,11 @@ Namespace Global.Brinofen.BusinessObjects
         Public Property EventID As Long
         Public Property VendorID As Long?
         Public Property IntegerKey As Integer?
-        Public Property IntegerKeyType As Integer
+        Public Property IntegerKeyType As String
         Public Property LongKey As Long?
-        Public Property LongKeyType As Integer
+        Public Property LongKeyType As String
         Public Property StringKey As String
-        Public Property StringKeyType As Integer
+        Public Property StringKeyType As String
         Public Property TaskQueueMessageID As Long?
         Public Property TaskNameID As Long
         Public Property ExecutionTime As DateTime
@@ -36,11 +36,11 @@ Namespace Global.Brinofen.BusinessObjects
             EventID = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "EventID", Nothing)
             VendorID = MxDataUtility.TryGetValueFromReader(Of Long?)(reader, "VendorID", Nothing)
             IntegerKey = MxDataUtility.TryGetValueFromReader(Of Integer?)(reader, "IntegerKey", Nothing)
-            IntegerKeyType = MxDataUtility.TryGetValueFromReader(Of Integer)(reader, "IntegerKeyType", Nothing)
+            IntegerKeyType = MxDataUtility.TryGetValueFromReader(Of String)(reader, "IntegerKeyType", Nothing)
             LongKey = MxDataUtility.TryGetValueFromReader(Of Long?)(reader, "LongKey", Nothing)
-            LongKeyType = MxDataUtility.TryGetValueFromReader(Of Integer)(reader, "LongKeyType", Nothing)
+            LongKeyType = MxDataUtility.TryGetValueFromReader(Of String)(reader, "LongKeyType", Nothing)
             StringKey = MxDataUtility.TryGetValueFromReader(Of String)(reader, "StringKey", Nothing)
-            StringKeyType = MxDataUtility.TryGetValueFromReader(Of Integer)(reader, "StringKeyType", Nothing)
+            StringKeyType = MxDataUtility.TryGetValueFromReader(Of String)(reader, "StringKeyType", Nothing)
             TaskQueueMessageID = MxDataUtility.TryGetValueFromReader(Of Long?)(reader, "TaskQueueMessageID", Nothing)
             TaskNameID = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "TaskNameID", Nothing)
             ExecutionTime = MxDataUtility.TryGetValueFromReader(Of DateTime)(reader, "ExecutionTime", Nothing)

@@ -11,7 +11,7 @@ Namespace Global.Brinofen.Data.Core.Reporting.Exports
         End Function
 
         Public Shared Function InsertTaskQueueMessage(
-            ByVal taskQueueMessageID As Long,
+            ByRef taskQueueMessageID As Long?,
             ByVal taskNameID As Long,
             ByVal eventID As Long,
             ByVal eventName As String,
@@ -19,11 +19,11 @@ Namespace Global.Brinofen.Data.Core.Reporting.Exports
             ByVal entityID As Long,
             ByVal businessDay As DateTime,
             ByVal vendorID As Nullable(Of Long),
-            ByVal integerKeyType As Integer,
-            ByVal integerKey As Integer,
-            ByVal longKeyType As Integer,
-            ByVal longKey As Long,
-            ByVal stringKeyType As Integer,
+            ByVal integerKeyType As String,
+            ByVal integerKey As Integer?,
+            ByVal longKeyType As String,
+            ByVal longKey As Long?,
+            ByVal stringKeyType As String,
             ByVal stringKey As String,
             ByVal executionTime As DateTime,
             ByVal retryCount As Integer,
@@ -31,8 +31,9 @@ Namespace Global.Brinofen.Data.Core.Reporting.Exports
             ByVal comment As String,
             ByVal completeTime As DateTime,
             Optional ByVal transaction As SqlTransaction = Nothing) As Integer
-            Return DataUtility.ExecuteNonQuery("InsertTaskQueueMessage", {
-                New SqlParameter("@taskQueueMessageID", taskQueueMessageID),
+            Dim idParameter As New SqlParameter("@taskQueueMessageID", SqlDbType.BigInt) With {.Direction = ParameterDirection.Output}
+            Dim result As Integer = DataUtility.ExecuteNonQuery("InsertTaskQueueMessage", {
+                idParameter,
                 New SqlParameter("@taskNameID", taskNameID),
                 New SqlParameter("@eventID", eventID),
                 New SqlParameter("@eventName", eventName),
@@ -51,13 +52,15 @@ Namespace Global.Brinofen.Data.Core.Reporting.Exports
                 New SqlParameter("@status", status),
                 New SqlParameter("@comment", comment),
                 New SqlParameter("@completeTime", completeTime)}, Nothing, transaction)
+            taskQueueMessageID = If(IsDBNull(idParameter.Value), New Long?, CLng(idParameter.Value))
+            Return result
         End Function
 
         Public Shared Function IsEntityIncluded_Scalar(
             ByVal taskId As Integer,
             ByVal entityId As Long,
-            Optional ByVal transaction As SqlTransaction = Nothing) As Boolean
-            Return CBool(DataUtility.ExecuteScalar("IsEntityIncluded", {New SqlParameter("@taskId", taskId), New SqlParameter("@entityId", entityId)}, Nothing, transaction))
+            Optional ByVal transaction As SqlTransaction = Nothing) As Integer
+            Return CInt(DataUtility.ExecuteScalar("IsEntityIncluded", {New SqlParameter("@taskId", taskId), New SqlParameter("@entityId", entityId)}, Nothing, transaction))
         End Function
 
         Public Shared Function ListEventDrivenServiceMethodTasksByEvent_Reader(
@@ -72,8 +75,8 @@ Namespace Global.Brinofen.Data.Core.Reporting.Exports
 
         Public Shared Function QueueTaskRetryCount_Scalar(
             ByVal taskQueueMessageID As Long,
-            Optional ByVal transaction As SqlTransaction = Nothing) As Boolean
-            Return CBool(DataUtility.ExecuteScalar("QueueTaskRetryCount", {New SqlParameter("@taskQueueMessageID", taskQueueMessageID)}, Nothing, transaction))
+            Optional ByVal transaction As SqlTransaction = Nothing) As Integer
+            Return CInt(DataUtility.ExecuteScalar("QueueTaskRetryCount", {New SqlParameter("@taskQueueMessageID", taskQueueMessageID)}, Nothing, transaction))
         End Function
 
         Public Shared Function SelectTaskQueueMessage_Reader(
@@ -91,11 +94,11 @@ Namespace Global.Brinofen.Data.Core.Reporting.Exports
             ByVal entityID As Long,
             ByVal businessDay As DateTime,
             ByVal vendorID As Nullable(Of Long),
-            ByVal integerKeyType As Integer,
-            ByVal integerKey As Integer,
-            ByVal longKeyType As Integer,
-            ByVal longKey As Long,
-            ByVal stringKeyType As Integer,
+            ByVal integerKeyType As String,
+            ByVal integerKey As Integer?,
+            ByVal longKeyType As String,
+            ByVal longKey As Long?,
+            ByVal stringKeyType As String,
             ByVal stringKey As String,
             ByVal executionTime As DateTime,
             ByVal retryCount As Integer,

@@ -1,0 +1,3 @@
+DROP PROCEDURE IF EXISTS qryMMSGroup_ListAll;
+CREATE PROCEDURE qryMMSGroup_ListAll()
+SELECT GroupID, GroupName FROM `Group` ORDER BY GroupName;

@@ -1,0 +1,3 @@
+DROP PROCEDURE IF EXISTS qryMMSJob_GetByJobName;
+CREATE PROCEDURE qryMMSJob_GetByJobName(IN jobName VARCHAR(100))
+SELECT j.* FROM Job j WHERE j.Name = jobName ORDER BY j.JobID;

@@ -1,0 +1,15 @@
+CREATE TABLE IF NOT EXISTS AttendShiftBreak (
+  AttendShiftBreakID BIGINT AUTO_INCREMENT PRIMARY KEY,
+  AttendShiftID BIGINT NOT NULL,
+  EmployeeID BIGINT NOT NULL,
+  BreakStartTime DATETIME,
+  BreakEndTime DATETIME,
+  BreakPayStartTime DATETIME,
+  BreakPayEndTime DATETIME,
+  BreakRostStartTime DATETIME,
+  BreakRostEndTime DATETIME,
+  Deduct BOOLEAN NOT NULL DEFAULT 1,
+  Active BOOLEAN NOT NULL DEFAULT 1,
+  Source VARCHAR(50),
+  IsScheduled BOOLEAN NOT NULL DEFAULT 0
+);

@@ -1,0 +1,5 @@
+CREATE TABLE IF NOT EXISTS EntityTime (
+  EntityID BIGINT NOT NULL,
+  DayOfWeek INT NOT NULL,
+  PRIMARY KEY (EntityID, DayOfWeek)
+);

@@ -1,0 +1,10 @@
+CREATE TABLE IF NOT EXISTS ServiceMethodTask (
+  NameId BIGINT PRIMARY KEY,
+  TaskName VARCHAR(100) NOT NULL,
+  ServiceMethod VARCHAR(200) NOT NULL,
+  EventID BIGINT,
+  DelaySeconds INT NOT NULL DEFAULT 0,
+  QueueNumber INT NOT NULL DEFAULT 1,
+  RetriesCount INT NOT NULL DEFAULT 0,
+  RetryIntervalSeconds INT NOT NULL DEFAULT 60
+);

@@ -1,0 +1,5 @@
+CREATE TABLE IF NOT EXISTS ServiceMethodTaskEntity (
+  NameId BIGINT NOT NULL,
+  EntityID BIGINT NOT NULL,
+  PRIMARY KEY (NameId, EntityID)
+);

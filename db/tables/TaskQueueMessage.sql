@@ -1,0 +1,21 @@
+CREATE TABLE IF NOT EXISTS TaskQueueMessage (
+  TaskQueueMessageID BIGINT AUTO_INCREMENT PRIMARY KEY,
+  TaskNameID BIGINT NOT NULL,
+  EventID BIGINT NOT NULL,
+  EventName VARCHAR(200),
+  EntityEventTime DATETIME,
+  EntityID BIGINT NOT NULL,
+  BusinessDay DATETIME,
+  VendorID BIGINT,
+  IntegerKeyType VARCHAR(50),
+  IntegerKey INT,
+  LongKeyType VARCHAR(50),
+  LongKey BIGINT,
+  StringKeyType VARCHAR(50),
+  StringKey VARCHAR(200),
+  ExecutionTime DATETIME,
+  RetryCount INT NOT NULL DEFAULT 0,
+  Status INT NOT NULL,
+  Comment TEXT,
+  CompleteTime DATETIME
+);

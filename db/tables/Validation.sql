@@ -1,0 +1,12 @@
+CREATE TABLE IF NOT EXISTS Validation (
+  ValidationID BIGINT AUTO_INCREMENT PRIMARY KEY,
+  EntityID BIGINT NOT NULL,
+  TransactionDate DATETIME,
+  BusinessDay DATETIME NOT NULL,
+  ClerkID BIGINT,
+  ValidationType INT NOT NULL,
+  Status INT NOT NULL,
+  Notes TEXT,
+  UpdatedBy BIGINT,
+  UpdateDate DATETIME
+);
