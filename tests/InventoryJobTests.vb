@@ -148,4 +148,26 @@ Public Class InventoryJobTests
         Assert.Equal("5050 14 9,5050 15 6,5051 14 4,5051 15 4", Sql("SELECT GROUP_CONCAT(ItemID, ' ', DAY(BusinessDay), ' ', ClosingQty ORDER BY ItemID, BusinessDay) FROM DailyStockBalance WHERE EntityID = 505"))
     End Sub
 
+    <Fact>
+    Public Sub ItemClassCostIsTheAverageOfItsItemsCostsAtTheStore()
+        Sql("DELETE FROM EntityItem WHERE EntityID IN (506, 507); DELETE FROM Item WHERE ItemID BETWEEN 5060 AND 5062")
+        Sql("INSERT INTO Item (ItemID, ItemClassID) VALUES (5060, 56), (5061, 56), (5062, 57); INSERT INTO EntityItem (EntityID, ItemID, InventoryUnitCost) VALUES (506, 5060, 2), (506, 5061, 3), (506, 5062, 10), (507, 5060, 8)")
+        Assert.Equal(2.5D, IoC.Resolve(Of IEntityItemClassService)().UpdateEntityItemClassCost(506, 56, Nothing))
+        Assert.Equal(2.5D, CDec(Sql("SELECT InventoryUnitCost FROM EntityItemClass WHERE EntityID = 506 AND ItemClassID = 56")))
+    End Sub
+
+    <Fact>
+    Public Sub TheoreticalCostIsTheSalesCostOfTheGroupsItemsInTheRange()
+        Sql("DELETE FROM InventoryTransaction WHERE EntityID = 508; DELETE FROM Item WHERE ItemID BETWEEN 5080 AND 5082")
+        Sql("INSERT INTO Item (ItemID, ItemGroupID, ItemSubGroupID) VALUES (5080, 1, 11), (5081, 1, 12), (5082, 2, 21)")
+        Dim day = #12/14/2026#
+        For Each sale In {Tuple.Create(5080L, 8, 1.5D), Tuple.Create(5081L, 9, 2D), Tuple.Create(5082L, 10, 4D), Tuple.Create(5080L, 30, 7D)}
+            InventoryService.DeductSale(508, sale.Item1, day.AddHours(sale.Item2), day, day.AddDays(1), 1, 5D, sale.Item3)
+        Next
+        InventoryService.DeductWaste(508, 5080, day.AddHours(12), day, day.AddDays(1), 1, 9D)
+        Dim usage = IoC.Resolve(Of IUsageCostService)()
+        Dim range As New Utils.DateTimeRange(day.AddHours(6), day.AddHours(23))
+        Assert.Equal({3.5D, 2D}, {usage.GetTotalTheoreticalCostByGroup(508, range, {"1"}), usage.GetTotalTheoreticalCostBySubGroup(508, range, {"12", "22"})})
+    End Sub
+
 End Class

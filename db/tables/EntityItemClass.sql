@@ -1,0 +1,6 @@
+CREATE TABLE IF NOT EXISTS EntityItemClass (
+  EntityID BIGINT NOT NULL,
+  ItemClassID BIGINT NOT NULL,
+  InventoryUnitCost DECIMAL(19,4) NOT NULL,
+  PRIMARY KEY (EntityID, ItemClassID)
+);
