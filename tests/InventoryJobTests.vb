@@ -2,6 +2,7 @@ Imports Brinofen.Common
 Imports Brinofen.Data
 Imports Brinofen.Inventory.BusinessObjects
 Imports Brinofen.Inventory.Services.Interfaces
+Imports Brinofen.MessageQueuing.Interfaces
 
 ' Inventory jobs: stock movements in the ledger, stock count processing, the stores' items.
 ' Seeded rows use entity ids 500-599 and item ids 5000-5999. Under Mono, touching HttpRuntime (ServiceCache)
@@ -74,13 +75,20 @@ Public Class InventoryJobTests
     End Sub
 
     <Fact>
-    Public Sub TransferLeavesTheSenderAndReachesTheReceiverOnlyOnceSent()
-        Sql("DELETE FROM InventoryTransaction WHERE EntityID IN (510, 511)")
-        Dim id = TransactionTransferService.Insert(510, 511, TransactionTransferService.TransferStatus.Pending, #12/14/2026#, #12/14/2026#, "", "", #12/14/2026#, #12/14/2026#, "Ann")
+    Public Sub MobileTransferIsReceivedOnlyOnceSentAndTheReceiverIsNotified()
+        Dim mails As String = "/tmp/brinofen-services/mail" ' stubs/Smtp's MailDirectory
+        Array.ForEach(IO.Directory.GetFiles(mails), AddressOf IO.File.Delete)
+        Sql("DELETE FROM InventoryTransaction WHERE EntityID IN (510, 511); DELETE FROM AutoNotification WHERE EntityID = 511; INSERT INTO AutoNotification (NoticeType, EntityID, EmailAddress) VALUES (23, 511, 'store511@example.com')")
+        Dim day = #12/14/2026#
+        Dim id = TransactionTransferService.Insert(510, 511, TransactionTransferService.TransferStatus.Pending, day, day, "", "", day, day, "Ann")
         TransactionTransferService.InsertDetail(id, 5100, 4, 8D, "EA", Nothing, Nothing, 4, 0, 0, 2D)
-        Assert.False(InventoryProcessing.TransferIn(id, 511, #12/14/2026 9:00:00 AM#, "Bob", #12/14/2026 9:00:00 AM#))
-        Assert.True(InventoryProcessing.TransferOut(id, 510, #12/14/2026 8:00:00 AM#, "Ann", #12/14/2026 8:00:00 AM#, "four"))
-        Assert.True(InventoryProcessing.TransferIn(id, 511, #12/14/2026 9:00:00 AM#, "Bob", #12/14/2026 9:00:00 AM#))
+        Dim perform = Function(direction As String) New BaseSystem.Queues.MobileClientStockTransfer(New Global.Brinofen.BusinessObjects.Mobile.MobileTransferHeader With {
+            .Id = id, .FromEntityId = 510, .ToEntityId = 511, .UserName = "Ann", .TransferStatus = "Pending", .TransferDirection = direction,
+            .ApplyDate = day.AddHours(If(direction = "TransferIn", 9, 8)), .TransferFromStoreDate = day.AddHours(8), .TransferToStoreDate = day.AddHours(9)}, Nothing).PerformAction(Nothing, Nothing)
+        Assert.Equal(ActionResult.RetryMe, perform("TransferIn"))
+        Assert.Equal(ActionResult.Completed, perform("TransferOut"))
+        Assert.Contains("store511@example.com", IO.File.ReadAllText(IO.Directory.GetFiles(mails).Single()))
+        Assert.Equal(ActionResult.Completed, perform("TransferIn"))
         Assert.Equal("510:-4,511:4", Sql("SELECT GROUP_CONCAT(EntityID, ':', Quantity ORDER BY EntityID) FROM InventoryTransaction WHERE ItemID = 5100"))
     End Sub
 
@@ -106,11 +114,12 @@ Public Class InventoryJobTests
 
     <Fact>
     Public Sub ItemTakesTheCostClassificationSavedByNameAndLosesIt()
-        Sql("DELETE FROM InventoryItemProductCostClassification WHERE ItemID = 5040; DELETE FROM ProductCostClassification WHERE Name = 'Dairy 5040'")
+        Sql("DELETE FROM InventoryItemProductCostClassification WHERE ItemID = 5040; DELETE FROM ProductCostClassification WHERE Name = 'Dairy 5040'; REPLACE INTO Item (ItemID) VALUES (5040)")
         Dim classifications = IoC.Resolve(Of IProductCostClassificationService)()
         Assert.False(classifications.NameExists("Dairy 5040"))
         classifications.Save(New ProductCostClassification With {.Name = "Dairy 5040", .Description = "Milk and cheese"})
         Dim items = IoC.Resolve(Of IInventoryItemService)()
+        Assert.Null(items.GetById(5041))
         Dim item = items.GetById(5040)
         Assert.Null(item.InventoryItemProductCostClassification)
         item.InventoryItemProductCostClassification = New InventoryItemProductCostClassification With {.InventoryItem = item, .ProductCostClassification = classifications.GetByName("Dairy 5040")}

@@ -1,5 +1,6 @@
 CREATE PROCEDURE qryMMSInventoryItem_GetByIDWithCostClassification(IN itemId BIGINT)
-SELECT itemId AS ItemID, p.Name AS ProductCostClassification
-FROM (SELECT itemId AS ItemID) i
+SELECT i.ItemID, p.Name AS ProductCostClassification
+FROM Item i
 LEFT JOIN InventoryItemProductCostClassification l ON l.ItemID = i.ItemID
-LEFT JOIN ProductCostClassification p ON p.ProductCostClassificationID = l.ProductCostClassificationID;
+LEFT JOIN ProductCostClassification p ON p.ProductCostClassificationID = l.ProductCostClassificationID
+WHERE i.ItemID = itemId;
