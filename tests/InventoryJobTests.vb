@@ -113,6 +113,14 @@ Public Class InventoryJobTests
     End Sub
 
     <Fact>
+    Public Sub ImportedItemReachesEveryStoreAndLeavesAStoresOwnSettings()
+        Sql("REPLACE INTO Entity (EntityID) VALUES (509), (510); DELETE FROM EntityItem WHERE ItemID = 5090; INSERT INTO EntityItem (EntityID, ItemID, InventoryUnitCost) VALUES (509, 5090, 4)")
+        EntityItemService.ImportEntityItemForAllEntity(5090, 1)
+        Assert.Equal(4D, EntityItemService.GetByEntityIDItemID_Reader(509, 5090).InventoryUnitCost)
+        Assert.True(EntityItemService.GetByEntityIDItemID_Reader(510, 5090).PerformStockCount)
+    End Sub
+
+    <Fact>
     Public Sub ItemTakesTheCostClassificationSavedByNameAndLosesIt()
         Sql("DELETE FROM InventoryItemProductCostClassification WHERE ItemID = 5040; DELETE FROM ProductCostClassification WHERE Name = 'Dairy 5040'; REPLACE INTO Item (ItemID) VALUES (5040)")
         Dim classifications = IoC.Resolve(Of IProductCostClassificationService)()
