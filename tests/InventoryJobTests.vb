@@ -2,6 +2,7 @@ Imports Brinofen.Common
 Imports Brinofen.Data
 Imports Brinofen.Inventory.BusinessObjects
 Imports Brinofen.Inventory.Services.Interfaces
+Imports Brinofen.MessageQueuing.Interfaces
 
 ' Inventory jobs: stock movements in the ledger, stock count processing, the stores' items.
 ' Seeded rows use entity ids 500-599 and item ids 5000-5999. Under Mono, touching HttpRuntime (ServiceCache)
@@ -74,13 +75,20 @@ Public Class InventoryJobTests
     End Sub
 
     <Fact>
-    Public Sub TransferLeavesTheSenderAndReachesTheReceiverOnlyOnceSent()
-        Sql("DELETE FROM InventoryTransaction WHERE EntityID IN (510, 511)")
-        Dim id = TransactionTransferService.Insert(510, 511, TransactionTransferService.TransferStatus.Pending, #12/14/2026#, #12/14/2026#, "", "", #12/14/2026#, #12/14/2026#, "Ann")
+    Public Sub MobileTransferIsReceivedOnlyOnceSentAndTheReceiverIsNotified()
+        Dim mails As String = "/tmp/brinofen-services/mail" ' stubs/Smtp's MailDirectory
+        Array.ForEach(IO.Directory.GetFiles(mails), AddressOf IO.File.Delete)
+        Sql("DELETE FROM InventoryTransaction WHERE EntityID IN (510, 511); DELETE FROM AutoNotification WHERE EntityID = 511; INSERT INTO AutoNotification (NoticeType, EntityID, EmailAddress) VALUES (23, 511, 'store511@example.com')")
+        Dim day = #12/14/2026#
+        Dim id = TransactionTransferService.Insert(510, 511, TransactionTransferService.TransferStatus.Pending, day, day, "", "", day, day, "Ann")
         TransactionTransferService.InsertDetail(id, 5100, 4, 8D, "EA", Nothing, Nothing, 4, 0, 0, 2D)
-        Assert.False(InventoryProcessing.TransferIn(id, 511, #12/14/2026 9:00:00 AM#, "Bob", #12/14/2026 9:00:00 AM#))
-        Assert.True(InventoryProcessing.TransferOut(id, 510, #12/14/2026 8:00:00 AM#, "Ann", #12/14/2026 8:00:00 AM#, "four"))
-        Assert.True(InventoryProcessing.TransferIn(id, 511, #12/14/2026 9:00:00 AM#, "Bob", #12/14/2026 9:00:00 AM#))
+        Dim perform = Function(direction As String) New BaseSystem.Queues.MobileClientStockTransfer(New Global.Brinofen.BusinessObjects.Mobile.MobileTransferHeader With {
+            .Id = id, .FromEntityId = 510, .ToEntityId = 511, .UserName = "Ann", .TransferStatus = "Pending", .TransferDirection = direction,
+            .ApplyDate = day.AddHours(If(direction = "TransferIn", 9, 8)), .TransferFromStoreDate = day.AddHours(8), .TransferToStoreDate = day.AddHours(9)}, Nothing).PerformAction(Nothing, Nothing)
+        Assert.Equal(ActionResult.RetryMe, perform("TransferIn"))
+        Assert.Equal(ActionResult.Completed, perform("TransferOut"))
+        Assert.Contains("store511@example.com", IO.File.ReadAllText(IO.Directory.GetFiles(mails).Single()))
+        Assert.Equal(ActionResult.Completed, perform("TransferIn"))
         Assert.Equal("510:-4,511:4", Sql("SELECT GROUP_CONCAT(EntityID, ':', Quantity ORDER BY EntityID) FROM InventoryTransaction WHERE ItemID = 5100"))
     End Sub
 
@@ -105,12 +113,21 @@ Public Class InventoryJobTests
     End Sub
 
     <Fact>
+    Public Sub ImportedItemReachesEveryStoreAndLeavesAStoresOwnSettings()
+        Sql("REPLACE INTO Entity (EntityID) VALUES (509), (510); DELETE FROM EntityItem WHERE ItemID = 5090; INSERT INTO EntityItem (EntityID, ItemID, InventoryUnitCost) VALUES (509, 5090, 4)")
+        EntityItemService.ImportEntityItemForAllEntity(5090, 1)
+        Assert.Equal(4D, EntityItemService.GetByEntityIDItemID_Reader(509, 5090).InventoryUnitCost)
+        Assert.True(EntityItemService.GetByEntityIDItemID_Reader(510, 5090).PerformStockCount)
+    End Sub
+
+    <Fact>
     Public Sub ItemTakesTheCostClassificationSavedByNameAndLosesIt()
-        Sql("DELETE FROM InventoryItemProductCostClassification WHERE ItemID = 5040; DELETE FROM ProductCostClassification WHERE Name = 'Dairy 5040'")
+        Sql("DELETE FROM InventoryItemProductCostClassification WHERE ItemID = 5040; DELETE FROM ProductCostClassification WHERE Name = 'Dairy 5040'; REPLACE INTO Item (ItemID) VALUES (5040)")
         Dim classifications = IoC.Resolve(Of IProductCostClassificationService)()
         Assert.False(classifications.NameExists("Dairy 5040"))
         classifications.Save(New ProductCostClassification With {.Name = "Dairy 5040", .Description = "Milk and cheese"})
         Dim items = IoC.Resolve(Of IInventoryItemService)()
+        Assert.Null(items.GetById(5041))
         Dim item = items.GetById(5040)
         Assert.Null(item.InventoryItemProductCostClassification)
         item.InventoryItemProductCostClassification = New InventoryItemProductCostClassification With {.InventoryItem = item, .ProductCostClassification = classifications.GetByName("Dairy 5040")}
@@ -146,6 +163,28 @@ Public Class InventoryJobTests
         InventoryService.DeductSale(505, 5050, day.AddHours(20), day, day.AddDays(1), 1, 3D, 0.5D)
         processing.ProcessInventoryMessage(505, 5050, day.AddHours(20), InventoryAdjustType.EndOfDay, True)
         Assert.Equal("5050 14 9,5050 15 6,5051 14 4,5051 15 4", Sql("SELECT GROUP_CONCAT(ItemID, ' ', DAY(BusinessDay), ' ', ClosingQty ORDER BY ItemID, BusinessDay) FROM DailyStockBalance WHERE EntityID = 505"))
+    End Sub
+
+    <Fact>
+    Public Sub ItemClassCostIsTheAverageOfItsItemsCostsAtTheStore()
+        Sql("DELETE FROM EntityItem WHERE EntityID IN (506, 507); DELETE FROM Item WHERE ItemID BETWEEN 5060 AND 5062")
+        Sql("INSERT INTO Item (ItemID, ItemClassID) VALUES (5060, 56), (5061, 56), (5062, 57); INSERT INTO EntityItem (EntityID, ItemID, InventoryUnitCost) VALUES (506, 5060, 2), (506, 5061, 3), (506, 5062, 10), (507, 5060, 8)")
+        Assert.Equal(2.5D, IoC.Resolve(Of IEntityItemClassService)().UpdateEntityItemClassCost(506, 56, Nothing))
+        Assert.Equal(2.5D, CDec(Sql("SELECT InventoryUnitCost FROM EntityItemClass WHERE EntityID = 506 AND ItemClassID = 56")))
+    End Sub
+
+    <Fact>
+    Public Sub TheoreticalCostIsTheSalesCostOfTheGroupsItemsInTheRange()
+        Sql("DELETE FROM InventoryTransaction WHERE EntityID = 508; DELETE FROM Item WHERE ItemID BETWEEN 5080 AND 5082")
+        Sql("INSERT INTO Item (ItemID, ItemGroupID, ItemSubGroupID) VALUES (5080, 1, 11), (5081, 1, 12), (5082, 2, 21)")
+        Dim day = #12/14/2026#
+        For Each sale In {Tuple.Create(5080L, 8, 1.5D), Tuple.Create(5081L, 9, 2D), Tuple.Create(5082L, 10, 4D), Tuple.Create(5080L, 30, 7D)}
+            InventoryService.DeductSale(508, sale.Item1, day.AddHours(sale.Item2), day, day.AddDays(1), 1, 5D, sale.Item3)
+        Next
+        InventoryService.DeductWaste(508, 5080, day.AddHours(12), day, day.AddDays(1), 1, 9D)
+        Dim usage = IoC.Resolve(Of IUsageCostService)()
+        Dim range As New Utils.DateTimeRange(day.AddHours(6), day.AddHours(23))
+        Assert.Equal({3.5D, 2D}, {usage.GetTotalTheoreticalCostByGroup(508, range, {"1"}), usage.GetTotalTheoreticalCostBySubGroup(508, range, {"12", "22"})})
     End Sub
 
 End Class
