@@ -55,16 +55,33 @@ Public Class SystemJobTests
         Assert.Equal(#12/15/2026#, MXDayService.GetCalendarDayForTradingTime(100, #12/15/2026 7:00:00 AM#))
     End Sub
 
-    <Fact>
-    Public Sub TaskNotificationGoesToHeadOfficeAndToTheEntityOnly()
+    Private Shared Function MailsAfter(ByVal seed As String, ByVal send As Func(Of Boolean)) As List(Of String)
         Dim mails As String = "/tmp/brinofen-services/mail" ' stubs/Smtp's MailDirectory
         Array.ForEach(IO.Directory.GetFiles(mails), AddressOf IO.File.Delete)
-        Sql("DELETE FROM AutoNotification WHERE TaskNameID = 1000; INSERT INTO AutoNotification (NoticeType, EntityID, TaskNameID, EmailAddress, Subject) VALUES
-             (" & CInt(AutoNotificationType.ForecastImportFailed) & ", NULL, 1000, 'office@example.com', NULL), (" & CInt(AutoNotificationType.ForecastImportFailed) & ", 100, 1000, 'store100@example.com', NULL), (" & CInt(AutoNotificationType.ForecastImportFailed) & ", 101, 1000, 'store101@example.com', NULL)")
-        Assert.True(AutoNotificationService.SendAutoNotificationByNoticeTypeAndTask(AutoNotificationType.ForecastImportFailed, 1000, "Import failed", "bad file", 0, 100))
-        Dim sent = IO.Directory.GetFiles(mails).Select(AddressOf IO.File.ReadAllText).ToList()
+        Sql(seed)
+        Assert.True(send())
+        Return IO.Directory.GetFiles(mails).Select(AddressOf IO.File.ReadAllText).ToList()
+    End Function
+
+    <Fact>
+    Public Sub TaskNotificationGoesToHeadOfficeAndToTheEntityOnly()
+        Dim type As Integer = AutoNotificationType.ForecastImportFailed
+        Dim sent = MailsAfter($"DELETE FROM AutoNotification WHERE TaskNameID = 1000; INSERT INTO AutoNotification (NoticeType, EntityID, TaskNameID, EmailAddress) VALUES
+             ({type}, NULL, 1000, 'office@example.com'), ({type}, 100, 1000, 'store100@example.com'), ({type}, 101, 1000, 'store101@example.com')",
+             Function() AutoNotificationService.SendAutoNotificationByNoticeTypeAndTask(AutoNotificationType.ForecastImportFailed, 1000, "Import failed", "bad file", 0, 100))
         Assert.Equal(2, sent.Count)
         Assert.Contains(sent, Function(m) m.Contains("office@example.com"))
+        Assert.Contains(sent, Function(m) m.Contains("store100@example.com"))
+    End Sub
+
+    <Fact>
+    Public Sub OrderNotificationGoesToTheVendorAndTheEntity()
+        Dim type As Integer = AutoNotificationType.OrderNotConfirmed
+        Dim sent = MailsAfter($"DELETE FROM AutoNotification WHERE NoticeType = {type}; INSERT INTO AutoNotification (NoticeType, EntityID, VendorID, EmailAddress) VALUES
+             ({type}, 100, NULL, 'store100@example.com'), ({type}, NULL, 1000, 'vendor1000@example.com'), ({type}, 101, NULL, 'store101@example.com'), ({type}, NULL, 1001, 'vendor1001@example.com')",
+             Function() AutoNotificationService.SendAutoNotificationByNoticeTypeAndEntityOrVendor(AutoNotificationType.OrderNotConfirmed, "Order 5", "attached", 0, 100, 1000))
+        Assert.Equal(2, sent.Count)
+        Assert.Contains(sent, Function(m) m.Contains("vendor1000@example.com"))
         Assert.Contains(sent, Function(m) m.Contains("store100@example.com"))
     End Sub
 
@@ -111,6 +128,20 @@ Public Class SystemJobTests
         Sql("DELETE FROM SalesItemCharacteristic WHERE SalesItemID = 1000; INSERT INTO SalesItemCharacteristic VALUES (1000, 1), (1000, 2)")
         BaseSystem.Characteristics.CharacteristicService.UpdateSalesItemCharacteristics(1000, New List(Of Integer) From {3, 2, 3})
         Assert.Equal("2,3", Sql("SELECT GROUP_CONCAT(CharacteristicValueID ORDER BY CharacteristicValueID) FROM SalesItemCharacteristic WHERE SalesItemID = 1000"))
+    End Sub
+
+    <Fact>
+    Public Sub OrderLinesTakeTheSortTheStoreSavedForTheVendor()
+        Sql("REPLACE INTO SortOrder VALUES (1000, 100, " & CInt(SortOrderList.SortColumn.SortOrder) & ", 1)")
+        Dim table As New DataTable
+        table.Columns.Add("Description", GetType(String))
+        table.Columns.Add("SortOrder", GetType(Integer))
+        table.Rows.Add("Milk", 2)
+        table.Rows.Add("Bread", 3)
+        table.Rows.Add("Eggs", 1)
+        Dim lines As New UnProcessedOrderDetailList(table.CreateDataReader())
+        SortOrderService.SortEntityBaseList(lines, 1000, 100)
+        Assert.Equal({"Bread", "Milk", "Eggs"}, lines.Select(Function(l) l.Items("Description")))
     End Sub
 
 End Class

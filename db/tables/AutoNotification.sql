@@ -3,6 +3,7 @@ CREATE TABLE AutoNotification (
   NoticeType INT NOT NULL,
   EntityID BIGINT,
   TaskNameID INT,
+  VendorID BIGINT,
   EmailAddress VARCHAR(500) NOT NULL,
   Subject VARCHAR(200),
   Body TEXT,

@@ -12,18 +12,26 @@ Public Class SortOrderService
 
     ''' <summary>
     ''' Sorts by the property, then by thenByProperty for equal values. An unknown property name
-    ''' sorts by thenByProperty alone; Nothing values come first.
+    ''' sorts by thenByProperty alone; Nothing values come first. Lines kept as EntityBase sort by their Items.
     ''' </summary>
     Public Shared Sub SortListByProperty(Of T)(ByVal list As List(Of T), ByVal propertyName As String, ByVal direction As SortDirection, ByVal thenByProperty As String)
-        Dim first As PropertyInfo = GetType(T).GetProperty(propertyName)
-        Dim second As PropertyInfo = GetType(T).GetProperty(thenByProperty)
         Dim sign As Integer = If(direction = SortDirection.Descending, -1, 1)
         list.Sort(Function(a, b)
-                      Dim result As Integer = If(first Is Nothing, 0, sign * Compare(first.GetValue(a, Nothing), first.GetValue(b, Nothing)))
-                      If result = 0 AndAlso second IsNot Nothing Then result = sign * Compare(second.GetValue(a, Nothing), second.GetValue(b, Nothing))
+                      Dim result As Integer = sign * Compare(ValueOf(a, propertyName), ValueOf(b, propertyName))
+                      If result = 0 Then result = sign * Compare(ValueOf(a, thenByProperty), ValueOf(b, thenByProperty))
                       Return result
                   End Function)
     End Sub
+
+    ''' <summary>The property's value, else the column of that name in an EntityBase's Items.</summary>
+    Private Shared Function ValueOf(ByVal item As Object, ByVal name As String) As Object
+        If name Is Nothing Then Return Nothing
+        Dim [property] As PropertyInfo = item.GetType().GetProperty(name)
+        If [property] IsNot Nothing Then Return [property].GetValue(item, Nothing)
+        Dim value As Object = Nothing
+        If TypeOf item Is EntityBase Then DirectCast(item, EntityBase).Items.TryGetValue(name, value)
+        Return If(IsDBNull(value), Nothing, value)
+    End Function
 
     Private Shared Function Compare(ByVal x As Object, ByVal y As Object) As Integer
         If x Is Nothing Then Return If(y Is Nothing, 0, -1)
