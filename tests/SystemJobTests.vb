@@ -48,11 +48,22 @@ Public Class SystemJobTests
         Assert.Equal({#12/30/2030#, #1/19/2031#}, {start, [end]})
     End Sub
 
+    Private Shared Sub SeedTradingDays()
+        Sql("DELETE FROM MXDay WHERE EntityID = 100; INSERT INTO MXDay (EntityID, DayOpen, DayClose, CalendarDay, DayType) VALUES (100, '2026-12-14 06:00', '2026-12-15 05:59', '2026-12-14', 0), (100, '2026-12-15 06:00', '2026-12-16 05:59', '2026-12-15', 0), (100, '2026-12-16 07:00', '2026-12-17 05:59', '2026-12-16', 0)")
+    End Sub
+
     <Fact>
     Public Sub TradingTimeAfterMidnightBelongsToTheDayBefore()
-        Sql("DELETE FROM MXDay WHERE EntityID = 100; INSERT INTO MXDay (EntityID, DayOpen, DayClose, CalendarDay, DayType) VALUES (100, '2026-12-14 06:00', '2026-12-15 05:59', '2026-12-14', 0), (100, '2026-12-15 06:00', '2026-12-16 05:59', '2026-12-15', 0)")
+        SeedTradingDays()
         Assert.Equal(#12/14/2026#, MXDayService.GetCalendarDayForTradingTime(100, #12/15/2026 2:00:00 AM#))
         Assert.Equal(#12/15/2026#, MXDayService.GetCalendarDayForTradingTime(100, #12/15/2026 7:00:00 AM#))
+    End Sub
+
+    <Fact>
+    Public Sub TradingDaysSpanFromTheFirstOpenToTheLastClose()
+        SeedTradingDays()
+        Dim range = MXDayService.GetOpenCloseTimeForTradingDateRange(100, #12/15/2026#, #12/16/2026#)
+        Assert.Equal({#12/15/2026 6:00:00 AM#, #12/17/2026 5:59:00 AM#}, {range.Start, range.End})
     End Sub
 
     Private Shared Function MailsAfter(ByVal seed As String, ByVal send As Func(Of Boolean)) As List(Of String)
@@ -99,6 +110,14 @@ Public Class SystemJobTests
         Dim users = IoC.Resolve(Of IUserDetailService)()
         Dim import = Function(entityId As Long, userId As Long) New EmployeeImport(New Hashtable) With {.FirstName = "BO", .LastName = "baker", .EntityID = entityId, .UserID = userId}
         Assert.Equal({True, False, False}, {users.DoesUserExistForImport(import(101, Long.MinValue)), users.DoesUserExistForImport(import(100, Long.MinValue)), users.DoesUserExistForImport(import(101, 1002))})
+    End Sub
+
+    <Fact>
+    Public Sub EmployeeNumberIsTakenOnlyByAnotherUserOnceZeroPadded()
+        Sql("REPLACE INTO Users (UserID, UserName, EntityID, EmployeeID, EmployeeNumber) VALUES (1003, 'cy', 100, 1004, '000042')")
+        Dim users = IoC.Resolve(Of IUserDetailService)()
+        Assert.Equal({True, False}, {users.CheckEmployeeNumberExists("42", 0, 6, 101), users.CheckEmployeeNumberExists("42", 1003, 6, 101)})
+        Assert.Equal({1004L, 0L}, {UserService.GetEmployeeIDByEmployeeNumber("000042", 100), UserService.GetEmployeeIDByEmployeeNumber("000042", 101)})
     End Sub
 
     <Fact>
