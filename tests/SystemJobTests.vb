@@ -66,6 +66,16 @@ Public Class SystemJobTests
         Assert.Equal({#12/15/2026 6:00:00 AM#, #12/17/2026 5:59:00 AM#}, {range.Start, range.End})
     End Sub
 
+    <Fact>
+    Public Sub DayRuleOfTheEntityElseTheDefaultDailyRule()
+        Sql("DELETE FROM MXDayRules WHERE EntityID IN (100, 101); INSERT INTO MXDayRules (EntityID, Type, StartTime, EndTime, CalendarDayRule, PriorDaysToFix) VALUES (100, 0, '2026-01-01 06:00', '2026-01-02 05:59', 4, 3)")
+        Dim rules = IoC.Resolve(Of IMxDayRulesService)()
+        Dim own = rules.GetRuleByEntityID(100)
+        Assert.Equal({MxDayRule.RuleType.AutoDay, MxDayRule.RuleType.Daily}, {own.Type, rules.GetRuleByEntityID(101).Type})
+        Assert.Equal(MxDayRule.CalendarDayRuleType.CalendarDayDeterminedByStartTime, own.CalendarDayRule)
+        Assert.Equal({False, True}, {own.IsNew, rules.GetRuleByEntityID(101).IsNew})
+    End Sub
+
     Private Shared Function MailsAfter(ByVal seed As String, ByVal send As Func(Of Boolean)) As List(Of String)
         Dim mails As String = "/tmp/brinofen-services/mail" ' stubs/Smtp's MailDirectory
         Array.ForEach(IO.Directory.GetFiles(mails), AddressOf IO.File.Delete)
