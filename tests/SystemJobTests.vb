@@ -131,6 +131,12 @@ Public Class SystemJobTests
     End Sub
 
     <Fact>
+    Public Sub ImportedEmployeeGetsTheFirstFreeUserName()
+        Sql("DELETE FROM Users WHERE UserName LIKE 'dandunn%'; INSERT INTO Users (UserID, UserName) VALUES (1005, 'dandunn'), (1006, 'dandunn1')")
+        Assert.Equal("dandunn2", UserService.GetUniqueUserName("Dan", "Dunn-", 5, 100))
+    End Sub
+
+    <Fact>
     Public Sub EntityIsReadOnTheCallersTransaction()
         Sql("REPLACE INTO Entity (EntityID, Entity, StoreNumber, EntityTypeID, OwnerEntityID) VALUES (100, 'Harbour Street', 'S100', 2, 150)")
         Dim transaction = DataUtility.BeginTransaction()
