@@ -123,7 +123,7 @@ Namespace Global.Brinofen.Data
             For Each parameter As SqlParameter In parameters
                 If parameter.Value Is Nothing AndAlso parameter.Direction = ParameterDirection.Input Then parameter.Value = DBNull.Value
                 ' Date.MinValue (a date not set) is below SQL Server's datetime range: it is stored as NULL, which reads back as Date.MinValue.
-                If TypeOf parameter.Value Is Date AndAlso CDate(parameter.Value) = Date.MinValue Then parameter.Value = DBNull.Value
+                If parameter.Direction = ParameterDirection.Input AndAlso TypeOf parameter.Value Is Date AndAlso CDate(parameter.Value) = Date.MinValue Then parameter.Value = DBNull.Value
                 command.Parameters.Add(parameter)
             Next
         End Sub
