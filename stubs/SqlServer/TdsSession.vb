@@ -172,13 +172,15 @@ Friend Class TdsSession
     End Sub
 
     ''' <summary>
-    ''' CALLs the MariaDB procedure of the same name (schema prefix dropped); its parameters take the
+    ''' CALLs the MariaDB procedure of the same name (schema prefix dropped, a long name shortened); its parameters take the
     ''' client's parameters of the same name (without "@", any case), NULL where the client sends none.
     ''' OUT and INOUT parameters go through session variables, read back into outputs.
     ''' </summary>
     Private Sub CallProcedure(ByVal name As String, ByVal parameters As List(Of Parameter), ByVal outputs As Dictionary(Of Parameter, Object))
         name = name.Replace("[", "").Replace("]", "").Replace("`", "")
         name = name.Substring(name.LastIndexOf("."c) + 1)
+        ' MariaDB's names stop at 64 characters: a longer one is its first 55, "_" and the first 8 hex digits of its MD5 (db/load.sh names it so).
+        If name.Length > 64 Then name = name.Substring(0, 55) & "_" & BitConverter.ToString(Security.Cryptography.MD5.Create().ComputeHash(Text.Encoding.UTF8.GetBytes(name)), 0, 4).Replace("-", "")
         Dim declared As New List(Of String()), args As New List(Of String), sets As New List(Of String)
         Dim fromVariables As New Dictionary(Of Parameter, String)
         Using query As New MySqlCommand("SELECT PARAMETER_NAME, PARAMETER_MODE FROM information_schema.PARAMETERS WHERE SPECIFIC_SCHEMA = DATABASE() AND SPECIFIC_NAME = @name AND ROUTINE_TYPE = 'PROCEDURE' ORDER BY ORDINAL_POSITION", db)
