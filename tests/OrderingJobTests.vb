@@ -211,4 +211,13 @@ Public Class OrderingJobTests
         Assert.Equal("MILK 10-14, CREAM 4-6", Sql("SELECT GROUP_CONCAT(CONCAT(VendorCode, ' ', ROUND(MinOrderQty), '-', ROUND(MaxOrderQty)) ORDER BY ItemID SEPARATOR ', ') FROM VendorEntityItem WHERE EntityID = 603"))
     End Sub
 
+    <Fact>
+    Public Sub InvoiceMatchedToAReceivedOrderIsRecordedOnItAndAddsToItsComment()
+        SeedOrders("(6111, 600, '6000', '2026-12-01', NULL, 'Received', 0, 'INV-1')")
+        Sql("UPDATE TransactionSupplyOrder SET OrderNote = 'checked' WHERE iTransaction_num = 6111")
+        Assert.Equal(1, TransactionSupplyOrderCreditNoteService.UpdateInvoices(6111, "CONS-9", "INV-1", 110D, 10D, ". matched"))
+        Dim order = TransactionSupplyOrderService.GetSupplyOrder(6111)
+        Assert.Equal({"Invoiced", "110", "checked. matched"}, {order.sStatus, order.InvoiceAmount.ToString("0"), PurchaseOrderService.SelectByOrderNumber(6111).Comment})
+    End Sub
+
 End Class
