@@ -220,4 +220,15 @@ Public Class OrderingJobTests
         Assert.Equal({"Invoiced", "110", "checked. matched"}, {order.sStatus, order.InvoiceAmount.ToString("0"), PurchaseOrderService.SelectByOrderNumber(6111).Comment})
     End Sub
 
+    <Fact>
+    Public Sub NewRequiredDateOfAFulfilledOrderMovesItsPickPackDispatchAndProductionDates()
+        SeedOrders("(6121, 604, '6000', '2026-12-01', NULL, 'Open', 0, NULL)")
+        Sql("UPDATE TransactionSupplyOrder SET iRequired_dt = '2026-12-20 08:00' WHERE iTransaction_num = 6121; REPLACE INTO FulfillmentCentre (FulfillmentCentreID, EntityID, VendorID, DefaultPickLeadTime, DefaultPackLeadTime, DefaultDispatchLeadTime) VALUES (6000, 699, 6000, 1800, 1800, 3600); " &
+            "DELETE FROM TransactionProductionOrder WHERE TransactionFulfillmentOrderID BETWEEN 6000 AND 6999; REPLACE INTO TransactionFulfillmentOrder (TransactionFulfillmentOrderID, FulfillmentCentreID, TransactionSupplyOrderID, EntityID) VALUES (6121, 6000, 6121, 604); " &
+            "INSERT INTO TransactionProductionOrder (TransactionFulfillmentOrderID, EntityID, RequiredDate) VALUES (6121, 699, NULL), (6121, 699, NULL), (6122, 699, NULL)")
+        FulfillmentService.UpdateFulfillmentOrderRequiredDates(6121)
+        Assert.Equal("2026-12-20 22:00 22:30 23:00", Sql("SELECT CONCAT(DATE_FORMAT(RequiredPickDate, '%Y-%m-%d %H:%i '), DATE_FORMAT(RequiredPackDate, '%H:%i '), DATE_FORMAT(RequiredDispatchDate, '%H:%i')) FROM TransactionFulfillmentOrder WHERE TransactionFulfillmentOrderID = 6121"))
+        Assert.Equal("2026-12-20 00:00,2026-12-20 00:00,-", Sql("SELECT GROUP_CONCAT(COALESCE(DATE_FORMAT(RequiredDate, '%Y-%m-%d %H:%i'), '-') ORDER BY TransactionProductionOrderID) FROM TransactionProductionOrder WHERE TransactionFulfillmentOrderID BETWEEN 6121 AND 6122"))
+    End Sub
+
 End Class

@@ -116,7 +116,7 @@ Namespace Global.Brinofen.Data
         Public Function qryRENVATECTransactionFulfillmentOrder_GetByTransactionSupplyOrderID_Reader(
             ByVal transactionSupplyOrderID As Long,
             Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader
-            Return DataUtility.ExecuteReader("qryRENVATECTransactionFulfillmentOrder_GetByTransactionSupplyOrderID", {New SqlParameter("@transactionSupplyOrderID", transactionSupplyOrderID)}, Nothing, transaction)
+            Return DataUtility.ExecuteReader("qryRENVATECTransactionFulfillmentOrder_GetBySupplyOrderID", {New SqlParameter("@transactionSupplyOrderID", transactionSupplyOrderID)}, Nothing, transaction)
         End Function
 
         Public Function qryRENVATECTransactionFulfillmentOrder_Insert(

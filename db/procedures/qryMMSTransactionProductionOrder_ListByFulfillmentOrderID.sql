@@ -1,0 +1,2 @@
+CREATE PROCEDURE qryMMSTransactionProductionOrder_ListByFulfillmentOrderID(IN transactionFulfillmentOrderId BIGINT)
+SELECT p.* FROM TransactionProductionOrder p WHERE p.TransactionFulfillmentOrderID = transactionFulfillmentOrderId ORDER BY p.TransactionProductionOrderID;

@@ -1,0 +1,2 @@
+CREATE PROCEDURE qryMMSTransactionProductionOrder_UpdateRequiredDate(IN transactionProductionOrderId BIGINT, IN requiredDate DATETIME)
+UPDATE TransactionProductionOrder p SET p.RequiredDate = requiredDate WHERE p.TransactionProductionOrderID = transactionProductionOrderId;

@@ -1,0 +1,2 @@
+CREATE PROCEDURE qryRENVATECTransactionFulfillmentOrder_GetBySupplyOrderID(IN transactionSupplyOrderID BIGINT)
+SELECT f.* FROM TransactionFulfillmentOrder f WHERE f.TransactionSupplyOrderID = transactionSupplyOrderID ORDER BY f.TransactionFulfillmentOrderID;
