@@ -231,4 +231,12 @@ Public Class OrderingJobTests
         Assert.Equal("2026-12-20 00:00,2026-12-20 00:00,-", Sql("SELECT GROUP_CONCAT(COALESCE(DATE_FORMAT(RequiredDate, '%Y-%m-%d %H:%i'), '-') ORDER BY TransactionProductionOrderID) FROM TransactionProductionOrder WHERE TransactionFulfillmentOrderID BETWEEN 6121 AND 6122"))
     End Sub
 
+    <Fact>
+    Public Sub DayCheckListsTheOrdersOfTheDayReceivedShortOnALine()
+        SeedOrders("(6141, 600, '6000', '2026-12-01', '2026-12-10 09:00', 'Received', 0, NULL), (6142, 600, '6000', '2026-12-01', '2026-12-10 10:00', 'Received', 0, NULL), (6143, 600, '6000', '2026-12-01', '2026-12-11 10:00', 'Received', 0, NULL)")
+        Sql("INSERT INTO TransactionSupplyOrderDetail (iTransaction_num, ItemID, fOrdered_qty, fShipped_qty) VALUES (6141, 6001, 4, 4), (6141, 6002, 3, 1), (6141, 6003, 2, 0), (6142, 6001, 4, 4), (6143, 6001, 4, 0)")
+        Dim orders = IoC.Resolve(Of Global.Brinofen.Ordering.Services.Interfaces.ITransactionSupplyOrderService)()
+        Assert.Equal({"6141"}, orders.CheckNonReceivedItemsExists(600, New DateTimeRange(#12/10/2026#, #12/10/2026 11:59:00 PM#)).Distinct())
+    End Sub
+
 End Class
