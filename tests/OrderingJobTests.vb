@@ -239,4 +239,16 @@ Public Class OrderingJobTests
         Assert.Equal({"6141"}, orders.CheckNonReceivedItemsExists(600, New DateTimeRange(#12/10/2026#, #12/10/2026 11:59:00 PM#)).Distinct())
     End Sub
 
+    <Fact>
+    Public Sub ShippingConfirmationOfAnInvoicedOrderFromAStoreOrderingByItemCodeIsRejected()
+        SeedOrders("(6151, 600, '6000', '2026-12-01', NULL, 'Invoiced', 0, 'A1'), (6152, 600, '6000', '2026-12-01', NULL, 'Open', 0, NULL)")
+        Sql("DELETE FROM VendorEntity WHERE EntityID BETWEEN 600 AND 699; INSERT INTO VendorEntity (VendorID, EntityID, OrderItemCode) VALUES (6000, 600, 'ItemCode'), (6001, 600, 'VendorCode')")
+        Dim errors = Function(orderNumber As Long, vendorId As Long)
+                         Dim import As New ShippingConfirmationImport(New Hashtable From {{"PurchaseOrderNumber", orderNumber}, {"VendorID", vendorId}, {"EntityID", 600L}})
+                         Call New ShippingConfirmationImportValidator().Validate(import)
+                         Return import.ValidationErrors.Count
+                     End Function
+        Assert.Equal({2, 0, 1, 1}, {errors(6151, 6000), errors(6152, 6001), errors(6152, 6002), errors(6999, 6001)})
+    End Sub
+
 End Class
