@@ -251,4 +251,14 @@ Public Class OrderingJobTests
         Assert.Equal({2, 0, 1, 1}, {errors(6151, 6000), errors(6152, 6001), errors(6152, 6002), errors(6999, 6001)})
     End Sub
 
+    <Fact>
+    Public Sub PurchaseReturnAddsToTheLinesReturnsAndLogsItForReversal()
+        SeedOrders("(6161, 600, '6000', '2026-12-01', '2026-12-02', 'Received', 0, NULL)")
+        Sql("INSERT INTO TransactionSupplyOrderDetail (iTransaction_num, ItemID, fOrdered_qty, fShipped_qty, fReturned_qty) VALUES (6161, 6001, 10, 10, 1)")
+        Dim lineId As Long = Sql("SELECT TransactionSupplyOrderDetailID FROM TransactionSupplyOrderDetail WHERE iTransaction_num = 6161")
+        TransactionSupplyOrderDetailService.UpdatePurchaseReturn(lineId, 2.5D, 3)
+        Assert.Equal(4D, TransactionSupplyOrderDetailService.ListByID_Reader(lineId).fReturned_qty)
+        Assert.Equal({-3D}, IoC.Resolve(Of Global.Brinofen.Ordering.Services.Interfaces.ITransactionReceiveLogService)().ListReturnForReverse(lineId).Select(Function(l) l.PurchaseAmt))
+    End Sub
+
 End Class
