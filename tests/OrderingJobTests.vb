@@ -211,4 +211,54 @@ Public Class OrderingJobTests
         Assert.Equal("MILK 10-14, CREAM 4-6", Sql("SELECT GROUP_CONCAT(CONCAT(VendorCode, ' ', ROUND(MinOrderQty), '-', ROUND(MaxOrderQty)) ORDER BY ItemID SEPARATOR ', ') FROM VendorEntityItem WHERE EntityID = 603"))
     End Sub
 
+    <Fact>
+    Public Sub InvoiceMatchedToAReceivedOrderIsRecordedOnItAndAddsToItsComment()
+        SeedOrders("(6111, 600, '6000', '2026-12-01', NULL, 'Received', 0, 'INV-1')")
+        Sql("UPDATE TransactionSupplyOrder SET OrderNote = 'checked' WHERE iTransaction_num = 6111")
+        Assert.Equal(1, TransactionSupplyOrderCreditNoteService.UpdateInvoices(6111, "CONS-9", "INV-1", 110D, 10D, ". matched"))
+        Dim order = TransactionSupplyOrderService.GetSupplyOrder(6111)
+        Assert.Equal({"Invoiced", "110", "checked. matched"}, {order.sStatus, order.InvoiceAmount.ToString("0"), PurchaseOrderService.SelectByOrderNumber(6111).Comment})
+    End Sub
+
+    <Fact>
+    Public Sub NewRequiredDateOfAFulfilledOrderMovesItsPickPackDispatchAndProductionDates()
+        SeedOrders("(6121, 604, '6000', '2026-12-01', NULL, 'Open', 0, NULL)")
+        Sql("UPDATE TransactionSupplyOrder SET iRequired_dt = '2026-12-20 08:00' WHERE iTransaction_num = 6121; REPLACE INTO FulfillmentCentre (FulfillmentCentreID, EntityID, VendorID, DefaultPickLeadTime, DefaultPackLeadTime, DefaultDispatchLeadTime) VALUES (6000, 699, 6000, 1800, 1800, 3600); " &
+            "DELETE FROM TransactionProductionOrder WHERE TransactionFulfillmentOrderID BETWEEN 6000 AND 6999; REPLACE INTO TransactionFulfillmentOrder (TransactionFulfillmentOrderID, FulfillmentCentreID, TransactionSupplyOrderID, EntityID) VALUES (6121, 6000, 6121, 604); " &
+            "INSERT INTO TransactionProductionOrder (TransactionFulfillmentOrderID, EntityID, RequiredDate) VALUES (6121, 699, NULL), (6121, 699, NULL), (6122, 699, NULL)")
+        FulfillmentService.UpdateFulfillmentOrderRequiredDates(6121)
+        Assert.Equal("2026-12-20 22:00 22:30 23:00", Sql("SELECT CONCAT(DATE_FORMAT(RequiredPickDate, '%Y-%m-%d %H:%i '), DATE_FORMAT(RequiredPackDate, '%H:%i '), DATE_FORMAT(RequiredDispatchDate, '%H:%i')) FROM TransactionFulfillmentOrder WHERE TransactionFulfillmentOrderID = 6121"))
+        Assert.Equal("2026-12-20 00:00,2026-12-20 00:00,-", Sql("SELECT GROUP_CONCAT(COALESCE(DATE_FORMAT(RequiredDate, '%Y-%m-%d %H:%i'), '-') ORDER BY TransactionProductionOrderID) FROM TransactionProductionOrder WHERE TransactionFulfillmentOrderID BETWEEN 6121 AND 6122"))
+    End Sub
+
+    <Fact>
+    Public Sub DayCheckListsTheOrdersOfTheDayReceivedShortOnALine()
+        SeedOrders("(6141, 600, '6000', '2026-12-01', '2026-12-10 09:00', 'Received', 0, NULL), (6142, 600, '6000', '2026-12-01', '2026-12-10 10:00', 'Received', 0, NULL), (6143, 600, '6000', '2026-12-01', '2026-12-11 10:00', 'Received', 0, NULL)")
+        Sql("INSERT INTO TransactionSupplyOrderDetail (iTransaction_num, ItemID, fOrdered_qty, fShipped_qty) VALUES (6141, 6001, 4, 4), (6141, 6002, 3, 1), (6141, 6003, 2, 0), (6142, 6001, 4, 4), (6143, 6001, 4, 0)")
+        Dim orders = IoC.Resolve(Of Global.Brinofen.Ordering.Services.Interfaces.ITransactionSupplyOrderService)()
+        Assert.Equal({"6141"}, orders.CheckNonReceivedItemsExists(600, New DateTimeRange(#12/10/2026#, #12/10/2026 11:59:00 PM#)).Distinct())
+    End Sub
+
+    <Fact>
+    Public Sub ShippingConfirmationOfAnInvoicedOrderFromAStoreOrderingByItemCodeIsRejected()
+        SeedOrders("(6151, 600, '6000', '2026-12-01', NULL, 'Invoiced', 0, 'A1'), (6152, 600, '6000', '2026-12-01', NULL, 'Open', 0, NULL)")
+        Sql("DELETE FROM VendorEntity WHERE EntityID BETWEEN 600 AND 699; INSERT INTO VendorEntity (VendorID, EntityID, OrderItemCode) VALUES (6000, 600, 'ItemCode'), (6001, 600, 'VendorCode')")
+        Dim errors = Function(orderNumber As Long, vendorId As Long)
+                         Dim import As New ShippingConfirmationImport(New Hashtable From {{"PurchaseOrderNumber", orderNumber}, {"VendorID", vendorId}, {"EntityID", 600L}})
+                         Call New ShippingConfirmationImportValidator().Validate(import)
+                         Return import.ValidationErrors.Count
+                     End Function
+        Assert.Equal({2, 0, 1, 1}, {errors(6151, 6000), errors(6152, 6001), errors(6152, 6002), errors(6999, 6001)})
+    End Sub
+
+    <Fact>
+    Public Sub PurchaseReturnAddsToTheLinesReturnsAndLogsItForReversal()
+        SeedOrders("(6161, 600, '6000', '2026-12-01', '2026-12-02', 'Received', 0, NULL)")
+        Sql("INSERT INTO TransactionSupplyOrderDetail (iTransaction_num, ItemID, fOrdered_qty, fShipped_qty, fReturned_qty) VALUES (6161, 6001, 10, 10, 1)")
+        Dim lineId As Long = Sql("SELECT TransactionSupplyOrderDetailID FROM TransactionSupplyOrderDetail WHERE iTransaction_num = 6161")
+        TransactionSupplyOrderDetailService.UpdatePurchaseReturn(lineId, 2.5D, 3)
+        Assert.Equal(4D, TransactionSupplyOrderDetailService.ListByID_Reader(lineId).fReturned_qty)
+        Assert.Equal({-3D}, IoC.Resolve(Of Global.Brinofen.Ordering.Services.Interfaces.ITransactionReceiveLogService)().ListReturnForReverse(lineId).Select(Function(l) l.PurchaseAmt))
+    End Sub
+
 End Class
