@@ -93,4 +93,61 @@ Public Class CashJobTests
         Assert.Equal({710L, 712L}, EntityFeeService.GetEntityFeeListByEntityList("710,712").Select(Function(f) f.EntityID))
     End Sub
 
+    <Fact>
+    Public Sub StoreCloseDepositCoversItsBusinessDayAndIsAudited()
+        Sql("DELETE FROM TransactionCashDeposit WHERE EntityID = 705; DELETE FROM Audit WHERE EventEntityID = 705")
+        Dim deposits = IoC.Resolve(Of Interfaces.ITransactionCashDepositService)()
+        Dim created = deposits.CreateStoreCloseDeposit(705, 1, 700, #12/7/2026#, #12/13/2026#, 50, "2026", #12/14/2026 11:30:00 PM#)
+        Assert.True(created.Result)
+        Dim deposit = deposits.GetById(created.CashDepositId)
+        Assert.Equal(#12/14/2026#, deposit.StartDate)
+        Assert.InRange(deposit.EndDate, #12/14/2026 11:59:59 PM#, #12/15/2026#)
+        Assert.Equal(1L, Sql("SELECT COUNT(*) FROM Audit WHERE EventEntityID = 705"))
+        Assert.True(deposits.Delete(created.CashDepositId))
+        Assert.Null(deposits.GetById(created.CashDepositId))
+    End Sub
+
+    <Fact>
+    Public Sub OnlyAManagerAuthorisesADeposit()
+        Sql("INSERT IGNORE INTO Entity (EntityID) VALUES (708); DELETE FROM TransactionCashDeposit WHERE EntityID = 708; INSERT INTO TransactionCashDeposit (EntityID, `Type`, StartDate, EndDate, ClerkName, CashDeposit) VALUES (708, 1, '2026-12-14 06:00', '2026-12-14 14:00', 'Ann', 420)")
+        Dim id As Long = Sql("SELECT MAX(TransactionCashDepositID) FROM TransactionCashDeposit WHERE EntityID = 708")
+        Dim deposits = IoC.Resolve(Of Interfaces.ITransactionCashDepositService)()
+        Dim clerk As New BusinessUser With {.UserID = 7008, .UserName = "ann", .EntityID = 708}
+        Dim manager As New BusinessUser With {.UserID = 7009, .UserName = "max", .DisplayName = "Max", .EntityID = 708, .PermittedTasks = New List(Of Integer) From {Permission.ManagerAccess}}
+        Assert.Throws(Of MxUnauthorizedException)(Sub() deposits.Authorize(deposits.GetById(id), clerk, clerk))
+        Assert.False(deposits.GetById(id).IsAuthorized)
+        deposits.Authorize(deposits.GetById(id), clerk, manager)
+        Assert.True(deposits.GetById(id).IsAuthorized)
+        Assert.Equal(1L, Sql("SELECT COUNT(*) FROM AuditCashDeposit WHERE TransactionCashDepositID = " & id))
+    End Sub
+
+    <Fact>
+    Public Sub FuelEventIsAddedChangedAndRemoved()
+        Sql("DELETE FROM TransactionFuelEvent WHERE EntityID = 706")
+        Dim price As New FuelEvent(706, 1, FuelManagement.FuelEventType.FuelEventTypeEnum.Pump, 7006, #12/14/2026 7:00:00 AM#, #12/14/2026#, 1.899D, 1.859D, "price", 7)
+        Assert.True(price.InsertEvent())
+        Dim changed As New FuelEvent(706, 1, FuelManagement.FuelEventType.FuelEventTypeEnum.Pump, 7006, #12/14/2026 7:00:00 AM#, #12/14/2026#, 1.879D, 1.859D, "price", 7, price.TransactionFuelEventID.Value)
+        Assert.True(changed.UpdateEvent())
+        Assert.Equal(1.879D, CDec(Sql("SELECT `Value` FROM TransactionFuelEvent WHERE EntityID = 706")))
+        Assert.True(changed.DeleteEvent())
+        Assert.Equal(0L, Sql("SELECT COUNT(*) FROM TransactionFuelEvent WHERE EntityID = 706"))
+    End Sub
+
+    <Fact>
+    Public Sub PumpEventsAreLockedOnceThePumpsMeterReadingIsAuthorised()
+        Sql("DELETE FROM TransactionFuelEvent WHERE EntityID = 713; DELETE FROM EntityFuelPumpRecon WHERE EntityID = 713; INSERT INTO EntityFuelPumpRecon (EntityID, BusinessDay, EntityPumpID, Status) VALUES (713, '2026-12-14', 7031, TRUE), (713, '2026-12-14', 7032, FALSE)")
+        Dim reading = Function(pump As Long) New PumpEvent(713, 4, FuelManagement.FuelEventType.FuelEventTypeEnum.Pump, 7006, #12/14/2026 9:00:00 PM#, #12/14/2026#, 1500D, 1400D, "meter", 7, pump)
+        Assert.False(reading(7031).InsertEvent())
+        Assert.True(reading(7032).InsertEvent())
+        Assert.Equal(7032L, Sql("SELECT EntityPumpID FROM TransactionFuelEvent WHERE EntityID = 713"))
+    End Sub
+
+    <Fact>
+    Public Sub PaidOutsOfTheCashiersShiftGoToItsDeposit()
+        Sql("DELETE FROM TransactionPettyCash WHERE EntityId = 714; INSERT INTO TransactionPettyCash (EntityId, Transactiondate, BusinessDay, ShiftNumber, ClerkIDName, ClerkID, TotalAmount) VALUES " &
+            "(714, '2026-12-14 09:00', '2026-12-14', 1, 'Ann', 7041, 12), (714, '2026-12-14 15:00', '2026-12-14', 2, 'Ann', 7041, 8), (714, '2026-12-14 10:00', '2026-12-14', 1, 'Bob', 7042, 5)")
+        PettyCashService.UpdateTransactionCashDepositID(714, "Ann", #12/14/2026 6:00:00 AM#, #12/14/2026 2:00:00 PM#, #12/14/2026#, 7041, 1, 7040, False)
+        Assert.Equal(12D, CDec(Sql("SELECT SUM(TotalAmount) FROM TransactionPettyCash WHERE TransactioncashDepositId = 7040")))
+    End Sub
+
 End Class

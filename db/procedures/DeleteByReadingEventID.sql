@@ -1,0 +1,2 @@
+CREATE PROCEDURE DeleteByReadingEventID(IN dipEventID BIGINT)
+DELETE r FROM EntityFuelPumpRecon r WHERE r.ReadingEventID = dipEventID;
