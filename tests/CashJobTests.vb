@@ -150,4 +150,23 @@ Public Class CashJobTests
         Assert.Equal(12D, CDec(Sql("SELECT SUM(TotalAmount) FROM TransactionPettyCash WHERE TransactioncashDepositId = 7040")))
     End Sub
 
+    <Fact>
+    Public Sub EditedDepositAuditsTheFieldsThatChanged()
+        Sql("INSERT IGNORE INTO Entity (EntityID) VALUES (715); DELETE FROM TransactionCashDeposit WHERE EntityID = 715; INSERT INTO TransactionCashDeposit (EntityID, `Type`, StartDate, EndDate, ClerkName, CashDeposit, CheckDeposit) VALUES (715, 1, '2026-12-14 06:00', '2026-12-14 14:00', 'Ann', 420, 30)")
+        Dim id As Long = Sql("SELECT MAX(TransactionCashDepositID) FROM TransactionCashDeposit WHERE EntityID = 715")
+        Dim deposits = IoC.Resolve(Of Interfaces.ITransactionCashDepositService)()
+        Dim deposit = deposits.GetById(id)
+        deposit.CashDeposit = 400D
+        Assert.True(deposits.Update(deposit, New AuditActionOriginator(New BusinessUser With {.UserName = "max", .EntityID = 715})))
+        Assert.Equal(400D, deposits.GetById(id).CashDeposit)
+        Assert.Equal("Cash in Drawer", Sql("SELECT GROUP_CONCAT(AuditField) FROM AuditCashDeposit WHERE TransactionCashDepositID = " & id))
+    End Sub
+
+    <Fact>
+    Public Sub LastClosingFloatIsTheRegistersLatest()
+        Sql("DELETE FROM TransactionCashDeposit WHERE EntityID = 716; INSERT INTO TransactionCashDeposit (EntityID, `Type`, RegisterNumber, StartDate, EndDate, CashFloat2) VALUES " &
+            "(716, 2, 1, '2026-12-13 06:00', '2026-12-13 22:00', 100), (716, 2, 1, '2026-12-14 06:00', '2026-12-14 22:00', 150), (716, 2, 2, '2026-12-15 06:00', '2026-12-15 22:00', 90)")
+        Assert.Equal(150D, IoC.Resolve(Of Interfaces.ITransactionCashDepositService)().GetLastClosingFloatByRegister(716, 1))
+    End Sub
+
 End Class
