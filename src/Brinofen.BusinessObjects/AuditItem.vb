@@ -18,7 +18,7 @@ Namespace Global.Brinofen.BusinessObjects
         Public Property UserEntity As String
         Public Property EventEntityID As Integer
         Public Property EventEntity As String
-        Public Property EventEntityLocalDateTime As DateTime
+        Public Property EventEntityLocalDateTime As DateTime?
         Public Property SourceIP As String
         Public Property HasChildren As Boolean
 

@@ -72,7 +72,7 @@ Namespace Global.Brinofen.MessageQueuing.Model
 
         Private Sub New(ByVal action As ForecastAction, ByVal entityID As Integer, ByVal startDate As DateTime)
             Me.Action = action
-            EntityId = entityID
+            Me.EntityId = entityID
             Me.StartDate = startDate
         End Sub
 

@@ -14,17 +14,17 @@ Namespace Global.Brinofen.BusinessObjects.Projections
         Public Property EntityID As Long
         Public Property EntityIds As String
         Public Property AdjustmentReason As String
-        Public Property ActualAdjustmentPercentage As Decimal
+        Public Property ActualAdjustmentPercentage As Decimal?
         Public Property AdjustmentName As String
         Public Property BaseEntityID As Long?
         Public Property ActualAdjustmentStartDate As DateTime?
         Public Property ActualAdjustmentEndDate As DateTime?
-        Public Property PromotionSalesItemID As Long
+        Public Property PromotionSalesItemID As Long?
         Public Property ReverseOut As String
         Public Property LimitedTimeOffer As String
         Public Property PromotionMirrorItemID As Long?
-        Public Property ActualMirrorStartDate As DateTime
-        Public Property ActualMirrorEndDate As DateTime
+        Public Property ActualMirrorStartDate As DateTime?
+        Public Property ActualMirrorEndDate As DateTime?
         Public Property AdjustmentType As String
         Public Property Zone As String
         Public Property AdjustmentStartDate As String
@@ -40,15 +40,15 @@ Namespace Global.Brinofen.BusinessObjects.Projections
             MyBase.New(values)
             [Date] = Field(Of DateTime)("Date")
             AdjustmentReason = Field(Of String)("AdjustmentReason")
-            ActualAdjustmentPercentage = Field(Of Decimal)("ActualAdjustmentPercentage")
+            ActualAdjustmentPercentage = Field(Of Decimal?)("ActualAdjustmentPercentage")
             AdjustmentName = Field(Of String)("AdjustmentName")
             BaseEntityID = Field(Of Long?)("BaseEntityID")
             ActualAdjustmentStartDate = Field(Of DateTime?)("ActualAdjustmentStartDate")
             ActualAdjustmentEndDate = Field(Of DateTime?)("ActualAdjustmentEndDate")
-            PromotionSalesItemID = Field(Of Long)("PromotionSalesItemID")
+            PromotionSalesItemID = Field(Of Long?)("PromotionSalesItemID")
             PromotionMirrorItemID = Field(Of Long?)("PromotionMirrorItemID")
-            ActualMirrorStartDate = Field(Of DateTime)("ActualMirrorStartDate")
-            ActualMirrorEndDate = Field(Of DateTime)("ActualMirrorEndDate")
+            ActualMirrorStartDate = Field(Of DateTime?)("ActualMirrorStartDate")
+            ActualMirrorEndDate = Field(Of DateTime?)("ActualMirrorEndDate")
             AdjustmentType = Field(Of String)("AdjustmentType")
             Zone = Field(Of String)("Zone")
             AdjustmentStartDate = Field(Of String)("AdjustmentStartDate")

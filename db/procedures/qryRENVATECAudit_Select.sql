@@ -1,0 +1,2 @@
+CREATE PROCEDURE qryRENVATECAudit_Select(IN auditID BIGINT)
+SELECT a.* FROM Audit a WHERE a.AuditID = auditID;

@@ -1,0 +1,5 @@
+CREATE TABLE IF NOT EXISTS EntityZone (
+  EntityID BIGINT NOT NULL,
+  ZoneID INT NOT NULL,
+  PRIMARY KEY (EntityID, ZoneID)
+);

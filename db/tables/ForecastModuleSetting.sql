@@ -1,0 +1,7 @@
+CREATE TABLE IF NOT EXISTS ForecastModuleSetting (
+  EntityID BIGINT NOT NULL,
+  ModuleID INT NOT NULL,
+  ForecastEntryId BIGINT NOT NULL,
+  UseOriginal BOOLEAN NOT NULL DEFAULT 0,
+  PRIMARY KEY (EntityID, ModuleID)
+);

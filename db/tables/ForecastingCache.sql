@@ -1,0 +1,11 @@
+CREATE TABLE IF NOT EXISTS ForecastingCache (
+  EntityID BIGINT NOT NULL,
+  IntervalStart DATETIME NOT NULL,
+  SalesItemID BIGINT NOT NULL DEFAULT 0,
+  ItemID BIGINT NOT NULL DEFAULT 0,
+  ForecastAmount DECIMAL(19,4) NOT NULL DEFAULT 0,
+  ForecastQuantity DECIMAL(19,4) NOT NULL DEFAULT 0,
+  AdjustedForecastAmount DECIMAL(19,4) NOT NULL DEFAULT 0,
+  AdjustedForecastQuantity DECIMAL(19,4) NOT NULL DEFAULT 0,
+  PRIMARY KEY (EntityID, IntervalStart, SalesItemID, ItemID)
+);

@@ -1,0 +1,77 @@
+Imports Brinofen.BusinessObjects
+Imports Brinofen.BusinessObjects.Projections
+Imports Brinofen.Data
+Imports Brinofen.Forecasting.BusinessObjects
+Imports Brinofen.MessageQueuing.Interfaces
+Imports Brinofen.MessageQueuing.Model
+Imports Brinofen.Services
+Imports Brinofen.Services.BaseSystem.Queues
+
+' Forecasting and data imports: the forecast cache (ForecastingCache) read per day, range and item,
+' adjusted by scales that the forecast adjustment import saves.
+Public Class ForecastImportJobTests
+
+    Private Shared Function Sql(ByVal text As String) As Object
+        Using connection = DataUtility.CreateSqlConnection()
+            connection.Open()
+            Return DataUtility.CreateCommand(text, connection, Nothing, 0, CommandType.Text).ExecuteScalar()
+        End Using
+    End Function
+
+    Private Shared Sub SeedForecast(ByVal entityId As Integer, ByVal rows As String)
+        Sql($"DELETE FROM ForecastingCache WHERE EntityID = {entityId}; DELETE FROM ForecastingAdjustmentScale WHERE EntityID = {entityId}; INSERT INTO ForecastingCache (EntityID, IntervalStart, ItemID, ForecastAmount, AdjustedForecastAmount) VALUES {rows}")
+    End Sub
+
+    ' One record at a time through ImportService.ImportRecord: a map provider's constructor touches
+    ' ServiceCache (HttpRuntime.Cache), which would blank the test domain's config (../shared/DESIGN.md).
+    <Fact>
+    Public Sub ForecastAdjustmentImportScalesEveryStoreOfTheZoneOnce()
+        Sql("DELETE FROM EntityZone WHERE ZoneID = 9000; INSERT INTO EntityZone VALUES (900, 9000), (901, 9000); DELETE FROM ForecastingAdjustmentScale WHERE Name = 'Lift 9000'")
+        Dim provider As New ForecastAdjustmentImportProvider(ImportService.ImportLoggingLevel.Basic, Nothing) With {.MasterAudit = ImportService.GetAuditItem(ImportService.ImportEvent.LogEvent, "Forecast Adjustment 9000", "Starting Data Import"), .AuditLog = New AuditDataImportList}
+        AuditService.InsertAuditItem(provider.MasterAudit)
+        Dim imported = Function()
+                           Dim record As New ForecastAdjustmentImport(New Hashtable From {{"AdjustmentName", "Lift 9000"}, {"AdjustmentType", "2"}, {"AdjustmentReason", "Promotion"}, {"BaseEntityID", 900L},
+                                                                                         {"ActualAdjustmentPercentage", 0.1D}, {"ActualAdjustmentStartDate", #12/14/2026#}, {"ActualAdjustmentEndDate", #12/20/2026 11:00:00 PM#}}) With {.ZoneID = 9000}
+                           Return ImportService.ImportRecord(provider, record, New Global.Brinofen.BusinessObjects.DataImports.ImportRecordArgs With {.Validator = New ForecastAdjustmentImportValidator}).ImportSuccessfull
+                       End Function
+        Assert.True(imported())
+        Assert.Equal("900 0.1 2026-12-20 00:00:00,901 0.1 2026-12-20 00:00:00", Sql("SELECT GROUP_CONCAT(EntityID, ' ', Scale, ' ', EndDateTime ORDER BY EntityID) FROM ForecastingAdjustmentScale WHERE Name = 'Lift 9000'"))
+        Assert.False(imported()) ' the name is taken now
+    End Sub
+
+    ' The projections are read through the calls that skip ServiceCache: HttpRuntime.Cache would
+    ' blank the test domain's config (../shared/DESIGN.md).
+    <Fact>
+    Public Sub ScaleMessageRaisesTheCachedForecastOfItsDaysOnly()
+        SeedForecast(902, "(902, '2026-12-14 10:00', 0, 100, 100), (902, '2026-12-15 10:00', 0, 50, 50)")
+        Sql("INSERT INTO ForecastingAdjustmentScale (Name, Scale, StartDateTime, EndDateTime, EntityID) VALUES ('Lift 9002', 0.1, '2026-12-14', '2026-12-14', 902)")
+        Dim scale As New ForecastingAdjustmentScale With {.Name = "Lift 9002", .Scale = 0.1, .StartDateTime = #12/14/2026#, .EndDateTime = #12/14/2026#, .EntityID = 902, .EntityIds = New List(Of Long)}
+        Assert.Equal(ActionResult.Succeeded, New ForecastAdjustmentMessage(ForecastMessage.ForecastAction.InsertScaleToCacheForEntities, scale).PerformAction(Nothing, Nothing))
+        Dim days = ForecastingService.GetSalesSummaryProjectionsPerGivenIntervalForDateRange(902, #12/14/2026#, #12/15/2026#, 1440, Nothing, True, -1)
+        Assert.Equal({110D, 50D}, days.Select(Function(d) d.AdjustedForecastAmount))
+    End Sub
+
+    <Fact>
+    Public Sub RollingCacheDayIsRegeneratedFromTheForecastAndItsScales()
+        SeedForecast(906, "(906, '2026-12-14 10:00', 0, 200, 0), (906, '2026-12-14 10:15', 0, 200, 0)")
+        Sql("INSERT INTO ForecastingAdjustmentScale (Name, Scale, StartDateTime, EndDateTime, EntityID) VALUES ('Dip 9006', -0.25, '2026-12-10', '2026-12-20', 906)")
+        Assert.Equal(ActionResult.Succeeded, New ForecastAdjustmentMessage(ForecastMessage.ForecastAction.UpdateRollingCacheForDay, 906, #12/14/2026#, #12/14/2026#, Nothing).PerformAction(Nothing, Nothing))
+        Assert.Equal(300D, ForecastingService.GetProjectionsPerGivenInterval(906, #12/14/2026 3:00:00 PM#, -1, -1, 60).Single().AdjustedForecastAmount)
+    End Sub
+
+    <Fact>
+    Public Sub ListedItemsGetOneProjectionEachPerInterval()
+        SeedForecast(904, "(904, '2026-12-14 10:00', 9001, 0, 10), (904, '2026-12-14 10:30', 9001, 0, 20), (904, '2026-12-14 10:15', 9002, 0, 5), (904, '2026-12-14 10:00', 9003, 0, 99)")
+        Dim projections = ForecastingService.GetProjectionsPerGivenInterval(904, #12/14/2026#, -1, -1, 60, itemIds:=New List(Of Long) From {9001, 9002})
+        Assert.Equal({"9001:30", "9002:5"}, projections.Select(Function(p) $"{p.ItemID}:{p.AdjustedForecastAmount:0.##}"))
+    End Sub
+
+    <Fact>
+    Public Sub OrderingReadsTheStoresModuleForecastSetting()
+        Sql("DELETE FROM ForecastModuleSetting WHERE EntityID = 905; INSERT INTO ForecastModuleSetting VALUES (905, 1, 9005, 0)")
+        Dim setting = ForecastService.GetModuleForecastSetting(905, ForecastService.ForecastModuleIdEnum.Ordering)
+        Assert.Equal({9005L, 0L}, {setting.ForecastEntryId, CLng(setting.UseOriginal)})
+        Assert.Null(ForecastService.GetModuleForecastSetting(905, ForecastService.ForecastModuleIdEnum.Labour))
+    End Sub
+
+End Class
