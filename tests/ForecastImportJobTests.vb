@@ -39,6 +39,23 @@ Public Class ForecastImportJobTests
         Assert.False(imported()) ' the name is taken now
     End Sub
 
+    <Fact>
+    Public Sub ImportedForecastReplacesTheStoresDayInTheCache()
+        Sql("REPLACE INTO Entity (EntityID, StoreNumber) VALUES (907, 'S907')")
+        SeedForecast(907, "(907, '2026-12-14 09:00', 0, 999, 999)")
+        Dim provider As New ForecastImportProvider(ImportService.ImportLoggingLevel.Basic, Nothing) With {.MasterAudit = ImportService.GetAuditItem(ImportService.ImportEvent.LogEvent, "Forecast Import 9007", "Starting Data Import"), .AuditLog = New AuditDataImportList}
+        AuditService.InsertAuditItem(provider.MasterAudit)
+        Dim forecast As New ForecastImport With {.StoreNumber = "S907", .BusinessDay = #12/14/2026#, .GenerationDate = #12/13/2026 8:00:00 PM#, .Sales = 300, .TransactionCount = 30}
+        forecast.MetricDetails.AddRange({New MetricDetailImport With {.IntervalStart = #12/14/2026 10:00:00 AM#, .ServiceType = "Dine", .Sales = 100},
+                                         New MetricDetailImport With {.IntervalStart = #12/14/2026 10:00:00 AM#, .ServiceType = "Drive", .Sales = 50},
+                                         New MetricDetailImport With {.IntervalStart = #12/14/2026 10:15:00 AM#, .ServiceType = "Dine", .Sales = 150}})
+        forecast.SalesItemDetails.Add(New SalesItemDetailImport With {.IntervalStart = #12/14/2026 10:00:00 AM#, .SalesItemCode = "BURGER", .TransactionCount = 12})
+        Assert.True(ImportService.ImportRecord(provider, forecast, New Global.Brinofen.BusinessObjects.DataImports.ImportRecordArgs With {.Validator = New ForecastImportValidator}).ImportSuccessfull, String.Join("; ", forecast.ValidationErrors.Select(Function(e) e.Text)))
+        Dim quarters = ForecastingService.GetSalesSummaryProjectionsPerGivenIntervalForDateRange(907, #12/14/2026#, #12/14/2026#, 15, Nothing, True, -1)
+        Assert.Equal({150D, 150D}, quarters.Select(Function(q) q.AdjustedForecastAmount))
+        Assert.Equal("BURGER 12", Sql("SELECT CONCAT(SalesItemCode, ' ', ROUND(TransactionCount)) FROM ForecastImportSalesItemDetail WHERE EntityID = 907"))
+    End Sub
+
     ' The projections are read through the calls that skip ServiceCache: HttpRuntime.Cache would
     ' blank the test domain's config (../shared/DESIGN.md).
     <Fact>

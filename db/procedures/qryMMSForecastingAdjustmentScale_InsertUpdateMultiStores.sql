@@ -3,5 +3,5 @@ CREATE PROCEDURE qryMMSForecastingAdjustmentScale_InsertUpdateMultiStores(IN nam
 INSERT INTO ForecastingAdjustmentScale (Name, Reason, Scale, StartDateTime, EndDateTime, AboveStore, CreatedByEntityID, EntityID)
 SELECT name, reason, scale, startDateTime, endDateTime, aboveStore, createdByEntityID, ids.EntityID
 FROM JSON_TABLE(CONCAT('[', CONCAT_WS(',', entityID, NULLIF(entityIds, '')), ']'), '$[*]' COLUMNS (EntityID BIGINT PATH '$')) AS ids
-ON DUPLICATE KEY UPDATE Reason = VALUES(Reason), Scale = VALUES(Scale), StartDateTime = VALUES(StartDateTime), EndDateTime = VALUES(EndDateTime),
-  AboveStore = VALUES(AboveStore), CreatedByEntityID = VALUES(CreatedByEntityID);
+-- (the parameters, named as the columns, give the new values)
+ON DUPLICATE KEY UPDATE Reason = reason, Scale = scale, StartDateTime = startDateTime, EndDateTime = endDateTime, AboveStore = aboveStore, CreatedByEntityID = createdByEntityID;
