@@ -22,17 +22,28 @@ Public Class ForecastImportJobTests
         Sql($"DELETE FROM ForecastingCache WHERE EntityID = {entityId}; DELETE FROM ForecastingAdjustmentScale WHERE EntityID = {entityId}; INSERT INTO ForecastingCache (EntityID, IntervalStart, ItemID, ForecastAmount, AdjustedForecastAmount) VALUES {rows}")
     End Sub
 
-    ' One record at a time through ImportService.ImportRecord: a map provider's constructor touches
-    ' ServiceCache (HttpRuntime.Cache), which would blank the test domain's config (../shared/DESIGN.md).
+    ' Imports go one record at a time through ImportService.ImportRecord, the provider given its run's
+    ' master audit as DataImportClassSet does: a map provider's constructor touches ServiceCache
+    ' (HttpRuntime.Cache), which would blank the test domain's config (../shared/DESIGN.md).
+    Private Shared Function Audited(Of T As IImportProvider)(ByVal provider As T) As T
+        provider.MasterAudit = ImportService.GetAuditItem(ImportService.ImportEvent.LogEvent, "Data Import 9000", "Starting Data Import")
+        provider.AuditLog = New AuditDataImportList
+        AuditService.InsertAuditItem(provider.MasterAudit)
+        Return provider
+    End Function
+
+    Private Shared Function ImportRecord(ByVal provider As IImportProvider, ByVal record As IImportable, ByVal validator As IValidator) As Boolean
+        Return ImportService.ImportRecord(provider, record, New Global.Brinofen.BusinessObjects.DataImports.ImportRecordArgs With {.Validator = validator}).ImportSuccessfull
+    End Function
+
     <Fact>
     Public Sub ForecastAdjustmentImportScalesEveryStoreOfTheZoneOnce()
         Sql("DELETE FROM EntityZone WHERE ZoneID = 9000; INSERT INTO EntityZone VALUES (900, 9000), (901, 9000); DELETE FROM ForecastingAdjustmentScale WHERE Name = 'Lift 9000'")
-        Dim provider As New ForecastAdjustmentImportProvider(ImportService.ImportLoggingLevel.Basic, Nothing) With {.MasterAudit = ImportService.GetAuditItem(ImportService.ImportEvent.LogEvent, "Forecast Adjustment 9000", "Starting Data Import"), .AuditLog = New AuditDataImportList}
-        AuditService.InsertAuditItem(provider.MasterAudit)
+        Dim provider = Audited(New ForecastAdjustmentImportProvider(ImportService.ImportLoggingLevel.Basic, Nothing))
         Dim imported = Function()
                            Dim record As New ForecastAdjustmentImport(New Hashtable From {{"AdjustmentName", "Lift 9000"}, {"AdjustmentType", "2"}, {"AdjustmentReason", "Promotion"}, {"BaseEntityID", 900L},
                                                                                          {"ActualAdjustmentPercentage", 0.1D}, {"ActualAdjustmentStartDate", #12/14/2026#}, {"ActualAdjustmentEndDate", #12/20/2026 11:00:00 PM#}}) With {.ZoneID = 9000}
-                           Return ImportService.ImportRecord(provider, record, New Global.Brinofen.BusinessObjects.DataImports.ImportRecordArgs With {.Validator = New ForecastAdjustmentImportValidator}).ImportSuccessfull
+                           Return ImportRecord(provider, record, New ForecastAdjustmentImportValidator)
                        End Function
         Assert.True(imported())
         Assert.Equal("900 0.1 2026-12-20 00:00:00,901 0.1 2026-12-20 00:00:00", Sql("SELECT GROUP_CONCAT(EntityID, ' ', Scale, ' ', EndDateTime ORDER BY EntityID) FROM ForecastingAdjustmentScale WHERE Name = 'Lift 9000'"))
@@ -43,17 +54,26 @@ Public Class ForecastImportJobTests
     Public Sub ImportedForecastReplacesTheStoresDayInTheCache()
         Sql("REPLACE INTO Entity (EntityID, StoreNumber) VALUES (907, 'S907')")
         SeedForecast(907, "(907, '2026-12-14 09:00', 0, 999, 999)")
-        Dim provider As New ForecastImportProvider(ImportService.ImportLoggingLevel.Basic, Nothing) With {.MasterAudit = ImportService.GetAuditItem(ImportService.ImportEvent.LogEvent, "Forecast Import 9007", "Starting Data Import"), .AuditLog = New AuditDataImportList}
-        AuditService.InsertAuditItem(provider.MasterAudit)
         Dim forecast As New ForecastImport With {.StoreNumber = "S907", .BusinessDay = #12/14/2026#, .GenerationDate = #12/13/2026 8:00:00 PM#, .Sales = 300, .TransactionCount = 30}
         forecast.MetricDetails.AddRange({New MetricDetailImport With {.IntervalStart = #12/14/2026 10:00:00 AM#, .ServiceType = "Dine", .Sales = 100},
                                          New MetricDetailImport With {.IntervalStart = #12/14/2026 10:00:00 AM#, .ServiceType = "Drive", .Sales = 50},
                                          New MetricDetailImport With {.IntervalStart = #12/14/2026 10:15:00 AM#, .ServiceType = "Dine", .Sales = 150}})
         forecast.SalesItemDetails.Add(New SalesItemDetailImport With {.IntervalStart = #12/14/2026 10:00:00 AM#, .SalesItemCode = "BURGER", .TransactionCount = 12})
-        Assert.True(ImportService.ImportRecord(provider, forecast, New Global.Brinofen.BusinessObjects.DataImports.ImportRecordArgs With {.Validator = New ForecastImportValidator}).ImportSuccessfull, String.Join("; ", forecast.ValidationErrors.Select(Function(e) e.Text)))
+        Assert.True(ImportRecord(Audited(New ForecastImportProvider(ImportService.ImportLoggingLevel.Basic, Nothing)), forecast, New ForecastImportValidator), String.Join("; ", forecast.ValidationErrors.Select(Function(e) e.Text)))
         Dim quarters = ForecastingService.GetSalesSummaryProjectionsPerGivenIntervalForDateRange(907, #12/14/2026#, #12/14/2026#, 15, Nothing, True, -1)
         Assert.Equal({150D, 150D}, quarters.Select(Function(q) q.AdjustedForecastAmount))
         Assert.Equal("BURGER 12", Sql("SELECT CONCAT(SalesItemCode, ' ', ROUND(TransactionCount)) FROM ForecastImportSalesItemDetail WHERE EntityID = 907"))
+    End Sub
+
+    <Fact>
+    Public Sub TrafficImportAddsTheReadingThenUpdatesIt()
+        Sql("DELETE FROM TrafficData WHERE EntityID = 908")
+        Dim provider = Audited(New TrafficDataImportProvider(ImportService.ImportLoggingLevel.Basic, Nothing))
+        For Each count In {40, 45}
+            Dim reading As New TrafficDataImport(New Hashtable From {{"StoreNumber", "S908"}, {"BusinessDay", #12/14/2026#}, {"ReadingMinutes", 600}, {"TrafficCount", count}}) With {.EntityID = 908}
+            Assert.True(ImportRecord(provider, reading, New TrafficDataImportValidator))
+        Next
+        Assert.Equal("600 45", Sql("SELECT GROUP_CONCAT(ReadingMinutes, ' ', TrafficCount) FROM TrafficData WHERE EntityID = 908"))
     End Sub
 
     ' The projections are read through the calls that skip ServiceCache: HttpRuntime.Cache would
