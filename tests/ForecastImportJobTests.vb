@@ -76,6 +76,17 @@ Public Class ForecastImportJobTests
         Assert.Equal("600 45", Sql("SELECT GROUP_CONCAT(ReadingMinutes, ' ', TrafficCount) FROM TrafficData WHERE EntityID = 908"))
     End Sub
 
+    <Fact>
+    Public Sub SystemForecastGenerationIsPostedToTheForecastApi()
+        Dim requests As String = "/tmp/brinofen-services/forecast-requests" ' stubs/ForecastApi's RequestDirectory
+        Array.ForEach(IO.Directory.GetFiles(requests, "909-*.json"), AddressOf IO.File.Delete)
+        Dim message As New SystemForecastGenerationMessage With {.EntityId = 909, .ForecastDate = #12/14/2026#, .ResetManagersForecast = True}
+        Assert.Equal(ActionResult.Success, message.PerformAction(Nothing, Nothing))
+        Dim request As String = IO.File.ReadAllText(IO.Directory.GetFiles(requests, "909-*.json").Single())
+        Assert.Contains("""EntityId"":909,""ForecastDate"":""2026-12-14T00:00:00""", request)
+        Assert.Contains("""ResetManagerForecast"":true", request)
+    End Sub
+
     ' The projections are read through the calls that skip ServiceCache: HttpRuntime.Cache would
     ' blank the test domain's config (../shared/DESIGN.md).
     <Fact>

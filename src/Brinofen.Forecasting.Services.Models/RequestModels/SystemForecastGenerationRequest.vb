@@ -4,9 +4,9 @@ Namespace Global.Brinofen.Forecasting.Services.Models.RequestModels
 
         Public Property EntityId As Long
         Public Property ForecastDate As DateTime
-        Public Property ForecastId As Long
-        Public Property SalesItemId As Long
-        Public Property ResetManagerForecast As String
+        Public Property ForecastId As Long?
+        Public Property SalesItemId As Long?
+        Public Property ResetManagerForecast As Boolean
 
         Public Sub New()
         End Sub
