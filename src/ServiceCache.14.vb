@@ -202,12 +202,7 @@ Partial Public Class ServiceCache
             ' threads that both passed the outer test from creating it twice.
             SyncLock _lock
                 If _httpRuntime Is Nothing Then
-                    ' Mono's System.Web takes ConfigurationManager over when it starts, and outside a web host
-                    ' the host's settings are then lost: they are put back.
-                    Dim configSystem = GetType(ConfigurationManager).GetField("configSystem", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static)
-                    Dim hostSettings = configSystem?.GetValue(Nothing)
                     _httpRuntime = New System.Web.HttpRuntime()
-                    configSystem?.SetValue(Nothing, hostSettings)
                 End If
             End SyncLock
         End If
