@@ -169,4 +169,15 @@ Public Class CashJobTests
         Assert.Equal(150D, IoC.Resolve(Of Interfaces.ITransactionCashDepositService)().GetLastClosingFloatByRegister(716, 1))
     End Sub
 
+    <Fact>
+    Public Sub CashierCloseOfAPosShiftMakesOneDepositForItsStore()
+        Sql("DELETE FROM TransactionCashDeposit WHERE EntityID = 717; REPLACE INTO MXShift (MXShiftID, EntityID, ShiftNumber, ShiftOpen, ShiftClose, BusinessDay, ClerkID, ClerkName) VALUES (7051, 717, 1, '2026-12-14 06:00', '2026-12-14 14:00', '2026-12-14', 7052, 'Ann')")
+        Dim deposits = IoC.Resolve(Of Interfaces.ITransactionCashDepositService)()
+        Dim close = Function(entityId As Long) deposits.CreateCashDeposit(7051, entityId, 1, 700, #12/7/2026#, #12/13/2026#, 50, "2026", "7052 Ann", 7052, 1).CashDepositId
+        Dim id = close(717)
+        Assert.Equal(id, close(717))
+        Assert.Equal(#12/14/2026 2:00:00 PM#, deposits.GetById(id).EndDate)
+        Assert.Throws(Of RENVATEC.Utilities.MxException)(Function() close(718))
+    End Sub
+
 End Class

@@ -1,0 +1,2 @@
+CREATE PROCEDURE qryMMSMXShift_GetByShiftID(IN mxShiftID BIGINT)
+SELECT s.* FROM MXShift s WHERE s.MXShiftID = mxShiftID;
