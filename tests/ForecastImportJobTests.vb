@@ -1,5 +1,6 @@
 Imports Brinofen.BusinessObjects
 Imports Brinofen.BusinessObjects.Projections
+Imports Brinofen.Common
 Imports Brinofen.Data
 Imports Brinofen.Forecasting.BusinessObjects
 Imports Brinofen.MessageQueuing.Interfaces
@@ -48,6 +49,30 @@ Public Class ForecastImportJobTests
         Assert.True(imported())
         Assert.Equal("900 0.1 2026-12-20 00:00:00,901 0.1 2026-12-20 00:00:00", Sql("SELECT GROUP_CONCAT(EntityID, ' ', Scale, ' ', EndDateTime ORDER BY EntityID) FROM ForecastingAdjustmentScale WHERE Name = 'Lift 9000'"))
         Assert.False(imported()) ' the name is taken now
+    End Sub
+
+    <Fact>
+    Public Sub PromotionImportForecastsTheItemFromItsMirrorItem()
+        Sql("DELETE FROM EntityZone WHERE ZoneID = 9010; INSERT INTO EntityZone VALUES (910, 9010); DELETE FROM ForecastingIntroduceItem WHERE Name = 'Promo 9010'")
+        SeedForecast(910, "(910, '2026-12-07 10:00', 0, 100, 100), (910, '2026-12-08 10:00', 0, 70, 70)")
+        Sql("UPDATE ForecastingCache SET SalesItemID = 9101 WHERE EntityID = 910")
+        Dim promotion As New ForecastAdjustmentImport(New Hashtable From {{"AdjustmentName", "Promo 9010"}, {"AdjustmentType", "1"}, {"BaseEntityID", 910L}, {"PromotionSalesItemID", 9100L}, {"PromotionMirrorItemID", 9101L},
+            {"ActualAdjustmentPercentage", 0.2D}, {"ActualAdjustmentStartDate", #12/14/2026#}, {"ActualAdjustmentEndDate", #12/14/2026#}, {"ActualMirrorStartDate", #12/7/2026#}, {"ActualMirrorEndDate", #12/8/2026#}}) With {.ZoneID = 9010}
+        Assert.True(ImportRecord(Audited(New ForecastAdjustmentImportProvider(ImportService.ImportLoggingLevel.Basic, Nothing)), promotion, New ForecastAdjustmentImportValidator))
+        Dim introduced = IoC.Resolve(Of Interfaces.IForecastingAdjustmentService)().GetIntroduceItemsByEntityIDDate(910, #12/14/2026#).Single()
+        Dim id As Long = Sql("SELECT ForecastingIntroduceItemID FROM ForecastingIntroduceItem WHERE Name = 'Promo 9010'")
+        Dim message As New ForecastAdjustmentMessage(ForecastMessage.ForecastAction.InsertIntroduceItemsAndImpactsToCacheForEntities, New List(Of Long) From {id}, New List(Of Long) From {910})
+        Assert.Equal(ActionResult.Succeeded, message.PerformAction(Nothing, Nothing))
+        Dim hours = ForecastingService.GetSalesSummaryProjectionsPerGivenIntervalForDateRange(910, #12/14/2026#, #12/15/2026#, 60, Nothing, True, -1)
+        Assert.Equal({"Promo 9010", "120"}, {introduced.Name, String.Join(",", hours.Select(Function(h) h.AdjustedForecastAmount.ToString("0.##")))})
+    End Sub
+
+    <Fact>
+    Public Sub StoresScalesOfADayAreListed()
+        SeedForecast(911, "(911, '2026-12-14 10:00', 0, 1, 1)")
+        Sql("INSERT INTO ForecastingAdjustmentScale (Name, Scale, StartDateTime, EndDateTime, EntityID) VALUES ('Week 9011', 0.1, '2026-12-14', '2026-12-20', 911), ('Later 9011', 0.1, '2026-12-15', '2026-12-20', 911)")
+        Dim scales = IoC.Resolve(Of Interfaces.IForecastingAdjustmentService)().GetScalesByEntityIDDate(911, #12/14/2026#)
+        Assert.Equal({"Week 9011"}, scales.Select(Function(x) x.Name))
     End Sub
 
     <Fact>

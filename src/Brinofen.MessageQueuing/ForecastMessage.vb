@@ -53,7 +53,7 @@ Namespace Global.Brinofen.MessageQueuing.Model
         Protected Sub New(ByVal action As ForecastAction, ByVal forecastingIntroduceItemIDs As List(Of Long), ByVal toEntityIDs As List(Of Long))
             Me.Action = action
             ForecastingIntroduceItems = forecastingIntroduceItemIDs
-            ToEntityIds = toEntityIDs
+            Me.ToEntityIds = toEntityIDs
             Compress()
         End Sub
 
