@@ -133,6 +133,14 @@ Public Class ForecastImportJobTests
     End Sub
 
     <Fact>
+    Public Sub StoreWithARuleGetsItsProjectionsInTheRulesInterval()
+        Sql("DELETE FROM ForecastingRule WHERE ForecastingRuleID = 9016; INSERT INTO ForecastingRule (ForecastingRuleID, Name, `Interval`) VALUES (9016, 'Half hours 9016', '30'); REPLACE INTO ForecastingRuleEntity (EntityID, ForecastingRuleID) VALUES (916, 9016)")
+        SeedForecast(916, "(916, '2026-12-14 10:00', 0, 0, 10), (916, '2026-12-14 10:15', 0, 0, 20), (916, '2026-12-14 10:30', 0, 0, 40)")
+        Dim halfHours = ForecastingService.GetProjectionsPerRuleInterval(916, #12/14/2026#, -1, -1, Nothing)
+        Assert.Equal({30D, 40D}, halfHours.Select(Function(h) h.AdjustedForecastAmount))
+    End Sub
+
+    <Fact>
     Public Sub ListedItemsGetOneProjectionEachPerInterval()
         SeedForecast(904, "(904, '2026-12-14 10:00', 9001, 0, 10), (904, '2026-12-14 10:30', 9001, 0, 20), (904, '2026-12-14 10:15', 9002, 0, 5), (904, '2026-12-14 10:00', 9003, 0, 99)")
         Dim projections = ForecastingService.GetProjectionsPerGivenInterval(904, #12/14/2026#, -1, -1, 60, itemIds:=New List(Of Long) From {9001, 9002})
