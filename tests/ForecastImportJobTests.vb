@@ -2,14 +2,15 @@ Imports Brinofen.BusinessObjects
 Imports Brinofen.BusinessObjects.Projections
 Imports Brinofen.Common
 Imports Brinofen.Data
-Imports Brinofen.Forecasting.BusinessObjects
 Imports Brinofen.MessageQueuing.Interfaces
 Imports Brinofen.MessageQueuing.Model
 Imports Brinofen.Services
 Imports Brinofen.Services.BaseSystem.Queues
 
-' Forecasting and data imports: the forecast cache (ForecastingCache) read per day, range and item,
-' adjusted by scales that the forecast adjustment import saves.
+' Forecasting and data imports: the store's forecast (ForecastingCache, filled by the forecast import)
+' read per interval and item, adjusted by the scales and promotions that the forecast adjustment
+' import saves. Projections are read through the calls that skip ServiceCache: HttpRuntime.Cache
+' would blank the test domain's config (../shared/DESIGN.md).
 Public Class ForecastImportJobTests
 
     Private Shared Function Sql(ByVal text As String) As Object
@@ -24,8 +25,7 @@ Public Class ForecastImportJobTests
     End Sub
 
     ' Imports go one record at a time through ImportService.ImportRecord, the provider given its run's
-    ' master audit as DataImportClassSet does: a map provider's constructor touches ServiceCache
-    ' (HttpRuntime.Cache), which would blank the test domain's config (../shared/DESIGN.md).
+    ' master audit as DataImportClassSet does (a map provider's constructor touches ServiceCache).
     Private Shared Function Audited(Of T As IImportProvider)(ByVal provider As T) As T
         provider.MasterAudit = ImportService.GetAuditItem(ImportService.ImportEvent.LogEvent, "Data Import 9000", "Starting Data Import")
         provider.AuditLog = New AuditDataImportList
@@ -69,8 +69,7 @@ Public Class ForecastImportJobTests
 
     <Fact>
     Public Sub StoresScalesOfADayAreListed()
-        SeedForecast(911, "(911, '2026-12-14 10:00', 0, 1, 1)")
-        Sql("INSERT INTO ForecastingAdjustmentScale (Name, Scale, StartDateTime, EndDateTime, EntityID) VALUES ('Week 9011', 0.1, '2026-12-14', '2026-12-20', 911), ('Later 9011', 0.1, '2026-12-15', '2026-12-20', 911)")
+        Sql("DELETE FROM ForecastingAdjustmentScale WHERE EntityID = 911; INSERT INTO ForecastingAdjustmentScale (Name, Scale, StartDateTime, EndDateTime, EntityID) VALUES ('Week 9011', 0.1, '2026-12-14', '2026-12-20', 911), ('Later 9011', 0.1, '2026-12-15', '2026-12-20', 911)")
         Dim scales = IoC.Resolve(Of Interfaces.IForecastingAdjustmentService)().GetScalesByEntityIDDate(911, #12/14/2026#)
         Assert.Equal({"Week 9011"}, scales.Select(Function(x) x.Name))
     End Sub
@@ -112,8 +111,6 @@ Public Class ForecastImportJobTests
         Assert.Contains("""ResetManagerForecast"":true", request)
     End Sub
 
-    ' The projections are read through the calls that skip ServiceCache: HttpRuntime.Cache would
-    ' blank the test domain's config (../shared/DESIGN.md).
     <Fact>
     Public Sub ScaleMessageRaisesTheCachedForecastOfItsDaysOnly()
         SeedForecast(902, "(902, '2026-12-14 10:00', 0, 100, 100), (902, '2026-12-15 10:00', 0, 50, 50)")
