@@ -5,7 +5,7 @@
 ''' in some manner surrounding v22.1
 ''' </summary>
 Public Class VendorServiceWrapper
-    Implements Interfaces.IVendorService
+    Implements Interfaces.IVendorService, Global.Brinofen.Ordering.Services.Interfaces.IVendorService
 
 #Region "  Methods   "
 
@@ -36,6 +36,14 @@ Public Class VendorServiceWrapper
         Dim reader As IDataReader = Data.Core.Administration.VendorEntityRepository.ListVendorsByEntityId_Reader(entityId)
         Return New BusinessObjects.VendorList(reader)
     End Function
+
+    ''' <summary>Inserts the imported vendor, or updates the one with its code; the cached vendor of that code is dropped.</summary>
+    Public Sub SaveVendorFromImport(ByVal vendorImport As BusinessObjects.VendorImport) Implements Global.Brinofen.Ordering.Services.Interfaces.IVendorService.SaveVendorFromImport
+        With vendorImport
+            Data.qryMMSVendor_SaveFromImport(.VendorCode, .VendorName, .PhoneNumber, .FaxNumber, .ContactName, .OrdersEmail, .Relationship, .VendorType, .Rating, .VendorNumber)
+        End With
+        ServiceCache.RemoveVendor(vendorImport.VendorCode)
+    End Sub
 
 #End Region
 

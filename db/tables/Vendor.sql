@@ -8,5 +8,12 @@ CREATE TABLE IF NOT EXISTS Vendor (
   OnceOff BOOLEAN NOT NULL DEFAULT 0,
   OrderConfirmationProcessStartTime VARCHAR(10),
   OrderConfirmationProcessEndTime VARCHAR(10),
-  OrderConfirmationProcessResponseTime INT
+  OrderConfirmationProcessResponseTime INT,
+  ContactName VARCHAR(100),
+  PhoneNumber VARCHAR(50),
+  FaxNumber VARCHAR(50),
+  OrdersEmail VARCHAR(200),
+  Relationship VARCHAR(50),
+  VendorType VARCHAR(50),
+  Rating VARCHAR(50)
 );

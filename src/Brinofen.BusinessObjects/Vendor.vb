@@ -11,6 +11,7 @@ Namespace Global.Brinofen.BusinessObjects
         Public Property OrderConfirmationProcessStartTime As String
         Public Property OrderConfirmationProcessEndTime As String
         Public Property OrderConfirmationProcessResponseTime As Integer
+        Public Property OrdersEmail As String
 
         Public Sub New()
         End Sub
@@ -33,6 +34,7 @@ Namespace Global.Brinofen.BusinessObjects
             OrderConfirmationProcessStartTime = MxDataUtility.TryGetValueFromReader(Of String)(reader, "OrderConfirmationProcessStartTime", Nothing)
             OrderConfirmationProcessEndTime = MxDataUtility.TryGetValueFromReader(Of String)(reader, "OrderConfirmationProcessEndTime", Nothing)
             OrderConfirmationProcessResponseTime = MxDataUtility.TryGetValueFromReader(Of Integer)(reader, "OrderConfirmationProcessResponseTime", Nothing)
+            OrdersEmail = MxDataUtility.TryGetValueFromReader(Of String)(reader, "OrdersEmail", Nothing)
         End Sub
 
     End Class

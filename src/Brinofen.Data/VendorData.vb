@@ -169,6 +169,17 @@ Namespace Global.Brinofen.Data
             Return DataUtility.ExecuteReader("qryMMSVendor_ListVendorByUserId", {New SqlParameter("@userID", userID), New SqlParameter("@getLocalVendor", getLocalVendor)}, Nothing, transaction)
         End Function
 
+        Public Function qryMMSVendor_SaveFromImport(
+            ByVal vendorCode As String, ByVal vendorName As String, ByVal phoneNumber As String, ByVal faxNumber As String, ByVal contactName As String,
+            ByVal ordersEmail As String, ByVal relationship As String, ByVal vendorType As String, ByVal rating As String, ByVal vendorNumber As String,
+            Optional ByVal transaction As SqlTransaction = Nothing) As Integer
+            Return DataUtility.ExecuteNonQuery("qryMMSVendor_SaveFromImport", {
+                New SqlParameter("@vendorCode", vendorCode), New SqlParameter("@vendorName", vendorName), New SqlParameter("@phoneNumber", phoneNumber),
+                New SqlParameter("@faxNumber", faxNumber), New SqlParameter("@contactName", contactName), New SqlParameter("@ordersEmail", ordersEmail),
+                New SqlParameter("@relationship", relationship), New SqlParameter("@vendorType", vendorType), New SqlParameter("@rating", rating),
+                New SqlParameter("@vendorNumber", vendorNumber)}, Nothing, transaction)
+        End Function
+
         Public Function qryMMSVendorEntity_ListByEntityID_Reader(
             ByVal entityID As Long,
             Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader
