@@ -37,12 +37,13 @@ Public Class VendorServiceWrapper
         Return New BusinessObjects.VendorList(reader)
     End Function
 
-    ''' <summary>Inserts the imported vendor, or updates the one with its code; the cached vendor of that code is dropped.</summary>
+    ''' <summary>Inserts the imported vendor, or updates the one with its code; the cached vendor of that code and the vendor reference list are dropped.</summary>
     Public Sub SaveVendorFromImport(ByVal vendorImport As BusinessObjects.VendorImport) Implements Global.Brinofen.Ordering.Services.Interfaces.IVendorService.SaveVendorFromImport
         With vendorImport
             Data.qryMMSVendor_SaveFromImport(.VendorCode, .VendorName, .PhoneNumber, .FaxNumber, .ContactName, .OrdersEmail, .Relationship, .VendorType, .Rating, .VendorNumber)
         End With
         ServiceCache.RemoveVendor(vendorImport.VendorCode)
+        ReferenceDataService.ClearCache(ReferenceDataService.ReferenceCacheKey.Vendor)
     End Sub
 
 #End Region

@@ -21,7 +21,9 @@ Public Class OrderingServiceJobTests
             classSet.ImportMapProvider.CreateRecord(New Hashtable From {{"VendorCode", "V-6500"}, {"VendorName", name}, {"OrdersEmail", email}, {"PhoneNumber", "555-6500"}}),
             New ImportRecordArgs With {.Validator = classSet.Validator}).ImportSuccessfull
         Assert.True(import("Fresh Farms", "orders@freshfarms.example"))
+        Assert.Equal("Fresh Farms", VendorService.GetVendorByVendorCode("V-6500").VendorName) ' now cached
         Assert.True(import("Fresh Farms Ltd", "po@freshfarms.example"))
+        Assert.Equal("Fresh Farms Ltd", VendorService.GetVendorByVendorCode("V-6500").VendorName)
         Assert.Equal("1 Fresh Farms Ltd po@freshfarms.example 555-6500", Sql("SELECT CONCAT(COUNT(*), ' ', MAX(VendorName), ' ', MAX(OrdersEmail), ' ', MAX(PhoneNumber)) FROM Vendor WHERE VendorCode = 'V-6500'"))
     End Sub
 
