@@ -13,7 +13,7 @@ Public Class CacheJobTests
     <Fact>
     Public Sub EntityLocalTimeTakesItsTimeZoneOffsetOnceReadAndCached()
         Sql("REPLACE INTO TimeZoneOffsets VALUES (300, 5.5)")
-        ServiceCache.RemoveTimeZones()
+        TimeZoneOffsetService.ClearCache()
         Dim expected = Date.UtcNow.AddHours(5.5)
         Assert.InRange(EntityService.GetLocalEntityTime(300), expected, expected.AddMinutes(1))
         Sql("UPDATE TimeZoneOffsets SET TimeZoneOffset = 1 WHERE EntityId = 300")

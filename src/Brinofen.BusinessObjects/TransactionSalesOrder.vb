@@ -7,7 +7,7 @@ Namespace Global.Brinofen.BusinessObjects
         Public Property Id As Long
         Public Property CustomSortByField As Integer
         Public Property CustomerSortDirection As Integer
-        Public Property sStatus As Integer
+        Public Property sStatus As String
         Public Property iTransaction_num As Integer
         Public Property iEntry_dt As DateTime
 
@@ -18,7 +18,7 @@ Namespace Global.Brinofen.BusinessObjects
             Id = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "TransactionSalesOrderID", Nothing)
             CustomSortByField = MxDataUtility.TryGetValueFromReader(Of Integer)(reader, "CustomSortByField", Nothing)
             CustomerSortDirection = MxDataUtility.TryGetValueFromReader(Of Integer)(reader, "CustomerSortDirection", Nothing)
-            sStatus = MxDataUtility.TryGetValueFromReader(Of Integer)(reader, "sStatus", Nothing)
+            sStatus = MxDataUtility.TryGetValueFromReader(Of String)(reader, "sStatus", Nothing)
             iTransaction_num = MxDataUtility.TryGetValueFromReader(Of Integer)(reader, "iTransaction_num", Nothing)
             iEntry_dt = MxDataUtility.TryGetValueFromReader(Of DateTime)(reader, "iEntry_dt", Nothing)
         End Sub
