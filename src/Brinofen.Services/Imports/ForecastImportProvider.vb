@@ -2,15 +2,12 @@ Imports Brinofen.BusinessObjects
 Imports Brinofen.Data
 Imports RENVATEC.Utilities
 
-''' <summary>Saves the store's imported forecast for the day with its interval, sales item and inventory item details, replacing any earlier import of that day.</summary>
+''' <summary>Saves the store's imported forecast for the day with its interval, sales item and inventory item details, replacing any earlier import of that day. It logs nothing on success: TaskWebServiceClient counts any audit log entry as a failed import.</summary>
 Public Class ForecastImportProvider
     Inherits ImportProviderBase
 
-    Private _taskController As ITaskController
-
     Public Sub New(ByVal logLevel As ImportService.ImportLoggingLevel, ByVal taskController As ITaskController)
         Me.LogLevel = logLevel
-        _taskController = taskController
     End Sub
 
     Public Overrides Sub Import(ByVal importRecord As IImportable)
@@ -33,7 +30,5 @@ Public Class ForecastImportProvider
             Data.DataUtility.RollbackTransaction(transaction)
             Throw
         End Try
-        Dim message As String = String.Format("Import Record #{0}: Forecast of store {1} for {2} saved", record.RecordNumber, record.StoreNumber, record.BusinessDay)
-        ImportService.LogEvent(message, "", ImportService.ImportEvent.LogEvent, ProcessLog, LogLevel, _taskController, New AuditDataImport(0, MasterAudit.AuditID, importRecord.RecordNumber, ImportService.DataImportType.Import, ImportService.DataImportEventType.SuccessEvent, ImportService.ImportOperation.Add, message), AuditLog, ImportService.ImportLoggingLevel.Verbose)
     End Sub
 End Class
