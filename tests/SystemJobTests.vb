@@ -18,20 +18,6 @@ Public Class SystemJobTests
         Sql("DELETE FROM PeriodDetail WHERE sFiscalyear = '2031'; INSERT INTO PeriodDetail (sFiscalyear, PeriodNo, iPeriodBegin_dt, iPeriodEnd_dt, MonthPeriodNo) VALUES ('2031', 2, '2031-01-06', '2031-01-12', 1), ('2031', 1, '2030-12-30', '2031-01-05', 1), ('2031', 3, '2031-01-13', '2031-01-19', 1)")
     End Sub
 
-    ' ConfigurationService keeps each setting in ServiceCache (HttpRuntime.Cache, which tests must not touch): this reads
-    ' the setting as its cache miss does.
-    <Fact>
-    Public Sub ConfigurationSettingOfAnEntitysTemplateOverridesTheDefault()
-        Dim setting As Integer = ConfigurationEnum.ConfigurationEmployeeNumberMaxLength
-        Sql($"DELETE FROM ConfigurationSettingValue WHERE ConfigurationTemplateID = 1000; DELETE FROM ConfigurationEntityTemplate WHERE ConfigurationTemplateID = 1000; DELETE FROM ConfigurationSetting WHERE ConfigurationEnum = {setting};
-             INSERT INTO ConfigurationSetting (ConfigurationSettingID, ConfigurationEnum, Value) VALUES (1000, {setting}, '6'); INSERT INTO ConfigurationSettingValue (ConfigurationSettingID, ConfigurationTemplateID, Value) VALUES (1000, 1000, '8');
-             INSERT INTO ConfigurationEntityTemplate (ConfigurationTemplateID, EntityID) VALUES (1000, 100)")
-        Using reader = ConfigurationSettingData.qryRENVATECConfigurationSetting_GetByEnumForCache_Reader(setting)
-            Dim cached = ConfigurationSettingCacheFactory.Create(setting, reader)
-            Assert.Equal({"8", "6"}, {cached.GetValue(100), cached.GetValue(101)})
-        End Using
-    End Sub
-
     <Fact>
     Public Sub WeekOfAFiscalYearGivesItsStartAndEnd()
         SeedFiscalYear2031()

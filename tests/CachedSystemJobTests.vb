@@ -1,0 +1,104 @@
+Imports Brinofen.BusinessObjects
+Imports Brinofen.BusinessObjects.BaseSystem.Rules
+Imports Brinofen.Common
+Imports Brinofen.Data
+Imports Brinofen.Services.Interfaces
+
+' System jobs that go through ServiceCache, which keeps what it holds for the whole test run: each test uses its own ids.
+Public Class CachedSystemJobTests
+
+    Private Shared Sub Sql(ByVal text As String)
+        Using connection = DataUtility.CreateSqlConnection()
+            connection.Open()
+            DataUtility.CreateCommand(text, connection, Nothing, 0, CommandType.Text).ExecuteNonQuery()
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ConfigurationOfAnEntitysTemplateOverridesTheDefaultAndIsKeptUntilCleared()
+        Dim setting = ConfigurationEnum.UseNewItemsTravelPathSort
+        Sql($"DELETE FROM ConfigurationSetting WHERE ConfigurationEnum = {CInt(setting)}; DELETE FROM ConfigurationSettingValue WHERE ConfigurationSettingID = 4000; DELETE FROM ConfigurationEntityTemplate WHERE ConfigurationTemplateID = 4000;
+             INSERT INTO ConfigurationSetting (ConfigurationSettingID, ConfigurationEnum, Value) VALUES (4000, {CInt(setting)}, '0'); INSERT INTO ConfigurationSettingValue (ConfigurationSettingID, ConfigurationTemplateID, Value) VALUES (4000, 4000, '1');
+             INSERT INTO ConfigurationEntityTemplate (ConfigurationTemplateID, EntityID) VALUES (4000, 400)")
+        ConfigurationService.ClearConfigurationCache(setting)
+        Assert.Equal({True, False}, {ConfigurationService.GetConfigurationBoolean(setting, 400), ConfigurationService.GetConfigurationBoolean(setting, 401)})
+        Sql("UPDATE ConfigurationSetting SET Value = 'True' WHERE ConfigurationSettingID = 4000")
+        Assert.False(ConfigurationService.GetConfigurationBoolean(setting, 401))
+        ConfigurationService.ClearConfigurationCache(setting)
+        Assert.True(ConfigurationService.GetConfigurationBoolean(setting, 401))
+    End Sub
+
+    <Fact>
+    Public Sub EntityIsKeptInTheCacheUntilRemovedFromIt()
+        Sql("REPLACE INTO Entity (EntityID, Entity, StoreNumber) VALUES (402, 'Quay', 'S402')")
+        Assert.Equal("S402", EntityService.GetEntityByEntityID(402).StoreNumber)
+        Sql("UPDATE Entity SET Entity = 'Pier' WHERE EntityID = 402")
+        Assert.Equal("Quay", EntityService.GetEntityByEntityID(402).Entity)
+        EntityService.RemoveEntityFromCache(402)
+        Assert.Equal("Pier", EntityService.GetEntityByEntityID(402).Entity)
+    End Sub
+
+    <Fact>
+    Public Sub CurrentTradingDayIsTheOneOpenAtTheEntitysLocalTime()
+        Sql("DELETE FROM MXDay WHERE EntityID = 403; INSERT INTO MXDay (EntityID, DayOpen, DayClose, CalendarDay) VALUES
+             (403, UTC_TIMESTAMP() - INTERVAL 30 HOUR, UTC_TIMESTAMP() - INTERVAL 6 HOUR, '2040-04-02'), (403, UTC_TIMESTAMP() - INTERVAL 6 HOUR, UTC_TIMESTAMP() + INTERVAL 18 HOUR, '2040-04-03')")
+        Assert.Equal(#4/3/2040#, EntityService.GetEntityCurrentTradingDay(403))
+    End Sub
+
+    <Fact>
+    Public Sub VendorNameIsKeptUntilItsReferenceListIsCleared()
+        Sql("REPLACE INTO Vendor (VendorID, VendorName) VALUES (4000, 'Acme')")
+        ReferenceDataService.ClearCache(ReferenceDataService.ReferenceCacheKey.Vendor)
+        Dim references = IoC.Resolve(Of IReferenceDataService)()
+        Assert.Equal("Acme", references.GetVendorName(4000))
+        Sql("UPDATE Vendor SET VendorName = 'Zenith' WHERE VendorID = 4000")
+        Assert.Equal("Acme", references.GetVendorName(4000))
+        ReferenceDataService.ClearCache(ReferenceDataService.ReferenceCacheKey.Vendor)
+        Assert.Equal("Zenith", references.GetVendorName(4000))
+    End Sub
+
+    <Fact>
+    Public Sub SavedRulesetOfAnEntityElseTheGlobalOneIsLoaded()
+        Dim rules = IoC.Resolve(Of IRuleService)()
+        For Each entityID In {404L, 0L}
+            Dim ruleset As New LabourRulesetBase With {.RuleModule = RuleModule.ItemSafetyStock, .EntityID = entityID, .RuleGroups = New RuleGroupCollection From {
+                New SafetyStockRuleGroup With {.Name = "SafetyStockRule", .SafetyStockRules = New SafetyStockRuleList From {New SafetyStockRule With {.UPTConditionValue = Conditions.GreaterThan, .SafetyStockNumber = If(entityID = 0, 1, 3)}}}}}
+            rules.Save(ruleset)
+        Next
+        Dim number = Function(entityID As Long) CType(rules.LoadByEntityId(RuleModule.ItemSafetyStock, entityID).RuleGroups(0), SafetyStockRuleGroup).SafetyStockRules.First().SafetyStockNumber
+        Assert.Equal({3.0, 1.0}, {number(404), number(405)})
+    End Sub
+
+    <Fact>
+    Public Sub PayCycleHoldingADateElseNone()
+        Sql("DELETE FROM PayCycle WHERE EntityID = 406; INSERT INTO PayCycle (EntityID, StartDate, EndDate) VALUES (406, '2040-03-15', '2040-03-28'), (406, '2040-03-01', '2040-03-14')")
+        Assert.Equal(#3/15/2040#, Labour.AnalysisService.GetPayCycleForDate(406, #3/20/2040#).Start)
+        Assert.Null(Labour.AnalysisService.GetPayCycleForDate(406, #3/29/2040#))
+    End Sub
+
+    Private Shared Sub SeedFiscalYear2044()
+        Sql("DELETE FROM PeriodDetail WHERE sFiscalyear = '2044'; INSERT INTO PeriodDetail (sFiscalyear, PeriodNo, iPeriodBegin_dt, iPeriodEnd_dt, MonthPeriodNo) VALUES ('2044', 1, '2044-01-05', '2044-01-11', 1), ('2044', 2, '2044-01-12', '2044-01-18', 1)")
+    End Sub
+
+    <Fact>
+    Public Sub WeekOfADateIsTheFiscalPeriodHoldingIt()
+        SeedFiscalYear2044()
+        Dim week = PeriodDayService.GetMxPeriodForDate(#1/14/2044#, PeriodDayService.PeriodType.Week)
+        Assert.Equal({"2044", "2"}, {week.FiscalYear, CStr(week.PeriodNo)})
+        Assert.Equal({#1/12/2044#, #1/18/2044#}, {week.StartDate, week.EndDate})
+    End Sub
+
+    <Fact>
+    Public Sub WeekBeginsWithItsPeriodElseOnTheMonday()
+        SeedFiscalYear2044()
+        Assert.Equal({#1/5/2044#, #2/8/2044#}, {PeriodDetailService.GetBeginningOfWeek(#1/7/2044#), PeriodDetailService.GetBeginningOfWeek(#2/10/2044#)})
+    End Sub
+
+    <Fact>
+    Public Sub RecipeZonesOfAStoreAreThoseOfTheRecipeType()
+        Sql("REPLACE INTO ZoneType (ZoneTypeID, ZoneType) VALUES (4000, 'Recipe'), (4001, 'Labour'); REPLACE INTO Zone (ZoneID, Zone, ZoneTypeID) VALUES (4000, 'North', 4000), (4001, 'Crew', 4001), (4002, 'Summer', 4000);
+             DELETE FROM EntityZone WHERE EntityID = 407; INSERT INTO EntityZone (EntityID, ZoneID) VALUES (407, 4000), (407, 4001), (407, 4002)")
+        Assert.Equal({4000, 4002}, EntityZoneService.GetRecipeZonesForStore(407))
+    End Sub
+
+End Class
