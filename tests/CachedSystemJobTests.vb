@@ -3,6 +3,7 @@ Imports Brinofen.BusinessObjects.BaseSystem.Rules
 Imports Brinofen.Common
 Imports Brinofen.Data
 Imports Brinofen.Services.Interfaces
+Imports RENVATEC.Utilities
 
 ' System jobs that go through ServiceCache, which keeps what it holds for the whole test run: each test uses its own ids.
 Public Class CachedSystemJobTests
@@ -99,6 +100,34 @@ Public Class CachedSystemJobTests
         Sql("REPLACE INTO ZoneType (ZoneTypeID, ZoneType) VALUES (4000, 'Recipe'), (4001, 'Labour'); REPLACE INTO Zone (ZoneID, Zone, ZoneTypeID) VALUES (4000, 'North', 4000), (4001, 'Crew', 4001), (4002, 'Summer', 4000);
              DELETE FROM EntityZone WHERE EntityID = 407; INSERT INTO EntityZone (EntityID, ZoneID) VALUES (407, 4000), (407, 4001), (407, 4002)")
         Assert.Equal({4000, 4002}, EntityZoneService.GetRecipeZonesForStore(407))
+    End Sub
+
+    <Fact>
+    Public Sub StoreNumberFindsItsEntityElseZero()
+        Sql("REPLACE INTO Entity (EntityID, StoreNumber) VALUES (408, 'S408')")
+        Assert.Equal({408L, 0L}, {EntityService.GetEntityIDByStoreNumber("S408"), EntityService.GetEntityIDByStoreNumber("S499")})
+    End Sub
+
+    <Fact>
+    Public Sub AmountsAreWrittenInTheEntitysCulture()
+        Sql("REPLACE INTO Entity (EntityID, CultureName) VALUES (409, 'de-DE')")
+        Assert.Equal("1.234,50", LocalisationService.FormatCurrencyValueNoSymbol(1234.5D, 409L))
+    End Sub
+
+    <Fact>
+    Public Sub MonthToDateStartsAtTheFirstWeekOfTheFiscalMonth()
+        Sql("DELETE FROM PeriodDetail WHERE sFiscalyear = '2045'; INSERT INTO PeriodDetail (sFiscalyear, PeriodNo, iPeriodBegin_dt, iPeriodEnd_dt, MonthPeriodNo) VALUES
+             ('2045', 5, '2045-02-06', '2045-02-12', 2), ('2045', 4, '2045-01-30', '2045-02-05', 2), ('2045', 3, '2045-01-23', '2045-01-29', 1)")
+        Dim periods = IoC.Resolve(Of IPeriodDetailService)()
+        Assert.Equal({#1/30/2045#, MxConstants.DATE_NULL}, {periods.GetMTDStartDate(#2/8/2045#), periods.GetMTDStartDate(#3/8/2045#)})
+    End Sub
+
+    <Fact>
+    Public Sub SalesItemCharacteristicImportNeedsEachNamedValueToExist()
+        Sql("REPLACE INTO Characteristic VALUES (4000, 'Colour', 0), (4001, 'Size', 0); REPLACE INTO CharacteristicValue VALUES (4000, 4000, 'Red'), (4001, 4001, 'Large')")
+        Dim record As New SalesItemCharacteristicImport(New Hashtable) With {.SalesItemID = 4000, .HierarchicalLevel1Name = "Colour", .HierarchicalLevel1Value = "red", .Attribute1Name = "Size", .Attribute1Value = "Huge"}
+        Assert.False(New SalesItemCharacteristicImportValidator().Validate(record))
+        Assert.Contains("'Huge' is not a value of characteristic 'Size'", CType(Assert.Single(record.ValidationErrors), MxEvent).Text)
     End Sub
 
 End Class

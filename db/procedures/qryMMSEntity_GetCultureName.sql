@@ -1,0 +1,2 @@
+CREATE PROCEDURE qryMMSEntity_GetCultureName(IN entityID BIGINT)
+SELECT e.CultureName FROM Entity e WHERE e.EntityID = entityID;

@@ -1,0 +1,5 @@
+CREATE TABLE IF NOT EXISTS Characteristic (
+  CharacteristicID BIGINT AUTO_INCREMENT PRIMARY KEY,
+  Name VARCHAR(100) NOT NULL,
+  CharacteristicType INT NOT NULL
+);
