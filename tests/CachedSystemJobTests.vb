@@ -41,9 +41,15 @@ Public Class CachedSystemJobTests
 
     <Fact>
     Public Sub CurrentTradingDayIsTheOneOpenAtTheEntitysLocalTime()
-        Sql("DELETE FROM MXDay WHERE EntityID = 403; INSERT INTO MXDay (EntityID, DayOpen, DayClose, CalendarDay) VALUES
-             (403, UTC_TIMESTAMP() - INTERVAL 30 HOUR, UTC_TIMESTAMP() - INTERVAL 6 HOUR, '2040-04-02'), (403, UTC_TIMESTAMP() - INTERVAL 6 HOUR, UTC_TIMESTAMP() + INTERVAL 18 HOUR, '2040-04-03')")
-        Assert.Equal(#4/3/2040#, EntityService.GetEntityCurrentTradingDay(403))
+        Sql("REPLACE INTO TimeZoneOffsets VALUES (403, 10); DELETE FROM MXDay WHERE EntityID = 403; INSERT INTO MXDay (EntityID, DayOpen, DayClose, CalendarDay) VALUES
+             (403, UTC_TIMESTAMP() - INTERVAL 20 HOUR, UTC_TIMESTAMP() + INTERVAL 4 HOUR, '2040-04-02'), (403, UTC_TIMESTAMP() + INTERVAL 4 HOUR, UTC_TIMESTAMP() + INTERVAL 28 HOUR, '2040-04-03')")
+        ' The offsets are cached as one set: it is read afresh here and not kept for the other tests.
+        TimeZoneOffsetService.ClearCache()
+        Try
+            Assert.Equal(#4/3/2040#, EntityService.GetEntityCurrentTradingDay(403))
+        Finally
+            TimeZoneOffsetService.ClearCache()
+        End Try
     End Sub
 
     <Fact>
@@ -56,6 +62,7 @@ Public Class CachedSystemJobTests
         Assert.Equal("Acme", references.GetVendorName(4000))
         ReferenceDataService.ClearCache(ReferenceDataService.ReferenceCacheKey.Vendor)
         Assert.Equal("Zenith", references.GetVendorName(4000))
+        ReferenceDataService.ClearCache(ReferenceDataService.ReferenceCacheKey.Vendor) ' one list for all vendors: not kept for the other tests
     End Sub
 
     <Fact>
