@@ -8,12 +8,12 @@ Imports RENVATEC.Utilities
 ' System jobs that go through ServiceCache, which keeps what it holds for the whole test run: each test uses its own ids.
 Public Class CachedSystemJobTests
 
-    Private Shared Sub Sql(ByVal text As String)
+    Private Shared Function Sql(ByVal text As String) As Object
         Using connection = DataUtility.CreateSqlConnection()
             connection.Open()
-            DataUtility.CreateCommand(text, connection, Nothing, 0, CommandType.Text).ExecuteNonQuery()
+            Return DataUtility.CreateCommand(text, connection, Nothing, 0, CommandType.Text).ExecuteScalar()
         End Using
-    End Sub
+    End Function
 
     <Fact>
     Public Sub ConfigurationOfAnEntitysTemplateOverridesTheDefaultAndIsKeptUntilCleared()
@@ -84,6 +84,22 @@ Public Class CachedSystemJobTests
         Assert.Null(Labour.AnalysisService.GetPayCycleForDate(406, #3/29/2040#))
     End Sub
 
+    <Fact>
+    Public Sub LabourPayOfThePayCycleIsStoredByTradingDayAndJob()
+        Dim setting = ConfigurationEnum.TimeandAttendancePayProcessing
+        Sql($"DELETE FROM ConfigurationSetting WHERE ConfigurationEnum = {CInt(setting)}; DELETE FROM ConfigurationSettingValue WHERE ConfigurationSettingID = 4001; DELETE FROM ConfigurationEntityTemplate WHERE ConfigurationTemplateID = 4001;
+             INSERT INTO ConfigurationSetting (ConfigurationSettingID, ConfigurationEnum, Value) VALUES (4001, {CInt(setting)}, '0'); INSERT INTO ConfigurationSettingValue (ConfigurationSettingID, ConfigurationTemplateID, Value) VALUES (4001, 4001, '1');
+             INSERT INTO ConfigurationEntityTemplate (ConfigurationTemplateID, EntityID) VALUES (4001, 412); DELETE FROM LabourPay WHERE EntityID = 412;
+             DELETE FROM PayCycle WHERE EntityID = 412; INSERT INTO PayCycle (EntityID, StartDate, EndDate) VALUES (412, '2040-05-01', '2040-05-14');
+             DELETE FROM AttendShift WHERE EntityID = 412; INSERT INTO AttendShift (EntityID, EmployeeID, JobID, LabourDay, PayStartTime, PayEndTime, PayRate) VALUES
+             (412, 4000, 4000, '2040-05-02', '2040-05-02 06:00', '2040-05-02 10:00', 20), (412, 4000, 4000, '2040-05-02', '2040-05-02 12:00', '2040-05-02 14:00', 20),
+             (412, 4000, 4001, '2040-05-03', '2040-05-03 08:00', '2040-05-03 09:30', 30), (412, 4000, 4000, '2040-05-20', '2040-05-20 06:00', '2040-05-20 10:00', 20)")
+        ConfigurationService.ClearConfigurationCache(setting)
+        Labour.AnalysisService.ProcessLabourPay(412, 4000, #5/5/2040 9:00:00 AM#)
+        Assert.Equal("2040-05-02 4000 120.00,2040-05-03 4001 45.00", Sql("SELECT GROUP_CONCAT(CONCAT(DATE(TradingDay), ' ', JobID, ' ', ROUND(ActualCost, 2)) ORDER BY TradingDay) FROM LabourPay WHERE EntityID = 412 AND EmployeeID = 4000"))
+        Assert.Throws(Of InvalidOperationException)(Sub() Labour.AnalysisService.ProcessLabourPay(412, 4000, #5/20/2040#))
+    End Sub
+
     Private Shared Sub SeedFiscalYear2044()
         Sql("DELETE FROM PeriodDetail WHERE sFiscalyear = '2044'; INSERT INTO PeriodDetail (sFiscalyear, PeriodNo, iPeriodBegin_dt, iPeriodEnd_dt, MonthPeriodNo) VALUES ('2044', 1, '2044-01-05', '2044-01-11', 1), ('2044', 2, '2044-01-12', '2044-01-18', 1)")
     End Sub
@@ -107,6 +123,12 @@ Public Class CachedSystemJobTests
         Sql("REPLACE INTO ZoneType (ZoneTypeID, ZoneType) VALUES (4000, 'Recipe'), (4001, 'Labour'); REPLACE INTO Zone (ZoneID, Zone, ZoneTypeID) VALUES (4000, 'North', 4000), (4001, 'Crew', 4001), (4002, 'Summer', 4000);
              DELETE FROM EntityZone WHERE EntityID = 407; INSERT INTO EntityZone (EntityID, ZoneID) VALUES (407, 4000), (407, 4001), (407, 4002)")
         Assert.Equal({4000, 4002}, EntityZoneService.GetRecipeZonesForStore(407))
+    End Sub
+
+    <Fact>
+    Public Sub EntitiesOfAZoneAreListed()
+        Sql("DELETE FROM EntityZone WHERE ZoneID = 4010; INSERT INTO EntityZone (EntityID, ZoneID) VALUES (411, 4010), (410, 4010), (410, 4011)")
+        Assert.Equal({410L, 411L}, EntityZoneService.GetEntityListByZoneID(4010))
     End Sub
 
     <Fact>

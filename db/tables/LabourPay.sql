@@ -1,0 +1,8 @@
+CREATE TABLE IF NOT EXISTS LabourPay (
+  EntityID BIGINT NOT NULL,
+  TradingDay DATETIME NOT NULL,
+  EmployeeID BIGINT NOT NULL,
+  JobID BIGINT NOT NULL,
+  ActualCost DECIMAL(19,4) NOT NULL DEFAULT 0,
+  PRIMARY KEY (EntityID, TradingDay, EmployeeID, JobID)
+);
