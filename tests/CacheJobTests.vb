@@ -13,6 +13,7 @@ Public Class CacheJobTests
     <Fact>
     Public Sub EntityLocalTimeTakesItsTimeZoneOffsetOnceReadAndCached()
         Sql("REPLACE INTO TimeZoneOffsets VALUES (300, 5.5)")
+        TimeZoneOffsetService.ClearCache() ' the offsets are one cached set, which tests run before may have read
         Dim expected = Date.UtcNow.AddHours(5.5)
         Assert.InRange(EntityService.GetLocalEntityTime(300), expected, expected.AddMinutes(1))
         Sql("UPDATE TimeZoneOffsets SET TimeZoneOffset = 1 WHERE EntityId = 300")

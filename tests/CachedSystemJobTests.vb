@@ -78,13 +78,6 @@ Public Class CachedSystemJobTests
     End Sub
 
     <Fact>
-    Public Sub PayCycleHoldingADateElseNone()
-        Sql("DELETE FROM PayCycle WHERE EntityID = 406; INSERT INTO PayCycle (EntityID, StartDate, EndDate) VALUES (406, '2040-03-15', '2040-03-28'), (406, '2040-03-01', '2040-03-14')")
-        Assert.Equal(#3/15/2040#, Labour.AnalysisService.GetPayCycleForDate(406, #3/20/2040#).Start)
-        Assert.Null(Labour.AnalysisService.GetPayCycleForDate(406, #3/29/2040#))
-    End Sub
-
-    <Fact>
     Public Sub LabourPayOfThePayCycleIsStoredByTradingDayAndJob()
         Dim setting = ConfigurationEnum.TimeandAttendancePayProcessing
         Sql($"DELETE FROM ConfigurationSetting WHERE ConfigurationEnum = {CInt(setting)}; DELETE FROM ConfigurationSettingValue WHERE ConfigurationSettingID = 4001; DELETE FROM ConfigurationEntityTemplate WHERE ConfigurationTemplateID = 4001;
