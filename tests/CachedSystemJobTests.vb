@@ -66,6 +66,14 @@ Public Class CachedSystemJobTests
     End Sub
 
     <Fact>
+    Public Sub AdjustmentReasonIsFoundByNameInAnyCaseElseMinValue()
+        Sql("REPLACE INTO AdjustmentReason VALUES (4000, 'Staff Meal')")
+        ReferenceDataService.ClearCache(ReferenceDataService.ReferenceCacheKey.AdjustmentReason)
+        Assert.Equal({4000L, Long.MinValue}, {ReferenceDataService.GetAdjustmentReasonID("staff meal"), ReferenceDataService.GetAdjustmentReasonID("Staff Meals")})
+        ReferenceDataService.ClearCache(ReferenceDataService.ReferenceCacheKey.AdjustmentReason)
+    End Sub
+
+    <Fact>
     Public Sub SavedRulesetOfAnEntityElseTheGlobalOneIsLoaded()
         Dim rules = IoC.Resolve(Of IRuleService)()
         For Each entityID In {404L, 0L}

@@ -89,11 +89,11 @@ Public Class ReferenceDataService
         Return NameFor(GetReferenceData(Function() Load(ReferenceDataData.qryMMSReferenceData_ListEditedPunchReasons_Reader()), ReferenceCacheKey.EditedPunchReason, False), editedPunchReasonID)
     End Function
 
-    ''' <summary>The ID of the adjustment reason with the name (any case); zero when there is none.</summary>
+    ''' <summary>The ID of the adjustment reason with the name (any case); Long.MinValue when there is none.</summary>
     Public Shared Function GetAdjustmentReasonID(ByVal reason As String) As Long
         Dim list = GetReferenceData(Function() Load(ReferenceDataData.qryMMSReferenceData_ListAdjustmentReasons_Reader()), ReferenceCacheKey.AdjustmentReason, False)
         Dim item As ReferenceData = list.FirstOrDefault(Function(i) String.Equals(i.Name, reason, StringComparison.OrdinalIgnoreCase))
-        Return If(item Is Nothing, 0L, CLng(item.Value))
+        Return If(item Is Nothing, Long.MinValue, CLng(item.Value))
     End Function
 
     ''' <summary>How customers heard about the scheme, by ID.</summary>

@@ -1,0 +1,4 @@
+CREATE TABLE IF NOT EXISTS AdjustmentReason (
+  AdjustmentReasonID BIGINT AUTO_INCREMENT PRIMARY KEY,
+  AdjustmentReason VARCHAR(100) NOT NULL
+);
