@@ -1,0 +1,31 @@
+Imports Brinofen.BusinessObjects
+Imports Brinofen.Data
+
+' Operational jobs that go through ServiceCache. Seeded rows use entity ids 730-749 and other ids 7500-7999,
+' which no other test uses, since cached values last for the whole run.
+Public Class CachedOperationsJobTests
+
+    Private Shared Function Sql(ByVal text As String) As Object
+        Using connection = DataUtility.CreateSqlConnection()
+            connection.Open()
+            Return DataUtility.CreateCommand(text, connection, Nothing, 0, CommandType.Text).ExecuteScalar()
+        End Using
+    End Function
+
+    <Fact>
+    Public Sub MobileReceiptUpdatesTheLinePostsItsStockInTheInventoryUnitAndIsAudited()
+        Sql("DELETE FROM InventoryTransaction WHERE EntityID = 730; DELETE FROM Audit WHERE EventEntityID = 730; DELETE FROM TransactionSupplyOrderDetail WHERE iTransaction_num = 7500; " &
+            "REPLACE INTO TimeZoneOffsets VALUES (730, 0); REPLACE INTO TransactionSupplyOrder (iTransaction_num, EntityID, sVendor_cd, iEntry_dt, sStatus) VALUES (7500, 730, '7500', '2026-12-01', 'Open'); " &
+            "INSERT INTO TransactionSupplyOrderDetail (iTransaction_num, EntityID, ItemID, sDescription, fOrdered_qty, fConversionRate) VALUES (7500, 730, 7500, 'Milk', 10, 12), (7500, 730, 7501, 'Eggs', 4, 1)")
+        Dim lines = TransactionSupplyOrderDetailService.ListByOrderID(7500)
+        Dim milk = lines.Cast(Of TransactionSupplyOrderDetail)().First(Function(d) d.ItemID = 7500)
+        milk.fShipped_qty = 8
+        milk.mUnitPrice_amt = 2D
+        Dim received As New TransactionSupplyOrderDetailList From {milk}
+        Assert.True(InventoryProcessing.MobileReceiveSupplyOrder(New TransactionSupplyOrder With {.iTransaction_num = 7500, .EntityID = 730, .iApply_dt = #12/14/2026#}, received))
+        Assert.Equal(96.0, Sql("SELECT SUM(Quantity) FROM InventoryTransaction WHERE EntityID = 730 AND ItemID = 7500 AND TransactionType = 'Purchase'"))
+        Assert.Equal("8.0000 16.0000 Received", Sql($"SELECT CONCAT(d.fShipped_qty, ' ', d.mExtended_amt, ' ', o.sStatus) FROM TransactionSupplyOrderDetail d JOIN TransactionSupplyOrder o USING (iTransaction_num) WHERE TransactionSupplyOrderDetailID = {milk.TransactionSupplyOrderDetailID}"))
+        Assert.Equal("Purchase Order Detail Update Received", Sql("SELECT AuditTitle FROM Audit WHERE EventEntityID = 730"))
+    End Sub
+
+End Class
