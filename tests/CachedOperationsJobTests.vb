@@ -1,5 +1,8 @@
 Imports Brinofen.BusinessObjects
+Imports Brinofen.Common
 Imports Brinofen.Data
+Imports Brinofen.Inventory.BusinessObjects
+Imports Brinofen.Inventory.Services.Interfaces
 
 ' Operational jobs that go through ServiceCache. Seeded rows use entity ids 730-749 and other ids 7500-7999,
 ' which no other test uses, since cached values last for the whole run.
@@ -26,6 +29,19 @@ Public Class CachedOperationsJobTests
         Assert.Equal(96.0, Sql("SELECT SUM(Quantity) FROM InventoryTransaction WHERE EntityID = 730 AND ItemID = 7500 AND TransactionType = 'Purchase'"))
         Assert.Equal("8.0000 16.0000 Received", Sql($"SELECT CONCAT(d.fShipped_qty, ' ', d.mExtended_amt, ' ', o.sStatus) FROM TransactionSupplyOrderDetail d JOIN TransactionSupplyOrder o USING (iTransaction_num) WHERE TransactionSupplyOrderDetailID = {milk.TransactionSupplyOrderDetailID}"))
         Assert.Equal("Purchase Order Detail Update Received", Sql("SELECT AuditTitle FROM Audit WHERE EventEntityID = 730"))
+    End Sub
+
+    <Fact>
+    Public Sub ChangedCountInTheStoresUnitIsReprocessedFromItsTimeOnlyAtTheStoresCost()
+        Sql("DELETE FROM InventoryTransaction WHERE EntityID = 731; DELETE FROM PeriodDetail WHERE sFiscalyear = '2033'; INSERT INTO PeriodDetail (sFiscalyear, PeriodNo, iPeriodBegin_dt, iPeriodEnd_dt) VALUES ('2033', 11, '2033-03-14', '2033-03-20'); " &
+            "REPLACE INTO Item (ItemID, InventoryUnit, ItemType) VALUES (7510, 'ea', 'Regular'); REPLACE INTO EntityItem (EntityID, ItemID, InventoryUnit, InventoryUnitCost) VALUES (731, 7510, 'ea', 2)")
+        Dim day = #3/15/2033#
+        For Each count In {(6, 4.0), (8, 7.0), (9, 7.0)}
+            Assert.True(New RegularInventoryItem(731, 7510, day.AddHours(count.Item1), count.Item2, 0).CreateInventory_StockCount(0, "Ann"))
+        Next
+        Assert.True(New RegularInventoryItem(731, 7510, day, 0, 0).UpdateInventory_StockCountChange(0, 0, "Ann", 0, 0, 6, 0, day.AddHours(8), Nothing))
+        IoC.Resolve(Of IStockCountProcessService)().ProcessStockCountMessage(731, 7510, day.AddHours(8), StockCountProcessType.StockCountChange)
+        Assert.Equal("0,6,1 14.0000", Sql("SELECT CONCAT(GROUP_CONCAT(Quantity ORDER BY TransactionTime), ' ', SUM(Cost)) FROM InventoryTransaction WHERE EntityID = 731 AND TransactionType = 'StockCount'"))
     End Sub
 
 End Class

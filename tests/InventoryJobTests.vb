@@ -5,8 +5,7 @@ Imports Brinofen.Inventory.Services.Interfaces
 Imports Brinofen.MessageQueuing.Interfaces
 
 ' Inventory jobs: stock movements in the ledger, stock count processing, the stores' items.
-' Seeded rows use entity ids 500-599 and item ids 5000-5999. Under Mono, touching HttpRuntime (ServiceCache)
-' empties the test domain's configuration, so the counts here leave the item balance cache alone.
+' Seeded rows use entity ids 500-599 and item ids 5000-5999.
 Public Class InventoryJobTests
 
     Private Shared Function Sql(ByVal text As String) As Object
@@ -24,25 +23,13 @@ Public Class InventoryJobTests
     Public Sub StockCountVarianceIsTheCountLessTheOnHandAfterTheMovements()
         Sql("DELETE FROM InventoryTransaction WHERE EntityID = 500")
         Dim day = #12/14/2026#
-        InventoryService.StockCount(500, 5000, day.AddHours(6), day, day.AddDays(1), 0, 10, 2D, Nothing, False)
+        InventoryService.StockCount(500, 5000, day.AddHours(6), day, day.AddDays(1), 0, 10, 2D)
         InventoryService.DeductSale(500, 5000, day.AddHours(12), day, day.AddDays(1), 3, 15D, 6D)
         InventoryService.DeductWaste(500, 5000, day.AddHours(13), day, day.AddDays(1), 1, 2D)
         InventoryService.AddProduction(500, 5000, day.AddHours(14), day, day.AddDays(1), 0.5, 1D)
-        InventoryService.StockCount(500, 5000, day.AddHours(22), day, day.AddDays(1), 0, 5, 2D, Nothing, False)
+        InventoryService.StockCount(500, 5000, day.AddHours(22), day, day.AddDays(1), 0, 5, 2D)
         IoC.Resolve(Of IStockCountProcessService)().ProcessStockCountMessage(500, 5000, day, StockCountProcessType.StockCount)
         Assert.Equal({10.0, -1.5}, CountVariances(5000))
-    End Sub
-
-    <Fact>
-    Public Sub ChangedCountIsReprocessedFromItsTimeOnly()
-        Sql("DELETE FROM InventoryTransaction WHERE EntityID = 500")
-        Dim day = #12/14/2026#
-        InventoryService.StockCount(500, 5001, day.AddHours(6), day, day.AddDays(1), 4, 4, 1D, Nothing, False)
-        InventoryService.StockCount(500, 5001, day.AddHours(8), day, day.AddDays(1), 0, 7, 1D, Nothing, False)
-        InventoryService.StockCount(500, 5001, day.AddHours(9), day, day.AddDays(1), 0, 7, 1D, Nothing, False)
-        InventoryData.qryMMSInventory_StockCountChange(500, 5001, day.AddHours(8), day, day.AddDays(1), 0, 6, 1D)
-        IoC.Resolve(Of IStockCountProcessService)().ProcessStockCountMessage(500, 5001, day.AddHours(8), StockCountProcessType.StockCountChange)
-        Assert.Equal({4.0, 2.0, 1.0}, CountVariances(5001))
     End Sub
 
     <Fact>

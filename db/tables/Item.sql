@@ -5,5 +5,9 @@ CREATE TABLE IF NOT EXISTS Item (
   InventoryUnit VARCHAR(20),
   ItemClassID BIGINT,
   ItemGroupID BIGINT,
-  ItemSubGroupID BIGINT
+  ItemSubGroupID BIGINT,
+  ItemType VARCHAR(20),
+  StocktakeUnit1 VARCHAR(20),
+  StocktakeUnit2 VARCHAR(20),
+  StocktakeUnit4 VARCHAR(20)
 );

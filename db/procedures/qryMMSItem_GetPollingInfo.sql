@@ -1,0 +1,2 @@
+CREATE PROCEDURE qryMMSItem_GetPollingInfo(IN itemID BIGINT)
+SELECT i.* FROM Item i WHERE i.ItemID = itemID;
