@@ -44,4 +44,21 @@ Public Class CachedOperationsJobTests
         Assert.Equal("0,6,1 14.0000", Sql("SELECT CONCAT(GROUP_CONCAT(Quantity ORDER BY TransactionTime), ' ', SUM(Cost)) FROM InventoryTransaction WHERE EntityID = 731 AND TransactionType = 'StockCount'"))
     End Sub
 
+    <Fact>
+    Public Sub StoresPollPosIsTheOneItsPollConfigurationNames()
+        Sql("REPLACE INTO PollPOS (PollPOSID, DayShiftProcessing, FilePathName) VALUES (7520, TRUE, '/polls/732'); REPLACE INTO PollConfiguration (EntityID, POSSystem) VALUES (732, '7520'), (733, 'Other')")
+        Dim pos = PollPOSService.GetPollPOSByEntityID(732)
+        Assert.Equal({"7520", "True", "/polls/732"}, {CStr(pos.PollPOSID), CStr(pos.DayShiftProcessing), pos.FilePathName})
+        Assert.Null(PollPOSService.GetPollPOSByEntityID(733))
+    End Sub
+
+    <Fact>
+    Public Sub NewSalesItemAsksEachIposStoreThatTakesProductUpdatesToFetchTheProducts()
+        Sql("DELETE FROM SessionCommand WHERE EntityID BETWEEN 734 AND 736; REPLACE INTO Entity (EntityID) VALUES (734), (735), (736); " &
+            "REPLACE INTO PollConfiguration (EntityID, POSSystem, AllowPOSProductUpdate) VALUES (734, '1', TRUE), (735, '1', FALSE), (736, '7520', TRUE)")
+        Assert.True(SalesItemService.AddSalesItem(New Global.Brinofen.BusinessObjects.SalesItem With {.ItemCode = "T7540", .Description = "Toastie"}) > 0)
+        Dim update = SessionService.IposCommandType.iPOSProductUpdate.ToString()
+        Assert.Equal({True, False, False}, {734, 735, 736}.Select(Function(store) SessionService.CheckPosCommand(store, update) IsNot Nothing))
+    End Sub
+
 End Class
