@@ -61,4 +61,26 @@ Public Class CachedOperationsJobTests
         Assert.Equal({True, False, False}, {734, 735, 736}.Select(Function(store) SessionService.CheckPosCommand(store, update) IsNot Nothing))
     End Sub
 
+    <Fact>
+    Public Sub StoreSalesItemImportAddsThenUpdatesTheStoresPriceAndFlags()
+        Dim id = Sql("DELETE FROM SalesItem WHERE ItemCode = 'T7550'; REPLACE INTO Entity (EntityID, StoreNumber) VALUES (737, 'S737'); INSERT INTO SalesItem (ItemCode, Description) VALUES ('T7550', 'Scone'); SELECT LAST_INSERT_ID()")
+        Dim provider As IImportProvider = New EntitySalesItemImportProvider(ImportService.ImportLoggingLevel.Basic, Nothing)
+        provider.MasterAudit = ImportService.GetAuditItem(ImportService.ImportEvent.LogEvent, "Data Import 7550", "Starting Data Import")
+        provider.AuditLog = New AuditDataImportList
+        AuditService.InsertAuditItem(provider.MasterAudit)
+        Dim import = Function(status As String, price As Decimal) ImportService.ImportRecord(provider, New EntitySalesItemImportMapProvider().CreateRecord(New Hashtable From {{"ItemCode", "T7550"}, {"StoreNumber", "S737"}, {"Status", status}, {"UnitSellingPrice", price}, {"Taxable", "Y"}}),
+            New Global.Brinofen.BusinessObjects.DataImports.ImportRecordArgs With {.Validator = New EntitySalesItemImportValidator}).ImportSuccessfull
+        Assert.True(import("A", 4.5D))
+        Assert.Equal("4.5000 1 1 0", Sql($"SELECT CONCAT_WS(' ', SalesUnitPrice, InUse, Taxable, Waste) FROM EntitySalesItem WHERE EntityID = 737 AND SalesItemID = {id}"))
+        Assert.True(import("I", 5D))
+        Assert.Equal("5.0000 0 1 0", Sql($"SELECT CONCAT_WS(' ', SalesUnitPrice, InUse, Taxable, Waste) FROM EntitySalesItem WHERE EntityID = 737 AND SalesItemID = {id}"))
+    End Sub
+
+    <Fact>
+    Public Sub SalesItemGoesOutOfUseAtTheStoresOfItsCountryOnly()
+        Sql("REPLACE INTO Entity (EntityID, CountryCode) VALUES (738, 'NZ'), (739, 'AU'); REPLACE INTO EntitySalesItem (EntityID, SalesItemID, InUse) VALUES (738, 7560, TRUE), (739, 7560, TRUE)")
+        Assert.Equal(1, EntitySalesItemService.UpdateInUse(7560, 0, "NZ"))
+        Assert.Equal("0,1", Sql("SELECT GROUP_CONCAT(InUse ORDER BY EntityID) FROM EntitySalesItem WHERE SalesItemID = 7560"))
+    End Sub
+
 End Class
