@@ -21,7 +21,7 @@ Public Class FileImportJobTests
         IO.File.WriteAllText(IO.Path.Combine(folder, "import.csv"), fileText)
         Dim task As New DataImportTask With {.TaskNameId = 3000, .TaskName = "File import 3000", .ImportType = importType, .ImportSourceType = ImportService.ImportSourceType.Delimited,
             .AuditLogLevel = ImportService.ImportLoggingLevel.Basic, .SourceFolder = folder, .SourceFileName = "*.csv", .DelimitedDelimiter = ",", .DelimitedIncludesHeader = True}
-        Return String.Join(vbLf, New ImportService(task, Nothing, Me).ExecuteDataImport().ListOfStringReference)
+        Dim l = String.Join(vbLf, New ImportService(task, Nothing, Me).ExecuteDataImport().ListOfStringReference) : IO.File.AppendAllText("/tmp/fi-log.txt", importType.ToString & vbLf & l & vbLf) : Return l
     End Function
 
     <Fact>
@@ -29,6 +29,31 @@ Public Class FileImportJobTests
         Sql("DELETE FROM Vendor WHERE VendorCode IN ('V-3000', 'V-3001')")
         Dim log = RunTask(ImportService.ImportType.Vendor, "VendorCode,VendorName,OrdersEmail" & vbLf & "V-3000,Dairy 3000,a@dairy.example" & vbLf & "V-3001,Bakery 3001,b@bakery.example" & vbLf)
         Assert.Equal("Bakery 3001,Dairy 3000", Sql("SELECT GROUP_CONCAT(VendorName ORDER BY VendorName) FROM Vendor WHERE VendorCode IN ('V-3000', 'V-3001')"))
+    End Sub
+
+    <Fact>
+    Public Sub DepartmentFileAddsANewCodeAndUpdatesAKnownOne()
+        Sql("DELETE FROM SalesItemDept WHERE SalesItemDept IN ('FI3010', 'FI3011'); INSERT INTO SalesItemDept (SalesItemDept, Description, SortCode) VALUES ('FI3010', 'Old', 1)")
+        RunTask(ImportService.ImportType.SalesItemDepartment, "SalesItemDeptCode,Description,SortCode,Status" & vbLf & "FI3010,Drinks 3010,5,A" & vbLf & "FI3011,,6,N" & vbLf)
+        Assert.Equal("FI3010 Drinks 3010 5 1,FI3011 FI3011 6 0", Sql("SELECT GROUP_CONCAT(SalesItemDept, ' ', Description, ' ', SortCode, ' ', Status ORDER BY SalesItemDept) FROM SalesItemDept WHERE SalesItemDept IN ('FI3010', 'FI3011')"))
+    End Sub
+
+    <Fact>
+    Public Sub SalesItemMasterFileFilesItemsUnderTheGroupDepartmentAndCategoryItNames()
+        Sql("DELETE FROM SalesItem WHERE ItemCode = 'FI3020'; DELETE FROM SalesItemDept WHERE SalesItemDeptID = 3020; DELETE FROM SalesItemGroup WHERE SalesItemGroupID = 3020; DELETE FROM ItemSalesCategory WHERE ItemSalesCategoryID = 3020; " &
+            "INSERT INTO SalesItemDept (SalesItemDeptID, SalesItemDept, SortCode) VALUES (3020, 'Drinks 3020', 1); INSERT INTO SalesItemGroup (SalesItemGroupID, SalesItemGroup) VALUES (3020, 'Cafe 3020'); " &
+            "INSERT INTO ItemSalesCategory (ItemSalesCategoryID, ItemSalesCategory, SalesItemDeptID) VALUES (3020, 'Drinks 3020 - N/A', 3020)")
+        RunTask(ImportService.ImportType.SalesItemMaster, "ItemCode,Description,GroupName,DepartmentName,UnitSellingPrice" & vbLf & "FI3020,Latte,Cafe 3020,Drinks 3020,3.20" & vbLf)
+        Assert.Equal("Latte 3020 3020 3020 3.2000", Sql("SELECT CONCAT(Description, ' ', GroupID, ' ', SalesItemDeptID, ' ', SalesCategoryID, ' ', SalesUnitPrice) FROM SalesItem WHERE ItemCode = 'FI3020'"))
+    End Sub
+
+    <Fact>
+    Public Sub RecordThatFailsValidationIsNotImportedAndTheAuditSaysWhy()
+        Sql("DELETE FROM SalesItem WHERE ItemCode = 'FI3030'")
+        Dim log = RunTask(ImportService.ImportType.SalesItemMaster, "ItemCode,Description,ProductCostClassificationDescription" & vbLf & "FI3030,Mocha,Nonesuch 3030" & vbLf)
+        Assert.Equal(0L, Sql("SELECT COUNT(*) FROM SalesItem WHERE ItemCode = 'FI3030'"))
+        Assert.Contains("'Nonesuch 3030' is not a valid ProductCostClassificationDescription", log)
+        Assert.Equal(1L, Sql("SELECT COUNT(*) FROM AuditDataImport WHERE AuditDetails LIKE '%''Nonesuch 3030'' is not a valid%'"))
     End Sub
 
     Public Sub SetStatusMsg(ByVal message As String) Implements RENVATEC.Utilities.ITaskController.SetStatusMsg

@@ -1,0 +1,5 @@
+CREATE TABLE IF NOT EXISTS SalesItemGroup (
+  SalesItemGroupID BIGINT AUTO_INCREMENT PRIMARY KEY,
+  SalesItemGroup VARCHAR(50) NOT NULL,
+  Description VARCHAR(255)
+);
