@@ -48,6 +48,15 @@ Public Class FileImportJobTests
     End Sub
 
     <Fact>
+    Public Sub TimePunchFileOpensAndClosesTheShiftOfTheStoresEmployee()
+        Sql("REPLACE INTO Entity (EntityID, StoreNumber) VALUES (350, 'S350'); REPLACE INTO Users (UserID, UserName, EntityID, EmployeeID, EmployeeNumber) VALUES (3040, 'fi3040', 350, 3040, 'E3040'); " &
+            "REPLACE INTO Job (JobID, Name) VALUES (3040, 'Grill 3040'); DELETE FROM AttendShiftBreak WHERE EmployeeID = 3040; DELETE FROM AttendShift WHERE EmployeeID = 3040")
+        RunTask(ImportService.ImportType.TimePunchImport, "StoreNumber,EmployeeNumber,PunchType,Time,LaborDay,JobName" & vbLf &
+            "S350,E3040,ClockIn,2026-12-14 08:00,2026-12-14,Grill 3040" & vbLf & "S350,E3040,ClockOut,2026-12-14 16:00,2026-12-14,Grill 3040" & vbLf)
+        Assert.Equal("350 3040 08:00-16:00", Sql("SELECT CONCAT(EntityID, ' ', JobID, ' ', TIME_FORMAT(StartTime, '%H:%i'), '-', TIME_FORMAT(EndTime, '%H:%i')) FROM AttendShift WHERE EmployeeID = 3040"))
+    End Sub
+
+    <Fact>
     Public Sub RecordThatFailsValidationIsNotImportedAndTheAuditSaysWhy()
         Sql("DELETE FROM SalesItem WHERE ItemCode = 'FI3030'")
         Dim log = RunTask(ImportService.ImportType.SalesItemMaster, "ItemCode,Description,ProductCostClassificationDescription" & vbLf & "FI3030,Mocha,Nonesuch 3030" & vbLf)

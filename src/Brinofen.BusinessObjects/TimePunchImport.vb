@@ -9,10 +9,10 @@ Namespace Global.Brinofen.BusinessObjects
         Public Property PunchType As String
         Public Property Time As DateTime
         Public Property LaborDay As DateTime
-        Public Property JobCode As String
+        Public Property JobCode As Integer
         Public Property JobName As String
         Public Property PosJobCode As String
-        Public Property RoleCode As String
+        Public Property RoleCode As Integer
         Public Property RoleName As String
         Public Property PayRate As Decimal
         Public Property Source As String
@@ -29,10 +29,10 @@ Namespace Global.Brinofen.BusinessObjects
             PunchType = Field(Of String)("PunchType")
             Time = Field(Of DateTime)("Time")
             LaborDay = Field(Of DateTime)("LaborDay")
-            JobCode = Field(Of String)("JobCode")
+            JobCode = If(Field(Of Integer?)("JobCode"), Int32.MinValue)
             JobName = Field(Of String)("JobName")
             PosJobCode = Field(Of String)("PosJobCode")
-            RoleCode = Field(Of String)("RoleCode")
+            RoleCode = If(Field(Of Integer?)("RoleCode"), Int32.MinValue)
             RoleName = Field(Of String)("RoleName")
             PayRate = Field(Of Decimal)("PayRate")
             Source = Field(Of String)("Source")
