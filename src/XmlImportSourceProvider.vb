@@ -961,7 +961,7 @@ Public Class XmlImportSourceProvider
         <EnumDescription("File")> File = 1
         <EnumDescription("String")> [String] = 2
         <EnumDescription("Undefined")> Undefined = 3
-        None = Undefined
+        None = Inline ' no schema of its own: the file is read against any it holds inline
     End Enum
 
     Public Enum XmlSourceType As Byte

@@ -15,19 +15,20 @@ Public Class FileImportJobTests
     End Function
 
     ' Writes the file to a new folder and runs the task on it; returns the run's process log.
-    Private Function RunTask(ByVal importType As ImportService.ImportType, ByVal fileText As String) As String
+    Private Function RunTask(ByVal importType As ImportService.ImportType, ByVal fileText As String, Optional ByVal fileName As String = "import.csv") As String
         Dim folder = IO.Path.Combine(IO.Path.GetTempPath(), "file-import-" & Guid.NewGuid().ToString("N"))
         IO.Directory.CreateDirectory(folder)
-        IO.File.WriteAllText(IO.Path.Combine(folder, "import.csv"), fileText)
-        Dim task As New DataImportTask With {.TaskNameId = 3000, .TaskName = "File import 3000", .ImportType = importType, .ImportSourceType = ImportService.ImportSourceType.Delimited,
-            .AuditLogLevel = ImportService.ImportLoggingLevel.Basic, .SourceFolder = folder, .SourceFileName = "*.csv", .DelimitedDelimiter = ",", .DelimitedIncludesHeader = True}
-        Dim l = String.Join(vbLf, New ImportService(task, Nothing, Me).ExecuteDataImport().ListOfStringReference) : IO.File.AppendAllText("/tmp/fi-log.txt", importType.ToString & vbLf & l & vbLf) : Return l
+        IO.File.WriteAllText(IO.Path.Combine(folder, fileName), fileText)
+        Dim task As New DataImportTask With {.TaskNameId = 3000, .TaskName = "File import 3000", .ImportType = importType,
+            .AuditLogLevel = ImportService.ImportLoggingLevel.Basic, .SourceFolder = folder, .SourceFileName = fileName, .DelimitedDelimiter = ",", .DelimitedIncludesHeader = True,
+            .ImportSourceType = If(fileName.EndsWith(".xml"), ImportService.ImportSourceType.Xml, ImportService.ImportSourceType.Delimited)}
+        Return String.Join(vbLf, New ImportService(task, Nothing, Me).ExecuteDataImport().ListOfStringReference)
     End Function
 
     <Fact>
     Public Sub VendorFileAddsItsVendors()
         Sql("DELETE FROM Vendor WHERE VendorCode IN ('V-3000', 'V-3001')")
-        Dim log = RunTask(ImportService.ImportType.Vendor, "VendorCode,VendorName,OrdersEmail" & vbLf & "V-3000,Dairy 3000,a@dairy.example" & vbLf & "V-3001,Bakery 3001,b@bakery.example" & vbLf)
+        RunTask(ImportService.ImportType.Vendor, "VendorCode,VendorName,OrdersEmail" & vbLf & "V-3000,Dairy 3000,a@dairy.example" & vbLf & "V-3001,Bakery 3001,b@bakery.example" & vbLf)
         Assert.Equal("Bakery 3001,Dairy 3000", Sql("SELECT GROUP_CONCAT(VendorName ORDER BY VendorName) FROM Vendor WHERE VendorCode IN ('V-3000', 'V-3001')"))
     End Sub
 
@@ -54,6 +55,15 @@ Public Class FileImportJobTests
         RunTask(ImportService.ImportType.TimePunchImport, "StoreNumber,EmployeeNumber,PunchType,Time,LaborDay,JobName" & vbLf &
             "S350,E3040,ClockIn,2026-12-14 08:00,2026-12-14,Grill 3040" & vbLf & "S350,E3040,ClockOut,2026-12-14 16:00,2026-12-14,Grill 3040" & vbLf)
         Assert.Equal("350 3040 08:00-16:00", Sql("SELECT CONCAT(EntityID, ' ', JobID, ' ', TIME_FORMAT(StartTime, '%H:%i'), '-', TIME_FORMAT(EndTime, '%H:%i')) FROM AttendShift WHERE EmployeeID = 3040"))
+    End Sub
+
+    <Fact>
+    Public Sub StockCountXmlFileIsEnteredAsAnAppliedCountAtTheStoresDefaultLocation()
+        Sql("REPLACE INTO Entity (EntityID, StoreNumber) VALUES (351, 'S351'); REPLACE INTO Item (ItemID, ItemCode, InventoryUnit) VALUES (3050, 'FI3050', 'EA'); DELETE FROM EntityLocation WHERE EntityID = 351; " &
+            "INSERT INTO EntityLocation (EntityLocationID, EntityID, LocationType) VALUES (3050, 351, 'SystemDefault'); DELETE d FROM TransactionStockCountLocationDetail d JOIN TransactionStockCountLocation l ON l.TransactionStockCountLocationID = d.TransactionStockCountLocationID WHERE l.EntityID = 351; DELETE FROM TransactionStockCountLocation WHERE EntityID = 351")
+        RunTask(ImportService.ImportType.StockCount, "<MxDataImport><StockCount StoreNumber=""S351"" StockCountApplyDateTime=""2026-12-14T22:00:00"" StockCountType=""Daily"">" &
+            "<StockCountItem><ItemCode>FI3050</ItemCode><InventoryUnitQty>12</InventoryUnitQty></StockCountItem></StockCount></MxDataImport>", "count.xml")
+        Assert.Equal("Applied Daily 3050 3050 EA", Sql("SELECT CONCAT(l.Status, ' ', l.StockCountType, ' ', d.ItemID, ' ', d.LocationID, ' ', d.StockUnit3) FROM TransactionStockCountLocation l JOIN TransactionStockCountLocationDetail d ON d.TransactionStockCountLocationID = l.TransactionStockCountLocationID WHERE l.EntityID = 351"))
     End Sub
 
     <Fact>

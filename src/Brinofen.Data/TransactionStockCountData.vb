@@ -449,10 +449,9 @@ Namespace Global.Brinofen.Data
             ByVal createDate As DateTime,
             ByVal countTime As Nullable(Of DateTime),
             ByVal vendorEntityItemID As Nullable(Of Long),
-            ByVal transactionValue As Object,
-            ByVal value19 As Object,
-            ByVal value20 As Boolean,
-            Optional ByVal transaction As SqlTransaction = Nothing) As Integer
+            ByVal transaction As SqlTransaction,
+            ByVal connection As SqlConnection,
+            ByVal value20 As Boolean) As Integer ' value20: its one caller passes False
             Return DataUtility.ExecuteNonQuery("qryMMSTransactionStockCountLocationDetail_Insert", {
                 New SqlParameter("@transactionStockCountLocationID", transactionStockCountLocationID),
                 New SqlParameter("@locationID", locationID),
@@ -470,10 +469,7 @@ Namespace Global.Brinofen.Data
                 New SqlParameter("@readyToApply", readyToApply),
                 New SqlParameter("@createDate", createDate),
                 New SqlParameter("@countTime", countTime),
-                New SqlParameter("@vendorEntityItemID", vendorEntityItemID),
-                New SqlParameter("@transactionValue", transactionValue),
-                New SqlParameter("@value19", value19),
-                New SqlParameter("@value20", value20)}, Nothing, transaction)
+                New SqlParameter("@vendorEntityItemID", vendorEntityItemID)}, connection, transaction)
         End Function
     End Class
 

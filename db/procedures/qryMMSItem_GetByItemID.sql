@@ -1,0 +1,2 @@
+CREATE PROCEDURE qryMMSItem_GetByItemID(IN itemID BIGINT)
+SELECT * FROM Item i WHERE i.ItemID = itemID;
