@@ -1,0 +1,85 @@
+Imports Brinofen.BusinessObjects
+Imports Brinofen.Data
+
+' Data import tasks as the task server runs them: the task's file, found in its source folder, read by the
+' source provider and mapped, validated and imported by the classes DataImportClassSet chooses for the
+' import type. Seeded rows use entity ids 350-399, other ids 3000-3499.
+Public Class FileImportJobTests
+    Implements MMS.Utilities.ITaskController ' as the task server's controller
+
+    Private Shared Function Sql(ByVal text As String) As Object
+        Using connection = DataUtility.CreateSqlConnection()
+            connection.Open()
+            Return DataUtility.CreateCommand(text, connection, Nothing, 0, CommandType.Text).ExecuteScalar()
+        End Using
+    End Function
+
+    ' Writes the file to a new folder and runs the task on it; returns the run's process log.
+    Private Function RunTask(ByVal importType As ImportService.ImportType, ByVal fileText As String, Optional ByVal fileName As String = "import.csv") As String
+        Dim folder = IO.Path.Combine(IO.Path.GetTempPath(), "file-import-" & Guid.NewGuid().ToString("N"))
+        IO.Directory.CreateDirectory(folder)
+        IO.File.WriteAllText(IO.Path.Combine(folder, fileName), fileText)
+        Dim task As New DataImportTask With {.TaskNameId = 3000, .TaskName = "File import 3000", .ImportType = importType,
+            .AuditLogLevel = ImportService.ImportLoggingLevel.Basic, .SourceFolder = folder, .SourceFileName = fileName, .DelimitedDelimiter = ",", .DelimitedIncludesHeader = True,
+            .ImportSourceType = If(fileName.EndsWith(".xml"), ImportService.ImportSourceType.Xml, ImportService.ImportSourceType.Delimited)}
+        Return String.Join(vbLf, New ImportService(task, Nothing, Me).ExecuteDataImport().ListOfStringReference)
+    End Function
+
+    <Fact>
+    Public Sub VendorFileAddsItsVendors()
+        Sql("DELETE FROM Vendor WHERE VendorCode IN ('V-3000', 'V-3001')")
+        RunTask(ImportService.ImportType.Vendor, "VendorCode,VendorName,OrdersEmail" & vbLf & "V-3000,Dairy 3000,a@dairy.example" & vbLf & "V-3001,Bakery 3001,b@bakery.example" & vbLf)
+        Assert.Equal("Bakery 3001,Dairy 3000", Sql("SELECT GROUP_CONCAT(VendorName ORDER BY VendorName) FROM Vendor WHERE VendorCode IN ('V-3000', 'V-3001')"))
+    End Sub
+
+    <Fact>
+    Public Sub DepartmentFileAddsANewCodeAndUpdatesAKnownOne()
+        Sql("DELETE FROM SalesItemDept WHERE SalesItemDept IN ('FI3010', 'FI3011'); INSERT INTO SalesItemDept (SalesItemDept, Description, SortCode) VALUES ('FI3010', 'Old', 1)")
+        RunTask(ImportService.ImportType.SalesItemDepartment, "SalesItemDeptCode,Description,SortCode,Status" & vbLf & "FI3010,Drinks 3010,5,A" & vbLf & "FI3011,,6,N" & vbLf)
+        Assert.Equal("FI3010 Drinks 3010 5 1,FI3011 FI3011 6 0", Sql("SELECT GROUP_CONCAT(SalesItemDept, ' ', Description, ' ', SortCode, ' ', Status ORDER BY SalesItemDept) FROM SalesItemDept WHERE SalesItemDept IN ('FI3010', 'FI3011')"))
+    End Sub
+
+    <Fact>
+    Public Sub SalesItemMasterFileFilesItemsUnderTheGroupDepartmentAndCategoryItNames()
+        Sql("DELETE FROM SalesItem WHERE ItemCode = 'FI3020'; DELETE FROM SalesItemDept WHERE SalesItemDeptID = 3020; DELETE FROM SalesItemGroup WHERE SalesItemGroupID = 3020; DELETE FROM ItemSalesCategory WHERE ItemSalesCategoryID = 3020; " &
+            "INSERT INTO SalesItemDept (SalesItemDeptID, SalesItemDept, SortCode) VALUES (3020, 'Drinks 3020', 1); INSERT INTO SalesItemGroup (SalesItemGroupID, SalesItemGroup) VALUES (3020, 'Cafe 3020'); " &
+            "INSERT INTO ItemSalesCategory (ItemSalesCategoryID, ItemSalesCategory, SalesItemDeptID) VALUES (3020, 'Drinks 3020 - N/A', 3020)")
+        RunTask(ImportService.ImportType.SalesItemMaster, "ItemCode,Description,GroupName,DepartmentName,UnitSellingPrice" & vbLf & "FI3020,Latte,Cafe 3020,Drinks 3020,3.20" & vbLf)
+        Assert.Equal("Latte 3020 3020 3020 3.2000", Sql("SELECT CONCAT(Description, ' ', GroupID, ' ', SalesItemDeptID, ' ', SalesCategoryID, ' ', SalesUnitPrice) FROM SalesItem WHERE ItemCode = 'FI3020'"))
+    End Sub
+
+    <Fact>
+    Public Sub TimePunchFileOpensAndClosesTheShiftOfTheStoresEmployee()
+        Sql("REPLACE INTO Entity (EntityID, StoreNumber) VALUES (350, 'S350'); REPLACE INTO Users (UserID, UserName, EntityID, EmployeeID, EmployeeNumber) VALUES (3040, 'fi3040', 350, 3040, 'E3040'); " &
+            "REPLACE INTO Job (JobID, Name) VALUES (3040, 'Grill 3040'); DELETE FROM AttendShiftBreak WHERE EmployeeID = 3040; DELETE FROM AttendShift WHERE EmployeeID = 3040")
+        RunTask(ImportService.ImportType.TimePunchImport, "StoreNumber,EmployeeNumber,PunchType,Time,LaborDay,JobName" & vbLf &
+            "S350,E3040,ClockIn,2026-12-14 08:00,2026-12-14,Grill 3040" & vbLf & "S350,E3040,ClockOut,2026-12-14 16:00,2026-12-14,Grill 3040" & vbLf)
+        Assert.Equal("350 3040 08:00-16:00", Sql("SELECT CONCAT(EntityID, ' ', JobID, ' ', TIME_FORMAT(StartTime, '%H:%i'), '-', TIME_FORMAT(EndTime, '%H:%i')) FROM AttendShift WHERE EmployeeID = 3040"))
+    End Sub
+
+    <Fact>
+    Public Sub StockCountXmlFileIsEnteredAsAnAppliedCountAtTheStoresDefaultLocation()
+        Sql("REPLACE INTO Entity (EntityID, StoreNumber) VALUES (351, 'S351'); REPLACE INTO Item (ItemID, ItemCode, InventoryUnit) VALUES (3050, 'FI3050', 'EA'); DELETE FROM EntityLocation WHERE EntityID = 351; " &
+            "INSERT INTO EntityLocation (EntityLocationID, EntityID, LocationType) VALUES (3050, 351, 'SystemDefault'); DELETE d FROM TransactionStockCountLocationDetail d JOIN TransactionStockCountLocation l ON l.TransactionStockCountLocationID = d.TransactionStockCountLocationID WHERE l.EntityID = 351; DELETE FROM TransactionStockCountLocation WHERE EntityID = 351")
+        RunTask(ImportService.ImportType.StockCount, "<MxDataImport><StockCount StoreNumber=""S351"" StockCountApplyDateTime=""2026-12-14T22:00:00"" StockCountType=""Daily"">" &
+            "<StockCountItem><ItemCode>FI3050</ItemCode><InventoryUnitQty>12</InventoryUnitQty></StockCountItem></StockCount></MxDataImport>", "count.xml")
+        Assert.Equal("Applied Daily 3050 3050 EA", Sql("SELECT CONCAT(l.Status, ' ', l.StockCountType, ' ', d.ItemID, ' ', d.LocationID, ' ', d.StockUnit3) FROM TransactionStockCountLocation l JOIN TransactionStockCountLocationDetail d ON d.TransactionStockCountLocationID = l.TransactionStockCountLocationID WHERE l.EntityID = 351"))
+    End Sub
+
+    <Fact>
+    Public Sub RecordThatFailsValidationIsNotImportedAndTheAuditSaysWhy()
+        Sql("DELETE FROM SalesItem WHERE ItemCode = 'FI3030'")
+        Dim log = RunTask(ImportService.ImportType.SalesItemMaster, "ItemCode,Description,ProductCostClassificationDescription" & vbLf & "FI3030,Mocha,Nonesuch 3030" & vbLf)
+        Assert.Equal(0L, Sql("SELECT COUNT(*) FROM SalesItem WHERE ItemCode = 'FI3030'"))
+        Assert.Contains("'Nonesuch 3030' is not a valid ProductCostClassificationDescription", log)
+        Assert.Equal(1L, Sql("SELECT COUNT(*) FROM AuditDataImport WHERE AuditDetails LIKE '%''Nonesuch 3030'' is not a valid%'"))
+    End Sub
+
+    Public Sub SetStatusMsg(ByVal message As String) Implements RENVATEC.Utilities.ITaskController.SetStatusMsg
+    End Sub
+
+    Public Function IsCancelled() As Boolean Implements RENVATEC.Utilities.ITaskController.IsCancelled
+        Return False
+    End Function
+
+End Class
