@@ -1,0 +1,50 @@
+Imports System.Messaging
+Imports Brinofen.BusinessObjects
+Imports Brinofen.BusinessObjects.Enums
+Imports Brinofen.Data
+Imports Brinofen.MessageQueuing
+Imports Brinofen.MessageQueuing.Interfaces
+Imports Brinofen.MessageQueuing.Queues
+Imports Brinofen.Services.BaseSystem.Queues
+
+' An event raised fans out to the tasks registered for it; the test does the task server's part.
+' Seeded ids: entities 760-789, others 7600-7899 (vendor 0: the vendor of an event raised without keys).
+Public Class EventJobTests
+
+    Private Shared Function Sql(ByVal text As String) As Object
+        Using connection = DataUtility.CreateSqlConnection()
+            connection.Open()
+            Return DataUtility.CreateCommand(text, connection, Nothing, 0, CommandType.Text).ExecuteScalar()
+        End Using
+    End Function
+
+    Public Sub New()
+        Sql("REPLACE INTO ServiceMethodTask (NameId, TaskName, ServiceMethod, EventID, QueueNumber) VALUES (7601, 'Events order check', 'OrderConfirmationVerificationTask', 40, 7);" &
+            "DELETE FROM ServiceMethodTaskEntity WHERE NameId = 7601; INSERT INTO ServiceMethodTaskEntity VALUES (7601, 760);" &
+            "DELETE FROM TaskQueueMessage WHERE TaskNameID = 7601; DELETE FROM Vendor WHERE VendorID IN (0, 7600);" &
+            "INSERT INTO Vendor (VendorID, VendorName, OrderConfirmationProcessStartTime, OrderConfirmationProcessEndTime, OrderConfirmationProcessResponseTime) VALUES (7600, 'Events Vendor', '00:00', '23:59:59', 0);" &
+            "UPDATE Vendor SET VendorID = 0 WHERE VendorID = 7600")
+    End Sub
+
+    <Fact>
+    Public Sub RaisedEventQueuesItsTaskWhoseMessageRunsIt()
+        Using queue = MessageUtility.OpenQueue($"{MessageUtility.QueuePath(MxQueueType.Task)}-7")
+            EventDrivenHandlerService.RaiseQueueEvent(760, EventDrivenType.BankingClosed, #12/14/2026#, False)
+            Assert.Equal("1 Banking Closed", Sql("SELECT CONCAT(Status, ' ', EventName) FROM TaskQueueMessage WHERE TaskNameID = 7601 AND EntityID = 760"))
+            queue.Formatter = New BinaryMessageFormatter()
+            Dim message = queue.Receive(TimeSpan.FromSeconds(10))
+            Assert.Equal(ActionResult.Unknown, DirectCast(message.Body, IMxMessage).PerformAction(message, Nothing))
+        End Using
+        Assert.Equal(CLng(TaskQueueMessageStatus.Processed), CLng(Sql("SELECT Status FROM TaskQueueMessage WHERE TaskNameID = 7601 AND EntityID = 760")))
+    End Sub
+
+    <Fact>
+    Public Sub TaskNotRegisteredForTheEntityIsAuditedNotQueued()
+        Const Audited As String = "SELECT COUNT(*) FROM Audit WHERE AuditDetails LIKE 'Failed to queue Event Driven task. IsEntityIncluded:False, IsTaskReadyToBeQueued:True%'"
+        Dim before = CLng(Sql(Audited))
+        EventDrivenHandlerService.RaiseQueueEvent(761, EventDrivenType.BankingClosed, #12/14/2026#, False)
+        Assert.Equal(0L, CLng(Sql("SELECT COUNT(*) FROM TaskQueueMessage WHERE TaskNameID = 7601")))
+        Assert.Equal(before + 1, CLng(Sql(Audited)))
+    End Sub
+
+End Class
