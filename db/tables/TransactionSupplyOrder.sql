@@ -19,5 +19,6 @@ CREATE TABLE IF NOT EXISTS TransactionSupplyOrder (
   ReceivedBy VARCHAR(100),
   ReceiveDate DATETIME,
   SupplyOrderAutoStatus INT,
-  CancelledBy VARCHAR(100)
+  CancelledBy VARCHAR(100),
+  DistributionVendorAcknowledge INT NOT NULL DEFAULT 0
 );

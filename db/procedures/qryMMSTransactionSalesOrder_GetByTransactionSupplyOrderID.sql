@@ -1,0 +1,4 @@
+DROP PROCEDURE IF EXISTS qryMMSTransactionSalesOrder_GetByTransactionSupplyOrderID;
+CREATE PROCEDURE qryMMSTransactionSalesOrder_GetByTransactionSupplyOrderID(IN transactionSupplyOrderID BIGINT)
+SELECT s.* FROM TransactionSalesOrder s JOIN TransactionSupplyOrder o ON o.TransactionSalesOrderID = s.TransactionSalesOrderID
+WHERE o.iTransaction_num = transactionSupplyOrderID;
