@@ -5,6 +5,10 @@ Namespace Global.Brinofen.BusinessObjects
         Public Property TaskID As Long
         Public Property TaskName As String
         Public Property ServerDirectory As String
+        Public Property QueueNumber As Integer
+        Public Property DelaySeconds As Integer
+        Public Property RetriesCount As Integer
+        Public Property RetryIntervalSeconds As Integer
 
         ''' <summary>
         ''' The full-record form: id, name, description, server directory, then the task's schedule
@@ -14,6 +18,15 @@ Namespace Global.Brinofen.BusinessObjects
             Me.TaskID = taskID
             Me.TaskName = taskName
             Me.ServerDirectory = serverDirectory
+        End Sub
+
+        ''' <summary>The queued form: a TaskXSLTExport row.</summary>
+        Public Sub New(ByVal reader As IDataReader)
+            Me.New(CLng(reader("TaskXSLTExportID")), CStr(reader("TaskName")), Nothing, CStr(reader("ServerDirectory")))
+            QueueNumber = CInt(reader("QueueNumber"))
+            DelaySeconds = CInt(reader("DelaySeconds"))
+            RetriesCount = CInt(reader("RetriesCount"))
+            RetryIntervalSeconds = CInt(reader("RetryIntervalSeconds"))
         End Sub
 
     End Class

@@ -1,0 +1,3 @@
+DROP PROCEDURE IF EXISTS qryMMSTaskXSLTExport_ListByEventID;
+CREATE PROCEDURE qryMMSTaskXSLTExport_ListByEventID(IN eventId SMALLINT)
+SELECT t.* FROM TaskXSLTExport t WHERE t.EventID = eventId ORDER BY t.TaskXSLTExportID;

@@ -1,0 +1,3 @@
+DROP PROCEDURE IF EXISTS qryMMSTaskXSLTExport_SelectByID;
+CREATE PROCEDURE qryMMSTaskXSLTExport_SelectByID(IN taskXSLTExportId BIGINT)
+SELECT t.* FROM TaskXSLTExport t WHERE t.TaskXSLTExportID = taskXSLTExportId;
