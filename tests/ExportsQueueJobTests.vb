@@ -13,6 +13,15 @@ Public Class ExportsQueueJobTests
 
     Private ReadOnly _folder As String = IO.Path.Combine(IO.Path.GetTempPath(), "exportsq-7900")
 
+    Private Shared Function OpenQueue() As MessageQueue
+        Return New MessageQueue($"{MessageUtility.QueuePath(MxQueueType.ExportQueue)}-7") With {.Formatter = New BinaryMessageFormatter()}
+    End Function
+
+    Private Shared Function Process(ByVal queue As MessageQueue) As ActionResult
+        Dim message = queue.Receive(TimeSpan.FromSeconds(10))
+        Return DirectCast(message.Body, IMxMessage).PerformAction(message, Nothing)
+    End Function
+
     Private Shared Function Sql(ByVal text As String) As Object
         Using connection = DataUtility.CreateSqlConnection()
             connection.Open()
@@ -22,6 +31,14 @@ Public Class ExportsQueueJobTests
 
     Public Sub New()
         If IO.Directory.Exists(_folder) Then IO.Directory.Delete(_folder, True)
+        Using queue = MessageUtility.OpenQueue($"{MessageUtility.QueuePath(MxQueueType.ExportQueue)}-7")
+            Try
+                Do
+                    queue.Receive(TimeSpan.Zero)
+                Loop
+            Catch ex As MessageQueueException
+            End Try
+        End Using
         Sql("REPLACE INTO Entity (EntityID, Entity) VALUES (790, 'Exports Store');" &
             "REPLACE INTO XSLTManager (XSLTManagerID, Name, StoredProcedure, FileName) VALUES (7900, 'Exports queue 7900', 'qryMMSXSLTManager_SelectByName', 'export<entityID>.xml');" &
             "DELETE FROM XSLTManagerDetails WHERE XSLTManagerID = 7900; DELETE FROM XSLTManagerScripts WHERE XSLTManagerID = 7900;" &
@@ -36,15 +53,27 @@ Public Class ExportsQueueJobTests
 
     <Fact>
     Public Sub RaisedEventQueuesItsExportWhoseMessageWritesTheFile()
-        Using queue = MessageUtility.OpenQueue($"{MessageUtility.QueuePath(MxQueueType.ExportQueue)}-7")
-            queue.Formatter = New BinaryMessageFormatter()
+        Using queue = OpenQueue()
             EventDrivenHandlerService.RaiseQueueEvent(790, EventDrivenType.ResetDailyStockRecalculation, #12/14/2026#, False)
             Assert.Equal(CLng(TaskQueueMessageStatus.ReadyToProcess), CLng(Sql("SELECT Status FROM XSLTQueueExport WHERE TaskXSLTExportID = 7900 AND EntityID = 790")))
-            Dim message = queue.Receive(TimeSpan.FromSeconds(10))
-            Assert.Equal(ActionResult.Success, DirectCast(message.Body, IMxMessage).PerformAction(message, Nothing))
+            Assert.Equal(ActionResult.Success, Process(queue))
         End Using
         Assert.Equal("Export 7900", IO.File.ReadAllText(IO.Path.Combine(_folder, "export00790.xml")))
         Assert.Equal(CLng(TaskQueueMessageStatus.Processed), CLng(Sql("SELECT Status FROM XSLTQueueExport WHERE TaskXSLTExportID = 7900 AND EntityID = 790")))
+    End Sub
+
+    <Fact>
+    Public Sub FailedExportIsRetriedThroughTheDelayQueueThenFails()
+        Sql("UPDATE TaskXSLTExport SET ServerDirectory = '/dev/null/exports', RetriesCount = 1, RetryIntervalSeconds = 0 WHERE TaskXSLTExportID = 7900")
+        Using queue = OpenQueue()
+            EventDrivenHandlerService.RaiseQueueEvent(790, EventDrivenType.ResetDailyStockRecalculation, #12/14/2026#, False)
+            Assert.Equal(ActionResult.Success, Process(queue))
+            Assert.Equal("0 1", Sql("SELECT CONCAT(Status, ' ', RetryCount) FROM XSLTQueueExport WHERE TaskXSLTExportID = 7900"))
+            Threading.Thread.Sleep(1000)
+            Common.IoC.Resolve(Of Exports.Interfaces.IExportsQueue)().ProcessDelayMessage()
+            Assert.Equal(ActionResult.Failure, Process(queue))
+        End Using
+        Assert.Equal(CLng(TaskQueueMessageStatus.Failed), CLng(Sql("SELECT Status FROM XSLTQueueExport WHERE TaskXSLTExportID = 7900")))
     End Sub
 
     <Fact>
