@@ -14,10 +14,10 @@ Public Class IoCTests
         Assert.Null(IoC.ResolveByName(Of IInventoryReportDataService)("InventoryReportDataService"))
     End Sub
 
-    ''' <summary>Each interface that the program takes from the container by IoC.Resolve has a class (IExportsQueue is the exports server's).</summary>
+    ''' <summary>Each interface that the program takes from the container by IoC.Resolve has a class.</summary>
     <Fact>
     Public Sub EveryInterfaceTheProgramResolvesHasAClass()
-        Dim names = ("IAnnualPartitionMaintenanceRepository IArtsSpeedOfServiceRepository " &
+        Dim names = ("IExportsQueue IAnnualPartitionMaintenanceRepository IArtsSpeedOfServiceRepository " &
             "IArtsTransactionDiscountRepository IArtsTransactionPaymentRepository " &
             "IArtsTransactionSalesItemRepository IArtsTransactionSummaryRepository IAttendShiftService " &
             "IBankingCreateService IBankingFloatCountValidationService IBaseOrder IBenefitAllocationService " &
