@@ -1,0 +1,41 @@
+Imports Brinofen.BusinessObjects
+Imports Brinofen.Data
+
+' Order, credit and employee file imports as the task server runs them (see FileImportJobTests).
+' Seeded rows use entity ids 360-379, other ids 3500-3999.
+Public Class OrderImportJobTests
+    Implements MMS.Utilities.ITaskController
+
+    Private Shared Function Sql(ByVal text As String) As Object
+        Using connection = DataUtility.CreateSqlConnection()
+            connection.Open()
+            Return DataUtility.CreateCommand(text, connection, Nothing, 0, CommandType.Text).ExecuteScalar()
+        End Using
+    End Function
+
+    Private Function RunTask(ByVal importType As ImportService.ImportType, ByVal fileText As String) As String
+        Dim folder = IO.Path.Combine(IO.Path.GetTempPath(), "order-import-" & Guid.NewGuid().ToString("N"))
+        IO.Directory.CreateDirectory(folder)
+        IO.File.WriteAllText(IO.Path.Combine(folder, "import.csv"), fileText)
+        Dim task As New DataImportTask With {.TaskNameId = 3500, .TaskName = "Order import 3500", .ImportType = importType, .AuditLogLevel = ImportService.ImportLoggingLevel.Basic,
+            .SourceFolder = folder, .SourceFileName = "import.csv", .DelimitedDelimiter = ",", .DelimitedIncludesHeader = True, .ImportSourceType = ImportService.ImportSourceType.Delimited}
+        Return String.Join(vbLf, New ImportService(task, Nothing, Me).ExecuteDataImport().ListOfStringReference)
+    End Function
+
+    <Fact>
+    Public Sub ReceiptAdviceFileReceivesTheOrdersLine()
+        Sql("DELETE FROM TransactionSupplyOrderDetail WHERE iTransaction_num = 3500; DELETE FROM TransactionSupplyOrder WHERE iTransaction_num = 3500; REPLACE INTO Vendor (VendorID, VendorName) VALUES (3500, 'Dairy 3500'); " &
+            "REPLACE INTO Item (ItemID, ItemCode, InventoryUnit) VALUES (3500, 'OI3500', 'EA'); INSERT INTO TransactionSupplyOrder (iTransaction_num, EntityID, sVendor_cd, iEntry_dt, iApply_dt, sStatus) VALUES (3500, 360, '3500', '2026-12-14', '2026-12-14', 'Open'); " &
+            "INSERT INTO TransactionSupplyOrderDetail (iTransaction_num, ItemID, sItem_cd, fOrdered_qty) VALUES (3500, 3500, 'OI3500', 5)")
+        RunTask(ImportService.ImportType.ReceiptAdviceImport, "PurchaseOrderNumber,ItemCode,ReceivedQuantity,ReceivedPrice,LotNumber" & vbLf & "3500,OI3500,4,2.50,L1" & vbLf)
+        Assert.Equal("4.0000 2.5000 1.0000 L1", Sql("SELECT CONCAT(fShipped_qty, ' ', mUnitPrice_amt, ' ', fBackorder_qty, ' ', LotNumber) FROM TransactionSupplyOrderDetail WHERE iTransaction_num = 3500"))
+    End Sub
+
+    Public Sub SetStatusMsg(ByVal message As String) Implements RENVATEC.Utilities.ITaskController.SetStatusMsg
+    End Sub
+
+    Public Function IsCancelled() As Boolean Implements RENVATEC.Utilities.ITaskController.IsCancelled
+        Return False
+    End Function
+
+End Class
