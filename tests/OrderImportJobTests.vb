@@ -31,6 +31,15 @@ Public Class OrderImportJobTests
         Assert.Equal("4.0000 2.5000 1.0000 L1", Sql("SELECT CONCAT(fShipped_qty, ' ', mUnitPrice_amt, ' ', fBackorder_qty, ' ', LotNumber) FROM TransactionSupplyOrderDetail WHERE iTransaction_num = 3500"))
     End Sub
 
+    <Fact>
+    Public Sub PurchaseOrderFileOrdersItsLinesOnTheStoresHeldOrderForTheVendor()
+        Sql("DELETE d FROM TransactionSupplyOrderDetail d JOIN TransactionSupplyOrder o ON o.iTransaction_num = d.iTransaction_num WHERE o.EntityID = 361; DELETE FROM TransactionSupplyOrder WHERE EntityID = 361; " &
+            "REPLACE INTO Entity (EntityID, StoreNumber) VALUES (361, 'S361'); REPLACE INTO Vendor (VendorID, VendorCode, VendorName) VALUES (3510, 'V-3510', 'Bakery 3510'); REPLACE INTO Item (ItemID, ItemCode, Description, InventoryUnit) VALUES (3510, 'OI3510', 'Rolls', 'EA'); " &
+            "DELETE FROM VendorEntityItem WHERE VendorEntityItemID = 3510; INSERT INTO VendorEntityItem (VendorEntityItemID, VendorID, EntityID, ItemID, VendorCode, PurchaseUnit, PurchasePrice) VALUES (3510, 3510, 361, 3510, 'VI3510', 'EA', 2)")
+        RunTask(ImportService.ImportType.PurchaseOrder, "StoreNumber,VendorCode,DeliveryDate,VendorItemCode,Quantity" & vbLf & "S361,V-3510,2026-12-20,VI3510,2" & vbLf & "S361,V-3510,2026-12-20,VI3510,3" & vbLf)
+        Assert.Equal("Hold 3510 VI3510 Rolls 5.0000 10.0000", Sql("SELECT GROUP_CONCAT(o.sStatus, ' ', o.sVendor_cd, ' ', d.sItem_cd, ' ', d.sDescription, ' ', d.fOrdered_qty, ' ', d.mSellUnitExtended_amt) FROM TransactionSupplyOrder o JOIN TransactionSupplyOrderDetail d ON d.iTransaction_num = o.iTransaction_num WHERE o.EntityID = 361"))
+    End Sub
+
     Public Sub SetStatusMsg(ByVal message As String) Implements RENVATEC.Utilities.ITaskController.SetStatusMsg
     End Sub
 
