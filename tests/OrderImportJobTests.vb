@@ -40,6 +40,16 @@ Public Class OrderImportJobTests
         Assert.Equal("Hold 3510 VI3510 Rolls 5.0000 10.0000", Sql("SELECT GROUP_CONCAT(o.sStatus, ' ', o.sVendor_cd, ' ', d.sItem_cd, ' ', d.sDescription, ' ', d.fOrdered_qty, ' ', d.mSellUnitExtended_amt) FROM TransactionSupplyOrder o JOIN TransactionSupplyOrderDetail d ON d.iTransaction_num = o.iTransaction_num WHERE o.EntityID = 361"))
     End Sub
 
+    <Fact>
+    Public Sub CreditNoteFileRaisesOneCreditNoteOnAReceivedOrder()
+        Sql("DELETE FROM TransactionSupplyOrderCreditNote WHERE iTransaction_num = 3520; DELETE FROM TransactionSupplyOrder WHERE iTransaction_num = 3520; REPLACE INTO Vendor (VendorID, VendorName) VALUES (3500, 'Dairy 3500'); " &
+            "INSERT INTO TransactionSupplyOrder (iTransaction_num, EntityID, sVendor_cd, iEntry_dt, iApply_dt, sStatus) VALUES (3520, 362, '3500', '2026-12-14', '2026-12-14', 'Received')")
+        Dim file = "PurchaseOrderNumber,Reason" & vbLf & "3520,Damaged" & vbLf
+        RunTask(ImportService.ImportType.CreditNote, file)
+        Assert.Contains("already has a credit note", RunTask(ImportService.ImportType.CreditNote, file))
+        Assert.Equal("Damaged", Sql("SELECT GROUP_CONCAT(Reason) FROM TransactionSupplyOrderCreditNote WHERE iTransaction_num = 3520"))
+    End Sub
+
     Public Sub SetStatusMsg(ByVal message As String) Implements RENVATEC.Utilities.ITaskController.SetStatusMsg
     End Sub
 
