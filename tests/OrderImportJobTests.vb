@@ -50,6 +50,23 @@ Public Class OrderImportJobTests
         Assert.Equal("Damaged", Sql("SELECT GROUP_CONCAT(Reason) FROM TransactionSupplyOrderCreditNote WHERE iTransaction_num = 3520"))
     End Sub
 
+    <Fact>
+    Public Sub EmployeeFileAddsTheEmployeeAtTheStoreWithTheirPrimaryJob()
+        Sql("DELETE j FROM EmployeeJob j JOIN Users u ON u.EmployeeID = j.EmployeeID WHERE u.EmployeeNumber = 'E3600'; DELETE e FROM EntityUser e JOIN Users u ON u.UserID = e.UserID WHERE u.EmployeeNumber = 'E3600'; " &
+            "DELETE FROM Users WHERE EmployeeNumber = 'E3600' OR UserName = 'oi3600'; REPLACE INTO Entity (EntityID, StoreNumber) VALUES (370, 'S370'); REPLACE INTO Job (JobID, Name) VALUES (3600, 'Cook 3600')")
+        RunTask(ImportService.ImportType.Employees, "EmployeeNumber,StoreNumber,FirstName,LastName,PrimaryJob,PrimaryPayRate,UserName" & vbLf & "E3600,S370,Ann,Lee,Cook 3600,12.50,oi3600" & vbLf)
+        Assert.Equal("oi3600 Ann Lee 370 3600 12.5000", Sql("SELECT CONCAT(u.UserName, ' ', u.FirstName, ' ', u.LastName, ' ', e.EntityID, ' ', j.JobID, ' ', j.PayRate) FROM Users u JOIN EntityUser e ON e.UserID = u.UserID AND e.IsDefault " &
+            "JOIN EmployeeJob j ON j.EmployeeID = u.EmployeeID AND j.IsPrimary WHERE u.EmployeeNumber = 'E3600'"))
+    End Sub
+
+    <Fact>
+    Public Sub EmployeeFileUpdatesTheEmployeeWithItsNumberInsteadOfAddingAnother()
+        Sql("DELETE FROM EntityUser WHERE UserID = 3610; DELETE FROM Users WHERE EmployeeNumber = 'E3610'; REPLACE INTO Entity (EntityID, StoreNumber) VALUES (371, 'S371'); " &
+            "INSERT INTO Users (UserID, UserName, FirstName, LastName, EntityID, EmployeeID, EmployeeNumber) VALUES (3610, 'oi3610', 'Bo', 'Old', 371, 3610, 'E3610'); INSERT INTO EntityUser (EntityID, UserID, IsDefault) VALUES (371, 3610, 1)")
+        RunTask(ImportService.ImportType.Employees, "EmployeeNumber,StoreNumber,FirstName,LastName" & vbLf & "E3610,S371,Bo,New" & vbLf)
+        Assert.Equal("3610 oi3610 Bo New", Sql("SELECT GROUP_CONCAT(UserID, ' ', UserName, ' ', FirstName, ' ', LastName) FROM Users WHERE EmployeeNumber = 'E3610'"))
+    End Sub
+
     Public Sub SetStatusMsg(ByVal message As String) Implements RENVATEC.Utilities.ITaskController.SetStatusMsg
     End Sub
 

@@ -7,6 +7,9 @@ CREATE TABLE Users (
   EntityID BIGINT,
   EmployeeID BIGINT,
   EmployeeNumber VARCHAR(50),
+  PersonId BIGINT,
+  Password VARCHAR(128),
+  CountryID BIGINT,
   SkinId INT,
   Culture VARCHAR(20)
 );

@@ -66,9 +66,14 @@ Public Class UserService
     End Function
 
     Public Shared Function GetEmployeesByEmployeeNumber(ByVal employeeNumber As String, ByVal entityID As Long) As EmployeeList
+        Dim employees As EmployeeList
         Using reader As IDataReader = UserData.qryMMSUser_GetByEmployeeNumber_Reader(employeeNumber, entityID)
-            Return New EmployeeList(reader)
+            employees = New EmployeeList(reader)
         End Using
+        For Each employee As Employee In employees
+            employee.EntityUserList = EntityUserService.GetEntityUsers_ByUserID(employee.UserID)
+        Next
+        Return employees
     End Function
 
     ''' <summary>Zero when no employee at the entity (any entity for 0) has the number.</summary>

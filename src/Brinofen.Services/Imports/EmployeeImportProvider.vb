@@ -30,7 +30,7 @@ Public Class EmployeeImportProvider
             Throw
         End Try
         Dim newJobID As Integer
-        If isNew AndAlso record.PrimaryJobID > 0 Then EmployeeService.InsertNewLabourEmployeeJob(record.UserID, record.PrimaryJobID, 0D, True, newJobID)
+        If isNew AndAlso record.PrimaryJobID > 0 Then EmployeeService.InsertNewLabourEmployeeJob(record.UserID, record.PrimaryJobID, record.PrimaryPayRate, True, newJobID)
         Dim message As String = String.Format("Import Record #{0}: Employee #{1} {2} {3} {4}", record.RecordNumber, record.EmployeeNumber, record.FirstName, record.LastName, If(isNew, "added", "updated"))
         ImportService.LogEvent(message, "", ImportService.ImportEvent.LogEvent, ProcessLog, LogLevel, _taskController, New AuditDataImport(0, MasterAudit.AuditID, importRecord.RecordNumber, ImportService.DataImportType.Import, ImportService.DataImportEventType.SuccessEvent, ImportService.ImportOperation.Add, message), AuditLog, ImportService.ImportLoggingLevel.Verbose)
     End Sub
