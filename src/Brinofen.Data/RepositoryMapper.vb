@@ -80,7 +80,6 @@ Namespace Global.Brinofen.Data
 
         Private Sub Add(ByVal parameters As List(Of SqlParameter), ByVal name As String, ByVal value As Object)
             If parameters.Exists(Function(p) String.Equals(p.ParameterName, "@" & name, StringComparison.OrdinalIgnoreCase)) Then Return
-            If TypeOf value Is Date AndAlso CDate(value) = Date.MinValue Then value = Nothing
             parameters.Add(New SqlParameter("@" & name, If(value, DBNull.Value)))
         End Sub
 
