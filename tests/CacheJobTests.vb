@@ -3,13 +3,6 @@ Imports Brinofen.Data
 ' Jobs that go through ServiceCache, on System.Web's HttpRuntime.Cache (the settings they need after it: see the .vbproj).
 Public Class CacheJobTests
 
-    Private Shared Sub Sql(ByVal text As String)
-        Using connection = DataUtility.CreateSqlConnection()
-            connection.Open()
-            DataUtility.CreateCommand(text, connection, Nothing, 0, CommandType.Text).ExecuteNonQuery()
-        End Using
-    End Sub
-
     <Fact>
     Public Sub EntityLocalTimeTakesItsTimeZoneOffsetOnceReadAndCached()
         Sql("REPLACE INTO TimeZoneOffsets VALUES (300, 5.5)")

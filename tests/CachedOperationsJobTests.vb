@@ -8,13 +8,6 @@ Imports Brinofen.Inventory.Services.Interfaces
 ' which no other test uses, since cached values last for the whole run.
 Public Class CachedOperationsJobTests
 
-    Private Shared Function Sql(ByVal text As String) As Object
-        Using connection = DataUtility.CreateSqlConnection()
-            connection.Open()
-            Return DataUtility.CreateCommand(text, connection, Nothing, 0, CommandType.Text).ExecuteScalar()
-        End Using
-    End Function
-
     <Fact>
     Public Sub MobileReceiptUpdatesTheLinePostsItsStockInTheInventoryUnitAndIsAudited()
         Sql("DELETE FROM InventoryTransaction WHERE EntityID = 730; DELETE FROM Audit WHERE EventEntityID = 730; DELETE FROM TransactionSupplyOrderDetail WHERE iTransaction_num = 7500; " &

@@ -8,13 +8,6 @@ Imports RENVATEC.Utilities
 ' System jobs that go through ServiceCache, which keeps what it holds for the whole test run: each test uses its own ids.
 Public Class CachedSystemJobTests
 
-    Private Shared Function Sql(ByVal text As String) As Object
-        Using connection = DataUtility.CreateSqlConnection()
-            connection.Open()
-            Return DataUtility.CreateCommand(text, connection, Nothing, 0, CommandType.Text).ExecuteScalar()
-        End Using
-    End Function
-
     <Fact>
     Public Sub ConfigurationOfAnEntitysTemplateOverridesTheDefaultAndIsKeptUntilCleared()
         Dim setting = ConfigurationEnum.UseNewItemsTravelPathSort

@@ -5,13 +5,6 @@ Imports Brinofen.Data
 ' Jobs of the cash, banking, fees, fuel and sales-summary services; seeded rows use entities 700-799.
 Public Class CashJobTests
 
-    Private Shared Function Sql(ByVal text As String) As Object
-        Using connection = DataUtility.CreateSqlConnection()
-            connection.Open()
-            Return DataUtility.CreateCommand(text, connection, Nothing, 0, CommandType.Text).ExecuteScalar()
-        End Using
-    End Function
-
     <Fact>
     Public Sub StoreIsNewUntilItsFirstFloatCount()
         Sql("DELETE FROM BankingFloatCount WHERE EntityID = 701")

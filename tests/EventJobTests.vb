@@ -11,13 +11,6 @@ Imports Brinofen.Services.BaseSystem.Queues
 ' Seeded ids: entities 760-789, others 7600-7899 (vendor and supply order 0: those of an event raised without keys).
 Public Class EventJobTests
 
-    Private Shared Function Sql(ByVal text As String) As Object
-        Using connection = DataUtility.CreateSqlConnection()
-            connection.Open()
-            Return DataUtility.CreateCommand(text, connection, Nothing, 0, CommandType.Text).ExecuteScalar()
-        End Using
-    End Function
-
     Public Sub New()
         Sql("REPLACE INTO ServiceMethodTask (NameId, TaskName, ServiceMethod, EventID, QueueNumber) VALUES (7601, 'Events order check', 'OrderConfirmationVerificationTask', 40, 7);" &
             "DELETE FROM ServiceMethodTaskEntity WHERE NameId = 7601; INSERT INTO ServiceMethodTaskEntity VALUES (7601, 760);" &

@@ -22,13 +22,6 @@ Public Class ExportsQueueJobTests
         Return DirectCast(message.Body, IMxMessage).PerformAction(message, Nothing)
     End Function
 
-    Private Shared Function Sql(ByVal text As String) As Object
-        Using connection = DataUtility.CreateSqlConnection()
-            connection.Open()
-            Return DataUtility.CreateCommand(text, connection, Nothing, 0, CommandType.Text).ExecuteScalar()
-        End Using
-    End Function
-
     Public Sub New()
         If IO.Directory.Exists(_folder) Then IO.Directory.Delete(_folder, True)
         Using queue = MessageUtility.OpenQueue($"{MessageUtility.QueuePath(MxQueueType.ExportQueue)}-7")

@@ -7,13 +7,6 @@ Imports Brinofen.Data
 Public Class FileImportJobTests
     Implements MMS.Utilities.ITaskController ' as the task server's controller
 
-    Private Shared Function Sql(ByVal text As String) As Object
-        Using connection = DataUtility.CreateSqlConnection()
-            connection.Open()
-            Return DataUtility.CreateCommand(text, connection, Nothing, 0, CommandType.Text).ExecuteScalar()
-        End Using
-    End Function
-
     ' Writes the file to a new folder and runs the task on it; returns the run's process log.
     Private Function RunTask(ByVal importType As ImportService.ImportType, ByVal fileText As String, Optional ByVal fileName As String = "import.csv") As String
         Dim folder = IO.Path.Combine(IO.Path.GetTempPath(), "file-import-" & Guid.NewGuid().ToString("N"))

@@ -13,13 +13,6 @@ Imports Brinofen.Services.BaseSystem.Queues
 ' would blank the test domain's config (../shared/DESIGN.md).
 Public Class ForecastImportJobTests
 
-    Private Shared Function Sql(ByVal text As String) As Object
-        Using connection = DataUtility.CreateSqlConnection()
-            connection.Open()
-            Return DataUtility.CreateCommand(text, connection, Nothing, 0, CommandType.Text).ExecuteScalar()
-        End Using
-    End Function
-
     Private Shared Sub SeedForecast(ByVal entityId As Integer, ByVal rows As String)
         Sql($"DELETE FROM ForecastingCache WHERE EntityID = {entityId}; DELETE FROM ForecastingAdjustmentScale WHERE EntityID = {entityId}; INSERT INTO ForecastingCache (EntityID, IntervalStart, ItemID, ForecastAmount, AdjustedForecastAmount) VALUES {rows}")
     End Sub

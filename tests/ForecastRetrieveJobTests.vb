@@ -13,13 +13,6 @@ Imports Brinofen.Services
 ' (stubs/ForecastApi) and imports it.
 Public Class ForecastRetrieveJobTests
 
-    Private Shared Function Sql(ByVal text As String) As Object
-        Using connection = DataUtility.CreateSqlConnection()
-            connection.Open()
-            Return DataUtility.CreateCommand(text, connection, Nothing, 0, CommandType.Text).ExecuteScalar()
-        End Using
-    End Function
-
     <Fact>
     Public Sub QueuedRetrievalImportsTheStoresForecastOfTheDay()
         Sql($"REPLACE INTO Entity (EntityID, StoreNumber, Entity) VALUES (950, 'S950', 'Store 950'); DELETE FROM ForecastImport WHERE EntityID = 950;

@@ -8,13 +8,6 @@ Imports Brinofen.MessageQueuing.Interfaces
 ' Seeded rows use entity ids 500-599 and item ids 5000-5999.
 Public Class InventoryJobTests
 
-    Private Shared Function Sql(ByVal text As String) As Object
-        Using connection = DataUtility.CreateSqlConnection()
-            connection.Open()
-            Return DataUtility.CreateCommand(text, connection, Nothing, 0, CommandType.Text).ExecuteScalar()
-        End Using
-    End Function
-
     Private Shared Function CountVariances(ByVal itemId As Long) As Double()
         Return Sql($"SELECT GROUP_CONCAT(Quantity ORDER BY TransactionTime) FROM InventoryTransaction WHERE EntityID = 500 AND ItemID = {itemId} AND TransactionType = 'StockCount'").ToString().Split(","c).Select(AddressOf Double.Parse).ToArray()
     End Function

@@ -9,13 +9,6 @@ Imports Brinofen.Services.Interfaces
 ' procedure through the SQL Server stand-in on MariaDB (db/); rows are seeded here.
 Public Class JobTests
 
-    Private Shared Function Sql(ByVal text As String) As Object
-        Using connection = DataUtility.CreateSqlConnection()
-            connection.Open()
-            Return DataUtility.CreateCommand(text, connection, Nothing, 0, CommandType.Text).ExecuteScalar()
-        End Using
-    End Function
-
     <Fact>
     Public Sub CurrencyInsertedIsFoundByCodeAndById()
         Assert.Equal(1, CurrencyService.InsertCurrency("SEK", "Swedish krona", 0.09, 0.09, "kr"))

@@ -7,13 +7,6 @@ Imports Brinofen.Services.Interfaces
 ' Jobs of the labour, security group, validation and task services; seeded ids: entities 200-299, others 2000-2999.
 Public Class LabourJobTests
 
-    Private Shared Function Sql(ByVal text As String) As Object
-        Using connection = DataUtility.CreateSqlConnection()
-            connection.Open()
-            Return DataUtility.CreateCommand(text, connection, Nothing, 0, CommandType.Text).ExecuteScalar()
-        End Using
-    End Function
-
     Private Const Groups As String = "REPLACE INTO `Group` (GroupID, GroupName, Usage1) VALUES (2001, 'Labour Cashiers', 5), (2002, 'Labour Managers', 3);"
 
     <Fact>

@@ -6,13 +6,6 @@ Imports Brinofen.Data
 Public Class OrderImportJobTests
     Implements MMS.Utilities.ITaskController
 
-    Private Shared Function Sql(ByVal text As String) As Object
-        Using connection = DataUtility.CreateSqlConnection()
-            connection.Open()
-            Return DataUtility.CreateCommand(text, connection, Nothing, 0, CommandType.Text).ExecuteScalar()
-        End Using
-    End Function
-
     Private Function RunTask(ByVal importType As ImportService.ImportType, ByVal fileText As String) As String
         Dim folder = IO.Path.Combine(IO.Path.GetTempPath(), "order-import-" & Guid.NewGuid().ToString("N"))
         IO.Directory.CreateDirectory(folder)

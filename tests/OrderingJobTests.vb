@@ -7,13 +7,6 @@ Imports Brinofen.Inventory.BusinessObjects
 ' Ordering and vendor jobs, each through the service its callers use, over db/ on the stand-in.
 Public Class OrderingJobTests
 
-    Private Shared Function Sql(ByVal text As String) As Object
-        Using connection = DataUtility.CreateSqlConnection()
-            connection.Open()
-            Return DataUtility.CreateCommand(text, connection, Nothing, 0, CommandType.Text).ExecuteScalar()
-        End Using
-    End Function
-
     Private Shared Sub SeedOrders(ByVal values As String)
         Sql("DELETE FROM TransactionSupplyOrderDetail WHERE iTransaction_num BETWEEN 6000 AND 6999; DELETE FROM TransactionSupplyOrder WHERE iTransaction_num BETWEEN 6000 AND 6999 OR EntityID BETWEEN 600 AND 699; " &
             "REPLACE INTO Vendor (VendorID, VendorName) VALUES (6000, 'Dairy Co'); INSERT INTO TransactionSupplyOrder (iTransaction_num, EntityID, sVendor_cd, iEntry_dt, iApply_dt, sStatus, TransactionSalesOrderID, InvoiceNumber) VALUES " & values)

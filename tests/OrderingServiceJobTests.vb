@@ -6,13 +6,6 @@ Imports Brinofen.Services.BaseSystem.Queues
 ' Ordering services that the program resolves through IoC. Seeded rows use entity ids 650-699, others 6500-6999.
 Public Class OrderingServiceJobTests
 
-    Private Shared Function Sql(ByVal text As String) As Object
-        Using connection = DataUtility.CreateSqlConnection()
-            connection.Open()
-            Return DataUtility.CreateCommand(text, connection, Nothing, 0, CommandType.Text).ExecuteScalar()
-        End Using
-    End Function
-
     <Fact>
     Public Sub VendorImportInsertsANewVendorThenUpdatesTheOneWithItsCode()
         Sql("DELETE FROM Vendor WHERE VendorCode = 'V-6500'")

@@ -7,13 +7,6 @@ Imports Brinofen.Services.BaseSystem.Queues
 Public Class SalesJobTests
     Implements RENVATEC.Utilities.ITaskController
 
-    Private Shared Function Sql(ByVal text As String) As Object
-        Using connection = DataUtility.CreateSqlConnection()
-            connection.Open()
-            Return DataUtility.CreateCommand(text, connection, Nothing, 0, CommandType.Text).ExecuteScalar()
-        End Using
-    End Function
-
     <Fact>
     Public Sub SalesItemMasterImportAddsANewCodeThenUpdatesIt()
         Sql("DELETE FROM SalesItem WHERE ItemCode = 'SJ8000'")

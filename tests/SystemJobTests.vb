@@ -7,13 +7,6 @@ Imports Brinofen.Services.Interfaces
 ' Jobs of the system services (entities, periods, days, users, notifications) on the db/ procedures.
 Public Class SystemJobTests
 
-    Private Shared Function Sql(ByVal text As String) As Object
-        Using connection = DataUtility.CreateSqlConnection()
-            connection.Open()
-            Return DataUtility.CreateCommand(text, connection, Nothing, 0, CommandType.Text).ExecuteScalar()
-        End Using
-    End Function
-
     Private Shared Sub SeedFiscalYear2031()
         Sql("DELETE FROM PeriodDetail WHERE sFiscalyear = '2031'; INSERT INTO PeriodDetail (sFiscalyear, PeriodNo, iPeriodBegin_dt, iPeriodEnd_dt, MonthPeriodNo) VALUES ('2031', 2, '2031-01-06', '2031-01-12', 1), ('2031', 1, '2030-12-30', '2031-01-05', 1), ('2031', 3, '2031-01-13', '2031-01-19', 1)")
     End Sub
