@@ -1,3 +1,9 @@
+Imports System.Messaging
+Imports Brinofen.MessageQueuing
+Imports Brinofen.MessageQueuing.Interfaces
+Imports Brinofen.MessageQueuing.Queues
+Imports Brinofen.Services.BaseSystem.Polling.SmartCache
+Imports Brinofen.Services.BaseSystem.Queues
 Imports Brinofen.Data
 
 ' Jobs that go through ServiceCache, on System.Web's HttpRuntime.Cache (the settings they need after it: see the .vbproj).
@@ -11,6 +17,44 @@ Public Class CacheJobTests
         Assert.InRange(EntityService.GetLocalEntityTime(300), expected, expected.AddMinutes(1))
         Sql("UPDATE TimeZoneOffsets SET TimeZoneOffset = 1 WHERE EntityId = 300")
         Assert.True(EntityService.GetLocalEntityTime(300) > Date.UtcNow.AddHours(5))
+    End Sub
+
+    <Fact>
+    Public Sub HelpArticlesInsertedThroughTheWrapperAreReadBackUntilRemoved()
+        Dim cache As New ServiceCacheWrapper()
+        cache.InsertHelpArticles(New Dictionary(Of String, Boolean) From {{"Banking", True}}, TimeSpan.FromMinutes(5), "t338")
+        Assert.True(cache.GetHelpArticles("t338")("Banking"))
+        Assert.Null(cache.GetHelpArticles("other"))
+    End Sub
+
+    <Fact>
+    Public Sub ClearAllOnEveryServerClearsHereAndQueuesAControlMessageThatClearsTheOthers()
+        Dim cache As New ServiceCacheWrapper()
+        Dim queue As New MxMessageQueue(Of mxPolledData_Message)(MxQueueType.Local, 1)
+        Using received = MessageUtility.OpenQueue(queue.QueueName)
+            received.Formatter = New XmlMessageFormatter(New Type() {GetType(mxPolledData_Control_Message)})
+            received.Purge()
+            cache.InsertHelpArticles(New Dictionary(Of String, Boolean) From {{"Cash", True}}, TimeSpan.FromMinutes(5), "t339")
+            cache.ClearAll(True)
+            Assert.Null(cache.GetHelpArticles("t339"))
+            Dim message = DirectCast(received.Receive(TimeSpan.FromSeconds(10)).Body, mxPolledData_Control_Message)
+            Assert.Null(message.Key)
+            cache.InsertHelpArticles(New Dictionary(Of String, Boolean) From {{"Cash", True}}, TimeSpan.FromMinutes(5), "t339")
+            Assert.Equal(ActionResult.Succeeded, message.PerformAction(Nothing, Nothing))
+            Assert.Null(cache.GetHelpArticles("t339"))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub TaxRateIsCachedOnlyForACachedSalesItemAndAStoredNotFoundReadsZero()
+        Dim cache As New EntitySalesItemCache()
+        cache.TryCacheTaxRate(1, 10, 2, 0.1)
+        Assert.Null(cache.GetTaxRate(1, 10, 2))
+        cache.TryAddDetailInfoToCache(10, 1, New EntitySalesItemInfo(1.5D, 9.95D))
+        cache.TryAddDetailInfoToCache(11, 1, Nothing)
+        cache.TryCacheTaxRate(1, 10, Nothing, 0.15)
+        Assert.Equal({0.15, Nothing}, {cache.GetTaxRate(1, 10, 0), cache.GetTaxRate(1, 10, 2)})
+        Assert.Equal(0.0, cache.GetTaxRate(1, 11, 2))
     End Sub
 
 End Class

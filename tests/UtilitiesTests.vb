@@ -92,4 +92,28 @@ Public Class UtilitiesTests
         Assert.Throws(Of InvalidOperationException)(Sub() engine.PerformStateTransition(order, "Approve"))
     End Sub
 
+    <Fact>
+    Public Sub DataSetHelpersTellAnEmptyTableFromAMissingOneAndGiveTheFirstRow()
+        Dim data As New DataSet()
+        Assert.False(ServicesUtility.DataSetValid(data))
+        data.Tables.Add().Columns.Add("Name")
+        Assert.True(ServicesUtility.DataSetValid(data))
+        Assert.Null(ServicesUtility.GetFirstRow(data))
+        data.Tables(0).Rows.Add("first")
+        data.Tables(0).Rows.Add("second")
+        Assert.Equal("first", ServicesUtility.GetFirstRow(data)("Name"))
+        Assert.True(New ServicesUtility.ServiceUtilityWrapper().DataSetHasRows(data))
+    End Sub
+
+    <Fact>
+    Public Sub FileEncodingIsUnicodeOnlyWithAByteOrderMark()
+        Dim path As String = IO.Path.GetTempFileName()
+        File.WriteAllText(path, "sales", New Text.UTF8Encoding(True))
+        Assert.Equal("Unicode", FileService.DetectEncoding(path))
+        File.WriteAllText(path, "sales", New Text.UTF8Encoding(False))
+        Assert.Equal("ASCII", FileService.DetectEncoding(path))
+        File.Delete(path)
+        Assert.Equal("", FileService.DetectEncoding(path))
+    End Sub
+
 End Class
