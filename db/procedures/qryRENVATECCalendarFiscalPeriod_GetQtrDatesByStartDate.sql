@@ -1,0 +1,4 @@
+CREATE PROCEDURE qryRENVATECCalendarFiscalPeriod_GetQtrDatesByStartDate(IN calendarID INT, IN startDate DATETIME)
+SELECT p.sFiscalYear, p.QuarterNo AS iQuarter, MIN(p.iPeriodBegin_dt) AS iPeriodBegin_dt, MAX(p.iPeriodEnd_dt) AS iPeriodEnd_dt
+FROM CalendarFiscalPeriod p WHERE p.CalendarID = calendarID
+GROUP BY p.sFiscalYear, p.QuarterNo HAVING DATE(MIN(p.iPeriodBegin_dt)) = DATE(startDate);

@@ -1,0 +1,3 @@
+CREATE PROCEDURE qryRENVATECCalendarFiscalPeriod_Insert(IN calendarID INT, IN fiscalYear VARCHAR(10), IN weekPeriodNo INT, IN weekStartDate DATETIME, IN weekEndDate DATETIME, IN weekPeriodName VARCHAR(50), IN quarter INT, IN monthPeriodName VARCHAR(50), IN monthPeriodNo INT, IN sequenceNo INT)
+INSERT INTO CalendarFiscalPeriod (CalendarID, sFiscalYear, PeriodNo, iPeriodBegin_dt, iPeriodEnd_dt, PeriodName, QuarterNo, MonthPeriodName, MonthPeriodNo, SequenceCode)
+VALUES (calendarID, fiscalYear, weekPeriodNo, weekStartDate, weekEndDate, weekPeriodName, quarter, monthPeriodName, monthPeriodNo, sequenceNo);
