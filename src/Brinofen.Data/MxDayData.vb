@@ -391,9 +391,8 @@ Namespace Global.Brinofen.Data
 
         Public Shared Function qryMMSMXDayShiftMarker_Delete(
             ByVal mxDayShiftMarkerID As Object,
-            ByVal value2 As Object,
             Optional ByVal transaction As SqlTransaction = Nothing) As Integer
-            Return DataUtility.ExecuteNonQuery("qryMMSMXDayShiftMarker_Delete", {New SqlParameter("@mxDayShiftMarkerID", mxDayShiftMarkerID), New SqlParameter("@value2", value2)}, Nothing, transaction)
+            Return DataUtility.ExecuteNonQuery("qryMMSMXDayShiftMarker_Delete", {New SqlParameter("@mxDayShiftMarkerID", mxDayShiftMarkerID)}, Nothing, transaction)
         End Function
 
         Public Shared Function qryMMSMXDayShiftMarker_DeleteDaysAndShiftsByDateRange(
@@ -486,14 +485,12 @@ Namespace Global.Brinofen.Data
             ByVal markerDateTime As Object,
             ByVal posCalendarDay As Object,
             ByVal description As Object,
-            ByVal value5 As Object,
             Optional ByVal transaction As SqlTransaction = Nothing) As Integer
             Return DataUtility.ExecuteNonQuery("qryMMSMXDayShiftMarker_Update", {
                 New SqlParameter("@mxDayShiftMarkerID", mxDayShiftMarkerID),
                 New SqlParameter("@markerDateTime", markerDateTime),
                 New SqlParameter("@posCalendarDay", posCalendarDay),
-                New SqlParameter("@description", description),
-                New SqlParameter("@value5", value5)}, Nothing, transaction)
+                New SqlParameter("@description", description)}, Nothing, transaction)
         End Function
 
         Public Shared Function qryRENVATECMxDayShift_GetList_Reader(

@@ -1,0 +1,12 @@
+CREATE TABLE MXDayShiftMarker (
+  MXDayShiftMarkerID BIGINT AUTO_INCREMENT PRIMARY KEY,
+  MarkerType TINYINT UNSIGNED NOT NULL,
+  EntityID BIGINT NOT NULL,
+  Description VARCHAR(500),
+  MarkerDateTime DATETIME NOT NULL,
+  PosCalendarDay DATETIME,
+  Source VARCHAR(50),
+  RegisterID BIGINT,
+  MinutesExclusionRange INT NOT NULL DEFAULT 0,
+  DayType INT NOT NULL DEFAULT 0
+);
