@@ -1,0 +1,10 @@
+CREATE TABLE IF NOT EXISTS Allocation (
+  AllocationID BIGINT AUTO_INCREMENT PRIMARY KEY,
+  StoreNumber VARCHAR(50),
+  EntityID BIGINT NOT NULL,
+  VendorItemCode VARCHAR(50) NOT NULL,
+  AllocationQuantity DOUBLE NOT NULL DEFAULT 0,
+  AllocationFrequency INT NOT NULL DEFAULT 0,
+  AllocationStart DATETIME NOT NULL,
+  AllocationEnd DATETIME NOT NULL
+);
