@@ -4,5 +4,8 @@ CREATE TABLE IF NOT EXISTS SessionCommand (
   CommandType VARCHAR(50) NOT NULL,
   CommandText VARCHAR(1000),
   Status INT NOT NULL DEFAULT 0,
-  IssuedDate DATETIME NOT NULL
+  IssuedDate DATETIME NOT NULL,
+  ServiceType VARCHAR(50),
+  MultiCommand TINYINT UNSIGNED NOT NULL DEFAULT 0,
+  ClearedDate DATETIME
 );

@@ -1,0 +1,2 @@
+CREATE PROCEDURE qryMMSPolledDataTransactionMessageProcessing_Delete(IN uniqueMessageId VARCHAR(200))
+DELETE FROM PolledDataTransactionMessageProcessing WHERE UniqueMessageId = uniqueMessageId;
