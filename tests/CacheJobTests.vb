@@ -30,15 +30,15 @@ Public Class CacheJobTests
     <Fact>
     Public Sub ClearAllOnEveryServerClearsHereAndQueuesAControlMessageThatClearsTheOthers()
         Dim cache As New ServiceCacheWrapper()
-        Dim queue As New MxMessageQueue(Of mxPolledData_Message)(MxQueueType.Local, 1)
-        Using received = MessageUtility.OpenQueue(queue.QueueName)
+        cache.InsertHelpArticles(New Dictionary(Of String, Boolean) From {{"Cash", True}}, TimeSpan.FromMinutes(5), "t339")
+        cache.ClearAll(True)
+        Assert.Null(cache.GetHelpArticles("t339"))
+        Using received = MessageUtility.OpenQueue(New MxMessageQueue(Of mxPolledData_Message)(MxQueueType.Local, 1).QueueName)
             received.Formatter = New XmlMessageFormatter(New Type() {GetType(mxPolledData_Control_Message)})
-            received.Purge()
-            cache.InsertHelpArticles(New Dictionary(Of String, Boolean) From {{"Cash", True}}, TimeSpan.FromMinutes(5), "t339")
-            cache.ClearAll(True)
-            Assert.Null(cache.GetHelpArticles("t339"))
-            Dim message = DirectCast(received.Receive(TimeSpan.FromSeconds(10)).Body, mxPolledData_Control_Message)
-            Assert.Null(message.Key)
+            Dim message As mxPolledData_Control_Message
+            Do ' the clear messages that earlier removals queued come first
+                message = DirectCast(received.Receive(TimeSpan.FromSeconds(10)).Body, mxPolledData_Control_Message)
+            Loop Until message.Key Is Nothing
             cache.InsertHelpArticles(New Dictionary(Of String, Boolean) From {{"Cash", True}}, TimeSpan.FromMinutes(5), "t339")
             Assert.Equal(ActionResult.Succeeded, message.PerformAction(Nothing, Nothing))
             Assert.Null(cache.GetHelpArticles("t339"))

@@ -1,0 +1,7 @@
+CREATE TABLE BusinessDay (
+  BusinessDayID BIGINT AUTO_INCREMENT PRIMARY KEY,
+  EntityID BIGINT NOT NULL,
+  BusinessDay DATETIME NOT NULL,
+  BusinessDayType INT NOT NULL,
+  BusinessDayStatus INT NOT NULL
+);
