@@ -66,4 +66,22 @@ Public Class BusinessDayJobTests
         Assert.Equal(MxDayRule.RuleType.Daily, rule.Type)
     End Sub
 
+    <Fact>
+    Public Sub PosDayAndMarkersRebuildTheLabourDayIntoAmAndPmShifts()
+        Sql("DELETE FROM POSDay WHERE EntityID = 11004; DELETE FROM POSShift WHERE EntityID = 11004; DELETE s FROM LabourShift s JOIN LabourDay d ON d.LabourDayID = s.LabourDayID WHERE d.EntityID = 11004; DELETE FROM LabourDay WHERE EntityID = 11004")
+        Assert.True(POSDayService.InsertBusinessDay("IPOS", 11004, #3/9/2026 6:00:00 AM#, #3/10/2026 6:00:00 AM#, #3/9/2026#, 110041) > 0)
+        Assert.Equal(#3/9/2026 6:00:00 AM#, POSDayService.GetOpenDateFromCurrentDay(11004, 110041))
+        POSShiftService.InsertDayMarker("IPOS", 11004, 1, 0, "", #3/9/2026 6:00:00 AM#, #3/9/2026 6:00:00 AM#, 110041, 0)
+        POSShiftService.InsertDayMarker("IPOS", 11004, 1, 0, "", #3/10/2026 6:00:00 AM#, #3/10/2026 6:00:00 AM#, 110042, 0)
+        Assert.True(POSShiftService.InsertShiftMarker("IPOS", 11004, 1, 7, "Ann", #3/9/2026 2:00:00 PM#, #3/9/2026 2:00:00 PM#, 110041, 1) > 0)
+        POSShiftService.MaintainLabourDay(11004, #3/9/2026 2:00:00 PM#)
+        Assert.Equal("AM 03-09 06:00-03-09 14:00;PM 03-09 14:00-03-10 06:00", Sql("SELECT GROUP_CONCAT(CONCAT(s.Description, ' ', DATE_FORMAT(s.StartTime, '%m-%d %H:%i'), '-', DATE_FORMAT(s.EndTime, '%m-%d %H:%i')) ORDER BY s.StartTime SEPARATOR ';') " &
+            "FROM LabourShift s JOIN LabourDay d ON d.LabourDayID = s.LabourDayID WHERE d.EntityID = 11004 AND d.StartTime = '2026-03-09 06:00'"))
+    End Sub
+
+    <Fact>
+    Public Sub UnknownPosDayHasNoOpenDate()
+        Assert.Equal(Date.MinValue, POSDayService.GetOpenDateFromCurrentDay(11999, 110049))
+    End Sub
+
 End Class

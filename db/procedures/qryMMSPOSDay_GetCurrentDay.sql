@@ -1,0 +1,2 @@
+CREATE PROCEDURE qryMMSPOSDay_GetCurrentDay(IN entityID BIGINT)
+SELECT p.* FROM POSDay p WHERE p.EntityID = entityID ORDER BY p.CurrentDay DESC, p.POSDayID DESC LIMIT 1;

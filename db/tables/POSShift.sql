@@ -1,0 +1,13 @@
+CREATE TABLE POSShift (
+  POSShiftID BIGINT AUTO_INCREMENT PRIMARY KEY,
+  POSType VARCHAR(20) NOT NULL,
+  EntityID BIGINT NOT NULL,
+  RegisterID INT,
+  ClerkID INT,
+  ClerkName VARCHAR(100),
+  OpenDate DATETIME,
+  CloseDate DATETIME,
+  CurrentDay INT,
+  CurrentShift INT,
+  MarkerType TINYINT UNSIGNED NOT NULL DEFAULT 0
+);
