@@ -48,7 +48,7 @@ Public Class BusinessDayJobTests
 
     <Fact>
     Public Sub DayRuleIsSetThenReadForItsEntity()
-        Sql("DELETE FROM MXDayRules WHERE EntityID = 11002")
+        Sql("DELETE FROM MXDayRules WHERE EntityID = 11002; INSERT INTO MXDayRules (EntityID, Type, ShiftNames, DaysInAdvance) VALUES (11002, 1, 'Day', 1)")
         Dim rule As New MxDayRule(0, 11002, MxDayRule.RuleType.AutoDay, #1/1/2026 6:00:00 AM#, #1/2/2026 5:59:00 AM#, MxDayRule.ContinuousType.True, 3, 2,
                                   MxDayRule.CalendarDayRuleType.CalendarDayDeterminedByStartTime, "AM,PM", 1, True, 4, 0)
         Assert.Equal(1, MXDayRulesService.SetRule(rule))
@@ -82,6 +82,25 @@ Public Class BusinessDayJobTests
     <Fact>
     Public Sub UnknownPosDayHasNoOpenDate()
         Assert.Equal(Date.MinValue, POSDayService.GetOpenDateFromCurrentDay(11999, 110049))
+    End Sub
+
+    <Fact>
+    Public Sub CashierShiftOpensIsListedOpenThenCloses()
+        Sql("DELETE FROM MXShift WHERE EntityID = 11005")
+        Dim id = DayShiftMarkerService.OpenCashierShift(11005, 7, "Ann", 2, #3/9/2026 8:00:00 AM#, 1, "Shift 1", "", "POS", #3/9/2026#, True)
+        Assert.True(id > 0)
+        Dim shifts = IoC.Resolve(Of IDayShiftMarkerService)()
+        Assert.Equal({id}, shifts.ListOpenCashierShifts(11005, #3/9/2026#, #3/9/2026#, #3/10/2026#).Select(Function(s) s.MXShiftID))
+        Assert.Equal(id, DayShiftMarkerService.CloseCashierShift(11005, 7, "Ann", 2, #3/9/2026 4:00:00 PM#))
+        Assert.Empty(shifts.ListOpenCashierShifts(11005, #3/9/2026#, #3/9/2026#, #3/10/2026#))
+    End Sub
+
+    <Fact>
+    Public Sub SameCashierShiftIsNotOpenedTwice()
+        Sql("DELETE FROM MXShift WHERE EntityID = 11006")
+        Assert.True(DayShiftMarkerService.OpenCashierShift(11006, 7, "Ann", 2, #3/9/2026 8:00:00 AM#, 1, "Shift 1", "", "POS", #3/9/2026#, True) > 0)
+        Assert.Equal(0L, DayShiftMarkerService.OpenCashierShift(11006, 7, "Ann", 2, #3/9/2026 8:00:00 AM#, 1, "Shift 1", "", "POS", #3/9/2026#, True))
+        Assert.Equal(1L, CLng(Sql("SELECT COUNT(*) FROM MXShift WHERE EntityID = 11006")))
     End Sub
 
 End Class

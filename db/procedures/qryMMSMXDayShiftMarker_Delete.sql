@@ -1,2 +1,2 @@
 CREATE PROCEDURE qryMMSMXDayShiftMarker_Delete(IN mxDayShiftMarkerID BIGINT)
-DELETE FROM MXDayShiftMarker WHERE MXDayShiftMarkerID = mxDayShiftMarkerID;
+DELETE m FROM MXDayShiftMarker m WHERE m.MXDayShiftMarkerID = mxDayShiftMarkerID;

@@ -1,2 +1,2 @@
 CREATE PROCEDURE qryMMSPOSShift_Delete(IN posShiftID BIGINT)
-DELETE FROM POSShift WHERE POSShiftID = posShiftID;
+DELETE s FROM POSShift s WHERE s.POSShiftID = posShiftID;

@@ -27,8 +27,8 @@ Namespace Global.Brinofen.Data
             ByVal clerkID As Integer,
             ByVal shiftNumber As Long,
             ByVal shiftOpen As DateTime,
-            Optional ByVal transaction As SqlTransaction = Nothing) As Boolean
-            Return CBool(DataUtility.ExecuteScalar("qryMMSMXShift_CheckForDuplicateShift", {
+            Optional ByVal transaction As SqlTransaction = Nothing) As Integer
+            Return CInt(DataUtility.ExecuteScalar("qryMMSMXShift_CheckForDuplicateShift", {
                 New SqlParameter("@entityID", entityID),
                 New SqlParameter("@clerkID", clerkID),
                 New SqlParameter("@shiftNumber", shiftNumber),
@@ -81,17 +81,19 @@ Namespace Global.Brinofen.Data
             ByVal clerkName As String,
             ByVal shiftClose As DateTime,
             ByRef mxShiftId As Long,
-            ByVal numberOfOpenShifts As Object,
+            ByRef numberOfOpenShifts As Integer,
             Optional ByVal transaction As SqlTransaction = Nothing) As Integer
             Dim mxShiftIdParameter As New SqlParameter("@mxShiftId", mxShiftId) With {.Direction = ParameterDirection.Output}
+            Dim numberOfOpenShiftsParameter As New SqlParameter("@numberOfOpenShifts", numberOfOpenShifts) With {.Direction = ParameterDirection.Output}
             Dim result As Integer = DataUtility.ExecuteNonQuery("qryMMSMXShift_CloseEarliestOpenShift", {
                 New SqlParameter("@entityId", entityId),
                 New SqlParameter("@clerkId", clerkId),
                 New SqlParameter("@clerkName", clerkName),
                 New SqlParameter("@shiftClose", shiftClose),
                 mxShiftIdParameter,
-                New SqlParameter("@numberOfOpenShifts", numberOfOpenShifts)}, Nothing, transaction)
+                numberOfOpenShiftsParameter}, Nothing, transaction)
             mxShiftId = If(IsDBNull(mxShiftIdParameter.Value), Nothing, mxShiftIdParameter.Value)
+            numberOfOpenShifts = If(IsDBNull(numberOfOpenShiftsParameter.Value), 0, numberOfOpenShiftsParameter.Value)
             Return result
         End Function
 
@@ -165,9 +167,10 @@ Namespace Global.Brinofen.Data
             ByVal clerkId As Object,
             ByVal clerkName As Object,
             ByVal businessDay As Object,
-            ByVal mxShiftId As Object,
+            ByRef mxShiftId As Long,
             Optional ByVal transaction As SqlTransaction = Nothing) As Integer
-            Return DataUtility.ExecuteNonQuery("qryMMSMXShift_Insert", {
+            Dim mxShiftIdParameter As New SqlParameter("@mxShiftId", mxShiftId) With {.Direction = ParameterDirection.Output}
+            Dim result As Integer = DataUtility.ExecuteNonQuery("qryMMSMXShift_Insert", {
                 New SqlParameter("@EntityId", EntityId),
                 New SqlParameter("@ShiftType", ShiftType),
                 New SqlParameter("@shiftnumber", shiftnumber),
@@ -183,7 +186,9 @@ Namespace Global.Brinofen.Data
                 New SqlParameter("@clerkId", clerkId),
                 New SqlParameter("@clerkName", clerkName),
                 New SqlParameter("@businessDay", businessDay),
-                New SqlParameter("@mxShiftId", mxShiftId)}, Nothing, transaction)
+                mxShiftIdParameter}, Nothing, transaction)
+            mxShiftId = If(IsDBNull(mxShiftIdParameter.Value), Nothing, mxShiftIdParameter.Value)
+            Return result
         End Function
 
         Public Shared Function qryMMSMXShift_InsertCashierClose(
@@ -198,9 +203,10 @@ Namespace Global.Brinofen.Data
             ByVal description As Object,
             ByVal source As Object,
             ByVal businessDay As Object,
-            ByVal mxShiftId As Object,
+            ByRef mxShiftId As Long,
             Optional ByVal transaction As SqlTransaction = Nothing) As Integer
-            Return DataUtility.ExecuteNonQuery("qryMMSMXShift_InsertCashierClose", {
+            Dim mxShiftIdParameter As New SqlParameter("@mxShiftId", mxShiftId) With {.Direction = ParameterDirection.Output}
+            Dim result As Integer = DataUtility.ExecuteNonQuery("qryMMSMXShift_InsertCashierClose", {
                 New SqlParameter("@entityID", entityID),
                 New SqlParameter("@registerID", registerID),
                 New SqlParameter("@clerkID", clerkID),
@@ -212,7 +218,9 @@ Namespace Global.Brinofen.Data
                 New SqlParameter("@description", description),
                 New SqlParameter("@source", source),
                 New SqlParameter("@businessDay", businessDay),
-                New SqlParameter("@mxShiftId", mxShiftId)}, Nothing, transaction)
+                mxShiftIdParameter}, Nothing, transaction)
+            mxShiftId = If(IsDBNull(mxShiftIdParameter.Value), Nothing, mxShiftIdParameter.Value)
+            Return result
         End Function
 
         Public Shared Function qryMMSMXShift_InsertCashierCloseOverMultipleDays(
@@ -227,9 +235,10 @@ Namespace Global.Brinofen.Data
             ByVal source As Object,
             ByVal daySpan As Object,
             ByVal businessDay As Object,
-            ByVal mxShiftId As Object,
+            ByRef mxShiftId As Long,
             Optional ByVal transaction As SqlTransaction = Nothing) As Integer
-            Return DataUtility.ExecuteNonQuery("qryMMSMXShift_InsertCashierCloseOverMultipleDays", {
+            Dim mxShiftIdParameter As New SqlParameter("@mxShiftId", mxShiftId) With {.Direction = ParameterDirection.Output}
+            Dim result As Integer = DataUtility.ExecuteNonQuery("qryMMSMXShift_InsertCashierCloseOverMultipleDays", {
                 New SqlParameter("@entityID", entityID),
                 New SqlParameter("@registerID", registerID),
                 New SqlParameter("@clerkID", clerkID),
@@ -241,7 +250,9 @@ Namespace Global.Brinofen.Data
                 New SqlParameter("@source", source),
                 New SqlParameter("@daySpan", daySpan),
                 New SqlParameter("@businessDay", businessDay),
-                New SqlParameter("@mxShiftId", mxShiftId)}, Nothing, transaction)
+                mxShiftIdParameter}, Nothing, transaction)
+            mxShiftId = If(IsDBNull(mxShiftIdParameter.Value), Nothing, mxShiftIdParameter.Value)
+            Return result
         End Function
 
         Public Shared Function qryMMSMXShift_InsertRegisterClose(
@@ -255,9 +266,10 @@ Namespace Global.Brinofen.Data
             ByVal description As Object,
             ByVal source As Object,
             ByVal businessDay As Object,
-            ByVal mxShiftId As Object,
+            ByRef mxShiftId As Long,
             Optional ByVal transaction As SqlTransaction = Nothing) As Integer
-            Return DataUtility.ExecuteNonQuery("qryMMSMXShift_InsertRegisterClose", {
+            Dim mxShiftIdParameter As New SqlParameter("@mxShiftId", mxShiftId) With {.Direction = ParameterDirection.Output}
+            Dim result As Integer = DataUtility.ExecuteNonQuery("qryMMSMXShift_InsertRegisterClose", {
                 New SqlParameter("@entityID", entityID),
                 New SqlParameter("@registerID", registerID),
                 New SqlParameter("@clerkID", clerkID),
@@ -268,7 +280,9 @@ Namespace Global.Brinofen.Data
                 New SqlParameter("@description", description),
                 New SqlParameter("@source", source),
                 New SqlParameter("@businessDay", businessDay),
-                New SqlParameter("@mxShiftId", mxShiftId)}, Nothing, transaction)
+                mxShiftIdParameter}, Nothing, transaction)
+            mxShiftId = If(IsDBNull(mxShiftIdParameter.Value), Nothing, mxShiftIdParameter.Value)
+            Return result
         End Function
 
         Public Shared Function qryMMSMXShift_ListByEntityDates_Reader(

@@ -1,0 +1,11 @@
+DELIMITER //
+CREATE PROCEDURE qryMMSMXShift_InsertCashierClose(IN entityID BIGINT, IN registerID INT, IN clerkID INT, IN clerkName VARCHAR(100), IN shiftClose DATETIME, IN ShiftType INT, IN shiftnumber INT, IN title VARCHAR(100), IN description VARCHAR(500), IN source VARCHAR(50), IN businessDay DATETIME, OUT mxShiftId BIGINT)
+BEGIN
+  -- A closed shift from the clerk's (register's) previous close, within the last 1 day(s), or from the business day's start, to this close.
+  INSERT INTO MXShift (EntityID, ShiftType, ShiftNumber, ShiftOpen, ShiftClose, Title, Description, Source, RegisterID, ClerkID, ClerkName, BusinessDay)
+  SELECT entityID, ShiftType, shiftnumber, COALESCE((SELECT MAX(s.ShiftClose) FROM MXShift s WHERE s.EntityID = entityID AND s.ShiftType = ShiftType
+      AND s.ClerkID = clerkID AND s.ClerkName = clerkName AND s.ShiftClose < shiftClose AND s.ShiftClose >= DATE(businessDay) - INTERVAL (1 - 1) DAY), DATE(businessDay)),
+    shiftClose, title, description, source, registerID, clerkID, clerkName, businessDay;
+  SET mxShiftId = LAST_INSERT_ID();
+END//
+DELIMITER ;
