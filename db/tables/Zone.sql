@@ -1,5 +1,9 @@
 CREATE TABLE IF NOT EXISTS Zone (
   ZoneID INT AUTO_INCREMENT PRIMARY KEY,
   Zone VARCHAR(100) NOT NULL,
-  ZoneTypeID BIGINT NOT NULL
+  ZoneTypeID BIGINT NOT NULL,
+  ShortName VARCHAR(50),
+  ZoneExtRefID VARCHAR(50),
+  Description VARCHAR(200),
+  CharacteristicValueID INT
 );

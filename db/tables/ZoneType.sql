@@ -1,5 +1,6 @@
 CREATE TABLE IF NOT EXISTS ZoneType (
   ZoneTypeID BIGINT AUTO_INCREMENT PRIMARY KEY,
   ZoneType VARCHAR(50) NOT NULL,
-  Description VARCHAR(200)
+  Description VARCHAR(200),
+  CharacteristicID INT
 );

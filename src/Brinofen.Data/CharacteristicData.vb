@@ -7,8 +7,8 @@ Namespace Global.Brinofen.Data
         Public Shared Function qryRENVATECSalesItemCharacteristic_HasValue_Scalar(
             ByVal salesItemID As Long,
             ByVal characteristicValueID As Integer,
-            Optional ByVal transaction As SqlTransaction = Nothing) As Boolean
-            Return CBool(DataUtility.ExecuteScalar("qryRENVATECSalesItemCharacteristic_HasValue", {
+            Optional ByVal transaction As SqlTransaction = Nothing) As Integer
+            Return CInt(DataUtility.ExecuteScalar("qryRENVATECSalesItemCharacteristic_HasValue", {
                 New SqlParameter("@salesItemID", salesItemID),
                 New SqlParameter("@characteristicValueID", characteristicValueID)}, Nothing, transaction))
         End Function

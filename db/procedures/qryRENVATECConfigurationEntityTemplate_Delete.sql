@@ -1,0 +1,2 @@
+CREATE PROCEDURE qryRENVATECConfigurationEntityTemplate_Delete(IN configurationEntityTemplateID INT)
+DELETE t FROM ConfigurationEntityTemplate t WHERE t.ConfigurationEntityTemplateID = configurationEntityTemplateID;

@@ -1,0 +1,2 @@
+CREATE PROCEDURE qryRENVATECConfigurationEntityTemplate_SelectByTemplateID(IN configurationTemplateID INT)
+SELECT t.ConfigurationEntityTemplateID, t.ConfigurationTemplateID, t.EntityID FROM ConfigurationEntityTemplate t WHERE t.ConfigurationTemplateID = configurationTemplateID ORDER BY t.EntityID;

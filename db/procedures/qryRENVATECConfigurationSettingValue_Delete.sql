@@ -1,0 +1,2 @@
+CREATE PROCEDURE qryRENVATECConfigurationSettingValue_Delete(IN configurationSettingValueID INT)
+DELETE v FROM ConfigurationSettingValue v WHERE v.ConfigurationSettingValueID = configurationSettingValueID;

@@ -1,0 +1,2 @@
+CREATE PROCEDURE qryRENVATECConfigurationZoneTemplate_Delete(IN configurationZoneTemplateID INT)
+DELETE t FROM ConfigurationZoneTemplate t WHERE t.ConfigurationZoneTemplateID = configurationZoneTemplateID;

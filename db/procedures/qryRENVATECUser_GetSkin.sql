@@ -1,0 +1,2 @@
+CREATE PROCEDURE qryRENVATECUser_GetSkin(IN userId BIGINT)
+SELECT u.SkinId FROM Users u WHERE u.UserID = userId;

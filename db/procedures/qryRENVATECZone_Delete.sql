@@ -1,0 +1,8 @@
+DROP PROCEDURE IF EXISTS qryRENVATECZone_Delete;
+DELIMITER //
+CREATE PROCEDURE qryRENVATECZone_Delete(IN zoneId INT)
+BEGIN
+  DELETE ez FROM EntityZone ez WHERE ez.ZoneID = zoneId;
+  DELETE z FROM Zone z WHERE z.ZoneID = zoneId;
+END//
+DELIMITER ;

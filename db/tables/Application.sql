@@ -1,0 +1,4 @@
+CREATE TABLE Application (
+  ApplicationId BIGINT PRIMARY KEY,
+  Created DATETIME
+);

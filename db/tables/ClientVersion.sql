@@ -1,0 +1,5 @@
+CREATE TABLE ClientVersion (
+  ClientVersionID INT AUTO_INCREMENT PRIMARY KEY,
+  ClientName VARCHAR(200) NOT NULL,
+  Version VARCHAR(50)
+);

@@ -1,0 +1,5 @@
+CREATE TABLE ConfigurationGroup (
+  ConfigurationGroupID INT AUTO_INCREMENT PRIMARY KEY,
+  Name VARCHAR(200),
+  SortOrder INT
+);

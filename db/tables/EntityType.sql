@@ -1,0 +1,5 @@
+CREATE TABLE EntityType (
+  EntityTypeID BIGINT PRIMARY KEY,
+  EntityType VARCHAR(100),
+  Level INT
+);
