@@ -156,4 +156,72 @@ Public Class SystemSetupJobTests
         Assert.Equal({True, False}, {characteristics.SalesItemHasCharacteristicValue(120000, 120002), characteristics.SalesItemHasCharacteristicValue(120000, 120003)})
     End Sub
 
+    <Fact>
+    Public Sub EntityMovesToAnotherZoneOfTheSameType()
+        Sql("REPLACE INTO Entity (EntityID, Entity) VALUES (12008, 'Wharf zqx'); REPLACE INTO ZoneType (ZoneTypeID, ZoneType) VALUES (120003, 'Area zqx');
+             DELETE FROM Zone WHERE ZoneTypeID = 120003; INSERT INTO Zone (ZoneID, Zone, ZoneTypeID) VALUES (120003, 'East', 120003), (120004, 'West', 120003); DELETE FROM EntityZone WHERE EntityID = 12008")
+        Dim zones = IoC.Resolve(Of IEntityZoneService)()
+        Assert.Equal(1, EntityZoneService.InsertUpdateEntityZone(12008, 120003))
+        Assert.True(zones.IsEntityInZone(12008, 120003))
+        EntityZoneService.InsertUpdateEntityZone(12008, 120004)
+        Assert.Equal({False, True}, {zones.IsEntityInZone(12008, 120003), zones.IsEntityInZone(12008, 120004)})
+    End Sub
+
+    <Fact>
+    Public Sub EntityWithoutALabourZoneHasNone()
+        Sql("DELETE FROM EntityZone WHERE EntityID = 12998")
+        Assert.Equal(Int32.MinValue, EntityZoneService.GetLabourZoneID(12998))
+    End Sub
+
+    <Fact>
+    Public Sub BrandIsAddedRenamedGivenToAnEntityAndDeletedWithItsSeasons()
+        Sql("DELETE FROM Brand WHERE Brand LIKE 'Brand zqx%'; DELETE FROM EntityBrand WHERE EntityID = 12009")
+        Dim brandID As Integer
+        BrandService.InsertBrand("Brand zqx", brandID)
+        Assert.Equal(1, BrandService.UpdateBrand(brandID, "Brand zqx two"))
+        Assert.Equal(CLng(brandID), BrandService.GetByBrand("Brand zqx two").BrandID)
+        BrandService.InsertEntityBrand(12009, New List(Of Integer) From {brandID})
+        Assert.Equal({brandID}, BrandService.GetAllBrandIDsByEntityID(12009))
+        Dim season As New Season With {.BrandID = brandID, .Name = "Summer"}
+        season.SeasonID = SeasonService.Insert(season)
+        season.Name = "High summer"
+        SeasonService.Update(season)
+        Assert.Equal({"High summer"}, BrandService.GetSeasonByBrand(brandID).Select(Function(s) s.Name))
+        Assert.Equal(1, SeasonService.Delete(season))
+        Assert.Equal(1, BrandService.DeleteBrand(brandID))
+        Assert.Empty(BrandService.GetAllBrandIDsByEntityID(12009))
+    End Sub
+
+    <Fact>
+    Public Sub ReferenceDataBrandsTerritoriesAndDateFormatsAreRead()
+        Sql("DELETE FROM Brand WHERE Brand = 'Listed zqx'; INSERT INTO Brand (Brand) VALUES ('Listed zqx'); DELETE FROM Territory WHERE Country = 'Zqxland';
+             INSERT INTO Territory (Territory, Country) VALUES ('South', 'Zqxland'), ('North', 'Zqxland'); REPLACE INTO Regional (CultureName, ShortDateFormat) VALUES ('is-IS', 'd.M.yyyy');
+             REPLACE INTO Users (UserID, UserName, Culture) VALUES (120002, 'regional zqx', 'is-IS'), (120003, 'plain zqx', NULL); REPLACE INTO Entity (EntityID, CultureName) VALUES (12010, 'xx-XX')")
+        ReferenceDataService.ClearCache(ReferenceDataService.ReferenceCacheKey.Brand)
+        Try
+            Assert.Contains(IoC.Resolve(Of IReferenceDataService)().GetAllBrands(), Function(b) b.Name = "Listed zqx")
+        Finally
+            ReferenceDataService.ClearCache(ReferenceDataService.ReferenceCacheKey.Brand) ' one list for all brands: not kept for the other tests
+        End Try
+        Assert.Equal({"North", "South"}, TerritoryService.GetByCountry("Zqxland").Tables(0).Rows.Cast(Of DataRow)().Select(Function(r) CStr(r("Territory"))))
+        Assert.Equal({True, False}, {RegionalService.GetDateFormats(120002, 12010) IsNot Nothing, RegionalService.GetDateFormats(120003, 12010) IsNot Nothing})
+    End Sub
+
+    <Fact>
+    Public Sub DropDownListItemIsAddedAndListed()
+        Sql("DELETE FROM DropDownList WHERE ListID = 120000")
+        Assert.Equal(1, DropDownListService.Insert(120000, "Sunny"))
+        DropDownListService.Insert(120000, "Rain")
+        Assert.Equal({"Rain", "Sunny"}, DropDownListService.ListByListID(CType(120000, DropDownListService.ListType)).Tables(0).Rows.Cast(Of DataRow)().Select(Function(r) CStr(r("ListItem"))))
+    End Sub
+
+    <Fact>
+    Public Sub ReasonAlreadyInTheListIsNotAddedAgain()
+        Sql("DELETE FROM DropDownList WHERE ListID = 120001")
+        DropDownListService.CheckAdjustmentReasonExists(120001, "Broken")
+        DropDownListService.CheckAdjustmentReasonExists(120001, "Broken")
+        Assert.Equal(1L, Sql("SELECT COUNT(*) FROM DropDownList WHERE ListID = 120001"))
+        Assert.True(DropDownListService.CheckValueExists(120001, "Broken"))
+    End Sub
+
 End Class

@@ -1,0 +1,2 @@
+CREATE PROCEDURE Season_GetAll()
+SELECT s.SeasonID, s.BrandID, s.Name FROM Season s ORDER BY s.Name;

@@ -1,0 +1,9 @@
+DROP PROCEDURE IF EXISTS qryMMSBrand_InsertBrand;
+DELIMITER //
+CREATE PROCEDURE qryMMSBrand_InsertBrand(IN brand VARCHAR(100), OUT brandID INT)
+BEGIN
+  INSERT INTO Brand (Brand) VALUES (brand);
+  SET brandID = LAST_INSERT_ID();
+  SELECT brandID;
+END//
+DELIMITER ;

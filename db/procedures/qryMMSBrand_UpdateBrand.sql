@@ -1,0 +1,8 @@
+DROP PROCEDURE IF EXISTS qryMMSBrand_UpdateBrand;
+DELIMITER //
+CREATE PROCEDURE qryMMSBrand_UpdateBrand(IN brandID INT, IN brand VARCHAR(100))
+BEGIN
+  UPDATE Brand b SET b.Brand = brand WHERE b.BrandID = brandID;
+  SELECT ROW_COUNT();
+END//
+DELIMITER ;

@@ -1,0 +1,2 @@
+CREATE PROCEDURE qryMMSEntityZone_Insert(IN entityID BIGINT, IN zoneID INT)
+INSERT INTO EntityZone (EntityID, ZoneID) VALUES (entityID, zoneID);

@@ -1,0 +1,5 @@
+CREATE TABLE EntityBrand (
+  EntityID BIGINT NOT NULL,
+  BrandID INT NOT NULL,
+  PRIMARY KEY (EntityID, BrandID)
+);

@@ -1,0 +1,4 @@
+CREATE TABLE Nationality (
+  NationalityID BIGINT PRIMARY KEY,
+  Nationality VARCHAR(100) NOT NULL
+);

@@ -1,0 +1,5 @@
+CREATE TABLE Season (
+  SeasonID INT AUTO_INCREMENT PRIMARY KEY,
+  BrandID INT,
+  Name VARCHAR(100)
+);

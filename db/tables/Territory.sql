@@ -1,0 +1,5 @@
+CREATE TABLE Territory (
+  TerritoryID INT AUTO_INCREMENT PRIMARY KEY,
+  Territory VARCHAR(100) NOT NULL,
+  Country VARCHAR(100) NOT NULL
+);
