@@ -28,4 +28,30 @@ Public Class CashBankingJobTests
         Assert.Equal(2, TransactionCashAccountabilityService.GetGroupTotals(13002, #12/14/2026#, #12/14/2026#).Count)
     End Sub
 
+    <Fact>
+    Public Sub DepositBagIsStoredItsCollectedAmountRecordedAndListedUntilConfirmed()
+        Sql("DELETE FROM BankingDeposit WHERE BankingID = 130031; DELETE FROM Banking WHERE EntityID = 13003; DELETE FROM Entity WHERE EntityID = 13003; " &
+            "INSERT INTO Entity (EntityID, StoreNumber) VALUES (13003, 'S13003'); INSERT INTO Banking (BankingID, EntityID, TransactionDate, BankingTypeID) VALUES (130031, 13003, '2026-12-14', 1)")
+        Assert.Equal(1, BankingDepositService.Insert(130031, #12/14/2026 10:00:00 PM#, "B1", 420D, 0D, 400D, 20D, False, 130032, 130033, "Wes", 0))
+        BankingDepositService.Insert(130031, #12/14/2026 11:00:00 PM#, "B2", 100D, 0D, 100D, 0D, False, 130032, 130033, "Wes", 0)
+        Assert.Equal(1, BankingDepositService.UpdateAmountCollected("S13003", #12/14/2026#, "B1", 415D))
+        Dim withSummary = BankingDepositService.ListUnconfirmedByEntityId(13003, #12/14/2026#, #12/14/2026#).Tables(0).Rows
+        Assert.Equal(520D, CDec(withSummary(2)("AmountDeposit")))
+        Dim rows = BankingDepositService.ListUnconfirmedByEntityId(13003, #12/14/2026#, #12/14/2026#, False).Tables(0).Rows
+        Assert.Equal({"B1", "B2"}, rows.Cast(Of DataRow).Select(Function(r) CStr(r("BagNo"))))
+        Assert.Equal({415D, -5D}, {CDec(rows(0)("AmountCollected")), CDec(rows(0)("Variance"))})
+    End Sub
+
+    <Fact>
+    Public Sub PosControlInfoOfAnUnknownCodeIsDefinedOnceAndListedForTheDaysCashup()
+        Sql("DELETE FROM TransactionControlInfo WHERE EntityID = 13004; DELETE FROM ControlInfo WHERE ControlInfoSystemCode = 'C13004'")
+        Dim id = ControlInfoService.GetUndefinedId("No Sale", "C13004")
+        Assert.True(id > 0)
+        Assert.Equal(id, CLng(Sql("SELECT MAX(ControlInfoID) FROM ControlInfo WHERE ControlInfoSystemCode = 'C13004'")))
+        Dim added = TransactionControlInfoService.InsertPOS(id, 13004, 1, 13000, "2026", #12/14/2026#, #12/14/2026#, 12, #12/14/2026 1:00:00 PM#, 2, "Ann", 0D, 3, 0, 130041, "", 1, 1, "", "", 130042, #12/14/2026#, 130043)
+        Assert.True(added > 0)
+        Dim row = TransactionControlInfoService.ListByDayForCashup(13004, #12/14/2026#).Tables(0).Rows.Cast(Of DataRow).Single()
+        Assert.Equal({"No Sale", "3"}, {CStr(row("Description")), CStr(row("ControlInfoCount"))})
+    End Sub
+
 End Class
