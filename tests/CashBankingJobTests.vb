@@ -54,4 +54,15 @@ Public Class CashBankingJobTests
         Assert.Equal({"No Sale", "3"}, {CStr(row("Description")), CStr(row("ControlInfoCount"))})
     End Sub
 
+    <Fact>
+    Public Sub PosDayGoesToItsWeekAndTakesTheDaysCashDeposits()
+        Sql("DELETE d FROM TransactionCashDetail d WHERE d.EntityID = 13005; DELETE FROM TransactionCashTotal WHERE EntityID = 13005; DELETE FROM TransactionCashDeposit WHERE EntityID = 13005; " &
+            "INSERT INTO TransactionCashDeposit (EntityID, `Type`, BusinessDay, StartDate, EndDate, CashDeposit, CheckDeposit) VALUES (13005, 1, '2026-12-14', '2026-12-14 06:00', '2026-12-14 14:00', 300, 20), (13005, 1, '2026-12-14', '2026-12-14 14:00', '2026-12-14 22:00', 200, 0)")
+        Assert.Equal(2, TransactionCashDetailService.InsertOrUpdateFromPOS(13005, "2026", #12/14/2026#, #12/20/2026#, #12/14/2026#, 80, 510, 46, 1, 13000, 12, 0.1))
+        Assert.Equal(1, TransactionCashDetailService.InsertOrUpdateFromPOS(13005, "2026", #12/14/2026#, #12/20/2026#, #12/14/2026#, 85, 515, 47, 1, 13000, 12, 0.1))
+        Assert.Equal(1, TransactionCashDetailService.UpdateFromCashDeposit(13005, "2026", #12/14/2026#, #12/20/2026#, #12/14/2026#))
+        Dim day = TransactionCashTotalService.GetTransactionByWeek(13005, "2026", #12/14/2026#, #12/20/2026#).Tables(0).Rows.Cast(Of DataRow).Single()
+        Assert.Equal({85D, 515D, 500D, 20D}, {CDec(day("CustomerCount")), CDec(day("Cash_In_Draw")), CDec(day("CashDeposit")), CDec(day("CheckDeposit"))})
+    End Sub
+
 End Class
