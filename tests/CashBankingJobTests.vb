@@ -65,4 +65,18 @@ Public Class CashBankingJobTests
         Assert.Equal({85D, 515D, 500D, 20D}, {CDec(day("CustomerCount")), CDec(day("Cash_In_Draw")), CDec(day("CashDeposit")), CDec(day("CheckDeposit"))})
     End Sub
 
+    <Fact>
+    Public Sub NewFinancialGroupOfTheCashDepositTypeIsLinkedWithTheDepositsAmount()
+        Sql("DELETE FROM TransactionCashDepositFinancial WHERE TransactionCashDepositID = 130061; DELETE m FROM FinancialTypeMember m JOIN FinancialGroups g USING (FinancialGroupID) WHERE g.Description = 'Safe drop 13006'; DELETE FROM FinancialGroups WHERE Description = 'Safe drop 13006'")
+        Dim groupId As Short
+        Assert.Equal(1, CashManagement.FinancialGroupService.InsertFinancialGroup("Safe drop 13006", groupId))
+        Dim memberId As Short
+        Assert.Equal(1, CashManagement.FinancialGroupService.InsertFinancialTypeMember(BusinessObjects.CashManagement.FinancialType.Type.CashDeposit, groupId, memberId, 1, 5, True, 0, 0, 0))
+        Assert.True(groupId > 0 AndAlso memberId > 0)
+        Sql($"INSERT INTO TransactionCashDepositFinancial (TransactionCashDepositID, FinancialTypeID, FinancialGroupID, Amount) VALUES (130061, 2, {groupId}, 250)")
+        Dim linked = IoC.Resolve(Of Interfaces.CashManagement.IFinancialGroupService)().GetLinkedGroupsByCashDeposit(BusinessObjects.CashManagement.FinancialType.Type.CashDeposit, 130061)
+        Assert.Equal(250D, linked.Single(Function(g) g.FgID = groupId).Amount)
+        Assert.Equal("Safe drop 13006", linked.Single(Function(g) g.FgID = groupId).FgDescription)
+    End Sub
+
 End Class

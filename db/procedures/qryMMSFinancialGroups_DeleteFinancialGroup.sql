@@ -1,0 +1,2 @@
+CREATE PROCEDURE qryMMSFinancialGroups_DeleteFinancialGroup(IN financialGroupID SMALLINT)
+DELETE FROM FinancialGroups WHERE FinancialGroups.FinancialGroupID = financialGroupID;

@@ -1,0 +1,2 @@
+CREATE PROCEDURE qryMMSFinancialSubGroup_Delete(IN parentFinancialGroupID SMALLINT, IN childFinancialGroupID SMALLINT)
+DELETE FROM FinancialSubGroup WHERE FinancialSubGroup.ParentFinancialGroupID = parentFinancialGroupID AND FinancialSubGroup.ChildFinancialGroupID = childFinancialGroupID;

@@ -1,0 +1,2 @@
+CREATE PROCEDURE qryMMSFinancialTypeMember_CountByFinancialGroupID(IN financialGroupID SMALLINT)
+SELECT COUNT(*) FROM FinancialTypeMember m WHERE m.FinancialGroupID = financialGroupID;

@@ -1,0 +1,2 @@
+CREATE PROCEDURE qryMMSFinancialTypeMember_Delete(IN financialTypeMemberID SMALLINT)
+DELETE FROM FinancialTypeMember WHERE FinancialTypeMember.FinancialTypeMemberID = financialTypeMemberID;

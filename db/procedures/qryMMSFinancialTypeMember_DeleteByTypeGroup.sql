@@ -1,0 +1,2 @@
+CREATE PROCEDURE qryMMSFinancialTypeMember_DeleteByTypeGroup(IN financialTypeID SMALLINT, IN financialGroupID SMALLINT)
+DELETE FROM FinancialTypeMember WHERE FinancialTypeMember.FinancialTypeID = financialTypeID AND FinancialTypeMember.FinancialGroupID = financialGroupID;

@@ -1,0 +1,4 @@
+CREATE TABLE FinancialGroups (
+  FinancialGroupID SMALLINT AUTO_INCREMENT PRIMARY KEY,
+  Description VARCHAR(100) NOT NULL
+);
