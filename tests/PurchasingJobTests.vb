@@ -48,4 +48,21 @@ Public Class PurchasingJobTests
         Assert.Contains("30 days 15", APTermsService.ListAll().Tables(0).Rows.Cast(Of DataRow).Select(Function(r) CStr(r("APTerms"))))
     End Sub
 
+    <Fact>
+    Public Sub VendorDistributionMethodIsStoredAndHandsOutEachEdiMessageItsNextReference()
+        Sql("DELETE FROM VendorDistributionMethod WHERE VendorID = 150000; DELETE FROM VendorDistributionFormat WHERE VendorDistributionFormatID = 150000")
+        Assert.Equal(1, VendorDistributionService.InsertVendorDistributionMethod(150000, 2, "127.0.0.1", "po", "secret", "po.xml", 21, True))
+        Assert.NotNull(VendorDistributionService.GetVendorDistributionMethod(150000, 2))
+        Dim methodId As Long = Sql("SELECT VendorDistributionMethodID FROM VendorDistributionMethod WHERE VendorID = 150000")
+        Assert.Equal({1L, 2L}, {VendorDistributionService.UpdateAndGetNextEdiMessageReferenceNo(methodId), VendorDistributionService.UpdateAndGetNextEdiMessageReferenceNo(methodId)})
+        VendorDistributionService.Insert(150000, 1, "Order XML", "<xsl:stylesheet/>", True)
+        Assert.NotNull(VendorDistributionService.GetVendorDistributionFormat(150000))
+    End Sub
+
+    <Fact>
+    Public Sub UnknownVendorDistributionFormatIsNothing()
+        Sql("DELETE FROM VendorDistributionFormat WHERE VendorDistributionFormatID = 150001")
+        Assert.Null(VendorDistributionService.GetVendorDistributionFormat(150001))
+    End Sub
+
 End Class

@@ -1,0 +1,2 @@
+CREATE PROCEDURE qryMMSVendorDistributionType_Select(IN vendorDistributionTypeID BIGINT)
+SELECT t.VendorDistributionTypeID, t.VendorDistributionType FROM VendorDistributionType t WHERE t.VendorDistributionTypeID = vendorDistributionTypeID;

@@ -1,0 +1,16 @@
+CREATE TABLE IF NOT EXISTS VendorDistributionMethod (
+  VendorDistributionMethodID BIGINT AUTO_INCREMENT PRIMARY KEY,
+  VendorID BIGINT NOT NULL,
+  VendorDistributionType INT NOT NULL,
+  Address VARCHAR(500),
+  LoginUsername VARCHAR(100),
+  LoginPassword VARCHAR(100),
+  FileName VARCHAR(255),
+  Port INT NOT NULL DEFAULT 0,
+  Active BOOLEAN NOT NULL DEFAULT 1,
+  EdiMapping SMALLINT NOT NULL DEFAULT 0,
+  EdiItemTypeCode TINYINT UNSIGNED NOT NULL DEFAULT 0,
+  EdiAcknowledgementRequired BOOLEAN NOT NULL DEFAULT 0,
+  EdiIncludePRI BOOLEAN NOT NULL DEFAULT 0,
+  EdiMessageReferenceNo BIGINT NOT NULL DEFAULT 0
+);
