@@ -65,4 +65,22 @@ Public Class PurchasingJobTests
         Assert.Null(VendorDistributionService.GetVendorDistributionFormat(150001))
     End Sub
 
+    <Fact>
+    Public Sub StandardOrderIsClonedToAnotherStoreWithTheLinesOfItemsThatStoreBuys()
+        Sql("DELETE d FROM VendorEntityStandardOrderDetail d JOIN VendorEntityStandardOrder s ON s.VendorEntityStandardOrderID = d.VendorEntityStandardOrderID WHERE s.VendorID = 150000; DELETE FROM VendorEntityStandardOrder WHERE VendorID = 150000; " &
+            "DELETE FROM VendorEntityItem WHERE VendorID = 150000; INSERT INTO VendorEntityItem (VendorID, EntityID, ItemID, VendorCode) VALUES (150000, 15000, 150001, 'MILK'), (150000, 15000, 150002, 'CREAM'), (150000, 15001, 150001, 'MILK')")
+        Dim id = CLng(VendorEntityStandardOrderService.Insert(New StandardOrder With {.EntityID = 15000, .VendorID = 150000, .StandardOrder = 1, .OrderClassID = 150000}))
+        Assert.True(VendorEntityStandardOrderDetailService.InsertStandardVendorEntityItem(id, 150000, 15000, 150001, 6, 1))
+        Assert.True(VendorEntityStandardOrderDetailService.InsertStandardVendorEntityItem(id, 150000, 15000, 150002, 2, 2))
+        Dim cloneId = VendorEntityStandardOrderService.CloneStandardOrder(id, 15001)
+        Assert.Equal({15001L, 1L}, {VendorEntityStandardOrderService.ListByID(cloneId).EntityID, CLng(VendorEntityStandardOrderService.ListByID(cloneId).StandardOrder)})
+        Assert.Equal("150001x6", Sql("SELECT GROUP_CONCAT(CONCAT(ItemID, 'x', StandardOrderQty)) FROM VendorEntityStandardOrderDetail WHERE VendorEntityStandardOrderID = " & cloneId))
+    End Sub
+
+    <Fact>
+    Public Sub StandardOrderLineOfAnItemTheStoreDoesNotBuyFromTheVendorIsRefused()
+        Sql("DELETE FROM VendorEntityItem WHERE VendorID = 150000 AND EntityID = 15002")
+        Assert.False(VendorEntityStandardOrderDetailService.InsertStandardVendorEntityItem(150000, 150000, 15002, 150001, 6, 1))
+    End Sub
+
 End Class

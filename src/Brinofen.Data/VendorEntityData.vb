@@ -7,12 +7,15 @@ Namespace Global.Brinofen.Data
         Public Shared Function qryMMSVendorEntityStandardOrder_Clone(
             ByVal vendorEntityStandardOrderId As Long,
             ByVal toEntityId As Long,
-            ByVal newStandardOrderId As Short,
+            ByRef newStandardOrderId As Short,
             Optional ByVal transaction As SqlTransaction = Nothing) As Integer
-            Return DataUtility.ExecuteNonQuery("qryMMSVendorEntityStandardOrder_Clone", {
+            Dim newStandardOrderIdParameter As New SqlParameter("@newStandardOrderId", SqlDbType.SmallInt) With {.Direction = ParameterDirection.Output}
+            Dim result As Integer = DataUtility.ExecuteNonQuery("qryMMSVendorEntityStandardOrder_Clone", {
                 New SqlParameter("@vendorEntityStandardOrderId", vendorEntityStandardOrderId),
                 New SqlParameter("@toEntityId", toEntityId),
-                New SqlParameter("@newStandardOrderId", newStandardOrderId)}, Nothing, transaction)
+                newStandardOrderIdParameter}, Nothing, transaction)
+            If Not IsDBNull(newStandardOrderIdParameter.Value) Then newStandardOrderId = CShort(newStandardOrderIdParameter.Value)
+            Return result
         End Function
 
         Public Shared Function qryMMSVendorEntityStandardOrder_Delete(

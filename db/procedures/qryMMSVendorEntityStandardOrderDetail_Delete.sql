@@ -1,0 +1,2 @@
+CREATE PROCEDURE qryMMSVendorEntityStandardOrderDetail_Delete(IN vendorEntityStandardOrderDetailID BIGINT)
+DELETE FROM VendorEntityStandardOrderDetail WHERE VendorEntityStandardOrderDetail.VendorEntityStandardOrderDetailID = vendorEntityStandardOrderDetailID;

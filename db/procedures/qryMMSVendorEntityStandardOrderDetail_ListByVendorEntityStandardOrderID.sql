@@ -1,0 +1,2 @@
+CREATE PROCEDURE qryMMSVendorEntityStandardOrderDetail_ListByVendorEntityStandardOrderID(IN vendorEntityStandardOrderID BIGINT)
+SELECT d.VendorEntityStandardOrderDetailID, d.VendorEntityStandardOrderID, d.VendorID, d.EntityID, d.ItemID, d.VendorEntityItemID, d.StandardOrderQty, d.SortOrder FROM VendorEntityStandardOrderDetail d WHERE d.VendorEntityStandardOrderID = vendorEntityStandardOrderID ORDER BY d.SortOrder, d.VendorEntityStandardOrderDetailID;
