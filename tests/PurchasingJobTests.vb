@@ -83,4 +83,39 @@ Public Class PurchasingJobTests
         Assert.False(VendorEntityStandardOrderDetailService.InsertStandardVendorEntityItem(150000, 150000, 15002, 150001, 6, 1))
     End Sub
 
+    Private Shared Sub SeedReceivedOrder(ByVal orderNumber As Long)
+        Sql("REPLACE INTO Vendor (VendorID, VendorName) VALUES (150000, 'Dairy 150000'); DELETE FROM InvoiceReconciliationStatus WHERE iTransaction_num = " & orderNumber & "; " &
+            "DELETE d FROM InvoiceReconciliationDetail d JOIN InvoiceReconciliation r ON r.InvoiceReconciliationID = d.InvoiceReconciliationID WHERE r.OrderNumber = '" & orderNumber & "'; DELETE FROM InvoiceReconciliation WHERE OrderNumber = '" & orderNumber & "'; " &
+            "DELETE FROM TransactionSupplyOrder WHERE iTransaction_num = " & orderNumber & "; INSERT INTO TransactionSupplyOrder (iTransaction_num, EntityID, sVendor_cd, iEntry_dt, sStatus, InvoiceNumber) VALUES (" & orderNumber & ", 15000, '150000', '2026-12-01', 'Received', 'INV-" & orderNumber & "')")
+    End Sub
+
+    Private Shared Function NewInvoice(ByVal orderNumber As Long) As Invoice
+        Return New Invoice(110D, 10D, 120D) With {.OrderNumber = CStr(orderNumber), .InvoiceNumber = "INV-" & orderNumber, .ConsolidatedInvoiceNumber = "CONS-" & orderNumber, .VendorID = 150000, .EntityID = 15000, .InvoiceDate = #12/2/2026#,
+            .LineItems = New InvoiceReconciliationDetailList From {New InvoiceReconciliationDetail With {.Quantity = 4, .UnitPrice = 27.5D, .ItemID = 150001, .VendorItemCode = "MILK"}}}
+    End Function
+
+    <Fact>
+    Public Sub InvoiceIsStoredWithItsLinesMatchedToItsOrderAndUnmatchedAgain()
+        SeedReceivedOrder(150010)
+        Dim invoice = NewInvoice(150010)
+        Assert.Equal(2, InvoiceReconciliationService.Insert(invoice))
+        Assert.Equal("MILK", InvoiceReconciliationDetailService.SelectByInvoiceReconciliationID(invoice.InvoiceReconciliationID).Single().VendorItemCode)
+        Assert.Equal(3, InvoiceReconciliationService.MatchPurchaseOrder(PurchaseOrderService.SelectByOrderNumber(150010), invoice, #12/3/2026#, "matched"))
+        Assert.Equal("Invoiced CONS-150010 1 1", Sql("SELECT CONCAT(o.sStatus, ' ', o.ConsolidatedInvoiceNumber, ' ', r.IsMatched, ' ', (SELECT COUNT(*) FROM InvoiceReconciliationStatus s WHERE s.iTransaction_num = 150010)) " &
+            "FROM TransactionSupplyOrder o JOIN InvoiceReconciliation r ON r.OrderNumber = '150010' WHERE o.iTransaction_num = 150010"))
+        Assert.Equal(2, InvoiceReconciliationStatusService.RemoveMapping(150010, False))
+        Assert.Equal(0, InvoiceReconciliationService.SelectByOrderNumber(150010).IsMatched)
+        Assert.Empty(InvoiceReconciliationStatusService.SelectByTransactionNo(150010))
+    End Sub
+
+    <Fact>
+    Public Sub OrderAlreadyMatchedToAnInvoiceIsNotMatchedAgain()
+        SeedReceivedOrder(150011)
+        Dim invoice = NewInvoice(150011)
+        InvoiceReconciliationService.Insert(invoice)
+        Sql("INSERT INTO InvoiceReconciliationStatus (iTransaction_num, InvoiceReconciliationID, Status) VALUES (150011, " & invoice.InvoiceReconciliationID & ", 1)")
+        Assert.Equal(-1, InvoiceReconciliationService.MatchPurchaseOrder(PurchaseOrderService.SelectByOrderNumber(150011), invoice, #12/3/2026#, "matched"))
+        Assert.Equal("Received", Sql("SELECT sStatus FROM TransactionSupplyOrder WHERE iTransaction_num = 150011"))
+    End Sub
+
 End Class

@@ -36,9 +36,10 @@ Namespace Global.Brinofen.Data
             ByVal accountsLinkID As Object,
             ByVal expectedAmountGross As Object,
             ByVal expectedAmountTax As Object,
-            ByVal invoiceReconciliationID As Object,
+            ByRef invoiceReconciliationID As Object,
             Optional ByVal transaction As SqlTransaction = Nothing) As Integer
-            Return DataUtility.ExecuteNonQuery("qryMMSInvoiceReconciliation_Insert", {
+            Dim invoiceReconciliationIDParameter As New SqlParameter("@invoiceReconciliationID", SqlDbType.BigInt) With {.Direction = ParameterDirection.InputOutput, .Value = invoiceReconciliationID}
+            Dim result As Integer = DataUtility.ExecuteNonQuery("qryMMSInvoiceReconciliation_Insert", {
                 New SqlParameter("@invoiceDate", invoiceDate),
                 New SqlParameter("@orderNumber", orderNumber),
                 New SqlParameter("@consolidatedInvoiceNumber", consolidatedInvoiceNumber),
@@ -58,7 +59,9 @@ Namespace Global.Brinofen.Data
                 New SqlParameter("@accountsLinkID", accountsLinkID),
                 New SqlParameter("@expectedAmountGross", expectedAmountGross),
                 New SqlParameter("@expectedAmountTax", expectedAmountTax),
-                New SqlParameter("@invoiceReconciliationID", invoiceReconciliationID)}, Nothing, transaction)
+                invoiceReconciliationIDParameter}, Nothing, transaction)
+            invoiceReconciliationID = invoiceReconciliationIDParameter.Value
+            Return result
         End Function
 
         Public Shared Function qryMMSInvoiceReconciliation_Select_Reader(
@@ -211,9 +214,10 @@ Namespace Global.Brinofen.Data
             ByVal taxAmount As Object,
             ByVal taxRate As Object,
             ByVal description As Object,
-            ByVal invoiceReconciliationDetailID As Object,
+            ByRef invoiceReconciliationDetailID As Object,
             Optional ByVal transaction As SqlTransaction = Nothing) As Integer
-            Return DataUtility.ExecuteNonQuery("qryMMSInvoiceReconciliationDetail_Insert", {
+            Dim invoiceReconciliationDetailIDParameter As New SqlParameter("@invoiceReconciliationDetailID", SqlDbType.BigInt) With {.Direction = ParameterDirection.InputOutput, .Value = invoiceReconciliationDetailID}
+            Dim result As Integer = DataUtility.ExecuteNonQuery("qryMMSInvoiceReconciliationDetail_Insert", {
                 New SqlParameter("@invoiceReconciliationID", invoiceReconciliationID),
                 New SqlParameter("@quantity", quantity),
                 New SqlParameter("@unitPrice", unitPrice),
@@ -224,7 +228,9 @@ Namespace Global.Brinofen.Data
                 New SqlParameter("@taxAmount", taxAmount),
                 New SqlParameter("@taxRate", taxRate),
                 New SqlParameter("@description", description),
-                New SqlParameter("@invoiceReconciliationDetailID", invoiceReconciliationDetailID)}, Nothing, transaction)
+                invoiceReconciliationDetailIDParameter}, Nothing, transaction)
+            invoiceReconciliationDetailID = invoiceReconciliationDetailIDParameter.Value
+            Return result
         End Function
 
         Public Shared Function qryMMSInvoiceReconciliationDetail_Select_Reader(
@@ -245,15 +251,18 @@ Namespace Global.Brinofen.Data
             ByVal status As Object,
             ByVal matchDate As Object,
             ByVal paymentApprovalDate As Object,
-            ByVal invoiceReconciliationStatusID As Object,
+            ByRef invoiceReconciliationStatusID As Object,
             Optional ByVal transaction As SqlTransaction = Nothing) As Integer
-            Return DataUtility.ExecuteNonQuery("qryMMSInvoiceReconciliationStatus_Insert", {
+            Dim invoiceReconciliationStatusIDParameter As New SqlParameter("@invoiceReconciliationStatusID", SqlDbType.BigInt) With {.Direction = ParameterDirection.InputOutput, .Value = invoiceReconciliationStatusID}
+            Dim result As Integer = DataUtility.ExecuteNonQuery("qryMMSInvoiceReconciliationStatus_Insert", {
                 New SqlParameter("@iTransaction_num", iTransaction_num),
                 New SqlParameter("@invoiceReconciliationID", invoiceReconciliationID),
                 New SqlParameter("@status", status),
                 New SqlParameter("@matchDate", matchDate),
                 New SqlParameter("@paymentApprovalDate", paymentApprovalDate),
-                New SqlParameter("@invoiceReconciliationStatusID", invoiceReconciliationStatusID)}, Nothing, transaction)
+                invoiceReconciliationStatusIDParameter}, Nothing, transaction)
+            invoiceReconciliationStatusID = invoiceReconciliationStatusIDParameter.Value
+            Return result
         End Function
 
         Public Shared Function qryMMSInvoiceReconciliationStatus_SelectByTranactionNo_Reader(

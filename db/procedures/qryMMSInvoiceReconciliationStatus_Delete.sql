@@ -1,0 +1,2 @@
+CREATE PROCEDURE qryMMSInvoiceReconciliationStatus_Delete(IN invoiceReconciliationStatusID BIGINT)
+DELETE FROM InvoiceReconciliationStatus WHERE InvoiceReconciliationStatus.InvoiceReconciliationStatusID = invoiceReconciliationStatusID;
