@@ -6,6 +6,20 @@ Imports Brinofen.Services.BaseSystem.Polling
 Public Class PollingJobTests
 
     <Fact>
+    Public Sub StoresPollConfigurationIsUpdatedAndItsRegistersAreListed()
+        Sql("DELETE FROM PollConfiguration WHERE EntityID = 16010; DELETE FROM PollPOSRegister WHERE EntityID = 16010; INSERT INTO PollConfiguration (PollConfigurationID, EntityID, POSSystem, IsPolled) VALUES (160010, 16010, '1', TRUE); " &
+            "INSERT INTO PollPOSRegister (EntityID, PollPOSID, RegisterID, RegisterNumber) VALUES (16010, 1, 160012, 2), (16010, 1, 160011, 1)")
+        Dim config = PollConfigurationService.GetPollConfigurationByEntity(16010)
+        config.POSStoreCode = "PJ16010"
+        config.AllowPOSProductUpdate = True
+        config.Sched_Retries = 3
+        Assert.Equal(1, PollConfigurationService.PollConfiguration_Update(config))
+        Assert.Equal("1 PJ16010 1 3 1", Sql("SELECT CONCAT(POSSystem, ' ', POSStoreCode, ' ', AllowPOSProductUpdate, ' ', Sched_Retries, ' ', IsPolled) FROM PollConfiguration WHERE EntityID = 16010"))
+        Assert.Equal(16010L, PollConfigurationService.GetPollConfiguration_ByPOSStoreCode("PJ16010").EntityID)
+        Assert.Equal({160011L, 160012L}, PollPOSRegisterService.GetRegistersByEntityID(16010).Tables(0).Rows.Cast(Of DataRow)().Select(Function(r) CLng(r("RegisterID"))))
+    End Sub
+
+    <Fact>
     Public Sub PolledTransactionIsStoredOnceAndASecondOfTheSameIsRefused()
         Sql("DELETE FROM PolledDataTransactionHeader WHERE EntityID = 16000")
         For Each expected In {True, False}
