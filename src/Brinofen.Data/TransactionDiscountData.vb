@@ -20,7 +20,7 @@ Namespace Global.Brinofen.Data
             ByVal comment As String,
             ByRef transactionDiscountID As Nullable(Of Long),
             Optional ByVal transaction As SqlTransaction = Nothing) As Integer
-            Dim transactionDiscountIDParameter As New SqlParameter("@transactionDiscountID", transactionDiscountID) With {.Direction = ParameterDirection.Output}
+            Dim transactionDiscountIDParameter As New SqlParameter("@transactionDiscountID", SqlDbType.BigInt) With {.Direction = ParameterDirection.Output}
             Dim result As Integer = DataUtility.ExecuteNonQuery("qryRENVATECTransactionDiscount_Insert", {
                 New SqlParameter("@transactionSummaryID", transactionSummaryID),
                 New SqlParameter("@discountTypeID", discountTypeID),

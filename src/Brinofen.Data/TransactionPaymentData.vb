@@ -18,7 +18,7 @@ Namespace Global.Brinofen.Data
             ByVal sequenceNo As Nullable(Of Integer),
             ByRef transactionPaymentID As Nullable(Of Long),
             Optional ByVal transaction As SqlTransaction = Nothing) As Integer
-            Dim transactionPaymentIDParameter As New SqlParameter("@transactionPaymentID", transactionPaymentID) With {.Direction = ParameterDirection.Output}
+            Dim transactionPaymentIDParameter As New SqlParameter("@transactionPaymentID", SqlDbType.BigInt) With {.Direction = ParameterDirection.Output}
             Dim result As Integer = DataUtility.ExecuteNonQuery("qryRENVATECTransactionPayment_Insert", {
                 New SqlParameter("@transactionSummaryID", transactionSummaryID),
                 New SqlParameter("@paymentTypeID", paymentTypeID),

@@ -19,7 +19,7 @@ Namespace Global.Brinofen.Data
             ByVal transactionSalesItemID As Nullable(Of Long),
             ByRef transactionPromoID As Nullable(Of Long),
             Optional ByVal transaction As SqlTransaction = Nothing) As Integer
-            Dim transactionPromoIDParameter As New SqlParameter("@transactionPromoID", transactionPromoID) With {.Direction = ParameterDirection.Output}
+            Dim transactionPromoIDParameter As New SqlParameter("@transactionPromoID", SqlDbType.BigInt) With {.Direction = ParameterDirection.Output}
             Dim result As Integer = DataUtility.ExecuteNonQuery("qryRENVATECTransactionPromo_Insert", {
                 New SqlParameter("@transactionSummaryID", transactionSummaryID),
                 New SqlParameter("@promoTypeID", promoTypeID),

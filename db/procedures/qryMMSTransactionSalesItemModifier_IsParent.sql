@@ -1,0 +1,2 @@
+CREATE PROCEDURE qryMMSTransactionSalesItemModifier_IsParent(IN transactionSalesItemID BIGINT)
+SELECT COUNT(*) FROM TransactionSalesItemModifier m WHERE m.ParentID = transactionSalesItemID;

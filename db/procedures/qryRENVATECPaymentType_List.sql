@@ -1,0 +1,2 @@
+CREATE PROCEDURE qryRENVATECPaymentType_List()
+SELECT t.* FROM PaymentType t ORDER BY t.PollPOSID, t.Code;

@@ -1,0 +1,8 @@
+CREATE TABLE IF NOT EXISTS PettyCashSubType (
+  PettyCashSubTypeID INT AUTO_INCREMENT PRIMARY KEY,
+  PettyCashTypeID INT NOT NULL,
+  PollPOSID BIGINT NOT NULL,
+  Code VARCHAR(50) NOT NULL,
+  Description VARCHAR(200),
+  UNIQUE KEY (PollPOSID, PettyCashTypeID, Code)
+);

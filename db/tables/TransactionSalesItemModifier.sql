@@ -1,0 +1,5 @@
+CREATE TABLE IF NOT EXISTS TransactionSalesItemModifier (
+  TransactionSalesItemID BIGINT PRIMARY KEY,
+  ParentID BIGINT NOT NULL,
+  KEY (ParentID)
+);
