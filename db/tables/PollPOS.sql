@@ -4,3 +4,5 @@ CREATE TABLE IF NOT EXISTS PollPOS (
   DayShiftProcessing BOOLEAN NOT NULL DEFAULT FALSE,
   FilePathName VARCHAR(500)
 );
+-- The poll POS of each register type (PollPos.Settings.RegisterType's values).
+INSERT INTO PollPOS (PollPOSID, Title) VALUES (2, 'Breeze'), (3, 'NAXML');

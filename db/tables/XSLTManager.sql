@@ -15,3 +15,8 @@ CREATE TABLE XSLTManager (
   LimitPerFile INT NOT NULL DEFAULT 0,
   HighWatermark BIGINT
 );
+-- The POS price update exports (PriceUpdaterBreeze, PriceUpdaterNAXML name them by Name).
+INSERT INTO XSLTManager (XSLTManagerID, Name, Description, StoredProcedure, FileName) VALUES
+  (170000, 'BreezePriceUpdateExport', 'Breeze register product prices (CSV)', 'qryMMSXSLTExport_BreezePriceUpdate', 'BreezePrices<storeNum>_<yyyy><mm><dd><hh><min><ss>.csv'),
+  (170001, 'NAXMLPriceUpdateMTC', 'NAXML merchandise code maintenance', 'qryMMSXSLTExport_NAXMLPriceUpdateMTC', 'MTC<storeNum>_<yyyy><mm><dd><hh><min><ss>.xml'),
+  (170002, 'NAXMLPriceUpdateITT', 'NAXML item maintenance (prices)', 'qryMMSXSLTExport_NAXMLPriceUpdateITT', 'ITT<storeNum>_<yyyy><mm><dd><hh><min><ss>.xml');

@@ -17,6 +17,17 @@ Namespace Global.Brinofen.BusinessObjects
             FilePathName = MxDataUtility.TryGetValueFromReader(Of String)(reader, "FilePathName", Nothing)
         End Sub
 
+        ''' <summary>The poll POS settings of the register types.</summary>
+        Public Class Settings
+
+            ''' <summary>Register types; each value is the PollPOSID of that type's poll POS row.</summary>
+            Public Enum RegisterType
+                BREEZE = 2
+                NAXML = 3
+            End Enum
+
+        End Class
+
     End Class
 
 End Namespace

@@ -5,6 +5,8 @@ Namespace Global.Brinofen.BusinessObjects
         Public Property TaskID As Long
         Public Property TaskName As String
         Public Property ServerDirectory As String
+        ''' <summary>The folder on the store's machine that the task's files are sent to.</summary>
+        Public Property TargetDirectory As String
         Public Property QueueNumber As Integer
         Public Property DelaySeconds As Integer
         Public Property RetriesCount As Integer
@@ -27,6 +29,7 @@ Namespace Global.Brinofen.BusinessObjects
             DelaySeconds = CInt(reader("DelaySeconds"))
             RetriesCount = CInt(reader("RetriesCount"))
             RetryIntervalSeconds = CInt(reader("RetryIntervalSeconds"))
+            TargetDirectory = MMS.Utilities.MxDataUtility.TryGetValueFromReader(Of String)(reader, "TargetDirectory", Nothing)
         End Sub
 
     End Class

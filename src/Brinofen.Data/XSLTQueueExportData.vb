@@ -12,6 +12,10 @@ Namespace Global.Brinofen.Data
             Return DataUtility.ExecuteReader("qryMMSTaskXSLTExport_SelectByID", {New SqlParameter("@taskXSLTExportId", taskXSLTExportId)}, Nothing, transaction)
         End Function
 
+        Public Function qryMMSTaskXSLTExport_SelectByTaskName_Reader(ByVal taskName As String, Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader
+            Return DataUtility.ExecuteReader("qryMMSTaskXSLTExport_SelectByTaskName", {New SqlParameter("@taskName", taskName)}, Nothing, transaction)
+        End Function
+
         Public Function qryMMSTaskXSLTExportManager_ListByTaskXSLTExportID_Reader(ByVal taskXSLTExportId As Long, Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader
             Return DataUtility.ExecuteReader("qryMMSTaskXSLTExportManager_ListByTaskXSLTExportID", {New SqlParameter("@taskXSLTExportId", taskXSLTExportId)}, Nothing, transaction)
         End Function
