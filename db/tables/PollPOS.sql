@@ -5,3 +5,5 @@ CREATE TABLE IF NOT EXISTS PollPOS (
   FilePathName VARCHAR(500),
   RegisterType VARCHAR(50)
 );
+-- The poll POS of each register type (PollPos.Settings.RegisterType's values).
+INSERT INTO PollPOS (PollPOSID, Title) VALUES (2, 'Breeze'), (3, 'NAXML');
