@@ -71,7 +71,7 @@ Namespace Global.Brinofen.BusinessObjects
             IsDerived = ReadField(record, "IsDerived")
             DerivedItemOffset = ReadField(record, "DerivedItemOffset")
             TransactionSupplyOrderID = ReadField(record, "TransactionSupplyOrderID")
-            TransactionSalesOrderID = ReadField(record, "TransactionSalesOrderID")
+            TransactionSalesOrderID = ReadField(record, "TransactionSalesOrderID", Long.MinValue)
             Flags = ReadField(record, "Flags")
             If loadItem Then ActionItem = New ActionItem(record)
         End Sub

@@ -10,6 +10,7 @@ Namespace Global.Brinofen.BusinessObjects
         Public Property sStatus As String
         Public Property iTransaction_num As Integer
         Public Property iEntry_dt As DateTime
+        Public Property iRequired_dt As DateTime
 
         Public Sub New()
         End Sub
@@ -21,6 +22,7 @@ Namespace Global.Brinofen.BusinessObjects
             sStatus = MxDataUtility.TryGetValueFromReader(Of String)(reader, "sStatus", Nothing)
             iTransaction_num = MxDataUtility.TryGetValueFromReader(Of Integer)(reader, "iTransaction_num", Nothing)
             iEntry_dt = MxDataUtility.TryGetValueFromReader(Of DateTime)(reader, "iEntry_dt", Nothing)
+            iRequired_dt = MxDataUtility.TryGetValueFromReader(Of DateTime)(reader, "iRequired_dt", Nothing)
         End Sub
 
     End Class

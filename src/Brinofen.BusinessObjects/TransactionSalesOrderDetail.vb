@@ -12,6 +12,9 @@ Namespace Global.Brinofen.BusinessObjects
         Public Property mUnitPrice_amt As Decimal
         Public Property iTaxableFlag As Boolean
         Public Property fConversionRate As Decimal
+        Public Property ItemID As Long
+        Public Property VendorID As Long
+        Public Property VendorEntityItemID As Long
 
         Public Sub New()
         End Sub
@@ -25,6 +28,9 @@ Namespace Global.Brinofen.BusinessObjects
             mUnitPrice_amt = MxDataUtility.TryGetValueFromReader(Of Decimal)(reader, "mUnitPrice_amt", Nothing)
             iTaxableFlag = MxDataUtility.TryGetValueFromReader(Of Boolean)(reader, "iTaxableFlag", Nothing)
             fConversionRate = MxDataUtility.TryGetValueFromReader(Of Decimal)(reader, "fConversionRate", Nothing)
+            ItemID = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "ItemID", Nothing)
+            VendorID = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "VendorID", Nothing)
+            VendorEntityItemID = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "VendorEntityItemID", Nothing)
         End Sub
 
     End Class

@@ -38,7 +38,7 @@ Namespace Global.Brinofen.Data
             Optional ByVal tableName As String = "table0",
             Optional ByVal connection As SqlConnection = Nothing,
             Optional ByVal transaction As SqlTransaction = Nothing) As DataSet
-            Return DataUtility.ExecuteDataSet("qryMMSTransactionSalesOrder_GetByTransAction_Num", {New SqlParameter("@transaction_num", transaction_num)}, tableName, connection, transaction)
+            Return DataUtility.ExecuteDataSet("qryMMSTransactionSalesOrder_GetByTransAction_Num", {New SqlParameter("@tX_num", transaction_num)}, tableName, connection, transaction)
         End Function
 
         Public Shared Function qryMMSTransactionSalesOrder_GetByTransAction_Num_Reader(
@@ -146,6 +146,24 @@ Namespace Global.Brinofen.Data
                 New SqlParameter("@orderNote", orderNote),
                 New SqlParameter("@requiredDate", requiredDate),
                 New SqlParameter("@daysToCover", daysToCover),
+                New SqlParameter("@orderReference", orderReference)}, Nothing, transaction)
+        End Function
+
+        Public Shared Function qryMMSTransactionSalesOrder_UpdateAppliedCount(
+            ByVal entityID As Long,
+            ByVal id As Long,
+            Optional ByVal transaction As SqlTransaction = Nothing) As Integer
+            Return DataUtility.ExecuteNonQuery("qryMMSTransactionSalesOrder_UpdateAppliedCount", {New SqlParameter("@entityID", entityID), New SqlParameter("@id", id)}, Nothing, transaction)
+        End Function
+
+        Public Shared Function qryMMSTransactionSalesOrder_UpdateStatus(
+            ByVal id As Long,
+            ByVal status As String,
+            ByVal orderReference As String,
+            Optional ByVal transaction As SqlTransaction = Nothing) As Integer
+            Return DataUtility.ExecuteNonQuery("qryMMSTransactionSalesOrder_UpdateStatus", {
+                New SqlParameter("@id", id),
+                New SqlParameter("@status", status),
                 New SqlParameter("@orderReference", orderReference)}, Nothing, transaction)
         End Function
 

@@ -575,6 +575,13 @@ Namespace Global.Brinofen.Data
                 New SqlParameter("@transactionSalesOrderID", transactionSalesOrderID)}, Nothing, transaction)
         End Function
 
+        Public Shared Function qryMMSTransactionSupplyOrder_UpdateStatusType(
+            ByVal transactionSupplyOrderId As Long,
+            ByVal statusType As Integer,
+            Optional ByVal transaction As SqlTransaction = Nothing) As Integer
+            Return DataUtility.ExecuteNonQuery("qryMMSTransactionSupplyOrder_UpdateStatusType", {New SqlParameter("@transactionSupplyOrderId", transactionSupplyOrderId), New SqlParameter("@statusType", statusType)}, Nothing, transaction)
+        End Function
+
         Public Shared Function qryMMSTransactionSupplyOrder_UpdateInvoiceNumber(
             ByVal transactionSupplyOrderId As Long,
             ByVal invoiceNumber As String,

@@ -10,11 +10,20 @@ Public Class OrderService
         End Using
     End Function
 
-    ''' <summary>The trackers of the orders scheduled (by their workflow tasks) to be placed on the day.</summary>
+    ''' <summary>
+    ''' The trackers of the orders scheduled (by their workflow tasks) to be placed on the day, each
+    ''' with its order action item instance and item; a ScheduledOrderTrackerList, which callers sort.
+    ''' </summary>
     Public Shared Function GetScheduledOrdersForDay(ByVal day As Date) As ScheduledOrderTrackerCollection
+        Dim trackers As New ScheduledOrderTrackerList
         Using reader As IDataReader = OrderData.qryMMSScheduledOrderTracker_ListForDay_Reader(day.Date)
-            Return Data.RepositoryMapper.ReadList(Of ScheduledOrderTrackerCollection)(reader)
+            While reader.Read()
+                Dim instance As New ActionItemInstance(reader, True)
+                trackers.Add(New ScheduledOrderTracker With {.EntityID = instance.EntityID, .VendorID = instance.ActionItem.VendorID,
+                    .OrderCutoffMinutes = If(IsDBNull(reader("OrderCutoffMinutes")), Short.MinValue, CShort(reader("OrderCutoffMinutes"))), .Status = CInt(reader("TrackerStatus")), .OrderItemInstance = instance})
+            End While
         End Using
+        Return trackers
     End Function
 
     ''' <summary>The delivery tasks (RENVATECActionItemInstance) that fall on the day.</summary>

@@ -1,0 +1,16 @@
+CREATE TABLE IF NOT EXISTS ActionItem (
+  ActionItemID INT AUTO_INCREMENT PRIMARY KEY,
+  ActionTypeID INT NOT NULL DEFAULT 0,
+  EntityID BIGINT,
+  Title VARCHAR(200),
+  Description VARCHAR(1000),
+  Status INT NOT NULL DEFAULT 0,
+  OrderTypeID INT NOT NULL DEFAULT 0,
+  VendorID BIGINT NOT NULL DEFAULT 0,
+  OrderClassID INT NOT NULL DEFAULT 0,
+  OrderFrequency INT NOT NULL DEFAULT 0,
+  OrderRequiredOffset INT NOT NULL DEFAULT 0,
+  OrderCutoffMinutes INT,
+  VendorEntityStandardOrderID BIGINT NOT NULL DEFAULT 0,
+  DerivedItemOffset INT NOT NULL DEFAULT 0
+);

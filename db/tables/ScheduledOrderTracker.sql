@@ -1,0 +1,6 @@
+CREATE TABLE IF NOT EXISTS ScheduledOrderTracker (
+  ScheduledOrderTrackerID BIGINT AUTO_INCREMENT PRIMARY KEY,
+  ActionItemInstanceID INT NOT NULL,
+  OrderDate DATE NOT NULL,
+  Status INT NOT NULL DEFAULT 0
+);
