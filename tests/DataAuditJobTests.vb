@@ -43,4 +43,32 @@ Public Class DataAuditJobTests
         Assert.True(New SalesDaCheck With {.Range = New DateTimeRange(Date.UtcNow.Date.AddDays(1), Date.UtcNow.Date.AddDays(1))}.CheckStore(26003).IsSuccessful)
     End Sub
 
+    <Fact>
+    Public Sub PartialReceiveCheckListsEachReceivedOrderOfTheRangeWithAShortLineOnce()
+        Sql("DELETE d FROM TransactionSupplyOrderDetail d JOIN TransactionSupplyOrder o USING (iTransaction_num) WHERE o.EntityID = 26004; DELETE FROM TransactionSupplyOrder WHERE EntityID = 26004;" &
+            "INSERT INTO TransactionSupplyOrder (iTransaction_num, EntityID, sVendor_cd, iEntry_dt, iApply_dt, sStatus) VALUES (260010, 26004, 'V', '2026-12-08', '2026-12-09', 'Received'), (260011, 26004, 'V', '2026-12-01', '2026-12-02', 'Received');" &
+            "INSERT INTO TransactionSupplyOrderDetail (iTransaction_num, ItemID, fOrdered_qty, fShipped_qty) VALUES (260010, 260001, 5, 2), (260010, 260002, 4, 1), (260010, 260003, 3, 3), (260011, 260001, 5, 0)")
+        Dim check As New PartialOrderReceiveDaCheck With {.Range = New DateTimeRange(#12/7/2026#, #12/13/2026#)}
+        Dim result = check.CheckStore(26004)
+        Assert.False(result.IsSuccessful)
+        Assert.Equal({"260010"}, DirectCast(result.Data, List(Of KeyValuePair(Of Object, Object))).Select(Function(pair) pair.Value))
+        Sql("UPDATE TransactionSupplyOrderDetail SET fShipped_qty = fOrdered_qty WHERE iTransaction_num = 260010")
+        Assert.True(check.CheckStore(26004).IsSuccessful)
+    End Sub
+
+    <Fact>
+    Public Sub StockCountVarianceCheckListsTheDaysActualCountWhoseVarianceIsOverTheStoresTolerance()
+        Sql("DELETE FROM ConfigurationSetting WHERE ConfigurationEnum = 66; INSERT INTO ConfigurationSetting (ConfigurationSettingID, ConfigurationEnum, Value) VALUES (260001, 66, '20');" &
+            "DELETE FROM MXDay WHERE EntityID = 26005; INSERT INTO MXDay (EntityID, DayOpen, DayClose, CalendarDay, Title, DayType) VALUES (26005, '2026-12-09 06:00', '2026-12-10 05:59:59', '2026-12-09', 'Wed', 0), (26005, '2026-12-10 06:00', '2026-12-11 05:59:59', '2026-12-10', 'Thu', 0);" &
+            "DELETE d FROM TransactionStockCountLocationDetail d JOIN TransactionStockCountLocation l USING (TransactionStockCountLocationID) WHERE l.EntityID = 26005; DELETE FROM TransactionStockCountLocation WHERE EntityID = 26005; DELETE FROM InventoryTransaction WHERE EntityID = 26005;" &
+            "INSERT INTO TransactionStockCountLocation (TransactionStockCountLocationID, EntityID, StockCountName, StockCountTypeID, Status, ApplyDate) VALUES (260020, 26005, 'Wednesday close', 0, 'Applied', '2026-12-09 22:00');" &
+            "INSERT INTO TransactionStockCountLocationDetail (TransactionStockCountLocationID, ItemID, StockCount) VALUES (260020, 260001, 15);" &
+            "INSERT INTO InventoryTransaction (EntityID, ItemID, TransactionTime, TransactionType, Quantity, InventoryQty) VALUES (26005, 260001, '2026-12-09 22:00', 'StockCount', 5, 15)")
+        Dim result = New StockCountVarianceDaCheck With {.Range = New DateTimeRange(#12/9/2026#, #12/9/2026#)}.CheckStore(26005)
+        Assert.False(result.IsSuccessful)
+        Dim count = DirectCast(DirectCast(result.Data, List(Of KeyValuePair(Of Object, Object))).Single().Value, KeyValuePair(Of Object, Object))
+        Assert.Equal({"Wednesday close", "260020"}, {count.Key, count.Value.ToString()})
+        Assert.True(New StockCountVarianceDaCheck With {.Range = New DateTimeRange(#12/10/2026#, #12/10/2026#)}.CheckStore(26005).IsSuccessful)
+    End Sub
+
 End Class
