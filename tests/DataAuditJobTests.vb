@@ -71,4 +71,32 @@ Public Class DataAuditJobTests
         Assert.True(New StockCountVarianceDaCheck With {.Range = New DateTimeRange(#12/10/2026#, #12/10/2026#)}.CheckStore(26005).IsSuccessful)
     End Sub
 
+    <Fact>
+    Public Sub FoodCostIsTheCostOfTheConfiguredGroupsSalesUsageOverNetSales()
+        Sql("DELETE FROM ConfigurationSetting WHERE ConfigurationEnum IN (39, 40); INSERT INTO ConfigurationSetting (ConfigurationSettingID, ConfigurationEnum, Value) VALUES (260002, 39, '260101|260102'), (260003, 40, '0');" &
+            "DELETE FROM MXDay WHERE EntityID = 26006; INSERT INTO MXDay (EntityID, DayOpen, DayClose, CalendarDay, Title, DayType) VALUES (26006, '2026-12-09 06:00', '2026-12-10 05:59:59', '2026-12-09', 'Wed', 0);" &
+            "REPLACE INTO Item (ItemID, ItemCode, ItemGroupID) VALUES (260001, 'DA260001', 260101), (260002, 'DA260002', 260103);" &
+            "DELETE FROM InventoryTransaction WHERE EntityID = 26006; INSERT INTO InventoryTransaction (EntityID, ItemID, TransactionTime, TransactionType, Cost) VALUES (26006, 260001, '2026-12-09 12:00', 'Sale', 30), (26006, 260001, '2026-12-10 07:00', 'Sale', 99), (26006, 260002, '2026-12-09 12:00', 'Sale', 50);" &
+            "DELETE FROM TransactionCashDetail WHERE EntityID = 26006; INSERT INTO TransactionCashDetail (EntityID, TransactionDate, Terminal, SubAccount) VALUES (26006, '2026-12-09', 220, 20)")
+        ServiceCache.ClearAll(False) ' the group settings are read afresh
+        Dim check = IoC.Resolve(Of FoodCostDaCheck)()
+        check.Range = New DateTimeRange(#12/9/2026#, #12/9/2026#)
+        Dim result = check.CheckStore(26006)
+        Assert.Equal(15D, CDec(result.Value))
+        Assert.Equal(" 15.00%", result.DisplayValue)
+    End Sub
+
+    <Fact>
+    Public Sub PackagingCostOfEachStoreOfAListIsItsSubGroupsSalesUsageOverNetSales()
+        Sql("DELETE FROM ConfigurationSetting WHERE ConfigurationEnum IN (51, 40); INSERT INTO ConfigurationSetting (ConfigurationSettingID, ConfigurationEnum, Value) VALUES (260004, 51, '260201'), (260003, 40, '1');" &
+            "REPLACE INTO Item (ItemID, ItemCode, ItemGroupID, ItemSubGroupID) VALUES (260003, 'DA260003', 260101, 260201), (260004, 'DA260004', 260201, 260202);" &
+            "DELETE FROM InventoryTransaction WHERE EntityID IN (26007, 26008); INSERT INTO InventoryTransaction (EntityID, ItemID, TransactionTime, TransactionType, Cost) VALUES (26007, 260003, '2026-12-09 12:00', 'Sale', 8), (26007, 260004, '2026-12-09 12:00', 'Sale', 50), (26008, 260003, '2026-12-11 12:00', 'Sale', 9);" &
+            "DELETE FROM TransactionCashDetail WHERE EntityID IN (26007, 26008); INSERT INTO TransactionCashDetail (EntityID, TransactionDate, Terminal, SubAccount) VALUES (26007, '2026-12-09', 100, 0), (26008, '2026-12-09', 100, 0)")
+        ServiceCache.ClearAll(False) ' the group settings are read afresh
+        Dim check = IoC.Resolve(Of PackagingCostPercentDaCheck)()
+        check.Range = New DateTimeRange(#12/9/2026#, #12/9/2026#)
+        Dim results = check.CheckStoreList(New List(Of Long) From {26007, 26008})
+        Assert.Equal({"  8.00%", "  0.00%"}, results.Select(Function(r) r.DisplayValue))
+    End Sub
+
 End Class
