@@ -76,7 +76,7 @@ Public Class DataAuditJobTests
         Sql("DELETE FROM ConfigurationSetting WHERE ConfigurationEnum IN (39, 40); INSERT INTO ConfigurationSetting (ConfigurationSettingID, ConfigurationEnum, Value) VALUES (260002, 39, '260101|260102'), (260003, 40, '0');" &
             "DELETE FROM MXDay WHERE EntityID = 26006; INSERT INTO MXDay (EntityID, DayOpen, DayClose, CalendarDay, Title, DayType) VALUES (26006, '2026-12-09 06:00', '2026-12-10 05:59:59', '2026-12-09', 'Wed', 0);" &
             "REPLACE INTO Item (ItemID, ItemCode, ItemGroupID) VALUES (260001, 'DA260001', 260101), (260002, 'DA260002', 260103);" &
-            "DELETE FROM InventoryTransaction WHERE EntityID = 26006; INSERT INTO InventoryTransaction (EntityID, ItemID, TransactionTime, TransactionType, Cost) VALUES (26006, 260001, '2026-12-09 12:00', 'Sale', 30), (26006, 260001, '2026-12-10 07:00', 'Sale', 99), (26006, 260002, '2026-12-09 12:00', 'Sale', 50);" &
+            "DELETE FROM TransactionItem WHERE EntityID = 26006; INSERT INTO TransactionItem (EntityID, ItemID, TransactionTime, InventoryCost) VALUES (26006, 260001, '2026-12-09 12:00', 30), (26006, 260001, '2026-12-10 07:00', 99), (26006, 260002, '2026-12-09 12:00', 50);" &
             "DELETE FROM TransactionCashDetail WHERE EntityID = 26006; INSERT INTO TransactionCashDetail (EntityID, TransactionDate, Terminal, SubAccount) VALUES (26006, '2026-12-09', 220, 20)")
         ServiceCache.ClearAll(False) ' the group settings are read afresh
         Dim check = IoC.Resolve(Of FoodCostDaCheck)()
@@ -90,13 +90,50 @@ Public Class DataAuditJobTests
     Public Sub PackagingCostOfEachStoreOfAListIsItsSubGroupsSalesUsageOverNetSales()
         Sql("DELETE FROM ConfigurationSetting WHERE ConfigurationEnum IN (51, 40); INSERT INTO ConfigurationSetting (ConfigurationSettingID, ConfigurationEnum, Value) VALUES (260004, 51, '260201'), (260003, 40, '1');" &
             "REPLACE INTO Item (ItemID, ItemCode, ItemGroupID, ItemSubGroupID) VALUES (260003, 'DA260003', 260101, 260201), (260004, 'DA260004', 260201, 260202);" &
-            "DELETE FROM InventoryTransaction WHERE EntityID IN (26007, 26008); INSERT INTO InventoryTransaction (EntityID, ItemID, TransactionTime, TransactionType, Cost) VALUES (26007, 260003, '2026-12-09 12:00', 'Sale', 8), (26007, 260004, '2026-12-09 12:00', 'Sale', 50), (26008, 260003, '2026-12-11 12:00', 'Sale', 9);" &
+            "DELETE FROM TransactionItem WHERE EntityID IN (26007, 26008); INSERT INTO TransactionItem (EntityID, ItemID, TransactionTime, InventoryCost) VALUES (26007, 260003, '2026-12-09 12:00', 8), (26007, 260004, '2026-12-09 12:00', 50), (26008, 260003, '2026-12-11 12:00', 9);" &
             "DELETE FROM TransactionCashDetail WHERE EntityID IN (26007, 26008); INSERT INTO TransactionCashDetail (EntityID, TransactionDate, Terminal, SubAccount) VALUES (26007, '2026-12-09', 100, 0), (26008, '2026-12-09', 100, 0)")
         ServiceCache.ClearAll(False) ' the group settings are read afresh
         Dim check = IoC.Resolve(Of PackagingCostPercentDaCheck)()
         check.Range = New DateTimeRange(#12/9/2026#, #12/9/2026#)
         Dim results = check.CheckStoreList(New List(Of Long) From {26007, 26008})
         Assert.Equal({"  8.00%", "  0.00%"}, results.Select(Function(r) r.DisplayValue))
+    End Sub
+
+    ' Store 26009 over 9-10 December: a cost budget of 3% in all, net sales 200, POS stock cost 30 of the food group against a theoretical usage cost of 25: an actual gap of 2.5%.
+    Private Shared Sub SeedGap(ByVal gapTargetThreshold As Integer)
+        Sql($"DELETE FROM ConfigurationSetting WHERE ConfigurationEnum IN (41, 42, 43, 44); INSERT INTO ConfigurationSetting (ConfigurationSettingID, ConfigurationEnum, Value) VALUES (260005, 41, '{gapTargetThreshold}'), (260006, 42, '260301'), (260007, 43, ''), (260008, 44, '0');" &
+            "DELETE FROM MXDay WHERE EntityID = 26009; INSERT INTO MXDay (EntityID, DayOpen, DayClose, CalendarDay, Title, DayType) VALUES (26009, '2026-12-09 06:00', '2026-12-10 05:59:59', '2026-12-09', 'Wed', 0), (26009, '2026-12-10 06:00', '2026-12-11 05:59:59', '2026-12-10', 'Thu', 0);" &
+            "DELETE FROM TransactionBudgetDetail WHERE EntityID = 26009; INSERT INTO TransactionBudgetDetail (EntityID, BudgetType, BudgetDate, Budget) VALUES (26009, 'Cost', '2026-12-09', 1.5), (26009, 'Cost', '2026-12-10', 1.5), (26009, 'Sales', '2026-12-10', 900);" &
+            "REPLACE INTO Item (ItemID, ItemCode, ItemGroupID) VALUES (260005, 'DA260005', 260301);" &
+            "DELETE FROM TransactionItem WHERE EntityID = 26009; INSERT INTO TransactionItem (EntityID, ItemID, TransactionTime, InventoryCost) VALUES (26009, 260005, '2026-12-10 12:00', 30);" &
+            "DELETE FROM InventoryTransaction WHERE EntityID = 26009; INSERT INTO InventoryTransaction (EntityID, ItemID, TransactionTime, TransactionType, Cost) VALUES (26009, 260005, '2026-12-10 12:00', 'Sale', 25);" &
+            "DELETE FROM TransactionCashDetail WHERE EntityID = 26009; INSERT INTO TransactionCashDetail (EntityID, TransactionDate, Terminal, SubAccount) VALUES (26009, '2026-12-10', 200, 0)")
+        ServiceCache.ClearAll(False) ' the gap settings are read afresh
+    End Sub
+
+    <Fact>
+    Public Sub GapActualCheckPassesOnlyWithinTheThresholdAroundTheTargetAndAnActualCountSuspendsADay()
+        SeedGap(1)
+        Dim check As New GapActualDaCheck With {.Range = New DateTimeRange(#12/9/2026#, #12/10/2026#)}
+        Dim result = check.CheckStore(26009)
+        Assert.Equal({"  2.50%", "  3.00"}, {result.DisplayValue, result.DisplayTarget})
+        Assert.True(result.IsSuccessful)
+        SeedGap(0)
+        Assert.False(check.CheckStore(26009).IsSuccessful)
+        Sql("DELETE FROM TransactionStockCountLocation WHERE EntityID = 26009; INSERT INTO TransactionStockCountLocation (EntityID, StockCountName, StockCountTypeID, Status, ApplyDate) VALUES (26009, 'Thursday', 0, 'Applied', '2026-12-10 22:00')")
+        check.Range = New DateTimeRange(#12/10/2026#, #12/10/2026#)
+        Assert.True(check.CheckStore(26009).IsSuspended)
+    End Sub
+
+    <Fact>
+    Public Sub GapTargetCheckFailsWhenTheActualGapIsOutsideTheTarget()
+        SeedGap(1)
+        Dim check As New GapTargetDaCheck With {.Range = New DateTimeRange(#12/9/2026#, #12/10/2026#)}
+        Dim result = check.CheckStore(26009)
+        Assert.Equal("+/-   3.00%", result.DisplayValue)
+        Assert.True(result.IsSuccessful)
+        Sql("UPDATE TransactionBudgetDetail SET Budget = 1 WHERE EntityID = 26009 AND BudgetType = 'Cost'")
+        Assert.False(check.CheckStore(26009).IsSuccessful)
     End Sub
 
 End Class

@@ -1,0 +1,8 @@
+CREATE TABLE TransactionBudgetDetail (
+  TransactionBudgetDetailID BIGINT AUTO_INCREMENT PRIMARY KEY,
+  EntityID BIGINT NOT NULL,
+  BudgetType VARCHAR(20) NOT NULL,
+  BudgetDate DATETIME NOT NULL,
+  Budget DECIMAL(19,4) NOT NULL DEFAULT 0,
+  Comment VARCHAR(1000)
+);
