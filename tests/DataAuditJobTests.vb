@@ -136,4 +136,15 @@ Public Class DataAuditJobTests
         Assert.False(check.CheckStore(26009).IsSuccessful)
     End Sub
 
+    <Fact>
+    Public Sub OrderReceiveCheckListsTheReceivedOrdersOfTheRangeStillWithoutAnInvoice()
+        Sql("DELETE FROM TransactionSupplyOrder WHERE EntityID = 26010;" &
+            "INSERT INTO TransactionSupplyOrder (iTransaction_num, EntityID, sVendor_cd, iEntry_dt, iApply_dt, sStatus, InvoiceNumber) VALUES (260030, 26010, 'V', '2026-12-08', '2026-12-09', 'Received', NULL), (260031, 26010, 'V', '2026-12-08', '2026-12-09', 'Received', 'INV-1')")
+        Dim check As New OrderReceiveDaCheck With {.Range = New DateTimeRange(#12/7/2026#, #12/13/2026#)}
+        Dim result = check.CheckStore(26010)
+        Assert.False(result.IsSuccessful)
+        Assert.Equal(DaActionItemEnum.ReceivingVerification, result.ActionItem.ActionValue)
+        Assert.Equal({"260030"}, DirectCast(result.Data, List(Of KeyValuePair(Of Object, Object))).Select(Function(pair) pair.Value))
+    End Sub
+
 End Class
