@@ -1,6 +1,7 @@
 Imports Brinofen.BusinessObjects
 Imports Brinofen.Common
 Imports Brinofen.Services.Interfaces
+Imports RENVATEC.Utilities
 
 ' Jobs of the business (trading) days, day rules, POS days and shifts, day and shift markers and period close (J49-J56);
 ' seeded ids: entities 11000-11999, others 110000-119999.
@@ -101,6 +102,55 @@ Public Class BusinessDayJobTests
         Assert.True(DayShiftMarkerService.OpenCashierShift(11006, 7, "Ann", 2, #3/9/2026 8:00:00 AM#, 1, "Shift 1", "", "POS", #3/9/2026#, True) > 0)
         Assert.Equal(0L, DayShiftMarkerService.OpenCashierShift(11006, 7, "Ann", 2, #3/9/2026 8:00:00 AM#, 1, "Shift 1", "", "POS", #3/9/2026#, True))
         Assert.Equal(1L, CLng(Sql("SELECT COUNT(*) FROM MXShift WHERE EntityID = 11006")))
+    End Sub
+
+    <Fact>
+    Public Sub DaysAndShiftsAreRebuiltFromTheDayAndShiftMarkers()
+        Sql("DELETE FROM MXDayRules WHERE EntityID = 11007; DELETE FROM MXDayShiftMarker WHERE EntityID = 11007; DELETE s FROM MXDayShift s JOIN MXDay d ON d.MXDayID = s.MXDayID WHERE d.EntityID = 11007; DELETE FROM MXDay WHERE EntityID = 11007;" &
+            "INSERT INTO MXDayRules (EntityID, Type, CalendarDayRule, ShiftNames, MaxShiftsPerDay, MarkerType) VALUES (11007, 1, 4, 'AM,PM', 2, 0);" &
+            "INSERT INTO MXDayShiftMarker (MarkerType, EntityID, Description, MarkerDateTime, Source) VALUES (0, 11007, 'Close', '2026-03-09 06:00', 'POS'), (1, 11007, 'Lunch', '2026-03-09 14:00', 'POS'), " &
+            "(0, 11007, 'Close', '2026-03-10 06:00', 'POS'), (0, 11007, 'Close', '2026-03-11 06:00', 'POS')")
+        DayShiftMarkerService.RebuildDaysAndShiftsForEntity(11007, #3/9/2026#, #3/11/2026 12:00:00 PM#)
+        Assert.Equal("2026-03-09 06:00 2026-03-10 06:00", Sql("SELECT CONCAT(DATE_FORMAT(DayOpen, '%Y-%m-%d %H:%i'), ' ', DATE_FORMAT(DayClose, '%Y-%m-%d %H:%i')) FROM MXDay WHERE EntityID = 11007 AND CalendarDay = '2026-03-09'"))
+        Assert.Equal("1 06:00-14:00;2 14:00-06:00", Sql("SELECT GROUP_CONCAT(CONCAT(s.ShiftNumber, ' ', DATE_FORMAT(s.ShiftOpen, '%H:%i'), '-', DATE_FORMAT(s.ShiftClose, '%H:%i')) ORDER BY s.ShiftNumber SEPARATOR ';') " &
+            "FROM MXDayShift s JOIN MXDay d ON d.MXDayID = s.MXDayID WHERE d.EntityID = 11007 AND d.CalendarDay = '2026-03-09'"))
+        Assert.Equal(1L, CLng(Sql("SELECT COUNT(*) FROM MXDay WHERE EntityID = 11007 AND CalendarDay = '2026-03-10' AND DayOpen = '2026-03-10 06:00'")))
+    End Sub
+
+    <Fact>
+    Public Sub WorkflowDayCloseAddsANextBusinessDayMarker()
+        Sql("DELETE FROM MXDayRules WHERE EntityID = 11008; DELETE FROM MXDayShiftMarker WHERE EntityID = 11008; DELETE FROM MXDay WHERE EntityID = 11008;" &
+            "INSERT INTO MXDay (EntityID, DayOpen, DayClose, CalendarDay, Title, DayType) VALUES (11008, '2026-03-09 06:00', '2026-03-10 05:59:59', '2026-03-09', 'Mon', 0)")
+        Assert.Equal(CInt(ActivityCompletionStatusType.SuccessForward), DayShiftMarkerService.WorkFlowEndOfDayMarker(11008, #3/9/2026 10:00:00 PM#))
+        Assert.Equal("4 WorkflowDayClose 2026-03-09", Sql("SELECT CONCAT(MarkerType, ' ', Description, ' ', DATE_FORMAT(PosCalendarDay, '%Y-%m-%d')) FROM MXDayShiftMarker WHERE EntityID = 11008"))
+    End Sub
+
+    <Fact>
+    Public Sub MarkerRequestWithoutABusinessDateIsRefused()
+        Dim request As New MarkerRequestDocument()
+        request.LoadXml("<request operation='GetData'><selection EntityId='11008'/></request>")
+        Dim response = DayShiftMarkerService.ProcessDayShiftMarkerRequest(request)
+        Assert.False(response.Success)
+        Assert.Equal("Error in selection arguments", response.Message)
+    End Sub
+
+    <Fact>
+    Public Sub PeriodClosesForItsModuleAfterItsDependencyAndALockedMonthIsReported()
+        Sql("DELETE FROM MXModuleDependency WHERE MxModuleID = 110001; DELETE FROM PeriodCloseMXModule WHERE EntityID = 11010; DELETE FROM EntityMxModule WHERE EntityID = 11010; DELETE FROM PeriodClose WHERE EntityID = 11010;" &
+            "INSERT INTO EntityMxModule (EntityID, MxModuleID, CloseType) VALUES (11010, 110001, 1); INSERT INTO PeriodCloseMXModule (EntityID, MxModuleID, CurrentOpenDay, Status) VALUES (11010, 110001, '2026-03-09', 1);" &
+            "INSERT INTO PeriodClose (EntityID, ModuleId, CalendarDay, LockedBy) VALUES (11010, 1, '2026-02-10', 'Manager')")
+        Assert.Equal(1, PeriodCloseService.InsertMxModuleDependency(CType(110001, MxModule.MXModuleType), CType(110002, MxModule.MXModuleType)))
+        PeriodCloseService.CloseThePeriod(11010, CType(110001, MxModule.MXModuleType), #3/9/2026#)
+        Assert.Equal("110001 2026-03-09 0;110001 2026-03-10 1;110002 2026-03-09 1", Sql("SELECT GROUP_CONCAT(CONCAT(MxModuleID, ' ', DATE_FORMAT(CurrentOpenDay, '%Y-%m-%d'), ' ', Status) ORDER BY MxModuleID, CurrentOpenDay SEPARATOR ';') FROM PeriodCloseMXModule WHERE EntityID = 11010"))
+        Dim periods As New PeriodCloseService(New PeriodCloseConfig())
+        Assert.True(periods.IsTimeInPeriodLockedOrClosed(11010, #2/20/2026 10:00:00 AM#))
+        Assert.False(periods.IsTimeInPeriodLockedOrClosed(11010, #3/20/2026 10:00:00 AM#))
+    End Sub
+
+    <Fact>
+    Public Sub PeriodWithoutAnOpenDayCannotBeClosed()
+        Sql("DELETE FROM PeriodCloseMXModule WHERE EntityID = 11011")
+        Assert.Throws(Of MxPeriodCloseException)(Sub() PeriodCloseService.CloseThePeriod(11011, CType(110001, MxModule.MXModuleType), #3/9/2026#))
     End Sub
 
 End Class

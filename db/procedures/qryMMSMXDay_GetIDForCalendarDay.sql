@@ -1,2 +1,2 @@
 CREATE PROCEDURE qryMMSMXDay_GetIDForCalendarDay(IN entityID BIGINT, IN calendarDay DATETIME, OUT mxDayID BIGINT)
-SELECT d.MXDayID INTO mxDayID FROM MXDay d WHERE d.EntityID = entityID AND d.CalendarDay = DATE(calendarDay) ORDER BY d.DayOpen LIMIT 1;
+SET mxDayID = (SELECT d.MXDayID FROM MXDay d WHERE d.EntityID = entityID AND d.CalendarDay = DATE(calendarDay) ORDER BY d.DayOpen LIMIT 1);

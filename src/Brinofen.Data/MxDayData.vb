@@ -180,16 +180,19 @@ Namespace Global.Brinofen.Data
             ByVal CalendarDay As DateTime,
             ByVal Title As Object,
             ByVal DayType As Object,
-            ByVal MXDayID As Object,
+            ByRef MXDayID As Long,
             Optional ByVal transaction As SqlTransaction = Nothing) As Integer
-            Return DataUtility.ExecuteNonQuery("qryMMSMXDay_Insert", {
+            Dim MXDayIDParameter As New SqlParameter("@MXDayID", MXDayID) With {.Direction = ParameterDirection.Output}
+            Dim result As Integer = DataUtility.ExecuteNonQuery("qryMMSMXDay_Insert", {
                 New SqlParameter("@EntityID", EntityID),
                 New SqlParameter("@DayOpen", DayOpen),
                 New SqlParameter("@DayClose", DayClose),
                 New SqlParameter("@CalendarDay", CalendarDay),
                 New SqlParameter("@Title", Title),
                 New SqlParameter("@DayType", DayType),
-                New SqlParameter("@MXDayID", MXDayID)}, Nothing, transaction)
+                MXDayIDParameter}, Nothing, transaction)
+            MXDayID = If(IsDBNull(MXDayIDParameter.Value), Nothing, MXDayIDParameter.Value)
+            Return result
         End Function
 
         Public Shared Function qryMMSMXDay_ListAllByCalendarDay(
@@ -358,9 +361,10 @@ Namespace Global.Brinofen.Data
             ByVal RegisterID As Object,
             ByVal ClerkID As Object,
             ByVal ClerkName As Object,
-            ByVal MXDayShiftID As Object,
+            ByRef MXDayShiftID As Long,
             Optional ByVal transaction As SqlTransaction = Nothing) As Integer
-            Return DataUtility.ExecuteNonQuery("qryMMSMXDayShift_Insert", {
+            Dim MXDayShiftIDParameter As New SqlParameter("@MXDayShiftID", MXDayShiftID) With {.Direction = ParameterDirection.Output}
+            Dim result As Integer = DataUtility.ExecuteNonQuery("qryMMSMXDayShift_Insert", {
                 New SqlParameter("@MXDayID", MXDayID),
                 New SqlParameter("@ShiftType", ShiftType),
                 New SqlParameter("@ShiftNumber", ShiftNumber),
@@ -375,7 +379,9 @@ Namespace Global.Brinofen.Data
                 New SqlParameter("@RegisterID", RegisterID),
                 New SqlParameter("@ClerkID", ClerkID),
                 New SqlParameter("@ClerkName", ClerkName),
-                New SqlParameter("@MXDayShiftID", MXDayShiftID)}, Nothing, transaction)
+                MXDayShiftIDParameter}, Nothing, transaction)
+            MXDayShiftID = If(IsDBNull(MXDayShiftIDParameter.Value), Nothing, MXDayShiftIDParameter.Value)
+            Return result
         End Function
 
         Public Shared Function qryMMSMXDayShift_ListByEntityDates_Reader(
@@ -408,9 +414,12 @@ Namespace Global.Brinofen.Data
 
         Public Shared Function qryMMSMXDayShiftMarker_GetLastDayMarkerDate(
             ByVal entityID As Long,
-            ByVal lastDayMarkerDate As DateTime,
+            ByRef lastDayMarkerDate As DateTime,
             Optional ByVal transaction As SqlTransaction = Nothing) As Integer
-            Return DataUtility.ExecuteNonQuery("qryMMSMXDayShiftMarker_GetLastDayMarkerDate", {New SqlParameter("@entityID", entityID), New SqlParameter("@lastDayMarkerDate", lastDayMarkerDate)}, Nothing, transaction)
+            Dim lastDayMarkerDateParameter As New SqlParameter("@lastDayMarkerDate", lastDayMarkerDate) With {.Direction = ParameterDirection.Output}
+            Dim result As Integer = DataUtility.ExecuteNonQuery("qryMMSMXDayShiftMarker_GetLastDayMarkerDate", {New SqlParameter("@entityID", entityID), lastDayMarkerDateParameter}, Nothing, transaction)
+            If Not IsDBNull(lastDayMarkerDateParameter.Value) Then lastDayMarkerDate = CDate(lastDayMarkerDateParameter.Value)
+            Return result
         End Function
 
         Public Shared Function qryMMSMXDayShiftMarker_InjectEndOfDay(
@@ -430,9 +439,10 @@ Namespace Global.Brinofen.Data
             ByVal RegisterID As Object,
             ByVal MinutesExclusionRange As Object,
             ByVal DayType As Object,
-            ByVal mxDayShiftMarkerId As Object,
+            ByRef mxDayShiftMarkerId As Long,
             Optional ByVal transaction As SqlTransaction = Nothing) As Integer
-            Return DataUtility.ExecuteNonQuery("qryMMSMXDayShiftMarker_Insert", {
+            Dim mxDayShiftMarkerIdParameter As New SqlParameter("@mxDayShiftMarkerId", mxDayShiftMarkerId) With {.Direction = ParameterDirection.Output}
+            Dim result As Integer = DataUtility.ExecuteNonQuery("qryMMSMXDayShiftMarker_Insert", {
                 New SqlParameter("@MarkerType", MarkerType),
                 New SqlParameter("@EntityID", EntityID),
                 New SqlParameter("@Description", Description),
@@ -442,7 +452,9 @@ Namespace Global.Brinofen.Data
                 New SqlParameter("@RegisterID", RegisterID),
                 New SqlParameter("@MinutesExclusionRange", MinutesExclusionRange),
                 New SqlParameter("@DayType", DayType),
-                New SqlParameter("@mxDayShiftMarkerId", mxDayShiftMarkerId)}, Nothing, transaction)
+                mxDayShiftMarkerIdParameter}, Nothing, transaction)
+            mxDayShiftMarkerId = If(IsDBNull(mxDayShiftMarkerIdParameter.Value), Nothing, mxDayShiftMarkerIdParameter.Value)
+            Return result
         End Function
 
         Public Shared Function qryMMSMXDayShiftMarker_ListByEntityDates_Reader(

@@ -1,0 +1,2 @@
+CREATE PROCEDURE qryMMSMXDayShiftMarker_ListMarkerTypeByEntityDates(IN entityID BIGINT, IN startDate DATETIME, IN endDate DATETIME, IN markerType TINYINT UNSIGNED)
+SELECT m.MXDayShiftMarkerID, m.MarkerType, m.EntityID, m.Description, m.MarkerDateTime, m.PosCalendarDay, m.Source, m.RegisterID, m.DayType FROM MXDayShiftMarker m WHERE m.EntityID = entityID AND m.MarkerType = markerType AND m.MarkerDateTime BETWEEN startDate AND endDate ORDER BY m.MarkerDateTime;

@@ -1,0 +1,7 @@
+DELIMITER //
+CREATE PROCEDURE qryMMSMXDay_Insert(IN EntityID BIGINT, IN DayOpen DATETIME, IN DayClose DATETIME, IN CalendarDay DATETIME, IN Title VARCHAR(100), IN DayType TINYINT UNSIGNED, OUT MXDayID BIGINT)
+BEGIN
+  INSERT INTO MXDay (EntityID, DayOpen, DayClose, CalendarDay, Title, DayType) VALUES (EntityID, DayOpen, DayClose, DATE(CalendarDay), Title, COALESCE(DayType, 0));
+  SET MXDayID = LAST_INSERT_ID();
+END//
+DELIMITER ;

@@ -1,0 +1,2 @@
+CREATE PROCEDURE qryMMSMXModuleDependency_Delete(IN mxModuleID INT, IN dependentMxModuleID INT)
+DELETE d FROM MXModuleDependency d WHERE d.MxModuleID = mxModuleID AND d.DependentMxModuleID = dependentMxModuleID;

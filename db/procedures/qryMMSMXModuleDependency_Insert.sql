@@ -1,0 +1,2 @@
+CREATE PROCEDURE qryMMSMXModuleDependency_Insert(IN mxModuleID INT, IN dependentMxModuleID INT)
+INSERT IGNORE INTO MXModuleDependency (MxModuleID, DependentMxModuleID) VALUES (mxModuleID, dependentMxModuleID);

@@ -1,0 +1,6 @@
+CREATE TABLE EntityMxModule (
+  EntityID BIGINT NOT NULL,
+  MxModuleID BIGINT NOT NULL,
+  CloseType INT NOT NULL DEFAULT 1,
+  PRIMARY KEY (EntityID, MxModuleID)
+);

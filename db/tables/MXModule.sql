@@ -1,0 +1,4 @@
+CREATE TABLE MXModule (
+  MxModuleID INT PRIMARY KEY,
+  MxModuleName VARCHAR(100)
+);

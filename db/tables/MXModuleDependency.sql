@@ -1,0 +1,5 @@
+CREATE TABLE MXModuleDependency (
+  MxModuleID INT NOT NULL,
+  DependentMxModuleID INT NOT NULL,
+  PRIMARY KEY (MxModuleID, DependentMxModuleID)
+);

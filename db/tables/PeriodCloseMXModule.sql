@@ -1,0 +1,8 @@
+CREATE TABLE PeriodCloseMXModule (
+  PeriodCloseMXModuleID BIGINT AUTO_INCREMENT PRIMARY KEY,
+  EntityID BIGINT NOT NULL,
+  MxModuleID BIGINT NOT NULL,
+  CurrentOpenDay DATETIME NOT NULL,
+  Status INT NOT NULL,
+  UpdatedUtc DATETIME
+);
