@@ -4,16 +4,16 @@ Namespace Global.Brinofen.BusinessObjects
     Public Class IntegralAuthorization
 
         Public Property token As String
-        Public Property companyID As Long
-        Public Property divisionID As Long
-        Public Property departmentID As Long
-        Public Property employeeID As Long
+        Public Property companyID As String
+        Public Property divisionID As String
+        Public Property departmentID As String
+        Public Property employeeID As String
         Public Property employeePassword As String
 
         Public Sub New()
         End Sub
 
-        Public Sub New(ByVal token As Guid, ByVal companyID As Long, ByVal divisionID As Long, ByVal departmentID As Long, ByVal employeeID As Long, ByVal employeePassword As String)
+        Public Sub New(ByVal token As Guid, ByVal companyID As String, ByVal divisionID As String, ByVal departmentID As String, ByVal employeeID As String, ByVal employeePassword As String)
             Me.token = token.ToString()
             Me.companyID = companyID
             Me.divisionID = divisionID

@@ -1,0 +1,5 @@
+CREATE TABLE AutoLogon (
+  AutoLogonID CHAR(36) PRIMARY KEY,
+  UserName VARCHAR(256) NOT NULL,
+  CreatedUtc DATETIME NOT NULL
+);
