@@ -4,6 +4,7 @@ Imports Brinofen.Services.Interfaces
 
 ' Jobs of system setup and configuration (J1-J30) on the db/ procedures; ids 12000-12999 (entities) and 120000-129999.
 Public Class SystemSetupJobTests
+    Implements MMS.Utilities.ITaskController
 
     Private Shared Sub SeedSetting(ByVal setting As ConfigurationEnum, ByVal settingID As Integer, ByVal value As String)
         Sql($"DELETE FROM ConfigurationSetting WHERE ConfigurationEnum = {CInt(setting)} OR ConfigurationSettingID = {settingID}; DELETE FROM ConfigurationSettingValue WHERE ConfigurationSettingID = {settingID};
@@ -222,6 +223,245 @@ Public Class SystemSetupJobTests
         DropDownListService.CheckAdjustmentReasonExists(120001, "Broken")
         Assert.Equal(1L, Sql("SELECT COUNT(*) FROM DropDownList WHERE ListID = 120001"))
         Assert.True(DropDownListService.CheckValueExists(120001, "Broken"))
+    End Sub
+
+    <Fact>
+    Public Sub WizardStepsComeFromTheWizardTypeOrTheConfiguredFormWizard()
+        Dim steps As List(Of WizardService.StepIdType) = Nothing, alwaysEnabled As List(Of WizardService.StepIdType) = Nothing
+        Dim start As WizardService.StepIdType, panel As String = Nothing, path As String = Nothing
+        WizardService.GetWizardStepsAndStatusPanel(WizardService.WizardType.VendorWizard, steps, alwaysEnabled, start, panel, path, Nothing)
+        Assert.Equal({1S, 2S}, steps.Select(Function(s) s.Order))
+        Assert.Equal(steps(0).Id, start.Id)
+        Assert.Equal({"Store setup"}, WizardService.GetFormWizards())
+        WizardService.GetWizardStepsAndStatusPanel(WizardService.WizardType.FormWizard, steps, alwaysEnabled, start, panel, path, "Store setup")
+        Assert.Equal({"WizardStepForm_Opening_hours", "WizardStepForm_Tills__setup"}, steps.Select(Function(s) s.Id))
+        Assert.Equal({"WizardStepForm", "TillSetup"}, steps.Select(Function(s) s.ControlName))
+    End Sub
+
+    <Fact>
+    Public Sub FormWizardNotConfiguredIsRefused()
+        Dim steps As List(Of WizardService.StepIdType) = Nothing, alwaysEnabled As List(Of WizardService.StepIdType) = Nothing
+        Dim start As WizardService.StepIdType, panel As String = Nothing, path As String = Nothing
+        Assert.Throws(Of Brinofen.Configuration.MxConfigurationException)(Sub() WizardService.GetWizardStepsAndStatusPanel(WizardService.WizardType.FormWizard, steps, alwaysEnabled, start, panel, path, "Closing zqx"))
+    End Sub
+
+    <Fact>
+    Public Sub PrintersTemplatesAndTheDefaultSmartSelectorAreListed()
+        Sql("DELETE FROM Printer WHERE Printer LIKE '% zqx'; INSERT INTO Printer (Printer, Path) VALUES ('Kitchen zqx', '/dev/lp0'); DELETE FROM ProductPropertyTemplate WHERE Name = 'Drinks zqx';
+             INSERT INTO ProductPropertyTemplate (ProductPropertyTemplateID, Name) VALUES (120000, 'Drinks zqx'); DELETE FROM ProductProperty WHERE ProductPropertyTemplateID = 120000;
+             INSERT INTO ProductProperty (ProductPropertyTemplateID, Name, SortOrder) VALUES (120000, 'Size', 1), (120000, 'Ice', 2); DELETE FROM SmartSelector WHERE EntityID = 0; INSERT INTO SmartSelector (EntityID, Mode, Settings) VALUES (0, 0, 'stores')")
+        Assert.Contains(PrinterService.ListAll().Tables(0).Rows.Cast(Of DataRow)(), Function(r) CStr(r("Printer")) = "Kitchen zqx")
+        Assert.Contains(ProductPropertyTemplateService.ListAll().Tables(0).Rows.Cast(Of DataRow)(), Function(r) CStr(r("Name")) = "Drinks zqx")
+        Assert.Equal(2, ProductPropertyTemplateService.ListProductPropertiesByProductPropertyTemplateId(120000).Count)
+        Assert.NotNull(SmartSelectorService.ListDefault())
+    End Sub
+
+    <Fact>
+    Public Sub NumbersAreHandedOutInTurnPerEntityAndKind()
+        Sql("DELETE FROM TakeANumber WHERE EntityID IN (12011, 12012)")
+        Assert.Equal({1L, 2L, 1L}, {TakeANumberService.UpdateAndTakeANumber(12011, TakeANumberService.TakeANumberType.Shift), TakeANumberService.UpdateAndTakeANumber(12011, TakeANumberService.TakeANumberType.Shift),
+                                    TakeANumberService.UpdateAndTakeANumber(12011, TakeANumberService.TakeANumberType.Day)})
+        Assert.Equal(3L, TakeANumberService.GetNextNumber(12011, TakeANumberService.TakeANumberType.Shift))
+        Assert.Equal(1L, TakeANumberService.InsertAndUpdate(12012, "Invoice"))
+    End Sub
+
+    <Fact>
+    Public Sub NumberOfAKindNotStartedIsNone()
+        Sql("DELETE FROM TakeANumber WHERE EntityID = 12013")
+        Assert.Equal(0L, TakeANumberService.UpdateAndGetNextNumber(12013, TakeANumberService.TakeANumberType.OracleERPExport))
+    End Sub
+
+    <Fact>
+    Public Sub FtpSendFileRequestIsRecordedForTheServer()
+        Sql("DELETE FROM ServerRequest WHERE EntityID = 12014")
+        Assert.True(ServerRequestService.InsertFtpSendFile("ftpuser", "secret", "127.0.0.1", 21, "/tmp/out.csv", "/in/out.csv", True, 2, 12014, "120004", "Ann"))
+        Assert.Equal("ftpSendFile ftpuser 127.0.0.1 21 /tmp/out.csv /in/out.csv True 2 0 120004", Sql("SELECT CONCAT_WS(' ', RequestID, Parameter1, Parameter3, Parameter4, Parameter5, Parameter6, Parameter7, Parameter8, RequestStatus, SessionUserID) FROM ServerRequest WHERE EntityID = 12014"))
+    End Sub
+
+    <Fact>
+    Public Sub LiveSyncTokenIsRecordedAndFoundOnlyByAllItsKeys()
+        Sql("DELETE FROM LiveSync WHERE EntityID = 12015")
+        Assert.True(LiveSyncService.Insert(12015, "StockCount", 120000, "token-a"))
+        Assert.NotNull(LiveSyncService.CheckExists(12015, "StockCount", 120000, "token-a"))
+        Assert.Null(LiveSyncService.CheckExists(12015, "StockCount", 120000, "token-b"))
+    End Sub
+
+    <Fact>
+    Public Sub ContactIsAddedWithAHashedPasswordUpdatedPutInAZoneAndDeleted()
+        Sql("DELETE FROM Contact WHERE ContactID = 120000 OR UserName = 'dana.zqx'; DELETE FROM ZoneContact WHERE ContactID = 120000; DELETE FROM ContactType WHERE ContactTypeID = 120000")
+        Assert.Equal(1, ContactTypeService.InsertContactType(New ContactType With {.ContactTypeID = 120000, .Description = "Supplier rep"}))
+        Assert.Equal("Supplier rep", ContactTypeService.ContactTypeGetById_Reader(120000).Description)
+        Assert.Equal(1, ContactService.Insert(New Contact With {.ContactID = 120000, .FirstName = "Dana", .LastName = "Fox", .UserName = "dana.zqx", .UserPassword = "pw1", .DateOfBirth = #1/1/1990#}))
+        Dim contact = ContactService.GetByContactId(120000)
+        Assert.Equal("Dana Fox", contact.ContactName)
+        Assert.True(ContactService.ValidateUser("dana.zqx", "pw1"))
+        contact.City = "Hull"
+        contact.ZoneId = 120005
+        contact.ContactTypeID = 120000
+        Assert.Equal(1, ContactService.Update(contact))
+        Assert.Equal(1, ContactService.InsertZoneContact(contact))
+        Assert.Equal({"Hull"}, ContactService.GetContactListByZoneAndType(120005, 120000).Select(Function(c) c.City))
+        Assert.True(ContactService.ValidateUser("dana.zqx", "pw1"))
+        Assert.True(ContactService.Delete(contact) > 0)
+        Assert.Null(ContactService.GetByContactId(120000))
+    End Sub
+
+    <Fact>
+    Public Sub ContactUserNameTakenByAnotherContactIsNotUnique()
+        Sql("DELETE FROM Contact WHERE ContactID = 120001 OR UserName = 'eli.zqx'; INSERT INTO Contact (ContactID, UserName) VALUES (120001, 'eli.zqx')")
+        Assert.Equal({False, True, True}, {ContactService.UserNameIsUnique("eli.zqx"), ContactService.UserNameIsUnique("eli.zqx", 120001), ContactService.UserNameIsUnique("new.zqx")})
+    End Sub
+
+    <Fact>
+    Public Sub DocumentIsAddedWithAFormatKeywordsAndANewVersion()
+        Sql("DELETE FROM Document WHERE OwnerID = 120000; DELETE FROM LibraryGroup WHERE LibraryGroup = 'Manuals zqx'")
+        Assert.Equal(1, LibraryGroupService.Insert("Manuals zqx", 0, 1, 1, 1, True))
+        Dim groupID = CLng(Sql("SELECT LibraryGroupID FROM LibraryGroup WHERE LibraryGroup = 'Manuals zqx'"))
+        Assert.NotNull(LibraryGroupService.CheckOrderable(CInt(groupID)).Tables(0).Rows(0))
+        Dim documentID = DocumentService.Insert("Fryer manual", "en", groupID, 120000)
+        Dim formatID = DocumentFormatService.InsertWithType(documentID, "PDF", "fryer.png", "Manual", "fryer.pdf")
+        Assert.Equal(1, DocumentFormatService.UpdateFilesize(formatID, "2048"))
+        Assert.Equal({"fryer.pdf", "2048"}, {CStr(DocumentFormatService.GetByID(formatID)("SystemFileName")), CStr(DocumentFormatService.GetByID(formatID)("Filesize"))})
+        Assert.Equal(120000L, DocumentFormatService.GetVendorIDFromDocumentFormat(formatID))
+        Assert.Equal(2, KeyWordService.InsertDocumentKeywords(documentID, "fryer", "oil", "", Nothing, Nothing, Nothing, Nothing))
+        Dim versionID = DocumentService.InsertNewVersion(documentID)
+        Dim version = DocumentService.GetByID(versionID)
+        Assert.Equal({2, CInt(documentID)}, {CInt(version("Version")), CInt(version("LinkDocumentID"))})
+        version("Title") = "Fryer manual v2"
+        Assert.Equal(1, DocumentService.UpdateByID(versionID, version))
+        Assert.Equal("Fryer manual v2", DocumentService.GetByID(versionID)("Title"))
+    End Sub
+
+    <Fact>
+    Public Sub UnknownDocumentHasNoRowAndNoNewVersion()
+        Sql("DELETE FROM Document WHERE DocumentID = 129999")
+        Assert.Null(DocumentService.GetByID(129999))
+        Assert.Equal(0L, DocumentService.InsertNewVersion(129999))
+    End Sub
+
+    <Fact>
+    Public Sub SalesDataOfAStoreIsPurgedAndPasswordExpirySet()
+        Sql("DELETE FROM `System`; INSERT INTO `System` (SystemID, CurrentFiscalYear) VALUES (120000, 2026); DELETE FROM TransactionSalesItem WHERE EntityID IN (12016, 12017);
+             INSERT INTO TransactionSalesItem (EntityID, SalesItemID, BusinessDay) VALUES (12016, 1, '2026-03-01'), (12016, 2, '2026-03-02'), (12016, 3, '2026-03-05'), (12017, 4, '2026-03-01')")
+        Assert.Equal(2, SystemService.DeleteSalesData(12016, #3/1/2026#, #3/3/2026#, True, False, False, "Bad poll"))
+        Assert.Equal("3,4", Sql("SELECT GROUP_CONCAT(SalesItemID ORDER BY SalesItemID) FROM TransactionSalesItem WHERE EntityID IN (12016, 12017)"))
+        Assert.Contains("Reason: Bad poll", CStr(Sql("SELECT AuditDetails FROM Audit WHERE EventEntityID = 12016 ORDER BY AuditID DESC LIMIT 1")))
+        Assert.Equal(1, SystemService.UpdatePasswordExpiry(True, 90))
+        Assert.Equal(90, Sql("SELECT PasswordExpiresAfterDays FROM `System`"))
+        Assert.Equal(2026, SystemService.Get().CurrentFiscalYear)
+        Assert.NotNull(SystemSetupService.ListPerformanceCheckData())
+    End Sub
+
+    <Fact>
+    Public Sub PurgeOfADayWithoutSalesIsNotAudited()
+        Sql("DELETE FROM TransactionSalesItem WHERE EntityID = 12018; DELETE FROM Audit WHERE EventEntityID = 12018")
+        Assert.True(SystemService.DeleteSalesData(12018, #3/1/2026#, #3/3/2026#, True, True, True, "None") <= 0)
+        Assert.Equal(0L, Sql("SELECT COUNT(*) FROM Audit WHERE EventEntityID = 12018"))
+    End Sub
+
+    <Fact>
+    Public Sub PartitionMaintenanceRunsEachTablesScriptsAndGoesOnPastAFailedOne()
+        Sql("DELETE FROM TablePurgeInfo; INSERT INTO TablePurgeInfo (TableName, UpdatePartitionScript, PurgePartitionScript) VALUES
+             ('Broken zqx', 'NoSuchScript_zqx', 'NoSuchScript_zqx'), ('Sales zqx', 'qryRENVATECSystem_Get', 'qryRENVATECSystem_Get'); DELETE FROM Audit WHERE AuditDetails LIKE '%Table: % zqx,%'")
+        Call New AnnualPartitionMaintenanceService().RunAnnualPartitionMaintenance(Me)
+        Assert.Equal("Table Partition Maintenance is started. Table: Broken zqx|Table Partition Maintenance is started. Table: Sales zqx|Table Partition Maintenance is finished. Table: Sales zqx",
+                     Sql("SELECT GROUP_CONCAT(SUBSTRING_INDEX(AuditDetails, ',', 1) ORDER BY AuditID SEPARATOR '|') FROM Audit WHERE AuditDetails LIKE '%Table: % zqx,%'"))
+        Assert.Contains("Purge partition scheme for table Sales zqx via script qryRENVATECSystem_Get", _statusMessages)
+    End Sub
+
+    Private ReadOnly _statusMessages As New List(Of String)
+
+    Public Sub SetStatusMsg(ByVal message As String) Implements RENVATEC.Utilities.ITaskController.SetStatusMsg
+        _statusMessages.Add(message)
+    End Sub
+
+    Public Function IsCancelled() As Boolean Implements RENVATEC.Utilities.ITaskController.IsCancelled
+        Return False
+    End Function
+
+    <Fact>
+    Public Sub RawDataLoggedIsProcessedIntoAlarmsOfStoresOutsideTheirThresholds()
+        Sql("REPLACE INTO Entity (EntityID, Entity, Status) VALUES (12019, 'Pier zqx', 2), (12020, 'Mole zqx', 2); DELETE FROM EntityMonitor WHERE EntityID IN (12019, 12020); DELETE FROM tbEntityMonitorRaw WHERE EntityId IN (12019, 12020);
+             REPLACE INTO tbSessionStatus (MachineId, ServiceType, EntityId) VALUES ('till-12020', 'Polling', 12020)")
+        For Each entityID In {12019, 12020}
+            MonitorService.CreateDeleteMonitorRecords("Polling", "Latest Data", entityID)
+            MonitorService.UpdateAlarmSetting(New Monitor With {.EntityID = entityID, .ServiceType = "Polling", .ServiceFunction = "Latest Data", .WarningMaxThreshold = "10", .ErrorMaxThreshold = "60", .AlarmActive = "1", .InUse = True})
+        Next
+        MonitorService.LogData(12019, "Polling", "Latest Data", "30")
+        Assert.True(MonitorService.LogData("till-12020", "Polling", "Latest Data", "5"))
+        MonitorService.ProcessRawData()
+        Dim alarms = MonitorService.GetStoresWithWarningOrError().Where(Function(m) m.EntityID = 12019 OrElse m.EntityID = 12020).ToList()
+        Assert.Equal({12019L}, alarms.Select(Function(m) m.EntityID))
+        Assert.Equal("1", Sql("SELECT Status FROM EntityMonitor WHERE EntityID = 12019").ToString())
+    End Sub
+
+    <Fact>
+    Public Sub RawDataOfAnUnknownMachineOrNotANumberIsNotLogged()
+        Sql("DELETE FROM tbSessionStatus WHERE MachineId = 'till-zqx'; REPLACE INTO Entity (EntityID, Status) VALUES (12021, 2); DELETE FROM tbEntityMonitorRaw WHERE EntityId = 12021")
+        Assert.False(MonitorService.LogData("till-zqx", "Polling", "Latest Data", "5"))
+        Assert.False(MonitorService.LogData(12021, "Polling", "Latest Data", "many", MonitorService.LogMethod.OnlyIfGreaterNumeric))
+        Assert.Equal(0L, Sql("SELECT COUNT(*) FROM tbEntityMonitorRaw WHERE EntityId = 12021"))
+    End Sub
+
+    <Fact>
+    Public Sub TextIsTranslatedForTheUsersCultureElseTheDefaultIsKept()
+        Sql("DELETE FROM LocalisationData WHERE ResourceType = 'Messages zqx'; INSERT INTO LocalisationData (CultureCode, ResourceType, ResourceKey, ResourceValue, SpecialType) VALUES ('en-GB', 'Messages zqx', 'Hello', 'Hiya', 0)")
+        Dim before = Threading.Thread.CurrentThread.CurrentUICulture
+        Threading.Thread.CurrentThread.CurrentUICulture = New Globalization.CultureInfo("en-GB")
+        Try
+            Dim localisation = IoC.Resolve(Of ILocalisationService)()
+            Assert.Equal({"Hiya", "Goodbye"}, {localisation.DataDrivenTranslation("Messages zqx", "Hello", "Hello"), localisation.DataDrivenTranslation("Messages zqx", "Bye", "Goodbye")})
+        Finally
+            Threading.Thread.CurrentThread.CurrentUICulture = before
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub CustomCultureIsRegisteredOnItsRegion()
+        Sql("DELETE FROM Localisation WHERE CultureName IN ('en-GB', 'en-ZQ', 'en-ZR'); INSERT INTO Localisation (LocalisationID, CultureName, Title) VALUES (120000, 'en-GB', 'British English')")
+        Assert.True(LocalisationService.InsertCustomLocalisation("en-ZQ", "Zqx English", 120000, "en-GB", "d/M/yy", "d MMMM yyyy"))
+        IoC.Resolve(Of ILocalisationService)().SetupLocalisation("en-ZQ")
+        Globalization.CultureAndRegionInfoBuilder.Unregister("en-ZQ") ' throws when SetupLocalisation did not register it
+        Assert.Equal({True, False}, {LocalisationService.LocalisationNameExists("en-ZQ"), LocalisationService.LocalisationNameExists("en-ZR")})
+    End Sub
+
+    <Fact>
+    Public Sub CustomCulturesValueIsEditedAndListedWithTheInheritedOne()
+        Sql("DELETE FROM Localisation WHERE CultureName IN ('en-IE', 'en-ZS'); INSERT INTO Localisation (LocalisationID, CultureName, Title) VALUES (120001, 'en-IE', 'Irish English');
+             INSERT INTO Localisation (CultureName, Title, Parent, Region, IsCustom) VALUES ('en-ZS', 'Zqx Irish', 120001, 'en-IE', 1); DELETE FROM LocalisationData WHERE ResourceType = 'Labels zqx'")
+        Assert.Equal(1, LocalisationService.CreateDefaultTranslationGeneric("Sales", "Labels zqx", "Total", "Total", 0))
+        LocalisationService.CreateDefaultTranslationGeneric("Sales", "Labels zqx", "Net", "Net", 0)
+        Assert.Equal(1, LocalisationService.UpdateLocalisationByValue("en-ZS", "Total", "Sum", "Sales", "Labels zqx", 0))
+        Dim rows = LocalisationService.ListLocalisationDataForDisplayEx("en-ZS", "Labels zqx", 0).Tables(0).Rows.Cast(Of DataRow)()
+        Assert.Equal({"Net  Net", "Total Sum Total"}, rows.Select(Function(r) $"{r("ResourceKey")} {If(IsDBNull(r("LocalisedValue")), "", r("LocalisedValue"))} {r("InheritedValues")}"))
+    End Sub
+
+    <Fact>
+    Public Sub EntityTimeZoneOffsetsFollowTheSystemTimeZones()
+        Dim tokyo = TimeZoneInfo.FindSystemTimeZoneById("Asia/Tokyo")
+        Sql($"DELETE FROM TimeZone WHERE TimeZone = '{tokyo.StandardName}' OR Id = 120000; INSERT INTO TimeZone (Id, TimeZone, TimeZoneOffset) VALUES (120000, '{tokyo.StandardName}', 0);
+             REPLACE INTO Entity (EntityID, TimeZoneID) VALUES (12022, 120000); DELETE FROM TimeZoneOffsets WHERE EntityId = 12022")
+        TimeZoneOffsetService.UpdateSystemTimeZones()
+        Try
+            Assert.Equal(9.0, CDbl(TimeZoneOffsetService.LoadEntityTimeZones().Tables(0).Rows.Find(12022L)("TimeZoneOffset")))
+        Finally
+            TimeZoneOffsetService.ClearCache()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub FormDataOfAnEntityAndDayIsStoredAndRead()
+        Sql("DELETE FROM EntityDateFormScalarData WHERE EntityID = 12023; DELETE FROM EntityDateFormStructuredData WHERE EntityID = 12023")
+        Dim forms = IoC.Resolve(Of Brinofen.Services.Interfaces.BaseSystem.Forms.IFormService)()
+        Assert.Equal(1, BaseSystem.Forms.FormService.SaveEntityDateFormScalarData(New EntityDateFormScalarData With {.EntityID = 12023, .DateKey = #6/1/2026#, .ExtraKey = "Covers", .IntegerValue = 140, .MoneyValue = 12.5D, .FloatValue = 0.5, .StringValue = "busy"}))
+        Dim scalar = BaseSystem.Forms.FormService.GetEntityDateFormScalarData(12023, #6/1/2026#, "Covers")
+        Assert.Equal({140D, 12.5D}, {CDec(scalar.IntegerValue), scalar.MoneyValue})
+        Assert.Equal("busy", scalar.StringValue)
+        Assert.Equal(3, BaseSystem.Forms.FormService.GetEntityDateFormScalarDataListByRange(12023, #6/1/2026#, #6/3/2026#, "Covers").Count)
+        Assert.Equal(1, forms.SaveEntityDateFormStructuredData(New Brinofen.BusinessObjects.BaseSystem.Forms.EntityDateFormStructuredData With {.EntityID = 12023, .DateKey = #6/2/2026#, .ExtraKey = "Checklist", .Contents = "<done/>"}))
+        Assert.Equal("<done/>", BaseSystem.Forms.FormService.GetEntityDateFormStructuredData(12023, #6/2/2026#, "Checklist").Contents)
+        Assert.Equal(1, forms.DeleteEntityDateFormStructuredData(12023, #6/2/2026#, "Checklist"))
+        Assert.Null(BaseSystem.Forms.FormService.GetEntityDateFormStructuredData(12023, #6/2/2026#, "Checklist"))
     End Sub
 
 End Class

@@ -5,11 +5,11 @@ Namespace Global.Brinofen.BusinessObjects
     Public Class EntityDateFormScalarData
 
         Public Property EntityID As Long
-        Public Property DateKey As String
+        Public Property DateKey As DateTime
         Public Property ExtraKey As String
-        Public Property FloatValue As Integer
+        Public Property FloatValue As Double
         Public Property IntegerValue As Integer
-        Public Property MoneyValue As Integer
+        Public Property MoneyValue As Decimal
         Public Property StringValue As String
 
         Public Sub New()
@@ -17,11 +17,11 @@ Namespace Global.Brinofen.BusinessObjects
 
         Public Sub New(ByVal reader As IDataReader, Optional ByVal includeLinkedObjectData As Boolean = False)
             EntityID = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "EntityID", Nothing)
-            DateKey = MxDataUtility.TryGetValueFromReader(Of String)(reader, "DateKey", Nothing)
+            DateKey = MxDataUtility.TryGetValueFromReader(Of DateTime)(reader, "DateKey", Nothing)
             ExtraKey = MxDataUtility.TryGetValueFromReader(Of String)(reader, "ExtraKey", Nothing)
-            FloatValue = MxDataUtility.TryGetValueFromReader(Of Integer)(reader, "FloatValue", Nothing)
+            FloatValue = MxDataUtility.TryGetValueFromReader(Of Double)(reader, "FloatValue", Nothing)
             IntegerValue = MxDataUtility.TryGetValueFromReader(Of Integer)(reader, "IntegerValue", Nothing)
-            MoneyValue = MxDataUtility.TryGetValueFromReader(Of Integer)(reader, "MoneyValue", Nothing)
+            MoneyValue = MxDataUtility.TryGetValueFromReader(Of Decimal)(reader, "MoneyValue", Nothing)
             StringValue = MxDataUtility.TryGetValueFromReader(Of String)(reader, "StringValue", Nothing)
         End Sub
 

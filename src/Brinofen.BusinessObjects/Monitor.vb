@@ -9,10 +9,10 @@ Namespace Global.Brinofen.BusinessObjects
         Public Property WarningMaxThreshold As String
         Public Property ErrorMinThreshold As String
         Public Property ErrorMaxThreshold As String
-        Public Property RestrictToTradingTimes As String
+        Public Property RestrictToTradingTimes As Boolean
         Public Property AlarmActive As String
         Public Property ReactivateAlarm As String
-        Public Property InUse As String
+        Public Property InUse As Boolean
         Public Property AlarmWarningRepeatHours As Decimal
         Public Property AlarmErrorRepeatHours As Decimal
         Public Property EntityID As Long
@@ -28,10 +28,10 @@ Namespace Global.Brinofen.BusinessObjects
             WarningMaxThreshold = MxDataUtility.TryGetValueFromReader(Of String)(reader, "WarningMaxThreshold", Nothing)
             ErrorMinThreshold = MxDataUtility.TryGetValueFromReader(Of String)(reader, "ErrorMinThreshold", Nothing)
             ErrorMaxThreshold = MxDataUtility.TryGetValueFromReader(Of String)(reader, "ErrorMaxThreshold", Nothing)
-            RestrictToTradingTimes = MxDataUtility.TryGetValueFromReader(Of String)(reader, "RestrictToTradingTimes", Nothing)
+            RestrictToTradingTimes = MxDataUtility.TryGetValueFromReader(Of Boolean)(reader, "RestrictToTradingTimes", Nothing)
             AlarmActive = MxDataUtility.TryGetValueFromReader(Of String)(reader, "AlarmActive", Nothing)
             ReactivateAlarm = MxDataUtility.TryGetValueFromReader(Of String)(reader, "ReactivateAlarm", Nothing)
-            InUse = MxDataUtility.TryGetValueFromReader(Of String)(reader, "InUse", Nothing)
+            InUse = MxDataUtility.TryGetValueFromReader(Of Boolean)(reader, "InUse", Nothing)
             AlarmWarningRepeatHours = MxDataUtility.TryGetValueFromReader(Of Decimal)(reader, "AlarmWarningRepeatHours", Nothing)
             AlarmErrorRepeatHours = MxDataUtility.TryGetValueFromReader(Of Decimal)(reader, "AlarmErrorRepeatHours", Nothing)
             EntityID = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "EntityID", Nothing)

@@ -102,7 +102,7 @@ Namespace Global.Brinofen.Configuration.Forms
         End Function
 
         Public Overloads Function GetEnumerator() As IEnumerator(Of TElement) Implements IEnumerable(Of TElement).GetEnumerator
-            Return Cast(Of TElement)().GetEnumerator()
+            Return Enumerable.Range(0, Count).Select(Function(i) CType(BaseGet(i), TElement)).GetEnumerator()
         End Function
 
     End Class

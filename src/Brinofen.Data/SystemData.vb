@@ -32,9 +32,12 @@ Namespace Global.Brinofen.Data
         End Function
 
         Public Shared Function qryRENVATECSystem_GetDatabaseName(
-            ByVal databaseName As String,
+            ByRef databaseName As String,
             Optional ByVal transaction As SqlTransaction = Nothing) As Integer
-            Return DataUtility.ExecuteNonQuery("qryRENVATECSystem_GetDatabaseName", {New SqlParameter("@databaseName", databaseName)}, Nothing, transaction)
+            Dim databaseNameParameter As New SqlParameter("@databaseName", SqlDbType.NVarChar, 128) With {.Direction = ParameterDirection.Output}
+            Dim result As Integer = DataUtility.ExecuteNonQuery("qryRENVATECSystem_GetDatabaseName", {databaseNameParameter}, Nothing, transaction)
+            databaseName = If(IsDBNull(databaseNameParameter.Value), Nothing, CStr(databaseNameParameter.Value))
+            Return result
         End Function
 
         Public Shared Function qryRENVATECSystem_Insert(

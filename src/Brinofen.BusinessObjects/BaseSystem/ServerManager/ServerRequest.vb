@@ -3,8 +3,8 @@ Namespace Global.Brinofen.BusinessObjects.BaseSystem.ServerManager
     Public Class ServerRequest
 
         Public Property EntityID As Long
-        Public Property RequestID As Long
-        Public Property SessionUserID As Long
+        Public Property RequestID As String
+        Public Property SessionUserID As String
         Public Property SessionUserName As String
         Public Property Parameter1 As String
         Public Property Parameter2 As String

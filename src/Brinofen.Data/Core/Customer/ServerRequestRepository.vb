@@ -7,8 +7,8 @@ Namespace Global.Brinofen.Data.Core.Customer
     Partial Public Class ServerRequestRepository
         Implements IServerRequestRepository
 
-        Public Function Save(ByVal model As ServerRequest) As Boolean Implements IServerRequestRepository.Save
-            Return DataUtility.ExecuteNonQuery("ServerRequest_Save", RepositoryMapper.Parameters("model", model)) > 0
+        Public Function Save(ByVal model As ServerRequest) As Integer Implements IServerRequestRepository.Save
+            Return DataUtility.ExecuteNonQuery("ServerRequest_Save", RepositoryMapper.Parameters("model", model))
         End Function
     End Class
 

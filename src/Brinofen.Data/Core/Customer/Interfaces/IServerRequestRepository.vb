@@ -4,7 +4,7 @@ Imports Brinofen.BusinessObjects.BaseSystem.ServerManager
 Namespace Global.Brinofen.Data.Core.Customer.Interfaces
 
     Public Interface IServerRequestRepository
-        Function Save(ByVal model As ServerRequest) As Boolean
+        Function Save(ByVal model As ServerRequest) As Integer
     End Interface
 
 End Namespace

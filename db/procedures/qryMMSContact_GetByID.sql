@@ -1,0 +1,2 @@
+CREATE PROCEDURE qryMMSContact_GetByID(IN contactID BIGINT)
+SELECT c.ContactID, c.ContactName, c.Title, c.FirstName, c.MiddleName, c.LastName, c.Address1, c.Address2, c.City, c.State, c.PostCode, c.Country, c.Telephone, c.Fax, c.MailAddress1, c.MailAddress2, c.MailCity, c.MailState, c.MailPostCode, c.MailCountry, c.JobTitle, c.`Rank`, c.Status, c.User_Email, c.Mobile, c.DateOfBirth, c.IDNumber, c.ModuleCode, c.RoleCode, c.CultureID, c.UserName, c.UserPassword, c.IdForModule FROM Contact c WHERE c.ContactID = contactID;

@@ -1,0 +1,3 @@
+CREATE PROCEDURE qryMMSContact_GetByZoneAndType(IN zoneID INT, IN contactTypeID INT)
+SELECT c.ContactID, c.ContactName, c.Title, c.FirstName, c.MiddleName, c.LastName, c.Address1, c.Address2, c.City, c.State, c.PostCode, c.Country, c.Telephone, c.Fax, c.MailAddress1, c.MailAddress2, c.MailCity, c.MailState, c.MailPostCode, c.MailCountry, c.JobTitle, c.`Rank`, c.Status, c.User_Email, c.Mobile, c.DateOfBirth, c.IDNumber, c.ModuleCode, c.RoleCode, c.CultureID, c.UserName, c.UserPassword, c.IdForModule, zc.ZoneID AS ZoneId, zc.ContactTypeID FROM ZoneContact zc JOIN Contact c ON c.ContactID = zc.ContactID
+WHERE zc.ZoneID = zoneID AND zc.ContactTypeID = contactTypeID ORDER BY c.ContactName;

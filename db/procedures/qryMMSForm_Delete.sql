@@ -1,0 +1,2 @@
+CREATE PROCEDURE qryMMSForm_Delete(IN formID INT)
+DELETE f FROM Form f WHERE f.FormID = formID;

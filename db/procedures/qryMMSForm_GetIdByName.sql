@@ -1,0 +1,2 @@
+CREATE PROCEDURE qryMMSForm_GetIdByName(IN name VARCHAR(200))
+SELECT IFNULL(MIN(f.FormID), 0) FROM Form f WHERE f.Name = name;

@@ -1,0 +1,3 @@
+CREATE PROCEDURE qryMMSZoneContact_ByEntityContactTypeId(IN contactTypeId INT, IN entityId BIGINT)
+SELECT c.ContactID, c.ContactName, c.Title, c.FirstName, c.MiddleName, c.LastName, c.Address1, c.Address2, c.City, c.State, c.PostCode, c.Country, c.Telephone, c.Fax, c.MailAddress1, c.MailAddress2, c.MailCity, c.MailState, c.MailPostCode, c.MailCountry, c.JobTitle, c.`Rank`, c.Status, c.User_Email, c.Mobile, c.DateOfBirth, c.IDNumber, c.ModuleCode, c.RoleCode, c.CultureID, c.UserName, c.UserPassword, c.IdForModule, zc.ZoneID AS ZoneId, zc.ContactTypeID FROM ZoneContact zc JOIN Contact c ON c.ContactID = zc.ContactID JOIN EntityZone ez ON ez.ZoneID = zc.ZoneID
+WHERE zc.ContactTypeID = contactTypeId AND ez.EntityID = entityId ORDER BY c.ContactName;

@@ -1,0 +1,2 @@
+CREATE PROCEDURE qryRENVATECEntityMonitor_GetAlarmSetting(IN entityID BIGINT, IN serviceType VARCHAR(50), IN serviceFunction VARCHAR(50))
+SELECT m.EntityID, m.ServiceType, m.ServiceFunction, m.Data, m.Status, m.WarningMinThreshold, m.WarningMaxThreshold, m.ErrorMinThreshold, m.ErrorMaxThreshold, m.RestrictToTradingTimes, m.AlarmActive, m.ReactivateAlarm, m.InUse, m.AlarmWarningRepeatHours, m.AlarmErrorRepeatHours, m.AlertLastSent, m.LastUpdated FROM EntityMonitor m WHERE m.EntityID = entityID AND m.ServiceType = serviceType AND m.ServiceFunction = serviceFunction;

@@ -1,0 +1,3 @@
+CREATE PROCEDURE qryRENVATECEntityMonitor_StoresWithWarningOrError()
+SELECT m.EntityID, m.ServiceType, m.ServiceFunction, m.Data, m.Status, m.WarningMinThreshold, m.WarningMaxThreshold, m.ErrorMinThreshold, m.ErrorMaxThreshold, m.RestrictToTradingTimes, m.AlarmActive, m.ReactivateAlarm, m.InUse, m.AlarmWarningRepeatHours, m.AlarmErrorRepeatHours, m.AlertLastSent, m.LastUpdated, e.Entity, e.StoreNumber FROM EntityMonitor m LEFT JOIN Entity e ON e.EntityID = m.EntityID
+WHERE m.Status IN (1, 2) AND m.InUse = 1 AND m.AlarmActive IN ('1', 'True') ORDER BY m.Status DESC, m.EntityID, m.ServiceType, m.ServiceFunction;

@@ -1,0 +1,2 @@
+CREATE PROCEDURE qryRENVATECLocalisation_GetTranslationSpecialThisLevel(IN cultureCode VARCHAR(20), IN subsection VARCHAR(100), IN resourceKey VARCHAR(255), IN specialType BIGINT, OUT returnString TEXT)
+SET returnString = (SELECT d.ResourceValue FROM LocalisationData d WHERE d.CultureCode = IFNULL(cultureCode, '') AND d.ResourceType = subsection AND d.ResourceKey = resourceKey AND d.SpecialType = specialType);

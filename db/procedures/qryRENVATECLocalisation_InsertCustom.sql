@@ -1,0 +1,2 @@
+CREATE PROCEDURE qryRENVATECLocalisation_InsertCustom(IN langName VARCHAR(20), IN langDescription VARCHAR(200), IN parent BIGINT, IN region VARCHAR(20), IN shortDateFormat VARCHAR(50), IN longDateFormat VARCHAR(100))
+INSERT INTO Localisation (CultureName, Title, Parent, Region, ShortDateFormat, LongDateFormat, IsCustom) VALUES (langName, langDescription, parent, region, shortDateFormat, longDateFormat, 1);

@@ -1,0 +1,2 @@
+CREATE PROCEDURE qryRENVATECSystem_Delete_All()
+DELETE FROM `System`;

@@ -1,0 +1,2 @@
+CREATE PROCEDURE qryRENVATECSystem_Get()
+SELECT s.SystemID, s.CurrentFiscalYear, s.CurrentPeriodDetailNum, s.CurrentStartDate, s.CurrentEndDate, s.CurrentPeriodNo, s.TaxCode, s.CurrencyConversionRate, s.PurchasingEntityID, s.StocktakeInventoryUpdateAll, s.PolledItemSales_IncludeGST, s.SystemCurrencyID, s.AccSystemID, s.TimeZoneOffsetHours, s.LanguageId, s.LongDateFormat, s.ShortDateFormat, s.CultureID, s.EnforcePasswordExpiry, s.PasswordExpiresAfterDays FROM `System` s ORDER BY s.SystemID LIMIT 1;

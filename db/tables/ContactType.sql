@@ -1,0 +1,4 @@
+CREATE TABLE ContactType (
+  ContactTypeID INT AUTO_INCREMENT PRIMARY KEY,
+  Description VARCHAR(100) NOT NULL
+);

@@ -1,0 +1,20 @@
+CREATE TABLE EntityMonitor (
+  EntityID BIGINT NOT NULL,
+  ServiceType VARCHAR(50) NOT NULL,
+  ServiceFunction VARCHAR(50) NOT NULL,
+  Data VARCHAR(200),
+  Status INT,
+  WarningMinThreshold VARCHAR(50),
+  WarningMaxThreshold VARCHAR(50),
+  ErrorMinThreshold VARCHAR(50),
+  ErrorMaxThreshold VARCHAR(50),
+  RestrictToTradingTimes TINYINT NOT NULL DEFAULT 0,
+  AlarmActive VARCHAR(5) NOT NULL DEFAULT '1',
+  ReactivateAlarm VARCHAR(5),
+  InUse TINYINT NOT NULL DEFAULT 1,
+  AlarmWarningRepeatHours DECIMAL(9,2),
+  AlarmErrorRepeatHours DECIMAL(9,2),
+  AlertLastSent DATETIME,
+  LastUpdated DATETIME,
+  PRIMARY KEY (EntityID, ServiceType, ServiceFunction)
+);

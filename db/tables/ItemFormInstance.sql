@@ -1,0 +1,8 @@
+CREATE TABLE ItemFormInstance (
+  ItemFormInstanceID BIGINT AUTO_INCREMENT PRIMARY KEY,
+  ItemID BIGINT NOT NULL,
+  FormID INT NOT NULL,
+  Version INT NOT NULL,
+  Contents LONGTEXT,
+  UNIQUE KEY (ItemID, FormID)
+);

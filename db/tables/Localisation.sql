@@ -1,0 +1,12 @@
+CREATE TABLE Localisation (
+  LocalisationID BIGINT AUTO_INCREMENT PRIMARY KEY,
+  CultureName VARCHAR(20) NOT NULL UNIQUE,
+  Title VARCHAR(200),
+  Parent BIGINT,
+  Region VARCHAR(20),
+  ShortDateFormat VARCHAR(50),
+  LongDateFormat VARCHAR(100),
+  IsCustom BOOLEAN NOT NULL DEFAULT 0,
+  IsActive BOOLEAN NOT NULL DEFAULT 1,
+  IsSystemDefault BOOLEAN NOT NULL DEFAULT 0
+);

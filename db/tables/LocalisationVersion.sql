@@ -1,0 +1,3 @@
+CREATE TABLE LocalisationVersion (
+  Version INT NOT NULL
+);

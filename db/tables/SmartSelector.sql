@@ -1,0 +1,6 @@
+CREATE TABLE SmartSelector (
+  SmartSelectorID INT AUTO_INCREMENT PRIMARY KEY,
+  EntityID BIGINT NOT NULL,
+  Mode INT NOT NULL,
+  Settings TEXT
+);

@@ -1,0 +1,22 @@
+CREATE TABLE `System` (
+  SystemID BIGINT PRIMARY KEY,
+  CurrentFiscalYear INT,
+  CurrentPeriodDetailNum INT,
+  CurrentStartDate DATETIME,
+  CurrentEndDate DATETIME,
+  CurrentPeriodNo VARCHAR(10),
+  TaxCode VARCHAR(20),
+  CurrencyConversionRate DECIMAL(19,6),
+  PurchasingEntityID BIGINT,
+  StocktakeInventoryUpdateAll VARCHAR(10),
+  PolledItemSales_IncludeGST VARCHAR(10),
+  SystemCurrencyID BIGINT,
+  AccSystemID BIGINT,
+  TimeZoneOffsetHours DECIMAL(9,2),
+  LanguageId BIGINT,
+  LongDateFormat VARCHAR(50),
+  ShortDateFormat VARCHAR(50),
+  CultureID BIGINT,
+  EnforcePasswordExpiry BOOLEAN NOT NULL DEFAULT 0,
+  PasswordExpiresAfterDays INT
+);

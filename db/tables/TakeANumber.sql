@@ -1,0 +1,6 @@
+CREATE TABLE TakeANumber (
+  EntityID BIGINT NOT NULL,
+  TakeANumber VARCHAR(50) NOT NULL,
+  Number BIGINT NOT NULL DEFAULT 0,
+  PRIMARY KEY (EntityID, TakeANumber)
+);

@@ -1,0 +1,6 @@
+CREATE TABLE ZoneContact (
+  ZoneID BIGINT NOT NULL,
+  ContactID BIGINT NOT NULL,
+  ContactTypeID BIGINT NOT NULL,
+  PRIMARY KEY (ZoneID, ContactID, ContactTypeID)
+);
