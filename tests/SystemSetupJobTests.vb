@@ -464,4 +464,15 @@ Public Class SystemSetupJobTests
         Assert.Null(BaseSystem.Forms.FormService.GetEntityDateFormStructuredData(12023, #6/2/2026#, "Checklist"))
     End Sub
 
+    <Fact>
+    Public Sub CurrencyIsUpdatedFoundByItsEntityAndDeleted()
+        Sql("DELETE FROM Currency WHERE CurrencyID = 120000; INSERT INTO Currency (CurrencyID, CurrencyCode, Title, Symbol, MerchantCurrencyCode) VALUES (120000, 'ZQA', 'Zqx dollar', '$', '999');
+             REPLACE INTO Entity (EntityID, CurrencyID) VALUES (12024, 120000), (12025, NULL)")
+        Assert.Equal(1, CurrencyService.UpdateCurrency(120000, "ZQB", "Zqx pound", 1.5, 1.5, "L"))
+        Assert.Equal({"ZQB", "L"}, {CurrencyService.GetByEntity(12024).CurrencyCode, CurrencyService.GetByMerchantCurrencyCode("999").Symbol})
+        Assert.Null(CurrencyService.GetByEntity(12025))
+        Assert.Equal(1, CurrencyService.DeleteById(120000))
+        Assert.Null(CurrencyService.GetByID(120000))
+    End Sub
+
 End Class

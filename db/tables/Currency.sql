@@ -5,5 +5,6 @@ CREATE TABLE Currency (
   ConversionRate DOUBLE,
   ReportingRate DOUBLE,
   Symbol VARCHAR(10),
-  MinorSymbol VARCHAR(10)
+  MinorSymbol VARCHAR(10),
+  MerchantCurrencyCode VARCHAR(3)
 );

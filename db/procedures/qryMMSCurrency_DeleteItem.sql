@@ -1,0 +1,2 @@
+CREATE PROCEDURE qryMMSCurrency_DeleteItem(IN currencyID BIGINT)
+DELETE c FROM Currency c WHERE c.CurrencyID = currencyID;
