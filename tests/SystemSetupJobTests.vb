@@ -475,4 +475,12 @@ Public Class SystemSetupJobTests
         Assert.Null(CurrencyService.GetByID(120000))
     End Sub
 
+    <Fact>
+    Public Sub EntitiesOfAUserIncludeTheirOwnersButNotClosedOnes()
+        Sql("REPLACE INTO Entity (EntityID, Entity, OwnerEntityID, Status) VALUES (12026, 'Region zqx', NULL, 2), (12027, 'Area zqx', 12026, 2), (12028, 'Quay zqx', 12027, 2), (12029, 'Old quay zqx', 12027, 3);
+             DELETE FROM EntityUser WHERE UserID = 120005; INSERT INTO EntityUser (EntityID, UserID) VALUES (12028, 120005), (12029, 120005)")
+        Dim entities = EntityServiceWrapper.GetByUserIDIncludingOwnerEntities({120005L, False, 0})
+        Assert.Equal({"Area zqx", "Quay zqx", "Region zqx"}, entities.Tables(0).Rows.Cast(Of DataRow)().Select(Function(r) CStr(r("Entity"))))
+    End Sub
+
 End Class

@@ -1,0 +1,2 @@
+CREATE PROCEDURE qryMMSEntity_GetPartnerID(IN entityId BIGINT)
+SELECT e.PartnerID FROM Entity e WHERE e.EntityID = entityId;

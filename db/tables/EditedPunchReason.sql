@@ -1,0 +1,4 @@
+CREATE TABLE EditedPunchReason (
+  EditedPunchReasonID BIGINT PRIMARY KEY,
+  EditedPunchReason VARCHAR(100) NOT NULL
+);

@@ -1,0 +1,4 @@
+CREATE TABLE OrderClass (
+  OrderClassID INT PRIMARY KEY,
+  OrderClass VARCHAR(100) NOT NULL
+);
