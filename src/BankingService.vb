@@ -1180,7 +1180,7 @@ Public Class BankingService
         Dim _result As Integer = -1
         ' The cache is cleared for every entity before the write, so the next
         ' BankingSettings_ListByEntityID call reloads settings from the database.
-        ServiceCache.GetBankingSettings("").Clear()
+        ServiceCache.GetBankingSettings("")?.Clear()
         Try
             _result = Brinofen.Data.BankingData.qryMMSEntityBankingSettings_InsertEntityBankingSetting(bankingSettingsID, entityID, transaction, 0, False)
 
@@ -1198,7 +1198,7 @@ Public Class BankingService
         Dim _result As Integer = -1
         ' This clears the shared settings cache for the same reason as the insert, so a
         ' removed mapping is not served from memory.
-        ServiceCache.GetBankingSettings("").Clear()
+        ServiceCache.GetBankingSettings("")?.Clear()
         Try
             _result = Brinofen.Data.BankingData.qryMMSEntityBankingSettings_DeleteEntityBankingSetting(bankingSettingsID, entityID, transaction, 0, False)
 

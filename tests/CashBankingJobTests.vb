@@ -79,4 +79,237 @@ Public Class CashBankingJobTests
         Assert.Equal("Safe drop 13006", linked.Single(Function(g) g.FgID = groupId).FgDescription)
     End Sub
 
+    ''' <summary>A cashier shift of Ann (06:00-14:00 on 14 Dec) at the store, with 320 of POS cash sales in a cash-deposit financial group of its own.</summary>
+    Private Shared Sub SeedCashierShift(ByVal entityId As Long)
+        Dim shiftId = entityId * 10 + 1, controlId = entityId * 10 + 5, group = "Cash sales " & entityId
+        Sql($"DELETE f FROM TransactionCashDepositFinancial f JOIN TransactionCashDeposit d USING (TransactionCashDepositID) WHERE d.EntityID = {entityId}; DELETE FROM TransactionCashDeposit WHERE EntityID = {entityId}; " &
+            $"DELETE FROM TransactionCashCount WHERE EntityID = {entityId}; DELETE FROM TransactionControlInfo WHERE EntityID = {entityId}; DELETE FROM Audit WHERE EventEntityID = {entityId}; " &
+            $"DELETE FROM FinancialGroupMember WHERE ControlInfoID = {controlId}; DELETE m FROM FinancialTypeMember m JOIN FinancialGroups g USING (FinancialGroupID) WHERE g.Description = '{group}'; DELETE FROM FinancialGroups WHERE Description = '{group}'; " &
+            $"INSERT INTO FinancialGroups (Description) VALUES ('{group}'); INSERT INTO FinancialTypeMember (FinancialTypeID, FinancialGroupID, OperationEnum, SortOrder, Active) SELECT 2, FinancialGroupID, 1, 1, TRUE FROM FinancialGroups WHERE Description = '{group}'; " &
+            $"INSERT INTO FinancialGroupMember (FinancialGroupID, ControlInfoID) SELECT FinancialGroupID, {controlId} FROM FinancialGroups WHERE Description = '{group}'; REPLACE INTO ControlInfo (ControlInfoID, Description) VALUES ({controlId}, '{group}'); " &
+            $"INSERT INTO TransactionControlInfo (EntityID, TransactionDate, ControlInfoAmount, ClerkName, ClerkID, ControlInfoID) VALUES ({entityId}, '2026-12-14 10:00', 320, 'Ann', 130072, {controlId}); " &
+            $"INSERT IGNORE INTO Entity (EntityID) VALUES ({entityId}); REPLACE INTO MXShift (MXShiftID, EntityID, ShiftNumber, ShiftOpen, ShiftClose, BusinessDay, ClerkID, ClerkName) VALUES ({shiftId}, {entityId}, 1, '2026-12-14 06:00', '2026-12-14 14:00', '2026-12-14', 130072, 'Ann')")
+    End Sub
+
+    Private Shared Function ShiftDeposit(ByVal entityId As Long) As String
+        Return CStr(Sql($"SELECT CONCAT(CashDeposit, ' ', CashOver, ' ', IsAuthorized, ' ', RegisterCountRefID > 0) FROM TransactionCashDeposit WHERE EntityID = {entityId}"))
+    End Function
+
+    <Fact>
+    Public Sub BreezeCashierShiftDepositIsCountedAgainstItsFinancialGroups()
+        SeedCashierShift(13007)
+        Assert.True(CashManagement.TransactionCashDepositFinancialService.CreateCashierShiftDepositWithCashCountBreeze(130071, 13007, 1, 13000, #12/14/2026 2:05:00 PM#, #12/14/2026#, #12/14/2026#, #12/20/2026#, 12, "2026", "Ann", 130072, 1, 300D, False))
+        Assert.Equal("300.0000 -20.0000 1 1", ShiftDeposit(13007))
+        Assert.Equal(1L, Sql("SELECT COUNT(*) FROM Audit WHERE EventEntityID = 13007 AND AuditTitle = 'Cashier Shift Deposit Created'"))
+    End Sub
+
+    <Fact>
+    Public Sub NaxmlCashierShiftDepositIsCountedAgainstItsFinancialGroups()
+        SeedCashierShift(13008)
+        Assert.True(CashManagement.TransactionCashDepositFinancialService.CreateCashierShiftDepositWithCashCountNAXML(130081, 13008, 1, 13000, #12/14/2026 2:05:00 PM#, #12/14/2026#, #12/14/2026#, #12/20/2026#, 12, "2026", "Ann", 130072, 1, 330D, False))
+        Assert.Equal("330.0000 10.0000 1 1", ShiftDeposit(13008))
+    End Sub
+
+    <Fact>
+    Public Sub RadiantCashierShiftDepositIsCountedAgainstItsFinancialGroups()
+        SeedCashierShift(13009)
+        Dim deposit = CashManagement.TransactionCashDepositFinancialService.CreateCashierShiftDepositWithCashCountRadiant(130091, 13009, 1, 13000, #12/14/2026 2:05:00 PM#, #12/14/2026#, #12/14/2026#, #12/20/2026#, 12, "2026", "Ann", 130072, 1, 320D, False)
+        Assert.Equal(#12/14/2026 2:00:00 PM#, deposit.EndDate)
+        Assert.Equal("320.0000 0.0000 1 1", ShiftDeposit(13009))
+    End Sub
+
+    <Fact>
+    Public Sub CashierShiftOfAnotherStoreMakesNoDeposit()
+        SeedCashierShift(13007)
+        Assert.Throws(Of MMS.Utilities.MxException)(Function() CashManagement.TransactionCashDepositFinancialService.CreateCashierShiftDepositWithCashCountBreeze(130071, 13010, 1, 13000, #12/14/2026 2:05:00 PM#, #12/14/2026#, #12/14/2026#, #12/20/2026#, 12, "2026", "Ann", 130072, 1, 300D, False))
+        Assert.Equal(0L, Sql("SELECT COUNT(*) FROM TransactionCashDeposit WHERE EntityID IN (13007, 13010)"))
+    End Sub
+
+    <Fact>
+    Public Sub CashupSettingsAreAddedThenChangedAndAStoreFloatIsAddedAndAudited()
+        Sql("DELETE FROM CashUpSettings WHERE Description = 'Blind 13011'; DELETE FROM StoreFloat WHERE EntityID = 13011; DELETE FROM Audit WHERE EventEntityID = 13011")
+        Assert.Equal(1, CashupSettingsService.InsertUpdate(New CashUpSettings With {.Description = "Blind 13011", .UseBlindCount = True, .FloatMinimum = 150D, .ControlVersion = "2"}, New List(Of Long) From {13011}))
+        Dim stored = CashupSettingsService.GetByDescription("Blind 13011")
+        stored.FloatMinimum = 175D
+        Assert.Equal(1, CashupSettingsService.InsertUpdate(stored, New List(Of Long)))
+        Assert.Equal(175D, CashupSettingsService.ListByCashupSettingsID(stored.CashupSettingsID).FloatMinimum)
+        Assert.Equal(1, CashupService.AddStoreFloat(13011))
+        CashupService.AddStoreFloat(13011)
+        Assert.Equal(2L, Sql("SELECT MAX(FloatNumber) FROM StoreFloat WHERE EntityID = 13011"))
+        Assert.Equal(2L, Sql("SELECT COUNT(*) FROM Audit WHERE EventEntityID = 13011"))
+    End Sub
+
+    <Fact>
+    Public Sub OnlyAManagersCashupAuthorisationCountsAsManagers()
+        Sql("DELETE FROM TransactionCashDeposit WHERE EntityID = 13012; INSERT INTO TransactionCashDeposit (TransactionCashDepositID, EntityID, `Type`, StartDate, EndDate, AuthorisedLevel) VALUES " &
+            "(130121, 13012, 1, '2026-12-14 06:00', '2026-12-14 14:00', 2), (130122, 13012, 1, '2026-12-14 14:00', '2026-12-14 22:00', 1)")
+        Assert.True(CashupService.IsCashupAuthorisedManager(130121))
+        Assert.False(CashupService.IsCashupAuthorisedManager(130122))
+        Assert.True(CashupService.IsCashupAuthorisedTeam(130122))
+    End Sub
+
+    <Fact>
+    Public Sub DeletedPettyCashLineTakesItsAmountBackIntoTheDaysCashOverUnder()
+        Sql("DELETE FROM TransactionPettyCash WHERE EntityId = 13013; DELETE FROM CashOverUnder WHERE EntityID = 13013; DELETE FROM Audit WHERE EventEntityID = 13013")
+        Dim line As New BusinessObjects.CashManagement.TransactionPettyCash With {.EntityId = 13013, .Transactiondate = #12/14/2026 11:00:00 AM#, .BusinessDay = #12/14/2026#, .TotalAmount = 25D, .GLAccountNumber = "6100", .Supplier = "Milk run", .PettyCashTypeID = PettyCashType.Withdrawal, .ClerkIDName = "Ann"}
+        Assert.Equal(1, PettyCashService.Insert(line))
+        Assert.Equal(Sql("SELECT MAX(TransactionpettyCashId) FROM TransactionPettyCash WHERE EntityId = 13013"), CObj(line.TransactionpettyCashId))
+        PettyCashService.DeleteAndAdjustCashOverUnder(line.TransactionpettyCashId, "max")
+        Assert.Equal(0L, Sql("SELECT COUNT(*) FROM TransactionPettyCash WHERE EntityId = 13013"))
+        Assert.Equal("25.0000 max", Sql("SELECT CONCAT(Amount, ' ', UserName) FROM CashOverUnder WHERE EntityID = 13013 AND TransactionDate = '2026-12-14 11:00'"))
+        Assert.Equal(3L, Sql("SELECT COUNT(*) FROM Audit WHERE EventEntityID = 13013"))
+    End Sub
+
+    <Fact>
+    Public Sub BankingTransactionIsRecordedAndItsExcessSplitOff()
+        Sql("DELETE FROM BankingTransaction WHERE EntityID = 13015")
+        Dim cash As New BankingTransaction With {.BankingID = 130151, .EntityID = 13015, .TransactionDate = #12/14/2026 10:00:00 PM#, .BusinessDay = #12/14/2026#, .Type = "Cash", .ClerkName = "Ann", .ExpectedDeposit = 500D, .TransactionCashDepositID = 130152}
+        Assert.Equal(1, BankingTransactionService.InsertBankingTransactionComplete(cash, Nothing))
+        Dim id As Long = Sql("SELECT BankingTransactionID FROM BankingTransaction WHERE EntityID = 13015")
+        Assert.Equal(2, BankingTransactionService.InsertSplitTransaction(id, 120D))
+        Assert.Equal("130151 380.0000,NULL 120.0000", Sql("SELECT GROUP_CONCAT(CONCAT(IFNULL(BankingID, 'NULL'), ' ', ExpectedDeposit) ORDER BY BankingTransactionID) FROM BankingTransaction WHERE EntityID = 13015"))
+        Assert.Equal(380D, BankingTransactionService.GetByTransactionCashDeposit(130152).ExpectedDeposit)
+    End Sub
+
+    <Fact>
+    Public Sub EftposVoucherAndPettyCashTakingsAreReconciledForTheBankingClose()
+        Sql("DELETE FROM BankingEftposRecon WHERE EntityID = 13016; DELETE FROM BankingVoucherRecon WHERE EntityID = 13016; DELETE FROM BankingPettyCashRecon WHERE EntityID = 13016; " &
+            "INSERT INTO BankingEftposRecon (EntityID, TransactionDate, BankingCloseID, CardType, AmountDeposit) VALUES (13016, '2026-12-14', 130161, 'Visa', 800); " &
+            "INSERT INTO BankingVoucherRecon (EntityID, TransactionDate, BankingCloseID, VoucherType, Amount) VALUES (13016, '2026-12-14', 130161, 'Gift', 60)")
+        Dim eftpos = BankingEftposReconService.ListByEntityIdAndDate(13016, #12/14/2026#).Single()
+        eftpos.AmountCollected = 790D
+        eftpos.Variance = -10D
+        eftpos.HOConfirmedByUserID = 130162
+        eftpos.Collected = True
+        Assert.Equal(1, BankingEftposReconService.UpdateEftposRecon_Authorise(eftpos))
+        Dim voucher = BankingVoucherReconService.ListByEntityIdAndDate(13016, #12/14/2026#, 130161).Single()
+        voucher.AmountCollected = 60D
+        voucher.HOConfirmedByUserID = 130162
+        voucher.Collected = True
+        Assert.Equal(1, BankingVoucherReconService.UpdateVoucherReconAuthorise(voucher))
+        Assert.Equal(1, BankingPettyCashReconService.InsertReconPettyCash(New BankingPettyCashRecon With {.EntityID = 13016, .TransactionDate = #12/14/2026#, .BankingCloseID = 130161, .ReconGLAccountNumber = "6100", .ReconClerkIDName = "Ann", .AmountDeposit = 15D, .GST = 1.5D}))
+        Assert.Equal("790.0000 -10.0000 1,60.0000 1", Sql("SELECT CONCAT((SELECT CONCAT(AmountCollected, ' ', Variance, ' ', Collected) FROM BankingEftposRecon WHERE EntityID = 13016), ',', (SELECT CONCAT(AmountCollected, ' ', Collected) FROM BankingVoucherRecon WHERE EntityID = 13016))"))
+        Assert.Equal(15D, BankingPettyCashReconService.GetByEntityDate(13016, #12/14/2026#).Single().AmountDeposit)
+    End Sub
+
+    <Fact>
+    Public Sub StoreTakesItsBankingSettingOnceLinkedAndKeepsItsChangeFund()
+        Sql("DELETE FROM EntityBankingSettings WHERE EntityID = 13017; DELETE FROM BankingSettings WHERE BankingSettingsID = 130171; DELETE FROM EntityFloat WHERE EntityID = 13017; " &
+            "INSERT INTO BankingSettings (BankingSettingsID, Description, NumberOfDeposits, OnlyIncludeCurrentDayTransactions) VALUES (130171, 'Two bags 13017', 2, TRUE)")
+        Assert.Null(BankingService.BankingSettings_ListByEntityID(13017))
+        Assert.Equal(1, BankingService.InsertEntityBankingSetting(130171, 13017))
+        Dim settings = BankingService.BankingSettings_ListByEntityID(13017)
+        Assert.Equal(2, settings.NumberOfDeposits)
+        Assert.True(settings.OnlyIncludeCurrentDayTransactions)
+        Assert.Equal(1, BankingService.UpdateStoreChangeFund(13017, 250))
+        BankingService.UpdateStoreChangeFund(13017, 300)
+        Assert.Equal(300D, CDec(BankingService.GetStoreChangeFund(13017)("StoreChangeFund")))
+    End Sub
+
+    ''' <summary>A store that banks once a day, its own day's cash-ups only, with two authorised cash-ups (300, 200) and one not yet authorised on 14 Dec.</summary>
+    Private Shared Sub SeedBankingStore(ByVal entityId As Long)
+        Dim settingsId = entityId * 10 + 1
+        Sql($"DELETE t FROM BankingTransaction t WHERE t.EntityID = {entityId}; DELETE FROM Banking WHERE EntityID = {entityId}; DELETE FROM TransactionCashDeposit WHERE EntityID = {entityId}; " &
+            $"DELETE FROM EntityBankingSettings WHERE EntityID = {entityId}; DELETE FROM BankingSettings WHERE BankingSettingsID = {settingsId}; DELETE FROM EntityCashupSettings WHERE EntityID = {entityId}; DELETE FROM CashUpSettings WHERE Description = 'Cash-up {entityId}'; " &
+            $"INSERT INTO BankingSettings (BankingSettingsID, Description, NumberOfDeposits, OnlyIncludeCurrentDayTransactions) VALUES ({settingsId}, 'Daily {entityId}', 1, TRUE); INSERT INTO EntityBankingSettings (BankingSettingsID, EntityID) VALUES ({settingsId}, {entityId}); " &
+            $"INSERT INTO CashUpSettings (Description) VALUES ('Cash-up {entityId}'); INSERT INTO EntityCashupSettings (CashUpSettingsID, EntityID) SELECT CashupSettingsID, {entityId} FROM CashUpSettings WHERE Description = 'Cash-up {entityId}'; " &
+            $"INSERT INTO TransactionCashDeposit (EntityID, `Type`, BusinessDay, StartDate, EndDate, ClerkName, CashDeposit, IsAuthorized) VALUES ({entityId}, 1, '2026-12-14', '2026-12-14 06:00', '2026-12-14 14:00', 'Ann', 300, TRUE), " &
+            $"({entityId}, 1, '2026-12-14', '2026-12-14 14:00', '2026-12-14 22:00', 'Bob', 200, TRUE), ({entityId}, 1, '2026-12-14', '2026-12-14 15:00', '2026-12-14 23:00', 'Cy', 90, FALSE)")
+        ServiceCache.GetBankingSettings("")?.Clear()
+    End Sub
+
+    <Fact>
+    Public Sub NightBankingTakesTheDaysAuthorisedCashupsOnce()
+        SeedBankingStore(13019)
+        Dim create = IoC.Resolve(Of Interfaces.CashManagement.IBankingCreateService)()
+        Dim banking = create.CreateBanking(13019, #12/14/2026#, 12, "2026", BankingService.BankingType.Night, True)
+        Assert.Equal(500D, banking.ExpectedDepositTotal)
+        Assert.Equal(banking.BankingID, create.CreateBanking(13019, #12/14/2026#, 12, "2026", BankingService.BankingType.Night, True).BankingID)
+        Assert.Equal(2L, Sql("SELECT COUNT(*) FROM BankingTransaction WHERE EntityID = 13019"))
+    End Sub
+
+    <Fact>
+    Public Sub TwoBankingsOfOneTypeOnADayStopTheBanking()
+        SeedBankingStore(13020)
+        Sql("INSERT INTO Banking (EntityID, CreateDate, TransactionDate, BankingTypeID) VALUES (13020, '2026-12-14', '2026-12-14', 3), (13020, '2026-12-14', '2026-12-14', 3)")
+        Assert.Throws(Of RENVATEC.Utilities.MxDataException)(Function() IoC.Resolve(Of Interfaces.CashManagement.IBankingCreateService)().CreateBanking(13020, #12/14/2026#, 12, "2026", BankingService.BankingType.Night, True))
+        Assert.Equal(0L, Sql("SELECT COUNT(*) FROM BankingTransaction WHERE EntityID = 13020"))
+    End Sub
+
+    <Fact>
+    Public Sub MorningBankingIsAuthorisedAndBankedThenReleased()
+        Sql("DELETE FROM Banking WHERE EntityID = 13021; INSERT INTO Banking (BankingID, EntityID, CreateDate, TransactionDate, BankingTypeID, ExpectedDepositTotal) VALUES (130211, 13021, '2026-12-14', '2026-12-14', 1, 500)")
+        Dim authorisation As New BankingAuthorisation With {.BankingID = 130211, .BEDEnvelopeNumber = "E-77", .PreparedByName = "Ann", .PreparedByAuthorised = True, .BankedByName = "Max", .BankedByAuthorised = True, .Completed = True}
+        Assert.True(BankingService.AuthoriseAndBank(13021, #12/14/2026#, 500D, 1, authorisation, False))
+        Assert.True(BankingService.IsBankingAuthorised(130211, 1))
+        Assert.Equal("E-77 Max", Sql("SELECT CONCAT(BEDEnvelopeNumber, ' ', BankedByName) FROM Banking WHERE BankingID = 130211"))
+        Assert.True(BankingService.ReleaseBanking(130211, 1))
+        Assert.False(BankingService.IsBankingAuthorised(130211, 1))
+    End Sub
+
+    <Fact>
+    Public Sub UnknownBankingIsNotReleased()
+        Assert.False(BankingService.ReleaseBanking(139997, 1))
+    End Sub
+
+    <Fact>
+    Public Sub BankingCloseIsSavedAsDraftThenAuthorisedAndAudited()
+        Sql("DELETE FROM BankingClose WHERE EntityID = 13022; DELETE FROM Audit WHERE EventEntityID = 13022; INSERT IGNORE INTO Entity (EntityID) VALUES (13022); " &
+            "INSERT INTO BankingClose (BankingCloseID, EntityID, BankingDate) VALUES (130221, 13022, '2026-12-14')")
+        Dim closes = IoC.Resolve(Of Interfaces.IBankingCloseService)()
+        Dim manager As New BusinessUser With {.UserID = 130222, .UserName = "max", .EntityID = 13022}
+        Dim old = closes.GetBankingCloseByBankingDate(#12/14/2026#, 13022)
+        Dim close = closes.GetBankingCloseByBankingDate(#12/14/2026#, 13022)
+        close.Comments = "recount the safe"
+        Assert.True(closes.SaveDraft(close, manager, old))
+        close.Eftpos = 800D
+        close.CashVariance = -5D
+        close.AuthorisedByUsername = "max"
+        Assert.Equal(1, closes.SaveAndAuthorise(close, manager, old))
+        Dim stored = closes.GetBankingCloseByBankingDate(#12/14/2026#, 13022)
+        Assert.True(stored.Authorised)
+        Assert.Equal({800D, -5D}, {stored.Eftpos, stored.CashVariance})
+        Assert.Equal("recount the safe", stored.Comments)
+        Assert.True(BankingService.IsBankingAuthorised(130221, 3))
+        Assert.Equal(2L, Sql("SELECT COUNT(*) FROM Audit WHERE EventEntityID = 13022"))
+    End Sub
+
+    <Fact>
+    Public Sub OfflineBankingHandedInIsStoredWithItsTransactionsAndItsSyncCompleted()
+        Sql("DELETE FROM OfflineSync WHERE EntityID = 13023; DELETE FROM BankingTransaction WHERE EntityID = 13023; DELETE FROM Banking WHERE EntityID = 13023; " &
+            "INSERT INTO OfflineSync (OfflineSyncId, EntityID, SyncType, RecordID) VALUES (130231, 13023, 'Banking', 130232)")
+        Dim sync = OfflineServiceShared.GetNextRecordToSync(13023)
+        Assert.Equal(OfflineSyncType.Banking, sync.SynchronisationType)
+        Dim record As New OfflineBankingRecord With {.BankingHeader = New Banking With {.BankingID = 130232, .EntityID = 13023, .CreateDate = #12/14/2026#, .TransactionDate = #12/14/2026#, .BankingTypeID = 3, .ExpectedDepositTotal = 320D},
+            .BankingDetail = New OfflineBankingTransactionRecordList From {New OfflineBankingTransactionRecord(New BankingTransaction With {.EntityID = 13023, .BusinessDay = #12/14/2026#, .Type = "Cash", .ExpectedDeposit = 320D}, Nothing)}}
+        Dim transaction = DataUtility.BeginTransaction()
+        OfflineServiceShared.ProcessBanking(record, transaction)
+        DataUtility.CommitTransaction(transaction)
+        Assert.Equal(1, OfflineServiceShared.SetSyncRecordComplete(sync))
+        Assert.Null(OfflineServiceShared.GetNextRecordToSync(13023))
+        Assert.Equal("130232 320.0000", Sql("SELECT CONCAT(t.BankingID, ' ', b.ExpectedDepositTotal) FROM BankingTransaction t JOIN Banking b USING (BankingID) WHERE t.EntityID = 13023"))
+    End Sub
+
+    <Fact>
+    Public Sub DayWhoseNetSalesMatchThePosIsValid()
+        Sql("DELETE FROM ValidationDetail WHERE ValidationID = 130251; DELETE FROM Validation WHERE ValidationID = 130251; DELETE FROM ValidationDetailType WHERE ValidationDetailTypeID = 130252; " &
+            "DELETE FROM TransactionCashDetail WHERE EntityID = 13025; DELETE FROM MXDay WHERE EntityID = 13025; " &
+            "INSERT INTO MXDay (EntityID, DayOpen, DayClose, CalendarDay) VALUES (13025, '2026-12-14 06:00', '2026-12-14 23:00', '2026-12-14'); " &
+            "INSERT INTO TransactionCashDetail (EntityID, TransactionDate, Terminal, SubAccount, CustomerCount) VALUES (13025, '2026-12-14', 1500, 100, 80); " &
+            "INSERT INTO Validation (ValidationID, EntityID, BusinessDay, ValidationType, Status) VALUES (130251, 13025, '2026-12-14', 1, 2); " &
+            "INSERT INTO ValidationDetailType (ValidationDetailTypeID, Code, Visible) VALUES (130252, 'NetSalesTotal', TRUE); " &
+            "INSERT INTO ValidationDetail (ValidationID, ValidationDetailTypeID, ExpectedAmount, ExpectedQuantity) VALUES (130251, 130252, 1400, 80)")
+        Assert.True(ValidateService.ValidateDay(New BusinessObjects.DataValidation.Validation With {.ValidationID = 130251, .EntityID = 13025, .BusinessDay = #12/14/2026#}))
+        Assert.Equal("1400.0000 80.0000 0", Sql("SELECT CONCAT(Amount, ' ', Quantity, ' ', Status) FROM ValidationDetail WHERE ValidationID = 130251"))
+        Assert.Equal(0, CInt(Sql("SELECT Status FROM Validation WHERE ValidationID = 130251")))
+    End Sub
+
+    <Fact>
+    Public Sub CashierValidationWithoutDetailsIsInvalid()
+        Sql("DELETE FROM ValidationDetail WHERE ValidationID = 130261; DELETE FROM Validation WHERE ValidationID = 130261; " &
+            "INSERT INTO Validation (ValidationID, EntityID, TransactionDate, BusinessDay, ClerkID, ValidationType, Status) VALUES (130261, 13026, '2026-12-14 14:00', '2026-12-14', 130262, 2, 0)")
+        Assert.False(ValidateService.ValidateCashier(New BusinessObjects.DataValidation.Validation With {.ValidationID = 130261, .EntityID = 13026, .TransactionDate = #12/14/2026 2:00:00 PM#, .ClerkID = 130262}))
+        Assert.Equal(1, CInt(Sql("SELECT Status FROM Validation WHERE ValidationID = 130261")))
+    End Sub
+
 End Class

@@ -11,6 +11,7 @@ Namespace Global.Brinofen.BusinessObjects
             While reader.Read()
                 Add(New Banking(reader))
             End While
+            reader.Close()
         End Sub
 
     End Class

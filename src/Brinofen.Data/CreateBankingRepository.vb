@@ -139,8 +139,8 @@ Namespace Global.Brinofen.Data
             ByVal entityId As Long,
             ByVal transactionCashDepositId As Long,
             ByVal receiptNo As String,
-            Optional ByVal transaction As SqlTransaction = Nothing) As Boolean
-            Return CBool(DataUtility.ExecuteScalar("IsBankingTransactionsCreatedForCashDeposit", {
+            Optional ByVal transaction As SqlTransaction = Nothing) As Integer
+            Return CInt(DataUtility.ExecuteScalar("IsBankingTransactionsCreatedForCashDeposit", {
                 New SqlParameter("@entityId", entityId),
                 New SqlParameter("@transactionCashDepositId", transactionCashDepositId),
                 New SqlParameter("@receiptNo", receiptNo)}, Nothing, transaction))
@@ -150,8 +150,8 @@ Namespace Global.Brinofen.Data
             ByVal entityId As Long,
             ByVal transactionControlInfoId As Long,
             ByVal receiptNo As String,
-            Optional ByVal transaction As SqlTransaction = Nothing) As Boolean
-            Return CBool(DataUtility.ExecuteScalar("IsBankingTransactionsCreatedForControlInfo", {
+            Optional ByVal transaction As SqlTransaction = Nothing) As Integer
+            Return CInt(DataUtility.ExecuteScalar("IsBankingTransactionsCreatedForControlInfo", {
                 New SqlParameter("@entityId", entityId),
                 New SqlParameter("@transactionControlInfoId", transactionControlInfoId),
                 New SqlParameter("@receiptNo", receiptNo)}, Nothing, transaction))

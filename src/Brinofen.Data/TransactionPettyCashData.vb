@@ -36,9 +36,10 @@ Namespace Global.Brinofen.Data
             ByVal pettyCashSubTypeID As Long,
             ByVal shiftNumber As Integer,
             ByVal businessDay As DateTime,
-            ByVal transactionpettyCashId As Long,
+            ByRef transactionpettyCashId As Long,
             Optional ByVal transaction As SqlTransaction = Nothing) As Integer
-            Return DataUtility.ExecuteNonQuery("qryMMSPettyCash_Insert", {
+            Dim transactionpettyCashIdParameter As New SqlParameter("@transactionpettyCashId", transactionpettyCashId) With {.Direction = ParameterDirection.Output}
+            Dim result As Integer = DataUtility.ExecuteNonQuery("qryMMSPettyCash_Insert", {
                 New SqlParameter("@entityId", entityId),
                 New SqlParameter("@entityTypeId", entityTypeId),
                 New SqlParameter("@ownerEntityId", ownerEntityId),
@@ -64,7 +65,9 @@ Namespace Global.Brinofen.Data
                 New SqlParameter("@pettyCashSubTypeID", pettyCashSubTypeID),
                 New SqlParameter("@shiftNumber", shiftNumber),
                 New SqlParameter("@businessDay", businessDay),
-                New SqlParameter("@transactionpettyCashId", transactionpettyCashId)}, Nothing, transaction)
+                transactionpettyCashIdParameter}, Nothing, transaction)
+            transactionpettyCashId = If(IsDBNull(transactionpettyCashIdParameter.Value), Nothing, transactionpettyCashIdParameter.Value)
+            Return result
         End Function
 
         Public Shared Function qryMMSPettyCash_SelectByBusinessDayForGrid_Reader(

@@ -224,6 +224,7 @@ Public Class BankingCreateService
                 ElseIf IsBankingTransactionsCreated(bt, transaction) Then
                     newBankingTransaction.Remove(bt)
                 Else
+                    bt.BankingID = bankingId
                     InsertBankingTransaction(bt, transaction)
                 End If
             Next

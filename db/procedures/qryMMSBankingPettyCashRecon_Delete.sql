@@ -1,0 +1,2 @@
+CREATE PROCEDURE qryMMSBankingPettyCashRecon_Delete(IN bankingPettyCashReconID BIGINT)
+DELETE FROM BankingPettyCashRecon WHERE BankingPettyCashRecon.BankingPettyCashReconID = bankingPettyCashReconID;

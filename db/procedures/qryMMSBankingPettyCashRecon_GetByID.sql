@@ -1,0 +1,2 @@
+CREATE PROCEDURE qryMMSBankingPettyCashRecon_GetByID(IN bankingPettyCashReconID BIGINT)
+SELECT r.* FROM BankingPettyCashRecon r WHERE r.BankingPettyCashReconID = bankingPettyCashReconID;

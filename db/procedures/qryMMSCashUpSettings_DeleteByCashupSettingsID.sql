@@ -1,0 +1,2 @@
+CREATE PROCEDURE qryMMSCashUpSettings_DeleteByCashupSettingsID(IN cashupSettingsID BIGINT)
+DELETE FROM CashUpSettings WHERE CashUpSettings.CashupSettingsID = cashupSettingsID;

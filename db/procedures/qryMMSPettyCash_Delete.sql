@@ -1,0 +1,2 @@
+CREATE PROCEDURE qryMMSPettyCash_Delete(IN transactionPettyCashID BIGINT)
+DELETE FROM TransactionPettyCash WHERE TransactionPettyCash.TransactionpettyCashId = transactionPettyCashID;

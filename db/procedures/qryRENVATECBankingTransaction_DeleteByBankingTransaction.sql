@@ -1,0 +1,2 @@
+CREATE PROCEDURE qryRENVATECBankingTransaction_DeleteByBankingTransaction(IN bankingTransactionID BIGINT)
+DELETE FROM BankingTransaction WHERE BankingTransaction.BankingTransactionID = bankingTransactionID;

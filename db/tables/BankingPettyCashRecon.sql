@@ -1,0 +1,20 @@
+CREATE TABLE BankingPettyCashRecon (
+  BankingPettyCashReconID BIGINT AUTO_INCREMENT PRIMARY KEY,
+  EntityID BIGINT NOT NULL,
+  TransactionDate DATETIME NOT NULL,
+  BankingCloseID BIGINT,
+  ReconGLAccountNumber VARCHAR(50),
+  ReconInvoiceNumber VARCHAR(50),
+  ReconRegisterId BIGINT,
+  ReconClerkIDName VARCHAR(100),
+  ReconComments VARCHAR(500),
+  AmountDeposit DECIMAL(19,4) NOT NULL DEFAULT 0,
+  Taxable BOOLEAN NOT NULL DEFAULT FALSE,
+  GST DECIMAL(19,4) NOT NULL DEFAULT 0,
+  AmountCollected DECIMAL(19,4) NOT NULL DEFAULT 0,
+  GSTCollected DECIMAL(19,4) NOT NULL DEFAULT 0,
+  UpdateAuthorise BOOLEAN NOT NULL DEFAULT FALSE,
+  Collected BOOLEAN NOT NULL DEFAULT FALSE,
+  HOConfirmedByUserID BIGINT,
+  HoClerkAuth BIGINT
+);

@@ -1,0 +1,12 @@
+CREATE TABLE BankingVoucherRecon (
+  BankingVoucherReconID BIGINT AUTO_INCREMENT PRIMARY KEY,
+  EntityID BIGINT NOT NULL,
+  TransactionDate DATETIME NOT NULL,
+  BankingCloseID BIGINT,
+  VoucherType VARCHAR(50),
+  Amount DECIMAL(19,4) NOT NULL DEFAULT 0,
+  AmountCollected DECIMAL(19,4) NOT NULL DEFAULT 0,
+  Variance DECIMAL(19,4) NOT NULL DEFAULT 0,
+  HOConfirmedByUserID BIGINT,
+  Collected BOOLEAN NOT NULL DEFAULT FALSE
+);

@@ -1,0 +1,10 @@
+CREATE TABLE OfflineSync (
+  OfflineSyncId BIGINT AUTO_INCREMENT PRIMARY KEY,
+  EntityID BIGINT NOT NULL,
+  SyncType VARCHAR(50) NOT NULL,
+  RecordID BIGINT,
+  CreatedDate DATETIME,
+  Complete BOOLEAN NOT NULL DEFAULT FALSE,
+  CompletedDate DATETIME,
+  KEY (EntityID, Complete)
+);

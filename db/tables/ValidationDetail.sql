@@ -1,0 +1,11 @@
+CREATE TABLE ValidationDetail (
+  ValidationDetailID BIGINT AUTO_INCREMENT PRIMARY KEY,
+  ValidationID BIGINT NOT NULL,
+  ValidationDetailTypeID BIGINT NOT NULL,
+  ExpectedAmount DECIMAL(19,4) NOT NULL DEFAULT 0,
+  ExpectedQuantity DECIMAL(19,4) NOT NULL DEFAULT 0,
+  Amount DECIMAL(19,4) NOT NULL DEFAULT 0,
+  Quantity DECIMAL(19,4) NOT NULL DEFAULT 0,
+  Status INT NOT NULL DEFAULT 0,
+  KEY (ValidationID)
+);
