@@ -312,4 +312,12 @@ Public Class CashBankingJobTests
         Assert.Equal(1, CInt(Sql("SELECT Status FROM Validation WHERE ValidationID = 130261")))
     End Sub
 
+    <Fact>
+    Public Sub DraftOfAnUnknownBankingCloseIsNotSavedNorAudited()
+        Sql("DELETE FROM Audit WHERE EventEntityID = 13027; INSERT IGNORE INTO Entity (EntityID) VALUES (13027)")
+        Dim close As New BankingClose With {.BankingCloseID = 139996, .EntityID = 13027, .BankingDate = #12/14/2026#, .Comments = "none"}
+        Assert.False(IoC.Resolve(Of Interfaces.IBankingCloseService)().SaveDraft(close, New BusinessUser With {.UserName = "max", .EntityID = 13027}, close))
+        Assert.Equal(0L, Sql("SELECT COUNT(*) FROM Audit WHERE EventEntityID = 13027"))
+    End Sub
+
 End Class

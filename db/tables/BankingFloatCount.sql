@@ -19,5 +19,7 @@ CREATE TABLE IF NOT EXISTS BankingFloatCount (
   AuthorisedBy1 VARCHAR(100),
   AuthorisedBy2 VARCHAR(100),
   Authorised BOOLEAN NOT NULL DEFAULT FALSE,
-  BankingTypeID INT
+  BankingTypeID INT,
+  AmountToCompare DECIMAL(19,4),
+  AuthorisedTime DATETIME
 );

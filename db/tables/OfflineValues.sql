@@ -1,0 +1,4 @@
+CREATE TABLE OfflineValues (
+  EntityID BIGINT PRIMARY KEY,
+  FloatValue DOUBLE NOT NULL DEFAULT 0
+);
