@@ -4,6 +4,7 @@ CREATE TABLE IF NOT EXISTS Validation (
   TransactionDate DATETIME,
   BusinessDay DATETIME NOT NULL,
   ClerkID BIGINT,
+  ClerkName VARCHAR(100),
   ValidationType INT NOT NULL,
   Status INT NOT NULL,
   Notes TEXT,

@@ -1,0 +1,2 @@
+CREATE PROCEDURE qryMMSFinancialGroupMember_Delete(IN financialGroupMemberID SMALLINT)
+DELETE FROM FinancialGroupMember WHERE FinancialGroupMember.FinancialGroupMemberID = financialGroupMemberID;

@@ -1,0 +1,2 @@
+CREATE PROCEDURE qryMMSFinancialGroupMember_DeleteByFinancialGroup(IN financialGroupID SMALLINT)
+DELETE FROM FinancialGroupMember WHERE FinancialGroupMember.FinancialGroupID = financialGroupID;

@@ -1,0 +1,2 @@
+CREATE PROCEDURE qryRENVATECCashDeposits_Delete(IN transactionControlInfoID BIGINT)
+DELETE FROM TransactionControlInfo WHERE TransactionControlInfo.TransactionControlInfoID = transactionControlInfoID;

@@ -1,0 +1,2 @@
+CREATE PROCEDURE qryRENVATECTransactionCashCount_Delete(IN transactionCashCountID BIGINT)
+DELETE FROM TransactionCashCount WHERE TransactionCashCount.TransactionCashCountID = transactionCashCountID;

@@ -1,0 +1,2 @@
+CREATE PROCEDURE qryRENVATECTransactionCheque_GetByID(IN id BIGINT)
+SELECT c.* FROM TransactionCheque c WHERE c.TransactionChequeID = id;
