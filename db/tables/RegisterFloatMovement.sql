@@ -1,0 +1,21 @@
+CREATE TABLE RegisterFloatMovement (
+  RegisterFloatMovementID BIGINT AUTO_INCREMENT PRIMARY KEY,
+  SyncId CHAR(36),
+  EntityID BIGINT NOT NULL,
+  RegisterFloatMovementTypeID BIGINT NOT NULL,
+  StoreTimeStamp DATETIME,
+  CalendarDay DATETIME,
+  FloatNumber INT,
+  Amount DECIMAL(19,4) NOT NULL DEFAULT 0,
+  ExpectedAmount DECIMAL(19,4) NOT NULL DEFAULT 0,
+  Variance DECIMAL(19,4) NOT NULL DEFAULT 0,
+  RunningTotal DECIMAL(19,4) NOT NULL DEFAULT 0,
+  RunningTotalAllRegisterFloats DECIMAL(19,4) NOT NULL DEFAULT 0,
+  ManagerID BIGINT,
+  TeamMemberID BIGINT,
+  ReferenceID BIGINT,
+  IsCurrentValue BOOLEAN NOT NULL DEFAULT FALSE,
+  RegisterFloatMovementSummaryID BIGINT,
+  KEY (EntityID, FloatNumber),
+  KEY (SyncId)
+);

@@ -1,0 +1,14 @@
+CREATE TABLE RegisterFloatMovementSummary (
+  RegisterFloatMovementSummaryID BIGINT AUTO_INCREMENT PRIMARY KEY,
+  SyncId CHAR(36),
+  EntityID BIGINT NOT NULL,
+  FloatNumber INT,
+  TradingDay DATETIME,
+  LastClosingCount DECIMAL(19,4) NOT NULL DEFAULT 0,
+  LastUsed DATETIME,
+  OpeningCount DECIMAL(19,4) NOT NULL DEFAULT 0,
+  Topup DECIMAL(19,4) NOT NULL DEFAULT 0,
+  Skim DECIMAL(19,4) NOT NULL DEFAULT 0,
+  ClosingCount DECIMAL(19,4) NOT NULL DEFAULT 0,
+  KEY (SyncId)
+);
