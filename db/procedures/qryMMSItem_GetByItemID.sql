@@ -1,2 +1,2 @@
 CREATE PROCEDURE qryMMSItem_GetByItemID(IN itemID BIGINT)
-SELECT * FROM Item i WHERE i.ItemID = itemID;
+SELECT i.*, i.ItemGroupID AS GroupID, i.ItemSubGroupID AS SubGroupID FROM Item i WHERE i.ItemID = itemID;

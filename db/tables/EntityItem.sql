@@ -48,5 +48,11 @@ CREATE TABLE IF NOT EXISTS EntityItem (
   AutoOrderTypeID BIGINT,
   LastCostUpdate DATETIME,
   LastCostUpdateBy VARCHAR(100),
+  StockTakeSortOrder INT,
+  ApplyCount BOOLEAN,
+  VarianceCheck BOOLEAN,
+  TaxableFlag SMALLINT,
+  TaxEffectiveFromDate DATETIME,
+  TaxDiscontinueFrom DATETIME,
   PRIMARY KEY (EntityID, ItemID)
 );

@@ -10,5 +10,7 @@ CREATE TABLE IF NOT EXISTS TransactionTransfer (
   TransferStoreDateTime DATETIME,
   ReceiveStoreDateTime DATETIME,
   RequestedBy VARCHAR(100),
-  Comment VARCHAR(255)
+  Comment VARCHAR(255),
+  CancelledBy VARCHAR(100),
+  CancelStoreDateTime DATETIME
 );

@@ -8,7 +8,7 @@ Namespace Global.Brinofen.Data
             ByVal entityID As Long,
             ByVal startDateTime As Date,
             ByVal endDateTime As Date,
-            ByVal enumUtils As Object,
+            ByVal type As Object,
             ByVal includeSalesCategory As String,
             ByVal excludeSalesCategory As String,
             ByVal useBusinessDayLogic As Boolean,
@@ -17,7 +17,7 @@ Namespace Global.Brinofen.Data
                 New SqlParameter("@entityID", entityID),
                 New SqlParameter("@startDateTime", startDateTime),
                 New SqlParameter("@endDateTime", endDateTime),
-                New SqlParameter("@enumUtils", enumUtils),
+                New SqlParameter("@type", type),
                 New SqlParameter("@includeSalesCategory", includeSalesCategory),
                 New SqlParameter("@excludeSalesCategory", excludeSalesCategory),
                 New SqlParameter("@useBusinessDayLogic", useBusinessDayLogic)}, Nothing, transaction)

@@ -1,0 +1,2 @@
+CREATE PROCEDURE ItemClass_DeleteItem(IN itemClassID BIGINT)
+DELETE FROM ItemClass WHERE ItemClass.ItemClassID = itemClassID;

@@ -1,0 +1,2 @@
+CREATE PROCEDURE qryMMSCountReason_ListAll()
+SELECT r.CountReasonID, r.CountReason FROM CountReason r ORDER BY r.CountReason;

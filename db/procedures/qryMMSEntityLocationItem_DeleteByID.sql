@@ -1,0 +1,2 @@
+CREATE PROCEDURE qryMMSEntityLocationItem_DeleteByID(IN entityLocationItemID BIGINT)
+DELETE FROM EntityLocationItem WHERE EntityLocationItem.EntityLocationItemID = entityLocationItemID;

@@ -1,0 +1,2 @@
+CREATE PROCEDURE qryMMSEntityLocationItem_DeleteByLocationID(IN entityLocationID BIGINT)
+DELETE FROM EntityLocationItem WHERE EntityLocationItem.EntityLocationID = entityLocationID;

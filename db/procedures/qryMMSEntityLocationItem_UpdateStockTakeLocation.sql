@@ -1,0 +1,2 @@
+CREATE PROCEDURE qryMMSEntityLocationItem_UpdateStockTakeLocation(IN entityLocationItemID BIGINT, IN entityLocationID BIGINT)
+UPDATE EntityLocationItem l SET l.EntityLocationID = entityLocationID WHERE l.EntityLocationItemID = entityLocationItemID;

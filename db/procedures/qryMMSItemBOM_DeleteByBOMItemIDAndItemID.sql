@@ -1,0 +1,2 @@
+CREATE PROCEDURE qryMMSItemBOM_DeleteByBOMItemIDAndItemID(IN bOMID BIGINT, IN itemID BIGINT, IN serviceTypeID INT, IN zoneID INT)
+DELETE FROM ItemBOM WHERE ItemBOM.BOMID = bOMID AND ItemBOM.ItemID = itemID AND ItemBOM.ServiceTypeID = serviceTypeID AND ItemBOM.ZoneID = zoneID;

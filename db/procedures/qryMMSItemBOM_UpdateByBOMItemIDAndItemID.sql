@@ -1,0 +1,3 @@
+CREATE PROCEDURE qryMMSItemBOM_UpdateByBOMItemIDAndItemID(IN bOMID BIGINT, IN itemID BIGINT, IN inventoryUnit VARCHAR(20), IN inventoryUnitAmount DOUBLE, IN wastePercent DOUBLE, IN classification VARCHAR(50), IN zoneID INT, IN serviceTypeID INT, IN oldZoneID INT, IN oldServiceTypeID INT)
+UPDATE ItemBOM b SET b.InventoryUnit = inventoryUnit, b.InventoryUnitAmount = inventoryUnitAmount, b.WastePercent = wastePercent, b.Classification = classification, b.ZoneID = zoneID, b.ServiceTypeID = serviceTypeID
+WHERE b.BOMID = bOMID AND b.ItemID = itemID AND b.ZoneID = oldZoneID AND b.ServiceTypeID = oldServiceTypeID;

@@ -1,0 +1,2 @@
+CREATE PROCEDURE qryMMSItemClass_ListAll()
+SELECT c.* FROM ItemClass c ORDER BY c.ItemClass;

@@ -1,0 +1,2 @@
+CREATE PROCEDURE qryMMSItemQty_Insert(IN itemID BIGINT, IN entityID BIGINT)
+INSERT IGNORE INTO ItemQty (EntityID, ItemID) VALUES (entityID, itemID);

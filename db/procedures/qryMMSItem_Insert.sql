@@ -1,0 +1,7 @@
+DELIMITER //
+CREATE PROCEDURE qryMMSItem_Insert(IN itemCode VARCHAR(50))
+BEGIN
+  INSERT INTO Item (ItemCode) VALUES (itemCode);
+  SELECT LAST_INSERT_ID() AS keycolumn;
+END//
+DELIMITER ;

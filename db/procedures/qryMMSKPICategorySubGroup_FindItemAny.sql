@@ -1,0 +1,2 @@
+CREATE PROCEDURE qryMMSKPICategorySubGroup_FindItemAny(IN newItem VARCHAR(100))
+SELECT k.* FROM KPICategorySubGroup k WHERE k.KPICategorySubGroup = newItem;

@@ -1,0 +1,2 @@
+CREATE PROCEDURE qryMMSKPICategorySubGroup_Insert(IN kpiCategorySubGroup VARCHAR(100))
+INSERT INTO KPICategorySubGroup (KPICategorySubGroup) VALUES (kpiCategorySubGroup);

@@ -1,0 +1,2 @@
+CREATE PROCEDURE qryMMSKPIItemClass_Insert(IN kpiItemClass VARCHAR(100))
+INSERT INTO KPIItemClass (KPIItemClass) VALUES (kpiItemClass);

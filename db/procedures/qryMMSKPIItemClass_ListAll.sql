@@ -1,0 +1,2 @@
+CREATE PROCEDURE qryMMSKPIItemClass_ListAll()
+SELECT k.* FROM KPIItemClass k ORDER BY k.SortOrder, k.KPIItemClass;

@@ -1,0 +1,2 @@
+CREATE PROCEDURE qryRENVATECItemRoyaltyGroup_Delete(IN itemRoyaltyGroupID BIGINT)
+DELETE FROM ItemRoyaltyGroup WHERE ItemRoyaltyGroup.ItemRoyaltyGroupID = itemRoyaltyGroupID;

@@ -1,0 +1,2 @@
+CREATE PROCEDURE qryRENVATECItemRoyaltyGroup_ListALL()
+SELECT r.* FROM ItemRoyaltyGroup r ORDER BY r.ItemRoyaltyGroup;

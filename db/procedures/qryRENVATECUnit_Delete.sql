@@ -1,0 +1,2 @@
+CREATE PROCEDURE qryRENVATECUnit_Delete(IN unitID BIGINT)
+DELETE FROM Unit WHERE Unit.sUnitID = unitID;

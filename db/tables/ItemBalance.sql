@@ -1,0 +1,10 @@
+CREATE TABLE IF NOT EXISTS ItemBalance (
+  ItemBalanceID BIGINT AUTO_INCREMENT PRIMARY KEY,
+  EntityID BIGINT NOT NULL,
+  ItemID BIGINT NOT NULL,
+  FiscalYear VARCHAR(10),
+  PeriodNo INT,
+  StartDate DATETIME NOT NULL,
+  EndDate DATETIME NOT NULL,
+  UNIQUE KEY (EntityID, ItemID, StartDate, EndDate)
+);

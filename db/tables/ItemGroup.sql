@@ -1,0 +1,6 @@
+CREATE TABLE IF NOT EXISTS ItemGroup (
+  ItemGroupID BIGINT AUTO_INCREMENT PRIMARY KEY,
+  ItemGroup VARCHAR(100),
+  Description VARCHAR(255),
+  ItemClassID BIGINT
+);

@@ -1,0 +1,4 @@
+CREATE TABLE IF NOT EXISTS ItemRoyaltyGroup (
+  ItemRoyaltyGroupID BIGINT AUTO_INCREMENT PRIMARY KEY,
+  ItemRoyaltyGroup VARCHAR(100)
+);

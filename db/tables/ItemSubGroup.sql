@@ -1,0 +1,6 @@
+CREATE TABLE IF NOT EXISTS ItemSubGroup (
+  ItemSubGroupID BIGINT AUTO_INCREMENT PRIMARY KEY,
+  ItemSubGroup VARCHAR(100),
+  Description VARCHAR(255),
+  GroupID BIGINT
+);

@@ -1,0 +1,9 @@
+CREATE TABLE IF NOT EXISTS Unit (
+  sUnitID BIGINT AUTO_INCREMENT PRIMARY KEY,
+  sFromUnit_cd VARCHAR(20) NOT NULL,
+  sToUnit_cd VARCHAR(20) NOT NULL,
+  fConversionRate DOUBLE NOT NULL,
+  fRoundTo_qty DOUBLE,
+  mRoundTo_amt DECIMAL(19,4),
+  sRemark VARCHAR(255)
+);
