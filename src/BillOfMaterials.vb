@@ -94,7 +94,7 @@ Public Class BillOfMaterials
             Optional ByVal breakSetItemList As ItemToppingList = Nothing,
             Optional ByVal totalToppingCount As Integer = 0)
 
-        entityID = entityId
+        Me.entityID = entityId
         Me.itemID = itemId
         Me.transactionDate = transactionDate
         Me.period = period

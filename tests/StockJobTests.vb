@@ -96,4 +96,17 @@ Public Class StockJobTests
         Assert.Equal("Applied", TransactionStockCountLocationService.GetByTransactionStockCountLocationID(kept).Status)
     End Sub
 
+    <Fact>
+    Public Sub SoldBomDeductsItsItemsAndAnUnknownItemMakesNoInventoryItem()
+        Sql("DELETE FROM InventoryTransaction WHERE EntityID = 14020; DELETE FROM ItemBOM WHERE BOMID = 140200; REPLACE INTO Item (ItemID, ItemType, InventoryUnit, BOMQty, InventoryUpdateMethod) VALUES " &
+            "(140200, 'BOM', 'EA', 1, 'Sales'), (140201, 'Regular', 'KG', NULL, NULL), (140202, 'Regular', 'EA', NULL, NULL); " &
+            "INSERT INTO ItemBOM (BOMID, ItemID, InventoryUnit, InventoryUnitAmount) VALUES (140200, 140201, 'KG', 0.25), (140200, 140202, 'EA', 2); " &
+            "REPLACE INTO EntityItem (EntityID, ItemID, InventoryUnit, InventoryUnitCost, YieldCorrectionFactor) VALUES (14020, 140201, 'KG', 8, 1), (14020, 140202, 'EA', 0.5, 1)")
+        Dim week As New Global.Brinofen.BusinessObjects.MxPeriod With {.FiscalYear = "2026", .PeriodNo = 51, .StartDate = #12/14/2026#, .EndDate = #12/20/2026#}
+        Dim sale = Function(itemId As Long) InventoryItemFactory.CreateInventoryItem(14020, itemId, #12/14/2026 12:00:00 PM#, week, 3, 15D, "EA", 0, 9, #12/14/2026#)
+        Assert.Null(sale(140299))
+        sale(140200).UpdateInventory_Sale(140200, Nothing)
+        Assert.Equal("140201:-0.75,140202:-6", Sql("SELECT GROUP_CONCAT(ItemID, ':', Quantity ORDER BY ItemID) FROM InventoryTransaction WHERE EntityID = 14020 AND TransactionType = 'Sale'"))
+    End Sub
+
 End Class

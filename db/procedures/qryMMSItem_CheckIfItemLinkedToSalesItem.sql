@@ -1,0 +1,2 @@
+CREATE PROCEDURE qryMMSItem_CheckIfItemLinkedToSalesItem(IN itemID BIGINT)
+SELECT COUNT(*) FROM SalesItem s WHERE s.InventoryLinkID = itemID;

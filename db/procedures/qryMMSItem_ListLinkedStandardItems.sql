@@ -1,0 +1,3 @@
+CREATE PROCEDURE qryMMSItem_ListLinkedStandardItems()
+-- The regular items that sales items are linked to.
+SELECT DISTINCT i.*, i.ItemGroupID AS GroupID, i.ItemSubGroupID AS SubGroupID FROM Item i JOIN SalesItem s ON s.InventoryLinkID = i.ItemID WHERE COALESCE(i.ItemType, '') <> 'BOM' ORDER BY i.ItemID;
