@@ -6,7 +6,7 @@ CREATE TABLE IF NOT EXISTS TransactionItem (
   TransactionTime DATETIME,
   InventoryCost DOUBLE,
   TransactionSalesItemID BIGINT,
-  InventoryUnit VARCHAR(20),
+  InventoryUnit VARCHAR(50),
   BusinessDay DATETIME,
   RevenueCentreID TINYINT UNSIGNED
 );

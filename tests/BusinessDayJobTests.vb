@@ -1,0 +1,106 @@
+Imports Brinofen.BusinessObjects
+Imports Brinofen.Common
+Imports Brinofen.Services.Interfaces
+
+' Jobs of the business (trading) days, day rules, POS days and shifts, day and shift markers and period close (J49-J56);
+' seeded ids: entities 11000-11999, others 110000-119999.
+Public Class BusinessDayJobTests
+
+    Private Const TradingDays As String = "DELETE FROM MXDay WHERE EntityID = 11001; INSERT INTO MXDay (MXDayID, EntityID, DayOpen, DayClose, CalendarDay, Title, DayType) VALUES " &
+        "(110001, 11001, '2026-03-09 06:00', '2026-03-10 05:59:59', '2026-03-09', 'Mon', 0), (110002, 11001, '2026-03-10 06:00', '2026-03-11 05:59:59', '2026-03-10', 'Tue', 0), " &
+        "(110003, 11001, '2026-03-11 06:00', '2026-03-12 05:59:59', '2026-03-11', 'Wed', 1);"
+
+    <Fact>
+    Public Sub TradingDayOfACalendarDayAndOfATradingTime()
+        Sql(TradingDays)
+        Dim open, close As Date
+        MXDayService.GetForCalendarDay(11001, #3/10/2026#, open, close)
+        Assert.Equal({#3/10/2026 6:00:00 AM#, #3/11/2026 5:59:59 AM#}, {open, close})
+        Dim service = IoC.Resolve(Of IMxDayService)()
+        Assert.Equal(#3/9/2026#, service.GetCalendarDayForTradingTime(11001, #3/10/2026 2:00:00 AM#, Nothing))
+        Assert.Equal({110001L, 110002L}, service.GetMXDayListByEntityDateRange(11001, #3/9/2026#, #3/10/2026#).Select(Function(d) d.MXDayID))
+    End Sub
+
+    <Fact>
+    Public Sub NoTradingDayForAnUnknownEntity()
+        Dim open, close As Date
+        MXDayService.GetForCalendarDay(11999, #3/10/2026#, open, close)
+        Assert.Equal(Date.MinValue, open)
+        Assert.Empty(IoC.Resolve(Of IMxDayService)().GetMXDayListByEntityDateRange(11999, #3/9/2026#, #3/10/2026#))
+    End Sub
+
+    <Fact>
+    Public Sub EndOfDayMarkerIsInjectedThenMovedAndTheDayCloseValidated()
+        Sql(TradingDays & "DELETE FROM MXDayShiftMarker WHERE EntityID = 11001")
+        Assert.Equal(1, MXDayService.InsertEndOfDayMarker(11001, #3/10/2026 11:30:00 PM#))
+        Dim id = CLng(Sql("SELECT MXDayShiftMarkerID FROM MXDayShiftMarker WHERE EntityID = 11001 AND MarkerType = 0"))
+        Dim marker As New MxDayShiftMarker(id, 0, 11001, "Moved close", #3/11/2026 12:30:00 AM#, #3/10/2026#, "Web", 0)
+        Assert.Equal(1, MXDayService.UpdateMarkers(marker))
+        Assert.Equal("Moved close 2026-03-11 00:30", Sql("SELECT CONCAT(Description, ' ', DATE_FORMAT(MarkerDateTime, '%Y-%m-%d %H:%i')) FROM MXDayShiftMarker WHERE MXDayShiftMarkerID = " & id))
+        Dim day = IoC.Resolve(Of IMxDayService)().GetMXDayListByEntityDateRange(11001, #3/9/2026#, #3/9/2026#).Single()
+        Assert.True(MXDayService.ValidateDayClose(11001, #3/9/2026#, day))
+    End Sub
+
+    <Fact>
+    Public Sub DayCloseWithoutABusinessDayIsRefused()
+        Assert.ThrowsAny(Of Exception)(Function() MXDayService.ValidateDayClose(11001, #3/8/2026#, Nothing))
+    End Sub
+
+    <Fact>
+    Public Sub DayRuleIsSetThenReadForItsEntity()
+        Sql("DELETE FROM MXDayRules WHERE EntityID = 11002; INSERT INTO MXDayRules (EntityID, Type, ShiftNames, DaysInAdvance) VALUES (11002, 1, 'Day', 1)")
+        Dim rule As New MxDayRule(0, 11002, MxDayRule.RuleType.AutoDay, #1/1/2026 6:00:00 AM#, #1/2/2026 5:59:00 AM#, MxDayRule.ContinuousType.True, 3, 2,
+                                  MxDayRule.CalendarDayRuleType.CalendarDayDeterminedByStartTime, "AM,PM", 1, True, 4, 0)
+        Assert.Equal(1, MXDayRulesService.SetRule(rule))
+        Dim stored = IoC.Resolve(Of IMxDayRulesService)().GetRuleByEntityID(11002)
+        Assert.False(stored.IsNew)
+        Assert.Equal({"AutoDay", "AM,PM", "3", "2", "4", "CalendarDayDeterminedByStartTime"},
+                     {stored.Type.ToString(), stored.ShiftNames, CStr(stored.DaysInAdvance), CStr(stored.MaxShiftsPerDay), CStr(stored.PriorDaysToFix), stored.CalendarDayRule.ToString()})
+    End Sub
+
+    <Fact>
+    Public Sub EntityWithoutARuleGetsTheDefaultDailyRule()
+        Sql("DELETE FROM MXDayRules WHERE EntityID = 11003")
+        Dim rule = IoC.Resolve(Of IMxDayRulesService)().GetRuleByEntityID(11003)
+        Assert.True(rule.IsNew)
+        Assert.Equal(MxDayRule.RuleType.Daily, rule.Type)
+    End Sub
+
+    <Fact>
+    Public Sub PosDayAndMarkersRebuildTheLabourDayIntoAmAndPmShifts()
+        Sql("DELETE FROM POSDay WHERE EntityID = 11004; DELETE FROM POSShift WHERE EntityID = 11004; DELETE s FROM LabourShift s JOIN LabourDay d ON d.LabourDayID = s.LabourDayID WHERE d.EntityID = 11004; DELETE FROM LabourDay WHERE EntityID = 11004")
+        Assert.True(POSDayService.InsertBusinessDay("IPOS", 11004, #3/9/2026 6:00:00 AM#, #3/10/2026 6:00:00 AM#, #3/9/2026#, 110041) > 0)
+        Assert.Equal(#3/9/2026 6:00:00 AM#, POSDayService.GetOpenDateFromCurrentDay(11004, 110041))
+        POSShiftService.InsertDayMarker("IPOS", 11004, 1, 0, "", #3/9/2026 6:00:00 AM#, #3/9/2026 6:00:00 AM#, 110041, 0)
+        POSShiftService.InsertDayMarker("IPOS", 11004, 1, 0, "", #3/10/2026 6:00:00 AM#, #3/10/2026 6:00:00 AM#, 110042, 0)
+        Assert.True(POSShiftService.InsertShiftMarker("IPOS", 11004, 1, 7, "Ann", #3/9/2026 2:00:00 PM#, #3/9/2026 2:00:00 PM#, 110041, 1) > 0)
+        POSShiftService.MaintainLabourDay(11004, #3/9/2026 2:00:00 PM#)
+        Assert.Equal("AM 03-09 06:00-03-09 14:00;PM 03-09 14:00-03-10 06:00", Sql("SELECT GROUP_CONCAT(CONCAT(s.Description, ' ', DATE_FORMAT(s.StartTime, '%m-%d %H:%i'), '-', DATE_FORMAT(s.EndTime, '%m-%d %H:%i')) ORDER BY s.StartTime SEPARATOR ';') " &
+            "FROM LabourShift s JOIN LabourDay d ON d.LabourDayID = s.LabourDayID WHERE d.EntityID = 11004 AND d.StartTime = '2026-03-09 06:00'"))
+    End Sub
+
+    <Fact>
+    Public Sub UnknownPosDayHasNoOpenDate()
+        Assert.Equal(Date.MinValue, POSDayService.GetOpenDateFromCurrentDay(11999, 110049))
+    End Sub
+
+    <Fact>
+    Public Sub CashierShiftOpensIsListedOpenThenCloses()
+        Sql("DELETE FROM MXShift WHERE EntityID = 11005")
+        Dim id = DayShiftMarkerService.OpenCashierShift(11005, 7, "Ann", 2, #3/9/2026 8:00:00 AM#, 1, "Shift 1", "", "POS", #3/9/2026#, True)
+        Assert.True(id > 0)
+        Dim shifts = IoC.Resolve(Of IDayShiftMarkerService)()
+        Assert.Equal({id}, shifts.ListOpenCashierShifts(11005, #3/9/2026#, #3/9/2026#, #3/10/2026#).Select(Function(s) s.MXShiftID))
+        Assert.Equal(id, DayShiftMarkerService.CloseCashierShift(11005, 7, "Ann", 2, #3/9/2026 4:00:00 PM#))
+        Assert.Empty(shifts.ListOpenCashierShifts(11005, #3/9/2026#, #3/9/2026#, #3/10/2026#))
+    End Sub
+
+    <Fact>
+    Public Sub SameCashierShiftIsNotOpenedTwice()
+        Sql("DELETE FROM MXShift WHERE EntityID = 11006")
+        Assert.True(DayShiftMarkerService.OpenCashierShift(11006, 7, "Ann", 2, #3/9/2026 8:00:00 AM#, 1, "Shift 1", "", "POS", #3/9/2026#, True) > 0)
+        Assert.Equal(0L, DayShiftMarkerService.OpenCashierShift(11006, 7, "Ann", 2, #3/9/2026 8:00:00 AM#, 1, "Shift 1", "", "POS", #3/9/2026#, True))
+        Assert.Equal(1L, CLng(Sql("SELECT COUNT(*) FROM MXShift WHERE EntityID = 11006")))
+    End Sub
+
+End Class
