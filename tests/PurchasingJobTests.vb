@@ -118,4 +118,36 @@ Public Class PurchasingJobTests
         Assert.Equal("Received", Sql("SELECT sStatus FROM TransactionSupplyOrder WHERE iTransaction_num = 150011"))
     End Sub
 
+    <Fact>
+    Public Sub OrdersWaitingForAnItemAreListedForAllocationApprovedOnesOnlyWhenAsked()
+        Sql("REPLACE INTO Entity (EntityID, Entity) VALUES (15000, 'Store 15000'), (15001, 'Store 15001'); REPLACE INTO Item (ItemID, ItemCode, ItemGroupID) VALUES (150001, 'MILK', 150000); " &
+            "DELETE FROM TransactionFulfillmentOrderDetail WHERE TransactionFulfillmentOrderID BETWEEN 150000 AND 150009; DELETE FROM TransactionFulfillmentOrder WHERE TransactionFulfillmentOrderID BETWEEN 150000 AND 150009; " &
+            "INSERT INTO TransactionFulfillmentOrder (TransactionFulfillmentOrderID, FulfillmentCentreID, TransactionSupplyOrderID, EntityID, FulfillmentStatus) VALUES (150000, 150000, 150020, 15000, 1), (150001, 150000, 150021, 15001, 0), (150002, 150000, 150022, 15000, 1); " &
+            "INSERT INTO TransactionFulfillmentOrderDetail (TransactionFulfillmentOrderID, ItemID, FulfillmentDetailStatus, OrderQty, BackorderQty) VALUES (150000, 150001, 5, 6, 4), (150001, 150001, 5, 2, 2), (150002, 150001, 4, 3, 0)")
+        Dim labels = Function(approvedOnly As Boolean) FulfillmentService.ListOrdersForAllocation(150000, 150000, 150001, approvedOnly).Select(Function(r) r.Text)
+        Assert.Equal({"150020 | Store 15000"}, labels(True))
+        Assert.Equal({"150020 | Store 15000", "150021 | Store 15001"}, labels(False).OrderBy(Function(t) t))
+    End Sub
+
+    <Fact>
+    Public Sub RejectedFulfillmentOrderRejectsItsLinesAndCancelsItsSupplyOrder()
+        Sql("REPLACE INTO Vendor (VendorID, VendorName) VALUES (150000, 'Dairy 150000'); REPLACE INTO Entity (EntityID, Entity) VALUES (15000, 'Store 15000'); " &
+            "DELETE FROM FulfillmentSettings; INSERT INTO FulfillmentSettings (IncludePick, IncludePack) VALUES (1, 1); REPLACE INTO FulfillmentCentre (FulfillmentCentreID, EntityID, VendorID) VALUES (150000, 15999, 150000); DELETE FROM TransactionSupplyOrder WHERE iTransaction_num = 150030; " &
+            "INSERT INTO TransactionSupplyOrder (iTransaction_num, EntityID, sVendor_cd, iEntry_dt, iRequired_dt, sStatus) VALUES (150030, 15000, '150000', '2026-12-14', '2026-12-16', 'Open'); " &
+            "DELETE FROM TransactionFulfillmentOrderDetail WHERE TransactionFulfillmentOrderID = 150010; DELETE FROM TransactionFulfillmentOrder WHERE TransactionFulfillmentOrderID = 150010; " &
+            "INSERT INTO TransactionFulfillmentOrder (TransactionFulfillmentOrderID, FulfillmentCentreID, TransactionSupplyOrderID, EntityID, FulfillmentStatus) VALUES (150010, 150000, 150030, 15000, 0); " &
+            "INSERT INTO TransactionFulfillmentOrderDetail (TransactionFulfillmentOrderID, ItemID, OrderItemCode, FulfillmentDetailStatus, OrderQty) VALUES (150010, 150001, 'MILK', 0, 3)")
+        Dim user As New BusinessUser With {.UserID = 150000, .EntityID = 15000, .FullName = "Ann Reject", .PermittedTasks = New List(Of Integer) From {Permission.Task.CanRejectOrders}}
+        Dim statuses = FulfillmentService.ProcessOrder(New FulfillmentOrder With {.TransactionFulfillmentOrderID = 150010}, Nothing, user, #12/14/2026 10:00:00 AM#, FulfillmentService.RejectAction)
+        Assert.Equal(ExecutionStatusCode.StateTransitioned, statuses.Last().ExecutionCode)
+        Assert.Equal("2 Ann Reject 2 Cancelled", Sql("SELECT CONCAT(o.FulfillmentStatus, ' ', o.RejectBy, ' ', d.FulfillmentDetailStatus, ' ', s.sStatus) FROM TransactionFulfillmentOrder o " &
+            "JOIN TransactionFulfillmentOrderDetail d ON d.TransactionFulfillmentOrderID = o.TransactionFulfillmentOrderID JOIN TransactionSupplyOrder s ON s.iTransaction_num = o.TransactionSupplyOrderID WHERE o.TransactionFulfillmentOrderID = 150010"))
+    End Sub
+
+    <Fact>
+    Public Sub UnknownFulfillmentActionIsRefusedAsInvalid()
+        Dim statuses = FulfillmentService.ProcessOrder(New FulfillmentOrder With {.TransactionFulfillmentOrderID = 150011}, Nothing, New BusinessUser(), #12/14/2026#, "Shred")
+        Assert.Equal(ExecutionStatusCode.InvalidAction, statuses.Single().ExecutionCode)
+    End Sub
+
 End Class

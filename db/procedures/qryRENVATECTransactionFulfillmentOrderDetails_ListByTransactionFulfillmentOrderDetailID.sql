@@ -1,0 +1,3 @@
+CREATE PROCEDURE qryRENVATECTransactionFulfillmentOrderDetails_ListByTransactionFulfillmentOrderDetailID(IN transactionFulfillmentOrderDetailID BIGINT)
+SELECT d.TransactionFulfillmentOrderDetailID, d.TransactionFulfillmentOrderID, d.TransactionSupplyOrderDetailID, d.ItemID, d.OrderItemCode, d.OrderPurchaseUnitCode, d.OrderItemConvRate, d.OrderSaleUnitPrice, d.RequiredDate,
+  d.FulfillmentDetailStatus, d.OrderQty, d.CommitedQty, d.AllocateQty, d.BackorderQty, d.PickQty, d.PackQty, d.DispatchQty, d.ReturnQty, d.HasGeneratedProductionOrder, d.GeneratedProductionOrderID, d.HasGeneratedSupplyOrder, d.GeneratedSupplyOrderID FROM TransactionFulfillmentOrderDetail d WHERE d.TransactionFulfillmentOrderDetailID = transactionFulfillmentOrderDetailID;

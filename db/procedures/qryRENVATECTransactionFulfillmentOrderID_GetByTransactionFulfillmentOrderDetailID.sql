@@ -1,0 +1,2 @@
+CREATE PROCEDURE qryRENVATECTransactionFulfillmentOrderID_GetByTransactionFulfillmentOrderDetailID(IN transactionFulfillmentOrderDetailID BIGINT)
+SELECT CAST(d.TransactionFulfillmentOrderID AS SIGNED INT) AS TransactionFulfillmentOrderID FROM TransactionFulfillmentOrderDetail d WHERE d.TransactionFulfillmentOrderDetailID = transactionFulfillmentOrderDetailID;
