@@ -48,7 +48,7 @@ Public Class BusinessDayJobTests
 
     <Fact>
     Public Sub DayRuleIsSetThenReadForItsEntity()
-        Sql("DELETE FROM MXDayRules WHERE EntityID = 11002")
+        Sql("DELETE FROM MXDayRules WHERE EntityID = 11002; INSERT INTO MXDayRules (EntityID, Type, ShiftNames, DaysInAdvance) VALUES (11002, 1, 'Day', 1)")
         Dim rule As New MxDayRule(0, 11002, MxDayRule.RuleType.AutoDay, #1/1/2026 6:00:00 AM#, #1/2/2026 5:59:00 AM#, MxDayRule.ContinuousType.True, 3, 2,
                                   MxDayRule.CalendarDayRuleType.CalendarDayDeterminedByStartTime, "AM,PM", 1, True, 4, 0)
         Assert.Equal(1, MXDayRulesService.SetRule(rule))
@@ -64,6 +64,43 @@ Public Class BusinessDayJobTests
         Dim rule = IoC.Resolve(Of IMxDayRulesService)().GetRuleByEntityID(11003)
         Assert.True(rule.IsNew)
         Assert.Equal(MxDayRule.RuleType.Daily, rule.Type)
+    End Sub
+
+    <Fact>
+    Public Sub PosDayAndMarkersRebuildTheLabourDayIntoAmAndPmShifts()
+        Sql("DELETE FROM POSDay WHERE EntityID = 11004; DELETE FROM POSShift WHERE EntityID = 11004; DELETE s FROM LabourShift s JOIN LabourDay d ON d.LabourDayID = s.LabourDayID WHERE d.EntityID = 11004; DELETE FROM LabourDay WHERE EntityID = 11004")
+        Assert.True(POSDayService.InsertBusinessDay("IPOS", 11004, #3/9/2026 6:00:00 AM#, #3/10/2026 6:00:00 AM#, #3/9/2026#, 110041) > 0)
+        Assert.Equal(#3/9/2026 6:00:00 AM#, POSDayService.GetOpenDateFromCurrentDay(11004, 110041))
+        POSShiftService.InsertDayMarker("IPOS", 11004, 1, 0, "", #3/9/2026 6:00:00 AM#, #3/9/2026 6:00:00 AM#, 110041, 0)
+        POSShiftService.InsertDayMarker("IPOS", 11004, 1, 0, "", #3/10/2026 6:00:00 AM#, #3/10/2026 6:00:00 AM#, 110042, 0)
+        Assert.True(POSShiftService.InsertShiftMarker("IPOS", 11004, 1, 7, "Ann", #3/9/2026 2:00:00 PM#, #3/9/2026 2:00:00 PM#, 110041, 1) > 0)
+        POSShiftService.MaintainLabourDay(11004, #3/9/2026 2:00:00 PM#)
+        Assert.Equal("AM 03-09 06:00-03-09 14:00;PM 03-09 14:00-03-10 06:00", Sql("SELECT GROUP_CONCAT(CONCAT(s.Description, ' ', DATE_FORMAT(s.StartTime, '%m-%d %H:%i'), '-', DATE_FORMAT(s.EndTime, '%m-%d %H:%i')) ORDER BY s.StartTime SEPARATOR ';') " &
+            "FROM LabourShift s JOIN LabourDay d ON d.LabourDayID = s.LabourDayID WHERE d.EntityID = 11004 AND d.StartTime = '2026-03-09 06:00'"))
+    End Sub
+
+    <Fact>
+    Public Sub UnknownPosDayHasNoOpenDate()
+        Assert.Equal(Date.MinValue, POSDayService.GetOpenDateFromCurrentDay(11999, 110049))
+    End Sub
+
+    <Fact>
+    Public Sub CashierShiftOpensIsListedOpenThenCloses()
+        Sql("DELETE FROM MXShift WHERE EntityID = 11005")
+        Dim id = DayShiftMarkerService.OpenCashierShift(11005, 7, "Ann", 2, #3/9/2026 8:00:00 AM#, 1, "Shift 1", "", "POS", #3/9/2026#, True)
+        Assert.True(id > 0)
+        Dim shifts = IoC.Resolve(Of IDayShiftMarkerService)()
+        Assert.Equal({id}, shifts.ListOpenCashierShifts(11005, #3/9/2026#, #3/9/2026#, #3/10/2026#).Select(Function(s) s.MXShiftID))
+        Assert.Equal(id, DayShiftMarkerService.CloseCashierShift(11005, 7, "Ann", 2, #3/9/2026 4:00:00 PM#))
+        Assert.Empty(shifts.ListOpenCashierShifts(11005, #3/9/2026#, #3/9/2026#, #3/10/2026#))
+    End Sub
+
+    <Fact>
+    Public Sub SameCashierShiftIsNotOpenedTwice()
+        Sql("DELETE FROM MXShift WHERE EntityID = 11006")
+        Assert.True(DayShiftMarkerService.OpenCashierShift(11006, 7, "Ann", 2, #3/9/2026 8:00:00 AM#, 1, "Shift 1", "", "POS", #3/9/2026#, True) > 0)
+        Assert.Equal(0L, DayShiftMarkerService.OpenCashierShift(11006, 7, "Ann", 2, #3/9/2026 8:00:00 AM#, 1, "Shift 1", "", "POS", #3/9/2026#, True))
+        Assert.Equal(1L, CLng(Sql("SELECT COUNT(*) FROM MXShift WHERE EntityID = 11006")))
     End Sub
 
 End Class
