@@ -1,4 +1,5 @@
 Imports Brinofen.BusinessObjects
+Imports Brinofen.Common
 Imports Brinofen.Data
 
 ' Ordering and vendor jobs J122-J139 not yet covered by OrderingJobTests, each through the entry its callers use.
@@ -148,6 +149,39 @@ Public Class PurchasingJobTests
     Public Sub UnknownFulfillmentActionIsRefusedAsInvalid()
         Dim statuses = FulfillmentService.ProcessOrder(New FulfillmentOrder With {.TransactionFulfillmentOrderID = 150011}, Nothing, New BusinessUser(), #12/14/2026#, "Shred")
         Assert.Equal(ExecutionStatusCode.InvalidAction, statuses.Single().ExecutionCode)
+    End Sub
+
+    <Fact>
+    Public Sub SalesOrderIsRaisedForTheStoreAndVendorAndItsHeaderUpdated()
+        Sql("DELETE FROM TransactionSalesOrder WHERE EntityID = 15000")
+        Dim id As Long
+        Assert.Equal(1, TransactionSalesOrderService.InsertNewSalesOrder(15000, 150000, "Dairy 150000", "BO-150001", 0, 150000, "Ann", id))
+        Assert.Equal(1, TransactionSalesOrderService.Update(id, 12.5D, "Bob", 2D, "Leave at the back door", #12/20/2026#, 3, "REF-150001"))
+        Assert.Equal("Unprocessed Dairy 150000 Ann 12.50 Bob 2.00 Leave at the back door 2026-12-20 3 REF-150001", Sql("SELECT CONCAT_WS(' ', sStatus, VendorName, CreatedBy, ROUND(Freight, 2), AuthorisedBy, ROUND(Discount, 2), OrderNote, DATE(iRequired_dt), DaysToCover, OrderReference) " &
+            "FROM TransactionSalesOrder WHERE TransactionSalesOrderID = " & id))
+        Assert.Equal("Unprocessed", TransactionSalesOrderService.GetTemplateStatus(id))
+    End Sub
+
+    <Fact>
+    Public Sub StandardOrderTemplateTakesTheStandardOrdersLinesAtTheStoresVendorPrices()
+        Sql("DELETE d FROM VendorEntityStandardOrderDetail d JOIN VendorEntityStandardOrder s ON s.VendorEntityStandardOrderID = d.VendorEntityStandardOrderID WHERE s.VendorID = 150001; DELETE FROM VendorEntityStandardOrder WHERE VendorID = 150001; " &
+            "DELETE FROM VendorEntityItem WHERE VendorID = 150001; INSERT INTO VendorEntityItem (VendorID, EntityID, ItemID, VendorCode, VendorDescription, PurchaseUnit, PurchasePrice) VALUES (150001, 15000, 150001, 'MILK', 'Milk 2L crate', 'Crate', 12.5), (150001, 15000, 150002, 'CREAM', 'Cream tub', 'Tub', 4); " &
+            "DELETE FROM TransactionSalesOrder WHERE EntityID = 15000")
+        Dim standardOrderId = CLng(VendorEntityStandardOrderService.Insert(New StandardOrder With {.EntityID = 15000, .VendorID = 150001, .StandardOrder = 1, .OrderClassID = 150000}))
+        Sql("INSERT INTO VendorEntityStandardOrderDetail (VendorEntityStandardOrderID, VendorID, EntityID, ItemID, StandardOrderQty, SortOrder) VALUES (" & standardOrderId & ", 150001, 15000, 150002, 2, 1), (" & standardOrderId & ", 150001, 15000, 150001, 6, 2)")
+        Dim salesOrderId = TransactionSalesOrderService.CreateOrderTemplate(OrderType.OrderTypes.StandardOrder, 15000, 150001, "Dairy 150001", "", 150000, standardOrderId, Date.MinValue, Date.MinValue, 0, 0, 0, "Ann")
+        Assert.Equal("Cream tub 2 Tub 4.00, Milk 2L crate 6 Crate 12.50", Sql("SELECT GROUP_CONCAT(CONCAT_WS(' ', sDescription, ROUND(fOrdered_qty), sSellUnit_cd, ROUND(mUnitPrice_amt, 2)) ORDER BY SortOrder SEPARATOR ', ') " &
+            "FROM TransactionSalesOrderDetail WHERE TransactionSalesOrderID = " & salesOrderId))
+    End Sub
+
+    <Fact>
+    Public Sub SalesOrderLineIsAddedForTheStoresVendorItemAfterTheOthers()
+        Sql("DELETE FROM VendorEntityItem WHERE VendorID = 150002; INSERT INTO VendorEntityItem (VendorID, EntityID, ItemID, VendorCode, VendorDescription) VALUES (150002, 15000, 150001, 'MILK', 'Milk 2L crate'); " &
+            "DELETE FROM TransactionSalesOrderDetail WHERE TransactionSalesOrderID = 150000; INSERT INTO TransactionSalesOrderDetail (TransactionSalesOrderID, VendorID, ItemID, SortOrder) VALUES (150000, 150002, 150002, 4)")
+        Dim vendorEntityItemId As Long = Sql("SELECT VendorEntityItemID FROM VendorEntityItem WHERE VendorID = 150002")
+        Dim lines = IoC.Resolve(Of Interfaces.ITransactionSalesOrderDetailService)()
+        Assert.Equal(1, lines.InsertByVendorEntityItemID(150000, 15000, vendorEntityItemId, 3, 12.5, "Crate", 1, True, True, 0, 0, 1, 0, 3))
+        Assert.Equal("150001 3 3 5 Crate", Sql("SELECT CONCAT_WS(' ', ItemID, ROUND(fOrdered_qty), ROUND(OriginalOrderQty), SortOrder, sSellUnit_cd) FROM TransactionSalesOrderDetail WHERE TransactionSalesOrderID = 150000 AND VendorEntityItemID = " & vendorEntityItemId))
     End Sub
 
 End Class

@@ -12,5 +12,11 @@ CREATE TABLE IF NOT EXISTS TransactionSalesOrder (
   sYourReference VARCHAR(50),
   CreatedBy VARCHAR(100),
   iRequired_dt DATETIME,
-  AppliedCount INT NOT NULL DEFAULT 0
+  AppliedCount INT NOT NULL DEFAULT 0,
+  Freight DECIMAL(19,4) NOT NULL DEFAULT 0,
+  Discount DECIMAL(19,4) NOT NULL DEFAULT 0,
+  AuthorisedBy VARCHAR(100),
+  OrderNote VARCHAR(1000),
+  DaysToCover INT NOT NULL DEFAULT 0,
+  OrderReference VARCHAR(50)
 );
