@@ -184,4 +184,24 @@ Public Class PurchasingJobTests
         Assert.Equal("150001 3 3 5 Crate", Sql("SELECT CONCAT_WS(' ', ItemID, ROUND(fOrdered_qty), ROUND(OriginalOrderQty), SortOrder, sSellUnit_cd) FROM TransactionSalesOrderDetail WHERE TransactionSalesOrderID = 150000 AND VendorEntityItemID = " & vendorEntityItemId))
     End Sub
 
+    <Fact>
+    Public Sub OrderActionItemIsSavedAndItsScheduledOrderCancelledBackToScheduled()
+        Sql("DELETE FROM ActionItemInstance WHERE EntityID = 15000; DELETE FROM ActionItem WHERE VendorID = 150000; REPLACE INTO Customisation (CustomisationFunction, EntityID, CustomisationValue) VALUES (219, 0, 48); " &
+            "DELETE FROM TransactionSupplyOrder WHERE iTransaction_num = 150040; INSERT INTO TransactionSupplyOrder (iTransaction_num, EntityID, sVendor_cd, iEntry_dt, sStatus) VALUES (150040, 15000, '150000', NOW(), 'Open')")
+        Dim item As New ActionItem With {.ActionTypeID = ActionItem.ActionType.Order, .EntityID = 15000, .Title = "Dairy order", .VendorID = 150000, .OrderClassID = 150000, .OrderRequiredOffset = 2880, .IsActive = True,
+            .Pattern = New DatePattern With {.Frequency = 2, .Interval = 1, .DaysOfWeek = "1#4", .StartDate = #12/14/2026#}}
+        Assert.Equal(1, ActionItemService.SaveOrderActionItem(item))
+        Dim stored = ActionItemService.GetActionItemById(item.ActionItemID)
+        Assert.Equal({"Dairy order", "150000", "2880", "1#4", "-"}, {stored.Title, CStr(stored.VendorID), CStr(stored.OrderRequiredOffset), stored.Pattern.DaysOfWeek, If(stored.ZoneID = Integer.MinValue, "-", "zone")})
+        Sql("INSERT INTO ActionItemInstance (ActionItemID, EntityID, ActionItemDate, Status, TransactionSupplyOrderID, TransactionSalesOrderID) VALUES (" & item.ActionItemID & ", 15000, '2026-12-14', 2, 150040, 150041)")
+        Assert.True(ActionItemService.TryCancelScheduledOrder(150040, 15000))
+        Assert.Equal("0 0 0", Sql("SELECT CONCAT_WS(' ', Status, COALESCE(TransactionSupplyOrderID, 0) = 150040, COALESCE(TransactionSalesOrderID, 0) = 150041) FROM ActionItemInstance WHERE ActionItemID = " & item.ActionItemID))
+    End Sub
+
+    <Fact>
+    Public Sub CancellingAnOrderNoActionItemPlacedHasNothingToUndo()
+        Sql("DELETE FROM ActionItemInstance WHERE TransactionSupplyOrderID = 150041")
+        Assert.True(ActionItemService.TryCancelScheduledOrder(150041, 15000))
+    End Sub
+
 End Class

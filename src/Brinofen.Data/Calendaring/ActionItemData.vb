@@ -112,10 +112,11 @@ Namespace Global.Brinofen.Data.Calendaring
             ByVal priceUpdateImportReference As String,
             ByVal workRestrictionApplies As Boolean,
             ByVal payAdjustmentApplies As Boolean,
-            ByVal actionItemID As Integer,
+            ByRef actionItemID As Integer,
             ByVal holidayType As Integer,
             Optional ByVal transaction As SqlTransaction = Nothing) As Integer
-            Return DataUtility.ExecuteNonQuery("qryMMSActionItem_Insert", {
+            Dim actionItemIDParameter As New SqlParameter("@actionItemID", SqlDbType.Int) With {.Direction = ParameterDirection.InputOutput, .Value = actionItemID}
+            Dim result As Integer = DataUtility.ExecuteNonQuery("qryMMSActionItem_Insert", {
                 New SqlParameter("@actionTypeID", actionTypeID),
                 New SqlParameter("@entityID", entityID),
                 New SqlParameter("@zoneID", zoneID),
@@ -164,8 +165,10 @@ Namespace Global.Brinofen.Data.Calendaring
                 New SqlParameter("@priceUpdateImportReference", priceUpdateImportReference),
                 New SqlParameter("@workRestrictionApplies", workRestrictionApplies),
                 New SqlParameter("@payAdjustmentApplies", payAdjustmentApplies),
-                New SqlParameter("@actionItemID", actionItemID),
+                actionItemIDParameter,
                 New SqlParameter("@holidayType", holidayType)}, Nothing, transaction)
+            If Not IsDBNull(actionItemIDParameter.Value) Then actionItemID = CInt(actionItemIDParameter.Value)
+            Return result
         End Function
 
         Public Shared Function qryMMSActionItem_ListByEntity_Reader(
