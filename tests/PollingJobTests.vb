@@ -1,6 +1,8 @@
 Imports Brinofen.BusinessObjects
 Imports Brinofen.Data
+Imports Brinofen.BusinessObjects.BaseSystem.Polling
 Imports Brinofen.Services.BaseSystem.Polling
+Imports Brinofen.Services.BaseSystem.Polling.iPOS
 
 ' Jobs of POS polling and the sales it stores, each through the program's own entry; rows seeded here use entity ids 16000-16999 and other ids 160000-169999.
 Public Class PollingJobTests
@@ -58,6 +60,73 @@ Public Class PollingJobTests
         Assert.NotNull(Sales.VoidTypeService.TranslateType(160050, "V1", "Manager void"))
         Assert.NotNull(Sales.VoidTypeService.TranslateType(160050, "V1", "Other text"))
         Assert.Equal("1 Manager void", Sql("SELECT CONCAT(COUNT(*), ' ', MAX(Description)) FROM VoidType WHERE PollPOSID = 160050"))
+    End Sub
+
+    <Fact>
+    Public Sub DriveThruTimesAreReadBackAndOnlyCompleteCarsCount()
+        Sql("DELETE FROM TransactionServiceTime WHERE EntityID = 16060")
+        For Each e In {("ORDER1", 160060L, 0), ("QORDER1", 160060L, 30), ("WINDOW1", 160060L, 90), ("TOTAL", 160060L, 120), ("COUNTER", 160061L, 10), ("ORDER1", 160062L, 40), ("WINDOW1", 160062L, 70)}
+            Assert.True(TransactionServiceTimeService.Insert(16060, 0, Nothing, #12/14/2026 12:00:00 PM#.AddSeconds(e.Item3), e.Item1, e.Item2, 7, "Ann", Nothing, e.Item3) > 0)
+        Next
+        Dim service = Common.IoC.Resolve(Of Interfaces.ITransactionServiceTimeService)()
+        Dim driveThru = service.GetDriveThruSpeedOfService(16060, #12/14/2026#, #12/14/2026#)
+        Assert.Equal({"ORDER1", "QORDER1", "WINDOW1", "TOTAL", "ORDER1", "WINDOW1"}, driveThru.Select(Function(t) t.ServiceEvent))
+        Assert.Equal({160060L}, service.GetValidSOSTransaction(driveThru).Select(Function(t) t.TransactionSummaryID).Distinct())
+        Assert.Equal({160060L, 160061L, 160062L}, TransactionServiceTimeService.GetPosTransactionServiceTimes(16060, #12/14/2026#).Keys)
+    End Sub
+
+    <Fact>
+    Public Sub StoreTrafficAndWeeklyTrackingAreStoredOnceADay()
+        Sql("DELETE FROM TrafficData WHERE EntityID = 16070; DELETE FROM TransactionTrackingData WHERE EntityID = 16070")
+        Assert.Equal(1, TrafficDataService.TrafficData_Insert(16070, #12/14/2026#, 600, 42))
+        Assert.Equal(42, TrafficDataService.GetTrafficDataByEntityIDBusinessDayReadingTime(16070, #12/14/2026#, 600).Single().TrafficCount)
+        Dim first = TransactionTrackingDataService.InsertUpdate(16070, #12/14/2026#, "Waste", 10D, "bread")
+        Assert.True(first > 0)
+        Assert.Equal(first, TransactionTrackingDataService.InsertUpdate(16070, #12/14/2026#, "Waste", 12D, "bread and milk"))
+        TransactionTrackingDataService.InsertUpdate(16070, #12/21/2026#, "Waste", 3D, "next week")
+        Assert.Single(TransactionTrackingDataService.SelectByEntityIDDateType(16070, #12/20/2026#, "Waste"))
+        Assert.Equal("12.0000 bread and milk", Sql("SELECT CONCAT(Amount, ' ', Comments) FROM TransactionTrackingData WHERE EntityID = 16070 AND TransactionDate = '2026-12-14'"))
+    End Sub
+
+    <Fact>
+    Public Sub AuthorisedWeekIsStoredOnceThenItsStatusChanges()
+        Sql("DELETE FROM TransactionStatus WHERE EntityID = 16080; REPLACE INTO Entity (EntityID, EntityTypeID, OwnerEntityID) VALUES (16080, 3, 16081)")
+        Dim status = TransactionStatusService.AuthoriseSales(16080, "2026", #12/7/2026#, #12/13/2026#, 50, 2)
+        Assert.True(status.TransactionStatusID > 0)
+        Assert.Equal("1 3 16081", Sql("SELECT CONCAT(SalesSummaryStatus, ' ', EntityTypeID, ' ', OwnerEntityID) FROM TransactionStatus WHERE EntityID = 16080"))
+        TransactionStatusService.AuthoriseSales(16080, "2026", #12/7/2026#, #12/13/2026#, 50, 2)
+        Dim week = TransactionStatusService.GetTransactionStatusByEntityList("16080,16082", "2026", #12/7/2026#, #12/13/2026#).Single()
+        Assert.Equal({status.TransactionStatusID, 2L}, {week.TransactionStatusID, CLng(week.SalesSummaryStatus)})
+    End Sub
+
+    <Fact>
+    Public Sub WeeksSalesGeneralRowIsAddedFromThePosAndCarriesItsWaste()
+        Sql("DELETE FROM TransactionSalesGeneral WHERE EntityID = 16090")
+        Dim id = TransactionSalesService.SalesGeneralInsertPOS(16090, "2026", #12/7/2026#, #12/13/2026#, 50, 3, 16091)
+        Assert.True(id > 0)
+        Assert.Equal(1, TransactionSalesService.SalesGeneralUpdateFromPos(id, 12.5, 30, 4, 2))
+        Dim week = TransactionSalesService.GetSalesGeneralTransactionsByWeek(16090, "2026", #12/7/2026#, #12/13/2026#).Tables(0).Rows.Cast(Of DataRow)().Single()
+        Assert.Equal($"{id} 12.5 30 16091", $"{week("TransactionSalesGeneralID")} {week("Waste")} {week("Discounts")} {week("OwnerEntityID")}")
+    End Sub
+
+    <Fact>
+    Public Sub OnAccountChargesAreListedByTypeAndStatusAndExportedForTheStores()
+        Sql("DELETE FROM TransactionARCharge WHERE EntityID BETWEEN 16100 AND 16102; INSERT INTO TransactionARCharge (iTransaction_num, EntityID, TransactionType, Status, TransactionDate, Amount) VALUES " &
+            "(160100, 16100, 1, 'Open', '2026-12-14', 20), (160101, 16100, 1, 'Exported', '2026-12-13', 30), (160102, 16100, 2, 'Open', '2026-12-12', 40), (160103, 16101, 1, 'Open', '2026-12-14', 50), (160104, 16102, 1, 'Open', '2026-12-14', 60)")
+        Assert.Equal({160100L}, TransactionARChargeService.ListByEntityTypeStatus(16100, 1, "Open").Tables(0).Rows.Cast(Of DataRow)().Select(Function(r) CLng(r("iTransaction_num"))))
+        Assert.Equal({160102L, 160101L, 160100L, 160103L}, TransactionARChargeService.GetExportData("16100,16101").Tables(0).Rows.Cast(Of DataRow)().Select(Function(r) CLng(r("iTransaction_num"))))
+    End Sub
+
+    <Fact>
+    Public Sub IposProductIsRelinkedToTheSalesItemAndStaffPasswordIsChanged()
+        Sql("DELETE FROM IPOSProducts WHERE SalesItemID = 160110 OR ProductKey IN ('160111', '160112'); DELETE FROM IPOSStaff WHERE UserID = 160113; INSERT INTO IPOSProducts (ProductKey, ProductName) VALUES ('160112', 'Toastie')")
+        iPOSService.InsertUpdateIposProduct(New iPOS.Product With {.SalesItemID = 160110, .ProductKey = "160111", .ProductName = "Panini", .Price = 4.5D, .Active = True})
+        Assert.Equal("Panini", iPOSService.GetIposProductBySalesItemId(160110).ProductName)
+        iPOSService.LinkProductKeySalesItem(160112, 160110, True)
+        Assert.Equal({"160112 Toastie"}, iPOSService.GetIposProductListBySalesItemId(160110).Cast(Of iPOS.Product)().Select(Function(p) $"{p.ProductKey} {p.ProductName}"))
+        Assert.Equal(1, iPOSService.InsertUpdateIposStaffByUserID(New iPOS.Staff With {.UserID = 160113, .PosSecurity = "7", .BackOfficePassword = "old", .ClockOperator = True}))
+        Assert.Equal(1, iPOSService.UpdateIposStaffBackOfficePassword(New iPOS.Staff With {.UserID = 160113, .BackOfficePassword = "new"}))
+        Assert.Equal("new", iPOSService.GetIposStaffByUserID(160113).BackOfficePassword)
     End Sub
 
     <Fact>

@@ -1,2 +1,2 @@
 CREATE PROCEDURE qryMMSPolledDataTransactionMessageProcessing_Delete(IN uniqueMessageId VARCHAR(200))
-DELETE FROM PolledDataTransactionMessageProcessing WHERE UniqueMessageId = uniqueMessageId;
+DELETE m FROM PolledDataTransactionMessageProcessing m WHERE m.UniqueMessageId = uniqueMessageId;

@@ -1,0 +1,2 @@
+CREATE PROCEDURE qryMMSIPOSStaff_DeleteByUserID(IN userID BIGINT)
+DELETE s FROM IPOSStaff s WHERE s.UserID = userID;

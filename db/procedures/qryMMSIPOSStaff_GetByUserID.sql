@@ -1,0 +1,2 @@
+CREATE PROCEDURE qryMMSIPOSStaff_GetByUserID(IN userID BIGINT)
+SELECT s.* FROM IPOSStaff s WHERE s.UserID = userID;

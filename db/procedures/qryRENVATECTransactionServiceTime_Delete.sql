@@ -1,0 +1,2 @@
+CREATE PROCEDURE qryRENVATECTransactionServiceTime_Delete(IN transactionServiceTimeID BIGINT)
+DELETE t FROM TransactionServiceTime t WHERE t.TransactionServiceTimeID = transactionServiceTimeID;

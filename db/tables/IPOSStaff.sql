@@ -1,0 +1,22 @@
+CREATE TABLE IF NOT EXISTS IPOSStaff (
+  UserID BIGINT PRIMARY KEY,
+  Administrator BOOLEAN,
+  PosSecurity VARCHAR(200),
+  BackOfficePassword VARCHAR(100),
+  BackOfficePasswordExpires DATETIME,
+  ClockOperator BOOLEAN,
+  ClockPassword VARCHAR(100),
+  ClockState VARCHAR(50),
+  LabourRate DECIMAL(19,4),
+  LabourSalary DECIMAL(19,4),
+  LabourDeptKey VARCHAR(20),
+  EagleDriver BOOLEAN,
+  TFN VARCHAR(50),
+  AvailabilityBreakfast BOOLEAN,
+  AvailabilityLunch BOOLEAN,
+  AvailabilityDinner BOOLEAN,
+  Notes TEXT,
+  CommissionRate DECIMAL(19,4),
+  IsSystemUser BOOLEAN,
+  IsTerminated BOOLEAN NOT NULL DEFAULT FALSE
+);

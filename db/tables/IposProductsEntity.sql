@@ -1,0 +1,6 @@
+CREATE TABLE IF NOT EXISTS IposProductsEntity (
+  SalesItemID BIGINT NOT NULL,
+  EntityID BIGINT NOT NULL,
+  Active BOOLEAN NOT NULL DEFAULT TRUE,
+  PRIMARY KEY (SalesItemID, EntityID)
+);

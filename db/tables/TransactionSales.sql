@@ -1,0 +1,14 @@
+CREATE TABLE IF NOT EXISTS TransactionSales (
+  TransactionSalesID BIGINT AUTO_INCREMENT PRIMARY KEY,
+  EntityID BIGINT NOT NULL,
+  FiscalYear VARCHAR(10) NOT NULL,
+  StartDate DATETIME NOT NULL,
+  EndDate DATETIME NOT NULL,
+  PeriodNo INT,
+  ItemSalesCategoryID INT NOT NULL,
+  GSTRate DOUBLE,
+  Quantity DOUBLE NOT NULL DEFAULT 0,
+  Sales_Incl_GST DOUBLE NOT NULL DEFAULT 0,
+  Sales_Excl_GST DOUBLE NOT NULL DEFAULT 0,
+  UNIQUE KEY (EntityID, StartDate, ItemSalesCategoryID)
+);
