@@ -130,6 +130,24 @@ Public Class PollingJobTests
     End Sub
 
     <Fact>
+    Public Sub PosItemCodeTranslatesToItsSystemCodeAndAnUndefinedSaleIsLogged()
+        Sql("DELETE FROM PosCodeTranslation WHERE PollPOSID = 160120; DELETE FROM ExceptionLog WHERE EntityID = 16120; INSERT INTO PosCodeTranslation (PollPOSID, POSCodeID, TranslationType, SystemCode, ServiceTypeId) VALUES (160120, 160121, 'Item', 'LATTE', 2), (160120, 160122, 'Media', 'CASH', 0)")
+        Assert.NotNull(PosCodeTranslationService.GetItemTranslation(160120, 160121))
+        Assert.Null(PosCodeTranslationService.GetItemTranslation(160120, 160122))
+        Dim systemCode As String = Nothing, serviceTypeId As Integer
+        Assert.True(PosCodeTranslationService.GetSystemCodeServiceType(160120, 160121, systemCode, serviceTypeId))
+        Assert.Equal("LATTE 2", $"{systemCode} {serviceTypeId}")
+        Assert.Equal(1, ExceptionService.InsertUndefinedItem(16120, "2026", #12/7/2026#, #12/13/2026#, 50, #12/14/2026 9:00:00 AM#, 3.5, 1, "Mystery muffin", 160123, 2, 160124, 160125, "A"))
+        Assert.Equal("UndefinedSalesItem Mystery muffin 160123", Sql("SELECT CONCAT(ExceptionCode, ' ', PollItem, ' ', PollItemID) FROM ExceptionLog WHERE EntityID = 16120"))
+    End Sub
+
+    <Fact>
+    Public Sub UnknownSystemCodeHasNoPosCode()
+        Sql("DELETE FROM PosCodeTranslation WHERE PollPOSID = 160126")
+        Assert.Equal(-1L, PosCodeTranslationService.GetPosCodeID(160126, "NOPE"))
+    End Sub
+
+    <Fact>
     Public Sub PolledTransactionIsStoredOnceAndASecondOfTheSameIsRefused()
         Sql("DELETE FROM PolledDataTransactionHeader WHERE EntityID = 16000")
         For Each expected In {True, False}

@@ -1,0 +1,3 @@
+CREATE PROCEDURE qryMMSExceptionRefund_Insert(IN entityID BIGINT, IN fiscalYear VARCHAR(10), IN startDate DATETIME, IN endDate DATETIME, IN periodNo INT, IN registerNumber INT, IN polledDate DATETIME, IN polledAmount DOUBLE, IN clerkID BIGINT, IN clerkName VARCHAR(100), IN polledCount DOUBLE)
+INSERT INTO ExceptionLog (ExceptionCode, EntityID, FiscalYear, StartDate, EndDate, PeriodNo, RegisterNumber, PolledDate, PolledAmount, ClerkID, ClerkName, PolledCount)
+VALUES ('Refund', entityID, fiscalYear, startDate, endDate, periodNo, registerNumber, polledDate, polledAmount, clerkID, clerkName, polledCount);

@@ -1,0 +1,4 @@
+CREATE PROCEDURE qryMMSExceptionUndefinedSalesItem_Insert(IN entityID BIGINT, IN fiscalYear VARCHAR(10), IN startDate DATETIME, IN endDate DATETIME, IN periodNo INT, IN polledDate DATETIME, IN polledAmount DOUBLE, IN pollCount DOUBLE, IN pollItem VARCHAR(200), IN pollItemID BIGINT,
+  IN registerNumber BIGINT, IN pOSTransactionID BIGINT, IN transactionSalesItemID BIGINT, IN priceLevel VARCHAR(50))
+INSERT INTO ExceptionLog (ExceptionCode, EntityID, FiscalYear, StartDate, EndDate, PeriodNo, PolledDate, PolledAmount, PolledCount, PollItem, PollItemID, RegisterNumber, POSTransactionID, TransactionSalesItemID, PriceLevel)
+VALUES ('UndefinedSalesItem', entityID, fiscalYear, startDate, endDate, periodNo, polledDate, polledAmount, pollCount, pollItem, pollItemID, registerNumber, pOSTransactionID, transactionSalesItemID, priceLevel);

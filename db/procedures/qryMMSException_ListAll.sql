@@ -1,0 +1,2 @@
+CREATE PROCEDURE qryMMSException_ListAll()
+SELECT e.* FROM Exception e ORDER BY e.ExceptionCode;

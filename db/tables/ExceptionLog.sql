@@ -1,0 +1,23 @@
+CREATE TABLE IF NOT EXISTS ExceptionLog (
+  ExceptionLogID BIGINT AUTO_INCREMENT PRIMARY KEY,
+  ExceptionCode VARCHAR(50) NOT NULL,
+  EntityID BIGINT NOT NULL,
+  FiscalYear VARCHAR(10),
+  StartDate DATETIME,
+  EndDate DATETIME,
+  PeriodNo INT,
+  RegisterNumber BIGINT,
+  PolledDate DATETIME,
+  PolledAmount DOUBLE,
+  PolledCount DOUBLE,
+  ClerkID BIGINT,
+  ClerkName VARCHAR(100),
+  PollItem VARCHAR(200),
+  PollItemID BIGINT,
+  POSTransactionID BIGINT,
+  TransactionSalesItemID BIGINT,
+  PriceLevel VARCHAR(50),
+  OpeningDate DATETIME,
+  OpeningAmount DOUBLE,
+  KEY (EntityID, ExceptionCode)
+);
