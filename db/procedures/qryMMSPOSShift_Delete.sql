@@ -1,0 +1,2 @@
+CREATE PROCEDURE qryMMSPOSShift_Delete(IN posShiftID BIGINT)
+DELETE s FROM POSShift s WHERE s.POSShiftID = posShiftID;
