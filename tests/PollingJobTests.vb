@@ -100,13 +100,18 @@ Public Class PollingJobTests
     End Sub
 
     <Fact>
-    Public Sub WeeksSalesGeneralRowIsAddedFromThePosAndCarriesItsWaste()
+    Public Sub WeeksSalesGeneralRowIsAddedFromThePosAndANonPolledDayIsSavedOnce()
         Sql("DELETE FROM TransactionSalesGeneral WHERE EntityID = 16090")
         Dim id = TransactionSalesService.SalesGeneralInsertPOS(16090, "2026", #12/7/2026#, #12/13/2026#, 50, 3, 16091)
         Assert.True(id > 0)
         Assert.Equal(1, TransactionSalesService.SalesGeneralUpdateFromPos(id, 12.5, 30, 4, 2))
         Dim week = TransactionSalesService.GetSalesGeneralTransactionsByWeek(16090, "2026", #12/7/2026#, #12/13/2026#).Tables(0).Rows.Cast(Of DataRow)().Single()
         Assert.Equal($"{id} 12.5 30 16091", $"{week("TransactionSalesGeneralID")} {week("Waste")} {week("Discounts")} {week("OwnerEntityID")}")
+        Sql("DELETE FROM TransactionSummary WHERE EntityID = 16090")
+        For Each gross In {110D, 121D}
+            Assert.True(SalesSummaryService.SaveNonPolled(New SalesSummary With {.GrossSales = gross, .Tax = 11D, .CustomerCount = 20}, 16090, #12/8/2026#, #12/7/2026#, #12/13/2026#, 50, "2026", New BusinessUser With {.FullName = "Ann"}) > 0)
+        Next
+        Assert.Equal({110D}, SalesSummaryService.ListByEntityDateRange(16090, #12/7/2026#, #12/13/2026#).Select(Function(day) day.NetSales))
     End Sub
 
     <Fact>
