@@ -22,8 +22,8 @@ Public Class PollingJobTests
     End Sub
 
     <Fact>
-    Public Sub PolledSaleIsStoredWithItsModifierAndTheStockItUsed()
-        Sql("DELETE m FROM TransactionSalesItemModifier m JOIN TransactionSalesItem s ON s.TransactionSalesItemID = m.ParentID WHERE s.EntityID = 16030; DELETE FROM TransactionSalesItem WHERE EntityID = 16030; DELETE FROM TransactionItem WHERE EntityID = 16030")
+    Public Sub PolledSaleIsStoredWithItsModifierComboCostAndTheStockItUsed()
+        Sql("DELETE m FROM TransactionSalesItemModifier m JOIN TransactionSalesItem s ON s.TransactionSalesItemID = m.ParentID WHERE s.EntityID = 16030; DELETE c FROM TransactionSalesItemCombo c JOIN TransactionSalesItem s ON s.TransactionSalesItemID = c.ParentID WHERE s.EntityID = 16030; DELETE c FROM TransactionSalesItemCost c JOIN TransactionSalesItem s USING (TransactionSalesItemID) WHERE s.EntityID = 16030; DELETE FROM TransactionSalesItem WHERE EntityID = 16030; DELETE FROM TransactionItem WHERE EntityID = 16030")
         Dim lines = {(160030L, 5.5D), (160031L, 0.5D)}.Select(Function(line) TransactionSalesItemService.TransactionSalesItem_Insert_POS(16030, 1, 1, "2026", #12/14/2026#, #12/20/2026#, 12, line.Item1, 1, line.Item2, line.Item2 / 1.1D, 0.1, 1, #12/14/2026 12:00:00 PM#, 0,
             0, Date.MinValue, 0, Date.MinValue, 0, Date.MinValue, "December", 160032, "7 Ann", 1, 0, Date.MinValue, 0, Date.MinValue, 0, Nothing, 1, 1, Nothing, Nothing, 0, "Standard", Nothing, 0, 160033, #12/14/2026#, Nothing, 1, Nothing, Nothing, Nothing, Nothing, Nothing)).ToArray()
         Assert.True(lines.All(Function(id) id > 0))
@@ -31,8 +31,11 @@ Public Class PollingJobTests
         Dim parent As Long
         Assert.True(TransactionSalesItemModifierService.IsChildInModifier(lines(1), parent))
         Assert.Equal(lines(0), parent)
+        Assert.Equal(1, TransactionSalesItemService.InsertTransactionSalesItemCombo(lines(1), lines(0), 6D, 0.5D, 0.4D))
+        Assert.True(TransactionSalesItemService.IsChildInPOSCombo(lines(1), parent) AndAlso parent = lines(0))
+        TransactionSalesItemService.InsertComboCosts(2.5D, lines(1), lines(0))
         Assert.Equal(1, TransactionItemService.Insert(16030, 160034, 0.25, #12/14/2026 12:00:00 PM#, 1.2, lines(0), "kg", #12/14/2026#, Nothing))
-        Assert.Equal("160030 5.5000 160032 0.25 kg", Sql($"SELECT CONCAT(s.SalesItemID, ' ', s.Sales_Incl_GST, ' ', s.POSTransactionID, ' ', i.InventoryQty, ' ', i.InventoryUnit) FROM TransactionSalesItem s JOIN TransactionItem i ON i.TransactionSalesItemID = s.TransactionSalesItemID WHERE s.TransactionSalesItemID = {lines(0)}"))
+        Assert.Equal("160030 5.5000 160032 0.25 kg 2.5000", Sql($"SELECT CONCAT(s.SalesItemID, ' ', s.Sales_Incl_GST, ' ', s.POSTransactionID, ' ', i.InventoryQty, ' ', i.InventoryUnit, ' ', c.SalesCost) FROM TransactionSalesItem s JOIN TransactionItem i ON i.TransactionSalesItemID = s.TransactionSalesItemID JOIN TransactionSalesItemCost c ON c.TransactionSalesItemID = s.TransactionSalesItemID WHERE s.TransactionSalesItemID = {lines(0)}"))
     End Sub
 
     <Fact>

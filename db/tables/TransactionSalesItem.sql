@@ -48,5 +48,6 @@ CREATE TABLE IF NOT EXISTS TransactionSalesItem (
   TaxCodeId SMALLINT,
   UsageQuantity DOUBLE,
   CustomerInformationId BIGINT,
-  RefundQuantity INT
+  RefundQuantity INT,
+  InventoryProcessed BOOLEAN NOT NULL DEFAULT FALSE
 );

@@ -258,11 +258,14 @@ Namespace Global.Brinofen.Data
 
         Public Shared Function qryRENVATECTransactionSalesItemCombo_IsChild(
             ByVal TransactionSalesItemID As Object,
-            ByVal ParentID As Object,
+            ByRef ParentID As Long,
             Optional ByVal transaction As SqlTransaction = Nothing) As Integer
-            Return DataUtility.ExecuteNonQuery("qryRENVATECTransactionSalesItemCombo_IsChild", {
+            Dim parentIDParameter As New SqlParameter("@ParentID", SqlDbType.BigInt) With {.Direction = ParameterDirection.Output}
+            Dim result As Integer = DataUtility.ExecuteNonQuery("qryRENVATECTransactionSalesItemCombo_IsChild", {
                 New SqlParameter("@TransactionSalesItemID", TransactionSalesItemID),
-                New SqlParameter("@ParentID", ParentID)}, Nothing, transaction)
+                parentIDParameter}, Nothing, transaction)
+            ParentID = If(IsDBNull(parentIDParameter.Value), 0, CLng(parentIDParameter.Value))
+            Return result
         End Function
 
         Public Shared Function qryRENVATECTransactionSalesItemCombo_IsParent_Scalar(

@@ -1,0 +1,2 @@
+CREATE PROCEDURE qryRENVATECTransactionSalesItemCombo_Insert(IN TransactionSalesItemId BIGINT, IN ParentId BIGINT, IN CombinedChildPrice DECIMAL(19,4), IN ChildPrice DECIMAL(19,4), IN notionalPrice DECIMAL(19,4))
+INSERT INTO TransactionSalesItemCombo (TransactionSalesItemID, ParentID, CombinedChildPrice, ChildPrice, NotionalPrice) VALUES (TransactionSalesItemId, ParentId, CombinedChildPrice, ChildPrice, notionalPrice);

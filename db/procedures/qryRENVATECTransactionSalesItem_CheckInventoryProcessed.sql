@@ -1,0 +1,2 @@
+CREATE PROCEDURE qryRENVATECTransactionSalesItem_CheckInventoryProcessed(IN transactionSalesItemId BIGINT)
+SELECT IFNULL((SELECT t.InventoryProcessed FROM TransactionSalesItem t WHERE t.TransactionSalesItemID = transactionSalesItemId), FALSE);

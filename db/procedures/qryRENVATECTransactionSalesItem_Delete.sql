@@ -1,0 +1,2 @@
+CREATE PROCEDURE qryRENVATECTransactionSalesItem_Delete(IN ID BIGINT)
+DELETE t FROM TransactionSalesItem t WHERE t.TransactionSalesItemID = ID;

@@ -1,0 +1,4 @@
+CREATE TABLE IF NOT EXISTS TransactionSalesItemCost (
+  TransactionSalesItemID BIGINT PRIMARY KEY,
+  SalesCost DECIMAL(19,4)
+);
