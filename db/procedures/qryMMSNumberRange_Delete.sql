@@ -1,0 +1,2 @@
+CREATE PROCEDURE qryMMSNumberRange_Delete(IN numberRangeID BIGINT)
+DELETE r FROM NumberRange r WHERE r.NumberRangeID = numberRangeID;

@@ -1,0 +1,4 @@
+CREATE TABLE IF NOT EXISTS NumberRangeAccountsLink (
+  NumberRangeID BIGINT PRIMARY KEY,
+  AccountsLinkID BIGINT NOT NULL
+);

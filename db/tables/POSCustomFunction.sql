@@ -1,0 +1,7 @@
+CREATE TABLE IF NOT EXISTS POSCustomFunction (
+  POSCustomFunctionID BIGINT AUTO_INCREMENT PRIMARY KEY,
+  PollPOSID BIGINT NOT NULL,
+  FunctionType INT NOT NULL,
+  StoredProcedureName VARCHAR(128) NOT NULL,
+  Description VARCHAR(200)
+);
