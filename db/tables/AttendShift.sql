@@ -24,5 +24,7 @@ CREATE TABLE IF NOT EXISTS AttendShift (
   Updated DATETIME,
   Logged DATETIME,
   Info TEXT,
-  UpdatedBy BIGINT
+  UpdatedBy BIGINT,
+  ExternalReference VARCHAR(100),
+  Edited INT NOT NULL DEFAULT 0
 );

@@ -1,0 +1,62 @@
+Imports Brinofen.BusinessObjects
+Imports Brinofen.BusinessObjects.Labour
+Imports Brinofen.Common
+Imports Brinofen.Services.Interfaces
+
+' Jobs of attendance, employees, payroll, training, approvals and labour pay (J88-J100); seeded ids: entities 19000-19999, others 190000-199999.
+Public Class PayrollJobTests
+
+    Private Const Shifts As String = "REPLACE INTO Entity (EntityID, StoreNumber, Entity) VALUES (19001, 'S19001', 'Labour Site');DELETE FROM AttendShiftBreak WHERE EmployeeID BETWEEN 190000 AND 190099; DELETE FROM AttendShift WHERE EmployeeID BETWEEN 190000 AND 190099;"
+
+    <Fact>
+    Public Sub PosClerkClocksInAndOutOfTheRosteredShift()
+        Sql(Shifts & "REPLACE INTO EmployeePOSId (EmployeeId, EntityID, POSIdName) VALUES (190001, 19001, 'LABPOS');" &
+            "INSERT INTO AttendShift (AttendShiftID, EntityID, EmployeeID, RostStartTime, RostEndTime) VALUES (190001, 19001, 190001, '2026-12-14 08:00', '2026-12-14 16:00')")
+        Assert.True(AttendShiftService.StartShiftFromPOS("LABPOS", 19001, #12/14/2026 7:57:00 AM#, "till 1", 5, 12.5, 190001, "R1"))
+        Assert.True(AttendShiftService.EndShiftFromPOS("LABPOS", 19001, #12/14/2026 4:02:00 PM#, "till 1", 5, "R2"))
+        Dim shift = AttendShiftService.ListByAttendShiftID_Reader(190001)
+        Assert.Equal({#12/14/2026 7:57:00 AM#, #12/14/2026 4:02:00 PM#, #12/14/2026 4:00:00 PM#}, {shift.StartTime, shift.EndTime, shift.PayEndTime})
+        Assert.Equal({190001L, 12.5D}, {shift.JobID, shift.PayRate})
+    End Sub
+
+    <Fact>
+    Public Sub ClockingOutWithNoOpenShiftFails()
+        Sql(Shifts)
+        Assert.False(AttendShiftService.EndShiftFromWebService(190003, 19001, #12/14/2026 1:30:00 PM#, "web", 5))
+    End Sub
+
+    <Fact>
+    Public Sub WebServicePunchesOpenAndCloseAShiftPaidAsWorked()
+        Sql(Shifts & "REPLACE INTO Users (UserID, EmployeeID, EntityID, UserName, FirstName, LastName) VALUES (190002, 190002, 19001, 'labws', 'Web', 'Punch')")
+        Assert.True(AttendShiftService.StartShiftFromWebService(190002, 19001, #12/14/2026 9:00:00 AM#, "web", 5, 10, 190001))
+        Assert.True(AttendShiftService.EndShiftFromWebService(190002, 19001, #12/14/2026 1:30:00 PM#, "web", 5))
+        Assert.Equal("09:00-13:30 WebService", Sql("SELECT CONCAT(TIME_FORMAT(PayStartTime, '%H:%i'), '-', TIME_FORMAT(PayEndTime, '%H:%i'), ' ', Source) FROM AttendShift WHERE EmployeeID = 190002"))
+    End Sub
+
+    <Fact>
+    Public Sub EditedShiftIsAuthorisedGivenABreakLoggedAndDeleted()
+        Sql(Shifts & "REPLACE INTO Users (UserID, EmployeeID, EntityID, UserName, FirstName, LastName) VALUES (190004, 190004, 19001, 'labedit', 'Edit', 'Shift'); DELETE FROM AttendShiftLog WHERE Username = 'labedit'")
+        Dim origin As New AuditActionOriginator("Test")
+        Assert.Equal(1, AttendShiftService.Insert(New AttendShift With {.EntityID = 19001, .EmployeeID = 190004, .JobID = 190001, .StartTime = #12/14/2026 8:00:00 AM#, .EndTime = #12/14/2026 4:00:00 PM#, .PayStartTime = #12/14/2026 8:00:00 AM#, .PayEndTime = #12/14/2026 4:00:00 PM#, .Active = True, .Source = "Manual"}))
+        Dim id = CLng(Sql("SELECT AttendShiftID FROM AttendShift WHERE EmployeeID = 190004"))
+        Dim before = AttendShiftService.ListByAttendShiftID(id)
+        Assert.Equal(1, AttendShiftService.Update(19001, id, 190004, #12/14/2026 8:00:00 AM#, #12/14/2026 4:00:00 PM#, #12/14/2026 8:00:00 AM#, #12/14/2026 3:30:00 PM#, #12/14/2026 8:00:00 AM#, #12/14/2026 4:00:00 PM#, 1, True, 190001, 0, origin))
+        Assert.True(AttendShiftLogService.LogAction(id, before, "labedit", AttendShiftLogService.ActionType.Authorise) > 0)
+        Assert.Equal(1, AttendShiftBreakService.InsertStartEndBreak(New AttendShiftBreak With {.AttendShiftID = id, .BreakStartTime = #12/14/2026 12:00:00 PM#, .BreakEndTime = #12/14/2026 12:30:00 PM#, .BreakPayStartTime = #12/14/2026 12:00:00 PM#, .BreakPayEndTime = #12/14/2026 12:30:00 PM#, .Deduct = True}, UserService.GetByEmployeeID(190004), 19001))
+        Assert.Equal("15:30 1 1 190004 15:30", Sql("SELECT CONCAT(TIME_FORMAT(s.PayEndTime, '%H:%i'), ' ', s.Authorised, ' ', COUNT(b.AttendShiftBreakID), ' ', b.EmployeeID, ' ', TIME_FORMAT(MAX(l.NewPayEndTime), '%H:%i')) FROM AttendShift s JOIN AttendShiftBreak b ON b.AttendShiftID = s.AttendShiftID JOIN AttendShiftLog l ON l.AttendShiftID = s.AttendShiftID WHERE s.AttendShiftID = " & id))
+        Assert.True(AttendShiftService.Delete(id, origin) > 0)
+        Assert.Null(AttendShiftService.ListByAttendShiftID_Reader(id))
+    End Sub
+
+    <Fact>
+    Public Sub AttendanceIsQueriedByEmployeeRosterAndPaidHours()
+        Sql(Shifts & "REPLACE INTO Users (UserID, EmployeeID, EntityID, UserName, FirstName, LastName, EmployeeNumber) VALUES (190005, 190005, 19002, 'labroster', 'Ros', 'Ter', 'E190005');" &
+            "REPLACE INTO Entity (EntityID, StoreNumber, Entity) VALUES (19002, 'S19002', 'Labour Store');" &
+            "INSERT INTO AttendShift (AttendShiftID, EntityID, EmployeeID, RostStartTime, RostEndTime, PayStartTime, PayEndTime, StartTime) VALUES (190005, 19002, 190005, '2026-12-14 08:00', '2026-12-14 16:00', '2026-12-14 08:00', '2026-12-14 16:00', '2026-12-14 08:00'), (190006, 19002, 190005, '2026-12-15 08:00', '2026-12-15 12:00', '2026-12-15 08:00', '2026-12-15 12:00', '2026-12-15 08:00');" &
+            "INSERT INTO AttendShiftBreak (AttendShiftID, EmployeeID, BreakPayStartTime, BreakPayEndTime) VALUES (190005, 190005, '2026-12-14 12:00', '2026-12-14 12:30')")
+        Assert.Equal({190005L, 190006L}, AttendShiftService.GetAttendanceByEmployee(19002, #12/14/2026#, #12/21/2026#, "E190005").Tables(0).Rows.Cast(Of DataRow).Select(Function(r) CLng(r("AttendShiftID"))))
+        Assert.Equal("E190005", AttendShiftService.GetRosterInformation("S19002", #12/15/2026#).Single().Items("EmployeeNumber"))
+        Assert.Equal(11.5, AttendShiftService.GetTotalHours(19002, #12/14/2026#, #12/21/2026#))
+    End Sub
+
+End Class
