@@ -1,0 +1,3 @@
+CREATE PROCEDURE qryMMSSalesItemBreak_Insert(IN salesItemBreakTypeID BIGINT, IN salesItemID BIGINT, IN quantity1 DECIMAL(19,4), IN quantity2 DECIMAL(19,4), IN quantity3 DECIMAL(19,4), IN quantity4 DECIMAL(19,4), IN quantity5 DECIMAL(19,4), IN quantity6 DECIMAL(19,4), IN quantity7 DECIMAL(19,4), IN quantity8 DECIMAL(19,4), IN quantity9 DECIMAL(19,4), IN quantity10 DECIMAL(19,4))
+  INSERT INTO SalesItemBreak (SalesItemBreakTypeID, SalesItemID, Quantity1, Quantity2, Quantity3, Quantity4, Quantity5, Quantity6, Quantity7, Quantity8, Quantity9, Quantity10)
+  VALUES (salesItemBreakTypeID, salesItemID, quantity1, quantity2, quantity3, quantity4, quantity5, quantity6, quantity7, quantity8, quantity9, quantity10);
