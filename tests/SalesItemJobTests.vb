@@ -1,5 +1,6 @@
 Imports Brinofen.BusinessObjects.Sales
 Imports Brinofen.Services.Sales
+Imports UpdateStatus = Brinofen.BusinessObjects.EntitySalesItemUpdate.EntitySalesItemUpdateStatus
 
 ' Sales items, recipes and pricing (J140-J149), each through the program's own entry; rows seeded here
 ' (entity ids 20000-20999, other ids 200000-209999).
@@ -49,6 +50,34 @@ Public Class SalesItemJobTests
     <Fact>
     Public Sub UnknownRevenueCentreIsNothing()
         Assert.Null(RevenueCentreService.GetByRevenueCentre("RC 209999"))
+    End Sub
+
+    <Fact>
+    Public Sub StoresSalesItemTaxRateIsTheSumOfItsCodesUntilTheStoreAltersThem()
+        Sql("DELETE FROM EntitySalesItemTaxCode WHERE EntityID = 20000; DELETE FROM TaxCode WHERE TaxCodeID IN (200030, 200031);
+             INSERT INTO TaxCode (TaxCodeID, Tax) VALUES (200030, 0.1), (200031, 0.05)")
+        EntitySalesItemTaxCodeService.AddTaxCode(20000, "200030", "200040,200041", 1, 1)
+        EntitySalesItemTaxCodeService.AddTaxCode(20000, "200031", "200040", 0, 1)
+        Assert.Equal(0.15, EntitySalesItemTaxCodeService.GetTaxRateFromCache(20000, 200040, 1, Nothing), 4)
+        EntitySalesItemTaxCodeService.AlterTaxCode(20000, "200031")
+        Assert.Equal(0.05, EntitySalesItemTaxCodeService.GetTaxRateFromCache(20000, 200041, Nothing, Nothing), 4)
+    End Sub
+
+    <Fact>
+    Public Sub SalesItemWithoutTaxCodesHasNoTax()
+        Assert.Equal(0.0, EntitySalesItemTaxCodeService.GetTaxRateFromCache(20000, 209999, 1, Nothing))
+    End Sub
+
+    <Fact>
+    Public Sub PriceUpdateIsQueuedSentOnceDueAndOverriddenByALaterOne()
+        Sql("DELETE FROM EntitySalesItemUpdate WHERE EntityID = 20001")
+        Dim insert = Function(day As Date, price As Decimal) EntitySalesItemUpdateService.Insert(20001, 200050, day, UpdateStatus.PreApplied, Global.Brinofen.BusinessObjects.EntitySalesItemUpdate.EntitySalesItemUpdateType.Price, price, Nothing, Nothing)
+        Assert.True(insert(#12/14/2026#, 4.5D))
+        Assert.True(insert(#12/20/2026#, 4.8D))
+        Assert.True(EntitySalesItemUpdateService.SetUpdateStatusToSend(20001, 200050, UpdateStatus.PreApplied, UpdateStatus.Send, #12/15/2026#))
+        Assert.Equal({4.5D}, EntitySalesItemUpdateService.ListForEntityByStatus(20001, UpdateStatus.Send).Select(Function(u) u.SalesUnitPrice.Value))
+        Assert.True(EntitySalesItemUpdateService.UpdateStatusByEntityItemDate(20001, 200050, UpdateStatus.Pending, UpdateStatus.PreApplied, UpdateStatus.Overridden, #12/21/2026#))
+        Assert.Equal({#12/20/2026#}, EntitySalesItemUpdateService.ListExceptStatusByDateRange(20001, #12/1/2026#, #12/31/2026#, UpdateStatus.Send).Select(Function(u) u.ApplyDate))
     End Sub
 
 End Class

@@ -30,7 +30,7 @@ Namespace Global.Brinofen.Data.Core.Inventory.SalesItem
             ByVal salesUnitPrice3 As Nullable(Of Decimal),
             Optional ByVal transaction As SqlTransaction = Nothing) As Boolean Implements IEntitySalesItemUpdateRepository.Insert
             Return DataUtility.ExecuteNonQuery("EntitySalesItemUpdate_Insert", RepositoryMapper.Parameters(
-                "entityId,salesItemId,applyDate,toByte,toByte5,salesUnitPrice,salesUnitPrice2,salesUnitPrice3",
+                "entityId,salesItemId,applyDate,updateStatus,updateType,salesUnitPrice,salesUnitPrice2,salesUnitPrice3",
                 entityId, salesItemId, applyDate, toByte, toByte5, salesUnitPrice, salesUnitPrice2, salesUnitPrice3), Nothing, transaction) > 0
         End Function
 

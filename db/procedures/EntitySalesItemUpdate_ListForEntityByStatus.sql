@@ -1,0 +1,2 @@
+CREATE PROCEDURE EntitySalesItemUpdate_ListForEntityByStatus(IN entityID BIGINT, IN updateStatus TINYINT UNSIGNED)
+  SELECT u.EntitySalesItemUpdateID, u.EntityID, u.SalesItemID, u.ApplyDate, u.UpdateStatus, u.UpdateType, u.SalesUnitPrice, u.SalesUnitPrice2, u.SalesUnitPrice3 FROM EntitySalesItemUpdate u WHERE u.EntityID = entityID AND u.UpdateStatus = updateStatus ORDER BY u.ApplyDate, u.SalesItemID, u.EntitySalesItemUpdateID;

@@ -1,0 +1,7 @@
+CREATE TABLE IF NOT EXISTS EntitySalesItemTaxCode (
+  EntityID BIGINT NOT NULL,
+  SalesItemID BIGINT NOT NULL,
+  ServiceTypeID INT NOT NULL DEFAULT 0,
+  TaxCodeID BIGINT NOT NULL,
+  PRIMARY KEY (EntityID, SalesItemID, ServiceTypeID, TaxCodeID)
+);

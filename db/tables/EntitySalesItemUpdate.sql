@@ -1,0 +1,12 @@
+CREATE TABLE IF NOT EXISTS EntitySalesItemUpdate (
+  EntitySalesItemUpdateID BIGINT AUTO_INCREMENT PRIMARY KEY,
+  EntityID BIGINT NOT NULL,
+  SalesItemID BIGINT NOT NULL,
+  ApplyDate DATETIME NOT NULL,
+  UpdateStatus TINYINT UNSIGNED NOT NULL DEFAULT 0,
+  UpdateType TINYINT UNSIGNED NOT NULL DEFAULT 0,
+  SalesUnitPrice DECIMAL(19,4),
+  SalesUnitPrice2 DECIMAL(19,4),
+  SalesUnitPrice3 DECIMAL(19,4),
+  KEY (EntityID, ApplyDate)
+);
