@@ -23,15 +23,12 @@ Public Class ForecastRetrieveJobTests
         ' the import runs under the first ForecastImport task: this one, removed after so that another test's is first again
         Try
             Using queue = MessageUtility.OpenQueue($"{MessageUtility.QueuePath(MxQueueType.ForecastAdjustment)}-1")
-                Try ' drains what earlier runs left (a queue not declared yet can't be purged)
-                    Do
-                        queue.Receive(TimeSpan.Zero)
-                    Loop
-                Catch ex As Exception
-                End Try
                 IoC.Resolve(Of IRetrieveForecastMessageService)().QueueSingle(950, #12/14/2026#, ConfigurationManager.AppSettings("ForecastRestApiUrl") & "/stores/S950/forecasts/12-14-2026", "key", "secret", "eu-west-1", "/tmp", "forecast.json")
                 queue.Formatter = New BinaryMessageFormatter()
-                Dim message = queue.Receive(TimeSpan.FromSeconds(10))
+                Dim message As Message
+                Do ' the forecast adjustment messages that other jobs queued on the same queue come first
+                    message = queue.Receive(TimeSpan.FromSeconds(10))
+                Loop Until message.Label = "RetrieveForecastMessage"
                 Assert.Equal(ActionResult.Success, DirectCast(message.Body, IMxMessage).PerformAction(message, Nothing))
             End Using
         Finally
