@@ -21,9 +21,7 @@ Public Class LocalisationServiceWrapper
 
     Public Function DataDrivenTranslationForceCulture(ByVal resourceType As String, ByVal resourceKey As String, ByVal defaultValue As String, _
                                                       ByVal cultureCode As String) As String Implements ILocalisationService.DataDrivenTranslationForceCulture
-        ' The shared method takes the culture code first, whereas this interface method takes
-        ' it last.
-        Return LocalisationService.DataDrivenTranslationForceCulture(cultureCode, resourceType, resourceKey, defaultValue)
+        Return LocalisationService.DataDrivenTranslationForceCulture(resourceType, resourceKey, defaultValue, cultureCode)
     End Function
 
     ''' <summary>

@@ -198,11 +198,17 @@ Public Class SystemSetupJobTests
         Sql("DELETE FROM Brand WHERE Brand = 'Listed zqx'; INSERT INTO Brand (Brand) VALUES ('Listed zqx'); DELETE FROM Territory WHERE Country = 'Zqxland';
              INSERT INTO Territory (Territory, Country) VALUES ('South', 'Zqxland'), ('North', 'Zqxland'); REPLACE INTO Regional (CultureName, ShortDateFormat) VALUES ('is-IS', 'd.M.yyyy');
              REPLACE INTO Users (UserID, UserName, Culture) VALUES (120002, 'regional zqx', 'is-IS'), (120003, 'plain zqx', NULL); REPLACE INTO Entity (EntityID, CultureName) VALUES (12010, 'xx-XX')")
+        Sql("DELETE FROM PettyCashReimburseSubject WHERE Name = 'Travel zqx'; INSERT INTO PettyCashReimburseSubject (Name) VALUES ('Travel zqx')")
         ReferenceDataService.ClearCache(ReferenceDataService.ReferenceCacheKey.Brand)
+        ReferenceDataService.ClearCache(ReferenceDataService.ReferenceCacheKey.PettyCashReimburseSubject)
         Try
-            Assert.Contains(IoC.Resolve(Of IReferenceDataService)().GetAllBrands(), Function(b) b.Name = "Listed zqx")
+            Dim references = IoC.Resolve(Of IReferenceDataService)()
+            Assert.Contains(references.GetAllBrands(), Function(b) b.Name = "Listed zqx")
+            Assert.Contains(references.GetPettyCashReimburseSubject(), Function(b) b.Name = "Travel zqx")
         Finally
-            ReferenceDataService.ClearCache(ReferenceDataService.ReferenceCacheKey.Brand) ' one list for all brands: not kept for the other tests
+            ' one list each for all brands and subjects: not kept for the other tests
+            ReferenceDataService.ClearCache(ReferenceDataService.ReferenceCacheKey.Brand)
+            ReferenceDataService.ClearCache(ReferenceDataService.ReferenceCacheKey.PettyCashReimburseSubject)
         End Try
         Assert.Equal({"North", "South"}, TerritoryService.GetByCountry("Zqxland").Tables(0).Rows.Cast(Of DataRow)().Select(Function(r) CStr(r("Territory"))))
         Assert.Equal({True, False}, {RegionalService.GetDateFormats(120002, 12010) IsNot Nothing, RegionalService.GetDateFormats(120003, 12010) IsNot Nothing})
@@ -411,6 +417,7 @@ Public Class SystemSetupJobTests
         Try
             Dim localisation = IoC.Resolve(Of ILocalisationService)()
             Assert.Equal({"Hiya", "Goodbye"}, {localisation.DataDrivenTranslation("Messages zqx", "Hello", "Hello"), localisation.DataDrivenTranslation("Messages zqx", "Bye", "Goodbye")})
+            Assert.Equal("Hiya", localisation.DataDrivenTranslationForceCulture("Messages zqx", "Hello", "Hello", "en-GB"))
         Finally
             Threading.Thread.CurrentThread.CurrentUICulture = before
         End Try

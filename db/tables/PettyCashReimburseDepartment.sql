@@ -1,0 +1,4 @@
+CREATE TABLE PettyCashReimburseDepartment (
+  Id BIGINT AUTO_INCREMENT PRIMARY KEY,
+  Name VARCHAR(100) NOT NULL
+);
