@@ -1,0 +1,5 @@
+CREATE TABLE ItemCharacteristic (
+  ItemID BIGINT NOT NULL,
+  CharacteristicValueID INT NOT NULL,
+  PRIMARY KEY (ItemID, CharacteristicValueID)
+);
