@@ -198,13 +198,15 @@ Public Class SystemSetupJobTests
         Sql("DELETE FROM Brand WHERE Brand = 'Listed zqx'; INSERT INTO Brand (Brand) VALUES ('Listed zqx'); DELETE FROM Territory WHERE Country = 'Zqxland';
              INSERT INTO Territory (Territory, Country) VALUES ('South', 'Zqxland'), ('North', 'Zqxland'); REPLACE INTO Regional (CultureName, ShortDateFormat) VALUES ('is-IS', 'd.M.yyyy');
              REPLACE INTO Users (UserID, UserName, Culture) VALUES (120002, 'regional zqx', 'is-IS'), (120003, 'plain zqx', NULL); REPLACE INTO Entity (EntityID, CultureName) VALUES (12010, 'xx-XX')")
-        Sql("DELETE FROM PettyCashReimburseSubject WHERE Name = 'Travel zqx'; INSERT INTO PettyCashReimburseSubject (Name) VALUES ('Travel zqx')")
+        Sql("DELETE FROM PettyCashReimburseSubject WHERE Name = 'Travel zqx'; INSERT INTO PettyCashReimburseSubject (Name) VALUES ('Travel zqx');
+             REPLACE INTO LoyaltyTenant (Id, TenantName, IsExternal) VALUES (120000, 'Harbour Loyalty zqx', 1), (120001, 'Inner Loyalty zqx', 0)")
         ReferenceDataService.ClearCache(ReferenceDataService.ReferenceCacheKey.Brand)
         ReferenceDataService.ClearCache(ReferenceDataService.ReferenceCacheKey.PettyCashReimburseSubject)
         Try
             Dim references = IoC.Resolve(Of IReferenceDataService)()
             Assert.Contains(references.GetAllBrands(), Function(b) b.Name = "Listed zqx")
             Assert.Contains(references.GetPettyCashReimburseSubject(), Function(b) b.Name = "Travel zqx")
+            Assert.Equal({120000L}, references.ListTenantsByName("LOYALTY ZQX").Select(Function(t) t.Value))
         Finally
             ' one list each for all brands and subjects: not kept for the other tests
             ReferenceDataService.ClearCache(ReferenceDataService.ReferenceCacheKey.Brand)
