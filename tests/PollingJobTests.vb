@@ -156,7 +156,7 @@ Public Class PollingJobTests
     End Sub
 
     <Fact>
-    Public Sub PolledTransactionIsStoredOnceAndASecondOfTheSameIsRefused()
+    Public Sub PolledTransactionAndItsMessageAreTakenOnceAndASecondOfTheSameIsRefused()
         Sql("DELETE FROM PolledDataTransactionHeader WHERE EntityID = 16000")
         For Each expected In {True, False}
             Dim transaction = DataUtility.BeginTransaction()
@@ -164,6 +164,18 @@ Public Class PollingJobTests
             DataUtility.CommitTransaction(transaction)
         Next
         Assert.Equal(1L, Sql("SELECT COUNT(*) FROM PolledDataTransactionHeader WHERE EntityID = 16000 AND POSTransactionID = 160000"))
+        Assert.True(PolledDataTransactionService.InsertTransactionHeader(16000, 160001, 2, #12/14/2026 10:16:00 AM#, 1) > 0)
+        Sql("DELETE FROM PolledDataTransactionMessageProcessing WHERE UniqueMessageId = 'PJ160002'")
+        Dim first = DataUtility.BeginTransaction()
+        PolledDataTransactionService.BeginUniqueMessageProcessing("PJ160002", first)
+        DataUtility.CommitTransaction(first)
+        Dim second = DataUtility.BeginTransaction()
+        Assert.Throws(Of SqlClient.SqlException)(Sub() PolledDataTransactionService.BeginUniqueMessageProcessing("PJ160002", second))
+        DataUtility.RollbackTransaction(second)
+        Dim ending = DataUtility.BeginTransaction()
+        PolledDataTransactionService.EndUniqueMessageProcessing("PJ160002", ending)
+        DataUtility.CommitTransaction(ending)
+        Assert.Equal(0L, Sql("SELECT COUNT(*) FROM PolledDataTransactionMessageProcessing WHERE UniqueMessageId = 'PJ160002'"))
     End Sub
 
     <Fact>
