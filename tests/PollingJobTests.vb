@@ -156,6 +156,13 @@ Public Class PollingJobTests
     End Sub
 
     <Fact>
+    Public Sub RegisterNumberUnknownAtTheStoreIsNotAPollRegister()
+        Sql("DELETE FROM PollPOSRegister WHERE EntityID = 16011; INSERT INTO PollPOSRegister (EntityID, PollPOSID, RegisterID, RegisterNumber) VALUES (16011, 1, 160013, 3)")
+        Assert.True(PollPOSRegisterService.IsPollPosRegister(16011, 3))
+        Assert.False(PollPOSRegisterService.IsPollPosRegister(16011, 4))
+    End Sub
+
+    <Fact>
     Public Sub PolledTransactionAndItsMessageAreTakenOnceAndASecondOfTheSameIsRefused()
         Sql("DELETE FROM PolledDataTransactionHeader WHERE EntityID = 16000")
         For Each expected In {True, False}
