@@ -164,7 +164,7 @@ Public Class PollingJobTests
 
     <Fact>
     Public Sub PolledTransactionAndItsMessageAreTakenOnceAndASecondOfTheSameIsRefused()
-        Sql("DELETE FROM PolledDataTransactionHeader WHERE EntityID = 16000")
+        Sql("DELETE FROM PolledDataTransactionHeader WHERE EntityID = 16000; DELETE FROM PolledLogTransaction WHERE EntityID = 16000")
         For Each expected In {True, False}
             Dim transaction = DataUtility.BeginTransaction()
             Assert.Equal(expected, PolledDataTransactionService.CheckUniqueAndInsert(16000, 160000, 2, #12/14/2026 10:15:00 AM#, #12/14/2026#, 1, True, transaction))
@@ -172,6 +172,7 @@ Public Class PollingJobTests
         Next
         Assert.Equal(1L, Sql("SELECT COUNT(*) FROM PolledDataTransactionHeader WHERE EntityID = 16000 AND POSTransactionID = 160000"))
         Assert.True(PolledDataTransactionService.InsertTransactionHeader(16000, 160001, 2, #12/14/2026 10:16:00 AM#, 1) > 0)
+        Assert.True(PolledDataTransactionService.InsertLog(16000, "2026", #12/14/2026#, #12/20/2026#, 12, "Radiant", 3, "Sales", "PJ160003.xml", 1, 1, "polled", "Polling", "Import", #12/14/2026 10:15:00 AM#) > 0)
         Sql("DELETE FROM PolledDataTransactionMessageProcessing WHERE UniqueMessageId = 'PJ160002'")
         Dim first = DataUtility.BeginTransaction()
         PolledDataTransactionService.BeginUniqueMessageProcessing("PJ160002", first)
