@@ -1,0 +1,2 @@
+CREATE PROCEDURE InsertAuditOrdering(IN auditID BIGINT, IN auditDetails TEXT, IN auditField VARCHAR(100), IN oldValue VARCHAR(500), IN newValue VARCHAR(500), IN orderNumber VARCHAR(50), IN orderDetailID BIGINT)
+INSERT INTO AuditOrdering (AuditID, AuditDetails, AuditField, OldValue, NewValue, OrderNumber, OrderDetailID) VALUES (auditID, auditDetails, auditField, oldValue, newValue, orderNumber, orderDetailID);

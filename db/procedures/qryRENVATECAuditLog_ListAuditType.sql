@@ -1,0 +1,2 @@
+CREATE PROCEDURE qryRENVATECAuditLog_ListAuditType()
+SELECT DISTINCT l.AuditType FROM AuditLog l WHERE l.AuditType IS NOT NULL ORDER BY l.AuditType;

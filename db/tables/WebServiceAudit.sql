@@ -1,0 +1,4 @@
+CREATE TABLE WebServiceAudit (
+  WebServiceAuditID BIGINT AUTO_INCREMENT PRIMARY KEY,
+  SavedUtc DATETIME NOT NULL
+);
