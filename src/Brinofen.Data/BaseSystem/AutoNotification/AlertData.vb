@@ -36,7 +36,7 @@ Namespace Global.Brinofen.Data.BaseSystem.AutoNotification
             ByVal entityId As Long,
             ByRef newAlertID As Nullable(Of Integer),
             Optional ByVal transaction As SqlTransaction = Nothing) As Integer
-            Dim newAlertIDParameter As New SqlParameter("@newAlertID", newAlertID) With {.Direction = ParameterDirection.Output}
+            Dim newAlertIDParameter As New SqlParameter("@newAlertID", newAlertID) With {.Direction = ParameterDirection.Output, .SqlDbType = SqlDbType.Int}
             Dim result As Integer = CInt(DataUtility.ExecuteScalar("qryMMSAlert_Insert", {
                 New SqlParameter("@createdByUser", createdByUser),
                 New SqlParameter("@dateCreated", dateCreated),

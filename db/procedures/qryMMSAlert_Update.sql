@@ -1,0 +1,3 @@
+CREATE PROCEDURE qryMMSAlert_Update(IN alertID INT, IN createdByUser VARCHAR(100), IN dateCreated DATETIME, IN subject VARCHAR(200), IN description TEXT, IN sentTo VARCHAR(200), IN startDate DATETIME, IN endDate DATETIME, IN frequency INT, IN autoOpen BOOLEAN, IN type VARCHAR(50), IN entityId BIGINT)
+UPDATE Alert a SET a.CreatedByUser = createdByUser, a.DateCreated = dateCreated, a.Subject = subject, a.Description = description, a.SentTo = sentTo, a.StartDate = startDate,
+  a.EndDate = endDate, a.Frequency = frequency, a.AutoOpen = autoOpen, a.Type = type, a.EntityId = entityId WHERE a.AlertID = alertID;

@@ -1,0 +1,14 @@
+CREATE TABLE Alert (
+  AlertID INT AUTO_INCREMENT PRIMARY KEY,
+  CreatedByUser VARCHAR(100),
+  DateCreated DATETIME,
+  Subject VARCHAR(200),
+  Description TEXT,
+  SentTo VARCHAR(200),
+  StartDate DATETIME,
+  EndDate DATETIME,
+  Frequency INT NOT NULL DEFAULT 0,
+  AutoOpen BOOLEAN NOT NULL DEFAULT FALSE,
+  Type VARCHAR(50),
+  EntityId BIGINT
+);
