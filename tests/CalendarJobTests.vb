@@ -58,6 +58,8 @@ Public Class CalendarJobTests
         Assert.Equal(#1/15/2091#, periods.GetBeginningOfWeek(#1/17/2091#))
         Assert.Equal(#1/15/2091#, periods.GetMTDStartDate(#1/24/2091#))
         Assert.Equal(#1/8/2091#, periods.GetPreviousPeriodByDate(#1/17/2091#).End.AddDays(-6))
+        Assert.NotNull(periods.GetPeriodByCalendarDate(#1/17/2091#))
+        Assert.Equal({2, 3}, PeriodDetailService.GetPeriodsByDateRange(#1/10/2091#, #1/16/2091#).Select(Function(p) p.PeriodNo))
     End Sub
 
     <Fact>
