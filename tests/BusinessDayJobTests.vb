@@ -145,6 +145,14 @@ Public Class BusinessDayJobTests
         Dim periods As New PeriodCloseService(New PeriodCloseConfig())
         Assert.True(periods.IsTimeInPeriodLockedOrClosed(11010, #2/20/2026 10:00:00 AM#))
         Assert.False(periods.IsTimeInPeriodLockedOrClosed(11010, #3/20/2026 10:00:00 AM#))
+        Dim standard = ConfigurationEnum.UseStandardPeriodClose
+        Sql($"DELETE FROM ConfigurationSetting WHERE ConfigurationEnum = {CInt(standard)}; DELETE FROM ConfigurationSettingValue WHERE ConfigurationSettingID = 110053; DELETE FROM ConfigurationEntityTemplate WHERE ConfigurationTemplateID = 110053;
+             INSERT INTO ConfigurationSetting (ConfigurationSettingID, ConfigurationEnum, Value) VALUES (110053, {CInt(standard)}, '0'); INSERT INTO ConfigurationSettingValue (ConfigurationSettingID, ConfigurationTemplateID, Value) VALUES (110053, 110053, '1');
+             INSERT INTO ConfigurationEntityTemplate (ConfigurationTemplateID, EntityID) VALUES (110053, 11010); DELETE FROM MXDay WHERE EntityID = 11010;
+             INSERT INTO MXDay (EntityID, DayOpen, DayClose, CalendarDay, DayType) VALUES (11010, '2026-03-09 06:00', '2026-03-10 05:59:59', '2026-03-09', 0)")
+        ConfigurationService.ClearConfigurationCache(standard)
+        Dim closed = IoC.Resolve(Of IPeriodCloseService)()
+        Assert.Equal({True, False}, {closed.IsTimeInPeriodClosed(11010, #3/9/2026 5:00:00 AM#), closed.IsTimeInPeriodClosed(11010, #3/9/2026 7:00:00 AM#)})
     End Sub
 
     <Fact>

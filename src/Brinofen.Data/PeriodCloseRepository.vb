@@ -6,9 +6,9 @@ Namespace Global.Brinofen.Data
 
         Public Shared Function GetMaxPeriodCloseDateForEntity_Scalar(
             ByVal entityId As Long,
-            ByVal value2 As Integer,
+            ByVal timeout As Integer,
             Optional ByVal transaction As SqlTransaction = Nothing) As Object
-            Return DataUtility.ExecuteScalar("GetMaxPeriodCloseDateForEntity", {New SqlParameter("@entityId", entityId), New SqlParameter("@value2", value2)}, Nothing, transaction)
+            Return DataUtility.ExecuteScalar("GetMaxPeriodCloseDateForEntity", {New SqlParameter("@entityId", entityId)}, Nothing, transaction, timeout)
         End Function
     End Class
 
