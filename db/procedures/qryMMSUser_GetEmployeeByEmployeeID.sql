@@ -1,3 +1,2 @@
-DROP PROCEDURE IF EXISTS qryMMSUser_GetEmployeeByEmployeeID;
 CREATE PROCEDURE qryMMSUser_GetEmployeeByEmployeeID(IN employeeID BIGINT)
 SELECT u.*, CONCAT_WS(' ', u.FirstName, u.LastName) AS FullName FROM Users u WHERE u.EmployeeID = employeeID;

@@ -4,6 +4,7 @@ CREATE TABLE Users (
   FirstName VARCHAR(100),
   LastName VARCHAR(100),
   DisplayName VARCHAR(200),
+  Email VARCHAR(256),
   EntityID BIGINT,
   EmployeeID BIGINT,
   EmployeeNumber VARCHAR(50),
