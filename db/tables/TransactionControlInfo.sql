@@ -23,5 +23,6 @@ CREATE TABLE IF NOT EXISTS TransactionControlInfo (
   SystemTransactionID BIGINT,
   BusinessDay DATETIME,
   ClerkID BIGINT,
-  TransactionCashDepositID BIGINT
+  TransactionCashDepositID BIGINT,
+  UserName VARCHAR(256)
 );
