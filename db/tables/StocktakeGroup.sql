@@ -1,0 +1,5 @@
+CREATE TABLE IF NOT EXISTS StocktakeGroup (
+  StocktakeGroupID BIGINT AUTO_INCREMENT PRIMARY KEY,
+  StocktakeGroup VARCHAR(100),
+  SortOrder INT NOT NULL DEFAULT 0
+);
