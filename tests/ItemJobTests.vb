@@ -9,7 +9,7 @@ Public Class ItemJobTests
 
     <Fact>
     Public Sub NewItemIsSavedFoundByItsCodeAndReadBack()
-        Sql("DELETE FROM Item WHERE ItemCode LIKE 'T1450%'")
+        Sql("DELETE FROM Item WHERE ItemCode LIKE 'T1450%'; REPLACE INTO Entity (EntityID) VALUES (14500)")
         Dim id = ItemService.InsertItem("T14500")
         Dim items = IoC.Resolve(Of IItemService)()
         Dim item = items.GetByItemID(id)
@@ -21,6 +21,9 @@ Public Class ItemJobTests
         Assert.Equal({"Oat milk T14500", "L", "145000"}, {items.GetByItemID(id).Description, items.GetByItemID(id).InventoryUnit, CStr(items.GetByItemID(id).GroupID)})
         Assert.Equal(id, CLng(ItemService.SearchByCodeAndDescription("milk T1450").Tables(0).Rows.Cast(Of DataRow)().Single()("ItemID")))
         Assert.Equal(id, items.GetItemIDByItemCode("T14500"))
+        ItemService.UpdateDefaultStoreItemSettings(New DefaultStoreItemSettings With {.ItemID = id, .InventoryUnitCost = 2.5D, .PurchaseUnit = "CASE", .StocktakeUnit1 = "CASE", .ReportingUnitID = 3, .InUse = True, .UpdateEntityItem = True})
+        Assert.Equal("CASE", ItemService.GetItemDefaultStoreItemSettings(id).PurchaseUnit)
+        Assert.Equal("CASE 2.5000 1", Sql($"SELECT CONCAT_WS(' ', PurchaseUnit, InventoryUnitCost, InUse) FROM EntityItem WHERE EntityID = 14500 AND ItemID = {id}"))
     End Sub
 
     <Fact>
