@@ -204,4 +204,13 @@ Public Class PurchasingJobTests
         Assert.True(ActionItemService.TryCancelScheduledOrder(150041, 15000))
     End Sub
 
+    <Fact>
+    Public Sub NewVendorIsAddedAndLinkedToEachListedStore()
+        Sql("DELETE ve FROM VendorEntity ve JOIN Vendor v ON v.VendorID = ve.VendorID WHERE v.VendorName = 'Bakery 15'; DELETE FROM Vendor WHERE VendorName = 'Bakery 15'")
+        Dim vendorId = VendorService.AddNewVendorWithEntityList(New List(Of Long) From {15000, 15001}, "Bakery 15", "Bea", "555-15", #12/14/2026#, True)
+        Dim vendor = IoC.Resolve(Of Interfaces.IVendorService)().GetVendorByVendorID(vendorId)
+        Assert.Equal({"Bakery 15", "True"}, {vendor.VendorName, CStr(vendor.LocalVendor)})
+        Assert.Equal("15000,15001", Sql("SELECT GROUP_CONCAT(EntityID ORDER BY EntityID) FROM VendorEntity WHERE VendorID = " & vendorId))
+    End Sub
+
 End Class

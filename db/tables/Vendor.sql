@@ -15,5 +15,6 @@ CREATE TABLE IF NOT EXISTS Vendor (
   OrdersEmail VARCHAR(200),
   Relationship VARCHAR(50),
   VendorType VARCHAR(50),
-  Rating VARCHAR(50)
+  Rating VARCHAR(50),
+  CreatedDate DATETIME
 );

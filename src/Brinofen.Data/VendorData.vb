@@ -91,17 +91,20 @@ Namespace Global.Brinofen.Data
             ByVal contactPhone As String,
             ByVal localVendor As Boolean,
             ByVal localDateTime As DateTime,
-            ByVal vendorID As Long,
+            ByRef vendorID As Long,
             Optional ByVal transaction As SqlTransaction = Nothing,
             Optional ByVal timeout As Integer = 0,
             Optional ByVal flag As Boolean = False) As Integer
-            Return DataUtility.ExecuteNonQuery("qryMMSVendor_InsertNew", {
+            Dim vendorIDParameter As New SqlParameter("@vendorID", SqlDbType.BigInt) With {.Direction = ParameterDirection.Output}
+            Dim result As Integer = DataUtility.ExecuteNonQuery("qryMMSVendor_InsertNew", {
                 New SqlParameter("@vendorName", vendorName),
                 New SqlParameter("@contactName", contactName),
                 New SqlParameter("@contactPhone", contactPhone),
                 New SqlParameter("@localVendor", localVendor),
                 New SqlParameter("@localDateTime", localDateTime),
-                New SqlParameter("@vendorID", vendorID)}, Nothing, transaction, timeout)
+                vendorIDParameter}, Nothing, transaction, timeout)
+            If Not IsDBNull(vendorIDParameter.Value) Then vendorID = CLng(vendorIDParameter.Value)
+            Return result
         End Function
 
         Public Function qryMMSVendor_InsertOnceOff(

@@ -1,0 +1,2 @@
+CREATE PROCEDURE qryMMSVendor_ListAll()
+SELECT v.* FROM Vendor v ORDER BY v.VendorName, v.VendorID;
