@@ -213,4 +213,14 @@ Public Class PurchasingJobTests
         Assert.Equal("15000,15001", Sql("SELECT GROUP_CONCAT(EntityID ORDER BY EntityID) FROM VendorEntity WHERE VendorID = " & vendorId))
     End Sub
 
+    <Fact>
+    Public Sub VendorItemIsStoredAndLinkedToItsGenericItem()
+        Sql("REPLACE INTO Vendor (VendorID, VendorName) VALUES (150003, 'Dairy 150003'); DELETE FROM VendorItem WHERE VendorID = 150003; DELETE FROM VendorGenericItem WHERE GenericVendorItemId = 150009")
+        Assert.Equal(1, VendorItemService.InsertVendorItem(New VendorItem With {.VendorID = 150003, .ItemID = 150001, .VendorCode = "MILK-15", .VendorPrice = 2.4D, .VendorDescription = "Milk 2L"}))
+        Dim item = VendorItemService.GetVendorItemByVendorIDItemID(150003, 150001)
+        Assert.Equal({"MILK-15", "2.40", "Dairy 150003"}, {item.VendorCode, item.VendorPrice.ToString("0.00"), item.VendorName})
+        Assert.Equal(1, Inventory.InventoryItems.VendorGenericItemService.InsertVendorGenericItem(New Global.Brinofen.BusinessObjects.Inventory.InventoryItems.VendorGenericItem With {.VendorItemId = item.VendorItemID, .GenericVendorItemId = 150009}))
+        Assert.Equal({150009L}, Inventory.InventoryItems.VendorGenericItemService.GetVendorGenericItemByConcreteItem(item.VendorItemID).Select(Function(g) g.GenericVendorItemId))
+    End Sub
+
 End Class

@@ -11,5 +11,10 @@ CREATE TABLE IF NOT EXISTS VendorItem (
   MaxOrderQty DECIMAL(18,4) NOT NULL DEFAULT 0,
   RestrictedOrder BOOLEAN NOT NULL DEFAULT 0,
   IntroductionDate DATETIME,
-  DiscontinueDate DATETIME
+  DiscontinueDate DATETIME,
+  PurchaseUnitID BIGINT,
+  InnerUnitID BIGINT,
+  BillingVendorID BIGINT,
+  PurchaseUnitTranslation VARCHAR(50),
+  NewVendorItemComment VARCHAR(500)
 );

@@ -68,7 +68,7 @@ Namespace Global.Brinofen.Data
             ByVal vendor As Long,
             ByVal itemID As Long,
             Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader
-            Return DataUtility.ExecuteReader("qryMMSVendorItem_GetByVendorIDItemID", {New SqlParameter("@vendor", vendor), New SqlParameter("@itemID", itemID)}, Nothing, transaction)
+            Return DataUtility.ExecuteReader("qryMMSVendorItem_GetByVendorIDItemID", {New SqlParameter("@vendorID", vendor), New SqlParameter("@itemID", itemID)}, Nothing, transaction)
         End Function
 
         Public Shared Function qryMMSVendorItem_GetByVendorIDItemIDVendorCode_Reader(

@@ -1,0 +1,2 @@
+CREATE PROCEDURE qryMMSVendorItem_Delete(IN vendorItemID BIGINT)
+DELETE FROM VendorItem WHERE VendorItem.VendorItemID = vendorItemID;

@@ -1,0 +1,5 @@
+CREATE TABLE IF NOT EXISTS VendorGenericItem (
+  VendorGenericItemID BIGINT AUTO_INCREMENT PRIMARY KEY,
+  VendorItemId BIGINT NOT NULL,
+  GenericVendorItemId BIGINT NOT NULL
+);
