@@ -204,4 +204,23 @@ Public Class PurchasingJobTests
         Assert.True(ActionItemService.TryCancelScheduledOrder(150041, 15000))
     End Sub
 
+    <Fact>
+    Public Sub NewVendorIsAddedAndLinkedToEachListedStore()
+        Sql("DELETE ve FROM VendorEntity ve JOIN Vendor v ON v.VendorID = ve.VendorID WHERE v.VendorName = 'Bakery 15'; DELETE FROM Vendor WHERE VendorName = 'Bakery 15'")
+        Dim vendorId = VendorService.AddNewVendorWithEntityList(New List(Of Long) From {15000, 15001}, "Bakery 15", "Bea", "555-15", #12/14/2026#, True)
+        Dim vendor = IoC.Resolve(Of Interfaces.IVendorService)().GetVendorByVendorID(vendorId)
+        Assert.Equal({"Bakery 15", "True"}, {vendor.VendorName, CStr(vendor.LocalVendor)})
+        Assert.Equal("15000,15001", Sql("SELECT GROUP_CONCAT(EntityID ORDER BY EntityID) FROM VendorEntity WHERE VendorID = " & vendorId))
+    End Sub
+
+    <Fact>
+    Public Sub VendorItemIsStoredAndLinkedToItsGenericItem()
+        Sql("REPLACE INTO Vendor (VendorID, VendorName) VALUES (150003, 'Dairy 150003'); DELETE FROM VendorItem WHERE VendorID = 150003; DELETE FROM VendorGenericItem WHERE GenericVendorItemId = 150009")
+        Assert.Equal(1, VendorItemService.InsertVendorItem(New VendorItem With {.VendorID = 150003, .ItemID = 150001, .VendorCode = "MILK-15", .VendorPrice = 2.4D, .VendorDescription = "Milk 2L"}))
+        Dim item = VendorItemService.GetVendorItemByVendorIDItemID(150003, 150001)
+        Assert.Equal({"MILK-15", "2.40", "Dairy 150003"}, {item.VendorCode, item.VendorPrice.ToString("0.00"), item.VendorName})
+        Assert.Equal(1, Inventory.InventoryItems.VendorGenericItemService.InsertVendorGenericItem(New Global.Brinofen.BusinessObjects.Inventory.InventoryItems.VendorGenericItem With {.VendorItemId = item.VendorItemID, .GenericVendorItemId = 150009}))
+        Assert.Equal({150009L}, Inventory.InventoryItems.VendorGenericItemService.GetVendorGenericItemByConcreteItem(item.VendorItemID).Select(Function(g) g.GenericVendorItemId))
+    End Sub
+
 End Class
