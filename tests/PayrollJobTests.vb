@@ -59,4 +59,35 @@ Public Class PayrollJobTests
         Assert.Equal(11.5, AttendShiftService.GetTotalHours(19002, #12/14/2026#, #12/21/2026#))
     End Sub
 
+    <Fact>
+    Public Sub PayrollEmployeeIsAddedWithBankingAndDetails()
+        Sql("DELETE FROM PayrollEmployeesDetail WHERE EntityID = 19003; DELETE FROM PayrollEmployees WHERE EntityID = 19003")
+        Dim number As String = "P190001"
+        Dim id = PayrollEmployeesService.InsertEmployee(19003, "Pay", "", "Roll", "1 Road", "", "555", "", "pay@example.com", "Town", "ST", "1000", "AU", #1/5/2026#, #3/4/1990#, number, False, True)
+        Assert.Equal(id.ToString(), number)
+        Assert.Equal(1, PayrollEmployeesService.UpdateBankingDetails(id, "Bank", "Main", "062000", "12345678", "Pay Roll"))
+        PayrollEmployeesDetailService.AddEmployeesDetail(19003, number, 21.5, id, 38)
+        Dim details = PayrollEmployeesDetailService.ListByEmployeeID(id)
+        details.Tables(0).Rows(0)("OvertimeRate") = 32.25D
+        Assert.Equal(1, PayrollEmployeesDetailService.UpdateByEmployeeID(id, details))
+        Assert.Equal("Pay Roll 12345678 21.50 32.25", Sql("SELECT CONCAT(p.EmployeeName, ' ', p.AccountNumber, ' ', FORMAT(d.HourlyRate, 2), ' ', FORMAT(d.OvertimeRate, 2)) FROM PayrollEmployees p JOIN PayrollEmployeesDetail d ON d.SystemEmployeeID = p.SystemEmployeeID WHERE p.SystemEmployeeID = " & id))
+        Assert.Equal("InsertPayrollEmployee", Sql("SELECT AuditType FROM AuditLog WHERE AuditNote LIKE '%employeeNumber: " & number & ",%' ORDER BY AuditLogID DESC LIMIT 1"))
+    End Sub
+
+    <Fact>
+    Public Sub RenamingAnUnknownPayrollEmployeeChangesNothing()
+        Assert.True(PayrollEmployeesService.UpdateEmployeeName(-190001, "Nobody") <= 0)
+        Assert.Equal(0L, CLng(Sql("SELECT COUNT(*) FROM AuditLog WHERE AuditNote LIKE '%SystemEmployeeID: -190001;%'")))
+    End Sub
+
+    <Fact>
+    Public Sub JobIsAddedRenamedListedAndDeleted()
+        Sql("DELETE FROM Job WHERE JobID = 190001")
+        Assert.Equal(1, JobService.InsertJob(New Job With {.JobID = 190001, .Name = "Labour Fryer", .SortOrder = 1}))
+        Assert.Equal(1, JobService.UpdateJob(New Job With {.JobID = 190001, .Name = "Labour Fry Cook", .SortOrder = 1}))
+        Assert.Contains(JobService.GetJobsForDropdown().Tables(0).Rows.Cast(Of DataRow), Function(r) CLng(r("JobID")) = 190001 AndAlso CStr(r("Name")) = "Labour Fry Cook")
+        Assert.Equal(1, JobService.DeleteJob(New Job With {.JobID = 190001}))
+        Assert.Null(JobService.GetJobById(190001))
+    End Sub
+
 End Class

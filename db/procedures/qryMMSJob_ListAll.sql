@@ -1,0 +1,3 @@
+DROP PROCEDURE IF EXISTS qryMMSJob_ListAll;
+CREATE PROCEDURE qryMMSJob_ListAll()
+SELECT j.* FROM Job j ORDER BY j.SortOrder, j.Name;

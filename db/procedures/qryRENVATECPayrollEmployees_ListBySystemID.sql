@@ -1,0 +1,3 @@
+DROP PROCEDURE IF EXISTS qryRENVATECPayrollEmployees_ListBySystemID;
+CREATE PROCEDURE qryRENVATECPayrollEmployees_ListBySystemID(IN employeeID BIGINT)
+SELECT p.* FROM PayrollEmployees p WHERE p.SystemEmployeeID = employeeID;
