@@ -90,4 +90,45 @@ Public Class PayrollJobTests
         Assert.Null(JobService.GetJobById(190001))
     End Sub
 
+    <Fact>
+    Public Sub QualificationCourseJobAndEmployeeTrainingAreStored()
+        Sql("DELETE FROM TrainingCourse WHERE TrainingQualificationID = 190001; DELETE FROM TrainingQualification WHERE TrainingQualificationID = 190001; DELETE FROM JobTraining WHERE JobID = 190002; DELETE FROM EmployeeTraining WHERE UserID = 190006")
+        Assert.Equal(1, TrainingQualificationCourseService.InsertTrainingQualification(New TrainingQualification With {.TrainingQualificationID = 190001, .Name = "Labour Food Safety", .Code = "LFS", .LearningDuration = 5, .ValidDuration = 365}))
+        Assert.Equal(1, TrainingQualificationCourseService.InsertTrainingCourse(New TrainingCourse With {.CourseID = 190101, .TrainingQualificationID = 190001}))
+        Assert.Equal(1, JobTrainingService.InsertJobTraining(New JobTraining With {.JobID = 190002, .TrainingQualificationID = 190001}))
+        Assert.Equal(1, EmployeeTrainingService.InsertEmployeeTraining(New EmployeeTraining With {.UserID = 190006, .TrainingQualificationID = 190001, .TargetDate = #12/31/2026#, .PercentageComplete = "50", .Status = "Started"}))
+        Assert.Equal("LFS", TrainingQualificationCourseService.GetAllTrainingQualifications().Single(Function(q) q.TrainingQualificationID = 190001).Code)
+        Assert.Equal(190101L, TrainingQualificationCourseService.GetTrainingCoursesByTrainingQualificationID(190001).Single().CourseID)
+        Assert.Equal(190001L, JobTrainingService.GetJobTrainingByJobID(190002).Single().TrainingQualificationID)
+        Assert.Equal("50 Started", EmployeeTrainingService.GetEmployeeTrainingListByUserID(190006).Select(Function(t) t.PercentageComplete & " " & t.Status).Single())
+    End Sub
+
+    <Fact>
+    Public Sub LeaveAndShiftApprovalsAreAuthorisedOnlyWhenAsked()
+        Sql("DELETE FROM LeaveApproval WHERE EntityID = 19004; DELETE FROM ShiftApproval WHERE EntityID = 19004")
+        Assert.Equal(1, LeaveApprovalService.InsertLeaveApproval(New LeaveApproval With {.LeaveApprovalID = 190001, .EntityID = 19004, .UserID = 190007, .StartDate = #12/21/2026#, .EndDate = #12/23/2026#, .LeaveType = "Annual", .Status = "Hold", .Authorised = "N"}))
+        Assert.Equal(1, LeaveApprovalService.UpdateLeaveApproval(New LeaveApproval With {.LeaveApprovalID = 190001, .EntityID = 19004, .UserID = 190007, .StartDate = #12/21/2026#, .EndDate = #12/24/2026#, .LeaveType = "Annual", .Status = "Approved", .Authorised = "Y", .AuthorisedByUserID = 190008, .UpdateAuthorise = "Y"}))
+        Assert.Equal(1, ShiftApprovalService.InsertShiftApproval(New ShiftApproval With {.ShiftApprovalID = 190001, .EntityID = 19004, .UserID = 190007, .StartTime = #12/14/2026 8:00:00 AM#, .EndTime = #12/14/2026 4:00:00 PM#, .JobID = 190001, .Status = 1}))
+        Assert.Equal(1, ShiftApprovalService.UpdateShiftApproval(New ShiftApproval With {.ShiftApprovalID = 190001, .EntityID = 19004, .UserID = 190007, .StartTime = #12/14/2026 8:00:00 AM#, .EndTime = #12/14/2026 3:00:00 PM#, .JobID = 190001, .Status = 2, .Authorised = True, .AuthorisedByUserID = 190008, .UpdateAuthorise = False}))
+        Dim leave = LeaveApprovalService.GetLeaveApprovalsByEntityDateRangeStatus(19004, #12/1/2026#, #12/31/2026#, False, False).Single()
+        Assert.Equal({"Y", "Approved", "190008"}, {leave.Authorised, leave.Status, leave.AuthorisedByUserID.ToString()})
+        Dim shift = ShiftApprovalService.GetShiftApprovalsByEntityDateRangeStatus(19004, #12/1/2026#, #12/31/2026#, True, False).Single()
+        Assert.Equal({#12/14/2026 3:00:00 PM#, #12/14/2026 8:00:00 AM#}, {shift.EndTime, shift.StartTime})
+        Assert.False(shift.Authorised)
+    End Sub
+
+    <Fact>
+    Public Sub PromotionGradePathAndHistoryAreStored()
+        Sql("DELETE FROM EmployeePromotionGrade WHERE EmployeePromotionGradeID = 190001; DELETE FROM PromotionPathJobs WHERE PromotionPathID = 190001; DELETE FROM PromotionPath WHERE PromotionPathID = 190001; DELETE FROM PromotionHistory WHERE SystemEmployeeID = 190009;" &
+            "REPLACE INTO Job (JobID, Name) VALUES (190003, 'Labour Shift Lead'); REPLACE INTO Users (UserID, EmployeeID, EntityID, UserName) VALUES (190009, 190009, 19001, 'labpromo')")
+        Assert.Equal(1, EmployeePromotionGradeService.InsertPromotionGrade(New EmployeePromotionGrade With {.EmployeePromotionGradeID = 190001, .GradeCode = "G9", .Name = "Labour Grade 9", .Level = 9, .TimeHeld = "6 months"}))
+        Assert.Equal("G9", EmployeePromotionGradeService.GetAllPromotionGrades().Single(Function(g) g.EmployeePromotionGradeID = 190001).GradeCode)
+        Assert.Equal(1, Global.Brinofen.Services.Labour.PromotionPathService.InsertPromotionPath(New Global.Brinofen.PromotionPath.PromotionPath With {.PromotionPathID = 190001, .PromotionPathName = "Labour Crew Path"}))
+        Global.Brinofen.Services.Labour.PromotionPathService.InsertPromotionPathJobs(New Global.Brinofen.PromotionPath.PromotionPathJobs With {.PromotionPathID = 190001, .JobID = 190003})
+        Dim tree = Global.Brinofen.Services.Labour.PromotionPathService.GetPromotionPathTreeRoot()
+        Assert.Equal("Labour Shift Lead", tree.SelectSingleNode("//PromotionPath[@PromotionPathID='190001']/Job/@Name").Value)
+        Assert.Equal(1, Global.Brinofen.Services.Labour.PromotionPathService.InsertEmployeePromotionHistory(New Global.Brinofen.BusinessObjects.BaseSystem.EmployeePromotionHistory With {.SystemEmployeeID = 190009, .EffectiveDate = #12/1/2026#, .Action = "Promote", .ToJobID = 190003, .AuthorisedBy = "labmanager"}))
+        Assert.Equal(190003L, Global.Brinofen.Services.Labour.PromotionPathService.GetPromotionHistoryForUser(190009).Single().ToJobID)
+    End Sub
+
 End Class

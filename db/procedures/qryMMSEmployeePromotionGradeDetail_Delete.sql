@@ -1,0 +1,3 @@
+DROP PROCEDURE IF EXISTS qryMMSEmployeePromotionGradeDetail_Delete;
+CREATE PROCEDURE qryMMSEmployeePromotionGradeDetail_Delete(IN employeePromotionGradeDetailID BIGINT)
+DELETE FROM EmployeePromotionGradeDetail WHERE EmployeePromotionGradeDetail.EmployeePromotionGradeDetailID = employeePromotionGradeDetailID;

@@ -1,0 +1,3 @@
+DROP PROCEDURE IF EXISTS qryMMSEmployeePromotionGradeDetail_GetByEmployeePromotionGradeID;
+CREATE PROCEDURE qryMMSEmployeePromotionGradeDetail_GetByEmployeePromotionGradeID(IN employeePromotionGradeID INT)
+SELECT x.* FROM EmployeePromotionGradeDetail x WHERE x.EmployeePromotionGradeID = employeePromotionGradeID ORDER BY x.EmployeePromotionGradeDetailID;

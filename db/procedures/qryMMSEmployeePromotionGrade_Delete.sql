@@ -1,0 +1,3 @@
+DROP PROCEDURE IF EXISTS qryMMSEmployeePromotionGrade_Delete;
+CREATE PROCEDURE qryMMSEmployeePromotionGrade_Delete(IN employeePromotionGradeID BIGINT)
+DELETE FROM EmployeePromotionGrade WHERE EmployeePromotionGrade.EmployeePromotionGradeID = employeePromotionGradeID;

@@ -1,0 +1,3 @@
+DROP PROCEDURE IF EXISTS qryMMSEmployeeTrainingDetail_Delete;
+CREATE PROCEDURE qryMMSEmployeeTrainingDetail_Delete(IN employeeTrainingDetailID BIGINT)
+DELETE FROM EmployeeTrainingDetail WHERE EmployeeTrainingDetail.EmployeeTrainingDetailID = employeeTrainingDetailID;

@@ -1,0 +1,3 @@
+DROP PROCEDURE IF EXISTS qryMMSJobTraining_GetByJobID;
+CREATE PROCEDURE qryMMSJobTraining_GetByJobID(IN jobID BIGINT)
+SELECT x.* FROM JobTraining x WHERE x.JobID = jobID ORDER BY x.JobTrainingID;

@@ -1,0 +1,3 @@
+DROP PROCEDURE IF EXISTS qryMMSPromotionPathJobActions_Delete;
+CREATE PROCEDURE qryMMSPromotionPathJobActions_Delete(IN promotionPathJobActionId BIGINT)
+DELETE FROM PromotionPathJobActions WHERE PromotionPathJobActions.PromotionPathJobActionId = promotionPathJobActionId;

@@ -1,0 +1,3 @@
+DROP PROCEDURE IF EXISTS qryMMSPromotionPath_GetAll;
+CREATE PROCEDURE qryMMSPromotionPath_GetAll()
+SELECT p.* FROM PromotionPath p ORDER BY p.PromotionPathName;

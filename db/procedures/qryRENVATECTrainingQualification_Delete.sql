@@ -1,0 +1,3 @@
+DROP PROCEDURE IF EXISTS qryRENVATECTrainingQualification_Delete;
+CREATE PROCEDURE qryRENVATECTrainingQualification_Delete(IN trainingQualificationID BIGINT)
+DELETE FROM TrainingQualification WHERE TrainingQualification.TrainingQualificationID = trainingQualificationID;

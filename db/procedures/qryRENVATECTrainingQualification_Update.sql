@@ -1,0 +1,3 @@
+DROP PROCEDURE IF EXISTS qryRENVATECTrainingQualification_Update;
+CREATE PROCEDURE qryRENVATECTrainingQualification_Update(IN trainingQualificationID BIGINT, IN name VARCHAR(255), IN code VARCHAR(255), IN description VARCHAR(255), IN isExternal BOOLEAN, IN learningDuration INT, IN validDuration INT, IN equivalentQualificationID BIGINT)
+UPDATE TrainingQualification x SET x.Name = name, x.Code = code, x.Description = description, x.IsExternal = isExternal, x.LearningDuration = learningDuration, x.ValidDuration = validDuration, x.EquivalentQualificationID = equivalentQualificationID WHERE x.TrainingQualificationID = trainingQualificationID;

@@ -1,0 +1,5 @@
+CREATE TABLE IF NOT EXISTS JobTraining (
+  JobTrainingID BIGINT AUTO_INCREMENT PRIMARY KEY,
+  JobID BIGINT,
+  TrainingQualificationID BIGINT
+);

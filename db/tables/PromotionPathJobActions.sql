@@ -1,0 +1,6 @@
+CREATE TABLE IF NOT EXISTS PromotionPathJobActions (
+  PromotionPathJobActionId BIGINT AUTO_INCREMENT PRIMARY KEY,
+  PromotionPathJobID BIGINT NOT NULL,
+  ToJobID BIGINT NOT NULL,
+  JobAction VARCHAR(50)
+);
