@@ -131,4 +131,29 @@ Public Class PayrollJobTests
         Assert.Equal(190003L, Global.Brinofen.Services.Labour.PromotionPathService.GetPromotionHistoryForUser(190009).Single().ToJobID)
     End Sub
 
+    <Fact>
+    Public Sub AvailabilityFillsTheWeekdaysOfThePeriodAndAbsenceReasonsAreListed()
+        Sql("DELETE FROM PeriodDetail WHERE sFiscalyear = '2191'; INSERT INTO PeriodDetail (sFiscalyear, PeriodNo, iPeriodBegin_dt, iPeriodEnd_dt) VALUES ('2191', 1, '2191-01-07', '2191-01-13');" &
+            "REPLACE INTO Users (UserID, EmployeeID, EntityID, UserName) VALUES (190010, 190010, 19005, 'labavail'); DELETE FROM EmployeeAvailability WHERE EmployeeID = 190010;" &
+            "INSERT INTO EmployeeAvailability (EmployeeID, AvailabilityStartDay, AvailabilityEndDay, AvailabilityStartTime, AvailabilityEndTime) VALUES (190010, 1, 5, 540, 1050);" &
+            "REPLACE INTO AbsenceReason (AbsenceReasonID, AbsenceReason) VALUES (190001, 'Labour Jury Duty')")
+        Dim week = EmployeeAvailabilityService.GetEmployeeAvailabilityList(19005, "2191", 1).Single().AvailabilityDateTime
+        Dim monday = week.Keys.Single(Function(d) d.DayOfWeek = DayOfWeek.Monday)
+        Assert.Equal({"9:00 - 17:30", ""}, {week(monday), week(week.Keys.Single(Function(d) d.DayOfWeek = DayOfWeek.Sunday))})
+        Assert.Equal(CInt(Sql("SELECT COUNT(*) FROM AbsenceReason")), IoC.Resolve(Of IEmployeeAbsenceService)().ListAbsenceReasons().Count())
+    End Sub
+
+    <Fact>
+    Public Sub ScheduleInfoTargetLabourAndTimeBarBreaksAreKept()
+        Sql("DELETE FROM AttendShift WHERE EmployeeID = 190011; DELETE FROM Schedule WHERE EntityID = 19006; DELETE FROM ScheduleTimeBarsBreaks WHERE ScheduleTimeBarID IN (190001, 190002);" &
+            "INSERT INTO AttendShift (EntityID, EmployeeID, RostStartTime, RostEndTime) VALUES (19006, 190011, '2026-12-15 08:00', '2026-12-15 16:00'), (19006, 190011, '2026-12-16 08:00', '2026-12-16 12:00'), (19007, 190011, '2026-12-16 13:00', '2026-12-16 17:00');" &
+            "INSERT INTO Schedule (EntityID) VALUES (19006);" &
+            "INSERT INTO ScheduleTimeBarsBreaks (ScheduleTimeBarID, BreakStartTime, BreakEndTime) VALUES (190001, '2026-12-15 10:00', '2026-12-15 10:15'), (190001, '2026-12-15 12:00', '2026-12-15 12:30')")
+        Assert.Equal(2, ScheduleService.GetScheduleInfo(19006, 190011).Count)
+        Assert.Equal(1, ScheduleService.UpdateTargetLabourTime(19006, 120.5, 40, 80.5))
+        Assert.Equal("120.5 40 80.5", Sql("SELECT CONCAT(TargetLabourTime, ' ', TotalManagementHours, ' ', TotalCrewHours) FROM Schedule WHERE EntityID = 19006"))
+        Assert.Equal(2, ScheduleTimeBarsService.CopyScheduleTimeBarsBreaks(190001, 190002))
+        Assert.Equal("12:00", Sql("SELECT TIME_FORMAT(MAX(BreakStartTime), '%H:%i') FROM ScheduleTimeBarsBreaks WHERE ScheduleTimeBarID = 190002"))
+    End Sub
+
 End Class

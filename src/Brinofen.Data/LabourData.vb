@@ -64,8 +64,8 @@ Namespace Global.Brinofen.Data
             ByVal entityID As Long,
             ByVal fiscalYear As String,
             ByVal periodNo As Integer,
-            ByVal value4 As Object,
-            ByVal value5 As Object,
+            ByVal labourDayID As Object,
+            ByVal labourShiftID As Object,
             Optional ByVal tableName As String = "table0",
             Optional ByVal connection As SqlConnection = Nothing,
             Optional ByVal transaction As SqlTransaction = Nothing) As DataSet
@@ -73,8 +73,8 @@ Namespace Global.Brinofen.Data
                 New SqlParameter("@entityID", entityID),
                 New SqlParameter("@fiscalYear", fiscalYear),
                 New SqlParameter("@periodNo", periodNo),
-                New SqlParameter("@value4", value4),
-                New SqlParameter("@value5", value5)}, tableName, connection, transaction)
+                New SqlParameter("@labourDayID", labourDayID),
+                New SqlParameter("@labourShiftID", labourShiftID)}, tableName, connection, transaction)
         End Function
 
         Public Shared Function qryRENVATECLabourShift_SelectBy_EntityID_Time_New(

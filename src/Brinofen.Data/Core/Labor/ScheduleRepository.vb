@@ -13,14 +13,13 @@ Namespace Global.Brinofen.Data.Core.Labor
             ByVal targetLabourTime As Double,
             ByVal totalManagementHours As Double,
             ByVal totalCrewHours As Double,
-            ByVal value5 As Integer,
+            ByVal timeout As Integer,
             Optional ByVal transaction As SqlTransaction = Nothing) As Integer
             Return DataUtility.ExecuteNonQuery("UpdateTargetLabourTime", {
                 New SqlParameter("@entityID", entityID),
                 New SqlParameter("@targetLabourTime", targetLabourTime),
                 New SqlParameter("@totalManagementHours", totalManagementHours),
-                New SqlParameter("@totalCrewHours", totalCrewHours),
-                New SqlParameter("@value5", value5)}, Nothing, transaction)
+                New SqlParameter("@totalCrewHours", totalCrewHours)}, Nothing, transaction, timeout)
         End Function
     End Class
 

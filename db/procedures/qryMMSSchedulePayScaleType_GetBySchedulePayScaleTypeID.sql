@@ -1,0 +1,3 @@
+DROP PROCEDURE IF EXISTS qryMMSSchedulePayScaleType_GetBySchedulePayScaleTypeID;
+CREATE PROCEDURE qryMMSSchedulePayScaleType_GetBySchedulePayScaleTypeID(IN schedulePayScaleTypeID BIGINT)
+SELECT t.* FROM SchedulePayScaleType t WHERE t.SchedulePayScaleTypeID = schedulePayScaleTypeID;

@@ -1,0 +1,3 @@
+DROP PROCEDURE IF EXISTS qryMMSSchedulePayScaleType_GetIDBySchedulePayTypeName;
+CREATE PROCEDURE qryMMSSchedulePayScaleType_GetIDBySchedulePayTypeName(IN schedulePayTypeNamee VARCHAR(100))
+SELECT t.SchedulePayScaleTypeID FROM SchedulePayScaleType t WHERE t.Name = schedulePayTypeNamee;

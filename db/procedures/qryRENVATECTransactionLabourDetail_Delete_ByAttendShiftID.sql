@@ -1,0 +1,3 @@
+DROP PROCEDURE IF EXISTS qryRENVATECTransactionLabourDetail_Delete_ByAttendShiftID;
+CREATE PROCEDURE qryRENVATECTransactionLabourDetail_Delete_ByAttendShiftID(IN attendShiftID BIGINT)
+DELETE FROM TransactionLabourDetail WHERE TransactionLabourDetail.AttendShiftID = attendShiftID;

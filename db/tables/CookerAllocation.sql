@@ -1,0 +1,7 @@
+CREATE TABLE IF NOT EXISTS CookerAllocation (
+  CookerAllocationID BIGINT AUTO_INCREMENT PRIMARY KEY,
+  CookerName VARCHAR(255),
+  EntityID BIGINT,
+  Position VARCHAR(255),
+  Flavour VARCHAR(255)
+);

@@ -1,0 +1,9 @@
+CREATE TABLE IF NOT EXISTS DmpcItemSettings (
+  DmpcItemSettingsID BIGINT AUTO_INCREMENT PRIMARY KEY,
+  EntityID BIGINT NOT NULL,
+  ItemID BIGINT NOT NULL,
+  SalesItemID BIGINT,
+  HoldTime INT,
+  CookTime INT,
+  SortOrder INT NOT NULL DEFAULT 0
+);

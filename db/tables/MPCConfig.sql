@@ -1,0 +1,22 @@
+CREATE TABLE IF NOT EXISTS MPCConfig (
+  MPCConfigID BIGINT AUTO_INCREMENT PRIMARY KEY,
+  MPCConfigTypeID BIGINT,
+  ItemID BIGINT,
+  SalesItemID BIGINT,
+  Divisor INT,
+  HoldTime INT,
+  CookTime INT,
+  PreparationTime INT,
+  ProjectionInterval INT,
+  EntityID BIGINT,
+  MinimumHoldQuantity DOUBLE,
+  MinimumCookQuantity DOUBLE,
+  ProductionFlag BOOLEAN,
+  PreparationFlag BOOLEAN,
+  BinFlag BOOLEAN,
+  ThawFlag BOOLEAN,
+  SortOrder INT,
+  ThawTime DOUBLE,
+  ReportDisplayType TINYINT UNSIGNED,
+  OverrideStoreConfig BOOLEAN
+);

@@ -1,0 +1,9 @@
+CREATE TABLE IF NOT EXISTS ScheduleTimeBars (
+  ScheduleTimeBarID BIGINT AUTO_INCREMENT PRIMARY KEY,
+  ScheduleID BIGINT,
+  EmployeeID BIGINT,
+  JobID BIGINT,
+  StartTime DATETIME,
+  EndTime DATETIME,
+  AttendShiftID BIGINT
+);

@@ -1,0 +1,7 @@
+CREATE TABLE IF NOT EXISTS ScheduleTimeBarsBreaks (
+  ScheduleTimeBarBreakID BIGINT AUTO_INCREMENT PRIMARY KEY,
+  ScheduleTimeBarID BIGINT NOT NULL,
+  BreakStartTime DATETIME,
+  BreakEndTime DATETIME,
+  Deduct BOOLEAN NOT NULL DEFAULT 1
+);

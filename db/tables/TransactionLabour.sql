@@ -1,0 +1,11 @@
+CREATE TABLE IF NOT EXISTS TransactionLabour (
+  TransactionLabourID BIGINT AUTO_INCREMENT PRIMARY KEY,
+  EntityID BIGINT NOT NULL,
+  FiscalYear VARCHAR(10) NOT NULL,
+  PeriodNo INT NOT NULL,
+  EmployeeID BIGINT NOT NULL,
+  LabourTypeID BIGINT NOT NULL,
+  Hours DOUBLE NOT NULL DEFAULT 0,
+  Cost DECIMAL(19,4) NOT NULL DEFAULT 0,
+  UNIQUE KEY (EntityID, FiscalYear, PeriodNo, EmployeeID, LabourTypeID)
+);
