@@ -1,4 +1,5 @@
 Imports Brinofen.BusinessObjects
+Imports Brinofen.Common
 Imports Brinofen.Data
 
 ' Ordering and vendor jobs J122-J139 not yet covered by OrderingJobTests, each through the entry its callers use.
@@ -116,6 +117,91 @@ Public Class PurchasingJobTests
         Sql("INSERT INTO InvoiceReconciliationStatus (iTransaction_num, InvoiceReconciliationID, Status) VALUES (150011, " & invoice.InvoiceReconciliationID & ", 1)")
         Assert.Equal(-1, InvoiceReconciliationService.MatchPurchaseOrder(PurchaseOrderService.SelectByOrderNumber(150011), invoice, #12/3/2026#, "matched"))
         Assert.Equal("Received", Sql("SELECT sStatus FROM TransactionSupplyOrder WHERE iTransaction_num = 150011"))
+    End Sub
+
+    <Fact>
+    Public Sub OrdersWaitingForAnItemAreListedForAllocationApprovedOnesOnlyWhenAsked()
+        Sql("REPLACE INTO Entity (EntityID, Entity) VALUES (15000, 'Store 15000'), (15001, 'Store 15001'); REPLACE INTO Item (ItemID, ItemCode, ItemGroupID) VALUES (150001, 'MILK', 150000); " &
+            "DELETE FROM TransactionFulfillmentOrderDetail WHERE TransactionFulfillmentOrderID BETWEEN 150000 AND 150009; DELETE FROM TransactionFulfillmentOrder WHERE TransactionFulfillmentOrderID BETWEEN 150000 AND 150009; " &
+            "INSERT INTO TransactionFulfillmentOrder (TransactionFulfillmentOrderID, FulfillmentCentreID, TransactionSupplyOrderID, EntityID, FulfillmentStatus) VALUES (150000, 150000, 150020, 15000, 1), (150001, 150000, 150021, 15001, 0), (150002, 150000, 150022, 15000, 1); " &
+            "INSERT INTO TransactionFulfillmentOrderDetail (TransactionFulfillmentOrderID, ItemID, FulfillmentDetailStatus, OrderQty, BackorderQty) VALUES (150000, 150001, 5, 6, 4), (150001, 150001, 5, 2, 2), (150002, 150001, 4, 3, 0)")
+        Dim labels = Function(approvedOnly As Boolean) FulfillmentService.ListOrdersForAllocation(150000, 150000, 150001, approvedOnly).Select(Function(r) r.Text)
+        Assert.Equal({"150020 | Store 15000"}, labels(True))
+        Assert.Equal({"150020 | Store 15000", "150021 | Store 15001"}, labels(False).OrderBy(Function(t) t))
+    End Sub
+
+    <Fact>
+    Public Sub RejectedFulfillmentOrderRejectsItsLinesAndCancelsItsSupplyOrder()
+        Sql("REPLACE INTO Vendor (VendorID, VendorName) VALUES (150000, 'Dairy 150000'); REPLACE INTO Entity (EntityID, Entity) VALUES (15000, 'Store 15000'); " &
+            "DELETE FROM FulfillmentSettings; INSERT INTO FulfillmentSettings (IncludePick, IncludePack) VALUES (1, 1); REPLACE INTO FulfillmentCentre (FulfillmentCentreID, EntityID, VendorID) VALUES (150000, 15999, 150000); DELETE FROM TransactionSupplyOrder WHERE iTransaction_num = 150030; " &
+            "INSERT INTO TransactionSupplyOrder (iTransaction_num, EntityID, sVendor_cd, iEntry_dt, iRequired_dt, sStatus) VALUES (150030, 15000, '150000', '2026-12-14', '2026-12-16', 'Open'); " &
+            "DELETE FROM TransactionFulfillmentOrderDetail WHERE TransactionFulfillmentOrderID = 150010; DELETE FROM TransactionFulfillmentOrder WHERE TransactionFulfillmentOrderID = 150010; " &
+            "INSERT INTO TransactionFulfillmentOrder (TransactionFulfillmentOrderID, FulfillmentCentreID, TransactionSupplyOrderID, EntityID, FulfillmentStatus) VALUES (150010, 150000, 150030, 15000, 0); " &
+            "INSERT INTO TransactionFulfillmentOrderDetail (TransactionFulfillmentOrderID, ItemID, OrderItemCode, FulfillmentDetailStatus, OrderQty) VALUES (150010, 150001, 'MILK', 0, 3)")
+        Dim user As New BusinessUser With {.UserID = 150000, .EntityID = 15000, .FullName = "Ann Reject", .PermittedTasks = New List(Of Integer) From {Permission.Task.CanRejectOrders}}
+        Dim statuses = FulfillmentService.ProcessOrder(New FulfillmentOrder With {.TransactionFulfillmentOrderID = 150010}, Nothing, user, #12/14/2026 10:00:00 AM#, FulfillmentService.RejectAction)
+        Assert.Equal(ExecutionStatusCode.StateTransitioned, statuses.Last().ExecutionCode)
+        Assert.Equal("2 Ann Reject 2 Cancelled", Sql("SELECT CONCAT(o.FulfillmentStatus, ' ', o.RejectBy, ' ', d.FulfillmentDetailStatus, ' ', s.sStatus) FROM TransactionFulfillmentOrder o " &
+            "JOIN TransactionFulfillmentOrderDetail d ON d.TransactionFulfillmentOrderID = o.TransactionFulfillmentOrderID JOIN TransactionSupplyOrder s ON s.iTransaction_num = o.TransactionSupplyOrderID WHERE o.TransactionFulfillmentOrderID = 150010"))
+    End Sub
+
+    <Fact>
+    Public Sub UnknownFulfillmentActionIsRefusedAsInvalid()
+        Dim statuses = FulfillmentService.ProcessOrder(New FulfillmentOrder With {.TransactionFulfillmentOrderID = 150011}, Nothing, New BusinessUser(), #12/14/2026#, "Shred")
+        Assert.Equal(ExecutionStatusCode.InvalidAction, statuses.Single().ExecutionCode)
+    End Sub
+
+    <Fact>
+    Public Sub SalesOrderIsRaisedForTheStoreAndVendorAndItsHeaderUpdated()
+        Sql("DELETE FROM TransactionSalesOrder WHERE EntityID = 15000")
+        Dim id As Long
+        Assert.Equal(1, TransactionSalesOrderService.InsertNewSalesOrder(15000, 150000, "Dairy 150000", "BO-150001", 0, 150000, "Ann", id))
+        Assert.Equal(1, TransactionSalesOrderService.Update(id, 12.5D, "Bob", 2D, "Leave at the back door", #12/20/2026#, 3, "REF-150001"))
+        Assert.Equal("Unprocessed Dairy 150000 Ann 12.50 Bob 2.00 Leave at the back door 2026-12-20 3 REF-150001", Sql("SELECT CONCAT_WS(' ', sStatus, VendorName, CreatedBy, ROUND(Freight, 2), AuthorisedBy, ROUND(Discount, 2), OrderNote, DATE(iRequired_dt), DaysToCover, OrderReference) " &
+            "FROM TransactionSalesOrder WHERE TransactionSalesOrderID = " & id))
+        Assert.Equal("Unprocessed", TransactionSalesOrderService.GetTemplateStatus(id))
+    End Sub
+
+    <Fact>
+    Public Sub StandardOrderTemplateTakesTheStandardOrdersLinesAtTheStoresVendorPrices()
+        Sql("DELETE d FROM VendorEntityStandardOrderDetail d JOIN VendorEntityStandardOrder s ON s.VendorEntityStandardOrderID = d.VendorEntityStandardOrderID WHERE s.VendorID = 150001; DELETE FROM VendorEntityStandardOrder WHERE VendorID = 150001; " &
+            "DELETE FROM VendorEntityItem WHERE VendorID = 150001; INSERT INTO VendorEntityItem (VendorID, EntityID, ItemID, VendorCode, VendorDescription, PurchaseUnit, PurchasePrice) VALUES (150001, 15000, 150001, 'MILK', 'Milk 2L crate', 'Crate', 12.5), (150001, 15000, 150002, 'CREAM', 'Cream tub', 'Tub', 4); " &
+            "DELETE FROM TransactionSalesOrder WHERE EntityID = 15000")
+        Dim standardOrderId = CLng(VendorEntityStandardOrderService.Insert(New StandardOrder With {.EntityID = 15000, .VendorID = 150001, .StandardOrder = 1, .OrderClassID = 150000}))
+        Sql("INSERT INTO VendorEntityStandardOrderDetail (VendorEntityStandardOrderID, VendorID, EntityID, ItemID, StandardOrderQty, SortOrder) VALUES (" & standardOrderId & ", 150001, 15000, 150002, 2, 1), (" & standardOrderId & ", 150001, 15000, 150001, 6, 2)")
+        Dim salesOrderId = TransactionSalesOrderService.CreateOrderTemplate(OrderType.OrderTypes.StandardOrder, 15000, 150001, "Dairy 150001", "", 150000, standardOrderId, Date.MinValue, Date.MinValue, 0, 0, 0, "Ann")
+        Assert.Equal("Cream tub 2 Tub 4.00, Milk 2L crate 6 Crate 12.50", Sql("SELECT GROUP_CONCAT(CONCAT_WS(' ', sDescription, ROUND(fOrdered_qty), sSellUnit_cd, ROUND(mUnitPrice_amt, 2)) ORDER BY SortOrder SEPARATOR ', ') " &
+            "FROM TransactionSalesOrderDetail WHERE TransactionSalesOrderID = " & salesOrderId))
+    End Sub
+
+    <Fact>
+    Public Sub SalesOrderLineIsAddedForTheStoresVendorItemAfterTheOthers()
+        Sql("DELETE FROM VendorEntityItem WHERE VendorID = 150002; INSERT INTO VendorEntityItem (VendorID, EntityID, ItemID, VendorCode, VendorDescription) VALUES (150002, 15000, 150001, 'MILK', 'Milk 2L crate'); " &
+            "DELETE FROM TransactionSalesOrderDetail WHERE TransactionSalesOrderID = 150000; INSERT INTO TransactionSalesOrderDetail (TransactionSalesOrderID, VendorID, ItemID, SortOrder) VALUES (150000, 150002, 150002, 4)")
+        Dim vendorEntityItemId As Long = Sql("SELECT VendorEntityItemID FROM VendorEntityItem WHERE VendorID = 150002")
+        Dim lines = IoC.Resolve(Of Interfaces.ITransactionSalesOrderDetailService)()
+        Assert.Equal(1, lines.InsertByVendorEntityItemID(150000, 15000, vendorEntityItemId, 3, 12.5, "Crate", 1, True, True, 0, 0, 1, 0, 3))
+        Assert.Equal("150001 3 3 5 Crate", Sql("SELECT CONCAT_WS(' ', ItemID, ROUND(fOrdered_qty), ROUND(OriginalOrderQty), SortOrder, sSellUnit_cd) FROM TransactionSalesOrderDetail WHERE TransactionSalesOrderID = 150000 AND VendorEntityItemID = " & vendorEntityItemId))
+    End Sub
+
+    <Fact>
+    Public Sub OrderActionItemIsSavedAndItsScheduledOrderCancelledBackToScheduled()
+        Sql("DELETE FROM ActionItemInstance WHERE EntityID = 15000; DELETE FROM ActionItem WHERE VendorID = 150000; REPLACE INTO Customisation (CustomisationFunction, EntityID, CustomisationValue) VALUES (219, 0, 48); " &
+            "DELETE FROM TransactionSupplyOrder WHERE iTransaction_num = 150040; INSERT INTO TransactionSupplyOrder (iTransaction_num, EntityID, sVendor_cd, iEntry_dt, sStatus) VALUES (150040, 15000, '150000', NOW(), 'Open')")
+        Dim item As New ActionItem With {.ActionTypeID = ActionItem.ActionType.Order, .EntityID = 15000, .Title = "Dairy order", .VendorID = 150000, .OrderClassID = 150000, .OrderRequiredOffset = 2880, .IsActive = True,
+            .Pattern = New DatePattern With {.Frequency = 2, .Interval = 1, .DaysOfWeek = "1#4", .StartDate = #12/14/2026#}}
+        Assert.Equal(1, ActionItemService.SaveOrderActionItem(item))
+        Dim stored = ActionItemService.GetActionItemById(item.ActionItemID)
+        Assert.Equal({"Dairy order", "150000", "2880", "1#4", "-"}, {stored.Title, CStr(stored.VendorID), CStr(stored.OrderRequiredOffset), stored.Pattern.DaysOfWeek, If(stored.ZoneID = Integer.MinValue, "-", "zone")})
+        Sql("INSERT INTO ActionItemInstance (ActionItemID, EntityID, ActionItemDate, Status, TransactionSupplyOrderID, TransactionSalesOrderID) VALUES (" & item.ActionItemID & ", 15000, '2026-12-14', 2, 150040, 150041)")
+        Assert.True(ActionItemService.TryCancelScheduledOrder(150040, 15000))
+        Assert.Equal("0 0 0", Sql("SELECT CONCAT_WS(' ', Status, COALESCE(TransactionSupplyOrderID, 0) = 150040, COALESCE(TransactionSalesOrderID, 0) = 150041) FROM ActionItemInstance WHERE ActionItemID = " & item.ActionItemID))
+    End Sub
+
+    <Fact>
+    Public Sub CancellingAnOrderNoActionItemPlacedHasNothingToUndo()
+        Sql("DELETE FROM ActionItemInstance WHERE TransactionSupplyOrderID = 150041")
+        Assert.True(ActionItemService.TryCancelScheduledOrder(150041, 15000))
     End Sub
 
 End Class

@@ -1,0 +1,83 @@
+Imports Brinofen.BusinessObjects.Sales
+Imports Brinofen.Services.Sales
+Imports UpdateStatus = Brinofen.BusinessObjects.EntitySalesItemUpdate.EntitySalesItemUpdateStatus
+
+' Sales items, recipes and pricing (J140-J149), each through the program's own entry; rows seeded here
+' (entity ids 20000-20999, other ids 200000-209999).
+Public Class SalesItemJobTests
+
+    <Fact>
+    Public Sub SalesItemBreakIsSavedChangedAndListedUnderItsType()
+        Sql("DELETE FROM SalesItemBreak WHERE SalesItemBreakTypeID = 200000")
+        Dim break As New SalesItemBreak With {.SalesItemBreakTypeID = 200000, .SalesItemID = 200001, .Quantity1 = 1D, .Quantity2 = 6D}
+        Assert.Equal(1, SalesItemBreakService.InsertSalesItemBreak(break))
+        break.Quantity2 = 12D
+        Assert.Equal(1, SalesItemBreakService.UpdateSalesItemBreak(break))
+        Assert.Equal(12D, SalesItemBreakService.GetSalesItemBreak(200000, 200001).Quantity2)
+        Assert.Equal({200001L}, SalesItemBreakService.ListSalesItemBreaksByType(200000).Select(Function(b) b.SalesItemID))
+        Assert.Equal(1, SalesItemBreakService.DeleteSalesItemBreak(break))
+    End Sub
+
+    <Fact>
+    Public Sub UnknownSalesItemBreakIsNothing()
+        Assert.Null(SalesItemBreakService.GetSalesItemBreak(200000, 209999))
+    End Sub
+
+    <Fact>
+    Public Sub PromotionListsTheSalesItemsAddedToIt()
+        Sql("DELETE FROM PromotionSalesItem WHERE PromotionID = 200010; DELETE FROM SalesItem WHERE SalesItemID IN (200011, 200012);
+             INSERT INTO SalesItem (SalesItemID, ItemCode, Description) VALUES (200011, 'SI200011', 'Latte'), (200012, 'SI200012', 'Mocha')")
+        Assert.Equal(1, PromotionService.PromotionSalesItem_Insert(200010, 200012))
+        Assert.Equal(1, PromotionService.PromotionSalesItem_Insert(200010, 200011))
+        Assert.Equal(1, PromotionService.PromotionSalesItem_Delete(200010, 200012))
+        Assert.Equal({"Latte"}, PromotionService.ListPromotionSalesItem(200010).Tables(0).Rows.Cast(Of DataRow).Select(Function(r) r("Description")))
+    End Sub
+
+    <Fact>
+    Public Sub RevenueCentreIsAddedFoundByNameAndIdAndIsTheDefault()
+        Sql("DELETE FROM RevenueCentre WHERE RevenueCentre LIKE 'RC 2000%'; UPDATE RevenueCentre SET IsDefault = FALSE")
+        Dim id As Byte
+        RevenueCentreService.InsertRevenueCentre("RC 200020", False, False, id)
+        Assert.Equal(1, RevenueCentreService.UpdateRevenueCentre(id, "RC 200020", True, True))
+        Assert.NotNull(RevenueCentreService.GetByID(id))
+        Assert.NotNull(RevenueCentreService.GetByRevenueCentre("RC 200020"))
+        Assert.NotNull(RevenueCentreService.GetDefault())
+        Assert.Equal("1 1", Sql($"SELECT CONCAT(IsDefault, ' ', ExcludeFromTransactionCount) FROM RevenueCentre WHERE RevenueCentreID = {id}"))
+        Assert.Equal(1, RevenueCentreService.DeleteRevenueCentre("RC 200020"))
+        Assert.Null(RevenueCentreService.GetDefault())
+    End Sub
+
+    <Fact>
+    Public Sub UnknownRevenueCentreIsNothing()
+        Assert.Null(RevenueCentreService.GetByRevenueCentre("RC 209999"))
+    End Sub
+
+    <Fact>
+    Public Sub StoresSalesItemTaxRateIsTheSumOfItsCodesUntilTheStoreAltersThem()
+        Sql("DELETE FROM EntitySalesItemTaxCode WHERE EntityID = 20000; DELETE FROM TaxCode WHERE TaxCodeID IN (200030, 200031);
+             INSERT INTO TaxCode (TaxCodeID, Tax) VALUES (200030, 0.1), (200031, 0.05)")
+        EntitySalesItemTaxCodeService.AddTaxCode(20000, "200030", "200040,200041", 1, 1)
+        EntitySalesItemTaxCodeService.AddTaxCode(20000, "200031", "200040", 0, 1)
+        Assert.Equal(0.15, EntitySalesItemTaxCodeService.GetTaxRateFromCache(20000, 200040, 1, Nothing), 4)
+        EntitySalesItemTaxCodeService.AlterTaxCode(20000, "200031")
+        Assert.Equal(0.05, EntitySalesItemTaxCodeService.GetTaxRateFromCache(20000, 200041, Nothing, Nothing), 4)
+    End Sub
+
+    <Fact>
+    Public Sub SalesItemWithoutTaxCodesHasNoTax()
+        Assert.Equal(0.0, EntitySalesItemTaxCodeService.GetTaxRateFromCache(20000, 209999, 1, Nothing))
+    End Sub
+
+    <Fact>
+    Public Sub PriceUpdateIsQueuedSentOnceDueAndOverriddenByALaterOne()
+        Sql("DELETE FROM EntitySalesItemUpdate WHERE EntityID = 20001")
+        Dim insert = Function(day As Date, price As Decimal) EntitySalesItemUpdateService.Insert(20001, 200050, day, UpdateStatus.PreApplied, Global.Brinofen.BusinessObjects.EntitySalesItemUpdate.EntitySalesItemUpdateType.Price, price, Nothing, Nothing)
+        Assert.True(insert(#12/14/2026#, 4.5D))
+        Assert.True(insert(#12/20/2026#, 4.8D))
+        Assert.True(EntitySalesItemUpdateService.SetUpdateStatusToSend(20001, 200050, UpdateStatus.PreApplied, UpdateStatus.Send, #12/15/2026#))
+        Assert.Equal({4.5D}, EntitySalesItemUpdateService.ListForEntityByStatus(20001, UpdateStatus.Send).Select(Function(u) u.SalesUnitPrice.Value))
+        Assert.True(EntitySalesItemUpdateService.UpdateStatusByEntityItemDate(20001, 200050, UpdateStatus.Pending, UpdateStatus.PreApplied, UpdateStatus.Overridden, #12/21/2026#))
+        Assert.Equal({#12/20/2026#}, EntitySalesItemUpdateService.ListExceptStatusByDateRange(20001, #12/1/2026#, #12/31/2026#, UpdateStatus.Send).Select(Function(u) u.ApplyDate))
+    End Sub
+
+End Class
