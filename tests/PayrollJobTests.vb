@@ -31,6 +31,8 @@ Public Class PayrollJobTests
         Assert.True(AttendShiftService.StartShiftFromWebService(190002, 19001, #12/14/2026 9:00:00 AM#, "web", 5, 10, 190001))
         Assert.True(AttendShiftService.EndShiftFromWebService(190002, 19001, #12/14/2026 1:30:00 PM#, "web", 5))
         Assert.Equal("09:00-13:30 WebService", Sql("SELECT CONCAT(TIME_FORMAT(PayStartTime, '%H:%i'), '-', TIME_FORMAT(PayEndTime, '%H:%i'), ' ', Source) FROM AttendShift WHERE EmployeeID = 190002"))
+        Dim punch = AttendShiftService.CreateTimePunch(19001, 190002, #12/14/2026 1:30:00 PM#, SimpleTimePunchType.ClockOut)
+        Assert.Equal({190002L, 190002L}, {punch.User.UserID, punch.Employee.EmployeeID})
     End Sub
 
     <Fact>
@@ -125,6 +127,7 @@ Public Class PayrollJobTests
         Assert.Equal("G9", EmployeePromotionGradeService.GetAllPromotionGrades().Single(Function(g) g.EmployeePromotionGradeID = 190001).GradeCode)
         Assert.Equal(1, Global.Brinofen.Services.Labour.PromotionPathService.InsertPromotionPath(New Global.Brinofen.PromotionPath.PromotionPath With {.PromotionPathID = 190001, .PromotionPathName = "Labour Crew Path"}))
         Global.Brinofen.Services.Labour.PromotionPathService.InsertPromotionPathJobs(New Global.Brinofen.PromotionPath.PromotionPathJobs With {.PromotionPathID = 190001, .JobID = 190003})
+        Assert.True(Global.Brinofen.Services.Labour.PromotionPathService.CheckExistPromotionPathJob(New Global.Brinofen.PromotionPath.PromotionPathJobs With {.PromotionPathID = 190001, .JobID = 190003}))
         Dim tree = Global.Brinofen.Services.Labour.PromotionPathService.GetPromotionPathTreeRoot()
         Assert.Equal("Labour Shift Lead", tree.SelectSingleNode("//PromotionPath[@PromotionPathID='190001']/Job/@Name").Value)
         Assert.Equal(1, Global.Brinofen.Services.Labour.PromotionPathService.InsertEmployeePromotionHistory(New Global.Brinofen.BusinessObjects.BaseSystem.EmployeePromotionHistory With {.SystemEmployeeID = 190009, .EffectiveDate = #12/1/2026#, .Action = "Promote", .ToJobID = 190003, .AuthorisedBy = "labmanager"}))

@@ -69,8 +69,8 @@ Namespace Global.Brinofen.Data
             ByVal promotionPathJobActionId As Long,
             ByVal promotionPathJobID As Long,
             ByVal toJobID As Long,
-            Optional ByVal transaction As SqlTransaction = Nothing) As Boolean
-            Return CBool(DataUtility.ExecuteScalar("qryMMSPromotionPathJobActions_CheckExist", {
+            Optional ByVal transaction As SqlTransaction = Nothing) As Integer
+            Return CInt(DataUtility.ExecuteScalar("qryMMSPromotionPathJobActions_CheckExist", {
                 New SqlParameter("@promotionPathJobActionId", promotionPathJobActionId),
                 New SqlParameter("@promotionPathJobID", promotionPathJobID),
                 New SqlParameter("@toJobID", toJobID)}, Nothing, transaction))
@@ -110,8 +110,8 @@ Namespace Global.Brinofen.Data
             ByVal promotionPathJobID As Long,
             ByVal promotionPathID As Long,
             ByVal jobID As Long,
-            Optional ByVal transaction As SqlTransaction = Nothing) As Boolean
-            Return CBool(DataUtility.ExecuteScalar("qryMMSPromotionPathJobs_CheckExist", {
+            Optional ByVal transaction As SqlTransaction = Nothing) As Integer
+            Return CInt(DataUtility.ExecuteScalar("qryMMSPromotionPathJobs_CheckExist", {
                 New SqlParameter("@promotionPathJobID", promotionPathJobID),
                 New SqlParameter("@promotionPathID", promotionPathID),
                 New SqlParameter("@jobID", jobID)}, Nothing, transaction))
