@@ -6,7 +6,7 @@ CREATE TABLE AuditLog (
   AuditNote TEXT,
   AuditQuantity DOUBLE,
   AuditValue DOUBLE,
-  UserName VARCHAR(100),
+  UserName VARCHAR(256),
   FullName VARCHAR(200),
   Entity VARCHAR(100),
   AuditDetails TEXT,
