@@ -80,4 +80,25 @@ Public Class SalesItemJobTests
         Assert.Equal({#12/20/2026#}, EntitySalesItemUpdateService.ListExceptStatusByDateRange(20001, #12/1/2026#, #12/31/2026#, UpdateStatus.Send).Select(Function(u) u.ApplyDate))
     End Sub
 
+    <Fact>
+    Public Sub NewSalesItemReachesEveryStoreAndOneStoresPricesAreClonedToAnother()
+        Sql("REPLACE INTO Entity (EntityID) VALUES (20010), (20011); DELETE FROM EntitySalesItem WHERE SalesItemID = 200060; DELETE FROM SalesItem WHERE SalesItemID = 200060;
+             INSERT INTO SalesItem (SalesItemID, ItemCode, Description, SalesUnitPrice, SalesUnitCost) VALUES (200060, 'SI200060', 'Scone', 3.5, 1.2)")
+        EntitySalesItemService.InsertBySalesItem(200060)
+        Assert.Equal("3.5000 3.5000", Sql("SELECT GROUP_CONCAT(SalesUnitPrice ORDER BY EntityID SEPARATOR ' ') FROM EntitySalesItem WHERE SalesItemID = 200060 AND EntityID IN (20010, 20011)"))
+        Sql("UPDATE EntitySalesItem SET SalesUnitPrice = 3.9, POSDepartmentID = 200061 WHERE EntityID = 20010 AND SalesItemID = 200060")
+        Assert.True(EntitySalesItemService.ClonePOSDepartmentIDandSalesPrice(20010, 20011) >= 1)
+        Assert.Equal("3.9000 200061", Sql("SELECT CONCAT(SalesUnitPrice, ' ', POSDepartmentID) FROM EntitySalesItem WHERE EntityID = 20011 AND SalesItemID = 200060"))
+    End Sub
+
+    <Fact>
+    Public Sub SalesItemIsReadWithItsPollingInfo()
+        Sql("DELETE FROM SalesItem WHERE SalesItemID = 200070; INSERT INTO SalesItem (SalesItemID, ItemCode, Description, SalesUnit, SalesUnitAmount, InventoryLinkID) VALUES (200070, 'SI200070', 'Cola', 'can', 0.33, 200071)")
+        Dim service As New SalesItemServiceWrapper(Nothing)
+        Assert.Equal("SI200070", service.GetBySalesItemID(200070).ItemCode)
+        Dim info = service.GetPollingInfo(200070)
+        Assert.Equal("Cola can 0.33 200071", $"{info.Description} {info.SalesUnit} {info.SalesUnitAmount:0.##} {info.InventoryLinkID}")
+        Assert.Null(service.GetPollingInfo(209999))
+    End Sub
+
 End Class

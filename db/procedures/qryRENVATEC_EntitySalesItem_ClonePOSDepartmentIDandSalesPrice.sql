@@ -1,0 +1,4 @@
+CREATE PROCEDURE qryRENVATEC_EntitySalesItem_ClonePOSDepartmentIDandSalesPrice(IN entityIDFrom BIGINT, IN entityIDTo BIGINT)
+  UPDATE EntitySalesItem t JOIN EntitySalesItem f ON f.SalesItemID = t.SalesItemID AND f.EntityID = entityIDFrom
+  SET t.POSDepartmentID = f.POSDepartmentID, t.SalesUnitPrice = f.SalesUnitPrice
+  WHERE t.EntityID = entityIDTo;

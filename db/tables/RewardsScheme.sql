@@ -1,0 +1,9 @@
+CREATE TABLE IF NOT EXISTS RewardsScheme (
+  RewardsSchemeID BIGINT AUTO_INCREMENT PRIMARY KEY,
+  SchemeName VARCHAR(100) NOT NULL,
+  RewardType VARCHAR(50),
+  IsDefault BOOLEAN NOT NULL DEFAULT FALSE,
+  CurrencyID BIGINT,
+  ConversionRate DOUBLE,
+  RedeemConversionRate DOUBLE
+);

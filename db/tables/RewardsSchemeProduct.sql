@@ -1,0 +1,6 @@
+CREATE TABLE IF NOT EXISTS RewardsSchemeProduct (
+  RewardsSchemeProductID BIGINT AUTO_INCREMENT PRIMARY KEY,
+  RewardsSchemeID BIGINT NOT NULL,
+  SalesItemID BIGINT NOT NULL,
+  RewardValue DOUBLE
+);
