@@ -1,4 +1,5 @@
 CREATE TABLE CustomerInformation (
   CustomerInformationID BIGINT AUTO_INCREMENT PRIMARY KEY,
-  EntityID BIGINT NOT NULL
+  EntityID BIGINT NOT NULL,
+  CustomerPassword VARCHAR(100)
 );

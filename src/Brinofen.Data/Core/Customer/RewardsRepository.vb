@@ -16,9 +16,7 @@ Namespace Global.Brinofen.Data.Core.Customer
             Return DataUtility.ExecuteDataSet("qryRENVATECRewards_Report_Vouchers_ByDateCustomer", {
                 New SqlParameter("@startDate", startDate),
                 New SqlParameter("@endDate", endDate),
-                New SqlParameter("@customerInformationID", customerInformationID),
-                New SqlParameter("@dataSet", dataSet),
-                New SqlParameter("@value5", value5)}, tableName, connection, transaction)
+                New SqlParameter("@customerInformationID", customerInformationID)}, tableName, connection, If(transaction, TryCast(value5, SqlTransaction)))
         End Function
     End Class
 

@@ -1,0 +1,9 @@
+CREATE TABLE IF NOT EXISTS RewardsVoucher (
+  RewardsVoucherID BIGINT AUTO_INCREMENT PRIMARY KEY,
+  CustomerInformationID BIGINT NOT NULL,
+  RewardsSchemeID BIGINT NOT NULL,
+  EntityID BIGINT NOT NULL,
+  Message VARCHAR(1000),
+  DateIssued DATETIME NOT NULL,
+  DateExpires DATETIME
+);

@@ -1,0 +1,63 @@
+' Loyalty, rewards and customers (J165-J168), each through the program's own entry; rows seeded here
+' (entity ids 20000-20999, other ids 200000-209999).
+Public Class LoyaltyJobTests
+
+    <Fact>
+    Public Sub DefaultSchemeOfATypeIsReadWithItsProductsAndGroupUpsells()
+        Sql("DELETE FROM RewardsScheme WHERE RewardsSchemeID IN (200100, 200101) OR RewardType = 'Type 200100';
+             DELETE FROM RewardsSchemeProduct WHERE RewardsSchemeID = 200100; DELETE FROM RewardsSchemeProductGroupUpsell WHERE RewardsSchemeID = 200100;
+             DELETE FROM SalesItem WHERE SalesItemID IN (200102, 200103);
+             INSERT INTO SalesItem (SalesItemID, ItemCode, Description) VALUES (200102, 'SI200102', 'Muffin'), (200103, 'SI200103', 'Cookie');
+             INSERT INTO RewardsScheme (RewardsSchemeID, SchemeName, RewardType, IsDefault) VALUES (200100, 'Beans 200100', 'Type 200100', TRUE), (200101, 'Old 200101', 'Type 200100', FALSE);
+             INSERT INTO RewardsSchemeProduct (RewardsSchemeID, SalesItemID, RewardValue) VALUES (200100, 200102, 2), (200100, 200103, 1);
+             INSERT INTO RewardsSchemeProductGroupUpsell (RewardsSchemeID, GroupID, UpsellSalesItemID, Message) VALUES (200100, 200104, 200103, 'Add a cookie?')")
+        Dim scheme = RewardsSchemeService.GetDefaultScheme("Type 200100")
+        Assert.Equal("Beans 200100", scheme("SchemeName"))
+        Assert.Equal({"Cookie", "Muffin"}, RewardsSchemeProductService.ListByRewardsSchemeID(200100).Tables(0).Rows.Cast(Of DataRow).Select(Function(r) r("Description")))
+        Assert.Equal("Add a cookie? Cookie", RewardsSchemeProductGroupUpsellService.ListByRewardsSchemeID(200100).Tables(0).Rows.Cast(Of DataRow).Select(Function(r) $"{r("Message")} {r("UpsellDescription")}").Single())
+    End Sub
+
+    <Fact>
+    Public Sub RewardTypeWithoutADefaultSchemeHasNone()
+        Assert.Null(RewardsSchemeService.GetDefaultScheme("Type 209999"))
+    End Sub
+
+    <Fact>
+    Public Sub PointsAreLoggedAndAddedToTheBalanceAndAVoucherIsReportedForItsDay()
+        Sql("DELETE FROM RewardsBalance WHERE CustomerInformationID = 200110; DELETE FROM RewardsCustomerPoints WHERE CustomerInformationID = 200110; DELETE FROM RewardsVoucher WHERE CustomerInformationID = 200110")
+        For Each points In {10.0, 5.0}
+            Assert.True(RewardsBalanceService.UpdateAndLog(20020, 1, 0, "2026", #12/1/2026#, #12/31/2026#, 12, #12/14/2026 10:00:00 AM#, "December", 200111, "Ann", 1, 200112,
+                                                           200110, 200100, 1, 12.5, 200113, "Points", 0.01, 1, "Earn", points, points / 100, 12.5D, 1, 1, 1, 1, 1, 1, "C200110"))
+        Next
+        Assert.Equal("15 2", Sql("SELECT CONCAT(Points, ' ', TransactionCount) FROM RewardsBalance WHERE CustomerInformationID = 200110 AND RewardsSchemeID = 200100"))
+        Assert.Equal(2L, Sql("SELECT COUNT(*) FROM RewardsCustomerPoints WHERE CustomerInformationID = 200110 AND CardNumber = 'C200110'"))
+        Dim voucherId = RewardsVoucherService.Insert(200110, 200100, 20020, "Free coffee", 30)
+        Assert.True(voucherId > 0)
+        Dim today = Date.Today.ToString("yyyy-MM-dd")
+        Dim vouchers = RewardsBalanceService.ReportVouchersByDateCustomer(today, today, 200110).Tables(0).Rows.Cast(Of DataRow)
+        Assert.Equal($"{voucherId} Free coffee", vouchers.Select(Function(r) $"{r("RewardsVoucherID")} {r("Message")}").Single())
+    End Sub
+
+    <Fact>
+    Public Sub NewCardLogsInAsANewCustomerWhoseBalanceIsThenRead()
+        Sql("DELETE FROM RewardsScheme WHERE RewardsSchemeID = 200120; INSERT INTO RewardsScheme (RewardsSchemeID, SchemeName, RewardType) VALUES (200120, 'MELMEREX 200120', 'Points');
+             DELETE FROM RewardsBalance WHERE RewardsSchemeID = 200120; DELETE FROM RewardsCustomerCards WHERE CardNumber = 'M200120'")
+        Dim created = LoyaltyMELMEREXService.CustomerLoginOrCreate("MELMEREX 200120", "M200120", "1234", 20021, "secret")
+        Assert.Equal({"M200120", "20021"}, {created.Card.CardNumber, CStr(created.Customer.EntityID)})
+        Dim again = LoyaltyMELMEREXService.CustomerLoginOrCreate("MELMEREX 200120", "M200120", "1234", 20021, "secret")
+        Assert.Equal(created.Customer.CustomerInformationID, again.Customer.CustomerInformationID)
+        Dim balance = LoyaltyMELMEREXService.GetCustomerRewardsBalance("MELMEREX 200120", "M200120", "1234", "secret")
+        Assert.Equal(created.Customer.CustomerInformationID, balance.Customer.CustomerInformationID)
+        Assert.NotNull(balance.Balance)
+    End Sub
+
+    <Fact>
+    Public Sub WrongPinIsRefused()
+        Sql("DELETE FROM RewardsScheme WHERE RewardsSchemeID = 200121; INSERT INTO RewardsScheme (RewardsSchemeID, SchemeName, RewardType) VALUES (200121, 'MELMEREX 200121', 'Points');
+             DELETE FROM RewardsCustomerCards WHERE CardNumber = 'M200121'")
+        Assert.NotNull(LoyaltyMELMEREXService.CustomerLoginOrCreate("MELMEREX 200121", "M200121", "1234", 20021, "secret"))
+        Assert.Null(LoyaltyMELMEREXService.CustomerLoginOrCreate("MELMEREX 200121", "M200121", "9999", 20021, "secret"))
+        Assert.Throws(Of ApplicationException)(Function() LoyaltyMELMEREXService.GetCustomerRewardsBalance("MELMEREX 200121", "M200121", "9999", "secret"))
+    End Sub
+
+End Class
