@@ -10,8 +10,8 @@ Namespace Global.Brinofen.Data
             ByVal periodNumber As Object,
             ByVal fiscalYear2 As Object,
             ByVal periodNumber2 As Object,
-            ByVal value6 As String,
-            ByVal value7 As String,
+            ByVal budgetStatus As String,
+            ByVal budgetType As String,
             Optional ByVal transaction As SqlTransaction = Nothing,
             Optional ByVal timeout As Integer = 0,
             Optional ByVal flag As Boolean = False) As Integer
@@ -21,8 +21,8 @@ Namespace Global.Brinofen.Data
                 New SqlParameter("@periodNumber", periodNumber),
                 New SqlParameter("@fiscalYear2", fiscalYear2),
                 New SqlParameter("@periodNumber2", periodNumber2),
-                New SqlParameter("@value6", value6),
-                New SqlParameter("@value7", value7)}, Nothing, transaction, timeout)
+                New SqlParameter("@budgetStatus", budgetStatus),
+                New SqlParameter("@budgetType", budgetType)}, Nothing, transaction, timeout)
         End Function
 
         Public Shared Function qryMMSTransactionBudget_TransferBetweenEntitiesByDateRange(
@@ -32,7 +32,7 @@ Namespace Global.Brinofen.Data
             ByVal periodNumber As Object,
             ByVal fiscalYear2 As Object,
             ByVal periodNumber2 As Object,
-            ByVal value7 As String,
+            ByVal budgetType As String,
             Optional ByVal transaction As SqlTransaction = Nothing,
             Optional ByVal timeout As Integer = 0,
             Optional ByVal flag As Boolean = False) As Integer
@@ -43,7 +43,7 @@ Namespace Global.Brinofen.Data
                 New SqlParameter("@periodNumber", periodNumber),
                 New SqlParameter("@fiscalYear2", fiscalYear2),
                 New SqlParameter("@periodNumber2", periodNumber2),
-                New SqlParameter("@value7", value7)}, Nothing, transaction, timeout)
+                New SqlParameter("@budgetType", budgetType)}, Nothing, transaction, timeout)
         End Function
 
         Public Shared Function qryMMSTransactionBudget_UpdateBudgetFromBudgetDetail(

@@ -1,0 +1,2 @@
+CREATE PROCEDURE qryMMSTransactionBudgetDetail_GetByBudgetDate(IN entityID BIGINT, IN budgetDate DATETIME)
+  SELECT d.TransactionBudgetDetailID, d.EntityID, d.EntityTypeID, d.OwnerEntityID, d.FiscalYear, d.StartDate, d.EndDate, d.PeriodNo, d.BudgetDate, d.BudgetStatus, d.BudgetType, d.Adjust, d.Budget, d.Actual, d.Comment, d.Forecast, d.Plan, d.Quantity, d.ForecastQty FROM TransactionBudgetDetail d WHERE d.EntityID = entityID AND d.BudgetDate = budgetDate ORDER BY d.BudgetType;

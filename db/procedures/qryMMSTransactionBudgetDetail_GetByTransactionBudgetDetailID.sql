@@ -1,0 +1,2 @@
+CREATE PROCEDURE qryMMSTransactionBudgetDetail_GetByTransactionBudgetDetailID(IN transactionBudgetDetailID BIGINT)
+  SELECT d.TransactionBudgetDetailID, d.EntityID, d.EntityTypeID, d.OwnerEntityID, d.FiscalYear, d.StartDate, d.EndDate, d.PeriodNo, d.BudgetDate, d.BudgetStatus, d.BudgetType, d.Adjust, d.Budget, d.Actual, d.Comment, d.Forecast, d.Plan, d.Quantity, d.ForecastQty FROM TransactionBudgetDetail d WHERE d.TransactionBudgetDetailID = transactionBudgetDetailID;

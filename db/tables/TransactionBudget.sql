@@ -1,0 +1,13 @@
+CREATE TABLE IF NOT EXISTS TransactionBudget (
+  TransactionBudgetID BIGINT AUTO_INCREMENT PRIMARY KEY,
+  EntityID BIGINT NOT NULL,
+  FiscalYear VARCHAR(10) NOT NULL,
+  PeriodNo INT NOT NULL,
+  BudgetType VARCHAR(20) NOT NULL,
+  BudgetStatus VARCHAR(20) NOT NULL DEFAULT 'Open',
+  Budget DECIMAL(19,4) NOT NULL DEFAULT 0,
+  Forecast DECIMAL(19,4) NOT NULL DEFAULT 0,
+  Quantity DECIMAL(19,4) NOT NULL DEFAULT 0,
+  ForecastQty DECIMAL(19,4) NOT NULL DEFAULT 0,
+  UNIQUE KEY (EntityID, FiscalYear, PeriodNo, BudgetType)
+);

@@ -1,0 +1,22 @@
+CREATE TABLE IF NOT EXISTS TransactionBudgetDetail (
+  TransactionBudgetDetailID BIGINT AUTO_INCREMENT PRIMARY KEY,
+  EntityID BIGINT NOT NULL,
+  EntityTypeID BIGINT,
+  OwnerEntityID BIGINT,
+  FiscalYear INT,
+  StartDate DATETIME,
+  EndDate DATETIME,
+  PeriodNo INT,
+  BudgetDate DATETIME NOT NULL,
+  BudgetStatus INT NOT NULL DEFAULT 0,
+  BudgetType INT NOT NULL DEFAULT 0,
+  Adjust DECIMAL(19,4) NOT NULL DEFAULT 0,
+  Budget DECIMAL(19,4) NOT NULL DEFAULT 0,
+  Actual DECIMAL(19,4) NOT NULL DEFAULT 0,
+  Comment VARCHAR(1000),
+  Forecast DECIMAL(19,4) NOT NULL DEFAULT 0,
+  Plan DECIMAL(19,4) NOT NULL DEFAULT 0,
+  Quantity DECIMAL(19,4) NOT NULL DEFAULT 0,
+  ForecastQty DECIMAL(19,4) NOT NULL DEFAULT 0,
+  UNIQUE KEY (EntityID, BudgetDate, BudgetType)
+);

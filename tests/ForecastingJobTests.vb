@@ -1,0 +1,34 @@
+Imports Brinofen.BusinessObjects
+Imports Brinofen.Common
+Imports Brinofen.Services.Interfaces
+
+' Forecasting, budgets and projections (J171-J176), each through the program's own entry; rows seeded here
+' (entity ids 20000-20999, other ids 200000-209999). Fiscal periods of 2091 are this class's own.
+Public Class ForecastingJobTests
+
+    <Fact>
+    Public Sub DailyBudgetsMakeThePeriodsBudgetWhichMovesToAnotherStore()
+        Sql("DELETE FROM PeriodDetail WHERE sFiscalyear = '2091'; INSERT INTO PeriodDetail (sFiscalyear, PeriodNo, iPeriodBegin_dt, iPeriodEnd_dt) VALUES ('2091', 1, '2091-01-01', '2091-01-28 23:59:59');
+             DELETE FROM TransactionBudgetDetail WHERE EntityID IN (20030, 20031); DELETE FROM TransactionBudget WHERE EntityID IN (20030, 20031)")
+        For Each budgetDay In {#1/5/2091#, #1/6/2091#}
+            TransactionBudgetDetailService.InsertTransactionDetailBudgetRecord(New TransactionBudgetDetail With {.EntityID = 20030, .BudgetDate = budgetDay, .BudgetType = 1, .Budget = If(budgetDay.Day = 5, 100D, 50D)})
+        Next
+        Assert.Equal("150.0000 1", Sql("SELECT CONCAT(Budget, ' ', PeriodNo) FROM TransactionBudget WHERE EntityID = 20030 AND FiscalYear = '2091' AND BudgetType = 'Sales'"))
+        Dim period As New DateRangeInfo With {.FiscalYear = "2091", .PeriodNumber = 1}
+        TransactionBudgetService.TransferBetweenEntitiesByDateRange(20030, 20031, period, period, True)
+        Assert.Equal("0.0000 150.0000", Sql("SELECT GROUP_CONCAT(Budget ORDER BY EntityID SEPARATOR ' ') FROM TransactionBudget WHERE EntityID IN (20030, 20031) AND FiscalYear = '2091'"))
+    End Sub
+
+    <Fact>
+    Public Sub DayBudgetIsSavedThenReplacedThroughTheService()
+        Sql("DELETE FROM TransactionBudgetDetail WHERE EntityID = 20032")
+        Dim service = IoC.Resolve(Of ITransactionBudgetDetailService)()
+        For Each budget In {80D, 90D}
+            service.InsertUpdateDetailBudgetRecord(New TransactionBudgetDetail With {.EntityID = 20032, .FiscalYear = 2091, .PeriodNo = 1, .BudgetDate = #1/7/2091#, .BudgetType = 1, .Budget = budget, .Comment = "Fair"})
+        Next
+        Dim budgetDay = service.GetByEntityIdAndBudgetDate(20032, #1/7/2091#)
+        Assert.Equal("90 Fair 1", $"{budgetDay.Budget:0} {budgetDay.Comment} {budgetDay.PeriodNo}")
+        Assert.Null(service.GetByEntityIdAndBudgetDate(20032, #1/8/2091#))
+    End Sub
+
+End Class
