@@ -31,4 +31,22 @@ Public Class ForecastingJobTests
         Assert.Null(service.GetByEntityIdAndBudgetDate(20032, #1/8/2091#))
     End Sub
 
+    <Fact>
+    Public Sub RuleIsAddedAndGivenToStoresWhichTheServiceThenFinds()
+        Sql("DELETE FROM ForecastingRuleEntity WHERE EntityID IN (20040, 20041); DELETE FROM ForecastingRule WHERE Name LIKE 'Rule 2002%'")
+        Assert.Equal(1, Projections.ForecastingRuleService.InsertRule(New Global.Brinofen.BusinessObjects.Projections.ForecastingRule With {.Name = "Rule 200200", .Interval = "30", .Weeks = "4"}))
+        Dim rule = Projections.ForecastingRuleService.GetRuleByName("Rule 200200")
+        Assert.True(Projections.ForecastingRuleService.CheckRuleNameExists("Rule 200200", ""))
+        Assert.False(Projections.ForecastingRuleService.CheckRuleNameExists("Rule 200200", "Rule 200200"))
+        Projections.ForecastingRuleService.InsertUpdateRuleEntity(New Global.Brinofen.BusinessObjects.Projections.ForecastingRuleEntity With {
+            .EntityIDs = New List(Of Long) From {20040, 20041}, .ForecastingRuleID = rule.ForecastingRuleID, .UpdateForecastingRuleID = True})
+        Dim found = IoC.Resolve(Of IForecastingRuleService)().GetRuleByEntityId(20041)
+        Assert.Equal("Rule 200200 30", $"{found.Name} {found.Interval}")
+    End Sub
+
+    <Fact>
+    Public Sub StoreWithoutARuleHasNone()
+        Assert.Null(IoC.Resolve(Of IForecastingRuleService)().GetRuleByEntityId(20999))
+    End Sub
+
 End Class

@@ -4,10 +4,10 @@ Namespace Global.Brinofen.BusinessObjects.Projections
 
     Public Class ForecastingRuleEntity
 
-        Public Property EntityIDs As String
-        Public Property UpdateForecastingRuleID As Long
-        Public Property UpdateCopyEntityID As Long
-        Public Property UpdateCopyDateEnd As DateTime
+        Public Property EntityIDs As List(Of Long)
+        Public Property UpdateForecastingRuleID As Boolean
+        Public Property UpdateCopyEntityID As Boolean
+        Public Property UpdateCopyDateEnd As Boolean
         Public Property ForecastingRuleID As Long
         Public Property CopyEntityID As Long
         Public Property CopyDateEnd As DateTime
@@ -16,10 +16,7 @@ Namespace Global.Brinofen.BusinessObjects.Projections
         End Sub
 
         Public Sub New(ByVal reader As IDataReader)
-            EntityIDs = MxDataUtility.TryGetValueFromReader(Of String)(reader, "EntityIDs", Nothing)
-            UpdateForecastingRuleID = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "UpdateForecastingRuleID", Nothing)
-            UpdateCopyEntityID = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "UpdateCopyEntityID", Nothing)
-            UpdateCopyDateEnd = MxDataUtility.TryGetValueFromReader(Of DateTime)(reader, "UpdateCopyDateEnd", Nothing)
+            EntityIDs = New List(Of Long) From {MxDataUtility.TryGetValueFromReader(Of Long)(reader, "EntityID", Nothing)}
             ForecastingRuleID = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "ForecastingRuleID", Nothing)
             CopyEntityID = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "CopyEntityID", Nothing)
             CopyDateEnd = MxDataUtility.TryGetValueFromReader(Of DateTime)(reader, "CopyDateEnd", Nothing)
