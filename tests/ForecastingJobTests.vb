@@ -57,4 +57,16 @@ Public Class ForecastingJobTests
         Assert.Equal({100D, 25D}, days.Select(Function(d) d.AdjustedForecastAmount))
     End Sub
 
+    <Fact>
+    Public Sub WeeklyBudgetIsSharedAmongTheGroupsItemsInProportionWithTheirQuantities()
+        Sql("DELETE FROM PeriodDetail WHERE sFiscalyear = '2092'; INSERT INTO PeriodDetail (sFiscalyear, PeriodNo, iPeriodBegin_dt, iPeriodEnd_dt) VALUES ('2092', 1, '2092-01-01', '2092-01-28 23:59:59');
+             DELETE FROM SalesItemBudget WHERE EntityID = 20060; DELETE FROM SalesItem WHERE SalesItemID IN (200300, 200301, 200302);
+             INSERT INTO SalesItem (SalesItemID, ItemCode, GroupID) VALUES (200300, 'SI200300', 200310), (200301, 'SI200301', 200310), (200302, 'SI200302', 200311)")
+        SalesItemBudgetService.InsertSalesItemBudget(New SalesItemBudget With {.EntityID = 20060, .Date = #1/5/2092#, .SalesItemGroupID = 200310})
+        SalesItemBudgetService.InsertSalesItemBudget(New SalesItemBudget With {.EntityID = 20060, .Date = #1/5/2092#, .SalesItemID = 200302})
+        Sql("UPDATE SalesItemBudget SET BudgetQuantity = IF(SalesItemID = 200300, 3, 1) WHERE EntityID = 20060")
+        SalesItemBudgetService.UpdateWithAlgorithmSetWeeklyBudget(20060, 200310, "Quantity", 400D, #1/1/2092#, #1/10/2092#, False)
+        Assert.Equal("200300:300.0000 200301:100.0000 200302:0.0000", Sql("SELECT GROUP_CONCAT(CONCAT(SalesItemID, ':', BudgetAmount) ORDER BY SalesItemID SEPARATOR ' ') FROM SalesItemBudget WHERE EntityID = 20060"))
+    End Sub
+
 End Class

@@ -55,39 +55,39 @@ Namespace Global.Brinofen.Data
 
         Public Shared Function qryMMSSalesItemBudget_Insert(
             ByVal entityID As Long,
-            ByVal value2 As DateTime,
+            ByVal budgetDate As DateTime,
             ByVal salesItemID As Long,
             ByVal salesItemBudgetID As Long,
             Optional ByVal transaction As SqlTransaction = Nothing) As Integer
             Return DataUtility.ExecuteNonQuery("qryMMSSalesItemBudget_Insert", {
                 New SqlParameter("@entityID", entityID),
-                New SqlParameter("@value2", value2),
+                New SqlParameter("@budgetDate", budgetDate),
                 New SqlParameter("@salesItemID", salesItemID),
                 New SqlParameter("@salesItemBudgetID", salesItemBudgetID)}, Nothing, transaction)
         End Function
 
         Public Shared Function qryMMSSalesItemBudget_InsertAll(
             ByVal entityID As Long,
-            ByVal value2 As DateTime,
+            ByVal budgetDate As DateTime,
             Optional ByVal transaction As SqlTransaction = Nothing) As Integer
-            Return DataUtility.ExecuteNonQuery("qryMMSSalesItemBudget_InsertAll", {New SqlParameter("@entityID", entityID), New SqlParameter("@value2", value2)}, Nothing, transaction)
+            Return DataUtility.ExecuteNonQuery("qryMMSSalesItemBudget_InsertAll", {New SqlParameter("@entityID", entityID), New SqlParameter("@budgetDate", budgetDate)}, Nothing, transaction)
         End Function
 
         Public Shared Function qryMMSSalesItemBudget_InsertSalesItemGroup(
             ByVal entityID As Long,
-            ByVal value2 As DateTime,
+            ByVal budgetDate As DateTime,
             ByVal salesItemGroupID As Long,
             Optional ByVal transaction As SqlTransaction = Nothing) As Integer
             Return DataUtility.ExecuteNonQuery("qryMMSSalesItemBudget_InsertSalesItemGroup", {
                 New SqlParameter("@entityID", entityID),
-                New SqlParameter("@value2", value2),
+                New SqlParameter("@budgetDate", budgetDate),
                 New SqlParameter("@salesItemGroupID", salesItemGroupID)}, Nothing, transaction)
         End Function
 
         Public Shared Function qryMMSSalesItemBudget_UpdateBySalesItemBudgetID(
             ByVal salesItemBudgetID As Long,
             ByVal entityID As Long,
-            ByVal value3 As DateTime,
+            ByVal budgetDate As DateTime,
             ByVal salesItemID As Long,
             ByVal budgetAmount As Decimal,
             ByVal budgetQuantity As Decimal,
@@ -97,7 +97,7 @@ Namespace Global.Brinofen.Data
             Return DataUtility.ExecuteNonQuery("qryMMSSalesItemBudget_UpdateBySalesItemBudgetID", {
                 New SqlParameter("@salesItemBudgetID", salesItemBudgetID),
                 New SqlParameter("@entityID", entityID),
-                New SqlParameter("@value3", value3),
+                New SqlParameter("@budgetDate", budgetDate),
                 New SqlParameter("@salesItemID", salesItemID),
                 New SqlParameter("@budgetAmount", budgetAmount),
                 New SqlParameter("@budgetQuantity", budgetQuantity)}, Nothing, transaction, timeout)
