@@ -64,14 +64,14 @@ Public Class CalendarJobTests
 
     <Fact>
     Public Sub BusinessCalendarWeekGoesInWithItsDaysAndYear()
-        Sql("DELETE FROM PeriodDetail WHERE sFiscalyear = '2092'; DELETE FROM BusinessCalendarDay WHERE sFiscalYear = '2092'; DELETE FROM BusinessCalendarYear WHERE sFiscalYear = '2092'")
-        BusinessCalendarService.BusinessCalendarWeek_Insert("2092", 1, #1/5/2092#, #1/11/2092#, "Week 1", 1, "January", 1, 119001)
-        BusinessCalendarService.BusinessCalendarDay_Insert("2092", 1, #1/5/2092#, #1/11/2092#, "Week 1", 1, "January", 1, 119001)
-        BusinessCalendarService.BusinessCalendarYear_InsertUpdate("2092", 1, #1/5/2092#, #1/11/2092#, "Week 1", 1, "January", 1, 119001)
-        Assert.Equal(7L, CLng(Sql("SELECT COUNT(*) FROM BusinessCalendarDay WHERE sFiscalYear = '2092' AND PeriodNo = 1")))
-        Assert.Equal("2092-01-11", CStr(Sql("SELECT DATE_FORMAT(iYearEnd_dt, '%Y-%m-%d') FROM BusinessCalendarYear WHERE sFiscalYear = '2092'")))
+        Sql("DELETE FROM PeriodDetail WHERE sFiscalyear = '2992'; DELETE FROM BusinessCalendarDay WHERE sFiscalYear = '2992'; DELETE FROM BusinessCalendarYear WHERE sFiscalYear = '2992'")
+        BusinessCalendarService.BusinessCalendarWeek_Insert("2992", 1, #1/5/2992#, #1/11/2992#, "Week 1", 1, "January", 1, 119001)
+        BusinessCalendarService.BusinessCalendarDay_Insert("2992", 1, #1/5/2992#, #1/11/2992#, "Week 1", 1, "January", 1, 119001)
+        BusinessCalendarService.BusinessCalendarYear_InsertUpdate("2992", 1, #1/5/2992#, #1/11/2992#, "Week 1", 1, "January", 1, 119001)
+        Assert.Equal(7L, CLng(Sql("SELECT COUNT(*) FROM BusinessCalendarDay WHERE sFiscalYear = '2992' AND PeriodNo = 1")))
+        Assert.Equal("2992-01-11", CStr(Sql("SELECT DATE_FORMAT(iYearEnd_dt, '%Y-%m-%d') FROM BusinessCalendarYear WHERE sFiscalYear = '2992'")))
         Dim max = BusinessCalendarService.GetMaximumValues()
-        Assert.Equal("2092", max("FiscalYear"))
+        Assert.Equal("2992", max("FiscalYear"))
         Assert.Equal(119001, max("SequenceCode"))
     End Sub
 

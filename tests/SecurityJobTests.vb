@@ -6,7 +6,7 @@ Imports Brinofen.Services.Interfaces
 ' persisted session values (J31-J37); seeded ids: entities 11000-11999, others 110000-119999.
 Public Class SecurityJobTests
 
-    Private Const User As String = "REPLACE INTO Users (UserID, UserName, FirstName, LastName, EntityID, EmployeeID, Email) VALUES (110001, 'users.ann', 'Ann', 'Lee', 11020, 110001, 'ann@example.com');"
+    Private Const User As String = "REPLACE INTO Users (UserID, UserName, FirstName, LastName, EntityID, EmployeeID, Email) VALUES (110001, 'users.ann', 'Ann', 'Leeuser', 11020, 110001, 'ann@example.com');"
 
     <Fact>
     Public Sub UserIsFoundByNameAndIdAndAnAppUserByName()
@@ -14,7 +14,7 @@ Public Class SecurityJobTests
         Dim users = IoC.Resolve(Of IUserService)()
         Assert.Equal(110001L, users.GetByUserName("users.ann").UserID)
         Assert.Equal("users.ann", users.GetByUserID_Reader(110001).UserName)
-        Assert.Equal({"users.ann", "ann@example.com"}, {UserService.GetByFullName("Ann Lee").UserName, UserService.GetEmailByUserID(110001, "none@example.com")})
+        Assert.Equal({"users.ann", "ann@example.com"}, {UserService.GetByFullName("Ann Leeuser").UserName, UserService.GetEmailByUserID(110001, "none@example.com")})
         Assert.Equal("Portal User", ReportPortalService.GetAppUserByName("users.portal").Tables(0).Rows(0)("DisplayName"))
     End Sub
 
