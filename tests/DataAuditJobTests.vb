@@ -103,7 +103,7 @@ Public Class DataAuditJobTests
     Private Shared Sub SeedGap(ByVal gapTargetThreshold As Integer)
         Sql($"DELETE FROM ConfigurationSetting WHERE ConfigurationEnum IN (41, 42, 43, 44); INSERT INTO ConfigurationSetting (ConfigurationSettingID, ConfigurationEnum, Value) VALUES (260005, 41, '{gapTargetThreshold}'), (260006, 42, '260301'), (260007, 43, ''), (260008, 44, '0');" &
             "DELETE FROM MXDay WHERE EntityID = 26009; INSERT INTO MXDay (EntityID, DayOpen, DayClose, CalendarDay, Title, DayType) VALUES (26009, '2026-12-09 06:00', '2026-12-10 05:59:59', '2026-12-09', 'Wed', 0), (26009, '2026-12-10 06:00', '2026-12-11 05:59:59', '2026-12-10', 'Thu', 0);" &
-            "DELETE FROM TransactionBudgetDetail WHERE EntityID = 26009; INSERT INTO TransactionBudgetDetail (EntityID, BudgetType, BudgetDate, Budget) VALUES (26009, 'Cost', '2026-12-09', 1.5), (26009, 'Cost', '2026-12-10', 1.5), (26009, 'Sales', '2026-12-10', 900);" &
+            "DELETE FROM TransactionBudgetDetail WHERE EntityID = 26009; INSERT INTO TransactionBudgetDetail (EntityID, BudgetType, BudgetDate, Budget) VALUES (26009, 1, '2026-12-09', 1.5), (26009, 1, '2026-12-10', 1.5), (26009, 0, '2026-12-10', 900);" &
             "REPLACE INTO Item (ItemID, ItemCode, ItemGroupID) VALUES (260005, 'DA260005', 260301);" &
             "DELETE FROM TransactionItem WHERE EntityID = 26009; INSERT INTO TransactionItem (EntityID, ItemID, TransactionTime, InventoryCost) VALUES (26009, 260005, '2026-12-10 12:00', 30);" &
             "DELETE FROM InventoryTransaction WHERE EntityID = 26009; INSERT INTO InventoryTransaction (EntityID, ItemID, TransactionTime, TransactionType, Cost) VALUES (26009, 260005, '2026-12-10 12:00', 'Sale', 25);" &
@@ -132,7 +132,7 @@ Public Class DataAuditJobTests
         Dim result = check.CheckStore(26009)
         Assert.Equal("+/-   3.00%", result.DisplayValue)
         Assert.True(result.IsSuccessful)
-        Sql("UPDATE TransactionBudgetDetail SET Budget = 1 WHERE EntityID = 26009 AND BudgetType = 'Cost'")
+        Sql("UPDATE TransactionBudgetDetail SET Budget = 1 WHERE EntityID = 26009 AND BudgetType = 1")
         Assert.False(check.CheckStore(26009).IsSuccessful)
     End Sub
 
