@@ -1,4 +1,4 @@
-CREATE TABLE IF NOT EXISTS AuditLog (
+CREATE TABLE AuditLog (
   AuditLogID BIGINT AUTO_INCREMENT PRIMARY KEY,
   AuditDateTime DATETIME NOT NULL,
   AuditType VARCHAR(100),
@@ -9,5 +9,7 @@ CREATE TABLE IF NOT EXISTS AuditLog (
   UserName VARCHAR(256),
   FullName VARCHAR(200),
   Entity VARCHAR(100),
-  AuditDetails TEXT
+  AuditDetails TEXT,
+  LinkID BIGINT,
+  IsAdjustment BOOLEAN NOT NULL DEFAULT FALSE
 );
