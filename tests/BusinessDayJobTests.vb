@@ -20,6 +20,8 @@ Public Class BusinessDayJobTests
         Dim service = IoC.Resolve(Of IMxDayService)()
         Assert.Equal(#3/9/2026#, service.GetCalendarDayForTradingTime(11001, #3/10/2026 2:00:00 AM#, Nothing))
         Assert.Equal({110001L, 110002L}, service.GetMXDayListByEntityDateRange(11001, #3/9/2026#, #3/10/2026#).Select(Function(d) d.MXDayID))
+        Assert.Equal(2, MXDayService.UpdateDayTypeByIds("110002,110003", MxDayShiftMarker.MxMarkerType.CloseMarker))
+        Assert.Equal({110001L, 110002L, 110003L}, MXDayService.GetByIdList("110001,110002,110003", Nothing).Select(Function(d) d.MXDayID))
     End Sub
 
     <Fact>
