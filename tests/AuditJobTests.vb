@@ -17,6 +17,11 @@ Public Class AuditJobTests
         Assert.Equal("Users order audit", Sql("SELECT AuditTitle FROM Audit WHERE AuditID = " & item.AuditID))
         Dim rows = AuditService.AuditOrderingListByAuditId(item.AuditID).Tables(0).Rows.Cast(Of DataRow)
         Assert.Equal({"Quantity 2>5", "Price 1.00>1.10"}, rows.Select(Function(r) $"{r("AuditField")} {r("OldValue")}>{r("NewValue")}"))
+        Dim shiftAudit = AuditService.GetStandardAuditItem(AuditItem.AuditCategory.Ordering, AuditItem.AuditEvent.Ordering_Order, "Users shift audit", "Shift changed", 11030)
+        IoC.Resolve(Of IAuditService)().Audit(shiftAudit, New AuditItemAttendanceList From {New AuditItemAttendance With {.AuditField = "ClockIn", .OldValue = "08:00", .NewValue = "08:15"}}, True)
+        Assert.Equal("ClockIn 08:15", AuditService.AuditItemAttendanceListByAuditID(shiftAudit.AuditID).Tables(0).Rows.Cast(Of DataRow).Select(Function(r) $"{r("AuditField")} {r("NewValue")}").Single())
+        AuditService.DeleteAuditItem(item)
+        Assert.Equal(0L, CLng(Sql("SELECT COUNT(*) FROM AuditOrdering WHERE AuditID = " & item.AuditID)))
     End Sub
 
     <Fact>
