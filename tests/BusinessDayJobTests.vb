@@ -147,6 +147,9 @@ Public Class BusinessDayJobTests
         Dim periods As New PeriodCloseService(New PeriodCloseConfig())
         Assert.True(periods.IsTimeInPeriodLockedOrClosed(11010, #2/20/2026 10:00:00 AM#))
         Assert.False(periods.IsTimeInPeriodLockedOrClosed(11010, #3/20/2026 10:00:00 AM#))
+        Assert.Equal({"Manager"}, PeriodCloseService.LockPeriod(11010, #3/12/2026#, 1, "month end", "Manager").Select(Function(r) r.LockedBy))
+        Assert.True(periods.IsTimeInPeriodLockedOrClosed(11010, #3/20/2026 10:00:00 AM#))
+        Assert.True(PeriodCloseService.UnlockPeriod(11010, #3/12/2026#))
         Dim standard = ConfigurationEnum.UseStandardPeriodClose
         Sql($"DELETE FROM ConfigurationSetting WHERE ConfigurationEnum = {CInt(standard)}; DELETE FROM ConfigurationSettingValue WHERE ConfigurationSettingID = 110053; DELETE FROM ConfigurationEntityTemplate WHERE ConfigurationTemplateID = 110053;
              INSERT INTO ConfigurationSetting (ConfigurationSettingID, ConfigurationEnum, Value) VALUES (110053, {CInt(standard)}, '0'); INSERT INTO ConfigurationSettingValue (ConfigurationSettingID, ConfigurationTemplateID, Value) VALUES (110053, 110053, '1');

@@ -118,19 +118,14 @@ Namespace Global.Brinofen.Data
             ByVal entityID As Long,
             ByVal moduleId As Integer,
             ByVal calendarDay As DateTime,
-            ByVal value4 As Object,
-            ByVal value5 As Integer,
-            ByVal value6 As Boolean,
-            ByVal value7 As Object,
-            Optional ByVal transaction As SqlTransaction = Nothing) As Integer
+            ByVal transaction As SqlTransaction,
+            ByVal timeout As Integer,
+            ByVal flag As Boolean,
+            ByVal value7 As Object) As Integer
             Return DataUtility.ExecuteNonQuery("qryMMSPeriodClose_Delete", {
                 New SqlParameter("@entityID", entityID),
                 New SqlParameter("@moduleId", moduleId),
-                New SqlParameter("@calendarDay", calendarDay),
-                New SqlParameter("@value4", value4),
-                New SqlParameter("@value5", value5),
-                New SqlParameter("@value6", value6),
-                New SqlParameter("@value7", value7)}, Nothing, transaction)
+                New SqlParameter("@calendarDay", calendarDay)}, Nothing, transaction, timeout)
         End Function
 
         Public Shared Function qryMMSPeriodClose_GetByDateRange_Reader(
@@ -163,25 +158,21 @@ Namespace Global.Brinofen.Data
             ByVal entityID As Long,
             ByVal moduleId As Integer,
             ByVal calendarDay As DateTime,
-            ByVal cShortValue As Short,
+            ByVal status As Short,
             ByVal updatedBy As String,
             ByVal entityTime As DateTime,
-            ByVal value7 As Object,
-            ByVal value8 As Integer,
-            ByVal value9 As Boolean,
-            ByVal comments As String,
-            Optional ByVal transaction As SqlTransaction = Nothing) As Integer
+            ByVal transaction As SqlTransaction,
+            ByVal timeout As Integer,
+            ByVal flag As Boolean,
+            ByVal comments As String) As Integer
             Return DataUtility.ExecuteNonQuery("qryMMSPeriodClose_InsertUpdate", {
                 New SqlParameter("@entityID", entityID),
                 New SqlParameter("@moduleId", moduleId),
                 New SqlParameter("@calendarDay", calendarDay),
-                New SqlParameter("@cShortValue", cShortValue),
+                New SqlParameter("@status", status),
                 New SqlParameter("@updatedBy", updatedBy),
                 New SqlParameter("@entityTime", entityTime),
-                New SqlParameter("@value7", value7),
-                New SqlParameter("@value8", value8),
-                New SqlParameter("@value9", value9),
-                New SqlParameter("@comments", comments)}, Nothing, transaction)
+                New SqlParameter("@comments", comments)}, Nothing, transaction, timeout)
         End Function
 
         Public Shared Function qryMMSPeriodCloseMXModule_Get_Reader(
