@@ -1,0 +1,72 @@
+Imports Brinofen.BusinessObjects
+Imports Brinofen.Common
+Imports Brinofen.Services.Interfaces
+
+' Forecasting, budgets and projections (J171-J176), each through the program's own entry; rows seeded here
+' (entity ids 20000-20999, other ids 200000-209999). Fiscal periods of 2091 are this class's own.
+Public Class ForecastingJobTests
+
+    <Fact>
+    Public Sub DailyBudgetsMakeThePeriodsBudgetWhichMovesToAnotherStore()
+        Sql("DELETE FROM PeriodDetail WHERE sFiscalyear = '2091'; INSERT INTO PeriodDetail (sFiscalyear, PeriodNo, iPeriodBegin_dt, iPeriodEnd_dt) VALUES ('2091', 1, '2091-01-01', '2091-01-28 23:59:59');
+             DELETE FROM TransactionBudgetDetail WHERE EntityID IN (20030, 20031); DELETE FROM TransactionBudget WHERE EntityID IN (20030, 20031)")
+        For Each budgetDay In {#1/5/2091#, #1/6/2091#}
+            TransactionBudgetDetailService.InsertTransactionDetailBudgetRecord(New TransactionBudgetDetail With {.EntityID = 20030, .BudgetDate = budgetDay, .BudgetType = 1, .Budget = If(budgetDay.Day = 5, 100D, 50D)})
+        Next
+        Assert.Equal("150.0000 1", Sql("SELECT CONCAT(Budget, ' ', PeriodNo) FROM TransactionBudget WHERE EntityID = 20030 AND FiscalYear = '2091' AND BudgetType = 'Sales'"))
+        Dim period As New DateRangeInfo With {.FiscalYear = "2091", .PeriodNumber = 1}
+        TransactionBudgetService.TransferBetweenEntitiesByDateRange(20030, 20031, period, period, True)
+        Assert.Equal("0.0000 150.0000", Sql("SELECT GROUP_CONCAT(Budget ORDER BY EntityID SEPARATOR ' ') FROM TransactionBudget WHERE EntityID IN (20030, 20031) AND FiscalYear = '2091'"))
+    End Sub
+
+    <Fact>
+    Public Sub DayBudgetIsSavedThenReplacedThroughTheService()
+        Sql("DELETE FROM TransactionBudgetDetail WHERE EntityID = 20032")
+        Dim service = IoC.Resolve(Of ITransactionBudgetDetailService)()
+        For Each budget In {80D, 90D}
+            service.InsertUpdateDetailBudgetRecord(New TransactionBudgetDetail With {.EntityID = 20032, .FiscalYear = 2091, .PeriodNo = 1, .BudgetDate = #1/7/2091#, .BudgetType = 1, .Budget = budget, .Comment = "Fair"})
+        Next
+        Dim budgetDay = service.GetByEntityIdAndBudgetDate(20032, #1/7/2091#)
+        Assert.Equal("90 Fair 1", $"{budgetDay.Budget:0} {budgetDay.Comment} {budgetDay.PeriodNo}")
+        Assert.Null(service.GetByEntityIdAndBudgetDate(20032, #1/8/2091#))
+    End Sub
+
+    <Fact>
+    Public Sub RuleIsAddedAndGivenToStoresWhichTheServiceThenFinds()
+        Sql("DELETE FROM ForecastingRuleEntity WHERE EntityID IN (20040, 20041); DELETE FROM ForecastingRule WHERE Name LIKE 'Rule 2002%'")
+        Assert.Equal(1, Projections.ForecastingRuleService.InsertRule(New Global.Brinofen.BusinessObjects.Projections.ForecastingRule With {.Name = "Rule 200200", .Interval = "30", .Weeks = "4"}))
+        Dim rule = Projections.ForecastingRuleService.GetRuleByName("Rule 200200")
+        Assert.True(Projections.ForecastingRuleService.CheckRuleNameExists("Rule 200200", ""))
+        Assert.False(Projections.ForecastingRuleService.CheckRuleNameExists("Rule 200200", "Rule 200200"))
+        Projections.ForecastingRuleService.InsertUpdateRuleEntity(New Global.Brinofen.BusinessObjects.Projections.ForecastingRuleEntity With {
+            .EntityIDs = New List(Of Long) From {20040, 20041}, .ForecastingRuleID = rule.ForecastingRuleID, .UpdateForecastingRuleID = True})
+        Dim found = IoC.Resolve(Of IForecastingRuleService)().GetRuleByEntityId(20041)
+        Assert.Equal("Rule 200200 30", $"{found.Name} {found.Interval}")
+    End Sub
+
+    <Fact>
+    Public Sub StoreWithoutARuleHasNone()
+        Assert.Null(IoC.Resolve(Of IForecastingRuleService)().GetRuleByEntityId(20999))
+    End Sub
+
+    <Fact>
+    Public Sub StoresProjectionsAreSummedPerDayOfTheRange()
+        Sql("DELETE FROM ForecastingCache WHERE EntityID = 20050; INSERT INTO ForecastingCache (EntityID, IntervalStart, ItemID, ForecastAmount, AdjustedForecastAmount) VALUES
+             (20050, '2091-01-05 10:00', 0, 40, 40), (20050, '2091-01-05 10:15', 0, 60, 60), (20050, '2091-01-06 11:00', 0, 25, 25), (20050, '2091-01-08 11:00', 0, 99, 99)")
+        Dim days = IoC.Resolve(Of IForecastingService)().GetProjectionsPerDayForDateRange(20050, #1/5/2091#, #1/6/2091#, -1, -1)
+        Assert.Equal({100D, 25D}, days.Select(Function(d) d.AdjustedForecastAmount))
+    End Sub
+
+    <Fact>
+    Public Sub WeeklyBudgetIsSharedAmongTheGroupsItemsInProportionWithTheirQuantities()
+        Sql("DELETE FROM PeriodDetail WHERE sFiscalyear = '2092'; INSERT INTO PeriodDetail (sFiscalyear, PeriodNo, iPeriodBegin_dt, iPeriodEnd_dt) VALUES ('2092', 1, '2092-01-01', '2092-01-28 23:59:59');
+             DELETE FROM SalesItemBudget WHERE EntityID = 20060; DELETE FROM SalesItem WHERE SalesItemID IN (200300, 200301, 200302);
+             INSERT INTO SalesItem (SalesItemID, ItemCode, GroupID) VALUES (200300, 'SI200300', 200310), (200301, 'SI200301', 200310), (200302, 'SI200302', 200311)")
+        SalesItemBudgetService.InsertSalesItemBudget(New SalesItemBudget With {.EntityID = 20060, .Date = #1/5/2092#, .SalesItemGroupID = 200310})
+        SalesItemBudgetService.InsertSalesItemBudget(New SalesItemBudget With {.EntityID = 20060, .Date = #1/5/2092#, .SalesItemID = 200302})
+        Sql("UPDATE SalesItemBudget SET BudgetQuantity = IF(SalesItemID = 200300, 3, 1) WHERE EntityID = 20060")
+        SalesItemBudgetService.UpdateWithAlgorithmSetWeeklyBudget(20060, 200310, "Quantity", 400D, #1/1/2092#, #1/10/2092#, False)
+        Assert.Equal("200300:300.0000 200301:100.0000 200302:0.0000", Sql("SELECT GROUP_CONCAT(CONCAT(SalesItemID, ':', BudgetAmount) ORDER BY SalesItemID SEPARATOR ' ') FROM SalesItemBudget WHERE EntityID = 20060"))
+    End Sub
+
+End Class
