@@ -101,4 +101,22 @@ Public Class SalesItemJobTests
         Assert.Null(service.GetPollingInfo(209999))
     End Sub
 
+    <Fact>
+    Public Sub PosDepartmentAndSalesItemDepartmentAreAddedAndRenamed()
+        Sql("DELETE FROM PosDepartment WHERE PosDepartment LIKE 'POS 2002%'; DELETE FROM SalesItemDept WHERE SalesItemDept LIKE 'SD2002%'")
+        Assert.Equal(1, SalesItemGroupService.PosDepartment_Insert("POS 200200"))
+        Dim id = CLng(SalesItemGroupService.FindItemAnyInPosDepartment("POS 200200").Tables(0).Rows(0)("PosDepartmentID"))
+        Assert.Equal(0, SalesItemGroupService.FindItemInPosDepartment(id, "POS 200200").Tables(0).Rows.Count)
+        Assert.Equal(1, SalesItemGroupService.PosDepartment_Update(id, "POS 200201"))
+        Assert.Contains("POS 200201", SalesItemGroupService.ListAllPosDepartment().Tables(0).Rows.Cast(Of DataRow).Select(Function(r) CStr(r("PosDepartment"))))
+        Assert.Equal(1, CategoryService.InsertSalesItemDept("SD200202", "Bakery"))
+        Assert.Equal("Bakery", Sql("SELECT Description FROM SalesItemDept WHERE SalesItemDept = 'SD200202'"))
+        Assert.True(CategoryService.CheckSalesItemDeptExists("SD200202"))
+    End Sub
+
+    <Fact>
+    Public Sub UnknownSalesItemDepartmentDoesNotExist()
+        Assert.False(CategoryService.CheckSalesItemDeptExists("SD209999"))
+    End Sub
+
 End Class
