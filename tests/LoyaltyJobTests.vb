@@ -1,3 +1,5 @@
+Imports Brinofen.BusinessObjects
+
 ' Loyalty, rewards and customers (J165-J168), each through the program's own entry; rows seeded here
 ' (entity ids 20000-20999, other ids 200000-209999).
 Public Class LoyaltyJobTests
@@ -58,6 +60,23 @@ Public Class LoyaltyJobTests
         Assert.NotNull(LoyaltyMELMEREXService.CustomerLoginOrCreate("MELMEREX 200121", "M200121", "1234", 20021, "secret"))
         Assert.Null(LoyaltyMELMEREXService.CustomerLoginOrCreate("MELMEREX 200121", "M200121", "9999", 20021, "secret"))
         Assert.Throws(Of ApplicationException)(Function() LoyaltyMELMEREXService.GetCustomerRewardsBalance("MELMEREX 200121", "M200121", "9999", "secret"))
+    End Sub
+
+    <Fact>
+    Public Sub TenantsCustomerKeepsItsStoreAndIsLinkedToTheExternalEntity()
+        Sql("DELETE FROM CustomerInformation WHERE CustomerInformationID = 200130; DELETE FROM ExtLinkCustomerInformationExternalEntity WHERE CustomerInformationID = 200130;
+             INSERT INTO CustomerInformation (CustomerInformationID, EntityID) VALUES (200130, 20022)")
+        Dim service = Global.Brinofen.Common.IoC.Resolve(Of Global.Brinofen.Services.Interfaces.ICustomerService)()
+        Assert.Equal(1, service.UpdateCustomerInformationExtended(New CustomerInformationExtended With {.CustomerInformationID = 200130, .EntityID = 20077, .TenantID = 200131}))
+        Dim customer = service.GetCustomerExtendedByCustomerID(200130).Single()
+        Assert.Equal("20022 200131", $"{customer.EntityID} {customer.TenantID}")
+        Assert.Equal(20077, Sql("SELECT ExternalEntityID FROM ExtLinkCustomerInformationExternalEntity WHERE CustomerInformationID = 200130"))
+    End Sub
+
+    <Fact>
+    Public Sub MembershipsSubscriptionsAreListed()
+        Sql("DELETE FROM Trans_Subscription WHERE MembershipID = 200140; INSERT INTO Trans_Subscription (MembershipID, CustomerInformationID, StartDate, Amount) VALUES (200140, 200130, '2026-12-01', 9.5), (200140, 200130, '2026-11-01', 9.5)")
+        Assert.Equal({#11/1/2026#, #12/1/2026#}, SubscriptionService.GetSubscriptionByMembership(200140).Tables(0).Rows.Cast(Of DataRow).Select(Function(r) CDate(r("StartDate"))))
     End Sub
 
 End Class

@@ -1,5 +1,6 @@
 CREATE TABLE CustomerInformation (
   CustomerInformationID BIGINT AUTO_INCREMENT PRIMARY KEY,
   EntityID BIGINT NOT NULL,
-  CustomerPassword VARCHAR(100)
+  CustomerPassword VARCHAR(100),
+  TenantID BIGINT NOT NULL DEFAULT 0
 );

@@ -10,7 +10,7 @@ Namespace Global.Brinofen.Data
             Optional ByVal tableName As String = "table0",
             Optional ByVal connection As SqlConnection = Nothing,
             Optional ByVal transaction As SqlTransaction = Nothing) As DataSet
-            Return DataUtility.ExecuteDataSet("qryRENVATECTrans_Subscription_GetByMembership", {New SqlParameter("@membershipID", membershipID), New SqlParameter("@value2", value2)}, tableName, connection, transaction)
+            Return DataUtility.ExecuteDataSet("qryRENVATECTrans_Subscription_GetByMembership", {New SqlParameter("@membershipID", membershipID)}, If(String.IsNullOrEmpty(value2), tableName, value2), connection, transaction)
         End Function
     End Class
 
