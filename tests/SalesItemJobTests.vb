@@ -119,4 +119,25 @@ Public Class SalesItemJobTests
         Assert.False(CategoryService.CheckSalesItemDeptExists("SD209999"))
     End Sub
 
+    <Fact>
+    Public Sub ComboIsMadeOfItsItemsPerZoneAndServiceType()
+        Sql("DELETE FROM SalesItemCombo WHERE ComboItemID = 200400; DELETE FROM SalesItem WHERE SalesItemID IN (200401, 200402);
+             INSERT INTO SalesItem (SalesItemID, ItemCode, Description) VALUES (200401, 'SI200401', 'Burger'), (200402, 'SI200402', 'Fries')")
+        Assert.Equal(1, SalesItemComboService.ComboInsert(200400, 200401, 1, 200403, 2))
+        Assert.Equal(1, SalesItemComboService.ComboInsert(200400, 200402, 1, 200403, 2))
+        Assert.Equal(1, SalesItemComboService.ComboInsert(200400, 200402, 1, 200403, 1))
+        Assert.True(SalesItemComboService.CheckExists(200400, 200401, 2, 200403))
+        Assert.Equal({"Burger", "Fries"}, SalesItemComboService.ListBySalesItemIDZoneIDServiceTypeID(200400, 200403, 2).Tables(0).Rows.Cast(Of DataRow).Select(Function(r) r("Description")))
+    End Sub
+
+    <Fact>
+    Public Sub ComboIsRecognisedFromTheSoldPartsOfItsReplaceItem()
+        Dim replaceId = ComboReplaceItemService.InsertComboReplaceItem(New Global.Brinofen.BusinessObjects.ComboReplaceItem With {.PLUToReplace = "P200410", .Description = "Meal 200410", .PolledDataTranslationID = 200411})
+        Assert.True(replaceId > 0)
+        For Each plu In {"P200412", "P200413"}
+            Assert.True(ComboRecognitionService.InsertComboRecognition(New Global.Brinofen.BusinessObjects.ComboRecognition With {.ComboMappingID = replaceId, .ComboPartPLU = plu, .ComboPartDescription = plu, .Quantity = 1}) > 0)
+        Next
+        Assert.Equal({"P200413"}, ComboRecognitionService.GetMatchedComboItems(replaceId, "P200499,P200413").Select(Function(c) c.ComboPartPLU))
+    End Sub
+
 End Class

@@ -1,0 +1,2 @@
+CREATE PROCEDURE qryMMSSalesItemCombo_Delete(IN id BIGINT)
+  DELETE c FROM SalesItemCombo c WHERE c.SalesItemComboID = id;

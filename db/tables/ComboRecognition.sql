@@ -1,0 +1,7 @@
+CREATE TABLE IF NOT EXISTS ComboRecognition (
+  ComboRecognitionID BIGINT AUTO_INCREMENT PRIMARY KEY,
+  ComboMappingID BIGINT NOT NULL,
+  ComboPartPLU VARCHAR(50) NOT NULL,
+  ComboPartDescription VARCHAR(255),
+  Quantity DECIMAL(19,4) NOT NULL DEFAULT 1
+);

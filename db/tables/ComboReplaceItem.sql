@@ -1,0 +1,6 @@
+CREATE TABLE IF NOT EXISTS ComboReplaceItem (
+  ComboReplaceItemID BIGINT AUTO_INCREMENT PRIMARY KEY,
+  PLUToReplace VARCHAR(50) NOT NULL,
+  Description VARCHAR(255),
+  PolledDataTranslationID BIGINT
+);
