@@ -140,4 +140,17 @@ Public Class SalesItemJobTests
         Assert.Equal({"P200413"}, ComboRecognitionService.GetMatchedComboItems(replaceId, "P200499,P200413").Select(Function(c) c.ComboPartPLU))
     End Sub
 
+    <Fact>
+    Public Sub RecipeLineIsAddedAndTheRecipeCopiedToAnotherSalesItem()
+        Sql("DELETE FROM SalesItemRecipe WHERE SalesItemID IN (200500, 200501); DELETE FROM SalesItem WHERE SalesItemID = 200500; DELETE FROM EntitySalesItem WHERE SalesItemID = 200500;
+             INSERT INTO SalesItem (SalesItemID, ItemCode, Description, SalesUnitPrice) VALUES (200500, 'SI200500', 'Toastie', 5);
+             INSERT INTO EntitySalesItem (EntityID, SalesItemID, SalesUnitPrice) VALUES (20050, 200500, 5.5)")
+        Dim line = SalesItemRecipeService.RecipeInsert(200500, "Item", 200502, "Cheese").Tables(0).Rows(0)
+        Assert.Equal("Cheese 200502", $"{line("TypeDescription")} {line("TypeID")}")
+        SalesItemRecipeService.RecipeInsert(200500, "Item", 200503, "Bread")
+        Assert.Equal(2, SalesItemRecipeService.CopyRecipeFromAnotherSalesItem(200500, 200501))
+        Assert.Equal("Bread,Cheese", Sql("SELECT GROUP_CONCAT(TypeDescription ORDER BY TypeDescription) FROM SalesItemRecipe WHERE SalesItemID = 200501"))
+        Assert.Equal(5.5D, CDec(ManageRecipesServices.SalesItem_SelectBySalesItem(20050, 200500).Tables(0).Rows(0)("SalesUnitPrice")))
+    End Sub
+
 End Class
