@@ -3,5 +3,8 @@ CREATE TABLE IF NOT EXISTS TransactionSupplyOrderCreditNote (
   iTransaction_num BIGINT NOT NULL,
   Reason VARCHAR(500),
   Reference VARCHAR(100),
-  CreatedDate DATETIME NOT NULL
+  CreatedDate DATETIME NOT NULL,
+  ConsolidatedInvoiceNumber VARCHAR(50),
+  CreditAmount DECIMAL(19,4),
+  CreditTaxAmount DECIMAL(19,4)
 );

@@ -255,7 +255,7 @@ Namespace Global.Brinofen.Data
             ByVal tX_num As Long,
             ByVal value2 As Boolean,
             Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader
-            Return DataUtility.ExecuteReader("qryMMSTransactionSupplyOrderDetail_ListByTX_Num", {New SqlParameter("@tX_num", tX_num), New SqlParameter("@value2", value2)}, Nothing, transaction)
+            Return DataUtility.ExecuteReader("qryMMSTransactionSupplyOrderDetail_ListByTX_Num", {New SqlParameter("@tX_num", tX_num), New SqlParameter("@sortByDescriptionAlpha", value2)}, Nothing, transaction)
         End Function
 
         Public Shared Function qryMMSTransactionSupplyOrderDetail_ListForReceive(

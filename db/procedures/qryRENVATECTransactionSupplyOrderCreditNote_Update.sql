@@ -1,0 +1,2 @@
+CREATE PROCEDURE qryRENVATECTransactionSupplyOrderCreditNote_Update(IN transactionSupplyOrderCreditNoteId BIGINT, IN iTransaction_num BIGINT)
+UPDATE TransactionSupplyOrderCreditNote n SET n.iTransaction_num = iTransaction_num WHERE n.TransactionSupplyOrderCreditNoteID = transactionSupplyOrderCreditNoteId;
