@@ -18,5 +18,7 @@ CREATE TABLE IF NOT EXISTS TransactionSalesOrder (
   AuthorisedBy VARCHAR(100),
   OrderNote VARCHAR(1000),
   DaysToCover INT NOT NULL DEFAULT 0,
-  OrderReference VARCHAR(50)
+  OrderReference VARCHAR(50),
+  CustomSortByField INT NOT NULL DEFAULT 0,
+  CustomerSortDirection INT NOT NULL DEFAULT 0
 );

@@ -1,0 +1,2 @@
+CREATE PROCEDURE qryMMSTransactionSalesOrderDetail_Clear(IN iTransaction_num BIGINT)
+DELETE FROM TransactionSalesOrderDetail WHERE TransactionSalesOrderDetail.TransactionSalesOrderID = iTransaction_num;

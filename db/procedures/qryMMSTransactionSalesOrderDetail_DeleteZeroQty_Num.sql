@@ -1,0 +1,2 @@
+CREATE PROCEDURE qryMMSTransactionSalesOrderDetail_DeleteZeroQty_Num(IN id BIGINT)
+DELETE FROM TransactionSalesOrderDetail WHERE TransactionSalesOrderDetail.TransactionSalesOrderID = id AND TransactionSalesOrderDetail.fOrdered_qty = 0;
