@@ -1,0 +1,120 @@
+Imports System.Messaging
+Imports Brinofen.BusinessObjects
+Imports Brinofen.BusinessObjects.AutoNotification
+Imports Brinofen.MessageQueuing
+Imports Brinofen.MessageQueuing.Interfaces
+Imports Brinofen.MessageQueuing.Queues
+Imports Brinofen.Services.BaseSystem.Queues
+
+' The queue messages, each built as its caller builds it, sent through its real queue and taken off it as
+' the task server does (binary for MessageUtility.Send, XML for MxMessageQueue(Of T)), then its PerformAction.
+' Seeded ids: entities 25000-25999, others 250000-259999; queue number 25 where the test chooses one.
+Public Class QueueMessageJobTests
+    Implements RENVATEC.Utilities.ITaskController
+
+    Private Const Mails As String = "/tmp/brinofen-services/mail" ' stubs/Smtp's MailDirectory
+
+    Public Sub New()
+        If IO.Directory.Exists(Mails) Then Array.ForEach(IO.Directory.GetFiles(Mails), AddressOf IO.File.Delete)
+        Sql("REPLACE INTO Entity (EntityID, Entity) VALUES (25000, 'Queues Store'), (25001, 'Queues Other Store');" &
+            "DELETE FROM AutoNotification WHERE EntityID IN (25000, 25001)")
+    End Sub
+
+    Private Shared Sub Notify(ByVal noticeType As AutoNotificationType, ByVal entityId As Integer, ByVal address As String)
+        Sql($"INSERT INTO AutoNotification (NoticeType, EntityID, EmailAddress) VALUES ({CInt(noticeType)}, {entityId}, '{address}')")
+    End Sub
+
+    Private Shared Function MailText() As String
+        Return String.Concat(IO.Directory.GetFiles(Mails).Select(AddressOf IO.File.ReadAllText))
+    End Function
+
+    ''' <summary>Empties the queue (one not made yet is made, empty), so that the next message received is the test's.</summary>
+    Private Shared Sub Drain(ByVal queueType As MxQueueType, ByVal number As Integer)
+        Using queue = MessageUtility.OpenQueue($"{MessageUtility.QueuePath(queueType)}-{number}")
+            Try
+                Do
+                    queue.Receive(TimeSpan.Zero)
+                Loop
+            Catch ex As MessageQueueException
+            End Try
+        End Using
+    End Sub
+
+    ''' <summary>The task server's part: takes the next message off the queue and calls its PerformAction.</summary>
+    Private Function Process(ByVal queueType As MxQueueType, ByVal number As Integer, Optional ByVal formatter As IMessageFormatter = Nothing) As ActionResult
+        Using queue = MessageUtility.OpenQueue($"{MessageUtility.QueuePath(queueType)}-{number}")
+            queue.Formatter = If(formatter, New BinaryMessageFormatter())
+            Dim message = queue.Receive(TimeSpan.FromSeconds(10))
+            Return DirectCast(message.Body, IMxMessage).PerformAction(message, Me)
+        End Using
+    End Function
+
+    ''' <summary>Sends the message as MessageUtility.Send does for a caller that picks the queue, and processes it.</summary>
+    Private Function SendAndProcess(ByVal message As IMxMessage, Optional ByVal queueType As MxQueueType = MxQueueType.MobileClient) As ActionResult
+        Drain(queueType, 25)
+        Assert.True(MessageUtility.Send(message, queueType, 25))
+        Return Process(queueType, 25)
+    End Function
+
+    <Fact>
+    Public Sub AutoNotificationMessageMailsTheStore()
+        Notify(AutoNotificationType.OrderNotConfirmed, 25000, "queues25000@example.com")
+        Drain(MxQueueType.EntityMasterData, 1)
+        Assert.True(New AutoNotificationMessage(25000, #12/14/2026#, AutoNotificationType.OrderNotConfirmed, "Low stock", "Milk below minimum", 0).Send())
+        Assert.Equal(ActionResult.Success, Process(MxQueueType.EntityMasterData, 1))
+        Dim mail = MailText()
+        Assert.Contains("queues25000@example.com", mail)
+        Assert.Contains("Store: Queues Store", mail)
+        Assert.Contains("Detail(s): Milk below minimum", mail)
+    End Sub
+
+    <Fact>
+    Public Sub AutoNotificationForAnUnknownStoreFails()
+        Drain(MxQueueType.EntityMasterData, 1)
+        Assert.True(New AutoNotificationMessage(25999, #12/14/2026#, AutoNotificationType.OrderNotConfirmed, "Low stock", "None", 0).Send())
+        Assert.Equal(ActionResult.Fail, Process(MxQueueType.EntityMasterData, 1))
+    End Sub
+
+    <Fact>
+    Public Sub ForecastNoticeMessagesMailTheirNotices()
+        Notify(AutoNotificationType.Forecast_API_Rejected, 25000, "rejected25000@example.com")
+        Notify(AutoNotificationType.Forecast_API_Import_Initiated, 25000, "imported25000@example.com")
+        Notify(AutoNotificationType.Forecast_API_Edit_Overwritten, 25000, "overwritten25000@example.com")
+        Assert.Equal(ActionResult.Success, SendAndProcess(New ForecastAPIRejectedMessage(New ForecastAPIRejected() With {.StoreNumber = "25000", .ApplyDate = #12/20/2026#, .RejectionMessage = "the day is closed", .EntityId = 25000})))
+        Assert.Equal(ActionResult.Success, SendAndProcess(New ForecastImportedFromAPIMessage(New ForecastImportedFromAPI() With {.StoreNumber = "25000", .ApplyDate = #12/20/2026#, .EntityId = 25000})))
+        Assert.Equal(ActionResult.Success, SendAndProcess(New ForecastManagerEditOverwrittenMessage(New ForecastManagerEditOverwritten() With {.StoreName = "Queues Store", .ApplyDate = #12/20/2026#, .EntityId = 25000})))
+        Dim mail = MailText()
+        Assert.Contains("rejected because the day is closed", mail)
+        Assert.Contains("initiated from the API for store 25000", mail)
+        Assert.Contains("previously edited for Queues Store", mail)
+        Assert.Contains("overwritten25000@example.com", mail)
+    End Sub
+
+    <Fact>
+    Public Sub StockTransferRequestNotifiesTheSendingSite()
+        Notify(AutoNotificationType.MxConnectTransferIn, 25001, "transfers25001@example.com")
+        Drain(MxQueueType.Transaction, 1)
+        Assert.True(New MobileClientStockTransferRequest(New MobileTransferRequestHeader() With {.TransferDirection = "TransferIn", .FromEntityId = 25001, .ToEntityId = 25000, .Id = 250000}).Send())
+        Assert.Equal(ActionResult.Success, Process(MxQueueType.Transaction, 1, New XmlMessageFormatter(New Type() {GetType(MobileClientStockTransferRequest)})))
+        Dim mail = MailText()
+        Assert.Contains("transfers25001@example.com", mail)
+        Assert.Contains("You have a pending transfer request.", mail)
+    End Sub
+
+    <Fact>
+    Public Sub OffsiteLocationActivationIsNotified()
+        Notify(AutoNotificationType.OP_OffsiteLocationUpdate, 25000, "offsite25000@example.com")
+        Assert.Equal(ActionResult.ActionResultSuccess, SendAndProcess(New MobileOffsiteLocationUpdatedMessage(New MobileOffsiteLocation() With {.Active = True, .StoreName = "Queues Store", .LocationName = "Stadium kiosk", .City = "Leeds", .EntityId = 25000})))
+        Dim mail = MailText()
+        Assert.Contains("Offsite Sales Location has been activated for Queues Store", mail)
+        Assert.Contains("Stadium kiosk", mail)
+    End Sub
+
+    Public Sub SetStatusMsg(ByVal message As String) Implements RENVATEC.Utilities.ITaskController.SetStatusMsg
+    End Sub
+
+    Public Function IsCancelled() As Boolean Implements RENVATEC.Utilities.ITaskController.IsCancelled
+        Return False
+    End Function
+
+End Class
