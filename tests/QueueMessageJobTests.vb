@@ -1,6 +1,7 @@
 Imports System.Messaging
 Imports Brinofen.BusinessObjects
 Imports Brinofen.BusinessObjects.AutoNotification
+Imports Brinofen.BusinessObjects.Enums
 Imports Brinofen.MessageQueuing
 Imports Brinofen.MessageQueuing.Interfaces
 Imports Brinofen.MessageQueuing.Queues
@@ -108,6 +109,57 @@ Public Class QueueMessageJobTests
         Dim mail = MailText()
         Assert.Contains("Offsite Sales Location has been activated for Queues Store", mail)
         Assert.Contains("Stadium kiosk", mail)
+    End Sub
+
+    <Fact>
+    Public Sub AlertAcknowledgedOnAMobileIsRecorded()
+        Sql("DELETE FROM AlertUser WHERE AlertID = 250000; INSERT INTO AlertUser (AlertID, UserID) VALUES (250000, 250001), (250000, 250002)")
+        Dim acknowledged = New MobileClientAlertMessage(25000, New Mobile.MobileAlertClient() With {.AlertDetails = New Mobile.MobileAlertDetailsClient() With {.AlertID = 250000},
+            .UserDetails = New Mobile.MobileAlertUserDetailsClient() With {.AlertID = 250000, .ForUser = 250001, .AcknowledgedOn = #12/14/2026 08:30#}})
+        Drain(MxQueueType.MobileManager, acknowledged.QueueNumber)
+        acknowledged.Compress()
+        Assert.True(acknowledged.Send())
+        Assert.Equal(ActionResult.Success, Process(MxQueueType.MobileManager, acknowledged.QueueNumber))
+        Assert.Equal("250001 2026-12-14 08:30:00", Sql("SELECT GROUP_CONCAT(CONCAT(UserID, ' ', AcknowledgedOn)) FROM AlertUser WHERE AlertID = 250000 AND AcknowledgedOn IS NOT NULL"))
+    End Sub
+
+    <Fact>
+    Public Sub SessionCommandResponseIsStoredOnce()
+        Sql("DELETE FROM SessionCommandResponse WHERE SessionCommandID = 250000")
+        Drain(MxQueueType.BASESYSTEM, 1)
+        For Each copy In {1, 2}
+            Dim response As New SessionCommandResponseMessage(25000, New SessionCommandResponse() With {.SessionCommandID = 250000, .MachineID = 250001, .ResponseID = 250002, .ResponseDate = #12/14/2026 09:00#, .EntityID = 25000, .Response = "Till restarted", .Status = 1})
+            response.Compress()
+            Assert.True(response.Send())
+            Assert.Equal(ActionResult.NONE, Process(MxQueueType.BASESYSTEM, 1))
+        Next
+        Assert.Equal("1 Till restarted 25000", Sql("SELECT CONCAT(COUNT(*), ' ', MAX(Response), ' ', MAX(EntityID)) FROM SessionCommandResponse WHERE SessionCommandID = 250000"))
+    End Sub
+
+    ''' <summary>Tasks of the order-confirmation check registered for the events that the mobile messages raise, for the store only; vendor 0 (that of an event raised without one) has confirmation times.</summary>
+    Private Shared Sub SeedEventTasks()
+        Sql("REPLACE INTO ServiceMethodTask (NameId, TaskName, ServiceMethod, EventID, QueueNumber) VALUES (250001, 'Queues forecast export', 'OrderConfirmationVerificationTask', 29, 25), (250002, 'Queues mobile event', 'OrderConfirmationVerificationTask', 38, 25);" &
+            "DELETE FROM ServiceMethodTaskEntity WHERE NameId IN (250001, 250002); INSERT INTO ServiceMethodTaskEntity (NameId, EntityID) VALUES (250001, 25000), (250002, 25000);" &
+            "DELETE FROM TaskQueueMessage WHERE TaskNameID IN (250001, 250002); DELETE FROM Vendor WHERE VendorID IN (0, 250000);" &
+            "INSERT INTO Vendor (VendorID, VendorName, OrderConfirmationProcessStartTime, OrderConfirmationProcessEndTime, OrderConfirmationProcessResponseTime) VALUES (250000, 'Queues Vendor', '00:00', '23:59:59', 0);" &
+            "UPDATE Vendor SET VendorID = 0 WHERE VendorID = 250000")
+    End Sub
+
+    <Fact>
+    Public Sub MobileEventRaisesItsEventDrivenTask()
+        SeedEventTasks()
+        Assert.Equal(ActionResult.ActionResultSuccess, SendAndProcess(New MobileEventMessage() With {.EntityId = 25000, .EventDrivenType = EventDrivenType.SafetyStockUpdatedAllVendors, .BusinessDay = #12/14/2026#,
+            .LongKey = 250003, .LongKeyType = EventDrivenKeyType.Task, .StringKey = String.Empty}))
+        Assert.Equal("38 Safety Stock Updated For All Vendors 250003 2026-12-14 00:00:00", Sql("SELECT CONCAT(EventID, ' ', EventName, ' ', LongKey, ' ', BusinessDay) FROM TaskQueueMessage WHERE TaskNameID = 250002 AND EntityID = 25000"))
+        Drain(MxQueueType.Task, 25)
+    End Sub
+
+    <Fact>
+    Public Sub MobileForecastExportRaisesTheForecastChangedTask()
+        SeedEventTasks()
+        Assert.Equal(ActionResult.Completed, SendAndProcess(New MobileClientForecastExportMessage() With {.EntityId = 25000, .ForecastId = 250004, .BusinessDay = #12/15/2026#}))
+        Assert.Equal("29 250004 2026-12-15 00:00:00", Sql("SELECT CONCAT(EventID, ' ', LongKey, ' ', BusinessDay) FROM TaskQueueMessage WHERE TaskNameID = 250001 AND EntityID = 25000"))
+        Drain(MxQueueType.Task, 25)
     End Sub
 
     Public Sub SetStatusMsg(ByVal message As String) Implements RENVATEC.Utilities.ITaskController.SetStatusMsg
