@@ -1,0 +1,2 @@
+CREATE PROCEDURE qryRENVATECQueueManager_DeleteByFQQueueName(IN queuename VARCHAR(300))
+DELETE FROM QueueManager WHERE FQQueueName = queuename;
