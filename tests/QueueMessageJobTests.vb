@@ -138,9 +138,10 @@ Public Class QueueMessageJobTests
 
     ''' <summary>Tasks of the order-confirmation check registered for the events that the mobile messages raise, for the store only; vendor 0 (that of an event raised without one) has confirmation times.</summary>
     Private Shared Sub SeedEventTasks()
-        Sql("REPLACE INTO ServiceMethodTask (NameId, TaskName, ServiceMethod, EventID, QueueNumber) VALUES (250001, 'Queues forecast export', 'OrderConfirmationVerificationTask', 29, 25), (250002, 'Queues mobile event', 'OrderConfirmationVerificationTask', 38, 25);" &
-            "DELETE FROM ServiceMethodTaskEntity WHERE NameId IN (250001, 250002); INSERT INTO ServiceMethodTaskEntity (NameId, EntityID) VALUES (250001, 25000), (250002, 25000);" &
-            "DELETE FROM TaskQueueMessage WHERE TaskNameID IN (250001, 250002); DELETE FROM Vendor WHERE VendorID IN (0, 250000);" &
+        Sql("REPLACE INTO ServiceMethodTask (NameId, TaskName, ServiceMethod, EventID, QueueNumber) VALUES (250001, 'Queues forecast export', 'OrderConfirmationVerificationTask', 29, 25), (250002, 'Queues mobile event', 'OrderConfirmationVerificationTask', 38, 25)," &
+            " (250003, 'Queues banking closed', 'OrderConfirmationVerificationTask', 40, 25);" &
+            "DELETE FROM ServiceMethodTaskEntity WHERE NameId IN (250001, 250002, 250003); INSERT INTO ServiceMethodTaskEntity (NameId, EntityID) VALUES (250001, 25000), (250002, 25000), (250003, 25000);" &
+            "DELETE FROM TaskQueueMessage WHERE TaskNameID IN (250001, 250002, 250003); DELETE FROM Vendor WHERE VendorID IN (0, 250000);" &
             "INSERT INTO Vendor (VendorID, VendorName, OrderConfirmationProcessStartTime, OrderConfirmationProcessEndTime, OrderConfirmationProcessResponseTime) VALUES (250000, 'Queues Vendor', '00:00', '23:59:59', 0);" &
             "UPDATE Vendor SET VendorID = 0 WHERE VendorID = 250000")
     End Sub
@@ -160,6 +161,22 @@ Public Class QueueMessageJobTests
         Assert.Equal(ActionResult.Completed, SendAndProcess(New MobileClientForecastExportMessage() With {.EntityId = 25000, .ForecastId = 250004, .BusinessDay = #12/15/2026#}))
         Assert.Equal("29 250004 2026-12-15 00:00:00", Sql("SELECT CONCAT(EventID, ' ', LongKey, ' ', BusinessDay) FROM TaskQueueMessage WHERE TaskNameID = 250001 AND EntityID = 25000"))
         Drain(MxQueueType.Task, 25)
+    End Sub
+
+    <Fact>
+    Public Sub FinalizedDayFromAMobileRaisesBankingClosed()
+        SeedEventTasks()
+        Sql("DELETE FROM BankingClose WHERE BankingCloseID = 250010; INSERT INTO BankingClose (BankingCloseID, EntityID, BankingDate) VALUES (250010, 25000, '2026-12-14')")
+        Assert.Equal(ActionResult.Success, SendAndProcess(New MobileClientFinalizeDayMessage() With {.EntityId = 25000, .BankingCloseId = 250010}))
+        Assert.Equal("40 Banking Closed 2026-12-14 00:00:00", Sql("SELECT CONCAT(EventID, ' ', EventName, ' ', BusinessDay) FROM TaskQueueMessage WHERE TaskNameID = 250003 AND EntityID = 25000"))
+        Drain(MxQueueType.Task, 25)
+    End Sub
+
+    <Fact>
+    Public Sub FinalizedDayOfAnUnknownBankingCloseFails()
+        SeedEventTasks()
+        Assert.Equal(ActionResult.Error, SendAndProcess(New MobileClientFinalizeDayMessage() With {.EntityId = 25000, .BankingCloseId = 259999}))
+        Assert.Equal(0L, CLng(Sql("SELECT COUNT(*) FROM TaskQueueMessage WHERE TaskNameID = 250003")))
     End Sub
 
     Public Sub SetStatusMsg(ByVal message As String) Implements RENVATEC.Utilities.ITaskController.SetStatusMsg
