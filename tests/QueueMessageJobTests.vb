@@ -179,6 +179,27 @@ Public Class QueueMessageJobTests
         Assert.Equal(0L, CLng(Sql("SELECT COUNT(*) FROM TaskQueueMessage WHERE TaskNameID = 250003")))
     End Sub
 
+    <Fact>
+    Public Sub DayValidationMarksTheDayAndItsUndefinedDetail()
+        Sql("DELETE FROM ValidationDetail WHERE ValidationID = 250020; DELETE FROM Validation WHERE ValidationID = 250020; REPLACE INTO ValidationDetailType (ValidationDetailTypeID, Code, Visible) VALUES (250020, 'QueuesHidden', FALSE);" &
+            "INSERT INTO Validation (ValidationID, EntityID, TransactionDate, BusinessDay, ValidationType, Status) VALUES (250020, 25000, '2026-12-14 23:00', '2026-12-14', 1, 1);" &
+            "INSERT INTO ValidationDetail (ValidationDetailID, ValidationID, ValidationDetailTypeID, Status) VALUES (250020, 250020, 250020, 0)")
+        Drain(MxQueueType.DayValidationQueue, 1)
+        Assert.True(New DayValidationMessage(New DataValidation.Validation() With {.ValidationID = 250020, .EntityID = 25000, .TransactionDate = #12/14/2026 23:00#, .BusinessDay = #12/14/2026#, .ValidationType = DataValidation.DataValidationType.Day}).Send())
+        Assert.Equal(ActionResult.Success, Process(MxQueueType.DayValidationQueue, 1))
+        Assert.Equal(CInt(DataValidation.Validation.StatusEnum.Valid) & " " & CInt(DataValidation.Validation.StatusEnum.ValidationNotDefined),
+            Sql("SELECT CONCAT(v.Status, ' ', d.Status) FROM Validation v JOIN ValidationDetail d ON d.ValidationID = v.ValidationID WHERE v.ValidationID = 250020"))
+    End Sub
+
+    <Fact>
+    Public Sub DayValidationWithoutDetailsFails()
+        Sql("DELETE FROM ValidationDetail WHERE ValidationID = 250021; REPLACE INTO Validation (ValidationID, EntityID, BusinessDay, ValidationType, Status) VALUES (250021, 25000, '2026-12-14', 1, 0)")
+        Drain(MxQueueType.DayValidationQueue, 1)
+        Assert.True(New DayValidationMessage(New DataValidation.Validation() With {.ValidationID = 250021, .EntityID = 25000, .BusinessDay = #12/14/2026#, .ValidationType = DataValidation.DataValidationType.Day}).Send())
+        Assert.Equal(ActionResult.Failure, Process(MxQueueType.DayValidationQueue, 1))
+        Assert.Equal(CInt(DataValidation.Validation.StatusEnum.Invalid), CInt(Sql("SELECT Status FROM Validation WHERE ValidationID = 250021")))
+    End Sub
+
     Public Sub SetStatusMsg(ByVal message As String) Implements RENVATEC.Utilities.ITaskController.SetStatusMsg
     End Sub
 
