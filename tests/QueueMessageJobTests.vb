@@ -200,6 +200,20 @@ Public Class QueueMessageJobTests
         Assert.Equal(CInt(DataValidation.Validation.StatusEnum.Invalid), CInt(Sql("SELECT Status FROM Validation WHERE ValidationID = 250021")))
     End Sub
 
+    <Fact>
+    Public Sub WaitingTaskIsListedResentAndFailsOnItsLastRetry()
+        Sql("REPLACE INTO ServiceMethodTask (NameId, TaskName, ServiceMethod, EventID, QueueNumber, RetriesCount, RetryIntervalSeconds) VALUES (250004, 'Queues retried task', 'QueuesNoSuchTask', 38, 25, 1, 60);" &
+            "DELETE FROM TaskQueueMessage WHERE TaskNameID = 250004; INSERT INTO TaskQueueMessage (TaskQueueMessageID, TaskNameID, EventID, EventName, EntityID, BusinessDay, ExecutionTime, RetryCount, Status)" &
+            " VALUES (250004, 250004, 38, 'Safety Stock Updated For All Vendors', 25000, '2026-12-14', NOW() - INTERVAL 1 HOUR, 0, " & CInt(TaskQueueMessageStatus.Delayed) & ")")
+        Assert.Contains(250004L, EventTaskQueueService.ListWaitingQueueTasks().Cast(Of TaskQueueMessage)().Select(Function(t) CLng(t.TaskQueueMessageID)))
+        Drain(MxQueueType.Task, 25)
+        EventTaskQueueService.SendQueueMessage(EventTaskQueueService.Select(250004))
+        Assert.Equal(CInt(TaskQueueMessageStatus.ReadyToProcess) & " 1", Sql("SELECT CONCAT(Status, ' ', RetryCount) FROM TaskQueueMessage WHERE TaskQueueMessageID = 250004"))
+        Assert.Equal(ActionResult.Failure, Process(MxQueueType.Task, 25))
+        Assert.Equal(CLng(TaskQueueMessageStatus.Failed), CLng(Sql("SELECT Status FROM TaskQueueMessage WHERE TaskQueueMessageID = 250004")))
+        Assert.NotEmpty(CStr(Sql("SELECT Comment FROM TaskQueueMessage WHERE TaskQueueMessageID = 250004")))
+    End Sub
+
     Public Sub SetStatusMsg(ByVal message As String) Implements RENVATEC.Utilities.ITaskController.SetStatusMsg
     End Sub
 
