@@ -209,7 +209,14 @@ Public Class QueueMessageJobTests
         Drain(MxQueueType.Task, 25)
         EventTaskQueueService.SendQueueMessage(EventTaskQueueService.Select(250004))
         Assert.Equal(CInt(TaskQueueMessageStatus.ReadyToProcess) & " 1", Sql("SELECT CONCAT(Status, ' ', RetryCount) FROM TaskQueueMessage WHERE TaskQueueMessageID = 250004"))
-        Assert.Equal(ActionResult.Failure, Process(MxQueueType.Task, 25))
+        Using queue = MessageUtility.OpenQueue($"{MessageUtility.QueuePath(MxQueueType.Task)}-25")
+            queue.Formatter = New BinaryMessageFormatter()
+            Dim message As Message
+            Do ' tasks of the store that an event raised earlier may still wait on the queue
+                message = queue.Receive(TimeSpan.FromSeconds(10))
+            Loop Until DirectCast(message.Body, IMxMessage).TransactionId = 250004
+            Assert.Equal(ActionResult.Failure, DirectCast(message.Body, IMxMessage).PerformAction(message, Me))
+        End Using
         Assert.Equal(CLng(TaskQueueMessageStatus.Failed), CLng(Sql("SELECT Status FROM TaskQueueMessage WHERE TaskQueueMessageID = 250004")))
         Assert.NotEmpty(CStr(Sql("SELECT Comment FROM TaskQueueMessage WHERE TaskQueueMessageID = 250004")))
     End Sub
