@@ -138,8 +138,7 @@ Public Class QueueMessageJobTests
 
     ''' <summary>Tasks of the order-confirmation check registered for the events that the mobile messages raise, for the store only; vendor 0 (that of an event raised without one) has confirmation times.</summary>
     Private Shared Sub SeedEventTasks()
-        Sql("REPLACE INTO ServiceMethodTask (NameId, TaskName, ServiceMethod, EventID, QueueNumber) VALUES (250001, 'Queues forecast export', 'OrderConfirmationVerificationTask', 29, 25), (250002, 'Queues mobile event', 'OrderConfirmationVerificationTask', 38, 25)," &
-            " (250003, 'Queues banking closed', 'OrderConfirmationVerificationTask', 40, 25);" &
+        Sql("REPLACE INTO ServiceMethodTask (NameId, TaskName, ServiceMethod, EventID, QueueNumber) VALUES (250001, 'Queues forecast export', 'OrderConfirmationVerificationTask', 29, 25), (250002, 'Queues mobile event', 'OrderConfirmationVerificationTask', 38, 25);" &
             "DELETE FROM ServiceMethodTaskEntity WHERE NameId IN (250001, 250002, 250003); INSERT INTO ServiceMethodTaskEntity (NameId, EntityID) VALUES (250001, 25000), (250002, 25000), (250003, 25000);" &
             "DELETE FROM TaskQueueMessage WHERE TaskNameID IN (250001, 250002, 250003); DELETE FROM Vendor WHERE VendorID IN (0, 250000);" &
             "INSERT INTO Vendor (VendorID, VendorName, OrderConfirmationProcessStartTime, OrderConfirmationProcessEndTime, OrderConfirmationProcessResponseTime) VALUES (250000, 'Queues Vendor', '00:00', '23:59:59', 0);" &
@@ -167,7 +166,12 @@ Public Class QueueMessageJobTests
     Public Sub FinalizedDayFromAMobileRaisesBankingClosed()
         SeedEventTasks()
         Sql("DELETE FROM BankingClose WHERE BankingCloseID = 250010; INSERT INTO BankingClose (BankingCloseID, EntityID, BankingDate) VALUES (250010, 25000, '2026-12-14')")
-        Assert.Equal(ActionResult.Success, SendAndProcess(New MobileClientFinalizeDayMessage() With {.EntityId = 25000, .BankingCloseId = 250010}))
+        Try
+            Sql("REPLACE INTO ServiceMethodTask (NameId, TaskName, ServiceMethod, EventID, QueueNumber) VALUES (250003, 'Queues banking closed', 'OrderConfirmationVerificationTask', 40, 25)")
+            Assert.Equal(ActionResult.Success, SendAndProcess(New MobileClientFinalizeDayMessage() With {.EntityId = 25000, .BankingCloseId = 250010}))
+        Finally ' other tests count the audits of the Banking Closed tasks that their stores are not registered for
+            Sql("DELETE FROM ServiceMethodTask WHERE NameId = 250003")
+        End Try
         Assert.Equal("40 Banking Closed 2026-12-14 00:00:00", Sql("SELECT CONCAT(EventID, ' ', EventName, ' ', BusinessDay) FROM TaskQueueMessage WHERE TaskNameID = 250003 AND EntityID = 25000"))
         Drain(MxQueueType.Task, 25)
     End Sub
