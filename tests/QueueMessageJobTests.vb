@@ -1,0 +1,235 @@
+Imports System.Messaging
+Imports Brinofen.BusinessObjects
+Imports Brinofen.BusinessObjects.AutoNotification
+Imports Brinofen.BusinessObjects.Enums
+Imports Brinofen.MessageQueuing
+Imports Brinofen.MessageQueuing.Interfaces
+Imports Brinofen.MessageQueuing.Queues
+Imports Brinofen.Services.BaseSystem.Queues
+
+' The queue messages, each built as its caller builds it, sent through its real queue and taken off it as
+' the task server does (binary for MessageUtility.Send, XML for MxMessageQueue(Of T)), then its PerformAction.
+' Seeded ids: entities 25000-25999, others 250000-259999; queue number 25 where the test chooses one.
+Public Class QueueMessageJobTests
+    Implements RENVATEC.Utilities.ITaskController
+
+    Private Const Mails As String = "/tmp/brinofen-services/mail" ' stubs/Smtp's MailDirectory
+
+    Public Sub New()
+        If IO.Directory.Exists(Mails) Then Array.ForEach(IO.Directory.GetFiles(Mails), AddressOf IO.File.Delete)
+        Sql("REPLACE INTO Entity (EntityID, Entity) VALUES (25000, 'Queues Store'), (25001, 'Queues Other Store');" &
+            "DELETE FROM AutoNotification WHERE EntityID IN (25000, 25001)")
+    End Sub
+
+    Private Shared Sub Notify(ByVal noticeType As AutoNotificationType, ByVal entityId As Integer, ByVal address As String)
+        Sql($"INSERT INTO AutoNotification (NoticeType, EntityID, EmailAddress) VALUES ({CInt(noticeType)}, {entityId}, '{address}')")
+    End Sub
+
+    Private Shared Function MailText() As String
+        Return String.Concat(IO.Directory.GetFiles(Mails).Select(AddressOf IO.File.ReadAllText))
+    End Function
+
+    ''' <summary>Empties the queue (one not made yet is made, empty), so that the next message received is the test's.</summary>
+    Private Shared Sub Drain(ByVal queueType As MxQueueType, ByVal number As Integer)
+        Using queue = MessageUtility.OpenQueue($"{MessageUtility.QueuePath(queueType)}-{number}")
+            Try
+                Do
+                    queue.Receive(TimeSpan.Zero)
+                Loop
+            Catch ex As MessageQueueException
+            End Try
+        End Using
+    End Sub
+
+    ''' <summary>The task server's part: takes the next message off the queue and calls its PerformAction.</summary>
+    Private Function Process(ByVal queueType As MxQueueType, ByVal number As Integer, Optional ByVal formatter As IMessageFormatter = Nothing) As ActionResult
+        Using queue = MessageUtility.OpenQueue($"{MessageUtility.QueuePath(queueType)}-{number}")
+            queue.Formatter = If(formatter, New BinaryMessageFormatter())
+            Dim message = queue.Receive(TimeSpan.FromSeconds(10))
+            Return DirectCast(message.Body, IMxMessage).PerformAction(message, Me)
+        End Using
+    End Function
+
+    ''' <summary>Sends the message as MessageUtility.Send does for a caller that picks the queue, and processes it.</summary>
+    Private Function SendAndProcess(ByVal message As IMxMessage, Optional ByVal queueType As MxQueueType = MxQueueType.MobileClient) As ActionResult
+        Drain(queueType, 25)
+        Assert.True(MessageUtility.Send(message, queueType, 25))
+        Return Process(queueType, 25)
+    End Function
+
+    <Fact>
+    Public Sub AutoNotificationMessageMailsTheStore()
+        Notify(AutoNotificationType.OrderNotConfirmed, 25000, "queues25000@example.com")
+        Drain(MxQueueType.EntityMasterData, 1)
+        Assert.True(New AutoNotificationMessage(25000, #12/14/2026#, AutoNotificationType.OrderNotConfirmed, "Low stock", "Milk below minimum", 0).Send())
+        Assert.Equal(ActionResult.Success, Process(MxQueueType.EntityMasterData, 1))
+        Dim mail = MailText()
+        Assert.Contains("queues25000@example.com", mail)
+        Assert.Contains("Store: Queues Store", mail)
+        Assert.Contains("Detail(s): Milk below minimum", mail)
+    End Sub
+
+    <Fact>
+    Public Sub AutoNotificationForAnUnknownStoreFails()
+        Drain(MxQueueType.EntityMasterData, 1)
+        Assert.True(New AutoNotificationMessage(25999, #12/14/2026#, AutoNotificationType.OrderNotConfirmed, "Low stock", "None", 0).Send())
+        Assert.Equal(ActionResult.Fail, Process(MxQueueType.EntityMasterData, 1))
+    End Sub
+
+    <Fact>
+    Public Sub ForecastNoticeMessagesMailTheirNotices()
+        Notify(AutoNotificationType.Forecast_API_Rejected, 25000, "rejected25000@example.com")
+        Notify(AutoNotificationType.Forecast_API_Import_Initiated, 25000, "imported25000@example.com")
+        Notify(AutoNotificationType.Forecast_API_Edit_Overwritten, 25000, "overwritten25000@example.com")
+        Assert.Equal(ActionResult.Success, SendAndProcess(New ForecastAPIRejectedMessage(New ForecastAPIRejected() With {.StoreNumber = "25000", .ApplyDate = #12/20/2026#, .RejectionMessage = "the day is closed", .EntityId = 25000})))
+        Assert.Equal(ActionResult.Success, SendAndProcess(New ForecastImportedFromAPIMessage(New ForecastImportedFromAPI() With {.StoreNumber = "25000", .ApplyDate = #12/20/2026#, .EntityId = 25000})))
+        Assert.Equal(ActionResult.Success, SendAndProcess(New ForecastManagerEditOverwrittenMessage(New ForecastManagerEditOverwritten() With {.StoreName = "Queues Store", .ApplyDate = #12/20/2026#, .EntityId = 25000})))
+        Dim mail = MailText()
+        Assert.Contains("rejected because the day is closed", mail)
+        Assert.Contains("initiated from the API for store 25000", mail)
+        Assert.Contains("previously edited for Queues Store", mail)
+        Assert.Contains("overwritten25000@example.com", mail)
+    End Sub
+
+    <Fact>
+    Public Sub StockTransferRequestNotifiesTheSendingSite()
+        Notify(AutoNotificationType.MxConnectTransferIn, 25001, "transfers25001@example.com")
+        Drain(MxQueueType.Transaction, 1)
+        Assert.True(New MobileClientStockTransferRequest(New MobileTransferRequestHeader() With {.TransferDirection = "TransferIn", .FromEntityId = 25001, .ToEntityId = 25000, .Id = 250000}).Send())
+        Assert.Equal(ActionResult.Success, Process(MxQueueType.Transaction, 1, New XmlMessageFormatter(New Type() {GetType(MobileClientStockTransferRequest)})))
+        Dim mail = MailText()
+        Assert.Contains("transfers25001@example.com", mail)
+        Assert.Contains("You have a pending transfer request.", mail)
+    End Sub
+
+    <Fact>
+    Public Sub OffsiteLocationActivationIsNotified()
+        Notify(AutoNotificationType.OP_OffsiteLocationUpdate, 25000, "offsite25000@example.com")
+        Assert.Equal(ActionResult.ActionResultSuccess, SendAndProcess(New MobileOffsiteLocationUpdatedMessage(New MobileOffsiteLocation() With {.Active = True, .StoreName = "Queues Store", .LocationName = "Stadium kiosk", .City = "Leeds", .EntityId = 25000})))
+        Dim mail = MailText()
+        Assert.Contains("Offsite Sales Location has been activated for Queues Store", mail)
+        Assert.Contains("Stadium kiosk", mail)
+    End Sub
+
+    <Fact>
+    Public Sub AlertAcknowledgedOnAMobileIsRecorded()
+        Sql("DELETE FROM AlertUser WHERE AlertID = 250000; INSERT INTO AlertUser (AlertID, UserID) VALUES (250000, 250001), (250000, 250002)")
+        Dim acknowledged = New MobileClientAlertMessage(25000, New Mobile.MobileAlertClient() With {.AlertDetails = New Mobile.MobileAlertDetailsClient() With {.AlertID = 250000},
+            .UserDetails = New Mobile.MobileAlertUserDetailsClient() With {.AlertID = 250000, .ForUser = 250001, .AcknowledgedOn = #12/14/2026 08:30#}})
+        Drain(MxQueueType.MobileManager, acknowledged.QueueNumber)
+        acknowledged.Compress()
+        Assert.True(acknowledged.Send())
+        Assert.Equal(ActionResult.Success, Process(MxQueueType.MobileManager, acknowledged.QueueNumber))
+        Assert.Equal("250001 2026-12-14 08:30:00", Sql("SELECT GROUP_CONCAT(CONCAT(UserID, ' ', AcknowledgedOn)) FROM AlertUser WHERE AlertID = 250000 AND AcknowledgedOn IS NOT NULL"))
+    End Sub
+
+    <Fact>
+    Public Sub SessionCommandResponseIsStoredOnce()
+        Sql("DELETE FROM SessionCommandResponse WHERE SessionCommandID = 250000")
+        Drain(MxQueueType.BASESYSTEM, 1)
+        For Each copy In {1, 2}
+            Dim response As New SessionCommandResponseMessage(25000, New SessionCommandResponse() With {.SessionCommandID = 250000, .MachineID = 250001, .ResponseID = 250002, .ResponseDate = #12/14/2026 09:00#, .EntityID = 25000, .Response = "Till restarted", .Status = 1})
+            response.Compress()
+            Assert.True(response.Send())
+            Assert.Equal(ActionResult.NONE, Process(MxQueueType.BASESYSTEM, 1))
+        Next
+        Assert.Equal("1 Till restarted 25000", Sql("SELECT CONCAT(COUNT(*), ' ', MAX(Response), ' ', MAX(EntityID)) FROM SessionCommandResponse WHERE SessionCommandID = 250000"))
+    End Sub
+
+    ''' <summary>Tasks of the order-confirmation check registered for the events that the mobile messages raise, for the store only; vendor 0 (that of an event raised without one) has confirmation times.</summary>
+    Private Shared Sub SeedEventTasks()
+        Sql("REPLACE INTO ServiceMethodTask (NameId, TaskName, ServiceMethod, EventID, QueueNumber) VALUES (250001, 'Queues forecast export', 'OrderConfirmationVerificationTask', 29, 25), (250002, 'Queues mobile event', 'OrderConfirmationVerificationTask', 38, 25);" &
+            "DELETE FROM ServiceMethodTaskEntity WHERE NameId IN (250001, 250002, 250003); INSERT INTO ServiceMethodTaskEntity (NameId, EntityID) VALUES (250001, 25000), (250002, 25000), (250003, 25000);" &
+            "DELETE FROM TaskQueueMessage WHERE TaskNameID IN (250001, 250002, 250003); DELETE FROM Vendor WHERE VendorID IN (0, 250000);" &
+            "INSERT INTO Vendor (VendorID, VendorName, OrderConfirmationProcessStartTime, OrderConfirmationProcessEndTime, OrderConfirmationProcessResponseTime) VALUES (250000, 'Queues Vendor', '00:00', '23:59:59', 0);" &
+            "UPDATE Vendor SET VendorID = 0 WHERE VendorID = 250000")
+    End Sub
+
+    <Fact>
+    Public Sub MobileEventRaisesItsEventDrivenTask()
+        SeedEventTasks()
+        Assert.Equal(ActionResult.ActionResultSuccess, SendAndProcess(New MobileEventMessage() With {.EntityId = 25000, .EventDrivenType = EventDrivenType.SafetyStockUpdatedAllVendors, .BusinessDay = #12/14/2026#,
+            .LongKey = 250003, .LongKeyType = EventDrivenKeyType.Task, .StringKey = String.Empty}))
+        Assert.Equal("38 Safety Stock Updated For All Vendors 250003 2026-12-14 00:00:00", Sql("SELECT CONCAT(EventID, ' ', EventName, ' ', LongKey, ' ', BusinessDay) FROM TaskQueueMessage WHERE TaskNameID = 250002 AND EntityID = 25000"))
+        Drain(MxQueueType.Task, 25)
+    End Sub
+
+    <Fact>
+    Public Sub MobileForecastExportRaisesTheForecastChangedTask()
+        SeedEventTasks()
+        Assert.Equal(ActionResult.Completed, SendAndProcess(New MobileClientForecastExportMessage() With {.EntityId = 25000, .ForecastId = 250004, .BusinessDay = #12/15/2026#}))
+        Assert.Equal("29 250004 2026-12-15 00:00:00", Sql("SELECT CONCAT(EventID, ' ', LongKey, ' ', BusinessDay) FROM TaskQueueMessage WHERE TaskNameID = 250001 AND EntityID = 25000"))
+        Drain(MxQueueType.Task, 25)
+    End Sub
+
+    <Fact>
+    Public Sub FinalizedDayFromAMobileRaisesBankingClosed()
+        SeedEventTasks()
+        Sql("DELETE FROM BankingClose WHERE BankingCloseID = 250010; INSERT INTO BankingClose (BankingCloseID, EntityID, BankingDate) VALUES (250010, 25000, '2026-12-14')")
+        Try
+            Sql("REPLACE INTO ServiceMethodTask (NameId, TaskName, ServiceMethod, EventID, QueueNumber) VALUES (250003, 'Queues banking closed', 'OrderConfirmationVerificationTask', 40, 25)")
+            Assert.Equal(ActionResult.Success, SendAndProcess(New MobileClientFinalizeDayMessage() With {.EntityId = 25000, .BankingCloseId = 250010}))
+        Finally ' other tests count the audits of the Banking Closed tasks that their stores are not registered for
+            Sql("DELETE FROM ServiceMethodTask WHERE NameId = 250003")
+        End Try
+        Assert.Equal("40 Banking Closed 2026-12-14 00:00:00", Sql("SELECT CONCAT(EventID, ' ', EventName, ' ', BusinessDay) FROM TaskQueueMessage WHERE TaskNameID = 250003 AND EntityID = 25000"))
+        Drain(MxQueueType.Task, 25)
+    End Sub
+
+    <Fact>
+    Public Sub FinalizedDayOfAnUnknownBankingCloseFails()
+        SeedEventTasks()
+        Assert.Equal(ActionResult.Error, SendAndProcess(New MobileClientFinalizeDayMessage() With {.EntityId = 25000, .BankingCloseId = 259999}))
+        Assert.Equal(0L, CLng(Sql("SELECT COUNT(*) FROM TaskQueueMessage WHERE TaskNameID = 250003")))
+    End Sub
+
+    <Fact>
+    Public Sub DayValidationMarksTheDayAndItsUndefinedDetail()
+        Sql("DELETE FROM ValidationDetail WHERE ValidationID = 250020; DELETE FROM Validation WHERE ValidationID = 250020; REPLACE INTO ValidationDetailType (ValidationDetailTypeID, Code, Visible) VALUES (250020, 'QueuesHidden', FALSE);" &
+            "INSERT INTO Validation (ValidationID, EntityID, TransactionDate, BusinessDay, ValidationType, Status) VALUES (250020, 25000, '2026-12-14 23:00', '2026-12-14', 1, 1);" &
+            "INSERT INTO ValidationDetail (ValidationDetailID, ValidationID, ValidationDetailTypeID, Status) VALUES (250020, 250020, 250020, 0)")
+        Drain(MxQueueType.DayValidationQueue, 1)
+        Assert.True(New DayValidationMessage(New DataValidation.Validation() With {.ValidationID = 250020, .EntityID = 25000, .TransactionDate = #12/14/2026 23:00#, .BusinessDay = #12/14/2026#, .ValidationType = DataValidation.DataValidationType.Day}).Send())
+        Assert.Equal(ActionResult.Success, Process(MxQueueType.DayValidationQueue, 1))
+        Assert.Equal(CInt(DataValidation.Validation.StatusEnum.Valid) & " " & CInt(DataValidation.Validation.StatusEnum.ValidationNotDefined),
+            Sql("SELECT CONCAT(v.Status, ' ', d.Status) FROM Validation v JOIN ValidationDetail d ON d.ValidationID = v.ValidationID WHERE v.ValidationID = 250020"))
+    End Sub
+
+    <Fact>
+    Public Sub DayValidationWithoutDetailsFails()
+        Sql("DELETE FROM ValidationDetail WHERE ValidationID = 250021; REPLACE INTO Validation (ValidationID, EntityID, BusinessDay, ValidationType, Status) VALUES (250021, 25000, '2026-12-14', 1, 0)")
+        Drain(MxQueueType.DayValidationQueue, 1)
+        Assert.True(New DayValidationMessage(New DataValidation.Validation() With {.ValidationID = 250021, .EntityID = 25000, .BusinessDay = #12/14/2026#, .ValidationType = DataValidation.DataValidationType.Day}).Send())
+        Assert.Equal(ActionResult.Failure, Process(MxQueueType.DayValidationQueue, 1))
+        Assert.Equal(CInt(DataValidation.Validation.StatusEnum.Invalid), CInt(Sql("SELECT Status FROM Validation WHERE ValidationID = 250021")))
+    End Sub
+
+    <Fact>
+    Public Sub WaitingTaskIsListedResentAndFailsOnItsLastRetry()
+        Sql("REPLACE INTO ServiceMethodTask (NameId, TaskName, ServiceMethod, EventID, QueueNumber, RetriesCount, RetryIntervalSeconds) VALUES (250004, 'Queues retried task', 'QueuesNoSuchTask', 38, 25, 1, 60);" &
+            "DELETE FROM TaskQueueMessage WHERE TaskNameID = 250004; INSERT INTO TaskQueueMessage (TaskQueueMessageID, TaskNameID, EventID, EventName, EntityID, BusinessDay, ExecutionTime, RetryCount, Status)" &
+            " VALUES (250004, 250004, 38, 'Safety Stock Updated For All Vendors', 25000, '2026-12-14', NOW() - INTERVAL 1 HOUR, 0, " & CInt(TaskQueueMessageStatus.Delayed) & ")")
+        Assert.Contains(250004L, EventTaskQueueService.ListWaitingQueueTasks().Cast(Of TaskQueueMessage)().Select(Function(t) CLng(t.TaskQueueMessageID)))
+        Drain(MxQueueType.Task, 25)
+        EventTaskQueueService.SendQueueMessage(EventTaskQueueService.Select(250004))
+        Assert.Equal(CInt(TaskQueueMessageStatus.ReadyToProcess) & " 1", Sql("SELECT CONCAT(Status, ' ', RetryCount) FROM TaskQueueMessage WHERE TaskQueueMessageID = 250004"))
+        Using queue = MessageUtility.OpenQueue($"{MessageUtility.QueuePath(MxQueueType.Task)}-25")
+            queue.Formatter = New BinaryMessageFormatter()
+            Dim message As Message
+            Do ' tasks of the store that an event raised earlier may still wait on the queue
+                message = queue.Receive(TimeSpan.FromSeconds(10))
+            Loop Until DirectCast(message.Body, IMxMessage).TransactionId = 250004
+            Assert.Equal(ActionResult.Failure, DirectCast(message.Body, IMxMessage).PerformAction(message, Me))
+        End Using
+        Assert.Equal(CLng(TaskQueueMessageStatus.Failed), CLng(Sql("SELECT Status FROM TaskQueueMessage WHERE TaskQueueMessageID = 250004")))
+        Assert.NotEmpty(CStr(Sql("SELECT Comment FROM TaskQueueMessage WHERE TaskQueueMessageID = 250004")))
+    End Sub
+
+    Public Sub SetStatusMsg(ByVal message As String) Implements RENVATEC.Utilities.ITaskController.SetStatusMsg
+    End Sub
+
+    Public Function IsCancelled() As Boolean Implements RENVATEC.Utilities.ITaskController.IsCancelled
+        Return False
+    End Function
+
+End Class
