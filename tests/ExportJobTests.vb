@@ -38,4 +38,30 @@ Public Class ExportJobTests
         Assert.Equal({15.5D, 20D}, rows.Select(Function(r) CDec(r("Amount"))).ToArray())
     End Sub
 
+    <Fact>
+    Public Sub ADayLeavesThePendingAccountsExportListOnceItsDailySalesAreExported()
+        Sql("DELETE FROM MXDay WHERE EntityID = 22004")
+        Sql("INSERT INTO MXDay (MXDayID, EntityID, DayOpen, DayClose, CalendarDay, Title, DayType, AccountsExport) VALUES (220201, 22004, '2026-02-02 06:00', '2026-02-03 05:59', '2026-02-02', 'Mon', 0, 0), (220202, 22004, '2026-02-03 06:00', '2026-02-04 05:59', '2026-02-03', 'Tue', 0, 0)")
+        Dim pending = Function() MXDayService.GetPendingDaysForAccountsExport().Tables("tbMXDay").Rows.Cast(Of DataRow)().Where(Function(r) CLng(r("EntityID")) = 22004).Select(Function(r) CLng(r("MXDayID"))).ToArray()
+        Assert.Equal({220201L, 220202L}, pending())
+
+        Assert.Equal(1, MXDayService.UpdateAccountsExport(220201, MXDayService.AccountsExportType.DailySales))
+        Assert.Equal({220202L}, pending())
+    End Sub
+
+    <Fact>
+    Public Sub AnExportDefinitionIsUpdatedListedAndDeletedWithItsScripts()
+        Sql("DELETE FROM XSLTManager WHERE Name LIKE 'Export 2203%'")
+        Dim id As Long = XSLTService.Insert("Export 220301", "first", "qryMMSXSLTManager_SelectByName", False, "", "<storeNum>.xml", "", True, False, False, "", False)
+        Assert.Equal(1, XSLTService.InsertScript(id, "<xsl:stylesheet version=""1.0"" xmlns:xsl=""http://www.w3.org/1999/XSL/Transform""/>"))
+
+        Assert.Equal(1, XSLTService.Update(id, "Export 220302", "second", "qryMMSXSLTManager_SelectByName", False, "", "<storeNum>.txt", "Daily", True, False, False, "", False))
+        Dim listed = Function() XSLTService.ListAll().Tables("table0").Rows.Cast(Of DataRow)().Where(Function(r) CLng(r("XSLTManagerID")) = id).ToList()
+        Assert.Equal("second", CStr(listed().Single()("Description")))
+
+        XSLTService.Delete(id)
+        Assert.Empty(listed())
+        Assert.Equal(0L, Convert.ToInt64(Sql("SELECT COUNT(*) FROM XSLTManagerScripts WHERE XSLTManagerID = " & id)))
+    End Sub
+
 End Class

@@ -1,0 +1,2 @@
+CREATE PROCEDURE qryMMSXSLTManagerDetails_DeleteByXSLTManagerID(IN xsltManagerId BIGINT)
+DELETE FROM XSLTManagerDetails WHERE XSLTManagerDetails.XSLTManagerID = xsltManagerId;

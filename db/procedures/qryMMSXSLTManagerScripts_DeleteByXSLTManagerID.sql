@@ -1,0 +1,2 @@
+CREATE PROCEDURE qryMMSXSLTManagerScripts_DeleteByXSLTManagerID(IN xsltManagerId BIGINT)
+DELETE FROM XSLTManagerScripts WHERE XSLTManagerScripts.XSLTManagerID = xsltManagerId;
