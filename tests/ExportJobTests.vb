@@ -64,4 +64,25 @@ Public Class ExportJobTests
         Assert.Equal(0L, Convert.ToInt64(Sql("SELECT COUNT(*) FROM XSLTManagerScripts WHERE XSLTManagerID = " & id)))
     End Sub
 
+    <Fact>
+    Public Sub TheAttendanceChecksumSetsAuthorisedHoursLessBreaksAgainstAllocatedPayHours()
+        Sql("REPLACE INTO Entity (EntityID, Entity, StoreNumber) VALUES (22005, 'Checksum Store', 'S22005')")
+        EntityService.RemoveEntityFromCache(22005)
+        Sql("DELETE FROM AttendShiftBreak WHERE AttendShiftID BETWEEN 220400 AND 220499")
+        Sql("DELETE FROM AttendShift WHERE EntityID = 22005")
+        Sql("DELETE FROM LabourPay WHERE EntityID = 22005")
+        Sql("INSERT INTO AttendShift (AttendShiftID, EntityID, EmployeeID, StartTime, EndTime, PayStartTime, PayEndTime, Authorised) VALUES " &
+            "(220401, 22005, 220001, '2026-05-04 08:00', '2026-05-04 16:00', '2026-05-04 08:00', '2026-05-04 16:00', 1), " &
+            "(220402, 22005, 220002, '2026-05-05 09:00', '2026-05-05 13:00', '2026-05-05 09:00', '2026-05-05 13:00', 1), " &
+            "(220403, 22005, 220003, '2026-05-05 10:00', '2026-05-05 20:00', '2026-05-05 10:00', '2026-05-05 20:00', 0)")
+        Sql("INSERT INTO AttendShiftBreak (AttendShiftID, EmployeeID, BreakPayStartTime, BreakPayEndTime, Deduct) VALUES (220401, 220001, '2026-05-04 12:00', '2026-05-04 12:30', 1)")
+        Sql("INSERT INTO LabourPay (EntityID, TradingDay, EmployeeID, JobID, Hours) VALUES (22005, '2026-05-04', 220001, 220001, 7.5), (22005, '2026-05-05', 220002, 220001, 3.5)")
+
+        Dim checksum = Labour.ExportService.GetTimeAndAttendanceChecksum(22005, #5/4/2026#, #5/11/2026#).Single()
+
+        Assert.Equal("S22005", checksum.StoreNumber)
+        Assert.Equal(11.5, checksum.AttendanceHours, 6)
+        Assert.Equal(11.0, checksum.ProcessedHours, 6)
+    End Sub
+
 End Class
