@@ -85,4 +85,29 @@ Public Class ExportJobTests
         Assert.Equal(11.0, checksum.ProcessedHours, 6)
     End Sub
 
+    <Fact>
+    Public Sub TheInTouchExportWritesTheEntitysEmployeesToItsFolder()
+        Dim folder As String = "/tmp/intouch-22000"
+        If IO.Directory.Exists(folder) Then IO.Directory.Delete(folder, True)
+        Sql("REPLACE INTO Entity (EntityID, Entity, StoreNumber) VALUES (22007, 'InTouch Store', 'S22007')")
+        Sql("DELETE FROM Users WHERE EntityID = 22007")
+        Sql("INSERT INTO Users (UserID, UserName, FirstName, LastName, EntityID, EmployeeID, EmployeeNumber) VALUES (220501, 'it220501', 'Ann', 'Ash', 22007, 220501, 'E220501'), (220502, 'it220502', 'Bob', 'Birch', 22007, 220502, 'E220502')")
+        Sql("REPLACE INTO XSLTManager (XSLTManagerID, Name, StoredProcedure, FileName) VALUES (220500, 'InTouch employees 22000', 'qryMMSUser_ListByEntityID', 'intouch.txt')")
+        Sql("DELETE FROM XSLTManagerDetails WHERE XSLTManagerID = 220500; DELETE FROM XSLTManagerScripts WHERE XSLTManagerID = 220500")
+        Sql("INSERT INTO XSLTManagerDetails (XSLTManagerID, Name, Type) VALUES (220500, '@entityID', 'entityId')")
+        Sql("INSERT INTO XSLTManagerScripts (XSLTManagerScriptID, XSLTManagerID, Script) VALUES (220500, 220500, '<xsl:stylesheet version=""1.0"" xmlns:xsl=""http://www.w3.org/1999/XSL/Transform""><xsl:output method=""text""/>" &
+            "<xsl:template match=""/""><xsl:for-each select=""Root/tbResults""><xsl:value-of select=""EmployeeNumber""/>;</xsl:for-each></xsl:template></xsl:stylesheet>')")
+
+        InTouchExportService.ExportEmployees(22007, Nothing, Nothing)
+
+        Dim file As String = IO.Path.Combine(folder, "intouch.txt")
+        Dim waited As Integer = 0
+        While Not IO.File.Exists(file) AndAlso waited < 20000
+            Threading.Thread.Sleep(200)
+            waited += 200
+        End While
+        Threading.Thread.Sleep(300)
+        Assert.Equal("E220501;E220502;", IO.File.ReadAllText(file))
+    End Sub
+
 End Class
