@@ -110,4 +110,20 @@ Public Class ExportJobTests
         Assert.Equal("E220501;E220502;", IO.File.ReadAllText(file))
     End Sub
 
+    <Fact>
+    Public Sub TheHDSPayrollExportListsTheEntitysEndedShiftsWithHoursLessBreaks()
+        Sql("DELETE FROM AttendShiftBreak WHERE AttendShiftID BETWEEN 220600 AND 220699")
+        Sql("DELETE FROM AttendShift WHERE EntityID = 22008")
+        Sql("DELETE FROM Users WHERE UserID = 220601")
+        Sql("INSERT INTO Users (UserID, UserName, FirstName, LastName, EntityID, EmployeeID, EmployeeNumber) VALUES (220601, 'hds220601', 'Cy', 'Cole', 22008, 220601, 'E220601')")
+        Sql("INSERT INTO AttendShift (AttendShiftID, EntityID, EmployeeID, StartTime, PayStartTime, PayEndTime, Authorised) VALUES " &
+            "(220601, 22008, 220601, '2026-05-04 08:00', '2026-05-04 08:00', '2026-05-04 14:00', 1), (220602, 22008, 220601, '2026-05-05 08:00', '2026-05-05 08:00', NULL, 0)")
+        Sql("INSERT INTO AttendShiftBreak (AttendShiftID, EmployeeID, BreakPayStartTime, BreakPayEndTime, Deduct) VALUES (220601, 220601, '2026-05-04 11:00', '2026-05-04 11:30', 1)")
+
+        Dim row As DataRow = AttendShiftService.GetHDSExport(22008, #5/4/2026#, #5/11/2026#).Tables("tbAttendShift").Rows.Cast(Of DataRow)().Single()
+
+        Assert.Equal("E220601", CStr(row("EmployeeNumber")))
+        Assert.Equal(5.5D, CDec(row("Hours")))
+    End Sub
+
 End Class
