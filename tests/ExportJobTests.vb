@@ -126,4 +126,14 @@ Public Class ExportJobTests
         Assert.Equal(5.5D, CDec(row("Hours")))
     End Sub
 
+    <Fact>
+    Public Sub TheArtsSummaryListsTheEntitysTransactionsOfTheBusinessDay()
+        Sql("DELETE FROM TransactionSummary WHERE TransactionSummaryID BETWEEN 220700 AND 220799")
+        Sql("INSERT INTO TransactionSummary (TransactionSummaryID, EntityID, TransactionDate, NetSales) VALUES (220702, 22009, '2026-06-01 13:00', 20), (220701, 22009, '2026-06-01 09:00', 10), (220703, 22009, '2026-06-02 09:00', 30), (220704, 22010, '2026-06-01 09:00', 40)")
+
+        Dim summaries = Common.IoC.Resolve(Of Interfaces.Reporting.Exports.IArtsTransactionSummaryService)().GetTransactionSummaryByEntityAndDates(22009, #6/1/2026#)
+
+        Assert.Equal({220701L, 220702L}, summaries.Rows.Cast(Of DataRow)().Select(Function(r) CLng(r("TransactionSummaryID"))).ToArray())
+    End Sub
+
 End Class

@@ -38,6 +38,8 @@ Namespace Global.Brinofen.Data
 
         ''' <summary>All rows, each added to a new TList (a dictionary takes the first two columns).</summary>
         Friend Function ReadList(Of TList)(ByVal reader As IDataReader) As TList
+            ' A list that is a DataTable loads the reader's rows through its own constructor.
+            If GetType(DataTable).IsAssignableFrom(GetType(TList)) Then Return CType(Activator.CreateInstance(GetType(TList), reader), TList)
             Dim list As Object = Activator.CreateInstance(GetType(TList), True)
             Dim add As MethodInfo = GetType(TList).GetMethods().First(Function(m) m.Name = "Add" AndAlso m.GetParameters().Length <= 2 AndAlso m.GetParameters().Length > 0)
             Dim types() As ParameterInfo = add.GetParameters()
