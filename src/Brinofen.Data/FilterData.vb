@@ -17,16 +17,19 @@ Namespace Global.Brinofen.Data
             ByVal filterType As Integer,
             ByVal value5 As Object,
             ByVal order As Object,
-            ByVal filterConditionId As Object,
+            ByRef filterConditionId As Integer,
             Optional ByVal transaction As SqlTransaction = Nothing) As Integer
-            Return DataUtility.ExecuteNonQuery("qryRENVATECFilterCondition_Insert", {
+            Dim filterConditionIdParameter As New SqlParameter("@filterConditionId", filterConditionId) With {.Direction = ParameterDirection.Output}
+            Dim result As Integer = DataUtility.ExecuteNonQuery("qryRENVATECFilterCondition_Insert", {
                 New SqlParameter("@filterGroupId", filterGroupId),
                 New SqlParameter("@fieldName", fieldName),
                 New SqlParameter("@filterOperator", filterOperator),
                 New SqlParameter("@filterType", filterType),
                 New SqlParameter("@value5", value5),
                 New SqlParameter("@order", order),
-                New SqlParameter("@filterConditionId", filterConditionId)}, Nothing, transaction)
+                filterConditionIdParameter}, Nothing, transaction)
+            filterConditionId = CInt(filterConditionIdParameter.Value)
+            Return result
         End Function
 
         Public Shared Function qryRENVATECFilterGroup_DeleteChildren(
@@ -53,13 +56,16 @@ Namespace Global.Brinofen.Data
             ByVal parentId As Object,
             ByVal joinType As Integer,
             ByVal order As Object,
-            ByVal filterGroupId As Object,
+            ByRef filterGroupId As Integer,
             Optional ByVal transaction As SqlTransaction = Nothing) As Integer
-            Return DataUtility.ExecuteNonQuery("qryRENVATECFilterGroup_Insert", {
+            Dim filterGroupIdParameter As New SqlParameter("@filterGroupId", filterGroupId) With {.Direction = ParameterDirection.Output}
+            Dim result As Integer = DataUtility.ExecuteNonQuery("qryRENVATECFilterGroup_Insert", {
                 New SqlParameter("@parentId", parentId),
                 New SqlParameter("@joinType", joinType),
                 New SqlParameter("@order", order),
-                New SqlParameter("@filterGroupId", filterGroupId)}, Nothing, transaction)
+                filterGroupIdParameter}, Nothing, transaction)
+            filterGroupId = CInt(filterGroupIdParameter.Value)
+            Return result
         End Function
 
         Public Shared Function qryRENVATECFilterGroup_Update(

@@ -1,0 +1,9 @@
+CREATE TABLE IF NOT EXISTS FilterCondition (
+  FilterConditionId INT AUTO_INCREMENT PRIMARY KEY,
+  FilterGroupId INT NOT NULL,
+  FieldName VARCHAR(200) NULL,
+  FilterOperator INT NOT NULL DEFAULT 0,
+  FilterType INT NOT NULL DEFAULT 0,
+  Value TEXT NULL,
+  `Order` INT NOT NULL DEFAULT 0
+);

@@ -1,0 +1,61 @@
+Imports Brinofen.BusinessObjects
+Imports Brinofen.BusinessObjects.BusinessIntelligence.Filter
+Imports Brinofen.Services.BusinessIntelligence.Filter
+
+' Reports (J242-J269), each through the program's own entry; rows seeded here
+' (entity ids 23000-23999, other ids 230000-239999).
+Public Class ReportJobTests
+
+    <Fact>
+    Public Sub FormulaIsStoredChangedListedForItsTypeAndEntityAndDeleted()
+        Sql("DELETE FROM Formula WHERE EntityID = 23001")
+        Assert.Equal(1, FormulaService.Insert(23001, "Margin", "Sales - Cost", "T230001"))
+        Dim formulaId = CInt(Sql("SELECT FormulaID FROM Formula WHERE EntityID = 23001 AND FormulaName = 'Margin'"))
+        Assert.Equal(1, FormulaService.Update(formulaId, 23001, "Margin %", "(Sales - Cost) / Sales", "T230001"))
+        Dim listed = FormulaService.ListAll("T230001", 23001)
+        Assert.Equal("Margin % (Sales - Cost) / Sales", listed.Select(Function(f) $"{f.FormulaName} {f.Formula}").Single())
+        Assert.Equal("Margin %", FormulaService.SelectFormula(formulaId).Single().FormulaName)
+        Assert.Empty(FormulaService.ListAll("T230002", 23001))
+        Assert.Equal(1, FormulaService.Delete(formulaId))
+        Assert.Empty(FormulaService.ListAll("T230001", 23001))
+    End Sub
+
+    <Fact>
+    Public Sub FormulaNamingAnUnknownColumnDoesNotParse()
+        Dim fields = {New FieldInformation With {.Name = "Sales", .DataType = GetType(Decimal)}}
+        Dim message As String = Nothing
+        Assert.True(EvaluationService.TryParseExpression(fields, "Sales * 2", message))
+        Assert.False(EvaluationService.TryParseExpression(fields, "Sales - Cost", message))
+        Assert.Contains("Cost", message)
+    End Sub
+
+    <Fact>
+    Public Sub FilterGroupIsSavedWithItsNestedConditionsReadBackInOrderAndResavedWithoutOldChildren()
+        Sql("DELETE FROM FilterCondition WHERE FieldName IN ('F230010', 'F230011', 'F230012')")
+        Dim inner As New FilterGroup With {.JoinType = FilterGroupJoinType.Or, .Order = 1}
+        inner.ChildElements.Add(New FilterCondition With {.FieldName = "F230011", .Value = "Bar", .Order = 1})
+        Dim root As New FilterGroup With {.JoinType = FilterGroupJoinType.And}
+        root.ChildElements.Add(New FilterCondition With {.FieldName = "F230010", .Value = "Cafe", .FilterOperator = 2, .Order = 2})
+        root.ChildElements.Add(inner)
+        FilterService.SaveFilterGroup(root)
+        Assert.True(root.FilterGroupId > 0)
+        Dim read = FilterService.GetFilterGroup(root.FilterGroupId, True)
+        Dim children = read.ChildElements
+        Assert.Equal(FilterGroupJoinType.Or, DirectCast(children(0), FilterGroup).JoinType)
+        Assert.Equal("F230011 Bar", DirectCast(children(0), FilterGroup).ChildElements.Cast(Of FilterCondition).Select(Function(c) $"{c.FieldName} {c.Value}").Single())
+        Assert.Equal("F230010 Cafe 2", DirectCast(children(1), FilterCondition).FieldName & " " & DirectCast(children(1), FilterCondition).Value & " " & DirectCast(children(1), FilterCondition).FilterOperator)
+        Dim again As New FilterGroup With {.FilterGroupId = root.FilterGroupId, .JoinType = FilterGroupJoinType.Or}
+        again.ChildElements.Add(New FilterCondition With {.FieldName = "F230012", .Value = "Shop", .Order = 1})
+        FilterService.SaveFilterGroup(again)
+        read = FilterService.GetFilterGroup(root.FilterGroupId, True)
+        Assert.Equal(FilterGroupJoinType.Or, read.JoinType)
+        Assert.Equal("F230012", read.ChildElements.Cast(Of FilterCondition).Single().FieldName)
+        Assert.Equal(0L, Sql("SELECT COUNT(*) FROM FilterCondition WHERE FieldName IN ('F230010', 'F230011')"))
+    End Sub
+
+    <Fact>
+    Public Sub UnknownFilterGroupIsNothing()
+        Assert.Null(FilterService.GetFilterGroup(239999, True))
+    End Sub
+
+End Class
