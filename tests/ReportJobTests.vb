@@ -58,4 +58,24 @@ Public Class ReportJobTests
         Assert.Null(FilterService.GetFilterGroup(239999, True))
     End Sub
 
+    <Fact>
+    Public Sub ReportsAreListedByGroupAndForAUserAtAnEntityOnceTheUsersGroupIsGivenAccess()
+        Sql("DELETE FROM Report WHERE ReportID IN (230020, 230021, 230022); DELETE FROM ReportSecurity WHERE ReportID IN (230020, 230021, 230022);
+             DELETE FROM GroupUser WHERE UserID = 230023; DELETE FROM EntityUser WHERE UserID = 230023;
+             INSERT INTO Report (ReportID, ReportName, ReportGroupID, Audience, Active, CanBeScheduled) VALUES
+               (230020, 'Sales 230020', 230024, 1, TRUE, TRUE), (230021, 'Old 230021', 230024, 1, FALSE, TRUE), (230022, 'Labour 230022', 230024, 1, TRUE, FALSE);
+             INSERT INTO GroupUser (UserID, GroupID) VALUES (230023, 230025); INSERT INTO EntityUser (EntityID, UserID) VALUES (23020, 230023)")
+        Assert.Empty(ReportService.ListReportsByGroup(230024, 1, False, False, 230023).Tables(0).Rows)
+        For Each reportId In {230020L, 230021L, 230022L}
+            Assert.Equal(1, ReportSecurityService.Update(reportId, 230025, 1))
+        Next
+        Dim names = Function(ds As DataSet) String.Join(", ", ds.Tables(0).Rows.Cast(Of DataRow).Select(Function(r) r("ReportName")))
+        Assert.Equal("Labour 230022, Old 230021, Sales 230020", names(ReportService.ListReportsByGroup(230024, 1, False, False, 230023)))
+        Assert.Equal("Sales 230020", names(ReportService.ListReportsByGroup(230024, 1, True, True, 230023)))
+        ReportSecurityService.Update(230022, 230025, 0)
+        Assert.Single(ReportUserService.GetReportsByUserAndEntity(23020, 230023))
+        Assert.Empty(ReportUserService.GetReportsByUserAndEntity(23021, 230023))
+        Assert.Single(ReportSecurityService.GetByReportId(230022))
+    End Sub
+
 End Class

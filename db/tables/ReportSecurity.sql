@@ -1,0 +1,6 @@
+CREATE TABLE IF NOT EXISTS ReportSecurity (
+  ReportID BIGINT NOT NULL,
+  GroupID BIGINT NOT NULL,
+  Active INT NOT NULL DEFAULT 1,
+  PRIMARY KEY (ReportID, GroupID)
+);
