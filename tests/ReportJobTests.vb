@@ -78,4 +78,17 @@ Public Class ReportJobTests
         Assert.Single(ReportSecurityService.GetByReportId(230022))
     End Sub
 
+    <Fact>
+    Public Sub TransferReportListsTheTransfersLinesWithItsStores()
+        Sql("DELETE FROM TransactionTransferDetail WHERE TransactionTransferID = 230030; DELETE FROM TransactionTransfer WHERE TransactionTransferID = 230030;
+             DELETE FROM Item WHERE ItemID IN (230031, 230032);
+             INSERT INTO Item (ItemID, ItemCode, Description, InventoryUnit) VALUES (230031, 'I230031', 'Milk', 'L'), (230032, 'I230032', 'Cups', 'Each');
+             INSERT INTO TransactionTransfer (TransactionTransferID, FromEntityID, ToEntityID, Status, TransferDate, TransferedBy, Comment) VALUES (230030, 23030, 23031, 1, '2026-12-10', 'Ann', 'Short on milk');
+             INSERT INTO TransactionTransferDetail (TransactionTransferID, ItemID, TransferQty, TransferCost, Code, Description) VALUES (230030, 230031, 4, 6, 'I230031', 'Milk'), (230030, 230032, 50, 2.5, 'I230032', 'Cups')")
+        Dim header = Inventory.Transfers.ReportingService.GetTranscationTransferData(230030).First()
+        Assert.Equal("23030 23031 Ann Short on milk 2026-12-10", $"{header.TransferFromEntityID} {header.TransferToEntityID} {header.TransferedBy} {header.Comment} {header.TransferDate:yyyy-MM-dd}")
+        Dim lines = Inventory.Transfers.ReportingService.GetTranscationTransferDetailData(230030)
+        Assert.Equal({"230031 4 6.0000 L", "230032 50 2.5000 Each"}, lines.Select(Function(l) $"{l.ItemID} {l.TransferQty:0.##} {l.TransferCost} {l.BaseUnit}"))
+    End Sub
+
 End Class
