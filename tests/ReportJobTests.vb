@@ -91,4 +91,18 @@ Public Class ReportJobTests
         Assert.Equal({"230031 4 6.0000 L", "230032 50 2.5000 Each"}, lines.Select(Function(l) $"{l.ItemID} {l.TransferQty:0.##} {l.TransferCost} {l.BaseUnit}"))
     End Sub
 
+    <Fact>
+    Public Sub ReportNotesAreStoredAndTheirNotesAndFlagsChanged()
+        Sql("DELETE FROM ReportNotes WHERE ReportID = 230040")
+        Assert.Equal(1, ReportNotesService.Insert(230040, "Weekly sales", "Run on Mondays", True, False, "PDF"))
+        Assert.Equal(1, ReportNotesService.UpdateActiveAndNotes(230040, "Run on Tuesdays", False, True, "Excel"))
+        Dim row = ReportNotesService.GetByReportId(230040)
+        Assert.Equal("Weekly sales Run on Tuesdays 0 1 Excel", $"{row("Title")} {row("Notes")} {row("Active")} {row("SecurityGroupOverride")} {row("DefaultReportFormat")}")
+    End Sub
+
+    <Fact>
+    Public Sub UnknownReportHasNoNotes()
+        Assert.Null(ReportNotesService.GetByReportId(239999))
+    End Sub
+
 End Class

@@ -1,0 +1,8 @@
+CREATE TABLE IF NOT EXISTS ReportNotes (
+  ReportID BIGINT PRIMARY KEY,
+  Title VARCHAR(200) NULL,
+  Notes TEXT NULL,
+  Active INT NOT NULL DEFAULT 1,
+  SecurityGroupOverride INT NOT NULL DEFAULT 0,
+  DefaultReportFormat VARCHAR(50) NULL
+);
