@@ -105,4 +105,14 @@ Public Class ReportJobTests
         Assert.Null(ReportNotesService.GetByReportId(239999))
     End Sub
 
+    <Fact>
+    Public Sub ExportAccessIsGivenToGroupsAndWithdrawn()
+        Sql("DELETE FROM ExportSecurity WHERE ExportID = 230050; DELETE FROM `Group` WHERE GroupID IN (230051, 230052);
+             INSERT INTO `Group` (GroupID, GroupName) VALUES (230051, 'Managers 230051'), (230052, 'Crew 230052')")
+        ExportSecurityService.Update(230050, 230051, 1)
+        ExportSecurityService.Update(230050, 230052, 1)
+        ExportSecurityService.Update(230050, 230052, 0)
+        Assert.Equal({"Managers 230051 1", "Crew 230052 0"}, ExportSecurityService.GetByExportId(230050).Rows.Cast(Of DataRow).Select(Function(r) $"{r("GroupName")} {r("Active")}"))
+    End Sub
+
 End Class
