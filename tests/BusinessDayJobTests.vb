@@ -20,6 +20,8 @@ Public Class BusinessDayJobTests
         Dim service = IoC.Resolve(Of IMxDayService)()
         Assert.Equal(#3/9/2026#, service.GetCalendarDayForTradingTime(11001, #3/10/2026 2:00:00 AM#, Nothing))
         Assert.Equal({110001L, 110002L}, service.GetMXDayListByEntityDateRange(11001, #3/9/2026#, #3/10/2026#).Select(Function(d) d.MXDayID))
+        Assert.Equal(2, MXDayService.UpdateDayTypeByIds("110002,110003", MxDayShiftMarker.MxMarkerType.CloseMarker))
+        Assert.Equal({110001L, 110002L, 110003L}, MXDayService.GetByIdList("110001,110002,110003", Nothing).Select(Function(d) d.MXDayID))
     End Sub
 
     <Fact>
@@ -145,6 +147,9 @@ Public Class BusinessDayJobTests
         Dim periods As New PeriodCloseService(New PeriodCloseConfig())
         Assert.True(periods.IsTimeInPeriodLockedOrClosed(11010, #2/20/2026 10:00:00 AM#))
         Assert.False(periods.IsTimeInPeriodLockedOrClosed(11010, #3/20/2026 10:00:00 AM#))
+        Assert.Equal({"Manager"}, PeriodCloseService.LockPeriod(11010, #3/12/2026#, 1, "month end", "Manager").Select(Function(r) r.LockedBy))
+        Assert.True(periods.IsTimeInPeriodLockedOrClosed(11010, #3/20/2026 10:00:00 AM#))
+        Assert.True(PeriodCloseService.UnlockPeriod(11010, #3/12/2026#))
         Dim standard = ConfigurationEnum.UseStandardPeriodClose
         Sql($"DELETE FROM ConfigurationSetting WHERE ConfigurationEnum = {CInt(standard)}; DELETE FROM ConfigurationSettingValue WHERE ConfigurationSettingID = 110053; DELETE FROM ConfigurationEntityTemplate WHERE ConfigurationTemplateID = 110053;
              INSERT INTO ConfigurationSetting (ConfigurationSettingID, ConfigurationEnum, Value) VALUES (110053, {CInt(standard)}, '0'); INSERT INTO ConfigurationSettingValue (ConfigurationSettingID, ConfigurationTemplateID, Value) VALUES (110053, 110053, '1');

@@ -101,4 +101,56 @@ Public Class SalesItemJobTests
         Assert.Null(service.GetPollingInfo(209999))
     End Sub
 
+    <Fact>
+    Public Sub PosDepartmentAndSalesItemDepartmentAreAddedAndRenamed()
+        Sql("DELETE FROM PosDepartment WHERE PosDepartment LIKE 'POS 2002%'; DELETE FROM SalesItemDept WHERE SalesItemDept LIKE 'SD2002%'")
+        Assert.Equal(1, SalesItemGroupService.PosDepartment_Insert("POS 200200"))
+        Dim id = CLng(SalesItemGroupService.FindItemAnyInPosDepartment("POS 200200").Tables(0).Rows(0)("PosDepartmentID"))
+        Assert.Equal(0, SalesItemGroupService.FindItemInPosDepartment(id, "POS 200200").Tables(0).Rows.Count)
+        Assert.Equal(1, SalesItemGroupService.PosDepartment_Update(id, "POS 200201"))
+        Assert.Contains("POS 200201", SalesItemGroupService.ListAllPosDepartment().Tables(0).Rows.Cast(Of DataRow).Select(Function(r) CStr(r("PosDepartment"))))
+        Assert.Equal(1, CategoryService.InsertSalesItemDept("SD200202", "Bakery"))
+        Assert.Equal("Bakery", Sql("SELECT Description FROM SalesItemDept WHERE SalesItemDept = 'SD200202'"))
+        Assert.True(CategoryService.CheckSalesItemDeptExists("SD200202"))
+    End Sub
+
+    <Fact>
+    Public Sub UnknownSalesItemDepartmentDoesNotExist()
+        Assert.False(CategoryService.CheckSalesItemDeptExists("SD209999"))
+    End Sub
+
+    <Fact>
+    Public Sub ComboIsMadeOfItsItemsPerZoneAndServiceType()
+        Sql("DELETE FROM SalesItemCombo WHERE ComboItemID = 200400; DELETE FROM SalesItem WHERE SalesItemID IN (200401, 200402);
+             INSERT INTO SalesItem (SalesItemID, ItemCode, Description) VALUES (200401, 'SI200401', 'Burger'), (200402, 'SI200402', 'Fries')")
+        Assert.Equal(1, SalesItemComboService.ComboInsert(200400, 200401, 1, 200403, 2))
+        Assert.Equal(1, SalesItemComboService.ComboInsert(200400, 200402, 1, 200403, 2))
+        Assert.Equal(1, SalesItemComboService.ComboInsert(200400, 200402, 1, 200403, 1))
+        Assert.True(SalesItemComboService.CheckExists(200400, 200401, 2, 200403))
+        Assert.Equal({"Burger", "Fries"}, SalesItemComboService.ListBySalesItemIDZoneIDServiceTypeID(200400, 200403, 2).Tables(0).Rows.Cast(Of DataRow).Select(Function(r) r("Description")))
+    End Sub
+
+    <Fact>
+    Public Sub ComboIsRecognisedFromTheSoldPartsOfItsReplaceItem()
+        Dim replaceId = ComboReplaceItemService.InsertComboReplaceItem(New Global.Brinofen.BusinessObjects.ComboReplaceItem With {.PLUToReplace = "P200410", .Description = "Meal 200410", .PolledDataTranslationID = 200411})
+        Assert.True(replaceId > 0)
+        For Each plu In {"P200412", "P200413"}
+            Assert.True(ComboRecognitionService.InsertComboRecognition(New Global.Brinofen.BusinessObjects.ComboRecognition With {.ComboMappingID = replaceId, .ComboPartPLU = plu, .ComboPartDescription = plu, .Quantity = 1}) > 0)
+        Next
+        Assert.Equal({"P200413"}, ComboRecognitionService.GetMatchedComboItems(replaceId, "P200499,P200413").Select(Function(c) c.ComboPartPLU))
+    End Sub
+
+    <Fact>
+    Public Sub RecipeLineIsAddedAndTheRecipeCopiedToAnotherSalesItem()
+        Sql("DELETE FROM SalesItemRecipe WHERE SalesItemID IN (200500, 200501); DELETE FROM SalesItem WHERE SalesItemID = 200500; DELETE FROM EntitySalesItem WHERE SalesItemID = 200500;
+             INSERT INTO SalesItem (SalesItemID, ItemCode, Description, SalesUnitPrice) VALUES (200500, 'SI200500', 'Toastie', 5);
+             INSERT INTO EntitySalesItem (EntityID, SalesItemID, SalesUnitPrice) VALUES (20050, 200500, 5.5)")
+        Dim line = SalesItemRecipeService.RecipeInsert(200500, "Item", 200502, "Cheese").Tables(0).Rows(0)
+        Assert.Equal("Cheese 200502", $"{line("TypeDescription")} {line("TypeID")}")
+        SalesItemRecipeService.RecipeInsert(200500, "Item", 200503, "Bread")
+        Assert.Equal(2, SalesItemRecipeService.CopyRecipeFromAnotherSalesItem(200500, 200501))
+        Assert.Equal("Bread,Cheese", Sql("SELECT GROUP_CONCAT(TypeDescription ORDER BY TypeDescription) FROM SalesItemRecipe WHERE SalesItemID = 200501"))
+        Assert.Equal(5.5D, CDec(ManageRecipesServices.SalesItem_SelectBySalesItem(20050, 200500).Tables(0).Rows(0)("SalesUnitPrice")))
+    End Sub
+
 End Class
