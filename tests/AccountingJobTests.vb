@@ -18,4 +18,21 @@ Public Class AccountingJobTests
         Assert.Equal(Long.MinValue, NumberRangeService.GetAccountsLinkID(NumberRangeService.NumberRangeType.ExternalInvoice, 2199999999L))
     End Sub
 
+    <Fact>
+    Public Sub ExternalInvoiceIsStoredWithTheAccountsLinkOfItsNumbersRange()
+        Sql("DELETE FROM InvoiceReconciliation WHERE EntityID = 21001; DELETE FROM NumberRangeAccountsLink WHERE NumberRangeID = 210002; DELETE FROM NumberRange WHERE NumberRangeID = 210002; " &
+            "INSERT INTO NumberRange (NumberRangeID, NumberRangeTypeID, LowerLimit, UpperLimit) VALUES (210002, 1, '2101000', '2101999'); INSERT INTO NumberRangeAccountsLink (NumberRangeID, AccountsLinkID) VALUES (210002, 210102)")
+        Dim invoice As New Invoice(100D, 10D, 110D) With {.EntityID = 21001, .InvoiceNumber = "2101500", .OrderNumber = "210001", .IsExternal = True, .AccountsLinkID = Long.MinValue, .InvoiceDate = #12/7/2026#, .LineItems = New InvoiceReconciliationDetailList()}
+        Assert.Equal(1, InvoiceService.InsertInvoice(invoice))
+        Assert.Equal(210102L, CLng(Sql("SELECT AccountsLinkID FROM InvoiceReconciliation WHERE EntityID = 21001 AND InvoiceNumber = '2101500'")))
+    End Sub
+
+    <Fact>
+    Public Sub ExternalInvoiceWhoseNumberIsNotANumberGetsNoAccountsLink()
+        Sql("DELETE FROM InvoiceReconciliation WHERE EntityID = 21002")
+        Dim invoice As New Invoice(100D, 10D, 110D) With {.EntityID = 21002, .InvoiceNumber = "INV-A", .OrderNumber = "210002", .IsExternal = True, .AccountsLinkID = Long.MinValue, .InvoiceDate = #12/7/2026#, .LineItems = New InvoiceReconciliationDetailList()}
+        InvoiceService.InsertInvoice(invoice)
+        Assert.Equal(Long.MinValue, invoice.AccountsLinkID)
+    End Sub
+
 End Class
