@@ -35,4 +35,13 @@ Public Class AccountingJobTests
         Assert.Equal(Long.MinValue, invoice.AccountsLinkID)
     End Sub
 
+    <Fact>
+    Public Sub DirectDebitAccountsLinkIsStoredAndListed()
+        Sql("DELETE FROM AccountsLink WHERE BankAccountTitle = 'Acct 21003'")
+        Dim id = AccountsLinkService.InsertAccountsLink("DD", "First Bank", "Ann", "210003", "Fees", "062-000", "21003001", "N", "13", "Acct 21003", "Fees 21003", "210003", "Brinofen", "ACH", "091000019", "First Bank", "1210003", "1210003000", "09100001")
+        Assert.True(id > 0)
+        Dim listed = AccountsLinkService.ListAllAccountsLink().Tables(0).Select("AccountsLinkID = " & id).Single()
+        Assert.Equal({"Acct 21003", "091000019"}, {listed("BankAccountTitle"), listed("ACH_ImmedDest")})
+    End Sub
+
 End Class

@@ -1,0 +1,2 @@
+CREATE PROCEDURE AccountsLink_ListAll()
+SELECT * FROM AccountsLink ORDER BY AccountsLinkID;

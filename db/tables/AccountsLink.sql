@@ -1,0 +1,22 @@
+CREATE TABLE IF NOT EXISTS AccountsLink (
+  AccountsLinkID BIGINT AUTO_INCREMENT PRIMARY KEY,
+  LinkType VARCHAR(50),
+  FinancialInstitution VARCHAR(100),
+  UserName VARCHAR(100),
+  UserID VARCHAR(50),
+  DescriptionType VARCHAR(50),
+  BSBNumber VARCHAR(20),
+  BankAccountNumber VARCHAR(50),
+  IndicatorType VARCHAR(10),
+  TransactionCode VARCHAR(10),
+  BankAccountTitle VARCHAR(100),
+  LodgementReference VARCHAR(50),
+  TraceReference VARCHAR(50),
+  RemitterName VARCHAR(100),
+  DirectDebitSystem VARCHAR(20),
+  ACH_ImmedDest VARCHAR(20),
+  ACH_ImmedDestName VARCHAR(50),
+  ACH_ImmedOrig VARCHAR(20),
+  ACH_CompanyID VARCHAR(20),
+  ACH_ODFI VARCHAR(20)
+);
