@@ -44,4 +44,12 @@ Public Class AccountingJobTests
         Assert.Equal({"Acct 21003", "091000019"}, {listed("BankAccountTitle"), listed("ACH_ImmedDest")})
     End Sub
 
+    <Fact>
+    Public Sub TaxZoneIsStoredForItsExportEntity()
+        Sql("DELETE FROM TaxZone WHERE ExportEntityID = 21004")
+        Dim zone As New BusinessObjects.ExportAndImports.AccountExportTaxMapping With {.ExportEntityID = 21004, .AccSystemID = 210004, .ItemMappingLevel = 1, .ItemMappingID = 210005, .TaxZoneDesc = "Acct zone 21004", .AccountName = "GST", .AccountNumber = "2-1004", .TaxTypeID = 210006, .TaxRate = 0.1D, .TaxMappingTypeID = 1}
+        Assert.Equal(1, Services.ExportAndImports.TaxZoneService.InsertTaxZone(zone))
+        Assert.Equal(1, Services.ExportAndImports.TaxZoneService.CheckTaxZoneExists("Acct zone 21004"))
+    End Sub
+
 End Class

@@ -1,0 +1,2 @@
+CREATE PROCEDURE qryMMSExportData_ListTaxZones()
+SELECT * FROM TaxZone ORDER BY TaxZoneDesc, TaxZoneID;

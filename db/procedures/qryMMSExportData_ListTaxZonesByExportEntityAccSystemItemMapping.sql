@@ -1,0 +1,2 @@
+CREATE PROCEDURE qryMMSExportData_ListTaxZonesByExportEntityAccSystemItemMapping(IN exportEntityID BIGINT, IN accSystemID BIGINT, IN itemMappingLevel VARCHAR(20), IN taxMappingTypeID INT)
+SELECT * FROM TaxZone z WHERE z.ExportEntityID = exportEntityID AND z.AccSystemID = accSystemID AND z.ItemMappingLevel = itemMappingLevel AND z.TaxMappingTypeID = taxMappingTypeID ORDER BY z.TaxZoneDesc, z.TaxZoneID;
