@@ -52,4 +52,14 @@ Public Class AccountingJobTests
         Assert.Equal(1, Services.ExportAndImports.TaxZoneService.CheckTaxZoneExists("Acct zone 21004"))
     End Sub
 
+    <Fact>
+    Public Sub FeeTotalsOfAMonthAreSummedPerEntityAndMovedToAnotherDirectDebitBatch()
+        Sql("DELETE FROM TransactionFeeTotal WHERE EntityID = 21005; INSERT INTO TransactionFeeTotal (TransactionFeeTotalID, EntityID, FiscalYear, CalendarMonth, TransactionDate, FeeTotal, TransactionDirectDebitTotalID) VALUES " &
+            "(210020, 21005, '2190', '12', '2190-12-07', 50, 210030), (210021, 21005, '2190', '12', '2190-12-14', 30, 210030), (210022, 21005, '2190', '11', '2190-11-30', 99, 210030)")
+        Dim month = TransactionFeeTotalService.GetRemittByFYMonth("2190", "12").Tables(0).Select("EntityID = 21005").Single()
+        Assert.Equal(80D, CDec(month("FeeTotal")))
+        Assert.Equal(1, TransactionFeeTotalService.ReprocessDirectDebit(210021, 210031))
+        Assert.Equal(210031L, CLng(Sql("SELECT TransactionDirectDebitTotalID FROM TransactionFeeTotal WHERE TransactionFeeTotalID = 210021")))
+    End Sub
+
 End Class

@@ -1,0 +1,2 @@
+CREATE PROCEDURE qryRENVATECTransactionFeeDetail_ReprocessDirectDebit(IN transactionFeeDetailID BIGINT, IN directDebitTotalID BIGINT)
+UPDATE TransactionFeeDetail d SET d.TransactionDirectDebitTotalID = directDebitTotalID WHERE d.TransactionFeeDetailID = transactionFeeDetailID;

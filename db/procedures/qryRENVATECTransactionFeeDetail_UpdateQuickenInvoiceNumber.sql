@@ -1,0 +1,2 @@
+CREATE PROCEDURE qryRENVATECTransactionFeeDetail_UpdateQuickenInvoiceNumber(IN transactionFeeDetailID BIGINT, IN quickenInvoiceNumber BIGINT)
+UPDATE TransactionFeeDetail d SET d.QuickenInvoiceNumber = quickenInvoiceNumber WHERE d.TransactionFeeDetailID = transactionFeeDetailID;

@@ -1,0 +1,11 @@
+CREATE TABLE IF NOT EXISTS TransactionFeeTotal (
+  TransactionFeeTotalID BIGINT AUTO_INCREMENT PRIMARY KEY,
+  EntityID BIGINT NOT NULL,
+  FiscalYear VARCHAR(10),
+  CalendarMonth VARCHAR(10),
+  TransactionDate DATETIME,
+  FeeNetTotal DECIMAL(19,4) NOT NULL DEFAULT 0,
+  FeeTax DECIMAL(19,4) NOT NULL DEFAULT 0,
+  FeeTotal DECIMAL(19,4) NOT NULL DEFAULT 0,
+  TransactionDirectDebitTotalID BIGINT
+);
