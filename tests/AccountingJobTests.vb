@@ -62,4 +62,19 @@ Public Class AccountingJobTests
         Assert.Equal(210031L, CLng(Sql("SELECT TransactionDirectDebitTotalID FROM TransactionFeeTotal WHERE TransactionFeeTotalID = 210021")))
     End Sub
 
+    <Fact>
+    Public Sub AchFileOfADirectDebitBatchHasTheHeaderOfItsAccountsLinkAndItsApprovedDebits()
+        Sql("DELETE FROM TransactionDirectDebitDetail WHERE EntityID IN (21007, 21008); DELETE FROM TransactionDirectDebitTotal WHERE AccountsLinkID = 210040; DELETE FROM AccountsLink WHERE AccountsLinkID = 210040; " &
+            "INSERT INTO AccountsLink (AccountsLinkID, ACH_ImmedDest, ACH_ImmedOrig, ACH_ImmedDestName, RemitterName, ACH_ODFI) VALUES (210040, '091000019', '1210040000', 'FIRST BANK', 'BRINOFEN', '09100001')")
+        Dim batchID = TransactionDirectDebitTotalService.Insert(210040, #12/14/2026#)
+        Sql("INSERT INTO TransactionDirectDebitDetail (TransactionDirectDebitTotalID, EntityID, TransactionCode, BSBNumber, BankAccountNumber, BankAccountTitle, Amount, Approved, Void) VALUES " &
+            "(" & batchID & ", 21007, '27', '021000021', '21007001', 'STORE 21007', 125.5, 1, 0), (" & batchID & ", 21008, '27', '021000021', '21008001', 'STORE 21008', 80, 1, 1)")
+        Dim header = CStr(TransactionDirectDebitTotalService.ACHDirectDebit_FileHeaderRecord(batchID).Tables(0).Rows(0)("Record"))
+        Assert.Equal(94, header.Length)
+        Assert.Equal({"101", " 091000019", "1210040000", "261214", "FIRST BANK"}, {header.Substring(0, 3), header.Substring(3, 10), header.Substring(13, 10), header.Substring(23, 6), header.Substring(40, 23).Trim()})
+        Assert.Equal(21007L, CLng(TransactionDirectDebitDetailService.ListForFileOutput(batchID).Tables(0).Rows.Cast(Of DataRow)().Single()("EntityID")))
+        Dim detail = CStr(TransactionDirectDebitTotalService.ACHDirectDebit_PPDRecords(batchID).Tables(0).Rows.Cast(Of DataRow)().Single()("Record"))
+        Assert.Equal({"627", "021000021", "21007001", "0000012550", "STORE 21007"}, {detail.Substring(0, 3), detail.Substring(3, 9), detail.Substring(12, 17).Trim(), detail.Substring(29, 10), detail.Substring(54, 22).Trim()})
+    End Sub
+
 End Class

@@ -1,0 +1,6 @@
+CREATE TABLE IF NOT EXISTS TransactionDirectDebitTotal (
+  TransactionDirectDebitTotalID BIGINT AUTO_INCREMENT PRIMARY KEY,
+  AccountsLinkID BIGINT NOT NULL,
+  DirectDebitDate DATETIME NOT NULL,
+  Processed BOOLEAN NOT NULL DEFAULT 0
+);
