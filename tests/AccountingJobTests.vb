@@ -77,4 +77,13 @@ Public Class AccountingJobTests
         Assert.Equal({"627", "021000021", "21007001", "0000012550", "STORE 21007"}, {detail.Substring(0, 3), detail.Substring(3, 9), detail.Substring(12, 17).Trim(), detail.Substring(29, 10), detail.Substring(54, 22).Trim()})
     End Sub
 
+    <Fact>
+    Public Sub HeadOfficeBillingOfAPeriodTotalsEachEntitysFees()
+        Sql("DELETE FROM TransactionHOBilling WHERE FiscalYear = '2191'; DELETE FROM TransactionFeeTotal WHERE EntityID = 21009; INSERT INTO TransactionFeeTotal (TransactionFeeTotalID, EntityID, FiscalYear, TransactionDate, FeeTotal) VALUES " &
+            "(210050, 21009, '2191', '2191-01-07', 40), (210051, 21009, '2191', '2191-01-14', 25), (210052, 21009, '2191', '2191-02-04', 99)")
+        Assert.Equal(1, TransactionHOBillingService.Insert("2191", #1/1/2191#, #1/31/2191#, 1))
+        Dim billed = TransactionHOBillingService.ListByFiscalYearPeriodNo_New("2191", 1).Tables(0).Rows.Cast(Of DataRow)().Single()
+        Assert.Equal({21009D, 65D}, {CDec(billed("EntityID")), CDec(billed("FeeTotal"))})
+    End Sub
+
 End Class

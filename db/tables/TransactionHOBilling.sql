@@ -1,0 +1,10 @@
+CREATE TABLE IF NOT EXISTS TransactionHOBilling (
+  TransactionHOBillingID BIGINT AUTO_INCREMENT PRIMARY KEY,
+  EntityID BIGINT NOT NULL,
+  FiscalYear VARCHAR(10),
+  PeriodNo INT NOT NULL,
+  StartDate DATETIME,
+  EndDate DATETIME,
+  FeeTotal DECIMAL(19,4) NOT NULL DEFAULT 0,
+  InvoiceStatus INT NOT NULL DEFAULT 0
+);
