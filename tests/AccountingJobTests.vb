@@ -1,0 +1,89 @@
+Imports Brinofen.BusinessObjects
+Imports Brinofen.Common
+Imports Brinofen.Data
+
+' Jobs of the accounting, billing and fee services; seeded rows use entities 21000-21999 and keys 210000-219999.
+Public Class AccountingJobTests
+
+    <Fact>
+    Public Sub NumberRangeLinkedToAnAccountsLinkFindsItForANumberInTheRange()
+        Sql("DELETE FROM NumberRangeAccountsLink WHERE NumberRangeID = 210001; DELETE FROM NumberRange WHERE NumberRangeID = 210001")
+        NumberRangeService.InsertNumberRange(New NumberRange With {.NumberRangeID = 210001, .NumberRangeTypeID = NumberRangeService.NumberRangeType.ExternalInvoice, .Description = "Acct invoices", .LowerLimit = "2100000", .UpperLimit = "2100999"})
+        NumberRangeService.InsertNumberRangeAccountsLink(New NumberRangeAccountsLink With {.NumberRangeID = 210001, .AccountsLinkID = 210101})
+        Assert.Equal(210101L, NumberRangeService.GetAccountsLinkID(NumberRangeService.NumberRangeType.ExternalInvoice, 2100500))
+    End Sub
+
+    <Fact>
+    Public Sub NumberOutsideEveryRangeHasNoAccountsLink()
+        Assert.Equal(Long.MinValue, NumberRangeService.GetAccountsLinkID(NumberRangeService.NumberRangeType.ExternalInvoice, 2199999999L))
+    End Sub
+
+    <Fact>
+    Public Sub ExternalInvoiceIsStoredWithTheAccountsLinkOfItsNumbersRange()
+        Sql("DELETE FROM InvoiceReconciliation WHERE EntityID = 21001; DELETE FROM NumberRangeAccountsLink WHERE NumberRangeID = 210002; DELETE FROM NumberRange WHERE NumberRangeID = 210002; " &
+            "INSERT INTO NumberRange (NumberRangeID, NumberRangeTypeID, LowerLimit, UpperLimit) VALUES (210002, 1, '2101000', '2101999'); INSERT INTO NumberRangeAccountsLink (NumberRangeID, AccountsLinkID) VALUES (210002, 210102)")
+        Dim invoice As New Invoice(100D, 10D, 110D) With {.EntityID = 21001, .InvoiceNumber = "2101500", .OrderNumber = "210001", .IsExternal = True, .AccountsLinkID = Long.MinValue, .InvoiceDate = #12/7/2026#, .LineItems = New InvoiceReconciliationDetailList()}
+        Assert.Equal(1, InvoiceService.InsertInvoice(invoice))
+        Assert.Equal(210102L, CLng(Sql("SELECT AccountsLinkID FROM InvoiceReconciliation WHERE EntityID = 21001 AND InvoiceNumber = '2101500'")))
+    End Sub
+
+    <Fact>
+    Public Sub ExternalInvoiceWhoseNumberIsNotANumberGetsNoAccountsLink()
+        Sql("DELETE FROM InvoiceReconciliation WHERE EntityID = 21002")
+        Dim invoice As New Invoice(100D, 10D, 110D) With {.EntityID = 21002, .InvoiceNumber = "INV-A", .OrderNumber = "210002", .IsExternal = True, .AccountsLinkID = Long.MinValue, .InvoiceDate = #12/7/2026#, .LineItems = New InvoiceReconciliationDetailList()}
+        InvoiceService.InsertInvoice(invoice)
+        Assert.Equal(Long.MinValue, invoice.AccountsLinkID)
+    End Sub
+
+    <Fact>
+    Public Sub DirectDebitAccountsLinkIsStoredAndListed()
+        Sql("DELETE FROM AccountsLink WHERE BankAccountTitle = 'Acct 21003'")
+        Dim id = AccountsLinkService.InsertAccountsLink("DD", "First Bank", "Ann", "210003", "Fees", "062-000", "21003001", "N", "13", "Acct 21003", "Fees 21003", "210003", "Brinofen", "ACH", "091000019", "First Bank", "1210003", "1210003000", "09100001")
+        Assert.True(id > 0)
+        Dim listed = AccountsLinkService.ListAllAccountsLink().Tables(0).Select("AccountsLinkID = " & id).Single()
+        Assert.Equal({"Acct 21003", "091000019"}, {listed("BankAccountTitle"), listed("ACH_ImmedDest")})
+    End Sub
+
+    <Fact>
+    Public Sub TaxZoneIsStoredForItsExportEntity()
+        Sql("DELETE FROM TaxZone WHERE ExportEntityID = 21004")
+        Dim zone As New BusinessObjects.ExportAndImports.AccountExportTaxMapping With {.ExportEntityID = 21004, .AccSystemID = 210004, .ItemMappingLevel = 1, .ItemMappingID = 210005, .TaxZoneDesc = "Acct zone 21004", .AccountName = "GST", .AccountNumber = "2-1004", .TaxTypeID = 210006, .TaxRate = 0.1D, .TaxMappingTypeID = 1}
+        Assert.Equal(1, Services.ExportAndImports.TaxZoneService.InsertTaxZone(zone))
+        Assert.Equal(1, Services.ExportAndImports.TaxZoneService.CheckTaxZoneExists("Acct zone 21004"))
+    End Sub
+
+    <Fact>
+    Public Sub FeeTotalsOfAMonthAreSummedPerEntityAndMovedToAnotherDirectDebitBatch()
+        Sql("DELETE FROM TransactionFeeTotal WHERE EntityID = 21005; INSERT INTO TransactionFeeTotal (TransactionFeeTotalID, EntityID, FiscalYear, CalendarMonth, TransactionDate, FeeTotal, TransactionDirectDebitTotalID) VALUES " &
+            "(210020, 21005, '2190', '12', '2190-12-07', 50, 210030), (210021, 21005, '2190', '12', '2190-12-14', 30, 210030), (210022, 21005, '2190', '11', '2190-11-30', 99, 210030)")
+        Dim month = TransactionFeeTotalService.GetRemittByFYMonth("2190", "12").Tables(0).Select("EntityID = 21005").Single()
+        Assert.Equal(80D, CDec(month("FeeTotal")))
+        Assert.Equal(1, TransactionFeeTotalService.ReprocessDirectDebit(210021, 210031))
+        Assert.Equal(210031L, CLng(Sql("SELECT TransactionDirectDebitTotalID FROM TransactionFeeTotal WHERE TransactionFeeTotalID = 210021")))
+    End Sub
+
+    <Fact>
+    Public Sub AchFileOfADirectDebitBatchHasTheHeaderOfItsAccountsLinkAndItsApprovedDebits()
+        Sql("DELETE FROM TransactionDirectDebitDetail WHERE EntityID IN (21007, 21008); DELETE FROM TransactionDirectDebitTotal WHERE AccountsLinkID = 210040; DELETE FROM AccountsLink WHERE AccountsLinkID = 210040; " &
+            "INSERT INTO AccountsLink (AccountsLinkID, ACH_ImmedDest, ACH_ImmedOrig, ACH_ImmedDestName, RemitterName, ACH_ODFI) VALUES (210040, '091000019', '1210040000', 'FIRST BANK', 'BRINOFEN', '09100001')")
+        Dim batchID = TransactionDirectDebitTotalService.Insert(210040, #12/14/2026#)
+        Sql("INSERT INTO TransactionDirectDebitDetail (TransactionDirectDebitTotalID, EntityID, TransactionCode, BSBNumber, BankAccountNumber, BankAccountTitle, Amount, Approved, Void) VALUES " &
+            "(" & batchID & ", 21007, '27', '021000021', '21007001', 'STORE 21007', 125.5, 1, 0), (" & batchID & ", 21008, '27', '021000021', '21008001', 'STORE 21008', 80, 1, 1)")
+        Dim header = CStr(TransactionDirectDebitTotalService.ACHDirectDebit_FileHeaderRecord(batchID).Tables(0).Rows(0)("Record"))
+        Assert.Equal(94, header.Length)
+        Assert.Equal({"101", " 091000019", "1210040000", "261214", "FIRST BANK"}, {header.Substring(0, 3), header.Substring(3, 10), header.Substring(13, 10), header.Substring(23, 6), header.Substring(40, 23).Trim()})
+        Assert.Equal(21007L, CLng(TransactionDirectDebitDetailService.ListForFileOutput(batchID).Tables(0).Rows.Cast(Of DataRow)().Single()("EntityID")))
+        Dim detail = CStr(TransactionDirectDebitTotalService.ACHDirectDebit_PPDRecords(batchID).Tables(0).Rows.Cast(Of DataRow)().Single()("Record"))
+        Assert.Equal({"627", "021000021", "21007001", "0000012550", "STORE 21007"}, {detail.Substring(0, 3), detail.Substring(3, 9), detail.Substring(12, 17).Trim(), detail.Substring(29, 10), detail.Substring(54, 22).Trim()})
+    End Sub
+
+    <Fact>
+    Public Sub HeadOfficeBillingOfAPeriodTotalsEachEntitysFees()
+        Sql("DELETE FROM TransactionHOBilling WHERE FiscalYear = '2191'; DELETE FROM TransactionFeeTotal WHERE EntityID = 21009; INSERT INTO TransactionFeeTotal (TransactionFeeTotalID, EntityID, FiscalYear, TransactionDate, FeeTotal) VALUES " &
+            "(210050, 21009, '2191', '2191-01-07', 40), (210051, 21009, '2191', '2191-01-14', 25), (210052, 21009, '2191', '2191-02-04', 99)")
+        Assert.Equal(1, TransactionHOBillingService.Insert("2191", #1/1/2191#, #1/31/2191#, 1))
+        Dim billed = TransactionHOBillingService.ListByFiscalYearPeriodNo_New("2191", 1).Tables(0).Rows.Cast(Of DataRow)().Single()
+        Assert.Equal({21009D, 65D}, {CDec(billed("EntityID")), CDec(billed("FeeTotal"))})
+    End Sub
+
+End Class
