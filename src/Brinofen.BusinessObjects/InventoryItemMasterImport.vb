@@ -45,7 +45,7 @@ Namespace Global.Brinofen.BusinessObjects
         Public Property BrandID As Long?
         Public Property IsSuggestedItem As String
         Public Property Status As String
-        Public Property InsertMissingProductCostClassifications As String
+        Public Property InsertMissingProductCostClassifications As Boolean
         Public Property ProductCostClassificationDescription As String
         Public Property InventoryUnitSame As Boolean
         Public Property ItemID As Long?

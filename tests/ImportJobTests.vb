@@ -1,0 +1,98 @@
+Imports Brinofen.BusinessObjects
+Imports Brinofen.Data
+
+' Import types as the task server runs them (see FileImportJobTests): the test writes the file, ImportService
+' picks it up and DataImportClassSet maps, validates and imports each record. Seeded rows use entity ids
+' 24000-24999, other ids 240000-249999.
+Public Class ImportJobTests
+    Implements MMS.Utilities.ITaskController
+
+    Private Function RunTask(ByVal importType As ImportService.ImportType, ByVal fileText As String, Optional ByVal fileName As String = "import.csv") As String
+        Dim folder = IO.Path.Combine(IO.Path.GetTempPath(), "import-" & Guid.NewGuid().ToString("N"))
+        IO.Directory.CreateDirectory(folder)
+        IO.File.WriteAllText(IO.Path.Combine(folder, fileName), fileText)
+        Dim task As New DataImportTask With {.TaskNameId = 240000, .TaskName = "Import 240000", .ImportType = importType,
+            .AuditLogLevel = ImportService.ImportLoggingLevel.Basic, .SourceFolder = folder, .SourceFileName = fileName, .DelimitedDelimiter = ",", .DelimitedIncludesHeader = True,
+            .ImportSourceType = If(fileName.EndsWith(".xml"), ImportService.ImportSourceType.Xml, ImportService.ImportSourceType.Delimited)}
+        Return String.Join(vbLf, New ImportService(task, Nothing, Me).ExecuteDataImport().ListOfStringReference)
+    End Function
+
+    <Fact>
+    Public Sub InventoryItemGroupFileAddsTheGroup()
+        Sql("DELETE FROM ItemGroup WHERE ItemGroup = 'IG240000'")
+        RunTask(ImportService.ImportType.InventoryItemGroup, "ItemGroupCode,Description" & vbLf & "IG240000,Dry goods" & vbLf)
+        Assert.Equal("Dry goods", Sql("SELECT GROUP_CONCAT(Description) FROM ItemGroup WHERE ItemGroup = 'IG240000'"))
+    End Sub
+
+    <Fact>
+    Public Sub InventoryItemSubGroupFileAddsTheSubGroupUnderItsGroup()
+        Sql("DELETE FROM ItemSubGroup WHERE ItemSubGroup = 'SG240010'; DELETE FROM ItemGroup WHERE ItemGroupID = 240010; INSERT INTO ItemGroup (ItemGroupID, ItemGroup, Description) VALUES (240010, 'IG240010', 'Frozen')")
+        RunTask(ImportService.ImportType.InventoryItemSubGroup, "ItemSubGroupCode,Description,ItemGroupCode" & vbLf & "SG240010,Ice cream,IG240010" & vbLf)
+        Assert.Equal("Ice cream", Sql("SELECT GROUP_CONCAT(Description) FROM ItemSubGroup WHERE ItemSubGroup = 'SG240010'"))
+    End Sub
+
+    <Fact>
+    Public Sub SalesItemGroupFileAddsTheGroup()
+        Sql("DELETE FROM SalesItemGroup WHERE SalesItemGroup = 'SIG240020'")
+        RunTask(ImportService.ImportType.SalesItemGroup, "SalesItemGroupCode,Description" & vbLf & "SIG240020,Cafe" & vbLf)
+        Assert.Equal("Cafe", Sql("SELECT GROUP_CONCAT(Description) FROM SalesItemGroup WHERE SalesItemGroup = 'SIG240020'"))
+    End Sub
+
+    <Fact>
+    Public Sub SalesItemCategoryFileAddsTheCategoryUnderItsDepartment()
+        Sql("DELETE FROM ItemSalesCategory WHERE ItemSalesCategory = 'SIC240030'; DELETE FROM SalesItemDept WHERE SalesItemDeptID = 240030; INSERT INTO SalesItemDept (SalesItemDeptID, SalesItemDept, SortCode) VALUES (240030, 'D240030', 1)")
+        RunTask(ImportService.ImportType.SalesItemCategory, "SalesItemCategoryCode,Description,SalesItemDeptCode,PosDepartmentCode,SortCode,Status" & vbLf & "SIC240030,Hot drinks,D240030,P30,4,A" & vbLf)
+        Assert.Equal("Hot drinks 240030 P30 4 1", Sql("SELECT GROUP_CONCAT(Description, ' ', SalesItemDeptID, ' ', PosDepartmentCode, ' ', SortCode, ' ', Status) FROM ItemSalesCategory WHERE ItemSalesCategory = 'SIC240030'"))
+    End Sub
+
+    <Fact>
+    Public Sub UnitsOfMeasureFileAddsBothUnitsAndTheirConversion()
+        Sql("DELETE FROM Unit WHERE sFromUnit_cd = 'C240040'; DELETE FROM UnitOfMeasure WHERE UomName IN ('C240040', 'E240040')")
+        RunTask(ImportService.ImportType.UnitsofMeasure, "FromUnitName,FromUnitDescription,ToUnitName,ToUnitDescription,ConversionRate" & vbLf & "C240040,Case,E240040,Each,12" & vbLf)
+        Assert.Equal(12D, CDec(UnitService.GetByFromTo("C240040", "E240040", Nothing)("fConversionRate")))
+    End Sub
+
+    <Fact>
+    Public Sub BusinessCalendarFileAddsTheWeeksDaysAndItsYear()
+        Sql("DELETE FROM BusinessCalendarDay WHERE sFiscalYear = '2440'; DELETE FROM BusinessCalendarYear WHERE sFiscalYear = '2440'")
+        RunTask(ImportService.ImportType.BusinessCalendar, "FiscalYear,QuarterNo,MonthPeriodNo,MonthPeriodName,WeekPeriodNo,WeekPeriodName,WeekStartDate,WeekEndDate,Sequence" & vbLf & "2440,1,1,Jan,1,Week 1,2026-01-05,2026-01-11,1" & vbLf)
+        Assert.Equal("7 2026-01-05", Sql("SELECT CONCAT(COUNT(*), ' ', DATE_FORMAT(MIN(CalendarDay), '%Y-%m-%d')) FROM BusinessCalendarDay WHERE sFiscalYear = '2440'"))
+    End Sub
+
+    <Fact>
+    Public Sub StoreCalendarFileAddsTheCalendarAndItsPeriod()
+        RunTask(ImportService.ImportType.StoreCalendar, "Calendar,FiscalYear,WeekPeriodNo,WeekStartDate,WeekEndDate,WeekPeriodName,QuarterNo,MonthPeriodName,MonthPeriodNo,Sequence" & vbLf & "Cal 240050,FY2405,1,2026-01-05,2026-01-11,Week 1,1,Jan,1,1" & vbLf)
+        Assert.Equal(1L, Sql("SELECT COUNT(*) FROM Calendar WHERE Calendar = 'Cal 240050'"))
+    End Sub
+
+    <Fact>
+    Public Sub EntityItemActivationFileSetsTheStoresMinLevelAndAverageCost()
+        Sql("REPLACE INTO Entity (EntityID, StoreNumber) VALUES (24000, 'S24000'); REPLACE INTO Item (ItemID, ItemCode, InventoryUnit) VALUES (240060, 'II240060', 'EA'); DELETE FROM EntityItem WHERE EntityID = 24000; DELETE FROM ItemQty WHERE EntityID = 24000; " &
+            "INSERT INTO EntityItem (EntityID, ItemID, InventoryUnit) VALUES (24000, 240060, 'EA'); INSERT INTO ItemQty (EntityID, ItemID) VALUES (24000, 240060)")
+        RunTask(ImportService.ImportType.EntityItemActivation, "StoreNumber,ItemCode,ActivationDate,OnHandQuantity,AverageCost,MinLevel" & vbLf & "S24000,II240060,,,2.75,4" & vbLf)
+        Assert.Equal("4 2.7500", Sql("SELECT CONCAT(q.MinLevel_qty, ' ', e.AverageCost) FROM EntityItem e JOIN ItemQty q ON q.EntityID = e.EntityID AND q.ItemID = e.ItemID WHERE e.EntityID = 24000 AND e.ItemID = 240060"))
+    End Sub
+
+    <Fact>
+    Public Sub FullyCostedLabourFileStoresTheDaysCostOfTheEmployeesJob()
+        Sql("REPLACE INTO Entity (EntityID, StoreNumber) VALUES (24001, 'S24001'); REPLACE INTO Users (UserID, UserName, EntityID, EmployeeID, EmployeeNumber) VALUES (240070, 'ij240070', 24001, 240070, 'E240070'); " &
+            "REPLACE INTO Job (JobID, Name) VALUES (240070, 'Grill 240070'); DELETE FROM LabourPay WHERE EntityID = 24001")
+        RunTask(ImportService.ImportType.FullyCostedLabour, "StoreNumber,TradingDay,EmployeeNumber,Job,ActualCost" & vbLf & "S24001,2026-12-14,E240070,Grill 240070,88.50" & vbLf)
+        Assert.Equal("240070 240070 88.5000", Sql("SELECT GROUP_CONCAT(EmployeeID, ' ', JobID, ' ', ActualCost) FROM LabourPay WHERE EntityID = 24001"))
+    End Sub
+
+    <Fact>
+    Public Sub EntityItemFileAddsTheItemAtTheStore()
+        Sql("REPLACE INTO Entity (EntityID, StoreNumber) VALUES (24002, 'S24002'); REPLACE INTO Item (ItemID, ItemCode, InventoryUnit) VALUES (240090, 'II240090', 'EA'); DELETE FROM EntityItem WHERE EntityID = 24002")
+        RunTask(ImportService.ImportType.EntityItem, "StoreNumber,ItemCode,Status,MinLevel,MaxLevel" & vbLf & "S24002,II240090,A,2,9" & vbLf)
+        Assert.Equal("2 9", Sql("SELECT GROUP_CONCAT(MinLevel_qty, ' ', MaxLevel_qty) FROM EntityItem WHERE EntityID = 24002 AND ItemID = 240090"))
+    End Sub
+
+    Public Sub SetStatusMsg(ByVal message As String) Implements RENVATEC.Utilities.ITaskController.SetStatusMsg
+    End Sub
+
+    Public Function IsCancelled() As Boolean Implements RENVATEC.Utilities.ITaskController.IsCancelled
+        Return False
+    End Function
+
+End Class
