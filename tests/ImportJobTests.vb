@@ -88,6 +88,31 @@ Public Class ImportJobTests
         Assert.Equal("2 9", Sql("SELECT GROUP_CONCAT(MinLevel_qty, ' ', MaxLevel_qty) FROM EntityItem WHERE EntityID = 24002 AND ItemID = 240090"))
     End Sub
 
+    <Fact>
+    Public Sub SourceSystemAndItsStoreMappingAreAddedAndListed()
+        Sql("DELETE FROM ImportMapSourceEntity WHERE ImportMapSourceID = 240100; DELETE FROM ImportMapSourceSystem WHERE ImportMapSourceID = 240100")
+        ImportMapSourceService.InsertImportMapSourceSystem(New ImportMapSourceSystem With {.ImportMapSourceID = 240100, .SourceSystemName = "POS 240100"})
+        ImportMapSourceEntityService.Insert(New ImportMapSourceEntity With {.ImportMapSourceID = 240100, .ImportEntityID = 240101, .SourceStoreNumber = "P-77", .EntityID = 24003})
+        Assert.True(ImportMapSourceService.CheckImportMapSourceSystemExists("POS 240100"))
+        Dim mapped = ImportMapSourceEntityService.ListBySourceIDImportEntityID(240100, 240101)
+        Assert.Equal("P-77 24003", String.Join(",", mapped.Select(Function(m) m.SourceStoreNumber & " " & m.EntityID)))
+    End Sub
+
+    <Fact>
+    Public Sub UploadedRowsWithAnUnknownStoreABadDateOrARepeatAreFound()
+        Sql("REPLACE INTO Entity (EntityID, StoreNumber) VALUES (24004, 'S24004')")
+        Dim table As New DataTable
+        table.Columns.Add("Store") : table.Columns.Add("WeekEnding") : table.Columns.Add("Amount")
+        table.Rows.Add("S24004", "2026/12/13", "10.50")
+        table.Rows.Add("S24999X", "13-12-2026", "11")
+        table.Rows.Add("S24004", "2026/12/13", "10.50")
+        Assert.Equal("S24999X", String.Join(",", DataUploadService.GetInvalidStoreNumbers(table)))
+        Assert.True(DataUploadService.CheckIsValidDate(table.Rows(0), 1, 1))
+        Assert.False(DataUploadService.CheckIsValidDate(table.Rows(1), 1, 2))
+        Assert.False(DataUploadService.CheckIsNotDuplicate(table, table.Rows(2), 3))
+        Assert.True(DataUploadService.CheckIsNotDuplicate(table, table.Rows(1), 2))
+    End Sub
+
     Public Sub SetStatusMsg(ByVal message As String) Implements RENVATEC.Utilities.ITaskController.SetStatusMsg
     End Sub
 

@@ -1,0 +1,4 @@
+CREATE TABLE IF NOT EXISTS ImportMapSourceSystem (
+  ImportMapSourceID BIGINT NOT NULL PRIMARY KEY,
+  SourceSystemName VARCHAR(100) NOT NULL
+);
