@@ -80,4 +80,77 @@ Public Class SalesItemJobTests
         Assert.Equal({#12/20/2026#}, EntitySalesItemUpdateService.ListExceptStatusByDateRange(20001, #12/1/2026#, #12/31/2026#, UpdateStatus.Send).Select(Function(u) u.ApplyDate))
     End Sub
 
+    <Fact>
+    Public Sub NewSalesItemReachesEveryStoreAndOneStoresPricesAreClonedToAnother()
+        Sql("REPLACE INTO Entity (EntityID) VALUES (20010), (20011); DELETE FROM EntitySalesItem WHERE SalesItemID = 200060; DELETE FROM SalesItem WHERE SalesItemID = 200060;
+             INSERT INTO SalesItem (SalesItemID, ItemCode, Description, SalesUnitPrice, SalesUnitCost) VALUES (200060, 'SI200060', 'Scone', 3.5, 1.2)")
+        EntitySalesItemService.InsertBySalesItem(200060)
+        Assert.Equal("3.5000 3.5000", Sql("SELECT GROUP_CONCAT(SalesUnitPrice ORDER BY EntityID SEPARATOR ' ') FROM EntitySalesItem WHERE SalesItemID = 200060 AND EntityID IN (20010, 20011)"))
+        Sql("UPDATE EntitySalesItem SET SalesUnitPrice = 3.9, POSDepartmentID = 200061 WHERE EntityID = 20010 AND SalesItemID = 200060")
+        Assert.True(EntitySalesItemService.ClonePOSDepartmentIDandSalesPrice(20010, 20011) >= 1)
+        Assert.Equal("3.9000 200061", Sql("SELECT CONCAT(SalesUnitPrice, ' ', POSDepartmentID) FROM EntitySalesItem WHERE EntityID = 20011 AND SalesItemID = 200060"))
+    End Sub
+
+    <Fact>
+    Public Sub SalesItemIsReadWithItsPollingInfo()
+        Sql("DELETE FROM SalesItem WHERE SalesItemID = 200070; INSERT INTO SalesItem (SalesItemID, ItemCode, Description, SalesUnit, SalesUnitAmount, InventoryLinkID) VALUES (200070, 'SI200070', 'Cola', 'can', 0.33, 200071)")
+        Dim service As New SalesItemServiceWrapper(Nothing)
+        Assert.Equal("SI200070", service.GetBySalesItemID(200070).ItemCode)
+        Dim info = service.GetPollingInfo(200070)
+        Assert.Equal("Cola can 0.33 200071", $"{info.Description} {info.SalesUnit} {info.SalesUnitAmount:0.##} {info.InventoryLinkID}")
+        Assert.Null(service.GetPollingInfo(209999))
+    End Sub
+
+    <Fact>
+    Public Sub PosDepartmentAndSalesItemDepartmentAreAddedAndRenamed()
+        Sql("DELETE FROM PosDepartment WHERE PosDepartment LIKE 'POS 2002%'; DELETE FROM SalesItemDept WHERE SalesItemDept LIKE 'SD2002%'")
+        Assert.Equal(1, SalesItemGroupService.PosDepartment_Insert("POS 200200"))
+        Dim id = CLng(SalesItemGroupService.FindItemAnyInPosDepartment("POS 200200").Tables(0).Rows(0)("PosDepartmentID"))
+        Assert.Equal(0, SalesItemGroupService.FindItemInPosDepartment(id, "POS 200200").Tables(0).Rows.Count)
+        Assert.Equal(1, SalesItemGroupService.PosDepartment_Update(id, "POS 200201"))
+        Assert.Contains("POS 200201", SalesItemGroupService.ListAllPosDepartment().Tables(0).Rows.Cast(Of DataRow).Select(Function(r) CStr(r("PosDepartment"))))
+        Assert.Equal(1, CategoryService.InsertSalesItemDept("SD200202", "Bakery"))
+        Assert.Equal("Bakery", Sql("SELECT Description FROM SalesItemDept WHERE SalesItemDept = 'SD200202'"))
+        Assert.True(CategoryService.CheckSalesItemDeptExists("SD200202"))
+    End Sub
+
+    <Fact>
+    Public Sub UnknownSalesItemDepartmentDoesNotExist()
+        Assert.False(CategoryService.CheckSalesItemDeptExists("SD209999"))
+    End Sub
+
+    <Fact>
+    Public Sub ComboIsMadeOfItsItemsPerZoneAndServiceType()
+        Sql("DELETE FROM SalesItemCombo WHERE ComboItemID = 200400; DELETE FROM SalesItem WHERE SalesItemID IN (200401, 200402);
+             INSERT INTO SalesItem (SalesItemID, ItemCode, Description) VALUES (200401, 'SI200401', 'Burger'), (200402, 'SI200402', 'Fries')")
+        Assert.Equal(1, SalesItemComboService.ComboInsert(200400, 200401, 1, 200403, 2))
+        Assert.Equal(1, SalesItemComboService.ComboInsert(200400, 200402, 1, 200403, 2))
+        Assert.Equal(1, SalesItemComboService.ComboInsert(200400, 200402, 1, 200403, 1))
+        Assert.True(SalesItemComboService.CheckExists(200400, 200401, 2, 200403))
+        Assert.Equal({"Burger", "Fries"}, SalesItemComboService.ListBySalesItemIDZoneIDServiceTypeID(200400, 200403, 2).Tables(0).Rows.Cast(Of DataRow).Select(Function(r) r("Description")))
+    End Sub
+
+    <Fact>
+    Public Sub ComboIsRecognisedFromTheSoldPartsOfItsReplaceItem()
+        Dim replaceId = ComboReplaceItemService.InsertComboReplaceItem(New Global.Brinofen.BusinessObjects.ComboReplaceItem With {.PLUToReplace = "P200410", .Description = "Meal 200410", .PolledDataTranslationID = 200411})
+        Assert.True(replaceId > 0)
+        For Each plu In {"P200412", "P200413"}
+            Assert.True(ComboRecognitionService.InsertComboRecognition(New Global.Brinofen.BusinessObjects.ComboRecognition With {.ComboMappingID = replaceId, .ComboPartPLU = plu, .ComboPartDescription = plu, .Quantity = 1}) > 0)
+        Next
+        Assert.Equal({"P200413"}, ComboRecognitionService.GetMatchedComboItems(replaceId, "P200499,P200413").Select(Function(c) c.ComboPartPLU))
+    End Sub
+
+    <Fact>
+    Public Sub RecipeLineIsAddedAndTheRecipeCopiedToAnotherSalesItem()
+        Sql("DELETE FROM SalesItemRecipe WHERE SalesItemID IN (200500, 200501); DELETE FROM SalesItem WHERE SalesItemID = 200500; DELETE FROM EntitySalesItem WHERE SalesItemID = 200500;
+             INSERT INTO SalesItem (SalesItemID, ItemCode, Description, SalesUnitPrice) VALUES (200500, 'SI200500', 'Toastie', 5);
+             INSERT INTO EntitySalesItem (EntityID, SalesItemID, SalesUnitPrice) VALUES (20050, 200500, 5.5)")
+        Dim line = SalesItemRecipeService.RecipeInsert(200500, "Item", 200502, "Cheese").Tables(0).Rows(0)
+        Assert.Equal("Cheese 200502", $"{line("TypeDescription")} {line("TypeID")}")
+        SalesItemRecipeService.RecipeInsert(200500, "Item", 200503, "Bread")
+        Assert.Equal(2, SalesItemRecipeService.CopyRecipeFromAnotherSalesItem(200500, 200501))
+        Assert.Equal("Bread,Cheese", Sql("SELECT GROUP_CONCAT(TypeDescription ORDER BY TypeDescription) FROM SalesItemRecipe WHERE SalesItemID = 200501"))
+        Assert.Equal(5.5D, CDec(ManageRecipesServices.SalesItem_SelectBySalesItem(20050, 200500).Tables(0).Rows(0)("SalesUnitPrice")))
+    End Sub
+
 End Class

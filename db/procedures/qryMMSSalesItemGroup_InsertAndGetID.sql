@@ -3,5 +3,5 @@ CREATE PROCEDURE qryMMSSalesItemGroup_InsertAndGetID(IN salesItemGroup VARCHAR(5
 BEGIN
   INSERT INTO SalesItemGroup (SalesItemGroup, Description) VALUES (salesItemGroup, description);
   SELECT LAST_INSERT_ID() AS SalesItemGroupID;
-END //
+END//
 DELIMITER ;
