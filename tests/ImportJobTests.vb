@@ -113,6 +113,21 @@ Public Class ImportJobTests
         Assert.True(DataUploadService.CheckIsNotDuplicate(table, table.Rows(1), 2))
     End Sub
 
+    <Fact>
+    Public Sub TransactionBudgetFileStoresTheStoresDayBudget()
+        Sql("REPLACE INTO Entity (EntityID, StoreNumber) VALUES (24005, 'S24005'); DELETE FROM TransactionBudgetDetail WHERE EntityID = 24005")
+        RunTask(ImportService.ImportType.TransactionBudget, "StoreNumber,BudgetDate,BudgetValue" & vbLf & "S24005,2026-12-14,1500.25" & vbLf)
+        Assert.Equal("1500.2500", Sql("SELECT GROUP_CONCAT(Budget) FROM TransactionBudgetDetail WHERE EntityID = 24005"))
+    End Sub
+
+    <Fact>
+    Public Sub EntitySalesItemCostFileStoresTheItemsCost()
+        Sql("REPLACE INTO Entity (EntityID, StoreNumber) VALUES (24006, 'S24006'); DELETE FROM SalesItem WHERE SalesItemID = 240110; INSERT INTO SalesItem (SalesItemID, ItemCode, Description) VALUES (240110, 'SI240110', 'Pie')")
+        Sql("DELETE FROM EntitySalesItemCost WHERE EntityID = 24006")
+        RunTask(ImportService.ImportType.EntitySalesItemCost, "StoreNumber,CostDate,ItemCode,SalesCost,CostType" & vbLf & "S24006,2026-12-14,SI240110,1.10,Standard" & vbLf)
+        Assert.Equal("240110 2026-12-14 1.1000", Sql("SELECT GROUP_CONCAT(SalesItemID, ' ', DATE_FORMAT(CostDate, '%Y-%m-%d'), ' ', SalesCost) FROM EntitySalesItemCost WHERE EntityID = 24006"))
+    End Sub
+
     Public Sub SetStatusMsg(ByVal message As String) Implements RENVATEC.Utilities.ITaskController.SetStatusMsg
     End Sub
 

@@ -1,0 +1,8 @@
+CREATE TABLE IF NOT EXISTS EntitySalesItemCost (
+  EntityID BIGINT NOT NULL,
+  SalesItemID BIGINT NOT NULL,
+  CostDate DATETIME NOT NULL,
+  CostType INT NOT NULL,
+  SalesCost DECIMAL(19,4) NOT NULL DEFAULT 0,
+  PRIMARY KEY (EntityID, SalesItemID, CostDate, CostType)
+);
