@@ -64,7 +64,7 @@ Public Class CalendarJobTests
 
     <Fact>
     Public Sub BusinessCalendarWeekGoesInWithItsDaysAndYear()
-        Sql("DELETE FROM PeriodDetail WHERE sFiscalyear = '2992'; DELETE FROM BusinessCalendarDay WHERE sFiscalYear = '2992'; DELETE FROM BusinessCalendarYear WHERE sFiscalYear = '2992'")
+        Sql("DELETE FROM PeriodDetail WHERE sFiscalyear >= '2992'; DELETE FROM BusinessCalendarDay WHERE sFiscalYear = '2992'; DELETE FROM BusinessCalendarYear WHERE sFiscalYear = '2992'")
         BusinessCalendarService.BusinessCalendarWeek_Insert("2992", 1, #1/5/2992#, #1/11/2992#, "Week 1", 1, "January", 1, 119001)
         BusinessCalendarService.BusinessCalendarDay_Insert("2992", 1, #1/5/2992#, #1/11/2992#, "Week 1", 1, "January", 1, 119001)
         BusinessCalendarService.BusinessCalendarYear_InsertUpdate("2992", 1, #1/5/2992#, #1/11/2992#, "Week 1", 1, "January", 1, 119001)
