@@ -55,7 +55,7 @@ Public Class ImportJobTests
     <Fact>
     Public Sub BusinessCalendarFileAddsTheWeeksDaysAndItsYear()
         Sql("DELETE FROM PeriodDetail WHERE sFiscalyear = '2994'; DELETE FROM BusinessCalendarDay WHERE sFiscalYear = '2994'; DELETE FROM BusinessCalendarYear WHERE sFiscalYear = '2994'")
-        RunTask(ImportService.ImportType.BusinessCalendar, "FiscalYear,QuarterNo,MonthPeriodNo,MonthPeriodName,WeekPeriodNo,WeekPeriodName,WeekStartDate,WeekEndDate,Sequence" & vbLf & "2994,1,1,Jan,1,Week 1,2994-01-05,2994-01-11,1" & vbLf)
+        RunTask(ImportService.ImportType.BusinessCalendar, "FiscalYear,QuarterNo,MonthPeriodNo,MonthPeriodName,WeekPeriodNo,WeekPeriodName,WeekStartDate,WeekEndDate,Sequence" & vbLf & "2994,1,1,Jan,1,Week 1,2994-01-05,2994-01-11,240001" & vbLf)
         Assert.Equal("7 2994-01-05", Sql("SELECT CONCAT(COUNT(*), ' ', DATE_FORMAT(MIN(CalendarDay), '%Y-%m-%d')) FROM BusinessCalendarDay WHERE sFiscalYear = '2994'"))
     End Sub
 
