@@ -5,17 +5,9 @@ Imports Brinofen.Data
 ' source provider and mapped, validated and imported by the classes DataImportClassSet chooses for the
 ' import type. Seeded rows use entity ids 350-399, other ids 3000-3499.
 Public Class FileImportJobTests
-    Implements MMS.Utilities.ITaskController ' as the task server's controller
 
-    ' Writes the file to a new folder and runs the task on it; returns the run's process log.
     Private Function RunTask(ByVal importType As ImportService.ImportType, ByVal fileText As String, Optional ByVal fileName As String = "import.csv") As String
-        Dim folder = IO.Path.Combine(IO.Path.GetTempPath(), "file-import-" & Guid.NewGuid().ToString("N"))
-        IO.Directory.CreateDirectory(folder)
-        IO.File.WriteAllText(IO.Path.Combine(folder, fileName), fileText)
-        Dim task As New DataImportTask With {.TaskNameId = 3000, .TaskName = "File import 3000", .ImportType = importType,
-            .AuditLogLevel = ImportService.ImportLoggingLevel.Basic, .SourceFolder = folder, .SourceFileName = fileName, .DelimitedDelimiter = ",", .DelimitedIncludesHeader = True,
-            .ImportSourceType = If(fileName.EndsWith(".xml"), ImportService.ImportSourceType.Xml, ImportService.ImportSourceType.Delimited)}
-        Return String.Join(vbLf, New ImportService(task, Nothing, Me).ExecuteDataImport().ListOfStringReference)
+        Return RunImportTask(3000, "File import 3000", importType, fileText, fileName)
     End Function
 
     <Fact>
@@ -67,12 +59,5 @@ Public Class FileImportJobTests
         Assert.Contains("'Nonesuch 3030' is not a valid ProductCostClassificationDescription", log)
         Assert.Equal(1L, Sql("SELECT COUNT(*) FROM AuditDataImport WHERE AuditDetails LIKE '%''Nonesuch 3030'' is not a valid%'"))
     End Sub
-
-    Public Sub SetStatusMsg(ByVal message As String) Implements RENVATEC.Utilities.ITaskController.SetStatusMsg
-    End Sub
-
-    Public Function IsCancelled() As Boolean Implements RENVATEC.Utilities.ITaskController.IsCancelled
-        Return False
-    End Function
 
 End Class

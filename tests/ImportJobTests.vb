@@ -5,16 +5,9 @@ Imports Brinofen.Data
 ' picks it up and DataImportClassSet maps, validates and imports each record. Seeded rows use entity ids
 ' 24000-24999, other ids 240000-249999.
 Public Class ImportJobTests
-    Implements MMS.Utilities.ITaskController
 
     Private Function RunTask(ByVal importType As ImportService.ImportType, ByVal fileText As String, Optional ByVal fileName As String = "import.csv") As String
-        Dim folder = IO.Path.Combine(IO.Path.GetTempPath(), "import-" & Guid.NewGuid().ToString("N"))
-        IO.Directory.CreateDirectory(folder)
-        IO.File.WriteAllText(IO.Path.Combine(folder, fileName), fileText)
-        Dim task As New DataImportTask With {.TaskNameId = 240000, .TaskName = "Import 240000", .ImportType = importType,
-            .AuditLogLevel = ImportService.ImportLoggingLevel.Basic, .SourceFolder = folder, .SourceFileName = fileName, .DelimitedDelimiter = ",", .DelimitedIncludesHeader = True,
-            .ImportSourceType = If(fileName.EndsWith(".xml"), ImportService.ImportSourceType.Xml, ImportService.ImportSourceType.Delimited)}
-        Return String.Join(vbLf, New ImportService(task, Nothing, Me).ExecuteDataImport().ListOfStringReference)
+        Return RunImportTask(240000, "Import 240000", importType, fileText, fileName)
     End Function
 
     <Fact>
@@ -127,12 +120,5 @@ Public Class ImportJobTests
         RunTask(ImportService.ImportType.EntitySalesItemCost, "StoreNumber,CostDate,ItemCode,SalesCost,CostType" & vbLf & "S24006,2026-12-14,SI240110,1.10,Standard" & vbLf)
         Assert.Equal("240110 2026-12-14 1.1000", Sql("SELECT GROUP_CONCAT(SalesItemID, ' ', DATE_FORMAT(CostDate, '%Y-%m-%d'), ' ', SalesCost) FROM EntitySalesItemCost WHERE EntityID = 24006"))
     End Sub
-
-    Public Sub SetStatusMsg(ByVal message As String) Implements RENVATEC.Utilities.ITaskController.SetStatusMsg
-    End Sub
-
-    Public Function IsCancelled() As Boolean Implements RENVATEC.Utilities.ITaskController.IsCancelled
-        Return False
-    End Function
 
 End Class

@@ -4,15 +4,9 @@ Imports Brinofen.Data
 ' Order, credit and employee file imports as the task server runs them (see FileImportJobTests).
 ' Seeded rows use entity ids 360-379, other ids 3500-3999.
 Public Class OrderImportJobTests
-    Implements MMS.Utilities.ITaskController
 
     Private Function RunTask(ByVal importType As ImportService.ImportType, ByVal fileText As String) As String
-        Dim folder = IO.Path.Combine(IO.Path.GetTempPath(), "order-import-" & Guid.NewGuid().ToString("N"))
-        IO.Directory.CreateDirectory(folder)
-        IO.File.WriteAllText(IO.Path.Combine(folder, "import.csv"), fileText)
-        Dim task As New DataImportTask With {.TaskNameId = 3500, .TaskName = "Order import 3500", .ImportType = importType, .AuditLogLevel = ImportService.ImportLoggingLevel.Basic,
-            .SourceFolder = folder, .SourceFileName = "import.csv", .DelimitedDelimiter = ",", .DelimitedIncludesHeader = True, .ImportSourceType = ImportService.ImportSourceType.Delimited}
-        Return String.Join(vbLf, New ImportService(task, Nothing, Me).ExecuteDataImport().ListOfStringReference)
+        Return RunImportTask(3500, "Order import 3500", importType, fileText)
     End Function
 
     <Fact>
@@ -59,12 +53,5 @@ Public Class OrderImportJobTests
         RunTask(ImportService.ImportType.Employees, "EmployeeNumber,StoreNumber,FirstName,LastName" & vbLf & "E3610,S371,Bo,New" & vbLf)
         Assert.Equal("3610 oi3610 Bo New", Sql("SELECT GROUP_CONCAT(UserID, ' ', UserName, ' ', FirstName, ' ', LastName) FROM Users WHERE EmployeeNumber = 'E3610'"))
     End Sub
-
-    Public Sub SetStatusMsg(ByVal message As String) Implements RENVATEC.Utilities.ITaskController.SetStatusMsg
-    End Sub
-
-    Public Function IsCancelled() As Boolean Implements RENVATEC.Utilities.ITaskController.IsCancelled
-        Return False
-    End Function
 
 End Class
