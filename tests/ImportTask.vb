@@ -4,19 +4,6 @@ Imports Brinofen.Data
 ''' <summary>Runs a data import task as the task server does, on a file that the test writes.</summary>
 Public Module ImportTask
 
-    ''' <summary>The task server's controller: never cancels.</summary>
-    Private Class TaskController
-        Implements MMS.Utilities.ITaskController
-
-        Public Sub SetStatusMsg(ByVal message As String) Implements RENVATEC.Utilities.ITaskController.SetStatusMsg
-        End Sub
-
-        Public Function IsCancelled() As Boolean Implements RENVATEC.Utilities.ITaskController.IsCancelled
-            Return False
-        End Function
-
-    End Class
-
     ''' <summary>Writes the file to a new folder and runs the task on it; returns the run's process log.</summary>
     Public Function RunImportTask(ByVal taskNameId As Integer, ByVal taskName As String, ByVal importType As ImportService.ImportType, ByVal fileText As String, Optional ByVal fileName As String = "import.csv") As String
         Dim folder = IO.Path.Combine(IO.Path.GetTempPath(), "import-" & Guid.NewGuid().ToString("N"))

@@ -10,7 +10,6 @@ Imports Brinofen.MessageQueuing.Queues
 ' and run from their TaskMessage, the scheduled sales orders by ServiceMethodTaskService's task name.
 ' Seeded ids: entity 18000, others 180000-180199 (tasks and their events 180001-180002, queue 18).
 Public Class OrderServiceJobTests
-    Implements MMS.Utilities.ITaskController ' as the task server's controller
 
     Private Const Today As String = "CURDATE()"
 
@@ -80,19 +79,12 @@ Public Class OrderServiceJobTests
         Sql("INSERT INTO ActionItem (ActionItemID, ActionTypeID, EntityID, Title, OrderTypeID, VendorID, OrderClassID, OrderCutoffMinutes) VALUES (180002, 2, 18000, 'OS scheduled order', " & CInt(OrderType.OrderTypes.BlankOrder) & ", 180001, 1, 0);" &
             "INSERT INTO ActionItemInstance (ActionItemInstanceID, ActionItemID, EntityID, ActionItemDate, OriginalDate, Status, Title) VALUES (180002, 180002, 18000, " & Today & ", " & Today & ", 1, 'OS scheduled order');" &
             "INSERT INTO ScheduledOrderTracker (ScheduledOrderTrackerID, ActionItemInstanceID, OrderDate, Status) VALUES (180002, 180002, " & Today & ", 0)")
-        ServiceMethodTaskService.RunServiceMethod("ScheduledOrderCreationService.CreateSalesOrdersFromSchedule", Nothing, Me)
-        ServiceMethodTaskService.RunServiceMethod("ScheduledOrderCreationService.CreateSalesOrdersFromSchedule", Nothing, Me)
+        ServiceMethodTaskService.RunServiceMethod("ScheduledOrderCreationService.CreateSalesOrdersFromSchedule", Nothing, New TaskController())
+        ServiceMethodTaskService.RunServiceMethod("ScheduledOrderCreationService.CreateSalesOrdersFromSchedule", Nothing, New TaskController())
         Dim orderId = CLng(Sql("SELECT TransactionSalesOrderID FROM TransactionSalesOrder WHERE EntityID = 18000"))
         Assert.Equal("180001 Order Service Vendor B Unprocessed", Sql("SELECT CONCAT(VendorID, ' ', VendorName, ' ', sStatus) FROM TransactionSalesOrder WHERE TransactionSalesOrderID = " & orderId))
         Assert.Equal(orderId & " " & CInt(ActionItemInstance.StatusType.Ordered), Sql("SELECT CONCAT(TransactionSalesOrderID, ' ', Status) FROM ActionItemInstance WHERE ActionItemInstanceID = 180002"))
         Assert.Equal(1L, CLng(Sql("SELECT COUNT(*) FROM Audit WHERE AuditDetails = 'Sales Order created from Schedule. SalesOrderId: " & orderId & ", EntityID: 18000, ActionItemID: 180002, ActionItemInstanceID: 180002'")))
     End Sub
-
-    Public Sub SetStatusMsg(ByVal message As String) Implements RENVATEC.Utilities.ITaskController.SetStatusMsg
-    End Sub
-
-    Public Function IsCancelled() As Boolean Implements RENVATEC.Utilities.ITaskController.IsCancelled
-        Return False
-    End Function
 
 End Class

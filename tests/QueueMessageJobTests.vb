@@ -11,7 +11,6 @@ Imports Brinofen.Services.BaseSystem.Queues
 ' the task server does (binary for MessageUtility.Send, XML for MxMessageQueue(Of T)), then its PerformAction.
 ' Seeded ids: entities 25000-25999, others 250000-259999; queue number 25 where the test chooses one.
 Public Class QueueMessageJobTests
-    Implements RENVATEC.Utilities.ITaskController
 
     Private Const Mails As String = "/tmp/brinofen-services/mail" ' stubs/Smtp's MailDirectory
 
@@ -46,7 +45,7 @@ Public Class QueueMessageJobTests
         Using queue = MessageUtility.OpenQueue($"{MessageUtility.QueuePath(queueType)}-{number}")
             queue.Formatter = If(formatter, New BinaryMessageFormatter())
             Dim message = queue.Receive(TimeSpan.FromSeconds(10))
-            Return DirectCast(message.Body, IMxMessage).PerformAction(message, Me)
+            Return DirectCast(message.Body, IMxMessage).PerformAction(message, New TaskController())
         End Using
     End Function
 
@@ -219,17 +218,10 @@ Public Class QueueMessageJobTests
             Do ' tasks of the store that an event raised earlier may still wait on the queue
                 message = queue.Receive(TimeSpan.FromSeconds(10))
             Loop Until DirectCast(message.Body, IMxMessage).TransactionId = 250004
-            Assert.Equal(ActionResult.Failure, DirectCast(message.Body, IMxMessage).PerformAction(message, Me))
+            Assert.Equal(ActionResult.Failure, DirectCast(message.Body, IMxMessage).PerformAction(message, New TaskController()))
         End Using
         Assert.Equal(CLng(TaskQueueMessageStatus.Failed), CLng(Sql("SELECT Status FROM TaskQueueMessage WHERE TaskQueueMessageID = 250004")))
         Assert.NotEmpty(CStr(Sql("SELECT Comment FROM TaskQueueMessage WHERE TaskQueueMessageID = 250004")))
     End Sub
-
-    Public Sub SetStatusMsg(ByVal message As String) Implements RENVATEC.Utilities.ITaskController.SetStatusMsg
-    End Sub
-
-    Public Function IsCancelled() As Boolean Implements RENVATEC.Utilities.ITaskController.IsCancelled
-        Return False
-    End Function
 
 End Class

@@ -7,7 +7,6 @@ Imports Brinofen.Services.BaseSystem.Queues
 
 ''' <summary>The task server's part: takes each message off its queue and calls its PerformAction.</summary>
 Public Class QueueTests
-    Implements RENVATEC.Utilities.ITaskController
 
     Private Shared Function OpenQueue(ByVal queueType As MxQueueType) As MessageQueue
         Return MessageUtility.OpenQueue($"{MessageUtility.QueuePath(queueType)}-1")
@@ -23,7 +22,7 @@ Public Class QueueTests
     End Function
 
     Private Function Process(ByVal message As Message) As ActionResult
-        Return DirectCast(message.Body, IMxMessage).PerformAction(message, Me)
+        Return DirectCast(message.Body, IMxMessage).PerformAction(message, New TaskController())
     End Function
 
     Public Sub New()
@@ -59,12 +58,5 @@ Public Class QueueTests
         Assert.Equal(MessagePriority.High, message.Priority)
         Assert.Equal(ActionResult.Failure, Process(message))
     End Sub
-
-    Public Sub SetStatusMsg(ByVal message As String) Implements RENVATEC.Utilities.ITaskController.SetStatusMsg
-    End Sub
-
-    Public Function IsCancelled() As Boolean Implements RENVATEC.Utilities.ITaskController.IsCancelled
-        Return False
-    End Function
 
 End Class

@@ -5,7 +5,6 @@ Imports Brinofen.Services.BaseSystem.Queues
 
 ' Jobs of sales items, loyalty, customers and polling, each through the program's own entry; rows seeded here (entity ids 800-899, other ids 8000-8999).
 Public Class SalesJobTests
-    Implements RENVATEC.Utilities.ITaskController
 
     <Fact>
     Public Sub SalesItemMasterImportAddsANewCodeThenUpdatesIt()
@@ -40,7 +39,7 @@ Public Class SalesJobTests
     <Fact>
     Public Sub MovedCardBelongsToTheNewCustomerOnTheNewScheme()
         Sql("DELETE FROM RewardsCustomerCards WHERE CardNumber = 'SJ8010'; DELETE FROM LoyaltySchemeCustomer WHERE CustomerInformationID = 8011; INSERT INTO RewardsCustomerCards (CardNumber, CustomerInformationID, EntityID) VALUES ('SJ8010', 8010, 800)")
-        Assert.Equal(ActionResult.Success, New LoyaltyMoveCustomerMessage(8011, 8010, "SJ8010", #12/14/2026#, 800, 8012).PerformAction(Nothing, Me))
+        Assert.Equal(ActionResult.Success, New LoyaltyMoveCustomerMessage(8011, 8010, "SJ8010", #12/14/2026#, 800, 8012).PerformAction(Nothing, New TaskController()))
         Assert.Equal(8011L, RewardsCustomerCardsService.GetByCardNumber("SJ8010"))
         Assert.Equal(8012L, Common.IoC.Resolve(Of Loyalty.Interfaces.ILoyaltyCustomerSchemeService)().GetByCustomerID(8011).NewLoyaltySchemeID)
     End Sub
@@ -101,7 +100,7 @@ Public Class SalesJobTests
     <Fact>
     Public Sub UndefinedSalesArePointedAtTheMappedItemUntilNoneAreLeft()
         Sql("DELETE FROM TransactionSalesItem WHERE PollItemID IN (8040, 8041); INSERT INTO TransactionSalesItem (EntityID, PollItemID, SalesItemID) VALUES (800, 8040, NULL), (800, 8040, 0), (800, 8040, 8042), (800, 8041, 0)")
-        Assert.Equal(ActionResult.Success, New UndefinedSalesMessage(8040, 8043, "Brinofen").PerformAction(Nothing, Me))
+        Assert.Equal(ActionResult.Success, New UndefinedSalesMessage(8040, 8043, "Brinofen").PerformAction(Nothing, New TaskController()))
         Assert.Equal("8041:0,8040:8042,8040:8043,8040:8043", Sql("SELECT GROUP_CONCAT(PollItemID, ':', SalesItemID ORDER BY PollItemID DESC, SalesItemID) FROM TransactionSalesItem WHERE PollItemID IN (8040, 8041)"))
     End Sub
 
@@ -111,12 +110,5 @@ Public Class SalesJobTests
         Dim toppings = Common.IoC.Resolve(Of Global.Brinofen.Inventory.Services.Interfaces.IItemToppingService)().GetByBreakSetID(8060)
         Assert.Equal({"8062 2 0.5 oz"}, toppings.Select(Function(t) $"{t.ItemID} {t.ToppingCount} {t.ToppingQty:0.0} {t.ToppingUnit}"))
     End Sub
-
-    Public Sub SetStatusMsg(ByVal message As String) Implements RENVATEC.Utilities.ITaskController.SetStatusMsg
-    End Sub
-
-    Public Function IsCancelled() As Boolean Implements RENVATEC.Utilities.ITaskController.IsCancelled
-        Return False
-    End Function
 
 End Class
