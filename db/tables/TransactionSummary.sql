@@ -13,5 +13,8 @@ CREATE TABLE TransactionSummary (
   StartDate DATETIME,
   EndDate DATETIME,
   PeriodNo INT,
-  IsPolled BOOLEAN NOT NULL DEFAULT TRUE
+  IsPolled BOOLEAN NOT NULL DEFAULT TRUE,
+  InOutDel INT,
+  AccountTransaction INT,
+  Voucher DECIMAL(19,4)
 );

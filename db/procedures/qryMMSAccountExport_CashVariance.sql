@@ -1,0 +1,10 @@
+CREATE PROCEDURE qryMMSAccountExport_CashVariance(IN exportEntityID BIGINT, IN accSystemID BIGINT, IN startDate DATETIME, IN endDate DATETIME, IN entityID BIGINT, IN entityList TEXT)
+SELECT DATE(v.TransactionDate) AS TransactionDate, SUM(v.Amount) AS CashVariance,
+       c.eCompanyNumber, c.eCountryCode, c.eBrandID, c.eCostCenter, c.eStateCode, a.glRegisterErrorsAccountNumber, a.glCashClearingAccountNumber
+FROM CashOverUnder v
+JOIN ExportEntityAccSystemAccountClass c ON c.EntityID = v.EntityID AND c.ExportEntityID = exportEntityID AND c.AccSystemID = accSystemID
+JOIN ExportEntityAccSystem a ON a.ExportEntityID = c.ExportEntityID AND a.AccSystemID = c.AccSystemID
+WHERE v.TransactionDate >= startDate AND v.TransactionDate < DATE_ADD(DATE(endDate), INTERVAL 1 DAY)
+  AND (entityID = 0 OR v.EntityID = entityID) AND (COALESCE(entityList, '') = '' OR FIND_IN_SET(v.EntityID, REPLACE(entityList, ' ', '')))
+GROUP BY v.EntityID, DATE(v.TransactionDate)
+ORDER BY DATE(v.TransactionDate), v.EntityID;

@@ -1,0 +1,22 @@
+CREATE TABLE ExportEntityAccSystem (
+  ExportEntityID BIGINT NOT NULL,
+  AccSystemID BIGINT NOT NULL,
+  glCashClearingAccountNumber VARCHAR(50),
+  glDebtorClearingAccountNumber VARCHAR(50),
+  glDiscountAccountNumber VARCHAR(50),
+  glGSTAccountNumber VARCHAR(50),
+  glSalesCateringAccountNumber VARCHAR(50),
+  glSalesDefaultAccountNumber VARCHAR(50),
+  glSalesVoucherAccountNumber VARCHAR(50),
+  glUnRedeemedVoucherAccountNumber VARCHAR(50),
+  glPettyCashGSTAccountNumber VARCHAR(50),
+  glPettyCashClearingAccountNumber VARCHAR(50),
+  glRegisterErrorsAccountNumber VARCHAR(50),
+  glCompanyTransferAccountNumber VARCHAR(50),
+  glFranchiseeTransferDrAccountNumber VARCHAR(50),
+  glFranchiseeTransferCrAccountNumber VARCHAR(50),
+  glFranchiseeTransferTaxAccountNumber VARCHAR(50),
+  glInventoryAccountNumber VARCHAR(50),
+  glStockMovementAccountNumber VARCHAR(50),
+  PRIMARY KEY (ExportEntityID, AccSystemID)
+);
