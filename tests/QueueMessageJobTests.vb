@@ -29,7 +29,7 @@ Public Class QueueMessageJobTests
     End Function
 
     ''' <summary>Empties the queue (one not made yet is made, empty), so that the next message received is the test's.</summary>
-    Private Shared Sub Drain(ByVal queueType As MxQueueType, ByVal number As Integer)
+    Friend Shared Sub Drain(ByVal queueType As MxQueueType, ByVal number As Integer)
         Using queue = MessageUtility.OpenQueue($"{MessageUtility.QueuePath(queueType)}-{number}")
             Try
                 Do

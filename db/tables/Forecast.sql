@@ -1,0 +1,12 @@
+CREATE TABLE Forecast (
+  Id BIGINT AUTO_INCREMENT PRIMARY KEY,
+  EntityId BIGINT NOT NULL,
+  BusinessDay DATETIME NOT NULL,
+  ExternalGenerationDate DATETIME,
+  Sales DECIMAL(19,4) NOT NULL DEFAULT 0,
+  TransactionCount INT NOT NULL DEFAULT 0,
+  LastYearSales DECIMAL(19,4) NOT NULL DEFAULT 0,
+  LastYearTransactionCount INT NOT NULL DEFAULT 0,
+  `ReadOnly` BOOLEAN NOT NULL DEFAULT FALSE,
+  ForecastBasis VARCHAR(50)
+);

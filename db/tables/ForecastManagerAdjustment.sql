@@ -1,0 +1,5 @@
+CREATE TABLE ForecastManagerAdjustment (
+  Id BIGINT AUTO_INCREMENT PRIMARY KEY,
+  ForecastId BIGINT NOT NULL,
+  AdjustedDate DATETIME NOT NULL
+);
