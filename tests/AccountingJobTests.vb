@@ -1,8 +1,10 @@
 Imports Brinofen.BusinessObjects
 Imports Brinofen.Common
 Imports Brinofen.Data
+Imports Brinofen.Services.Interfaces
 
-' Jobs of the accounting, billing and fee services; seeded rows use entities 21000-21999 and keys 210000-219999.
+' Jobs of the accounting, billing and fee services; seeded rows use entities 21000-21999 and keys 210000-219999,
+' and (J78, J80, J84, J85) ids 31000-31999.
 Public Class AccountingJobTests
 
     <Fact>
@@ -84,6 +86,46 @@ Public Class AccountingJobTests
         Assert.Equal(1, TransactionHOBillingService.Insert("2191", #1/1/2191#, #1/31/2191#, 1))
         Dim billed = TransactionHOBillingService.ListByFiscalYearPeriodNo_New("2191", 1).Tables(0).Rows.Cast(Of DataRow)().Single()
         Assert.Equal({21009D, 65D}, {CDec(billed("EntityID")), CDec(billed("FeeTotal"))})
+    End Sub
+
+    <Fact>
+    Public Sub ExportMappingsOfAnAccountingSystemAreSavedAndListedForTheirExport()
+        Sql("DELETE FROM EntityAccSystemAccountMapping WHERE ExportEntityID = 31001; DELETE FROM EntityAccSystemSalesItemMapping WHERE ExportEntityID = 31001; DELETE FROM EntityAccSystemPettyCashMapping WHERE ExportEntityID = 31001")
+        Dim account As New ExportEntityAccSystemAccountMapping With {.ExportEntityID = 31001, .AccSystemID = 31002, .AccountMappingID = 31003, .AccountName = "Sales", .AccountNumber = "4-1000", .AccountKey3 = "K3"}
+        Assert.Equal(1, AccountingService.InsertUpdateExportEntityAccSystemAccountMapping(account))
+        account.AccountNumber = "4-1100"
+        AccountingService.InsertUpdateExportEntityAccSystemAccountMapping(account)
+        Dim listed = AccountingService.ListAllExportEntityAccSystemAccountMappings(31001, 31002).Single()
+        Assert.Equal({"Sales", "4-1100", "K3"}, {listed.AccountName, listed.AccountNumber, listed.AccountKey3})
+        AccountingService.InsertUpdateExportEntityAccSystemSalesItemMapping(New ExportEntityAccSystemSalesItemMapping With {.ExportEntityID = 31001, .AccSystemID = 31002, .SalesItemMappingID = 3, .SalesItemCategoryID = 31004, .AccountName = "Drinks", .AccountNumber = "4-2000"})
+        Assert.Equal("4-2000", AccountingService.ListAllExportEntityAccSystemSalesItemMappings(31001, 31002, 3, 0).Single(Function(m) m.SalesItemCategoryID = 31004).AccountNumber)
+        Dim service = IoC.Resolve(Of IAccountingService)()
+        service.InsertUpdateExportEntityAccSystemPettyCashTypeMapping(New ExportEntityAccSystemPettyCashTypeMapping With {.ExportEntityID = 31001, .AccSystemID = 31002, .PettyCashTypeID = 31005, .AccountNumber = "6-3000", .AccountName = "Petty cash"})
+        Assert.Equal("6-3000", service.ListAllExportEntityAccSystemPettyCashTypeMappings(31001, 31002).Single().AccountNumber)
+    End Sub
+
+    <Fact>
+    Public Sub UnknownAccountingSystemNameFindsNoSystem()
+        Assert.Null(IoC.Resolve(Of IAccountingService)().GetAccSystemBySystem("No system 31006"))
+    End Sub
+
+    <Fact>
+    Public Sub EntityAccountCodeChartOfAccountsAndVendorAccountCodesOfTheConfiguredAccountingSystem()
+        Sql("DELETE FROM EntityAccSystemAccCode WHERE EntityID = 31010; DELETE FROM ChartOfAccounts WHERE LedgerChartOfAccountsID BETWEEN 31020 AND 31022; " &
+            "INSERT INTO ChartOfAccounts (LedgerChartOfAccountsID, EntityID, GLAccountNumber, MXAccountUsage) VALUES (31020, NULL, '6-1000', 1048576), (31021, 31010, '6-1100', 1048576), (31022, 31011, '6-1200', 1048576); " &
+            "DELETE FROM AccSystem WHERE AccSystemID = 31013; INSERT INTO AccSystem (AccSystemID, AccSystem) VALUES (31013, 'Acc 31013'); DELETE FROM EntityAccSystemVendorMapping WHERE AccSystemID = 31013; " &
+            "INSERT INTO EntityAccSystemVendorMapping (ExportEntityID, AccSystemID, VendorID, AccountName, AccountNumber) VALUES (1, 31013, 31014, 'Bakery', '2-3100'), (1, 31013, 31015, 'Bakery two', '2-3100'), (1, 31013, 31016, 'Dairy', '2-3000'); " &
+            "DELETE FROM ConfigurationSetting WHERE ConfigurationEnum = 1; INSERT INTO ConfigurationSetting (ConfigurationSettingID, ConfigurationEnum, Value) VALUES (31017, 1, 'Acc 31013')")
+        ConfigurationService.ClearConfigurationCache(ConfigurationEnum.AccSystem)
+        Assert.Equal(1, EntityAccountsLinkService.InsertEntityAccSystemAccCode(31010, 31013, "Sales", 4100, "Sale", "A"))
+        Assert.Equal("Sales", EntityAccountsLinkService.EntityAccSystemAccCode_ListSaleByAccSystemID(31010, 31013).Tables(0).Rows.Cast(Of DataRow)().Single()("AccCode"))
+        Assert.Equal(2, ChartOfAccountsService.ListAccountsByMxUsageWithDefaults(31010, 1048576).Count)
+        Assert.Equal({"2-3000 - Dairy", "2-3100 - Bakery"}, AccSystemAccCodeService.GetVendorAccountCodeList().Select(Function(v) v.AccountName))
+    End Sub
+
+    <Fact>
+    Public Sub EntityWithoutAccountsOfAnAccountingSystemHasNoAccountsRow()
+        Assert.Null(EntityAccService.GetByEntityIDAccSystemID(31018, 31013))
     End Sub
 
 End Class

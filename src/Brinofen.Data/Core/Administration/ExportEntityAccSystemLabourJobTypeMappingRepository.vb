@@ -13,7 +13,7 @@ Namespace Global.Brinofen.Data.Core.Administration
             ByVal accountNameAdditional As Object,
             ByVal accountNumberAdditional As Object,
             Optional ByVal transaction As SqlTransaction = Nothing) As Integer
-            Return CInt(DataUtility.ExecuteScalar("InsertUpdate", {
+            Return CInt(DataUtility.ExecuteScalar("ExportEntityAccSystemLabourJobTypeMapping_InsertUpdate", {
                 New SqlParameter("@exportEntityID", exportEntityID),
                 New SqlParameter("@accSystemID", accSystemID),
                 New SqlParameter("@jobID", jobID),
@@ -27,7 +27,7 @@ Namespace Global.Brinofen.Data.Core.Administration
             ByVal exportEntityID As Long,
             ByVal accSystemID As Long,
             Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader
-            Return DataUtility.ExecuteReader("ListByExportEntityIDAndAccSystemID", {New SqlParameter("@exportEntityID", exportEntityID), New SqlParameter("@accSystemID", accSystemID)}, Nothing, transaction)
+            Return DataUtility.ExecuteReader("ExportEntityAccSystemLabourJobTypeMapping_ListByExportEntityIDAndAccSystemID", {New SqlParameter("@exportEntityID", exportEntityID), New SqlParameter("@accSystemID", accSystemID)}, Nothing, transaction)
         End Function
     End Class
 

@@ -1,0 +1,2 @@
+CREATE PROCEDURE EntityAccSystemAccCode_Delete(IN id BIGINT)
+DELETE c FROM EntityAccSystemAccCode c WHERE c.EntityAccSystemAccCodeID = id;

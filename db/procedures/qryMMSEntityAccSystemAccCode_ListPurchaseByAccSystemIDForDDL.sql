@@ -1,0 +1,3 @@
+CREATE PROCEDURE qryMMSEntityAccSystemAccCode_ListPurchaseByAccSystemIDForDDL(IN entityID BIGINT, IN accSystemID BIGINT)
+SELECT c.EntityAccSystemAccCodeID, c.AccCode, CONCAT(c.AccNumber, ' - ', c.AccCode) AS AccDescription FROM EntityAccSystemAccCode c
+WHERE c.EntityID = entityID AND c.AccSystemID = accSystemID AND c.AccCategory = 'Purchase' ORDER BY c.AccNumber, c.AccCode;

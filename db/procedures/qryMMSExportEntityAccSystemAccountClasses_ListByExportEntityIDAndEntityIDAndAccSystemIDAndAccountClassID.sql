@@ -1,0 +1,2 @@
+CREATE PROCEDURE qryMMSExportEntityAccSystemAccountClasses_ListByExportEntityIDAndEntityIDAndAccSystemIDAndAccountClassID(IN exportEntityID BIGINT, IN entityID BIGINT, IN accSystemID BIGINT, IN accountClassID INT)
+SELECT c.* FROM ExportEntityAccSystemAccountClass c WHERE c.ExportEntityID = exportEntityID AND c.EntityID = entityID AND c.AccSystemID = accSystemID AND c.AccountClassID = accountClassID;

@@ -1,0 +1,2 @@
+CREATE PROCEDURE qryMMSGLAccountCodes_Delete(IN ledgerChartOfAccountsID INT)
+DELETE c FROM ChartOfAccounts c WHERE c.LedgerChartOfAccountsID = ledgerChartOfAccountsID;

@@ -1,0 +1,2 @@
+CREATE PROCEDURE qryMMSGLAccountCodes_InsertBlank()
+INSERT INTO ChartOfAccounts (GLAccountNumber, GLAccountName) VALUES ('', '');

@@ -1,0 +1,4 @@
+CREATE TABLE IF NOT EXISTS AccountInventoryMapping (
+  InventoryMappingID BIGINT AUTO_INCREMENT PRIMARY KEY,
+  InventoryMapping VARCHAR(100) NOT NULL
+);

@@ -1,0 +1,4 @@
+CREATE TABLE IF NOT EXISTS AccountSalesItemMapping (
+  SalesItemMappingID BIGINT AUTO_INCREMENT PRIMARY KEY,
+  SalesItemMapping VARCHAR(100) NOT NULL
+);

@@ -1,0 +1,9 @@
+CREATE TABLE IF NOT EXISTS EntityAccSystemAccCode (
+  EntityAccSystemAccCodeID BIGINT AUTO_INCREMENT PRIMARY KEY,
+  EntityID BIGINT NOT NULL,
+  AccSystemID BIGINT NOT NULL,
+  AccCode VARCHAR(50),
+  AccNumber BIGINT,
+  AccCategory VARCHAR(50),
+  AccClass VARCHAR(50)
+);

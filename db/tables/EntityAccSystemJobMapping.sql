@@ -1,0 +1,10 @@
+CREATE TABLE IF NOT EXISTS EntityAccSystemJobMapping (
+  ExportEntityID BIGINT NOT NULL,
+  AccSystemID BIGINT NOT NULL,
+  JobID BIGINT NOT NULL,
+  AccountName VARCHAR(200),
+  AccountNumber VARCHAR(50),
+  AccountNameAdditional VARCHAR(200),
+  AccountNumberAdditional VARCHAR(50),
+  PRIMARY KEY (ExportEntityID, AccSystemID, JobID)
+);

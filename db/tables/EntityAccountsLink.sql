@@ -1,0 +1,6 @@
+CREATE TABLE IF NOT EXISTS EntityAccountsLink (
+  EntityAccountsLinkID BIGINT AUTO_INCREMENT PRIMARY KEY,
+  EntityID BIGINT NOT NULL,
+  AccountsLinkID BIGINT NOT NULL,
+  LinkType VARCHAR(50)
+);
