@@ -3,15 +3,20 @@
 Public Class FinanceOneExportJobTests
 
     Public Sub New()
-        Sql("DELETE FROM ExportEntityAccSystem WHERE ExportEntityID = 30001; DELETE FROM ExportEntityAccSystemAccountClass WHERE ExportEntityID = 30001;" &
+        Dim accounts = {"CashClearing 1100", "DebtorClearing 1200", "Discount 4100", "GST 2100", "SalesCatering 4200", "SalesDefault 4000", "SalesVoucher 4300", "UnRedeemedVoucher 2200",
+                        "PettyCashGST 2150", "PettyCashClearing 1150", "RegisterErrors 6100", "CompanyTransfer 1300", "FranchiseeTransferDr 1310", "FranchiseeTransferCr 1320",
+                        "FranchiseeTransferTax 2120", "Inventory 1400", "StockMovement 5100"}.Select(Function(a, i) (Id:=300001 + i, Name:=a.Split(" "c)(0), Number:=a.Split(" "c)(1))).ToList()
+        Dim classes = {"Company", "Country", "Brand", "CostCentre", "State", "Debtor"}
+        Dim stores = {"30002 C1 AU 7 CC02 NSW D30002", "30003 C1 AU 7 CC03 VIC D30003", "30004 C2 AU 8 CC04 QLD D30004"}
+        Sql("DELETE FROM AccountMapping WHERE AccountMappingID BETWEEN 300001 AND 300099; DELETE FROM AccountClass WHERE AccountClassID BETWEEN 30001 AND 30009;" &
+            "DELETE FROM EntityAccSystemAccountMapping WHERE ExportEntityID = 30001; DELETE FROM ExportEntityAccSystemAccountClass WHERE ExportEntityID = 30001;" &
             "DELETE FROM TakeANumber WHERE EntityID = 30001;" &
             "INSERT INTO TakeANumber (EntityID, TakeANumber, Number) VALUES (30001, 'FinanceOneExportGL', 300100), (30001, 'FinanceOneExportAR', 300200);" &
-            "INSERT INTO ExportEntityAccSystem (ExportEntityID, AccSystemID, glCashClearingAccountNumber, glDebtorClearingAccountNumber, glDiscountAccountNumber, glGSTAccountNumber, " &
-            "glSalesCateringAccountNumber, glSalesDefaultAccountNumber, glSalesVoucherAccountNumber, glUnRedeemedVoucherAccountNumber, glPettyCashGSTAccountNumber, glPettyCashClearingAccountNumber, " &
-            "glRegisterErrorsAccountNumber, glCompanyTransferAccountNumber, glFranchiseeTransferDrAccountNumber, glFranchiseeTransferCrAccountNumber, glFranchiseeTransferTaxAccountNumber, " &
-            "glInventoryAccountNumber, glStockMovementAccountNumber) VALUES (30001, 30001, '1100', '1200', '4100', '2100', '4200', '4000', '4300', '2200', '2150', '1150', '6100', '1300', '1310', '1320', '2120', '1400', '5100');" &
-            "INSERT INTO ExportEntityAccSystemAccountClass (ExportEntityID, AccSystemID, EntityID, AccountClass, eCompanyNumber, eCountryCode, eBrandID, eCostCenter, eStateCode, debtorAccountNumber) VALUES " &
-            "(30001, 30001, 30002, 'Company', 'C1', 'AU', 7, 'CC02', 'NSW', 'D30002'), (30001, 30001, 30003, 'Company', 'C1', 'AU', 7, 'CC03', 'VIC', 'D30003'), (30001, 30001, 30004, 'Franchisee', 'C2', 'AU', 8, 'CC04', 'QLD', 'D30004')")
+            "INSERT INTO AccountMapping (AccountMappingID, AccountMapping) VALUES " & String.Join(", ", accounts.Select(Function(a) $"({a.Id}, '{a.Name}')")) & ";" &
+            "INSERT INTO EntityAccSystemAccountMapping (ExportEntityID, AccSystemID, AccountMappingID, AccountNumber) VALUES " & String.Join(", ", accounts.Select(Function(a) $"(30001, 30001, {a.Id}, '{a.Number}')")) & ";" &
+            "INSERT INTO AccountClass (AccountClassID, AccountClass) VALUES " & String.Join(", ", classes.Select(Function(c, i) $"({30001 + i}, '{c}')")) & ";" &
+            "INSERT INTO ExportEntityAccSystemAccountClass (ExportEntityID, AccSystemID, EntityID, AccountClassID, AccountCode) VALUES " &
+            String.Join(", ", stores.SelectMany(Function(s) s.Split(" "c).Skip(1).Select(Function(code, i) $"(30001, 30001, {s.Split(" "c)(0)}, {30001 + i}, '{code}')"))))
     End Sub
 
     ''' <summary>Each data line as (account, amount); the two header lines are checked and left out.</summary>

@@ -5,9 +5,12 @@ SELECT DATE(t.TransactionDate) AS TransactionDate, COALESCE(t.AccountTransaction
        a.glCashClearingAccountNumber, a.glDebtorClearingAccountNumber, a.glDiscountAccountNumber, a.glGSTAccountNumber, a.glSalesCateringAccountNumber,
        a.glSalesDefaultAccountNumber, a.glSalesVoucherAccountNumber, a.glUnRedeemedVoucherAccountNumber
 FROM TransactionSummary t
-JOIN ExportEntityAccSystemAccountClass c ON c.EntityID = t.EntityID AND c.ExportEntityID = exportEntityID AND c.AccSystemID = accSystemID
-JOIN ExportEntityAccSystem a ON a.ExportEntityID = c.ExportEntityID AND a.AccSystemID = c.AccSystemID
-WHERE t.TransactionDate >= startDate AND t.TransactionDate < DATE_ADD(DATE(endDate), INTERVAL 1 DAY)
-  AND (entityID = 0 OR t.EntityID = entityID) AND (COALESCE(entityList, '') = '' OR FIND_IN_SET(t.EntityID, REPLACE(entityList, ' ', '')))
+JOIN (SELECT x.EntityID, MAX(CASE WHEN k.AccountClass = 'Company' THEN x.AccountCode END) AS eCompanyNumber, MAX(CASE WHEN k.AccountClass = 'Country' THEN x.AccountCode END) AS eCountryCode, MAX(CASE WHEN k.AccountClass = 'Brand' THEN x.AccountCode END) AS eBrandID, MAX(CASE WHEN k.AccountClass = 'CostCentre' THEN x.AccountCode END) AS eCostCenter, MAX(CASE WHEN k.AccountClass = 'State' THEN x.AccountCode END) AS eStateCode
+      FROM ExportEntityAccSystemAccountClass x JOIN AccountClass k ON k.AccountClassID = x.AccountClassID
+      WHERE x.ExportEntityID = exportEntityID AND x.AccSystemID = accSystemID GROUP BY x.EntityID) c ON c.EntityID = t.EntityID
+CROSS JOIN (SELECT MAX(CASE WHEN m.AccountMapping = 'CashClearing' THEN a.AccountNumber END) AS glCashClearingAccountNumber, MAX(CASE WHEN m.AccountMapping = 'DebtorClearing' THEN a.AccountNumber END) AS glDebtorClearingAccountNumber, MAX(CASE WHEN m.AccountMapping = 'Discount' THEN a.AccountNumber END) AS glDiscountAccountNumber, MAX(CASE WHEN m.AccountMapping = 'GST' THEN a.AccountNumber END) AS glGSTAccountNumber, MAX(CASE WHEN m.AccountMapping = 'SalesCatering' THEN a.AccountNumber END) AS glSalesCateringAccountNumber, MAX(CASE WHEN m.AccountMapping = 'SalesDefault' THEN a.AccountNumber END) AS glSalesDefaultAccountNumber, MAX(CASE WHEN m.AccountMapping = 'SalesVoucher' THEN a.AccountNumber END) AS glSalesVoucherAccountNumber, MAX(CASE WHEN m.AccountMapping = 'UnRedeemedVoucher' THEN a.AccountNumber END) AS glUnRedeemedVoucherAccountNumber
+      FROM EntityAccSystemAccountMapping a JOIN AccountMapping m ON m.AccountMappingID = a.AccountMappingID
+      WHERE a.ExportEntityID = exportEntityID AND a.AccSystemID = accSystemID) a
+WHERE t.TransactionDate >= startDate AND t.TransactionDate < DATE_ADD(DATE(endDate), INTERVAL 1 DAY) AND (entityID = 0 OR t.EntityID = entityID) AND (COALESCE(entityList, '') = '' OR FIND_IN_SET(t.EntityID, REPLACE(entityList, ' ', '')))
 GROUP BY t.EntityID, DATE(t.TransactionDate), COALESCE(t.AccountTransaction, 0), COALESCE(t.InOutDel, 0)
 ORDER BY DATE(t.TransactionDate), t.EntityID, COALESCE(t.AccountTransaction, 0), COALESCE(t.InOutDel, 0);
