@@ -1,0 +1,2 @@
+CREATE PROCEDURE qryMMSTransactionPurchaseJournalExport_Insert(IN entityID BIGINT, IN startTransactionPurchaseJournalID BIGINT, IN endTransactionPurchaseJournalID BIGINT, IN accountingSystemName VARCHAR(50))
+INSERT INTO TransactionPurchaseJournalExport (EntityID, StartTransactionPurchaseJournalID, EndTransactionPurchaseJournalID, AccountingSystemName) VALUES (entityID, startTransactionPurchaseJournalID, endTransactionPurchaseJournalID, accountingSystemName);

@@ -1,0 +1,21 @@
+CREATE TABLE TransactionPurchaseJournal (
+  TransactionPurchaseJournalID BIGINT AUTO_INCREMENT PRIMARY KEY,
+  EntityID BIGINT NOT NULL,
+  FiscalYear VARCHAR(10),
+  PeriodNo INT,
+  StartDate DATETIME,
+  EndDate DATETIME,
+  TransactionSupplyOrderID INT NOT NULL,
+  VendorCode VARCHAR(50),
+  InvoiceNumber VARCHAR(50),
+  InvoiceDate DATETIME NOT NULL,
+  PurchaseAmount DECIMAL(19,4) NOT NULL DEFAULT 0,
+  GSTAmount DECIMAL(19,4) NOT NULL DEFAULT 0,
+  TotalAmount DECIMAL(19,4) NOT NULL DEFAULT 0,
+  AccSystemID BIGINT,
+  GSTPayableACC VARCHAR(50),
+  AccountsPayableACC VARCHAR(50),
+  TaxClass VARCHAR(50),
+  GSTPayableAccClass VARCHAR(50),
+  AccountsPayableAccClass VARCHAR(50)
+);
