@@ -32,7 +32,7 @@ Public Class FinanceOneExportJobTests
 
     <Fact>
     Public Sub TheGeneralLedgerExportsTheDaysSalesPettyCashAndRegisterErrorsUnderOneDocument()
-        Sql("DELETE FROM TransactionSummary WHERE TransactionSummaryID BETWEEN 300000 AND 300099; DELETE FROM BankingPettyCashRecon WHERE EntityID IN (30002, 30003); DELETE FROM CashOverUnder WHERE EntityID IN (30002, 30003)")
+        Sql("DELETE FROM TransactionSummary WHERE TransactionSummaryID BETWEEN 300000 AND 300009; DELETE FROM BankingPettyCashRecon WHERE EntityID IN (30002, 30003); DELETE FROM CashOverUnder WHERE EntityID IN (30002, 30003)")
         Sql("INSERT INTO TransactionSummary (TransactionSummaryID, EntityID, TransactionDate, GrossSales, Tax, Discounts, Voucher, InOutDel, AccountTransaction) VALUES " &
             "(300001, 30002, '2026-03-02 10:00', 60, 10, 5, 0, 1, 0), (300002, 30002, '2026-03-02 12:00', 50, 0, 0, 0, 1, 0), (300003, 30002, '2026-03-03 12:00', 70, 7, 0, 0, 1, 0), (300004, 30003, '2026-03-02 12:00', 80, 8, 0, 0, 1, 0)")
         Sql("INSERT INTO BankingPettyCashRecon (EntityID, TransactionDate, ReconGLAccountNumber, ReconInvoiceNumber, AmountDeposit, GST, HOConfirmedByUserID) VALUES " &

@@ -1,0 +1,6 @@
+CREATE TABLE XSLTManagerHighWatermark (
+  EntityID BIGINT NOT NULL,
+  XSLTManagerID BIGINT NOT NULL,
+  HighWatermark BIGINT NOT NULL DEFAULT 0,
+  PRIMARY KEY (EntityID, XSLTManagerID)
+);
