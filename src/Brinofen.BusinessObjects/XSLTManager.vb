@@ -10,6 +10,7 @@ Namespace Global.Brinofen.BusinessObjects
         Public Property StoredProcedure As String
         Public Property ServiceMethod As String
         Public Property LimitPerFile As Integer
+        Public Property CheckExportStatus As Boolean
 
         Public Sub New()
         End Sub
@@ -21,6 +22,7 @@ Namespace Global.Brinofen.BusinessObjects
             StoredProcedure = MxDataUtility.TryGetValueFromReader(Of String)(reader, "StoredProcedure", Nothing)
             ServiceMethod = MxDataUtility.TryGetValueFromReader(Of String)(reader, "ServiceMethod", Nothing)
             LimitPerFile = MxDataUtility.TryGetValueFromReader(Of Integer)(reader, "LimitPerFile", Nothing)
+            CheckExportStatus = MxDataUtility.TryGetValueFromReader(Of Boolean)(reader, "CheckExportStatus", Nothing)
         End Sub
 
     End Class

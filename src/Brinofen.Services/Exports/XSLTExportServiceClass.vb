@@ -52,12 +52,29 @@ Public Class XSLTExportServiceClass
         If managers Is Nothing Then managers = _exportManagerList.Select(Function(id) XSLTService.SelectByXSLTManagerID(id)).Where(Function(m) m IsNot Nothing).ToList()
         For Each manager As XSLTManager In managers
             For Each entityID As Long In _exportEntities
-                Export(manager, entityID)
+                If manager.CheckExportStatus Then
+                    ExportPendingDays(manager, entityID)
+                Else
+                    Export(manager, entityID, _fileDate)
+                End If
             Next
         Next
     End Sub
 
-    Private Sub Export(ByVal manager As XSLTManager, ByVal entityID As Long)
+    ''' <summary>An export that checks its status runs once for each business day not yet exported, and records each day's outcome.</summary>
+    Private Sub ExportPendingDays(ByVal manager As XSLTManager, ByVal entityID As Long)
+        For Each day As XSLTPendingExport In XSLTService.ListPendingDaysByEntityXSLTManager(entityID, manager.XSLTManagerID, True, True, False, False)
+            Try
+                Export(manager, entityID, day.CalendarDay)
+            Catch
+                XSLTTradingDayExportStatusService.AddExportStatus(entityID, day.CalendarDay, manager.XSLTManagerID, XSLTService.ExportStatus.ExportFailed)
+                Throw
+            End Try
+            XSLTTradingDayExportStatusService.AddExportStatus(entityID, day.CalendarDay, manager.XSLTManagerID, XSLTService.ExportStatus.ExportSuccessful)
+        Next
+    End Sub
+
+    Private Sub Export(ByVal manager As XSLTManager, ByVal entityID As Long, ByVal fileDate As Date)
         Try
             Dim storeNumber As String = EntityService.GetStoreNumberByEntityID(entityID)
             Dim folder As String = If(_exportToServer, _exportTask.ServerDirectory, MxAppSettings.ReportCachedDirectory)
@@ -66,17 +83,17 @@ Public Class XSLTExportServiceClass
             Dim parameters As New Dictionary(Of ParameterType, Object)
             parameters.Add(ParameterType.entityId, entityID)
             parameters.Add(ParameterType.exportDate, Now)
-            parameters.Add(ParameterType.exportStartDate, _fileDate.Date)
-            parameters.Add(ParameterType.exportEndDate, _fileDate)
+            parameters.Add(ParameterType.exportStartDate, fileDate.Date)
+            parameters.Add(ParameterType.exportEndDate, fileDate)
             parameters.Add(ParameterType.StoreNumber, storeNumber)
             ' The provider reads every detail's type from these, ExportDefinition too, whose value is the detail's own.
             parameters.Add(ParameterType.ExportDefinition, Nothing)
 
             If _exportList IsNot Nothing Then
-                Dim fileName As String = XSLTService.ResolveFileName(manager.FileName, storeNumber, entityID, _fileDate, parameters)
+                Dim fileName As String = XSLTService.ResolveFileName(manager.FileName, storeNumber, entityID, fileDate, parameters)
                 XSLTService.WriteStreamToFile(Path.Combine(folder, fileName), XSLTService.GenerateXSLT(CInt(manager.XSLTManagerID), _exportList))
             Else
-                Dim provider As New XSLTReportProvider(storeNumber, entityID, _fileDate, manager, parameters)
+                Dim provider As New XSLTReportProvider(storeNumber, entityID, fileDate, manager, parameters)
                 provider.ProduceReport(Path.Combine(folder, provider.DownloadFileName), Nothing)
             End If
         Catch ex As Exception

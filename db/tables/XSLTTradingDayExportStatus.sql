@@ -1,0 +1,7 @@
+CREATE TABLE XSLTTradingDayExportStatus (
+  EntityID BIGINT NOT NULL,
+  CalendarDay DATETIME NOT NULL,
+  XSLTManagerID BIGINT NOT NULL,
+  ExportStatus TINYINT UNSIGNED NOT NULL,
+  PRIMARY KEY (EntityID, CalendarDay, XSLTManagerID)
+);
