@@ -1,0 +1,2 @@
+CREATE PROCEDURE ListTaskXSLTWebService()
+SELECT w.* FROM TaskXSLTWebService w ORDER BY w.WebServiceType, w.TaskXSLTWebServiceID;
