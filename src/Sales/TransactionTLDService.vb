@@ -116,7 +116,7 @@ Public Class TransactionTLDService
         ' Example: transaction 1237 lands in subdirectory "7\", which spreads a day's files over
         ' at most ten one-character directories. That is why callers list subdirectories with the
         ' pattern "?". With no transaction id, the path ends at the day directory.
-        Return Path.Combine(tldPath, String.Format(DirStructureFormat, pathType, entityId, businessDay, If(Not posTransactionId.HasValue, String.Empty, String.Format("{0}\", posTransactionId.Value Mod 10))))
+        Return Path.Combine(tldPath, String.Format(DirStructureFormat, pathType, entityId, businessDay, If(Not posTransactionId.HasValue, String.Empty, String.Format("{0}\", posTransactionId.Value Mod 10))).Replace("\"c, Path.DirectorySeparatorChar))
     End Function
 
     ''' <summary>
