@@ -128,4 +128,49 @@ Public Class AccountingJobTests
         Assert.Null(EntityAccService.GetByEntityIDAccSystemID(31018, 31013))
     End Sub
 
+    <Fact>
+    Public Sub SetFeeOfAWeekIsSummedAndSavedWithTheEntitysRemittance()
+        Sql("DELETE FROM EntityFee WHERE EntityID = 31030; DELETE FROM EntityRemittance WHERE EntityID = 31030; DELETE FROM TransactionEntityFeeSummaryDetail WHERE TransactionEntityFeeSummaryID IN (SELECT TransactionEntityFeeSummaryID FROM TransactionEntityFeeSummary WHERE EntityID = 31030); " &
+            "DELETE FROM TransactionEntityFeeSummary WHERE EntityID = 31030; INSERT INTO EntityFee (EntityID, FeeID, FeeTitle, FeeTypeID, Fee, CurrentFee, `Date`) VALUES (31030, 31031, 'Marketing 31030', 2, 70, 70, '2230-01-01')")
+        Dim fees = RemittanceService.GetEntityFeeSummaryForDateRange(31030, #1/7/2231#, #1/13/2231#)
+        Assert.Equal(70D, fees.Single().FeeTotal)
+        Dim remittance As New EntityRemittance(31030, #1/7/2231#, #1/13/2231#, True, False, False) With {.FeeTotal = 70D}
+        Assert.True(RemittanceService.SaveToDatabase(fees, New InvoiceList(), New TransactionEntityPaymentSummaryCollection(), remittance, True, False, False))
+        Dim saved = EntityRemittanceService.GetByEntityIDAndPeriod(31030, #1/7/2231#, #1/13/2231#)
+        Assert.Equal({True, False}, {saved.FeesAuthorised, saved.PaymentAuthorised})
+        Assert.Equal(70D, saved.FeeTotal)
+        Assert.Equal(70D, CDec(Sql("SELECT FeeTotal FROM TransactionEntityFeeSummary WHERE EntityID = 31030 AND Title = 'Marketing 31030'")))
+    End Sub
+
+    <Fact>
+    Public Sub FeeTheEntityDoesNotPayHasNoFeeData()
+        Assert.Null(RemittanceService.GetEntityFeeDataForDateRange(31032, 31031, #1/7/2231#, #1/13/2231#))
+    End Sub
+
+    <Fact>
+    Public Sub BillingOverviewOfAPeriodShowsTheFeesAndKeepsTheirAuthorisation()
+        Sql("DELETE FROM EntityFee WHERE EntityID = 31040; DELETE FROM EntityRemittance WHERE EntityID = 31040; DELETE FROM TransactionEntityFeeSummaryDetail WHERE TransactionEntityFeeSummaryID IN (SELECT TransactionEntityFeeSummaryID FROM TransactionEntityFeeSummary WHERE EntityID = 31040); " &
+            "DELETE FROM TransactionEntityFeeSummary WHERE EntityID = 31040; DELETE FROM TransactionEntityPaymentSummary WHERE EntityID = 31040; DELETE FROM PeriodDetail WHERE PeriodDetailID = 31041; " &
+            "INSERT INTO PeriodDetail (PeriodDetailID, sFiscalyear, PeriodNo, iPeriodBegin_dt, iPeriodEnd_dt) VALUES (31041, '2232', 1, '2232-01-07', '2232-01-13'); " &
+            "INSERT INTO EntityFee (EntityID, FeeID, FeeTitle, FeeTypeID, Fee, CurrentFee, `Date`) VALUES (31040, 31042, 'Royalty 31040', 2, 140, 140, '2231-01-01')")
+        Dim period As New MxPeriod With {.FiscalYear = "2232", .PeriodNo = 1, .StartDate = #1/7/2232#, .EndDate = #1/13/2232#}
+        Dim stores As New SimpleEntityList From {New SimpleEntity With {.EntityID = 31040, .Entity = "Store 31040"}}
+        Dim overview = BillingService.GetBillingOverviewList(stores, period).Single()
+        Assert.Equal({140D, 140D}, {overview.FeeTotal, overview.FeeSummaryList.Single().FeeTotal})
+        Dim transaction = DataUtility.BeginTransaction("", IsolationLevel.RepeatableRead)
+        BillingService.AuthoriseFees(overview, transaction)
+        BillingService.AuthorisePayment(overview, transaction)
+        DataUtility.CommitTransaction(transaction)
+        Dim saved = BillingService.GetBillingOverviewList(stores, period).Single()
+        Assert.Equal({True, True, True}, {saved.FeesAuthorised, saved.InvoicesAuthorised, saved.PaymentAuthorised})
+        Assert.Equal({"2232", "140"}, {saved.FiscalYear, saved.FeeTotal.ToString("0")})
+    End Sub
+
+    <Fact>
+    Public Sub FeesAuthorisedAlreadyAreNotSavedAgain()
+        Sql("DELETE FROM EntityRemittance WHERE EntityID = 31043")
+        BillingService.AuthoriseFees(New EntityRemittance(31043, #1/7/2232#, #1/13/2232#, True, False, False), Nothing)
+        Assert.Equal(0L, CLng(Sql("SELECT COUNT(*) FROM EntityRemittance WHERE EntityID = 31043")))
+    End Sub
+
 End Class
