@@ -2,5 +2,8 @@ CREATE TABLE IF NOT EXISTS TransactionDirectDebitTotal (
   TransactionDirectDebitTotalID BIGINT AUTO_INCREMENT PRIMARY KEY,
   AccountsLinkID BIGINT NOT NULL,
   DirectDebitDate DATETIME NOT NULL,
-  Processed BOOLEAN NOT NULL DEFAULT 0
+  Processed BOOLEAN NOT NULL DEFAULT 0,
+  Title VARCHAR(100),
+  FileName VARCHAR(255),
+  Approved BOOLEAN NOT NULL DEFAULT 0
 );

@@ -65,7 +65,7 @@ Namespace Global.Brinofen.Data
         Public Shared Function qryMMSTaxCode_GetByID_Reader(
             ByVal taxCodeID As Short,
             Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader
-            Return DataUtility.ExecuteReader("qryMMSTaxCode_GetByID", {New SqlParameter("@taxCodeID", taxCodeID)}, Nothing, transaction)
+            Return DataUtility.ExecuteReader("qryMMSTaxCode_GetByID", {New SqlParameter("@id", taxCodeID)}, Nothing, transaction)
         End Function
 
         Public Shared Function qryMMSTaxCode_GetDefaultInItemTaxControl_Reader(Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader

@@ -1,0 +1,2 @@
+CREATE PROCEDURE qryMMSExportData_GetTaxZoneMappingTypes()
+SELECT m.TaxZoneMappingTypeID, m.TaxZoneMappingType FROM TaxZoneMappingType m ORDER BY m.TaxZoneMappingTypeID;

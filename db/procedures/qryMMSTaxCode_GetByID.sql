@@ -1,0 +1,2 @@
+CREATE PROCEDURE qryMMSTaxCode_GetByID(IN id BIGINT)
+SELECT t.* FROM TaxCode t WHERE t.TaxCodeID = id;

@@ -1,0 +1,2 @@
+CREATE PROCEDURE qryRENVATECTransactionDirectDebitTotal_DeleteBatchOnly(IN transactionDirectDebitTotalID BIGINT)
+DELETE t FROM TransactionDirectDebitTotal t WHERE t.TransactionDirectDebitTotalID = transactionDirectDebitTotalID;

@@ -1,0 +1,2 @@
+CREATE PROCEDURE qryRENVATECTransactionDirectDebitTotal_GetByID(IN transactionDirectDebitTotalID BIGINT)
+SELECT t.* FROM TransactionDirectDebitTotal t WHERE t.TransactionDirectDebitTotalID = transactionDirectDebitTotalID;
