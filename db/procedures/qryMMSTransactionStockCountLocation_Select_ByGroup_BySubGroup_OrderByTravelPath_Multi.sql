@@ -1,0 +1,2 @@
+CREATE PROCEDURE qryMMSTransactionStockCountLocation_Select_ByGroup_BySubGroup_OrderByTravelPath_Multi(IN id BIGINT, IN locationID BIGINT, IN stillToAppliedOnly BOOLEAN, IN changeMode BOOLEAN, IN groupID BIGINT, IN subGroupID BIGINT)
+CALL TransactionStockCountLocation_SelectLines(id, locationID, stillToAppliedOnly, changeMode, groupID, subGroupID, TRUE);
