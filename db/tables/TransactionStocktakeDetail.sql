@@ -1,0 +1,11 @@
+CREATE TABLE IF NOT EXISTS TransactionStocktakeDetail (
+  TransactionStocktakeDetailID BIGINT AUTO_INCREMENT PRIMARY KEY,
+  EntityID BIGINT NOT NULL,
+  ItemID BIGINT NOT NULL,
+  FiscalYear VARCHAR(10) NOT NULL,
+  StartDate DATETIME NOT NULL,
+  EndDate DATETIME NOT NULL,
+  OpeningQty DOUBLE NOT NULL DEFAULT 0,
+  ClosingQty DOUBLE NOT NULL DEFAULT 0,
+  UNIQUE KEY (EntityID, ItemID, StartDate, EndDate)
+);
