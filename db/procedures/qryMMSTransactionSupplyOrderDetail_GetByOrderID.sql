@@ -1,3 +1,4 @@
 CREATE PROCEDURE qryMMSTransactionSupplyOrderDetail_GetByOrderID(IN orderID BIGINT)
-SELECT d.*, o.iEntry_dt, o.iApply_dt, o.iRequired_dt AS SupplyOrderDate FROM TransactionSupplyOrderDetail d JOIN TransactionSupplyOrder o ON o.iTransaction_num = d.iTransaction_num
+SELECT COALESCE(d.iEntry_dt, o.iEntry_dt) AS iEntry_dt, COALESCE(d.iApply_dt, o.iApply_dt) AS iApply_dt, COALESCE(d.SupplyOrderDate, o.iRequired_dt) AS SupplyOrderDate, d.*
+FROM TransactionSupplyOrderDetail d JOIN TransactionSupplyOrder o ON o.iTransaction_num = d.iTransaction_num
 WHERE d.iTransaction_num = orderID ORDER BY d.TransactionSupplyOrderDetailID;

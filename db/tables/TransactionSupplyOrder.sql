@@ -20,5 +20,6 @@ CREATE TABLE IF NOT EXISTS TransactionSupplyOrder (
   ReceiveDate DATETIME,
   SupplyOrderAutoStatus INT,
   CancelledBy VARCHAR(100),
-  DistributionVendorAcknowledge INT NOT NULL DEFAULT 0
+  DistributionVendorAcknowledge INT NOT NULL DEFAULT 0,
+  PaymentApproval INT NOT NULL DEFAULT 0
 );

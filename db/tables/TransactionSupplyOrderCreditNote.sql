@@ -6,5 +6,6 @@ CREATE TABLE IF NOT EXISTS TransactionSupplyOrderCreditNote (
   CreatedDate DATETIME NOT NULL,
   ConsolidatedInvoiceNumber VARCHAR(50),
   CreditAmount DECIMAL(19,4),
-  CreditTaxAmount DECIMAL(19,4)
+  CreditTaxAmount DECIMAL(19,4),
+  PaymentApproval INT NOT NULL DEFAULT 0
 );

@@ -25,5 +25,10 @@ CREATE TABLE IF NOT EXISTS TransactionSupplyOrderDetail (
   sTax_cd VARCHAR(20),
   fTax_pc DECIMAL(9,4) NOT NULL DEFAULT 0,
   iTaxableFlag BOOLEAN NOT NULL DEFAULT 0,
-  AddedOnReceive BOOLEAN NOT NULL DEFAULT 0
+  AddedOnReceive BOOLEAN NOT NULL DEFAULT 0,
+  iTransaction_typ INT, iDetail_num INT, iStatus_typ INT, sLocation_cd VARCHAR(50), iApply_dt DATETIME, iEntry_dt DATETIME, SupplyOrderDate DATETIME,
+  sJob_cd VARCHAR(50), sRevenueAcct_cd VARCHAR(50), mCost_amt DECIMAL(19,4), mTax_amt DECIMAL(19,4), mDiscount_amt DECIMAL(19,4), fDiscount_pc DECIMAL(9,4),
+  iItem_typ INT, iLine_id BIGINT, iKit_id BIGINT, iSourceDetail_num INT, SortOrder INT NOT NULL DEFAULT 0,
+  OverReceive DECIMAL(18,4) NOT NULL DEFAULT 0, `Short` DECIMAL(18,4) NOT NULL DEFAULT 0, Damaged DECIMAL(18,4) NOT NULL DEFAULT 0, LowQuality BOOLEAN NOT NULL DEFAULT 0,
+  OverShelf DECIMAL(18,4) NOT NULL DEFAULT 0, Comments VARCHAR(500)
 );

@@ -1,0 +1,2 @@
+CREATE PROCEDURE qryMMSTransactionSupplyOrderDetail_ListForReceive(IN tX_Num BIGINT, IN enablePurchasePrice BOOLEAN)
+CALL TransactionSupplyOrderDetail_ListForReceiving(tX_Num, enablePurchasePrice, FALSE);
