@@ -7,5 +7,6 @@ CREATE TABLE IF NOT EXISTS ItemQty (
   MinLevel_qty DOUBLE,
   MaxLevel_qty DOUBLE,
   ReorderLevel_qty DOUBLE,
+  AuthorisedBy VARCHAR(100),
   PRIMARY KEY (EntityID, ItemID)
 );

@@ -16,5 +16,6 @@ CREATE TABLE IF NOT EXISTS Vendor (
   Relationship VARCHAR(50),
   VendorType VARCHAR(50),
   Rating VARCHAR(50),
-  CreatedDate DATETIME
+  CreatedDate DATETIME,
+  ZoneID INT
 );

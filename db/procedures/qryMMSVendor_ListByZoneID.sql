@@ -1,0 +1,2 @@
+CREATE PROCEDURE qryMMSVendor_ListByZoneID(IN zoneID INT)
+CALL qryMMSVendor_GetByZoneId(zoneID);

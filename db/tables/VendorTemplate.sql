@@ -1,0 +1,5 @@
+CREATE TABLE IF NOT EXISTS VendorTemplate (
+  VendorTemplateID INT AUTO_INCREMENT PRIMARY KEY,
+  VendorTemplate VARCHAR(100) NOT NULL,
+  Description VARCHAR(200)
+);
