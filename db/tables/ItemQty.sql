@@ -8,5 +8,6 @@ CREATE TABLE IF NOT EXISTS ItemQty (
   MaxLevel_qty DOUBLE,
   ReorderLevel_qty DOUBLE,
   AuthorisedBy VARCHAR(100),
+  fCommitted_qty DOUBLE NOT NULL DEFAULT 0,
   PRIMARY KEY (EntityID, ItemID)
 );
