@@ -16,6 +16,8 @@ Namespace Global.Brinofen.BusinessObjects
         Public Property VendorID As Long
         Public Property ItemID As Long
         Public Property PurchasePrice As Decimal
+        Public Property EntityID As Long
+        Public Property ItemGroupID As Long
 
         Public Sub New()
         End Sub

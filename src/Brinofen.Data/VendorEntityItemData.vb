@@ -122,7 +122,7 @@ Namespace Global.Brinofen.Data
         Public Shared Function qryMMSVendorEntityItem_UpdateByVendorIDItemIDVendorCodeEntities(
             ByVal vendorEntityItem As VendorEntityItem,
             Optional ByVal transaction As SqlTransaction = Nothing) As Integer
-            Return DataUtility.ExecuteNonQuery("qryMMSVendorEntityItem_UpdateByVendorIDItemIDVendorCodeEntities", RepositoryMapper.Parameters("vendorEntityItem", vendorEntityItem), Nothing, transaction)
+            Return DataUtility.ExecuteNonQuery("qryMMSVendorEntityItem_UpdateByVendorIDItemIDVendorCodeEntities", RepositoryMapper.Parameters("vendorEntityItem,entityIds", vendorEntityItem, vendorEntityItem.EntityIds), Nothing, transaction)
         End Function
 
         Public Shared Function qryMMSVendorEntityItem_UpdateMinMax(
