@@ -1,14 +1,15 @@
-CREATE TABLE TransactionPurchaseJournal (
+CREATE TABLE IF NOT EXISTS TransactionPurchaseJournal (
   TransactionPurchaseJournalID BIGINT AUTO_INCREMENT PRIMARY KEY,
   EntityID BIGINT NOT NULL,
+  ItemID BIGINT,
   FiscalYear VARCHAR(10),
   PeriodNo INT,
   StartDate DATETIME,
   EndDate DATETIME,
-  TransactionSupplyOrderID INT NOT NULL,
+  TransactionSupplyOrderID INT,
   VendorCode VARCHAR(50),
   InvoiceNumber VARCHAR(50),
-  InvoiceDate DATETIME NOT NULL,
+  InvoiceDate DATETIME,
   PurchaseAmount DECIMAL(19,4) NOT NULL DEFAULT 0,
   GSTAmount DECIMAL(19,4) NOT NULL DEFAULT 0,
   TotalAmount DECIMAL(19,4) NOT NULL DEFAULT 0,
@@ -17,5 +18,10 @@ CREATE TABLE TransactionPurchaseJournal (
   AccountsPayableACC VARCHAR(50),
   TaxClass VARCHAR(50),
   GSTPayableAccClass VARCHAR(50),
-  AccountsPayableAccClass VARCHAR(50)
+  AccountsPayableAccClass VARCHAR(50),
+  TransferInQty DOUBLE NOT NULL DEFAULT 0,
+  TransferInAmount DECIMAL(19,4) NOT NULL DEFAULT 0,
+  TransferOutQty DOUBLE NOT NULL DEFAULT 0,
+  TransferOutAmount DECIMAL(19,4) NOT NULL DEFAULT 0,
+  UNIQUE KEY (EntityID, ItemID, FiscalYear, PeriodNo)
 );
