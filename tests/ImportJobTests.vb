@@ -3,7 +3,7 @@ Imports Brinofen.Data
 
 ' Import types as the task server runs them (see FileImportJobTests): the test writes the file, ImportService
 ' picks it up and DataImportClassSet maps, validates and imports each record. Seeded rows use entity ids
-' 24000-24999, other ids 240000-249999.
+' 24000-24999, other ids 240000-249999; those of the tests after them (task 330000) entity ids 33000-33999, other ids 330000-339999.
 Public Class ImportJobTests
 
     Private Function RunTask(ByVal importType As ImportService.ImportType, ByVal fileText As String, Optional ByVal fileName As String = "import.csv") As String
@@ -119,6 +119,25 @@ Public Class ImportJobTests
         Sql("DELETE FROM EntitySalesItemCost WHERE EntityID = 24006")
         RunTask(ImportService.ImportType.EntitySalesItemCost, "StoreNumber,CostDate,ItemCode,SalesCost,CostType" & vbLf & "S24006,2026-12-14,SI240110,1.10,Standard" & vbLf)
         Assert.Equal("240110 2026-12-14 1.1000", Sql("SELECT GROUP_CONCAT(SalesItemID, ' ', DATE_FORMAT(CostDate, '%Y-%m-%d'), ' ', SalesCost) FROM EntitySalesItemCost WHERE EntityID = 24006"))
+    End Sub
+
+    Private Function RunTask3(ByVal importType As ImportService.ImportType, ByVal fileText As String, Optional ByVal fileName As String = "import.csv") As String
+        Return RunImportTask(330000, "Import 330000", importType, fileText, fileName)
+    End Function
+
+    <Fact>
+    Public Sub InventoryItemMasterFileAddsTheItemWithItsExpiryInHours()
+        Sql("DELETE FROM Item WHERE ItemCode = '330200'; DELETE FROM UnitOfMeasure WHERE UomName = 'EA330'; INSERT INTO UnitOfMeasure (UomName) VALUES ('EA330')")
+        RunTask3(ImportService.ImportType.InventoryItemMaster, "ItemCode,Description,InventoryUnit,ExpiryTimeDays,ExpiryTimeHours,Status" & vbLf & "330200,Flour,EA330,2,5,A" & vbLf)
+        Assert.Equal("Flour EA330 53.0000", Sql("SELECT CONCAT(Description, ' ', InventoryUnit, ' ', ExpiryTime) FROM Item WHERE ItemCode = '330200'"))
+    End Sub
+
+    <Fact>
+    Public Sub InventoryItemMasterRowWithALetteredCodeIsRefused()
+        Sql("DELETE FROM Item WHERE ItemCode = 'X330201'")
+        Dim log = RunTask3(ImportService.ImportType.InventoryItemMaster, "ItemCode,Description,InventoryUnit" & vbLf & "X330201,Sugar,EA330" & vbLf)
+        Assert.Contains("'X330201' is not a valid ItemCode", log)
+        Assert.Equal(0L, Sql("SELECT COUNT(*) FROM Item WHERE ItemCode = 'X330201'"))
     End Sub
 
 End Class

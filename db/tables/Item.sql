@@ -53,7 +53,7 @@ CREATE TABLE IF NOT EXISTS Item (
   OtherID BIGINT,
   OrderClassID BIGINT,
   MultiOrder TINYINT UNSIGNED,
-  ExpiryTime DATETIME,
+  ExpiryTime DECIMAL(18,4),
   OrderCategoryID BIGINT,
   LocalOrderItem VARCHAR(20),
   IncludeInForecast BOOLEAN,

@@ -57,7 +57,7 @@ Namespace Global.Brinofen.BusinessObjects
         Public Property OtherID As Long
         Public Property OrderClassID As Long
         Public Property MultiOrder As Byte
-        Public Property ExpiryTime As DateTime
+        Public Property ExpiryTime As Decimal
         Public Property OrderCategoryID As Long
         Public Property LocalOrderItem As String
         Public Property IncludeInForecast As Boolean
@@ -142,7 +142,7 @@ Namespace Global.Brinofen.BusinessObjects
             OtherID = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "OtherID", Nothing)
             OrderClassID = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "OrderClassID", Nothing)
             MultiOrder = MxDataUtility.TryGetValueFromReader(Of Byte)(reader, "MultiOrder", Nothing)
-            ExpiryTime = MxDataUtility.TryGetValueFromReader(Of DateTime)(reader, "ExpiryTime", Nothing)
+            ExpiryTime = MxDataUtility.TryGetValueFromReader(Of Decimal)(reader, "ExpiryTime", Nothing)
             OrderCategoryID = MxDataUtility.TryGetValueFromReader(Of Long)(reader, "OrderCategoryID", Nothing)
             LocalOrderItem = MxDataUtility.TryGetValueFromReader(Of String)(reader, "LocalOrderItem", Nothing)
             IncludeInForecast = MxDataUtility.TryGetValueFromReader(Of Boolean)(reader, "IncludeInForecast", Nothing)

@@ -214,9 +214,10 @@ Namespace Global.Brinofen.Data
             ByVal pullFromStockroom As Object,
             ByVal ingredientTypeID As Object,
             ByVal newItemComment As Object,
-            ByVal itemID As Object,
+            ByRef itemID As Object,
             Optional ByVal transaction As SqlTransaction = Nothing) As Integer
-            Return DataUtility.ExecuteNonQuery("qryMMSItem_InsertAllFields", {
+            Dim itemIDParameter As New SqlParameter("@itemID", SqlDbType.BigInt) With {.Direction = ParameterDirection.InputOutput, .Value = itemID}
+            Dim result As Integer = DataUtility.ExecuteNonQuery("qryMMSItem_InsertAllFields", {
                 New SqlParameter("@itemCode", itemCode),
                 New SqlParameter("@description", description),
                 New SqlParameter("@barcode", barcode),
@@ -293,7 +294,9 @@ Namespace Global.Brinofen.Data
                 New SqlParameter("@pullFromStockroom", pullFromStockroom),
                 New SqlParameter("@ingredientTypeID", ingredientTypeID),
                 New SqlParameter("@newItemComment", newItemComment),
-                New SqlParameter("@itemID", itemID)}, Nothing, transaction)
+                itemIDParameter}, Nothing, transaction)
+            itemID = itemIDParameter.Value
+            Return result
         End Function
 
         Public Function qryMMSItem_InsertOther(ByVal key As Long, Optional ByVal transaction As SqlTransaction = Nothing) As Integer
