@@ -140,4 +140,29 @@ Public Class ImportJobTests
         Assert.Equal(0L, Sql("SELECT COUNT(*) FROM Item WHERE ItemCode = 'X330201'"))
     End Sub
 
+    <Fact>
+    Public Sub QuarebexGoLiveFileSetsTheStoresGoLiveForNextMondayWithItsChangeAmount()
+        Sql("REPLACE INTO Entity (EntityID, StoreNumber) VALUES (33010, '33010'); DELETE FROM CFAGoLive WHERE EntityID = 33010")
+        RunTask3(ImportService.ImportType.QUAREBEXGoLiveImport, "LOCATION_NUM,CHANGE_AMT" & vbLf & "33010,150.00" & vbLf)
+        Dim monday = Date.Today.AddDays(If(Date.Today.DayOfWeek = DayOfWeek.Sunday, 1, 8 - CInt(Date.Today.DayOfWeek)))
+        Assert.Equal(monday.ToString("yyyy-MM-dd") & " 150.0000", Sql("SELECT CONCAT(DATE_FORMAT(GoLiveDate, '%Y-%m-%d'), ' ', ChangeAmount) FROM CFAGoLive WHERE EntityID = 33010"))
+    End Sub
+
+    <Fact>
+    Public Sub QuarebexCustomerFileReplacesTheImportedCustomers()
+        Sql("REPLACE INTO Entity (EntityID, StoreNumber) VALUES (33011, '33011'); INSERT INTO CFACustomerImport (EntityID, CUSTOMER_ID) VALUES (33011, 'OLD330110')")
+        RunTask3(ImportService.ImportType.QUAREBEXCustomerImport, "LOCATION_NUM,CUSTOMER_ID,CUSTOMER_NAME,CONTACT_NAME,PHONE,CELL_PHONE,BILL_TO_ADDRESS_1,BILL_TO_ADDRESS_2,BILL_TO_CITY,BILL_TO_STATE,BILL_TO_ZIP_CODE,FAX,EMAIL_ADDRESS,STATUS_CODE,CUSTOMER_NOTE" & vbLf &
+            "33011,C330110,Harbour School,Ann Lee,555-0100,,1 Quay St,,Portsmouth,NH,03801,,office@school.example,A,Net 30" & vbLf)
+        Assert.Equal("33011 C330110 Harbour School Portsmouth A", Sql("SELECT GROUP_CONCAT(EntityID, ' ', CUSTOMER_ID, ' ', CUSTOMER_NAME, ' ', BILL_TO_CITY, ' ', STATUS_CODE) FROM CFACustomerImport WHERE EntityID = 33011"))
+    End Sub
+
+    <Fact>
+    Public Sub QuarebexOnAccountSalesFileStoresEachSaleWithItsCustomerBalanceEvent()
+        Sql("REPLACE INTO Entity (EntityID, StoreNumber) VALUES (33012, '33012'); DELETE FROM CFACustomerBalanceEvent WHERE EntityID = 33012; DELETE FROM CFAOnAccountSale WHERE EntityID = 33012")
+        RunTask3(ImportService.ImportType.QUAREBEXOnAccountSalesImport, "LOCATION_NUM,TRANSACTION_ID,CUSTOMER_ID,CUSTOMER_NAME,CASHIER_NAME,SHIFT,BUSINESS_DATE,INVOICE_NUM,SALE_AMT,SALES_TAX,ALLOCATED,UNCOLLECTIBLE,OUTSIDE_SALE_TYPE,TAXEXEMPT_SALE_TYPE" & vbLf &
+            "33012,T1,C330120,Harbour School,Bo,1,2026-12-14,INV-1,40.00,2.50,N,N,N,N" & vbLf & "33012,T2,C330121,Quay Club,Bo,1,2026-12-14,INV-2,10.00,0,N,N,N,N" & vbLf)
+        Assert.Equal("C330120 INV-1 2026-12-14 42.5000,C330121 INV-2 2026-12-14 10.0000", Sql("SELECT GROUP_CONCAT(s.CustomerID, ' ', s.InvoiceNumber, ' ', DATE_FORMAT(e.EventDate, '%Y-%m-%d'), ' ', e.Amount ORDER BY s.CustomerID) " &
+            "FROM CFAOnAccountSale s JOIN CFACustomerBalanceEvent e ON e.CFAOnAccountSaleID = s.CFAOnAccountSaleID WHERE s.EntityID = 33012"))
+    End Sub
+
 End Class

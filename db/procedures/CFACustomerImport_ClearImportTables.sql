@@ -1,0 +1,2 @@
+CREATE PROCEDURE CFACustomerImport_ClearImportTables()
+DELETE FROM CFACustomerImport;

@@ -1,0 +1,2 @@
+CREATE PROCEDURE CFAOnAccountSalesImport_ClearImportTables()
+DELETE FROM CFAOnAccountSalesImport;

@@ -1,0 +1,8 @@
+CREATE TABLE IF NOT EXISTS CFACustomerBalanceEvent (
+  CFACustomerBalanceEventID BIGINT AUTO_INCREMENT PRIMARY KEY,
+  CFAOnAccountSaleID BIGINT NOT NULL,
+  EntityID BIGINT NOT NULL,
+  CustomerID VARCHAR(50),
+  EventDate DATETIME,
+  Amount DECIMAL(19,4)
+);
