@@ -121,8 +121,8 @@ Public Class ImportJobTests
         Assert.Equal("240110 2026-12-14 1.1000", Sql("SELECT GROUP_CONCAT(SalesItemID, ' ', DATE_FORMAT(CostDate, '%Y-%m-%d'), ' ', SalesCost) FROM EntitySalesItemCost WHERE EntityID = 24006"))
     End Sub
 
-    Private Function RunTask3(ByVal importType As ImportService.ImportType, ByVal fileText As String, Optional ByVal fileName As String = "import.csv") As String
-        Return RunImportTask(330000, "Import 330000", importType, fileText, fileName)
+    Private Function RunTask3(ByVal importType As ImportService.ImportType, ByVal fileText As String, Optional ByVal fileName As String = "import.csv", Optional ByVal setUp As Action(Of DataImportTask) = Nothing) As String
+        Return RunImportTask(330000, "Import 330000", importType, fileText, fileName, setUp)
     End Function
 
     <Fact>
@@ -163,6 +163,26 @@ Public Class ImportJobTests
             "33012,T1,C330120,Harbour School,Bo,1,2026-12-14,INV-1,40.00,2.50,N,N,N,N" & vbLf & "33012,T2,C330121,Quay Club,Bo,1,2026-12-14,INV-2,10.00,0,N,N,N,N" & vbLf)
         Assert.Equal("C330120 INV-1 2026-12-14 42.5000,C330121 INV-2 2026-12-14 10.0000", Sql("SELECT GROUP_CONCAT(s.CustomerID, ' ', s.InvoiceNumber, ' ', DATE_FORMAT(e.EventDate, '%Y-%m-%d'), ' ', e.Amount ORDER BY s.CustomerID) " &
             "FROM CFAOnAccountSale s JOIN CFACustomerBalanceEvent e ON e.CFAOnAccountSaleID = s.CFAOnAccountSaleID WHERE s.EntityID = 33012"))
+    End Sub
+
+    Private Shared Sub MappedFrom(ByVal sourceSystemId As Long, ByVal importEntityId As Long, ByVal task As DataImportTask)
+        task.ImportMapSourceSystemID = sourceSystemId
+        task.ImportEntityID = importEntityId
+    End Sub
+
+    <Fact>
+    Public Sub CustomerItemGroupFileAddsTheGroupAndMapsItsSourceId()
+        Sql("DELETE FROM ItemGroup WHERE ItemGroup = 'IG330300'; DELETE FROM ImportMapSourceItemGroup WHERE ImportMapSourceID = 330300")
+        RunTask3(ImportService.ImportType.Customer_ItemGroup, "ExternalLinkID,Name,Description" & vbLf & "EXT330300,IG330300,Sauces" & vbLf, setUp:=Sub(t) MappedFrom(330300, 330301, t))
+        Assert.Equal("Sauces EXT330300", Sql("SELECT GROUP_CONCAT(g.Description, ' ', m.SourceItemGroupID) FROM ItemGroup g JOIN ImportMapSourceItemGroup m ON m.ItemGroupID = g.ItemGroupID AND m.ImportMapSourceID = 330300 AND m.ImportEntityID = 330301 WHERE g.ItemGroup = 'IG330300'"))
+    End Sub
+
+    <Fact>
+    Public Sub CustomerItemGroupWithTheNameOfAnotherGroupIsRefused()
+        Sql("DELETE FROM ItemGroup WHERE ItemGroup = 'IG330310'; INSERT INTO ItemGroup (ItemGroup, Description) VALUES ('IG330310', 'Dry')")
+        Dim log = RunTask3(ImportService.ImportType.Customer_ItemGroup, "ExternalLinkID,Name,Description" & vbLf & "EXT330310,IG330310,Wet" & vbLf, setUp:=Sub(t) MappedFrom(330310, 330311, t))
+        Assert.Contains("Item Group 'IG330310' already exists", log)
+        Assert.Equal("Dry", Sql("SELECT GROUP_CONCAT(Description) FROM ItemGroup WHERE ItemGroup = 'IG330310'"))
     End Sub
 
 End Class

@@ -36,12 +36,15 @@ Namespace Global.Brinofen.Data
         Public Function qryRENVATECItemGroup_Insert(
             ByVal itemGroup As Object,
             ByVal description As Object,
-            ByVal itemGroupID As Object,
+            ByRef itemGroupID As Object,
             Optional ByVal transaction As SqlTransaction = Nothing) As Integer
-            Return DataUtility.ExecuteNonQuery("qryRENVATECItemGroup_Insert", {
+            Dim itemGroupIDParameter As New SqlParameter("@itemGroupID", SqlDbType.BigInt) With {.Direction = ParameterDirection.InputOutput, .Value = itemGroupID}
+            Dim result As Integer = DataUtility.ExecuteNonQuery("qryRENVATECItemGroup_Insert", {
                 New SqlParameter("@itemGroup", itemGroup),
                 New SqlParameter("@description", description),
-                New SqlParameter("@itemGroupID", itemGroupID)}, Nothing, transaction)
+                itemGroupIDParameter}, Nothing, transaction)
+            itemGroupID = itemGroupIDParameter.Value
+            Return result
         End Function
 
         Public Function qryRENVATECItemGroup_ListAll(

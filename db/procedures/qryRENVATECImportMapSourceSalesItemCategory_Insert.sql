@@ -1,0 +1,2 @@
+CREATE PROCEDURE qryRENVATECImportMapSourceSalesItemCategory_Insert(IN importMapSourceID BIGINT, IN importEntityID BIGINT, IN sourceSalesItemCategoryID VARCHAR(50), IN itemSalesCategoryID BIGINT)
+INSERT INTO ImportMapSourceSalesItemCategory (ImportMapSourceID, ImportEntityID, SourceCategoryID, ItemSalesCategoryID) VALUES (importMapSourceID, importEntityID, sourceSalesItemCategoryID, itemSalesCategoryID);

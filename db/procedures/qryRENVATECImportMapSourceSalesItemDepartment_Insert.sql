@@ -1,0 +1,2 @@
+CREATE PROCEDURE qryRENVATECImportMapSourceSalesItemDepartment_Insert(IN importMapSourceID BIGINT, IN importEntityID BIGINT, IN sourceSalesItemDepartmentID VARCHAR(50), IN salesItemDeptID BIGINT)
+INSERT INTO ImportMapSourceSalesItemDepartment (ImportMapSourceID, ImportEntityID, SourceDepartmentID, SalesItemDeptID) VALUES (importMapSourceID, importEntityID, sourceSalesItemDepartmentID, salesItemDeptID);
