@@ -74,6 +74,23 @@ Public Class LoyaltyJobTests
     End Sub
 
     <Fact>
+    Public Sub CustomersCommunicationsAreSavedListedMovedToAnotherCustomerAndDeleted()
+        Sql("DELETE FROM CustomerCommunication WHERE CustomerInformationID IN (340050, 340051)")
+        Dim letter As New Global.Brinofen.BusinessObjects.BaseSystem.Customer.CustomerCommunication With {.CustomerInformationID = 340050, .CommunicationType = 34050, .CommunicationDate = #12/1/2026 9:00:00 AM#}
+        letter.CustomerCommunicationID = CustomerCommunicationService.Save(letter)
+        CustomerCommunicationService.Save(New Global.Brinofen.BusinessObjects.BaseSystem.Customer.CustomerCommunication With {.CustomerInformationID = 340050, .CommunicationType = 34050, .CommunicationDate = #12/10/2026#})
+        letter.CommunicationDate = #12/5/2026#
+        Assert.Equal(letter.CustomerCommunicationID, CustomerCommunicationService.Save(letter))
+        Assert.Equal(#12/5/2026#, CustomerCommunicationService.GetById(letter.CustomerCommunicationID).CommunicationDate)
+        Assert.Equal({#12/5/2026#}, CustomerCommunicationService.ListByCustomerStartDateEndDate(340050, #12/1/2026#, #12/6/2026#).Select(Function(c) c.CommunicationDate))
+        Assert.Equal(2, CustomerCommunicationService.ListByCommunicationType(#12/1/2026#, #12/10/2026#, 34050).Count)
+        CustomerCommunicationService.UpdateCustomerInformationId(340050, 340051)
+        Assert.Equal(2, CustomerCommunicationService.ListByCustomer(340051).Count)
+        Assert.Equal(1, CustomerCommunicationService.Delete(letter))
+        Assert.Null(CustomerCommunicationService.GetById(letter.CustomerCommunicationID))
+    End Sub
+
+    <Fact>
     Public Sub MembershipsSubscriptionsAreListed()
         Sql("DELETE FROM Trans_Subscription WHERE MembershipID = 200140; INSERT INTO Trans_Subscription (MembershipID, CustomerInformationID, StartDate, Amount) VALUES (200140, 200130, '2026-12-01', 9.5), (200140, 200130, '2026-11-01', 9.5)")
         Assert.Equal({#11/1/2026#, #12/1/2026#}, SubscriptionService.GetSubscriptionByMembership(200140).Tables(0).Rows.Cast(Of DataRow).Select(Function(r) CDate(r("StartDate"))))

@@ -102,6 +102,20 @@ Public Class SalesItemJobTests
     End Sub
 
     <Fact>
+    Public Sub LinkedSalesItemsComponentsAreTheItemsOfItsBom()
+        Sql("DELETE FROM ItemBOM WHERE BOMID = 340000; DELETE FROM SalesItem WHERE SalesItemID IN (340001, 340002);
+             INSERT INTO SalesItem (SalesItemID, ItemCode, Description, SalesUnit, SalesUnitAmount, InventoryLinkID) VALUES (340001, 'SI340001', 'Club', 'EA', 1, 340000), (340002, 'SI340002', 'Tea', 'EA', 1, NULL);
+             REPLACE INTO Item (ItemID, ItemType, InventoryUnit, BOMQty, InventoryUpdateMethod) VALUES (340000, 'BOM', 'EA', 1, 'Sales'), (340003, 'Regular', 'KG', NULL, NULL), (340004, 'Regular', 'EA', NULL, NULL);
+             INSERT INTO ItemBOM (BOMID, ItemID, InventoryUnit, InventoryUnitAmount) VALUES (340000, 340003, 'KG', 0.25), (340000, 340004, 'EA', 2);
+             REPLACE INTO EntityItem (EntityID, ItemID, InventoryUnit, InventoryUnitCost, YieldCorrectionFactor) VALUES (34000, 340003, 'KG', 8, 1), (34000, 340004, 'EA', 0.5, 1)")
+        Dim service = Global.Brinofen.Common.IoC.Resolve(Of Global.Brinofen.Services.Interfaces.ISalesItemsService)()
+        Dim week As New Global.Brinofen.BusinessObjects.MxPeriod With {.FiscalYear = "2026", .PeriodNo = 51, .StartDate = #12/14/2026#, .EndDate = #12/20/2026#}
+        Dim components = service.GetSalesItemComponentList(34000, 340001, Global.Brinofen.BusinessObjects.MxEnums.PosServiceType.All, #12/14/2026 12:00:00 PM#, week, False)
+        Assert.Equal("340003:0.25 KG,340004:2 EA", String.Join(",", components.Select(Function(c) $"{c.ItemID}:{c.InventoryUnitAmount} {c.InventoryUnit}")))
+        Assert.Null(service.GetSalesItemComponentList(34000, 340002, Global.Brinofen.BusinessObjects.MxEnums.PosServiceType.All, #12/14/2026 12:00:00 PM#, week, False))
+    End Sub
+
+    <Fact>
     Public Sub PosDepartmentAndSalesItemDepartmentAreAddedAndRenamed()
         Sql("DELETE FROM PosDepartment WHERE PosDepartment LIKE 'POS 2002%'; DELETE FROM SalesItemDept WHERE SalesItemDept LIKE 'SD2002%'")
         Assert.Equal(1, SalesItemGroupService.PosDepartment_Insert("POS 200200"))
@@ -138,6 +152,54 @@ Public Class SalesItemJobTests
             Assert.True(ComboRecognitionService.InsertComboRecognition(New Global.Brinofen.BusinessObjects.ComboRecognition With {.ComboMappingID = replaceId, .ComboPartPLU = plu, .ComboPartDescription = plu, .Quantity = 1}) > 0)
         Next
         Assert.Equal({"P200413"}, ComboRecognitionService.GetMatchedComboItems(replaceId, "P200499,P200413").Select(Function(c) c.ComboPartPLU))
+    End Sub
+
+    <Fact>
+    Public Sub ComboLinesAreChangedCopiedAndCostedAndDeleted()
+        Sql("DELETE FROM SalesItemCombo WHERE ComboItemID IN (340020, 340021); DELETE FROM SalesItem WHERE SalesItemID BETWEEN 340020 AND 340023; DELETE FROM EntityZone WHERE EntityID = 34020;
+             INSERT INTO SalesItem (SalesItemID, ItemCode, Description, SalesUnitCost) VALUES (340020, 'SI340020', 'Meal', 0), (340021, 'SI340021', 'Meal copy', 0), (340022, 'SI340022', 'Burger', 2), (340023, 'SI340023', 'Fries', 0.5);
+             INSERT INTO EntityZone (EntityID, ZoneID) VALUES (34020, 34021)")
+        Dim allZones = Integer.MinValue
+        SalesItemComboService.ComboInsert(340020, 340022, 1, allZones, 9)
+        SalesItemComboService.ComboInsert(340020, 340023, 1, 34022, 9)
+        Assert.Equal(1, SalesItemComboService.ComboUpdateByComboItemIDAndSalesItemID(340020, 340023, 2, 34021, 9, 9, 34022))
+        Assert.Equal(2, SalesItemComboService.CopyComboFromAnotherSalesItem(340020, 340021))
+        Assert.Equal({"Burger", "Fries"}, SalesItemComboService.ListZonesServiceTypes(340021, 34020, 3).Tables(0).Rows.Cast(Of DataRow).Select(Function(r) r("Description")))
+        SalesItemComboService.UpdateCostByComboID(340021)
+        Assert.Equal(2D, CDec(Sql("SELECT SalesUnitCost FROM SalesItem WHERE SalesItemID = 340021")))
+        Assert.Equal({340020L, 340021L}, SalesItemComboService.ListBySalesItemID(340023).Tables(0).Rows.Cast(Of DataRow).Select(Function(r) CLng(r("ComboItemID"))))
+        Assert.Equal(2.0, CDbl(SalesItemComboService.SelectByComboItemIDAndSalesItemID(340021, 340023, 9, 34021).Tables(0).Rows(0)("SalesUnitAmount")))
+        Assert.Equal(1, SalesItemComboService.ComboDeleteByComboItemIDAndSalesItemID(340021, 340023, 9, 34021))
+        Assert.Equal(2, SalesItemComboService.ComboDeleteAllForSalesItem(340020))
+        Assert.Equal(1L, Sql("SELECT COUNT(*) FROM SalesItemCombo WHERE ComboItemID IN (340020, 340021)"))
+    End Sub
+
+    <Fact>
+    Public Sub ReplaceItemsAreCopiedToAnotherTranslationAndRecognisedOnlyWhenAllTheirPartsAreSold()
+        Sql("DELETE c FROM ComboRecognition c JOIN ComboReplaceItem r ON r.ComboReplaceItemID = c.ComboMappingID WHERE r.PolledDataTranslationID IN (340030, 340032);
+             DELETE FROM ComboReplaceItem WHERE PolledDataTranslationID IN (340030, 340032);
+             REPLACE INTO PolledDataTranslation (PolledDataTranslationID, SalesItemID, PosConfigID) VALUES (340030, 340031, 34030), (340032, 340033, 34031)")
+        Dim replaceId = ComboReplaceItemService.InsertComboReplaceItem(New Global.Brinofen.BusinessObjects.ComboReplaceItem With {.PLUToReplace = "P340030", .Description = "Meal 340030", .PolledDataTranslationID = 340030})
+        For Each plu In {"P340034", "P340035"}
+            ComboRecognitionService.InsertComboRecognition(New Global.Brinofen.BusinessObjects.ComboRecognition With {.ComboMappingID = replaceId, .ComboPartPLU = plu, .ComboPartDescription = plu, .Quantity = 1})
+        Next
+        Assert.Equal(2, ComboRecognitionService.GetComboTree(340031, 34030).Tables(0).Rows.Count)
+        ComboReplaceItemService.CopyFromExisting(340031, 34030, 340032)
+        Assert.Equal({"P340030"}, ComboReplaceItemService.ListBySalesItemPosConfig(340033, 34031).Select(Function(r) r.PLUToReplace))
+        Assert.Equal({340032L}, ComboReplaceItemService.GetCombo("P340099,P340035,P340034", 34031).Select(Function(r) r.PolledDataTranslationID))
+        Assert.Empty(ComboReplaceItemService.GetCombo("P340034", 34031))
+        Assert.Equal(3, ComboReplaceItemService.DeleteByPolledDatatranslation(340032))
+        Assert.Empty(ComboReplaceItemService.ListBySalesItemPosConfig(340033, 34031))
+    End Sub
+
+    <Fact>
+    Public Sub AddInItemIsListedUnderItsTranslationUntilDeleted()
+        Sql("DELETE FROM ComboAddInItem WHERE PolledDataTranslationID = 340040")
+        Assert.Equal(1, ComboAddInItemService.InsertAddInItem(New Global.Brinofen.BusinessObjects.ComboAddInItem With {.AddInItemPLU = "P340041", .Description = "Extra cheese", .PolledDataTranslationID = 340040}))
+        Dim added = ComboAddInItemService.GetByPolledDataTranslation(340040).Single()
+        Assert.Equal("P340041 Extra cheese", $"{added.AddInItemPLU} {added.Description}")
+        Assert.Equal(1, ComboAddInItemService.DeleteByComboAddInItemID(added.ComboAddInItemID))
+        Assert.Empty(ComboAddInItemService.GetByPolledDataTranslation(340040))
     End Sub
 
     <Fact>

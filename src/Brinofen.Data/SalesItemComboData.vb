@@ -20,12 +20,10 @@ Namespace Global.Brinofen.Data
         Public Shared Function qryMMSSalesItemCombo_CopyCombo(
             ByVal copyFromComboID As Long,
             ByVal copyToComboID As Long,
-            ByVal value3 As Object,
-            Optional ByVal transaction As SqlTransaction = Nothing) As Integer
+            ByVal transaction As SqlTransaction) As Integer
             Return DataUtility.ExecuteNonQuery("qryMMSSalesItemCombo_CopyCombo", {
                 New SqlParameter("@copyFromComboID", copyFromComboID),
-                New SqlParameter("@copyToComboID", copyToComboID),
-                New SqlParameter("@value3", value3)}, Nothing, transaction)
+                New SqlParameter("@copyToComboID", copyToComboID)}, Nothing, transaction)
         End Function
 
         Public Shared Function qryMMSSalesItemCombo_Delete(ByVal id As Long, Optional ByVal transaction As SqlTransaction = Nothing) As Integer

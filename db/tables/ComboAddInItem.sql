@@ -1,0 +1,6 @@
+CREATE TABLE IF NOT EXISTS ComboAddInItem (
+  ComboAddInItemID BIGINT AUTO_INCREMENT PRIMARY KEY,
+  AddInItemPLU VARCHAR(50) NOT NULL,
+  Description VARCHAR(255),
+  PolledDataTranslationID BIGINT
+);
