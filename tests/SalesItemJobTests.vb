@@ -92,6 +92,24 @@ Public Class SalesItemJobTests
     End Sub
 
     <Fact>
+    Public Sub StoresSalesItemsAreSearchedPricedForThePosAndCopiedToAnotherStore()
+        Sql("REPLACE INTO Entity (EntityID) VALUES (34060), (34061); DELETE FROM EntitySalesItem WHERE EntityID IN (34060, 34061); DELETE FROM EntitySalesItemTaxCode WHERE EntityID = 34060;
+             DELETE FROM SalesItem WHERE SalesItemID BETWEEN 340060 AND 340062; DELETE FROM TaxCode WHERE TaxCodeID = 340063;
+             INSERT INTO SalesItem (SalesItemID, ItemCode, Description, `Type`, GroupID) VALUES (340060, 'Q340060', 'Flat white', 'Standard', 340064), (340061, 'Q340061', 'Flat bread', 'Combo', 340064), (340062, 'Q340062', 'Flan', 'Standard', 340065);
+             INSERT INTO EntitySalesItem (EntityID, SalesItemID, SalesUnitPrice, InUse) VALUES (34060, 340060, 4, TRUE), (34060, 340061, 6, FALSE), (34060, 340062, 5, TRUE);
+             INSERT INTO TaxCode (TaxCodeID, Tax) VALUES (340063, 0.1); INSERT INTO EntitySalesItemTaxCode (EntityID, SalesItemID, TaxCodeID) VALUES (34060, 340060, 340063)")
+        Assert.Equal({340061L, 340060L}, EntitySalesItemService.ListByEntityIDBySearchTopNumber(34060, 0, 0, "Flat", 2).Select(Function(i) i.SalesItemID))
+        Assert.Equal({340060L}, EntitySalesItemService.ListByEntityIDBySearchTopNumber(34060, 1, 0, "Flat", 2).Select(Function(i) i.SalesItemID))
+        Assert.Equal({"Q340061"}, EntitySalesItemService.ListByGroupSearchType(34060, 340064, "Q34006", "Combo").Tables(0).Rows.Cast(Of DataRow).Select(Function(r) r("ItemCode")))
+        Assert.True(EntitySalesItemService.UpdateSalesUnitPrice(34060, 340060, 4.2D))
+        Dim pos = EntitySalesItemService.GetByEntityIdSalesItemIdForPOS(34060, 340060)
+        Assert.Equal("4.2 0.1", $"{pos.SalesUnitPrice:0.0#} {pos.GST:0.0#}")
+        EntitySalesItemService.SetEntitySalesItemDefault(34060, "34061")
+        EntitySalesItemService.SetEntitySalesItemTaxCodeDefault(34060, "34061")
+        Assert.Equal("3 1", Sql("SELECT CONCAT(COUNT(*), ' ', (SELECT COUNT(*) FROM EntitySalesItemTaxCode WHERE EntityID = 34061)) FROM EntitySalesItem WHERE EntityID = 34061"))
+    End Sub
+
+    <Fact>
     Public Sub SalesItemIsReadWithItsPollingInfo()
         Sql("DELETE FROM SalesItem WHERE SalesItemID = 200070; INSERT INTO SalesItem (SalesItemID, ItemCode, Description, SalesUnit, SalesUnitAmount, InventoryLinkID) VALUES (200070, 'SI200070', 'Cola', 'can', 0.33, 200071)")
         Dim service As New SalesItemServiceWrapper(Nothing)
@@ -126,6 +144,16 @@ Public Class SalesItemJobTests
         Assert.Equal(1, CategoryService.InsertSalesItemDept("SD200202", "Bakery"))
         Assert.Equal("Bakery", Sql("SELECT Description FROM SalesItemDept WHERE SalesItemDept = 'SD200202'"))
         Assert.True(CategoryService.CheckSalesItemDeptExists("SD200202"))
+    End Sub
+
+    <Fact>
+    Public Sub ItemSalesCategoryIsPutUnderAKpiCategoryAndListedWithItUnderItsDepartment()
+        Sql("DELETE FROM ItemSalesCategory WHERE ItemSalesCategoryID = 340071; DELETE FROM KPICategory WHERE KPICategoryID = 340070;
+             INSERT INTO KPICategory (KPICategoryID, KPICategory) VALUES (340070, 'Beverages 340070');
+             INSERT INTO ItemSalesCategory (ItemSalesCategoryID, ItemSalesCategory, SalesItemDeptID) VALUES (340071, 'ISC340071', 340072)")
+        Assert.Equal(1, CategoryService.UpdateAllItemSalesCategory(340071, "P71", "ISC340071", "Juices", 1, 340070, 340072))
+        Assert.Equal("Juices Beverages 340070", CategoryService.GetListByDeptWithKPI(340072).Tables(0).Rows.Cast(Of DataRow).Select(Function(r) $"{r("Description")} {r("KPICategory")}").Single())
+        Assert.Equal(340071L, ItemSalesCategoryService.GetItemSalesCategoryByItemSalesCategory("ISC340071").ItemSalesCategoryID)
     End Sub
 
     <Fact>

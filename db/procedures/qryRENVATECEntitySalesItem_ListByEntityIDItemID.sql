@@ -1,0 +1,2 @@
+CREATE PROCEDURE qryRENVATECEntitySalesItem_ListByEntityIDItemID(IN entityID BIGINT, IN salesItemID BIGINT)
+  SELECT es.EntityID, es.SalesItemID, s.ItemCode, s.Description, s.`Type`, s.GroupID, s.BrandID, s.SalesUnit, es.SalesUnitPrice, es.SalesUnitCost, es.InUse, es.Taxable, es.Waste, es.POSDepartmentID FROM EntitySalesItem es JOIN SalesItem s ON s.SalesItemID = es.SalesItemID WHERE es.EntityID = entityID AND es.SalesItemID = salesItemID;

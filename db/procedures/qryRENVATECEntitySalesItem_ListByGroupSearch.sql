@@ -1,0 +1,3 @@
+-- the store's sales items of the group whose code starts with the text
+CREATE PROCEDURE qryRENVATECEntitySalesItem_ListByGroupSearch(IN entityID BIGINT, IN groupID BIGINT, IN itemCode VARCHAR(50))
+  SELECT es.EntityID, es.SalesItemID, s.ItemCode, s.Description, s.`Type`, s.GroupID, s.BrandID, s.SalesUnit, es.SalesUnitPrice, es.SalesUnitCost, es.InUse, es.Taxable, es.Waste, es.POSDepartmentID FROM EntitySalesItem es JOIN SalesItem s ON s.SalesItemID = es.SalesItemID WHERE es.EntityID = entityID AND s.GroupID = groupID AND s.ItemCode LIKE CONCAT(IFNULL(itemCode, ''), '%') ORDER BY s.ItemCode;

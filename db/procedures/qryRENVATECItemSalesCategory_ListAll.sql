@@ -1,0 +1,2 @@
+CREATE PROCEDURE qryRENVATECItemSalesCategory_ListAll()
+  SELECT c.* FROM ItemSalesCategory c ORDER BY c.SortCode, c.ItemSalesCategory;
