@@ -231,6 +231,23 @@ Public Class SalesItemJobTests
     End Sub
 
     <Fact>
+    Public Sub RecipeLineIsMovedToAZoneCostedAtItsItemsCostAndAppliesOnlyWhereTheStoreHasTheZone()
+        Sql("DELETE FROM SalesItemRecipe WHERE SalesItemID = 340080; DELETE FROM SalesItem WHERE SalesItemID = 340080; DELETE FROM EntityZone WHERE EntityID IN (34080, 34081);
+             INSERT INTO SalesItem (SalesItemID, ItemCode, Description) VALUES (340080, 'SI340080', 'Salad'); REPLACE INTO Item (ItemID, ItemCode, Description, InventoryUnit, InventoryUnitCost) VALUES (340081, 'I340081', 'Lettuce', 'KG', 4);
+             INSERT INTO EntityZone (EntityID, ZoneID) VALUES (34080, 34082)")
+        SalesItemRecipeService.RecipeInsert(340080, "Item", 340081, "Lettuce")
+        Assert.True(SalesItemRecipeService.CheckExists(340080, "Item", 340081, 0, 0))
+        Assert.Equal(1, SalesItemRecipeService.RecipeUpdateBySalesItemIDAndItemID(340080, "Item", 340081, 1, "KG", 0.25, "Veg", 0, 0, 34082, 3, 0, 0))
+        Assert.False(SalesItemRecipeService.CheckExists(340080, "Item", 340081, 0, 0))
+        Assert.Equal(1, SalesItemRecipeService.UpdateItemCost(340080, 340081, 3))
+        Assert.Equal(1.0, CDbl(SalesItemRecipeService.ListBySalesItemIDAndItemID("Item", 340080, 340081, 3, 34082).Tables(0).Rows(0)("SalesUnitCost")))
+        Assert.Single(SalesItemRecipeService.ListZonesServiceTypes_Reader(340080, 34080, 3))
+        Assert.Empty(SalesItemRecipeService.ListZonesServiceTypes_Reader(340080, 34081, 3))
+        Assert.Equal({"Salad"}, ManageRecipesServices.SalesItem_SelectByInventoryItem(34080, 340081).Tables(0).Rows.Cast(Of DataRow).Select(Function(r) r("Description")))
+        Assert.Equal(1, SalesItemRecipeService.RecipeDeleteBySalesItemIDAndItemID("Item", 340080, 340081, 3, 34082))
+    End Sub
+
+    <Fact>
     Public Sub RecipeLineIsAddedAndTheRecipeCopiedToAnotherSalesItem()
         Sql("DELETE FROM SalesItemRecipe WHERE SalesItemID IN (200500, 200501); DELETE FROM SalesItem WHERE SalesItemID = 200500; DELETE FROM EntitySalesItem WHERE SalesItemID = 200500;
              INSERT INTO SalesItem (SalesItemID, ItemCode, Description, SalesUnitPrice) VALUES (200500, 'SI200500', 'Toastie', 5);

@@ -1,0 +1,2 @@
+CREATE PROCEDURE qryRENVATECSalesItemRecipe_ListBySalesItemIDAndItemID(IN salesItemID BIGINT, IN `type` VARCHAR(20), IN itemID BIGINT, IN serviceTypeId INT, IN zoneid INT)
+  SELECT r.SalesItemRecipeID, r.SalesItemID, r.`Type`, r.TypeID, r.TypeDescription, r.PerformVarianceAnalysis, r.SalesUnit, r.SalesUnitAmount, r.SalesUnitCost, r.SalesPrice, r.Classification, r.WastePercent, r.ZoneID, r.ServiceTypeID FROM SalesItemRecipe r WHERE r.SalesItemID = salesItemID AND r.`Type` = `type` AND r.TypeID = itemID AND r.ServiceTypeID = serviceTypeId AND r.ZoneID = zoneid;

@@ -1,0 +1,2 @@
+CREATE PROCEDURE qryRENVATECSalesItemRecipe_ListBySalesItemIDZoneIDServiceTypeID(IN id BIGINT, IN zoneID INT, IN serviceTypeID INT)
+  SELECT r.SalesItemRecipeID, r.SalesItemID, r.`Type`, r.TypeID, r.TypeDescription, r.PerformVarianceAnalysis, r.SalesUnit, r.SalesUnitAmount, r.SalesUnitCost, r.SalesPrice, r.Classification, r.WastePercent, r.ZoneID, r.ServiceTypeID FROM SalesItemRecipe r WHERE r.SalesItemID = id AND r.ZoneID = zoneID AND r.ServiceTypeID = serviceTypeID ORDER BY r.TypeDescription, r.SalesItemRecipeID;
