@@ -127,6 +127,18 @@ Public Class CashJobTests
     End Sub
 
     <Fact>
+    Public Sub TankEventClearsItsDipReconciliationWhenDeletedAndIsLockedOnceTheDipIsAuthorised()
+        Sql("DELETE FROM TransactionFuelEvent WHERE EntityID = 34093; DELETE FROM EntityFuelTankRecon WHERE EntityID = 34093")
+        Dim delivery = Function(tank As Long) New TankEvent(34093, 5, FuelManagement.FuelEventType.FuelEventTypeEnum.Tank, 340093, #12/14/2026 8:00:00 AM#, #12/14/2026#, 20000D, 0D, "delivery", 7, tank)
+        Dim dip = delivery(340094)
+        Assert.True(dip.InsertEvent())
+        Sql($"INSERT INTO EntityFuelTankRecon (EntityID, BusinessDay, EntityTankID, Status, DipEventID) VALUES (34093, '2026-12-14', 340094, FALSE, {dip.TransactionFuelEventID.Value}), (34093, '2026-12-14', 340095, TRUE, NULL)")
+        Assert.True(dip.DeleteEvent())
+        Assert.Equal(1L, Sql("SELECT COUNT(*) FROM EntityFuelTankRecon WHERE EntityID = 34093"))
+        Assert.False(delivery(340095).InsertEvent())
+    End Sub
+
+    <Fact>
     Public Sub PumpEventsAreLockedOnceThePumpsMeterReadingIsAuthorised()
         Sql("DELETE FROM TransactionFuelEvent WHERE EntityID = 713; DELETE FROM EntityFuelPumpRecon WHERE EntityID = 713; INSERT INTO EntityFuelPumpRecon (EntityID, BusinessDay, EntityPumpID, Status) VALUES (713, '2026-12-14', 7031, TRUE), (713, '2026-12-14', 7032, FALSE)")
         Dim reading = Function(pump As Long) New PumpEvent(713, 4, FuelManagement.FuelEventType.FuelEventTypeEnum.Pump, 7006, #12/14/2026 9:00:00 PM#, #12/14/2026#, 1500D, 1400D, "meter", 7, pump)

@@ -3,6 +3,8 @@ CREATE TABLE IF NOT EXISTS EntityFuelPumpRecon (
   EntityID BIGINT NOT NULL,
   BusinessDay DATETIME NOT NULL,
   EntityPumpID BIGINT NOT NULL,
+  EntityTankID BIGINT,
+  Variance DECIMAL(19,4),
   Status BOOLEAN NOT NULL DEFAULT FALSE,
   ReadingEventID BIGINT,
   ManualReadingEventID BIGINT

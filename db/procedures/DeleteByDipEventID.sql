@@ -1,0 +1,2 @@
+CREATE PROCEDURE DeleteByDipEventID(IN dipEventID BIGINT)
+  DELETE r FROM EntityFuelTankRecon r WHERE r.DipEventID = dipEventID;

@@ -1,0 +1,2 @@
+CREATE PROCEDURE DeleteByEntityPumpID(IN entityPumpID BIGINT)
+  DELETE r FROM EntityFuelPumpRecon r WHERE r.EntityPumpID = entityPumpID;

@@ -1,0 +1,2 @@
+CREATE PROCEDURE DeleteByEntityTankID(IN entityTankID BIGINT)
+  DELETE r FROM EntityFuelPumpRecon r WHERE r.EntityTankID = entityTankID;

@@ -1,0 +1,2 @@
+CREATE PROCEDURE GetCountofUnauthorised(IN entityID BIGINT, IN businessDay DATETIME)
+  SELECT COUNT(*) FROM EntityFuelPumpRecon r WHERE r.EntityID = entityID AND r.BusinessDay = businessDay AND NOT r.Status;

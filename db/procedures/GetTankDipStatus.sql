@@ -1,0 +1,2 @@
+CREATE PROCEDURE GetTankDipStatus(IN entityID BIGINT, IN businessDay DATETIME, IN entityTankID BIGINT)
+  SELECT r.Status FROM EntityFuelTankRecon r WHERE r.EntityID = entityID AND r.BusinessDay = businessDay AND r.EntityTankID = entityTankID;
