@@ -20,6 +20,20 @@ Public Class ForecastingJobTests
     End Sub
 
     <Fact>
+    Public Sub StoresFirstBudgetReadOfAYearCreatesItsDaysWhoseChangeMakesThePeriodsBudget()
+        Sql("DELETE FROM PeriodDetail WHERE sFiscalyear = '2094'; INSERT INTO PeriodDetail (sFiscalyear, PeriodNo, iPeriodBegin_dt, iPeriodEnd_dt) VALUES ('2094', 1, '2094-01-01', '2094-01-07 23:59:59'), ('2094', 2, '2094-01-08', '2094-01-14 23:59:59');
+             DELETE FROM TransactionBudgetDetail WHERE EntityID = 34100; DELETE FROM TransactionBudget WHERE EntityID = 34100; REPLACE INTO Entity (EntityID, EntityTypeID, OwnerEntityID) VALUES (34100, 3, 34101)")
+        Dim days = TransactionBudgetDetailService.GetByStartDateEndDateInsertIfNotExist(34100, "2094", #1/8/2094#, #1/9/2094#)
+        Assert.Equal({#1/8/2094#, #1/9/2094#}, days.Select(Function(d) d.BudgetDate))
+        Assert.Equal(14, TransactionBudgetDetailService.ExistsForYear(34100, "2094", "Sales").Count)
+        days(1).Budget = 70D
+        days(1).Comment = "Fair"
+        Assert.Equal(1, TransactionBudgetDetailService.UpdateWithComment(days(1)))
+        TransactionBudgetService.UpdateFromBudgetDetail(34100, #1/8/2094#, #1/9/2094#)
+        Assert.Equal("2 70.0000", Sql("SELECT CONCAT(PeriodNo, ' ', Budget) FROM TransactionBudget WHERE EntityID = 34100 AND FiscalYear = '2094'"))
+    End Sub
+
+    <Fact>
     Public Sub DayBudgetIsSavedThenReplacedThroughTheService()
         Sql("DELETE FROM TransactionBudgetDetail WHERE EntityID = 20032")
         Dim service = IoC.Resolve(Of ITransactionBudgetDetailService)()

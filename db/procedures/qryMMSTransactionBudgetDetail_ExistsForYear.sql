@@ -1,0 +1,3 @@
+-- the store's budget days of the fiscal year and type (Cost or Sales)
+CREATE PROCEDURE qryMMSTransactionBudgetDetail_ExistsForYear(IN entityID BIGINT, IN fiscalYear VARCHAR(10), IN budgetType VARCHAR(20))
+  SELECT d.TransactionBudgetDetailID, d.EntityID, d.EntityTypeID, d.OwnerEntityID, d.FiscalYear, d.StartDate, d.EndDate, d.PeriodNo, d.BudgetDate, d.BudgetStatus, d.BudgetType, d.Adjust, d.Budget, d.Actual, d.Comment, d.Forecast, d.Plan, d.Quantity, d.ForecastQty FROM TransactionBudgetDetail d WHERE d.EntityID = entityID AND d.FiscalYear = fiscalYear AND d.BudgetType = IF(budgetType = 'Cost', 1, 0) ORDER BY d.BudgetDate;

@@ -1,0 +1,3 @@
+CREATE PROCEDURE qryMMSTransactionBudgetDetail_GetByStartAndEndDate_Version2(IN entityID BIGINT, IN startDate DATETIME, IN endDate DATETIME, IN budgetType VARCHAR(20))
+  SELECT d.TransactionBudgetDetailID, d.EntityID, d.EntityTypeID, d.OwnerEntityID, d.FiscalYear, d.StartDate, d.EndDate, d.PeriodNo, d.BudgetDate, d.BudgetStatus, d.BudgetType, d.Adjust, d.Budget, d.Actual, d.Comment, d.Forecast, d.Plan, d.Quantity, d.ForecastQty FROM TransactionBudgetDetail d
+  WHERE d.EntityID = entityID AND d.BudgetType = IF(budgetType = 'Cost', 1, 0) AND d.BudgetDate BETWEEN startDate AND endDate ORDER BY d.BudgetDate;
