@@ -34,6 +34,18 @@ Public Class ForecastingJobTests
     End Sub
 
     <Fact>
+    Public Sub AnnualSalesItemBudgetIsSharedByQuantityThenAdjustedAndReadForADay()
+        Sql("DELETE FROM PeriodDetail WHERE sFiscalyear = '2094'; INSERT INTO PeriodDetail (sFiscalyear, PeriodNo, iPeriodBegin_dt, iPeriodEnd_dt) VALUES ('2094', 1, '2094-01-01', '2094-01-07 23:59:59'), ('2094', 2, '2094-01-08', '2094-01-14 23:59:59');
+             DELETE FROM SalesItemBudget WHERE EntityID = 34110; DELETE FROM SalesItem WHERE SalesItemID IN (340110, 340111);
+             INSERT INTO SalesItem (SalesItemID, ItemCode, Description, GroupID) VALUES (340110, 'SI340110', 'Pie', 340112), (340111, 'SI340111', 'Pasty', 340112);
+             INSERT INTO SalesItemBudget (EntityID, `Date`, SalesItemID, BudgetAmount, BudgetQuantity) VALUES (34110, '2094-01-03', 340110, 0, 3), (34110, '2094-01-03', 340111, 0, 1), (34110, '2093-01-04', 340110, 50, 0)")
+        SalesItemBudgetService.UpdateWithAlgorithm(34110, 340112, "2094", "SetAnnualBudget", "Quantity", 0, 400D, #1/1/2094#, #1/14/2094#, False)
+        SalesItemBudgetService.UpdateWithAlgorithm(34110, 340112, "2094", "AdjustCurrentBudget", "", 10, 0D, #1/1/2094#, #1/14/2094#, False)
+        Assert.Equal({"340110 330"}, SalesItemBudgetService.GetSalesItemBudgetByEntityDateSalesItemGroup(34110, #1/3/2094#, #1/4/2093#, 340112, "Pi").Select(Function(b) $"{b.SalesItemID} {b.BudgetAmount:0}"))
+        Assert.Equal(440D, SalesItemBudgetService.GetTotalSalesItemBudgetByEntityDateSalesItemGroup(34110, #1/3/2094#, #1/4/2093#, 340112, "").BudgetAmount)
+    End Sub
+
+    <Fact>
     Public Sub DayBudgetIsSavedThenReplacedThroughTheService()
         Sql("DELETE FROM TransactionBudgetDetail WHERE EntityID = 20032")
         Dim service = IoC.Resolve(Of ITransactionBudgetDetailService)()
