@@ -150,6 +150,15 @@ Public Class PollingJobTests
     End Sub
 
     <Fact>
+    Public Sub PosCustomFunctionRunsItsProcedureWithTheParametersItNames()
+        Sql("DELETE FROM PeriodDetail WHERE sFiscalyear = '2095'; INSERT INTO PeriodDetail (sFiscalyear, PeriodNo, iPeriodBegin_dt, iPeriodEnd_dt) VALUES ('2095', 1, '2095-01-01', '2095-01-07 23:59:59');
+             DELETE FROM TransactionBudget WHERE EntityID = 34120; DELETE FROM TransactionBudgetDetail WHERE EntityID = 34120;
+             INSERT INTO TransactionBudgetDetail (EntityID, BudgetDate, Budget) VALUES (34120, '2095-01-02', 25), (34120, '2095-01-03', 15)")
+        POSCustomFunctionService.Execute("qryMMSTransactionBudget_UpdateFromBudgetDetail", 34120, "2095", #1/1/2095#, #1/7/2095#, 1, #1/3/2095#, 1, 340120, 0, 0, 0, "", 0, 0, "", "", "", "", 1, #1/3/2095#)
+        Assert.Equal(40D, CDec(Sql("SELECT Budget FROM TransactionBudget WHERE EntityID = 34120 AND FiscalYear = '2095'")))
+    End Sub
+
+    <Fact>
     Public Sub UnknownSystemCodeHasNoPosCode()
         Sql("DELETE FROM PosCodeTranslation WHERE PollPOSID = 160126")
         Assert.Equal(-1L, PosCodeTranslationService.GetPosCodeID(160126, "NOPE"))
