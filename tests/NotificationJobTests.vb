@@ -48,6 +48,34 @@ Public Class NotificationJobTests
     End Sub
 
     <Fact>
+    Public Sub AlertReachesTheStoresManagersTheContactsOfATypeOrAListOfUsers()
+        Sql("REPLACE INTO Users (UserID, UserName) VALUES (340130, 'mgr.340130'), (340131, 'clerk.340131'), (340132, 'contact.340132');
+             DELETE FROM EntityUser WHERE EntityID = 34130; INSERT INTO EntityUser (EntityID, UserID) VALUES (34130, 340130), (34130, 340131);
+             DELETE FROM GroupUser WHERE UserID IN (340130, 340131); REPLACE INTO `Group` (GroupID, GroupName, Usage1) VALUES (340133, 'Managers 340133', 1 << 42), (340134, 'Clerks 340134', 1);
+             INSERT INTO GroupUser (UserID, GroupID) VALUES (340130, 340133), (340131, 340134);
+             DELETE FROM ZoneContact WHERE ContactTypeID = 34135; DELETE FROM Contact WHERE ContactID = 340136; INSERT INTO Contact (ContactID, UserName) VALUES (340136, 'contact.340132');
+             REPLACE INTO ContactType (ContactTypeID, Description) VALUES (34135, 'Area managers 34135'); INSERT INTO ZoneContact (ZoneID, ContactID, ContactTypeID) VALUES (34137, 340136, 34135)")
+        Dim raise = Function(target As Alert.AlertTarget, contactType As Integer, users As List(Of String)) AlertService.InsertAlert(New Alert With {.Subject = "Alert 34130", .StartDate = #3/9/2026#, .EndDate = #3/20/2026#, .Type = "General", .EntityId = 34130}, target, 34130, 0, 0, contactType, "Users", users)
+        Dim recipients = Function(alertID As Integer) CStr(Sql($"SELECT GROUP_CONCAT(UserID ORDER BY UserID) FROM AlertUser WHERE AlertID = {alertID}"))
+        Assert.Equal("340130", recipients(raise(Alert.AlertTarget.Manager, 0, Nothing)))
+        Assert.Equal("340132", recipients(raise(Alert.AlertTarget.Contact, 34135, Nothing)))
+        Assert.Equal("340131,340132", recipients(raise(Alert.AlertTarget.Contact, 0, New List(Of String) From {"340131", "340132"})))
+    End Sub
+
+    <Fact>
+    Public Sub StoresLabourAlertsThatNobodyAcknowledgedGiveWayToTheLatest()
+        Sql("DELETE u FROM AlertUser u JOIN Alert a ON a.AlertID = u.AlertID WHERE a.EntityId = 34140; DELETE FROM Alert WHERE EntityId = 34140; REPLACE INTO Users (UserID, UserName) VALUES (340140, 'labour.340140')")
+        Dim raise = Function() AlertService.InsertAlert(New Alert With {.Subject = "Labour 34140", .StartDate = #3/9/2026#, .EndDate = #3/20/2026#, .Type = "Labour", .EntityId = 34140}, Alert.AlertTarget.User, 34140, 0, 340140, 0)
+        Dim first = raise()
+        Dim latest = raise()
+        Assert.Equal(latest, AlertService.PreviousLabourAlertsNotAcknowledged(34140))
+        AlertService.RemovePreviousDisregardedLabourAlerts(latest)
+        Assert.Null(AlertService.GetAlertById(first))
+        AlertService.AcknowledgeAllUserAlertsByAlertId(latest, #3/10/2026#)
+        Assert.Equal(0, AlertService.PreviousLabourAlertsNotAcknowledged(34140))
+    End Sub
+
+    <Fact>
     Public Sub UnknownAlertIsNotFound()
         Assert.Null(AlertService.GetAlertById(119999))
     End Sub
