@@ -74,4 +74,23 @@ Public Class AuditJobTests
         Assert.Equal(before + 1, CLng(Sql("SELECT COUNT(*) FROM WebServiceAudit")))
     End Sub
 
+    <Fact>
+    Public Sub AttendanceAuditReportTakesEachShiftsEndFromTheShiftItNames()
+        Sql("DELETE FROM Audit WHERE EventEntityID = 34150; DELETE FROM AttendShift WHERE AttendShiftID IN (340150, 340151);
+             INSERT INTO AttendShift (AttendShiftID, EntityID, EmployeeID, StartTime, EndTime) VALUES (340150, 34150, 340152, '2031-03-04 09:00', '2031-03-04 17:00'), (340151, 34150, 340153, '2031-03-04 10:00', '2031-03-04 15:30');
+             INSERT INTO Audit (AuditDateTime, AuditCategoryID, AuditEventID, AuditDetails, EventEntityID) VALUES
+               ('2031-03-04 09:01', 3, 1, 'For Ann Smith - PunchIn (Username:ann, EmployeeNumber: E340152). Shift Started 2031-03-04 09:00:00 (AttendShiftID: 340150)', 34150),
+               ('2031-03-04 10:01', 3, 1, 'For Bob Jones - PunchIn (Username:bob, EmployeeNumber: E340153). Shift Started 2031-03-04 10:00:00 (WorkedShiftId: 340151).', 34150)")
+        Dim report = AuditService.GetTimeAttendanceAuditReportData(#3/4/2031#, #3/5/2031#)
+        Assert.Equal({"Ann Smith 17:00", "Bob Jones 15:30"}, report.Select(Function(a) $"{a.PartnerFullName} {a.EndTime:HH:mm}"))
+    End Sub
+
+    <Fact>
+    Public Sub ForecastAdjustmentAuditsAreListedByTheDatesTheyAdjust()
+        Sql("DELETE f FROM AuditForecastAdjustment f JOIN Audit a ON a.AuditID = f.AuditID WHERE a.EventEntityID = 34155; DELETE FROM Audit WHERE EventEntityID = 34155;
+             INSERT INTO Audit (AuditDateTime, AuditCategoryID, AuditEventID, AuditTitle, EventEntityID) VALUES ('2031-02-01', 1, 1, 'Scale 34155', 34155), ('2031-02-02', 1, 1, 'Item 34155', 34155);
+             INSERT INTO AuditForecastAdjustment (AuditID, StartDate, EndDate) SELECT AuditID, IF(AuditTitle LIKE 'Scale%', '2031-03-01', '2031-04-01'), IF(AuditTitle LIKE 'Scale%', '2031-03-07', '2031-04-07') FROM Audit WHERE EventEntityID = 34155")
+        Assert.Equal({"Scale 34155"}, AuditService.ListByForecastAdjustmentDate(34155, #3/5/2031#, #3/20/2031#).Select(Function(a) a.AuditTitle))
+    End Sub
+
 End Class
