@@ -166,4 +166,15 @@ Public Class BusinessDayJobTests
         Assert.Throws(Of MxPeriodCloseException)(Sub() PeriodCloseService.CloseThePeriod(11011, CType(110001, MxModule.MXModuleType), #3/9/2026#))
     End Sub
 
+    <Fact>
+    Public Sub StillOpenEarlierDaysCloseWhenTheNextOpensAndADayIsSetToBeExportedAgain()
+        Sql("DELETE FROM MXDay WHERE EntityID = 34170; INSERT INTO MXDay (MXDayID, EntityID, DayOpen, DayClose, CalendarDay, AccountsExport) VALUES
+             (340170, 34170, '2026-03-09 06:00', '9999-12-31 23:59:59', '2026-03-09', 1), (340171, 34170, '2026-03-10 06:00', '9999-12-31 23:59:59', '2026-03-10', 1)")
+        DayShiftMarkerService.ClosePreviousDayWorkflow(34170, #3/10/2026#)
+        Assert.Equal(ActivityCompletionStatusType.SuccessForward, CType(DayShiftMarkerService.WorkFlowEndOfDayMarkerCheck(34170, #3/9/2026 10:00:00 AM#), ActivityCompletionStatusType))
+        Assert.Equal(ActivityCompletionStatusType.Failure, CType(DayShiftMarkerService.WorkFlowEndOfDayMarkerCheck(34170, #3/10/2026 10:00:00 AM#), ActivityCompletionStatusType))
+        Assert.Equal(1, MXDayService.UpdateByEntityBusinessDay(34170, #3/10/2026#))
+        Assert.Equal("1 0", Sql("SELECT GROUP_CONCAT(AccountsExport ORDER BY MXDayID SEPARATOR ' ') FROM MXDay WHERE EntityID = 34170"))
+    End Sub
+
 End Class

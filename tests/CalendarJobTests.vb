@@ -75,4 +75,12 @@ Public Class CalendarJobTests
         Assert.Equal(119001, max("SequenceCode"))
     End Sub
 
+    <Fact>
+    Public Sub SameStoreSalesDateIsFoundOnlyForADayOfTheCalendar()
+        Sql("DELETE FROM CalendarFiscalDay WHERE CalendarID = 34180; INSERT INTO CalendarFiscalDay (CalendarID, sFiscalYear, DayDate, PeriodNo) VALUES
+             (34180, '2025', '2025-01-06', 1), (34180, '2025', '2025-01-07', 1), (34180, '2026', '2026-01-05', 1), (34180, '2026', '2026-01-06', 1)")
+        Assert.NotNull(CalendarService.GetSameStoreSalesReportDate(#1/6/2026#, 1, 34180))
+        Assert.Null(CalendarService.GetSameStoreSalesReportDate(#1/9/2026#, 1, 34180))
+    End Sub
+
 End Class
