@@ -320,4 +320,37 @@ Public Class CashBankingJobTests
         Assert.Equal(0L, Sql("SELECT COUNT(*) FROM Audit WHERE EventEntityID = 13027"))
     End Sub
 
+    <Fact>
+    Public Sub AuthorisedCloseAndBankingPutTheDaysEftposAndBankedOnItsSalesSummaryAndTheVouchersInTheirReconciliation()
+        Sql("DELETE FROM BankingClose WHERE EntityID = 34190; DELETE FROM SalesSummary WHERE EntityID = 34190; DELETE FROM BankingVoucherRecon WHERE EntityID = 34190; DELETE FROM Banking WHERE EntityID = 34190;
+             INSERT INTO BankingClose (BankingCloseID, EntityID, BankingDate, Vouchers) VALUES (340190, 34190, '2026-12-14', 35);
+             INSERT INTO Banking (EntityID, TransactionDate, FiscalYear, PeriodNo, ActualBankedTotal) VALUES (34190, '2026-12-14', 2026, 50, 400), (34190, '2026-12-15', 2026, 50, 300)")
+        BankingService.AuthoriseBankingCloseAndEftPos(34190, #12/14/2026#, 820, 0, 0, -5, 340190, "max")
+        BankingService.UpdateBankedOnSalesSummary(34190, #12/14/2026#, 400)
+        BankingService.UpdateBankedOnSalesSummary(34190, #12/14/2026#, 100)
+        Assert.Equal("500.0000 820.0000", Sql("SELECT CONCAT(Banked, ' ', Eftpos) FROM SalesSummary WHERE EntityID = 34190"))
+        BankingService.UpdateAndOverrideBankedOnSalesSummary(34190, #12/14/2026#, 450)
+        Assert.Equal(450D, CDec(Sql("SELECT Banked FROM SalesSummary WHERE EntityID = 34190")))
+        Assert.Equal(1, BankingVoucherReconService.InsertOrUpdateAmountDeposit(34190, #12/14/2026#, 340190))
+        Assert.Equal(35D, CDec(Sql("SELECT Amount FROM BankingVoucherRecon WHERE EntityID = 34190")))
+        Assert.NotNull(BankingService.CloseDetailSelect(#12/14/2026#, #12/20/2026#, 34190, #12/14/2026#, 50, "2026"))
+    End Sub
+
+    <Fact>
+    Public Sub PettyCashOfNoKnownTypeIsInvalid()
+        Sql("DELETE FROM TransactionPettyCash WHERE EntityId = 34191; INSERT INTO TransactionPettyCash (EntityId, Transactiondate, BusinessDay, PettyCashTypeID, TotalAmount) VALUES (34191, '2026-12-14 09:00', '2026-12-14', 1, 12), (34191, '2026-12-15 09:00', '2026-12-15', 7, 12)")
+        Assert.Equal({"Withdrawal", "Deposit"}, PettyCashService.PettyCashType_ListAll().Tables(0).Rows.Cast(Of DataRow).Select(Function(r) r("Description")))
+        Assert.False(PettyCashService.CheckForInvalid(34191, #12/14/2026#, #12/14/2026#))
+        Assert.True(PettyCashService.CheckForInvalid(34191, #12/14/2026#, #12/15/2026#))
+    End Sub
+
+    <Fact>
+    Public Sub CashDetailTakesTheDaysCustomersAndTaxFromTheTransactionSummaries()
+        Sql("DELETE FROM TransactionCashDetail WHERE EntityID = 34192; DELETE FROM TransactionSummary WHERE EntityID = 34192;
+             INSERT INTO TransactionSummary (EntityID, TransactionDate, Tax, CustomerCount, FiscalYear) VALUES (34192, '2026-12-14 10:00', 4.5, 30, '2026'), (34192, '2026-12-14 15:00', 2, 12, '2026'), (34192, '2026-12-15 10:00', 1, 5, '2026');
+             INSERT INTO TransactionCashDetail (EntityID, TransactionDate, CashDeposit) VALUES (34192, '2026-12-14', 300)")
+        TransactionCashDetailService.UpdateCashDetailFromTransactionSummary("2026", 50, #12/14/2026#, #12/15/2026#, 34192)
+        Assert.Equal({"42 6.50 300.00"}, TransactionCashDetailService.GetCashDetailListByDate_MYOB(34192, #12/1/2026#, #12/31/2026#).Tables(0).Rows.Cast(Of DataRow).Select(Function(r) $"{r("CustomerCount")} {r("GST_Amount"):0.00} {r("CashDeposit"):0.00}"))
+    End Sub
+
 End Class

@@ -1,0 +1,7 @@
+CREATE TABLE IF NOT EXISTS SalesSummary (
+  EntityID BIGINT NOT NULL,
+  TransactionDate DATETIME NOT NULL,
+  Banked DECIMAL(19,4) NOT NULL DEFAULT 0,
+  Eftpos DECIMAL(19,4) NOT NULL DEFAULT 0,
+  PRIMARY KEY (EntityID, TransactionDate)
+);
