@@ -91,6 +91,17 @@ Public Class LoyaltyJobTests
     End Sub
 
     <Fact>
+    Public Sub StoresAndRewardsSchemesCurrencyConversionsAreRead()
+        Sql("DELETE FROM Currency WHERE CurrencyID = 34210; INSERT INTO Currency (CurrencyID, CurrencyCode, ConversionRate) VALUES (34210, 'NZD', 1.08);
+             REPLACE INTO Entity (EntityID, CurrencyID) VALUES (34210, 34210);
+             DELETE FROM RewardsScheme WHERE RewardsSchemeID = 340210; INSERT INTO RewardsScheme (RewardsSchemeID, SchemeName, CurrencyID, ConversionRate) VALUES (340210, 'Scheme 340210', 34211, 0.5)")
+        Dim systemRate, entityRate, schemeRate As Double
+        Dim systemCurrency, entityCurrency, schemeCurrency As Long
+        Assert.True(RewardsSchemeService.GetCurrencyConversions(34210, 340210, systemRate, systemCurrency, entityRate, entityCurrency, schemeRate, schemeCurrency))
+        Assert.Equal("34210 1.08 34211 0.5", $"{entityCurrency} {entityRate} {schemeCurrency} {schemeRate}")
+    End Sub
+
+    <Fact>
     Public Sub MembershipsSubscriptionsAreListed()
         Sql("DELETE FROM Trans_Subscription WHERE MembershipID = 200140; INSERT INTO Trans_Subscription (MembershipID, CustomerInformationID, StartDate, Amount) VALUES (200140, 200130, '2026-12-01', 9.5), (200140, 200130, '2026-11-01', 9.5)")
         Assert.Equal({#11/1/2026#, #12/1/2026#}, SubscriptionService.GetSubscriptionByMembership(200140).Tables(0).Rows.Cast(Of DataRow).Select(Function(r) CDate(r("StartDate"))))
