@@ -46,6 +46,19 @@ Public Class ForecastingJobTests
     End Sub
 
     <Fact>
+    Public Sub WeeksBudgetIsSetAnotherWeekTakesLastYearsSalesAndBothAreReadByWeek()
+        Sql("DELETE FROM PeriodDetail WHERE sFiscalyear IN ('2093', '2094'); INSERT INTO PeriodDetail (sFiscalyear, PeriodNo, iPeriodBegin_dt, iPeriodEnd_dt) VALUES
+             ('2094', 1, '2094-01-01', '2094-01-07 23:59:59'), ('2094', 2, '2094-01-08', '2094-01-14 23:59:59'), ('2093', 1, '2093-01-02', '2093-01-08 23:59:59'), ('2093', 2, '2093-01-09', '2093-01-15 23:59:59');
+             DELETE FROM TransactionBudgetDetail WHERE EntityID = 34220")
+        TransactionBudgetDetailService.Insert(34220, 3, 34221, "2093", "Sales")
+        TransactionBudgetDetailService.Insert(34220, 3, 34221, "2094", "Sales")
+        Sql("UPDATE TransactionBudgetDetail SET Actual = 10 WHERE EntityID = 34220 AND FiscalYear = 2093")
+        Assert.Equal(7, TransactionBudgetDetailService.UpdateForWeekWithAlgorithm(34220, 1, "2094", "SetWeeklyBudget", "", 700D))
+        Assert.Equal(7, TransactionBudgetDetailService.UpdateWithAlgorithm(34220, "2094", "2093", "LastYearSalesAdjustedPercentage", "", 50D, 0D, 2, 2, False))
+        Assert.Equal({"1 700 70", "2 105 70"}, TransactionBudgetDetailService.GetWeeklyInfo(34220, "2094", "2093").Select(Function(w) $"{w.PeriodNo} {w.Budget:0} {w.Sales_Prev1:0}"))
+    End Sub
+
+    <Fact>
     Public Sub DayBudgetIsSavedThenReplacedThroughTheService()
         Sql("DELETE FROM TransactionBudgetDetail WHERE EntityID = 20032")
         Dim service = IoC.Resolve(Of ITransactionBudgetDetailService)()
