@@ -5,6 +5,7 @@ Imports System.IO
 ''' Report provider that runs a caller-supplied list through the transform chosen by the XSLT
 ''' manager, instead of loading data of its own.
 ''' </summary>
+<Serializable()>
 Public Class SimpleXsltReportProvider
     Inherits XSLTReportProvider
 

@@ -6,6 +6,7 @@ Imports System.IO
 Imports System.Text
 Imports System.Xml
 
+<Serializable()>
 Public Class XSLTReportProvider
     Inherits ReportProviderBase
 

@@ -131,9 +131,10 @@ Namespace Global.Brinofen.BusinessObjects
             End Get
         End Property
 
+        ''' <summary>Not produced yet: waiting to be created now or in the queue.</summary>
         Public ReadOnly Property IsPending As Boolean
             Get
-                Return BaseStatus = CachedReportStatus.Pending
+                Return BaseStatus = CachedReportStatus.Pending OrElse BaseStatus = CachedReportStatus.Queued
             End Get
         End Property
 

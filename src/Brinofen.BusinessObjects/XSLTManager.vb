@@ -2,6 +2,7 @@ Imports MMS.Utilities
 
 Namespace Global.Brinofen.BusinessObjects
 
+    <Serializable()>
     Public Class XSLTManager
 
         Public Property XSLTManagerID As Long

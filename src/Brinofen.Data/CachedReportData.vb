@@ -91,9 +91,10 @@ Namespace Global.Brinofen.Data
             ByVal queueExportId As Object,
             ByVal xsltManagerId As Object,
             ByVal providerType As Object,
-            ByVal cachedReportID As Object,
+            ByRef cachedReportID As Object,
             Optional ByVal transaction As SqlTransaction = Nothing) As Integer
-            Return DataUtility.ExecuteNonQuery("qryRENVATECCachedReport_Insert", {
+            Dim cachedReportIDParameter As New SqlParameter("@cachedReportID", SqlDbType.Int) With {.Direction = ParameterDirection.Output}
+            Dim result As Integer = DataUtility.ExecuteNonQuery("qryRENVATECCachedReport_Insert", {
                 New SqlParameter("@reportFile", reportFile),
                 New SqlParameter("@parameters", parameters),
                 New SqlParameter("@parameterHash", parameterHash),
@@ -111,7 +112,9 @@ Namespace Global.Brinofen.Data
                 New SqlParameter("@queueExportId", queueExportId),
                 New SqlParameter("@xsltManagerId", xsltManagerId),
                 New SqlParameter("@providerType", providerType),
-                New SqlParameter("@cachedReportID", cachedReportID)}, Nothing, transaction)
+                cachedReportIDParameter}, Nothing, transaction)
+            cachedReportID = cachedReportIDParameter.Value
+            Return result
         End Function
 
         Public Shared Function qryRENVATECCachedReport_Update(

@@ -1,0 +1,21 @@
+CREATE TABLE CachedReport (
+  CachedReportID BIGINT AUTO_INCREMENT PRIMARY KEY,
+  ReportFile VARCHAR(255),
+  Parameters TEXT,
+  ParameterHash INT,
+  OutputFile VARCHAR(1000),
+  GeneratedOn DATETIME,
+  CountUsed INT NOT NULL DEFAULT 0,
+  Title VARCHAR(255),
+  ReportType INT,
+  UserID BIGINT,
+  ReportStatus INT,
+  LastDownloadUserID BIGINT,
+  LastDownloadDate DATETIME,
+  ProcessID CHAR(36),
+  StableDate DATETIME,
+  DownloadFileName VARCHAR(255),
+  QueueExportId BIGINT,
+  XsltManagerId BIGINT,
+  ProviderType SMALLINT
+);
