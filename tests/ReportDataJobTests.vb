@@ -10,13 +10,15 @@ Public Class ReportDataJobTests
 
     Private Shared ReadOnly Ann As New BusinessUser With {.UserID = 270001, .FullName = "Ann Report"}
 
-    ' An export definition whose script lists the rows as "Key=Value;".
-    Private Shared Function Manager(ByVal id As Long, ByVal fileName As String) As XSLTManager
-        Sql($"REPLACE INTO XSLTManager (XSLTManagerID, Name, FileName) VALUES ({id}, 'Report {id}', '{fileName}');
-              DELETE FROM XSLTManagerScripts WHERE XSLTManagerID = {id};
-              INSERT INTO XSLTManagerScripts (XSLTManagerID, Script) VALUES ({id}, '<xsl:stylesheet version=""1.0"" xmlns:xsl=""http://www.w3.org/1999/XSL/Transform""><xsl:output method=""text""/>
-              <xsl:template match=""/""><xsl:for-each select=""Root/tbResults""><xsl:value-of select=""Key""/>=<xsl:value-of select=""Value""/>;</xsl:for-each></xsl:template></xsl:stylesheet>');
-              DELETE FROM CachedReport WHERE XsltManagerId = {id}")
+    ' An export definition whose script lists the rows as "Key=Value;" (or runs the given script).
+    Private Shared Function Manager(ByVal id As Long, ByVal fileName As String, Optional ByVal storedProcedure As String = Nothing,
+                                    Optional ByVal script As String = "<xsl:for-each select=""Root/tbResults""><xsl:value-of select=""Key""/>=<xsl:value-of select=""Value""/>;</xsl:for-each>") As XSLTManager
+        Dim method = If(script.StartsWith("<xsl:copy-of"), "xml", "text")
+        Sql($"REPLACE INTO XSLTManager (XSLTManagerID, Name, FileName, StoredProcedure) VALUES ({id}, 'Report {id}', '{fileName}', {If(storedProcedure Is Nothing, "NULL", $"'{storedProcedure}'")});
+              DELETE FROM XSLTManagerScripts WHERE XSLTManagerID = {id}; DELETE FROM XSLTManagerDetails WHERE XSLTManagerID = {id};
+              INSERT INTO XSLTManagerScripts (XSLTManagerID, Script, HeaderText) VALUES ({id}, '<xsl:stylesheet version=""1.0"" xmlns:xsl=""http://www.w3.org/1999/XSL/Transform""><xsl:output method=""{method}""/>
+              <xsl:template match=""/"">{script}</xsl:template></xsl:stylesheet>', '');
+              DELETE FROM CachedReport WHERE XsltManagerId = {id} OR ReportFile IN ('Zip Archive', 'Acknowledgement File', '{id}')")
         IO.Directory.CreateDirectory("/tmp/reports-27000")
         Return XSLTService.SelectByXSLTManagerID(id)
     End Function
@@ -59,6 +61,67 @@ Public Class ReportDataJobTests
         Dim stored = CachedReportService.GetCachedReportByID(CLng(Sql("SELECT CachedReportID FROM CachedReport WHERE XsltManagerId = 270011")))
         Assert.Equal("Ready queued27001.csv", $"{stored.ReportStatus} {stored.Title}")
         Assert.Equal("Coffee=12.5;Tea=3;", IO.File.ReadAllText(stored.OutputFile))
+    End Sub
+
+    ' Card and cash takings of store 27002 in December, and one sale in November.
+    Private Shared Function Tenders(ByVal fromDate As Date, ByVal toDate As Date) As XSLTReportProvider
+        Sql("DELETE FROM TransactionPayment WHERE TransactionSummaryID BETWEEN 270100 AND 270199; DELETE FROM TransactionSummary WHERE TransactionSummaryID BETWEEN 270100 AND 270199;
+             DELETE FROM PaymentType WHERE PaymentTypeID IN (27010, 27011);
+             INSERT INTO PaymentType (PaymentTypeID, PollPOSID, Code, Description) VALUES (27010, 270001, 'CASH27', 'Cash'), (27011, 270001, 'CARD27', 'Card');
+             INSERT INTO TransactionSummary (TransactionSummaryID, EntityID, TransactionDate) VALUES (270100, 27002, '2026-12-02 10:00'), (270101, 27002, '2026-12-03 12:00'), (270102, 27002, '2026-11-20 12:00');
+             INSERT INTO TransactionPayment (TransactionSummaryID, PaymentTypeID, Amount, Quantity) VALUES (270100, 27010, 10, 1), (270101, 27010, 5.5, 1), (270101, 27011, 20, 1), (270102, 27010, 100, 1)")
+        Dim definition = Manager(270012, "tenders<storeNum>.csv", "qryRENVATEC_XSLT_SalesItemByTender_PetrolLink_Reliance",
+                                 "<xsl:for-each select=""Root/tbResults""><xsl:value-of select=""Code""/>=<xsl:value-of select=""Amount""/>;</xsl:for-each>")
+        Sql("INSERT INTO XSLTManagerDetails (XSLTManagerID, Name, Type) VALUES (270012, '@entityID', 'entityId'), (270012, '@startDate', 'StartingDate'), (270012, '@endDate', 'EndingDate')")
+        Dim values As New Dictionary(Of ParameterType, Object) From {{ParameterType.entityId, 27002L}, {ParameterType.StartingDate, fromDate}, {ParameterType.EndingDate, toDate}}
+        Return New XSLTReportProvider("27002", 27002, toDate, definition, values)
+    End Function
+
+    <Fact>
+    Public Sub AnExportDefinitionsReportTotalsTheStoresTakingsByTenderForItsDates()
+        Dim report = CachedReportService.CreateReports(New List(Of IReportProvider) From {Tenders(#12/1/2026#, #12/31/2026#)}, Ann, True).Single()
+        Assert.Equal("tenders27002.csv", report.DownloadFileName)
+        Assert.Equal("CASH27=15.5000;CARD27=20.0000;", IO.File.ReadAllText(report.OutputFile))
+    End Sub
+
+    <Fact>
+    Public Sub AnExportDefinitionsReportOfDatesWithoutSalesIsAnEmptyFile()
+        Dim report = CachedReportService.CreateReports(New List(Of IReportProvider) From {Tenders(#1/1/2026#, #1/31/2026#)}, Ann, True).Single()
+        Assert.Equal(CachedReport.CachedReportStatus.Ready, report.ReportStatus)
+        Assert.Equal("", IO.File.ReadAllText(report.OutputFile))
+    End Sub
+
+    ' Two stores' sales reports, each written as XML rows.
+    Private Shared Function StoreReports() As List(Of IReportProvider)
+        Dim definition = Manager(270013, "store<storeNum>.xml", script:="<xsl:copy-of select=""/""/>")
+        Dim sales = Function(entityId As Long, coffee As Decimal) New SimpleXsltReportProvider(entityId, CStr(entityId), definition,
+            New List(Of KeyValuePair(Of String, Decimal)) From {New KeyValuePair(Of String, Decimal)("Coffee", coffee)}, #12/14/2026#, Nothing)
+        Return New List(Of IReportProvider) From {sales(27003, 12.5D), sales(27004, 7D)}
+    End Function
+
+    <Fact>
+    Public Sub CombinedReportTransformsTheStoresReportsTogether()
+        Dim stores = StoreReports()
+        Manager(270014, "all.txt", script:="Coffee <xsl:value-of select=""sum(Root/mxExportData/tbResults/Value)""/> in <xsl:value-of select=""count(Root/mxExportData/tbResults)""/> stores")
+        Dim combiner As New XSLTReportCombiner("", "all.txt", 270014, "All stores", #12/14/2026#, stores, False, True)
+        Dim report = CachedReportService.CreateReports(New List(Of IReportProvider) From {combiner}, Ann, True).Single()
+        Assert.Equal("Coffee 19.5 in 2 stores", IO.File.ReadAllText(report.OutputFile))
+        Assert.Equal(CachedReport.CachedReportStatus.Ready Or CachedReport.CachedReportStatus.Hidden, stores(0).CachedReport.ReportStatus)
+    End Sub
+
+    <Fact>
+    Public Sub ZipReportBundlesTheStoresReportsWithTheSuccessAcknowledgementOnly()
+        Dim reports = StoreReports()
+        Dim success As New AcknowledgementReportProvider("27003", 27003, "ok<storeNum>.txt", #12/14/2026#, reports, AcknowledgementReportProvider.AcknowledgementType.SuccessFile)
+        Dim failure As New AcknowledgementReportProvider("27003", 27003, "failed<storeNum>.txt", #12/14/2026#, reports, AcknowledgementReportProvider.AcknowledgementType.ErrorFile)
+        Dim zip As New ZipReportCombiner("Stores", "stores.zip", reports.Concat({success, failure}).ToList(), True, False)
+        Dim report = CachedReportService.CreateReports(New List(Of IReportProvider) From {zip}, Ann, True).Single()
+        Using archive As New IO.Compression.ZipArchive(IO.File.OpenRead(report.OutputFile))
+            Dim text = Function(e As IO.Compression.ZipArchiveEntry) New IO.StreamReader(e.Open()).ReadToEnd()
+            Assert.Equal({"store27003.xml", "store27004.xml", "ok27003.txt"}, archive.Entries.Select(Function(e) e.FullName))
+            Assert.Contains("<Value>7</Value>", text(archive.Entries(1)))
+            Assert.Equal("ok27003.txt", text(archive.Entries(2)))
+        End Using
     End Sub
 
     <Fact>
