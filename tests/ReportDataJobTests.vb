@@ -139,6 +139,25 @@ Public Class ReportDataJobTests
     End Sub
 
     <Fact>
+    Public Sub GrossProfitIsTakenOnTheStoresItemSalesAtItsCostsForOneStoreInItsReportingCurrencyAndForAll()
+        Sql("DELETE FROM TransactionSalesItem WHERE EntityID IN (27030, 27031); DELETE FROM TransactionSalesItem WHERE BusinessDay BETWEEN '2071-03-01' AND '2071-03-31';
+             DELETE FROM SalesItem WHERE SalesItemID = 270300; DELETE FROM EntitySalesItem WHERE SalesItemID = 270300; DELETE FROM PeriodDetail WHERE sFiscalyear = '2071';
+             REPLACE INTO Currency (CurrencyID, CurrencyCode, ReportingRate) VALUES (27030, 'R27', 0.5);
+             REPLACE INTO Entity (EntityID, CurrencyID) VALUES (27030, 27030), (27031, NULL);
+             INSERT INTO SalesItem (SalesItemID, ItemCode, Description, SalesUnitCost) VALUES (270300, 'S270300', 'Latte', 2);
+             INSERT INTO EntitySalesItem (EntityID, SalesItemID, SalesUnitCost) VALUES (27030, 270300, 3);
+             INSERT INTO PeriodDetail (sFiscalyear, PeriodNo, iPeriodBegin_dt, iPeriodEnd_dt) VALUES ('2071', 3, '2071-03-01', '2071-03-31');
+             INSERT INTO TransactionSalesItem (EntityID, SalesItemID, BusinessDay, Quantity, Sales_Excl_GST) VALUES
+               (27030, 270300, '2071-03-02', 10, 50), (27030, 270300, '2071-04-02', 2, 10), (27031, 270300, '2071-03-03', 5, 20)")
+        Dim figures = Function(r As DataRow) $"{r("Sales"):0.##} {r("Cost"):0.##} {r("GP"):0.##} {r("GPPercent"):0.##}"
+        Assert.Equal("25 15 10 40", figures(GPService.SelectGPByStartDateEndDateCurrency(27030, #3/1/2071#, #3/31/2071#, 1)))
+        Assert.Equal("50 30 20 40", figures(GPService.SelectGPByStartDateEndDateCurrency(27030, #3/1/2071#, #3/31/2071#, 0)))
+        Assert.Equal("70 40 30 42.86", figures(GPAllService.SelectGPByStartDateEndDate(#3/1/2071#, #3/31/2071#, 0)))
+        Dim item = SystemService.TheoreticalGPByItemStore_ByPeriod_PerEntity(27030, "2071", 3).Tables(0).Rows.Cast(Of DataRow).Single()
+        Assert.Equal("S270300 10 50 30 20", $"{item("ItemCode")} {item("Quantity")} {item("Sales"):0.##} {item("TheoreticalCost"):0.##} {item("TheoreticalGP"):0.##}")
+    End Sub
+
+    <Fact>
     Public Sub UnknownCachedReportIsNothing()
         Assert.Null(CachedReportService.GetCachedReportByID(279999))
     End Sub
