@@ -1,8 +1,10 @@
 Imports System.Messaging
 Imports Brinofen.BusinessObjects
+Imports Brinofen.Common
 Imports Brinofen.MessageQueuing
 Imports Brinofen.MessageQueuing.Queues
 Imports Brinofen.Services.BaseSystem.Queues
+Imports Brinofen.Services.Interfaces
 
 ' Reports from the database (J243-J265 but the cube's), each through the program's own entry; rows seeded here
 ' (entity ids 27000-27999, other ids 270000-279999).
@@ -155,6 +157,27 @@ Public Class ReportDataJobTests
         Assert.Equal("70 40 30 42.86", figures(GPAllService.SelectGPByStartDateEndDate(#3/1/2071#, #3/31/2071#, 0)))
         Dim item = SystemService.TheoreticalGPByItemStore_ByPeriod_PerEntity(27030, "2071", 3).Tables(0).Rows.Cast(Of DataRow).Single()
         Assert.Equal("S270300 10 50 30 20", $"{item("ItemCode")} {item("Quantity")} {item("Sales"):0.##} {item("TheoreticalCost"):0.##} {item("TheoreticalGP"):0.##}")
+    End Sub
+
+    <Fact>
+    Public Sub InventoryReportsTotalTheStoresMovementsPerItemClassItsReceiptsAndItsStockOnHand()
+        Sql("DELETE FROM InventoryTransaction WHERE EntityID = 27040; DELETE FROM DailyStockBalance WHERE EntityID = 27040; DELETE FROM Item WHERE ItemID IN (270400, 270401);
+             DELETE FROM ItemClass WHERE ItemClassID IN (270400, 270401); DELETE FROM TransactionSupplyOrderDetail WHERE iTransaction_num IN (270400, 270401); DELETE FROM TransactionSupplyOrder WHERE iTransaction_num IN (270400, 270401);
+             INSERT INTO ItemClass (ItemClassID, ItemClass) VALUES (270400, 'Dairy 27'), (270401, 'Paper 27');
+             INSERT INTO Item (ItemID, ItemCode, Description, InventoryUnit, ItemClassID, InventoryUnitCost) VALUES (270400, 'I270400', 'Milk', 'L', 270400, 1.5), (270401, 'I270401', 'Cups', 'Each', 270401, 0.1);
+             INSERT INTO InventoryTransaction (EntityID, ItemID, TransactionTime, TransactionType, Quantity, Cost) VALUES
+               (27040, 270400, '2026-12-08 09:00', 'Purchase', 20, 30), (27040, 270400, '2026-12-09 12:00', 'Sale', -8, -12), (27040, 270400, '2026-12-09 13:00', 'Waste', -1, -1.5),
+               (27040, 270401, '2026-12-09 10:00', 'TransferIn', 100, 10), (27040, 270401, '2026-12-20 10:00', 'Purchase', 100, 10);
+             INSERT INTO TransactionSupplyOrder (iTransaction_num, EntityID, sVendor_cd, iEntry_dt, iApply_dt, sStatus, InvoiceNumber, InvoiceAmount) VALUES
+               (270400, 27040, 'V27', '2026-12-07', '2026-12-08', 'Received', 'INV-27', 30), (270401, 27040, 'V27', '2026-12-07', '2026-12-08', 'Open', NULL, NULL);
+             INSERT INTO TransactionSupplyOrderDetail (iTransaction_num, ItemID, mExtended_amt) VALUES (270400, 270400, 18), (270400, 270400, 12), (270401, 270400, 5);
+             INSERT INTO DailyStockBalance (EntityID, ItemID, BusinessDay, ClosingQty) VALUES (27040, 270400, '2026-12-09', 11), (27040, 270401, '2026-12-09', 100), (27040, 270400, '2026-12-10', 9)")
+        Dim classes = InventoryReportDataService.GetInventoryAggregatedItemClassReportData(27040, #12/8/2026#, #12/9/2026#).Tables(0).Rows.Cast(Of DataRow)
+        Assert.Equal({"Dairy 27 30 0 -12 -1.5", "Paper 27 0 10 0 0"}, classes.Select(Function(r) $"{r("ItemClass")} {r("Purchases"):0.##} {r("TransfersIn"):0.##} {r("Usage"):0.##} {r("Waste"):0.##}"))
+        Dim receipts = IoC.Resolve(Of IInventoryReportDataService)().ListInventoryInvoiveTransaction_Receipt(27040, #12/1/2026#, #12/31/2026#)
+        Assert.Equal("INV-27 30", receipts.Rows.Cast(Of DataRow).Select(Function(r) $"{r("InvoiceNumber")} {r("ReceivedAmount"):0.##}").Single())
+        Dim onHand = IoC.Resolve(Of IInventoryReportDataService)().GetArtsInventoryExportList(27040, #12/9/2026#)
+        Assert.Equal({"I270400 11 16.5", "I270401 100 10"}, onHand.Rows.Cast(Of DataRow).Select(Function(r) $"{r("ItemCode")} {r("ClosingQty")} {r("ClosingValue"):0.##}"))
     End Sub
 
     <Fact>
