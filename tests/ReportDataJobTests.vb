@@ -181,6 +181,19 @@ Public Class ReportDataJobTests
     End Sub
 
     <Fact>
+    Public Sub WeeklySummaryDriversCompareTheStoresWeekWithTheSameWeekOfTheYearBefore()
+        Sql("DELETE FROM TransactionSummary WHERE EntityID = 27050; DELETE FROM PeriodDetail WHERE sFiscalyear IN ('2072', '2073');
+             INSERT INTO PeriodDetail (sFiscalyear, PeriodNo, iPeriodBegin_dt, iPeriodEnd_dt) VALUES ('2072', 1, '2072-01-04', '2072-01-10'), ('2072', 2, '2072-01-11', '2072-01-17'),
+               ('2073', 1, '2073-01-03', '2073-01-09'), ('2073', 2, '2073-01-10', '2073-01-16');
+             INSERT INTO TransactionSummary (EntityID, TransactionDate, GrossSales, NetSales, Discounts, CustomerCount) VALUES
+               (27050, '2073-01-10 12:00', 660, 600, 30, 40), (27050, '2073-01-16 18:00', 440, 400, 20, 10), (27050, '2073-01-17 09:00', 99, 99, 0, 9),
+               (27050, '2072-01-12 12:00', 880, 800, 0, 40), (27050, '2073-01-05 12:00', 77, 77, 0, 7)")
+        Dim week = BAReportService.GetDriverData_V2(27050, "2073", 2).Tables(0).Rows.Cast(Of DataRow).Single()
+        Assert.Equal("1000 50 20 800 40 20 25 25 0", String.Join(" ", {"NetSales", "CustomerCount", "AverageCheck", "LastYearNetSales", "LastYearCustomerCount", "LastYearAverageCheck",
+                                                                         "NetSalesChangePercent", "CustomerCountChangePercent", "AverageCheckChangePercent"}.Select(Function(c) $"{week(c):0.##}")))
+    End Sub
+
+    <Fact>
     Public Sub UnknownCachedReportIsNothing()
         Assert.Null(CachedReportService.GetCachedReportByID(279999))
     End Sub
