@@ -166,14 +166,14 @@ Public Class ReportDataJobTests
              INSERT INTO ItemClass (ItemClassID, ItemClass) VALUES (270400, 'Dairy 27'), (270401, 'Paper 27');
              INSERT INTO Item (ItemID, ItemCode, Description, InventoryUnit, ItemClassID, InventoryUnitCost) VALUES (270400, 'I270400', 'Milk', 'L', 270400, 1.5), (270401, 'I270401', 'Cups', 'Each', 270401, 0.1);
              INSERT INTO InventoryTransaction (EntityID, ItemID, TransactionTime, TransactionType, Quantity, Cost) VALUES
-               (27040, 270400, '2026-12-08 09:00', 'Purchase', 20, 30), (27040, 270400, '2026-12-09 12:00', 'Sale', -8, -12), (27040, 270400, '2026-12-09 13:00', 'Waste', -1, -1.5),
+               (27040, 270400, '2026-12-08 09:00', 'Purchase', 20, 30), (27040, 270400, '2026-12-09 12:00', 'Sale', -8, 12), (27040, 270400, '2026-12-09 13:00', 'Waste', -1, 1.5),
                (27040, 270401, '2026-12-09 10:00', 'TransferIn', 100, 10), (27040, 270401, '2026-12-20 10:00', 'Purchase', 100, 10);
              INSERT INTO TransactionSupplyOrder (iTransaction_num, EntityID, sVendor_cd, iEntry_dt, iApply_dt, sStatus, InvoiceNumber, InvoiceAmount) VALUES
                (270400, 27040, 'V27', '2026-12-07', '2026-12-08', 'Received', 'INV-27', 30), (270401, 27040, 'V27', '2026-12-07', '2026-12-08', 'Open', NULL, NULL);
              INSERT INTO TransactionSupplyOrderDetail (iTransaction_num, ItemID, mExtended_amt) VALUES (270400, 270400, 18), (270400, 270400, 12), (270401, 270400, 5);
              INSERT INTO DailyStockBalance (EntityID, ItemID, BusinessDay, ClosingQty) VALUES (27040, 270400, '2026-12-09', 11), (27040, 270401, '2026-12-09', 100), (27040, 270400, '2026-12-10', 9)")
         Dim classes = InventoryReportDataService.GetInventoryAggregatedItemClassReportData(27040, #12/8/2026#, #12/9/2026#).Tables(0).Rows.Cast(Of DataRow)
-        Assert.Equal({"Dairy 27 30 0 -12 -1.5", "Paper 27 0 10 0 0"}, classes.Select(Function(r) $"{r("ItemClass")} {r("Purchases"):0.##} {r("TransfersIn"):0.##} {r("Usage"):0.##} {r("Waste"):0.##}"))
+        Assert.Equal({"Dairy 27 30 0 12 1.5", "Paper 27 0 10 0 0"}, classes.Select(Function(r) $"{r("ItemClass")} {r("Purchases"):0.##} {r("TransfersIn"):0.##} {r("Usage"):0.##} {r("Waste"):0.##}"))
         Dim receipts = IoC.Resolve(Of IInventoryReportDataService)().ListInventoryInvoiveTransaction_Receipt(27040, #12/1/2026#, #12/31/2026#)
         Assert.Equal("INV-27 30", receipts.Rows.Cast(Of DataRow).Select(Function(r) $"{r("InvoiceNumber")} {r("ReceivedAmount"):0.##}").Single())
         Dim onHand = IoC.Resolve(Of IInventoryReportDataService)().GetArtsInventoryExportList(27040, #12/9/2026#)
@@ -191,6 +191,19 @@ Public Class ReportDataJobTests
         Dim week = BAReportService.GetDriverData_V2(27050, "2073", 2).Tables(0).Rows.Cast(Of DataRow).Single()
         Assert.Equal("1000 50 20 800 40 20 25 25 0", String.Join(" ", {"NetSales", "CustomerCount", "AverageCheck", "LastYearNetSales", "LastYearCustomerCount", "LastYearAverageCheck",
                                                                          "NetSalesChangePercent", "CustomerCountChangePercent", "AverageCheckChangePercent"}.Select(Function(c) $"{week(c):0.##}")))
+    End Sub
+
+    <Fact>
+    Public Sub UPTComparisonGivesEachStoresUnitsOfTheItemsUsedPerThousandOfSalesEachWeekOfTheMonth()
+        Sql("DELETE FROM TransactionSummary WHERE EntityID IN (27060, 27061); DELETE FROM InventoryTransaction WHERE EntityID IN (27060, 27061); DELETE FROM Item WHERE ItemID IN (270600, 270601);
+             DELETE FROM PeriodDetail WHERE sFiscalyear = '2074';
+             INSERT INTO PeriodDetail (sFiscalyear, PeriodNo, iPeriodBegin_dt, iPeriodEnd_dt, MonthPeriodNo) VALUES ('2074', 5, '2074-02-01', '2074-02-07', 2), ('2074', 6, '2074-02-08', '2074-02-14', 2), ('2074', 7, '2074-02-15', '2074-02-21', 3);
+             INSERT INTO Item (ItemID, ItemCode, Description) VALUES (270600, 'I270600', 'Cups'), (270601, 'I270601', 'Lids');
+             INSERT INTO TransactionSummary (EntityID, TransactionDate, NetSales) VALUES (27060, '2074-02-02 12:00', 2000), (27060, '2074-02-09 12:00', 500), (27061, '2074-02-03 12:00', 4000);
+             INSERT INTO InventoryTransaction (EntityID, ItemID, TransactionTime, TransactionType, Quantity) VALUES (27060, 270600, '2074-02-02 12:00', 'Sale', -300),
+               (27060, 270600, '2074-02-09 12:00', 'Sale', -50), (27060, 270601, '2074-02-02 12:00', 'Sale', -99), (27061, 270600, '2074-02-03 12:00', 'ProductionUse', -200), (27060, 270600, '2074-02-16 12:00', 'Sale', -7)")
+        Dim weeks = New Reporting.UPTComparisonService().GetUPTComparisonReportData("27060,27061", "2074", 2, "270600")
+        Assert.Equal({"27060 5 300 2000 150", "27060 6 50 500 100", "27061 5 200 4000 50", "27061 6 0 0 0"}, weeks.Select(Function(w) $"{w.EntityID} {w.PeriodNo} {w.Usage} {w.NetSales:0.##} {w.UPT}"))
     End Sub
 
     <Fact>
