@@ -207,6 +207,29 @@ Public Class ReportDataJobTests
     End Sub
 
     <Fact>
+    Public Sub CashReconciliationGivesTheStoresBankingsOfThePeriodAndItsDayPerCashierAndBankingType()
+        Sql("DELETE FROM BankingDeposit WHERE BankingID BETWEEN 270700 AND 270799; DELETE FROM Banking WHERE EntityID = 27070; DELETE FROM TransactionCashDeposit WHERE EntityID = 27070;
+             DELETE FROM PeriodDetail WHERE sFiscalyear = '2075'; INSERT INTO PeriodDetail (sFiscalyear, PeriodNo, iPeriodBegin_dt, iPeriodEnd_dt) VALUES ('2075', 4, '2075-01-22', '2075-01-28');
+             INSERT INTO Banking (BankingID, EntityID, TransactionDate, BankingTypeID, ExpectedDepositTotal, ActualDepositTotal) VALUES
+               (270700, 27070, '2075-01-23 21:00', 1, 500, 490), (270701, 27070, '2075-01-23 22:00', 2, 80, 80), (270702, 27070, '2075-01-28 21:00', 1, 300, 300), (270703, 27070, '2075-01-29 21:00', 1, 9, 9);
+             INSERT INTO BankingDeposit (BankingID, AmountDeposit) VALUES (270700, 250), (270700, 240);
+             INSERT INTO TransactionCashDeposit (EntityID, BusinessDay, ClerkID, ClerkName, `Type`, RegisterNumber, StartDate, EndDate, RegisterSales, CashDeposit, EFTPOS, CashOver) VALUES
+               (27070, '2075-01-23', 270701, 'Ann', 1, 1, '2075-01-23 06:00', '2075-01-23 14:00', 700, 300, 400, 0), (27070, '2075-01-23', 270702, 'Bob', 1, 2, '2075-01-23 14:00', '2075-01-23 22:00', 450, 195, 250, -5),
+               (27070, '2075-01-23', 270701, 'Ann', 1, 1, '2075-01-23 17:00', '2075-01-23 18:00', 10, 5, 5, 0)")
+        Dim period = New Reporting.CashReconciliationBankingService().GetCashReconciliationBankingData(27070, 4, "2075")
+        Assert.Equal({"1 -10 500", "2 0 500", "1 0 0"}, period.Rows.Cast(Of DataRow).Select(Function(r) $"{r("BankingTypeID")} {r("Variance"):0.##} {r("RegisterCashDeposit"):0.##}"))
+        Dim cashiers = Reporting.DailyReconciliationRSService.GetDailyReconciliationRS_Cashier(27070, #1/23/2075#)
+        Assert.Equal({"Ann 1 710 305 405 0", "Bob 2 450 195 250 -5"}, cashiers.Rows.Cast(Of DataRow).Select(Function(r) $"{r("ClerkName")} {r("RegisterNumber")} {r("RegisterSales"):0.##} {r("CashDeposit"):0.##} {r("EFTPOS"):0.##} {r("CashOver"):0.##}"))
+        Dim banking = Reporting.DailyReconciliationRSService.GetDailyReconciliationRS_Banking(27070, #1/23/2075#, 1)
+        Assert.Equal("500 490 -10 2 490", $"{banking.ExpectedDepositTotal:0.##} {banking.ActualDepositTotal:0.##} {banking.Variance:0.##} {banking.Deposits} {banking.AmountDeposited:0.##}")
+    End Sub
+
+    <Fact>
+    Public Sub ADayWithoutBankingOfTheTypeHasNoBankingReport()
+        Assert.Null(Reporting.DailyReconciliationRSService.GetDailyReconciliationRS_Banking(27070, #1/23/2075#, 9))
+    End Sub
+
+    <Fact>
     Public Sub UnknownCachedReportIsNothing()
         Assert.Null(CachedReportService.GetCachedReportByID(279999))
     End Sub
