@@ -230,6 +230,25 @@ Public Class ReportDataJobTests
     End Sub
 
     <Fact>
+    Public Sub LabourKPIsSetTheStoresLabourAgainstItsSalesByDayAndForTheAreaAndDriversAreRankedByTheirDeliveries()
+        Sql("DELETE FROM TransactionSummary WHERE EntityID IN (27080, 27081); DELETE FROM LabourPay WHERE EntityID IN (27080, 27081); DELETE FROM TransactionServiceTime WHERE EntityID IN (27080, 27081);
+             DELETE FROM PeriodDetail WHERE sFiscalyear = '2076'; INSERT INTO PeriodDetail (sFiscalyear, PeriodNo, iPeriodBegin_dt, iPeriodEnd_dt) VALUES ('2076', 9, '2076-03-01', '2076-03-07');
+             REPLACE INTO Entity (EntityID, OwnerEntityID) VALUES (27082, NULL), (27080, 27082), (27081, 27082);
+             INSERT INTO TransactionSummary (EntityID, TransactionDate, NetSales) VALUES (27080, '2076-03-01 12:00', 1000), (27080, '2076-03-02 12:00', 500), (27081, '2076-03-02 12:00', 800);
+             INSERT INTO LabourPay (EntityID, TradingDay, EmployeeID, JobID, Hours, ActualCost) VALUES (27080, '2076-03-01', 270801, 1, 8, 200), (27080, '2076-03-01', 270802, 1, 2, 50),
+               (27080, '2076-03-02', 270801, 1, 5, 125), (27081, '2076-03-02', 270803, 1, 10, 240);
+             INSERT INTO TransactionServiceTime (TransactionSummaryID, EntityID, DriverID, DriverName, ServiceTime, ServiceEvent, Value) VALUES
+               (270801, 27080, 270810, 'Dan', '2076-03-01 18:00', 'TOTAL', 1200), (270802, 27080, 270810, 'Dan', '2076-03-01 19:00', 'TOTAL', 1800), (270803, 27081, 270811, 'Eve', '2076-03-02 19:00', 'TOTAL', 900),
+               (270804, 27080, NULL, NULL, '2076-03-01 19:00', 'TOTAL', 60)")
+        Dim days = Labour.Reporting.ReportingService.GetStoreWtdDailyKpiReport1(27080, "2076", 9).Tables(0).Rows.Cast(Of DataRow).Take(3)
+        Assert.Equal({"01 1000 10 250 25 100", "02 500 5 125 25 100", "03 0 0 0  "}, days.Select(Function(r) $"{r("TradingDay"):dd} {r("NetSales"):0.##} {r("LabourHours")} {r("LabourCost"):0.##} {r("LabourPercent"):0.##} {r("SalesPerLabourHour"):0.##}"))
+        Dim area = Labour.Reporting.ReportingService.GetAMKPISummary_Labour(27082, #3/1/2076#, #3/7/2076#).Tables(0).Rows.Cast(Of DataRow)
+        Assert.Equal({"27080 1500 15 375 25", "27081 800 10 240 30", "27082 0 0 0 "}, area.Select(Function(r) $"{r("EntityID")} {r("NetSales"):0.##} {r("LabourHours")} {r("LabourCost"):0.##} {r("LabourPercent"):0.##}"))
+        Dim drivers = Labour.Reporting.ReportingService.GetDriverPerformanceReportData("27080,27081", #3/1/2076#, #3/7/2076#)
+        Assert.Equal({"Dan 2 1500", "Eve 1 900"}, drivers.Rows.Cast(Of DataRow).Select(Function(r) $"{r("DriverName")} {r("Deliveries")} {r("AverageTime"):0.##}"))
+    End Sub
+
+    <Fact>
     Public Sub UnknownCachedReportIsNothing()
         Assert.Null(CachedReportService.GetCachedReportByID(279999))
     End Sub
