@@ -249,6 +249,21 @@ Public Class ReportDataJobTests
     End Sub
 
     <Fact>
+    Public Sub SalesBudgetSetsEachPeriodsSalesAgainstItsBudgetAndLastYearAndTaxExemptSalesAreListedByCustomer()
+        Sql("DELETE FROM TransactionSummary WHERE EntityID = 27090; DELETE FROM TransactionBudget WHERE EntityID = 27090; DELETE FROM PeriodDetail WHERE sFiscalyear IN ('2077', '2078');
+             INSERT INTO PeriodDetail (sFiscalyear, PeriodNo, iPeriodBegin_dt, iPeriodEnd_dt) VALUES ('2077', 1, '2077-01-04', '2077-01-31'), ('2077', 2, '2077-02-01', '2077-02-28'),
+               ('2078', 1, '2078-01-03', '2078-01-30'), ('2078', 2, '2078-01-31', '2078-02-27');
+             INSERT INTO TransactionBudget (EntityID, FiscalYear, PeriodNo, BudgetType, Budget) VALUES (27090, '2078', 1, 'Sales', 1000), (27090, '2078', 2, 'Sales', 1200), (27090, '2078', 2, 'Labour', 99);
+             INSERT INTO TransactionSummary (EntityID, TransactionDate, NetSales, Tax, CustomerName) VALUES (27090, '2078-01-05 12:00', 900, 90, NULL), (27090, '2078-01-30 20:00', 200, 20, NULL),
+               (27090, '2078-02-10 12:00', 1300, 130, NULL), (27090, '2077-01-10 12:00', 800, 80, NULL),
+               (27090, '2078-03-01 10:00', 50, 0, 'Zed School'), (27090, '2078-03-02 10:00', 30, 0, 'Acme Charity'), (27090, '2078-03-03 10:00', 55, 5, 'Taxed Co'), (27090, '2078-03-04 10:00', 20, 0, NULL)")
+        Dim periods = Services.Sales.Reporting.ReportingService.GetSalesBudgetReportData(27090, "2078")
+        Assert.Equal({"1 1000 1100 800 100", "2 1200 1300 0 100"}, periods.Select(Function(p) $"{p.PeriodNo} {p.Budget:0.##} {p.Sales:0.##} {p.LastYearSales:0.##} {p.Variance:0.##}"))
+        Dim exempt = New Services.Sales.Reporting.ReportingService().GetTaxExemptReportData(27090, #3/1/2078#, #3/31/2078#)
+        Assert.Equal({"Acme Charity", "Zed School"}, exempt.Select(Function(t) t.CustomerName))
+    End Sub
+
+    <Fact>
     Public Sub UnknownCachedReportIsNothing()
         Assert.Null(CachedReportService.GetCachedReportByID(279999))
     End Sub

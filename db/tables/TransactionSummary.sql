@@ -7,6 +7,7 @@ CREATE TABLE TransactionSummary (
   NetSales DECIMAL(19,4),
   Discounts DECIMAL(19,4),
   CustomerCount INT,
+  CustomerName VARCHAR(100),
   RegisterNumber INT,
   FullName VARCHAR(100),
   FiscalYear VARCHAR(10),
