@@ -1,0 +1,86 @@
+Imports Brinofen.BusinessObjects
+
+' Cube-backed reports (J248-J253, J255, J261, J266), each through the program's own entry; the cube's
+' measures are computed from the rows seeded here (entity ids 28000-28999, other ids 280000-289999).
+Public Class ReportCubeJobTests
+
+    Private Const LikeStores As Integer = MxCustomisation.CustomisationFunction.LikeStores
+
+    Private Sub SeedPeriodSales()
+        Sql($"DELETE FROM TransactionSummary WHERE EntityID IN (28001, 28002); DELETE FROM Customisation WHERE CustomisationFunction = {LikeStores};
+             DELETE FROM Entity WHERE EntityID IN (28001, 28002); INSERT INTO Entity (EntityID, Entity) VALUES (28001, 'Store 28001'), (28002, 'Store 28002');
+             INSERT INTO TransactionSummary (TransactionSummaryID, EntityID, TransactionDate, NetSales, GrossSales, CustomerCount, FiscalYear, PeriodNo) VALUES
+               (280001, 28001, '2081-03-05', 100, 110, 10, '2081', 3), (280002, 28001, '2081-03-06', 50, 55, 4, '2081', 3), (280003, 28001, '2080-03-05', 120, 132, 9, '2080', 3),
+               (280004, 28001, '2081-04-05', 999, 999, 99, '2081', 4), (280005, 28002, '2081-03-05', 80, 88, 8, '2081', 3)")
+    End Sub
+
+    <Fact>
+    Public Sub StoreReportsOfAPeriodSumItsSalesBankingAndStockVarianceAndLikeStoresNeedLastYearsSales()
+        SeedPeriodSales()
+        Sql("DELETE FROM Banking WHERE EntityID = 28001; DELETE FROM TransactionVariance WHERE TransactionVarianceStatusID = 280001;
+             DELETE FROM TransactionVarianceStatus WHERE TransactionVarianceStatusId = 280001; DELETE FROM ItemClass WHERE ItemClassID = 280001;
+             INSERT INTO Banking (BankingID, EntityID, TransactionDate, FiscalYear, PeriodNo, ExpectedDepositTotal, ActualDepositTotal) VALUES
+               (280001, 28001, '2081-03-05', 2081, 3, 100, 95), (280002, 28001, '2081-03-06', 2081, 3, 50, 50), (280003, 28001, '2081-03-13', 2081, 3, 70, 75);
+             INSERT INTO ItemClass (ItemClassID, ItemClass) VALUES (280001, 'Chicken 280001');
+             INSERT INTO TransactionVarianceStatus (TransactionVarianceStatusId, EntityID, FiscalYear, PeriodNo, ItemClassID) VALUES (280001, 28001, '2081', 3, 280001);
+             INSERT INTO TransactionVariance (TransactionVarianceStatusID, TransactionVarianceDetailID, Quantity, Sales) VALUES (280001, 280001, 12, 10), (280001, 280002, 5, 5)")
+        Dim sales = Brinofen.Services.Sales.GarleViaReportService.GetSales("2081", 3, 28001).Tables(0).Rows.Cast(Of DataRow).Single()
+        Assert.Equal("Store 28001 150 165 14 120", $"{sales("Entity")} {sales("NetSales"):0} {sales("GrossSales"):0} {sales("Customers"):0} {sales("LastYearNetSales"):0}")
+        Assert.Equal(80D, CDec(Brinofen.Services.Sales.GarleViaReportService.GetSales("2081", 3, 28002).Tables(0).Rows(0)("NetSales")))
+        Sql($"INSERT INTO Customisation (CustomisationFunction, EntityID, CustomisationValue) VALUES ({LikeStores}, 0, 1)")
+        Try
+            Assert.Single(Brinofen.Services.Sales.GarleViaReportService.GetSales("2081", 3, 28001).Tables(0).Rows)
+            Assert.Empty(Brinofen.Services.Sales.GarleViaReportService.GetSales("2081", 3, 28002).Tables(0).Rows)
+        Finally
+            Sql($"DELETE FROM Customisation WHERE CustomisationFunction = {LikeStores}")
+        End Try
+        Dim weeks = Brinofen.Services.Sales.GarleViaReportService.GetWeeklyBankingMonitor("2081", 3, 28001).Tables(0).Rows.Cast(Of DataRow)
+        Assert.Equal({"150 145 -5", "70 75 5"}, weeks.Select(Function(r) $"{CDec(r("ExpectedDeposit")):0} {CDec(r("ActualDeposit")):0} {CDec(r("Variance")):0}"))
+        Dim variance = Brinofen.Services.Sales.GarleViaReportService.GetStockVariance("2081", 3, 28001).Tables(0).Rows.Cast(Of DataRow).Single()
+        Assert.Equal("Chicken 280001 17 15 2", $"{variance("ItemClass")} {variance("ActualUsage")} {variance("IdealUsage")} {variance("Variance")}")
+    End Sub
+
+    <Fact>
+    Public Sub HeadOfficeReportsAcrossStoresGiveALinePerStoreOrDiscountType()
+        SeedPeriodSales()
+        Sql("DELETE FROM TransactionSalesItemCost WHERE TransactionSalesItemID IN (280001, 280002); DELETE FROM TransactionSalesItem WHERE EntityID IN (28001, 28002);
+             DELETE FROM TransactionDiscount WHERE TransactionDiscountID IN (280001, 280002, 280003);
+             INSERT INTO TransactionSalesItem (TransactionSalesItemID, EntityID, FiscalYear, PeriodNo, Quantity, Sales_Excl_GST) VALUES (280001, 28001, '2081', 3, 2, 100), (280002, 28002, '2081', 3, 1, 40);
+             INSERT INTO TransactionSalesItemCost (TransactionSalesItemID, SalesCost) VALUES (280001, 30), (280002, 10);
+             INSERT INTO TransactionDiscount (TransactionDiscountID, TransactionSummaryID, DiscountTypeID, Amount, Quantity) VALUES (280001, 280001, 1, 5, 1), (280002, 280002, 2, 3, 1), (280003, 280005, 1, 4, 1)")
+        Assert.Equal(2, Brinofen.Services.Sales.GarleViaReportService2.GetSales("2081", "3", "28001,28002").Count)
+        Sql($"INSERT INTO Customisation (CustomisationFunction, EntityID, CustomisationValue) VALUES ({LikeStores}, 0, 1)")
+        Try
+            Assert.Single(Brinofen.Services.Sales.GarleViaReportService2.GetSales("2081", "3", "28001,28002"))
+        Finally
+            Sql($"DELETE FROM Customisation WHERE CustomisationFunction = {LikeStores}")
+        End Try
+        Assert.Equal(2, Brinofen.Services.Sales.GarleViaReportService2.GetAchievedMargin("2081", "3", "28001,28002").Count)
+        Assert.Equal(3, Brinofen.Services.Sales.GarleViaReportService2.GetDiscounts("2081", "3", "28001,28002").Count)
+        Assert.Equal(2, Brinofen.Services.Sales.GarleViaReportService2.GetDiscounts("2081", "3", "28001").Count)
+    End Sub
+
+    <Fact>
+    Public Sub HeadOfficeCashAndStockVarianceGiveALinePerStoreOrItemClassAndWeek()
+        Sql("DELETE FROM CashOverUnder WHERE EntityID IN (28003, 28004); DELETE FROM PeriodDetail WHERE PeriodDetailID = 280001; DELETE FROM Banking WHERE EntityID = 28003;
+             DELETE FROM TransactionVariance WHERE TransactionVarianceStatusID IN (280002, 280003); DELETE FROM TransactionVarianceStatus WHERE TransactionVarianceStatusId IN (280002, 280003);
+             INSERT INTO PeriodDetail (PeriodDetailID, sFiscalyear, PeriodNo, iPeriodBegin_dt, iPeriodEnd_dt) VALUES (280001, '2081', 3, '2081-03-01', '2081-03-28');
+             INSERT INTO CashOverUnder (EntityID, TransactionDate, Amount) VALUES (28003, '2081-03-02', -5), (28003, '2081-03-28 22:00', 2), (28004, '2081-03-10', 1), (28004, '2081-04-10', 9);
+             INSERT INTO Banking (BankingID, EntityID, TransactionDate, FiscalYear, PeriodNo, ExpectedDepositTotal, ActualDepositTotal) VALUES (280004, 28003, '2081-03-05', 2081, 3, 100, 95), (280005, 28003, '2081-03-13', 2081, 3, 70, 75);
+             INSERT INTO TransactionVarianceStatus (TransactionVarianceStatusId, EntityID, FiscalYear, PeriodNo, ItemClassID) VALUES (280002, 28003, '2081', 3, 280002), (280003, 28004, '2081', 3, 280002);
+             INSERT INTO TransactionVariance (TransactionVarianceStatusID, TransactionVarianceDetailID, Quantity, Sales) VALUES (280002, 280003, 4, 3), (280003, 280004, 2, 2)")
+        Assert.Equal(2, CashManagement.GarleViaReportService.GetCashVariance("2081", "3", "28003,28004").Count)
+        Dim cash = Brinofen.Services.Sales.GarleViaReportService.GetCashVariance("2081", 3, 28004).Tables(0).Rows(0)
+        Assert.Equal("1 0 1", $"{cash("CashOver"):0} {cash("CashUnder"):0} {cash("CashVariance"):0}")
+        Assert.Equal(2, CashManagement.GarleViaReportService.GetWeeklyBankingMonitor("2081", "3", "28003").Count)
+        Assert.Equal(2, Inventory.GarleViaReportService.GetStockVariance("2081", "3", "28003,28004").Count)
+        Assert.True(Inventory.GarleViaReportService.GetStockVariance("2081", "3", "All").Count >= 2)
+    End Sub
+
+    <Fact>
+    Public Sub HeadOfficeReportForAStoreWithoutFiguresIsOneBlankLine()
+        Assert.Single(Inventory.GarleViaReportService.GetStockVariance("2081", "3", "28999"))
+        Assert.Single(CashManagement.GarleViaReportService.GetCashVariance("2081", "3", "28999"))
+    End Sub
+
+End Class
