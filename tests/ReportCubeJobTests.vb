@@ -83,4 +83,59 @@ Public Class ReportCubeJobTests
         Assert.Single(CashManagement.GarleViaReportService.GetCashVariance("2081", "3", "28999"))
     End Sub
 
+    <Fact>
+    Public Sub DashboardsListTheStoresOfTheDayAndTheWeekEndingOfThePeriod()
+        Sql("DELETE FROM TransactionSummary WHERE EntityID IN (28010, 28011); DELETE FROM Entity WHERE EntityID IN (28010, 28011); DELETE FROM PeriodDetail WHERE PeriodDetailID = 280002;
+             INSERT INTO Entity (EntityID, Entity) VALUES (28010, 'Store 28010'), (28011, 'Store 28011');
+             INSERT INTO PeriodDetail (PeriodDetailID, sFiscalyear, PeriodNo, iPeriodBegin_dt, iPeriodEnd_dt) VALUES (280002, '2081', 5, '2081-02-01', '2081-02-07');
+             INSERT INTO TransactionSummary (EntityID, TransactionDate, NetSales, CustomerCount, FiscalYear, PeriodNo) VALUES
+               (28010, '2081-02-03', 100, 10, '2081', 5), (28010, '2081-02-05', 50, 5, '2081', 5), (28011, '2081-02-04', 70, 7, '2081', 5)")
+        Dim reportDate = EntityService.GetLocalEntityTime(28010).Date.AddDays(-1)
+        Sql($"INSERT INTO TransactionSummary (EntityID, TransactionDate, NetSales, CustomerCount) VALUES (28010, '{reportDate:yyyy-MM-dd}', 40, 4)")
+        Dim stores = SalesReportDataService.GetDailyDashboardByStoreReportData("28011,28010")
+        Assert.Equal({$"Store 28010 {reportDate:d}", $"Store 28011 {reportDate:d}"}, stores.Select(Function(s) $"{s.StoreName} {s.ReportDate:d}"))
+        Dim week = SalesReportDataService.GetWeeklyDashboardSalesSummaryRalvefen(28010, "2081", 5).Single()
+        Assert.Equal("Store 28010 2081-02-07", $"{week.StoreName} {week.WeekEndingDate:yyyy-MM-dd}")
+        Assert.Empty(SalesReportDataService.GetWeeklyDashboardSalesSummaryRalvefen(28011, "2081", 4))
+        Assert.Equal(2, SalesReportDataService.GetWeeklyDashboardDMReportData("28010,28011", "2081", "5").Count)
+    End Sub
+
+    <Fact>
+    Public Sub SpeedOfServiceIsListedByDayForAStoreAndByHourForAnArea()
+        Sql("DELETE FROM TransactionServiceTime WHERE EntityID = 28012; DELETE FROM TransactionSummary WHERE EntityID = 28012; DELETE FROM Entity WHERE EntityID IN (28012, 28013, 28014);
+             INSERT INTO Entity (EntityID, Entity, OwnerEntityID, CountryCode) VALUES (28012, 'Store 28012', 28014, 'NZ'), (28014, 'Area 28014', 28013, 'NZ'), (28013, 'Territory 28013', NULL, 'NZ');
+             INSERT INTO TransactionSummary (TransactionSummaryID, EntityID, TransactionDate, FiscalYear, PeriodNo) VALUES (280010, 28012, '2081-02-10', '2081', 6), (280011, 28012, '2081-02-11', '2081', 6);
+             INSERT INTO TransactionServiceTime (TransactionSummaryID, EntityID, ServiceTime, ServiceEvent, Value) VALUES
+               (280010, 28012, '2081-02-10 12:05', 'Order', 30), (280010, 28012, '2081-02-10 12:40', 'Order', 50), (280010, 28012, '2081-02-10 13:10', 'Pay', 20), (280011, 28012, '2081-02-11 09:00', 'Order', 40)")
+        Assert.Equal(3, SalesReportDataService.GetSOSByStoreByDay(28012, "2081", "6").Count)
+        Assert.Equal(2, SalesReportDataService.GetSOSByAreaByHour("NZ", "Territory 28013", "Area 28014", #2/10/2081#).Count)
+        Assert.Single(SalesReportDataService.GetSOSByAreaByHour("NZ", "Territory 28013", "Area 28014", #2/12/2081#))
+    End Sub
+
+    <Fact>
+    Public Sub DetailedDiscountsOfAPeriodAndAStoresProductMixAreListed()
+        Sql("DELETE FROM TransactionDiscount WHERE TransactionDiscountID IN (280010, 280011); DELETE FROM TransactionSummary WHERE EntityID = 28015; DELETE FROM TransactionSalesItem WHERE EntityID = 28015;
+             INSERT INTO TransactionSummary (TransactionSummaryID, EntityID, TransactionDate, FiscalYear, PeriodNo) VALUES (280012, 28015, '2082-07-01', '2082', 7), (280013, 28015, '2082-08-01', '2082', 8);
+             INSERT INTO TransactionDiscount (TransactionDiscountID, TransactionSummaryID, DiscountTypeID, Amount, Quantity, AuthoriserName, Comment) VALUES
+               (280010, 280012, 1, 5, 1, 'Manager 280010', 'Staff meal'), (280011, 280013, 1, 9, 1, 'Manager 280011', 'Later period');
+             INSERT INTO TransactionSalesItem (EntityID, SalesItemID, BusinessDay, Quantity, Sales_Excl_GST, Sales_Incl_GST) VALUES
+               (28015, 280001, '2082-07-01', 3, 30, 33), (28015, 280002, '2082-07-02', 1, 10, 11), (28015, 280001, '2082-07-03', 1, 10, 11), (28015, 280003, '2082-07-09', 5, 50, 55)")
+        Dim discount = SalesReportDataService.GetDetailedDiscounts("2082", "7").Rows.Cast(Of DataRow).Single()
+        Assert.Equal("28015 Manager 280010 Staff meal 5", $"{discount("EntityID")} {discount("AuthoriserName")} {discount("Comment")} {discount("Amount"):0}")
+        Assert.Equal(2, SalesReportDataService.ProductMixByEntityByDate(28015, #7/1/2082#, #7/3/2082#).Count)
+    End Sub
+
+    <Fact>
+    Public Sub TestReportFromTheCubeSumsEachStoresSalesOfTheYear()
+        Sql("DELETE FROM TransactionSummary WHERE EntityID = 28016;
+             INSERT INTO TransactionSummary (EntityID, TransactionDate, NetSales, CustomerCount, FiscalYear, PeriodNo) VALUES (28016, '2083-01-05', 100, 10, '2083', 1), (28016, '2083-02-05', 50, 4, '2083', 2)")
+        Dim row = TestReportService.GetTestReportDataFromCube().Tables(0).Rows.Cast(Of DataRow).Single(Function(r) CLng(r("EntityID")) = 28016)
+        Assert.Equal("2083 150 14", $"{row("FiscalYear")} {row("NetSales"):0} {row("Customers"):0}")
+    End Sub
+
+    <Fact>
+    Public Sub SpeedOfServiceForAStoreWithoutServiceTimesIsOneBlankLine()
+        Assert.Single(SalesReportDataService.GetSOSByStoreByDay(28999, "2081", "6"))
+    End Sub
+
 End Class

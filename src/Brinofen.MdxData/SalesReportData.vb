@@ -5,6 +5,11 @@ Namespace Global.Brinofen.MdxData
 
     Public Class SalesReportData
 
+        ''' <summary>A list of ids or names as the procedures take it: its items separated by commas.</summary>
+        Private Shared Function Joined(ByVal values As Object) As String
+            Return String.Join(",", CType(values, IEnumerable).Cast(Of Object)())
+        End Function
+
         Public Shared Function DetailedDiscounts(ByVal fiscalYear As String, ByVal periodNo As String) As DataSet
             Return DataUtility.ExecuteDataSet("DetailedDiscounts", {New SqlParameter("@fiscalYear", fiscalYear), New SqlParameter("@periodNo", periodNo)})
         End Function
@@ -30,7 +35,7 @@ Namespace Global.Brinofen.MdxData
         End Function
 
         Public Shared Function GetDailyDashboardDMReportData(ByVal idList As Object, ByVal tradingDate As Date) As DataSet
-            Return DataUtility.ExecuteDataSet("GetDailyDashboardDMReportData", {New SqlParameter("@idList", idList), New SqlParameter("@tradingDate", tradingDate)})
+            Return DataUtility.ExecuteDataSet("GetDailyDashboardDMReportData", {New SqlParameter("@idList", Joined(idList)), New SqlParameter("@tradingDate", tradingDate)})
         End Function
 
         Public Shared Function GetDailyDashboardSalesWTDRalvefen(ByVal entityID As Long, ByVal reportDate As Date) As DataSet
@@ -55,7 +60,7 @@ Namespace Global.Brinofen.MdxData
 
         Public Shared Function GetWeeklyDashboardDMReportData(ByVal idList As Object, ByVal fiscalYear As String, ByVal periodNo As String) As DataSet
             Return DataUtility.ExecuteDataSet("GetWeeklyDashboardDMReportData", {
-                New SqlParameter("@idList", idList),
+                New SqlParameter("@idList", Joined(idList)),
                 New SqlParameter("@fiscalYear", fiscalYear),
                 New SqlParameter("@periodNo", periodNo)})
         End Function
@@ -149,7 +154,7 @@ Namespace Global.Brinofen.MdxData
             ByVal fiscalYear As String,
             ByVal periodNo As String) As DataSet
             Return DataUtility.ExecuteDataSet("GetWeeklySellThroughByColourReportData", {
-                New SqlParameter("@idList", idList),
+                New SqlParameter("@idList", Joined(idList)),
                 New SqlParameter("@fiscalYear", fiscalYear),
                 New SqlParameter("@periodNo", periodNo)})
         End Function
@@ -161,11 +166,11 @@ Namespace Global.Brinofen.MdxData
             ByVal brandName As String,
             ByVal split As Object) As DataSet
             Return DataUtility.ExecuteDataSet("GetWeeklySellThroughBySeasonReportData", {
-                New SqlParameter("@idList", idList),
+                New SqlParameter("@idList", Joined(idList)),
                 New SqlParameter("@fiscalYear", fiscalYear),
                 New SqlParameter("@periodNo", periodNo),
                 New SqlParameter("@brandName", brandName),
-                New SqlParameter("@split", split)})
+                New SqlParameter("@split", Joined(split))})
         End Function
 
         Public Shared Function GetWTDDailyDashboardReportData(
