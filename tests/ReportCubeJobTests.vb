@@ -138,4 +138,26 @@ Public Class ReportCubeJobTests
         Assert.Single(SalesReportDataService.GetSOSByStoreByDay(28999, "2081", "6"))
     End Sub
 
+    <Fact>
+    Public Sub WeeklySalesYearToDateOverlaysTheCubesWeeksAndCostOfGoodsOnTheStoresSubmittedWeeks()
+        Sql("DELETE FROM TransactionSummary WHERE EntityID = 28020; DELETE FROM Banking WHERE EntityID = 28020; DELETE FROM TransactionLabour WHERE EntityID = 28020;
+             DELETE FROM CashOverUnder WHERE EntityID = 28020; DELETE FROM InventoryTransaction WHERE EntityID = 28020; DELETE FROM Item WHERE ItemID = 280020;
+             DELETE FROM StocktakeGroup WHERE StocktakeGroupID = 280020; DELETE FROM PeriodDetail WHERE PeriodDetailID IN (280020, 280021);
+             INSERT INTO PeriodDetail (PeriodDetailID, sFiscalyear, PeriodNo, iPeriodBegin_dt, iPeriodEnd_dt) VALUES (280020, '2081', 1, '2081-01-01', '2081-01-07'), (280021, '2081', 2, '2081-01-08', '2081-01-14');
+             INSERT INTO TransactionSummary (EntityID, TransactionDate, NetSales, GrossSales, FiscalYear, PeriodNo) VALUES
+               (28020, '2081-01-02', 100, 110, '2081', 1), (28020, '2081-01-03', 50, 55, '2081', 1), (28020, '2081-01-09', 80, 88, '2081', 2), (28020, '2080-01-03', 120, 130, '2080', 1);
+             INSERT INTO Banking (BankingID, EntityID, TransactionDate, FiscalYear, PeriodNo, Completed) VALUES (280020, 28020, '2081-01-07', 2081, 1, TRUE), (280021, 28020, '2081-01-14', 2081, 2, FALSE);
+             INSERT INTO TransactionLabour (EntityID, FiscalYear, PeriodNo, EmployeeID, LabourTypeID, Cost) VALUES (28020, '2081', 1, 280020, 1, 30), (28020, '2081', 2, 280020, 1, 20), (28020, '2080', 1, 280020, 1, 25);
+             INSERT INTO CashOverUnder (EntityID, TransactionDate, Amount) VALUES (28020, '2081-01-04', -2), (28020, '2081-01-10', 5);
+             INSERT INTO StocktakeGroup (StocktakeGroupID, StocktakeGroup) VALUES (280020, 'Food 280020');
+             INSERT INTO Item (ItemID, ItemCode, StocktakeGroupID, InventoryUnitCost) VALUES (280020, 'I280020', 280020, 2);
+             INSERT INTO InventoryTransaction (EntityID, ItemID, TransactionTime, TransactionType, Quantity, Cost) VALUES
+               (28020, 280020, '2080-12-30', 'Purchase', 10, 20), (28020, 280020, '2081-01-03', 'Sale', -4, 8), (28020, 280020, '2081-01-10', 'Purchase', 5, 10), (28020, 280020, '2081-01-11', 'Sale', -3, 6)")
+        Dim service As New Brinofen.Services.Reporting.WeeklySalesYTDService()
+        Dim weeks = service.GetWeeklySalesYTDReportData("28020", "2081", 0)
+        Assert.Equal({"1 150 120 165 130 -2 30 25 8 8", "2 80 0 88 0 3 50 0 6 6"},
+                     weeks.Select(Function(w) $"{w.PeriodNo} {w.AdjustedSales:0} {w.PreviousYearAdjustedSales:0} {w.RoyaltySales:0} {w.PreviousYearRoyaltySales:0} {w.CashOverUnderYTD:0} {w.LaborCostYTD:0} {w.Prev_LaborCost:0} {w.FoodCost:0} {w.COGSSales:0}"))
+        Assert.Equal(1, service.GetWeeklySalesYTDReportData("28020", "2081", 1).Single().PeriodNo)
+    End Sub
+
 End Class
