@@ -160,4 +160,27 @@ Public Class ReportCubeJobTests
         Assert.Equal(1, service.GetWeeklySalesYTDReportData("28020", "2081", 1).Single().PeriodNo)
     End Sub
 
+    <Fact>
+    Public Sub CustomersAreListedByStatusAndLoyaltyReportsCountVouchersTenVisitMembersAndThoseYetToBeRewarded()
+        ' The ten-visit reports are those of loyalty scheme 5 (GetMonthlyTracking10Visits sends it).
+        Dim visits = String.Join(", ", Enumerable.Range(10, 10).Select(Function(d) $"(28031, 280032, '2084-01-{d} 12:00', 1)"))
+        Sql($"DELETE FROM CustomerInformation WHERE EntityID = 28031; DELETE FROM TransactionSalesItem WHERE EntityID = 28031; DELETE FROM Entity WHERE EntityID = 28031;
+             DELETE FROM LoyaltyScheme WHERE SchemeId = 28030; DELETE FROM LoyaltySchemeCustomer WHERE CustomerInformationID IN (280031, 280032); DELETE FROM LoyaltyVoucher WHERE CustomerInformationID IN (280031, 280032);
+             DELETE FROM PeriodDetail WHERE PeriodDetailID IN (280030, 280031);
+             INSERT INTO Entity (EntityID, Entity, OwnerEntityID) VALUES (28031, 'Store 28031', 28032);
+             INSERT INTO CustomerInformation (CustomerInformationID, EntityID, CustomerName, Active) VALUES (280031, 28031, 'Zoe', TRUE), (280032, 28031, 'Adam', TRUE), (280033, 28031, 'Bob', FALSE);
+             INSERT INTO TransactionSalesItem (EntityID, CustomerInformationId, TransactionTime, Quantity) VALUES {visits}, (28031, 280031, '2084-01-05 09:00', 1);
+             INSERT INTO PeriodDetail (PeriodDetailID, sFiscalyear, PeriodNo, iPeriodBegin_dt, iPeriodEnd_dt, MonthPeriodNo) VALUES (280030, '2084', 1, '2084-01-01', '2084-01-07', 1), (280031, '2084', 2, '2084-01-08', '2084-01-31', 1);
+             INSERT INTO LoyaltyScheme (SchemeId, Name) VALUES (28030, 'Ten visits 28030');
+             INSERT INTO LoyaltySchemeCustomer (CustomerInformationID, LoyaltySchemeID, StartDate) VALUES (280031, 28030, '2083-12-01'), (280032, 5, '2084-01-02');
+             INSERT INTO LoyaltyVoucher (CustomerInformationID, LoyaltySchemeID, VoucherValue, DateIssued) VALUES (280031, 28030, 5, '2084-01-05')")
+        Dim active = Customer.Reporting.ReportingService.GetCustomerListingData(28031, Customer.Reporting.ReportingService.CustomerSortField.CustomerName, Customer.Reporting.ReportingService.CustomerStatusFilter.Active)
+        Assert.Equal({"Adam 2084-01-19", "Zoe 2084-01-05"}, active.Select(Function(c) $"{c.CustomerName} {c.LastTransactionDate:yyyy-MM-dd}"))
+        Assert.Equal("Bob", Customer.Reporting.ReportingService.GetCustomerListingData(28031, 0, Customer.Reporting.ReportingService.CustomerStatusFilter.Inactive).Single().CustomerName)
+        Assert.Equal(3, Customer.Reporting.ReportingService.GetCustomerListingData(28031, 0, Customer.Reporting.ReportingService.CustomerStatusFilter.All).Count)
+        Assert.Equal(2, Loyalty.ReportingService.GetMonthlyBenefitsScheme("2084", "1").Count)
+        Dim tracking = Loyalty.ReportingService.GetMonthlyTracking10Visits(#1/1/2084#, #1/31/2084#, "28032")
+        Assert.Equal({"2084-01-07 0", "2084-01-31 1"}, tracking.Select(Function(t) $"{t.AsOfDate:yyyy-MM-dd} {t.RewardYetToEarn}"))
+    End Sub
+
 End Class

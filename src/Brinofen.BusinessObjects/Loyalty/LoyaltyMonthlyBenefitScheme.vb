@@ -8,7 +8,7 @@ Namespace Global.Brinofen.BusinessObjects.Loyalty
         Public Sub New()
         End Sub
 
-        Public Sub New(ByVal reader As IDataReader)
+        Public Sub New(ByVal row As DataRow)
         End Sub
 
     End Class

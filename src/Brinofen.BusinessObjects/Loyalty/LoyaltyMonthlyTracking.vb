@@ -10,9 +10,9 @@ Namespace Global.Brinofen.BusinessObjects.Loyalty
         Public Sub New()
         End Sub
 
-        Public Sub New(ByVal reader As IDataReader)
-            AsOfDate = MxDataUtility.TryGetValueFromReader(Of DateTime)(reader, "AsOfDate", Nothing)
-            RewardYetToEarn = MxDataUtility.TryGetValueFromReader(Of String)(reader, "RewardYetToEarn", Nothing)
+        Public Sub New(ByVal row As DataRow)
+            AsOfDate = MxDataUtility.TryGetValueFromRow(Of DateTime)(row, "AsOfDate", Nothing)
+            RewardYetToEarn = MxDataUtility.TryGetValueFromRow(Of String)(row, "RewardYetToEarn", Nothing)
         End Sub
 
     End Class
