@@ -123,6 +123,15 @@ Public Class ReportCubeJobTests
         Dim discount = SalesReportDataService.GetDetailedDiscounts("2082", "7").Rows.Cast(Of DataRow).Single()
         Assert.Equal("28015 Manager 280010 Staff meal 5", $"{discount("EntityID")} {discount("AuthoriserName")} {discount("Comment")} {discount("Amount"):0}")
         Assert.Equal(2, SalesReportDataService.ProductMixByEntityByDate(28015, #7/1/2082#, #7/3/2082#).Count)
+        Sql("DELETE FROM SalesItem WHERE SalesItemID = 280040; DELETE FROM Season WHERE SeasonID IN (28041, 28042); DELETE FROM Brand WHERE BrandID = 28040;
+             DELETE FROM InventoryTransaction WHERE EntityID = 28015; DELETE FROM PeriodDetail WHERE PeriodDetailID = 280040;
+             INSERT INTO Brand (BrandID, Brand) VALUES (28040, 'Brand 28040'); INSERT INTO Season (SeasonID, BrandID, Name) VALUES (28041, 28040, 'Summer'), (28042, 28040, 'Winter');
+             INSERT INTO SalesItem (SalesItemID, ItemCode, SeasonID, InventoryLinkID) VALUES (280040, 'SI280040', 28041, 280041);
+             INSERT INTO PeriodDetail (PeriodDetailID, sFiscalyear, PeriodNo, iPeriodBegin_dt, iPeriodEnd_dt) VALUES (280040, '2082', 7, '2082-07-01', '2082-07-07');
+             INSERT INTO TransactionSalesItem (EntityID, SalesItemID, FiscalYear, PeriodNo, Quantity) VALUES (28015, 280040, '2082', 6, 3), (28015, 280040, '2082', 7, 1);
+             INSERT INTO InventoryTransaction (EntityID, ItemID, TransactionTime, TransactionType, Quantity) VALUES (28015, 280041, '2082-06-01', 'Purchase', 10), (28015, 280041, '2082-07-02', 'Sale', -4)")
+        Assert.Single(SalesReportDataService.GetWeeklySellThroughBySeasonReportData("28015", "2082", "7", "Brand 28040", "Summer,Winter"))
+        Assert.Empty(SalesReportDataService.GetWeeklySellThroughBySeasonReportData("28015", "2082", "5", "Brand 28040", "Summer,Winter"))
     End Sub
 
     <Fact>

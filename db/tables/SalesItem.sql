@@ -22,5 +22,6 @@ CREATE TABLE IF NOT EXISTS SalesItem (
   Brand_Make VARCHAR(100),
   Flavour_Model VARCHAR(100),
   ItemSize VARCHAR(50),
-  BrandID BIGINT
+  BrandID BIGINT,
+  SeasonID INT
 );
