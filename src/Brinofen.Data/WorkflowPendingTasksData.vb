@@ -21,13 +21,16 @@ Namespace Global.Brinofen.Data
             ByVal confirmationQuery As String,
             ByVal storeEntityId As Long,
             ByVal storeDate As DateTime,
-            ByVal status As Integer,
+            ByRef status As Integer,
             Optional ByVal transaction As SqlTransaction = Nothing) As Integer
-            Return DataUtility.ExecuteNonQuery("qryRENVATECWorkFlowPendingTasks_RunConfirmationQuery", {
+            Dim statusParameter As New SqlParameter("@status", status) With {.Direction = ParameterDirection.InputOutput}
+            Dim result As Integer = DataUtility.ExecuteNonQuery("qryRENVATECWorkFlowPendingTasks_RunConfirmationQuery", {
                 New SqlParameter("@confirmationQuery", confirmationQuery),
                 New SqlParameter("@storeEntityId", storeEntityId),
                 New SqlParameter("@storeDate", storeDate),
-                New SqlParameter("@status", status)}, Nothing, transaction)
+                statusParameter}, Nothing, transaction)
+            status = If(IsDBNull(statusParameter.Value), 0, CInt(statusParameter.Value))
+            Return result
         End Function
 
         Public Shared Function qryRENVATECWorkFlowPendingTasks_SelectByInstance(

@@ -1,0 +1,2 @@
+CREATE PROCEDURE WorkFlowTasksAutoStartPoll_DeleteWorkFlowTasksAutoStartPoll(IN workFlowAutoStartPollId BIGINT)
+DELETE FROM WorkFlowTasksAutoStartPoll WHERE WorkFlowTasksAutoStartPoll.Id = workFlowAutoStartPollId;

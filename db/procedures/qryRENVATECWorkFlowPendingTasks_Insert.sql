@@ -1,0 +1,2 @@
+CREATE PROCEDURE qryRENVATECWorkFlowPendingTasks_Insert(IN workflowStatusID BIGINT)
+INSERT IGNORE INTO WorkFlowPendingTasks (TaskStatusID) VALUES (workflowStatusID);

@@ -1,0 +1,2 @@
+CREATE PROCEDURE qryRENVATECWorkFlowTasksStatus_Delete(IN workFlowStatusID BIGINT)
+DELETE FROM WorkFlowTasksStatus WHERE WorkFlowTasksStatus.WorkFlowStatusID = workFlowStatusID;

@@ -1,0 +1,2 @@
+CREATE PROCEDURE qryRENVATECWorkFlow_DeleteDependency(IN workFlowDependencyID BIGINT)
+DELETE FROM WorkFlowDependency WHERE WorkFlowDependency.WorkFlowDependencyID = workFlowDependencyID;

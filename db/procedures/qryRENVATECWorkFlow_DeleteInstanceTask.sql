@@ -1,0 +1,2 @@
+CREATE PROCEDURE qryRENVATECWorkFlow_DeleteInstanceTask(IN workFlowStatusID BIGINT)
+CALL qryRENVATECWorkFlowTasksStatus_Delete(workFlowStatusID);

@@ -1,0 +1,2 @@
+CREATE PROCEDURE qryRENVATECWorkFlow_DeleteOverride(IN overrideID BIGINT)
+DELETE FROM WorkFlowOverride WHERE WorkFlowOverride.OverrideID = overrideID;

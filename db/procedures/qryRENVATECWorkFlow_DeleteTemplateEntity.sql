@@ -1,0 +1,2 @@
+CREATE PROCEDURE qryRENVATECWorkFlow_DeleteTemplateEntity(IN templateID BIGINT)
+DELETE FROM WorkFlowTemplateEntity WHERE WorkFlowTemplateEntity.TemplateID = templateID;

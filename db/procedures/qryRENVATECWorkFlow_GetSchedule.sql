@@ -1,0 +1,2 @@
+CREATE PROCEDURE qryRENVATECWorkFlow_GetSchedule(IN datePatternID BIGINT)
+CALL qryRENVATECWorkFlow_GetDatePattern(datePatternID);

@@ -1,0 +1,3 @@
+CREATE PROCEDURE qryRENVATECWorkFlow_SelectInstances(IN entityID BIGINT, IN userDate DATETIME, IN timeFrame BIGINT)
+SELECT i.InstanceID, i.TemplateID, t.TemplateName, t.Description, i.EntityID, i.BusinessDay, i.CreatedDate FROM WorkFlowInstance i JOIN WorkFlowTemplate t ON t.TemplateID = i.TemplateID
+WHERE i.EntityID = entityID AND i.BusinessDay BETWEEN DATE(userDate) - INTERVAL timeFrame DAY AND DATE(userDate) ORDER BY i.BusinessDay DESC, i.InstanceID;

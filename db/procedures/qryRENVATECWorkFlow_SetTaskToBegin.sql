@@ -1,0 +1,2 @@
+CREATE PROCEDURE qryRENVATECWorkFlow_SetTaskToBegin(IN workFlowStatusID BIGINT)
+UPDATE WorkFlowTasksStatus s SET s.StartTime = NOW(), s.StatusID = 7 WHERE s.WorkFlowStatusID = workFlowStatusID;

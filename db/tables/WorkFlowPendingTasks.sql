@@ -1,0 +1,3 @@
+CREATE TABLE IF NOT EXISTS WorkFlowPendingTasks (
+  TaskStatusID BIGINT PRIMARY KEY
+);

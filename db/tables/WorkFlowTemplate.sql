@@ -1,0 +1,6 @@
+CREATE TABLE IF NOT EXISTS WorkFlowTemplate (
+  TemplateID BIGINT AUTO_INCREMENT PRIMARY KEY,
+  TemplateName VARCHAR(100) NOT NULL,
+  Description VARCHAR(255),
+  DefaultTemplate BOOLEAN NOT NULL DEFAULT 0
+);

@@ -1,0 +1,5 @@
+CREATE TABLE IF NOT EXISTS WorkflowTasksZones (
+  TaskID BIGINT NOT NULL,
+  ZoneID BIGINT NOT NULL,
+  PRIMARY KEY (TaskID, ZoneID)
+);

@@ -1,0 +1,93 @@
+Imports Brinofen.BusinessObjects
+Imports Brinofen.Common
+Imports Brinofen.Services.Interfaces
+
+' Jobs of the workflow, pending-task, checklist and action-item services; seeded ids: entities 29000-29099, others 29000-29999.
+Public Class WorkflowJobTests
+
+    Private Const Store As String = "REPLACE INTO Entity (EntityID, Entity) VALUES (29000, 'Workflow Store');" &
+        "DELETE FROM MXDay WHERE EntityID = 29000; INSERT INTO MXDay (EntityID, DayOpen, DayClose, CalendarDay) VALUES (29000, '2026-12-14 06:00', '2026-12-15 02:00', '2026-12-14');"
+
+    <Fact>
+    Public Sub TemplateTasksDependencyScheduleAndZoneAreDefined()
+        Sql("DELETE k FROM WorkFlowTasks k JOIN WorkFlowTemplate t ON t.TemplateID = k.TemplateID WHERE t.TemplateName = 'Workflow 29000'; DELETE FROM WorkFlowTemplate WHERE TemplateName = 'Workflow 29000'")
+        Dim pattern = WorkflowService.InsertDatePattern(New DatePattern With {.Frequency = 2, .Interval = 1, .StartDate = #12/14/2026#, .DaysOfWeek = "1#3"})
+        Dim template = WorkflowService.CreateTemplate("Workflow 29000", "Opening checks", False)
+        Dim count = WorkflowService.InsertTask(template, "Count the till", 0, False, True, False, False, pattern, True, False, "08:00", "09:00", False, False, False, True, False)
+        Dim lock = WorkflowService.InsertTask(template, "Lock the safe", 0, False, False, False, False, pattern, True, False, "21:00", "22:00", False, False, False, False, True)
+        Assert.Equal(1, WorkflowService.InsertDependency(lock, count))
+        Assert.Equal(1, WorkflowService.AddZoneToWorkFlowTask(lock, 29000))
+        Assert.Equal({"Count the till", "Lock the safe"}, WorkflowService.GetByTemplate(template).Tables(0).Rows.Cast(Of DataRow).Select(Function(r) CStr(r("Description"))))
+        Assert.Equal(count, CLng(WorkflowService.GetDependencies(lock).Tables(0).Rows.Cast(Of DataRow).Single()("DependentTaskID")))
+        Assert.Equal(29000L, WorkflowService.GetZonesForTaskID(lock).Single().ZoneID)
+        Dim schedule = WorkflowService.GetDatePatternObject(pattern)
+        Assert.True(schedule.MatchesDate(#12/16/2026#))
+        Assert.False(schedule.MatchesDate(#12/15/2026#))
+    End Sub
+
+    <Fact>
+    Public Sub UnknownTaskHasTheDefaultNotCompleteMessage()
+        Assert.Equal("Task has not been completed yet", WorkflowService.GetTaskNotCompleteMessage(29999))
+    End Sub
+
+    ''' <summary>Template 29001 (default): a daily task, one on Tuesdays only, one for a zone the store is not in, one for its zone.</summary>
+    Private Shared Sub SeedTemplate()
+        Sql(Store & "DELETE s FROM WorkFlowTasksStatus s JOIN WorkFlowInstance i ON i.InstanceID = s.InstanceID WHERE i.EntityID = 29000; DELETE FROM WorkFlowInstance WHERE EntityID = 29000;" &
+            "DELETE FROM WorkFlowTasks WHERE TaskID BETWEEN 29001 AND 29004; DELETE FROM WorkflowTasksZones WHERE TaskID BETWEEN 29001 AND 29004;" &
+            "REPLACE INTO WorkFlowTemplate (TemplateID, TemplateName, Description, DefaultTemplate) VALUES (29001, 'Workflow 29001', 'Day close', 1);" &
+            "REPLACE INTO DatePattern (DatePatternID, Frequency, `Interval`, StartDate, DaysOfWeek) VALUES (29001, 1, 1, '2026-12-01', NULL), (29002, 2, 1, '2026-12-01', '2');" &
+            "INSERT INTO WorkFlowTasks (TaskID, TemplateID, Description, SequenceNo, ScheduleID, Active) VALUES (29001, 29001, 'Count the till', 1, 29001, 1), " &
+            "(29002, 29001, 'Tuesday delivery', 2, 29002, 1), (29003, 29001, 'Other zone task', 3, 29001, 1), (29004, 29001, 'Own zone task', 4, 29001, 1);" &
+            "INSERT INTO WorkflowTasksZones (TaskID, ZoneID) VALUES (29003, 29001), (29004, 29000);" &
+            "DELETE FROM EntityZone WHERE EntityID = 29000; REPLACE INTO ZoneType (ZoneTypeID, ZoneType) VALUES (29000, 'Workflow zones');" &
+            "REPLACE INTO Zone (ZoneID, Zone, ZoneTypeID) VALUES (29000, 'Workflow North', 29000), (29001, 'Workflow South', 29000); INSERT INTO EntityZone (EntityID, ZoneID) VALUES (29000, 29000)")
+    End Sub
+
+    <Fact>
+    Public Sub InstanceIsCreatedForTheDayItsTaskCompletedAndRolledBack()
+        SeedTemplate()
+        Dim instance = WorkflowService.CreateWorkFlowInstanceForDate(29000, 29000, "Workflow 29001", #12/14/2026#)
+        Assert.Equal(instance, WorkflowService.InstanceExists(29000, #12/14/2026#))
+        Dim tasks = WorkflowService.GetTasksByInstanceID(instance).Tables(0).Rows.Cast(Of DataRow)
+        Assert.Equal({29001L, 29004L}, tasks.Select(Function(r) CLng(r("TaskID"))))
+        Dim till = CLng(tasks.First()("WorkFlowStatusID"))
+        Assert.Equal(1, WorkflowService.UpdateTaskStatus(till, WorkflowService.WorkFlowStatus.Completed))
+        Assert.Equal(CLng(WorkflowService.WorkFlowStatus.Completed), WorkflowService.GetTaskInstanceByWorkflowStatusID_Reader(till).StatusID)
+        Assert.Equal(2, WorkflowService.RollbackEntireWorkFlow(instance))
+        Assert.Equal(CLng(WorkflowService.WorkFlowStatus.NotStarted), WorkflowService.GetTaskInstanceByWorkflowStatusID_Reader(till).StatusID)
+    End Sub
+
+    <Fact>
+    Public Sub InstanceOfATemplateWithNothingScheduledIsNotCreated()
+        SeedTemplate()
+        Assert.Equal(Long.MinValue, WorkflowService.CreateWorkFlowInstanceForDate(29000, 29000, "Workflow 29999", #12/14/2026#))
+        Assert.Equal(Long.MinValue, WorkflowService.InstanceExists(29000, #12/14/2026#))
+    End Sub
+
+    <Fact>
+    Public Sub PendingTaskClosesByItsQueryAndStartsItsFollowUp()
+        Sql(Store & "DELETE FROM WorkFlowTasksStatus WHERE WorkFlowStatusID IN (29010, 29011); DELETE FROM WorkFlowPendingTasks WHERE TaskStatusID IN (29010, 29011);" &
+            "DELETE FROM WorkFlowTasks WHERE TaskID IN (29010, 29011); DELETE FROM WorkFlowTasksAutoStartPoll WHERE Id = 29010;" &
+            "REPLACE INTO WorkFlowTemplate (TemplateID, TemplateName, DefaultTemplate) VALUES (29010, 'Workflow 29010', 0);" &
+            "REPLACE INTO WorkFlowInstance (InstanceID, TemplateID, EntityID, BusinessDay) VALUES (29010, 29010, 29000, '2026-12-14');" &
+            "INSERT INTO WorkFlowTasks (TaskID, TemplateID, Description, SequenceNo, ConfirmComplete, ConfirmationQuery) VALUES " &
+            "(29010, 29010, 'Day opened', 1, 1, 'SELECT IF(EXISTS (SELECT 1 FROM MXDay WHERE EntityID = @storeEntityId AND CalendarDay = DATE(@storeDate)), 4, 0) INTO @status |*| day row'), " &
+            "(29011, 29010, 'Takings banked', 2, 1, 'SET @status = 5');" &
+            "INSERT INTO WorkFlowTasksStatus (WorkFlowStatusID, TaskID, InstanceID, StatusID) VALUES (29010, 29010, 29010, 7), (29011, 29011, 29010, 0);" &
+            "INSERT INTO WorkFlowTasksAutoStartPoll (Id, TaskId, AutoStartPollTaskId) VALUES (29010, 29010, 29011)")
+        WorkFlowPendingTasksService.AddPendingTask(29010)
+        Dim service = IoC.Resolve(Of IWorkFlowPendingTasksService)()
+        Dim closed = service.CheckPendingTasks(29010, 29000, #12/14/2026#)
+        Assert.Equal(4, closed(29010))
+        Assert.Equal(1, closed.Count)
+        Assert.Equal(4L, WorkflowService.GetTaskInstanceByWorkflowStatusID_Reader(29010).StatusID)
+        Assert.Equal(5L, WorkflowService.GetTaskInstanceByWorkflowStatusID_Reader(29011).StatusID)
+        Assert.Empty(service.CheckPendingTasks(29010, 29000, #12/14/2026#))
+    End Sub
+
+    <Fact>
+    Public Sub TaskCheckWithAMalformedServiceMethodIsRefused()
+        Assert.Throws(Of RENVATEC.Utilities.MxException)(Function() IoC.Resolve(Of IWorkFlowPendingTasksService)().RunTaskCheck("Custom:NoMethod", #12/14/2026#, 29000))
+    End Sub
+
+End Class
