@@ -29,7 +29,7 @@ Public Class QueueMessageJobTests
     End Function
 
     ''' <summary>Empties the queue (one not made yet is made, empty), so that the next message received is the test's.</summary>
-    Private Shared Sub Drain(ByVal queueType As MxQueueType, ByVal number As Integer)
+    Friend Shared Sub Drain(ByVal queueType As MxQueueType, ByVal number As Integer)
         Using queue = MessageUtility.OpenQueue($"{MessageUtility.QueuePath(queueType)}-{number}")
             Try
                 Do
@@ -41,7 +41,7 @@ Public Class QueueMessageJobTests
     End Sub
 
     ''' <summary>The task server's part: takes the next message off the queue and calls its PerformAction.</summary>
-    Private Function Process(ByVal queueType As MxQueueType, ByVal number As Integer, Optional ByVal formatter As IMessageFormatter = Nothing) As ActionResult
+    Friend Shared Function Process(ByVal queueType As MxQueueType, ByVal number As Integer, Optional ByVal formatter As IMessageFormatter = Nothing) As ActionResult
         Using queue = MessageUtility.OpenQueue($"{MessageUtility.QueuePath(queueType)}-{number}")
             queue.Formatter = If(formatter, New BinaryMessageFormatter())
             Dim message = queue.Receive(TimeSpan.FromSeconds(10))

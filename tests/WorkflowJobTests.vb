@@ -1,5 +1,10 @@
 Imports Brinofen.BusinessObjects
+Imports Brinofen.BusinessObjects.Enums
+Imports Brinofen.BusinessObjects.Mobile
 Imports Brinofen.Common
+Imports Brinofen.MessageQueuing.Interfaces
+Imports Brinofen.MessageQueuing.Queues
+Imports Brinofen.Services.BaseSystem.Queues
 Imports Brinofen.Services.Interfaces
 
 ' Jobs of the workflow, pending-task, checklist and action-item services; seeded ids: entities 29000-29099, others 29000-29999.
@@ -88,6 +93,42 @@ Public Class WorkflowJobTests
     <Fact>
     Public Sub TaskCheckWithAMalformedServiceMethodIsRefused()
         Assert.Throws(Of RENVATEC.Utilities.MxException)(Function() IoC.Resolve(Of IWorkFlowPendingTasksService)().RunTaskCheck("Custom:NoMethod", #12/14/2026#, 29000))
+    End Sub
+
+    <Fact>
+    Public Sub ChecklistIsSavedAndItsCompletedInstanceAndATransactionCheckRecorded()
+        Sql("DELETE FROM CheckedList WHERE Title = 'Checklist 29000'; DELETE FROM CheckedListInstance WHERE EntityID = 29000; DELETE FROM TransactionCheckList WHERE EntityID = 29000")
+        Dim list As New CheckedList With {.Title = "Checklist 29000", .Description = "Fridge temperatures", .Active = True}
+        Assert.Equal(1, CheckedListService.SaveCheckedList(list))
+        list.Description = "Fridge and freezer temperatures"
+        Assert.Equal(1, CheckedListService.SaveCheckedList(list))
+        Assert.Equal("Fridge and freezer temperatures", CheckedListService.GetCheckedListByID(CInt(list.CheckedListID)).Description)
+        Dim instance As New CheckedListInstance With {.ActionItemInstanceID = Integer.MinValue, .Title = "Checklist 29000", .IsComplete = True, .UserID = 29000, .CompletionDate = #12/14/2026 7:00:00 AM#, .EntityID = 29000}
+        Assert.Equal(1, CheckedListService.InsertInstance(instance))
+        Assert.Equal("Checklist 29000", CheckedListService.GetCheckedListInstance(CInt(instance.CheckedListInstanceID)).Title)
+        Dim check = TransactionCheckListService.InsertByTypeByLink("Delivery", 29000, 29000, 1, "Seals intact", "Manager")
+        Assert.Equal("Delivery 29000 Seals intact", Sql($"SELECT CONCAT(CheckListType, ' ', LinkID, ' ', Comment) FROM TransactionCheckList WHERE TransactionCheckListID = {check}"))
+    End Sub
+
+    Private Shared Function MobileChecklist() As MobileClientCheckedListMessage
+        Return New MobileClientCheckedListMessage(29000, New MobileCheckedListClient With {
+            .Instance = New MobileCheckedListInstanceClient With {.EntityID = 29000, .Title = "Mobile checklist 29000", .IsComplete = True, .UserID = 29000, .CompletionDate = #12/14/2026 7:30:00 AM#},
+            .CorrectiveActions = New List(Of CheckedListInstanceCorrectiveAction) From {New CheckedListInstanceCorrectiveAction With {.CheckedListInstanceCorrectiveActionID = 5, .Title = "Call the engineer", .IsComplete = True}},
+            .InstanceDetail = New List(Of CheckedListInstanceDetail) From {New CheckedListInstanceDetail With {.Title = "Fridge temperature", .NumericAnswer = 9, .IsComplete = True, .CheckedListInstanceCorrectiveActionID = 5}}})
+    End Function
+
+    <Fact>
+    Public Sub ChecklistCompletedOnAMobileIsRecordedWithItsCorrectiveAction()
+        Sql("DELETE FROM CheckedListInstance WHERE EntityID = 29000")
+        Dim message = MobileChecklist()
+        QueueMessageJobTests.Drain(MxQueueType.MobileManager, message.QueueNumber)
+        message.Compress()
+        Assert.True(message.Send())
+        Assert.Equal(ActionResult.Success, QueueMessageJobTests.Process(MxQueueType.MobileManager, message.QueueNumber))
+        Dim instance = CInt(Sql("SELECT CheckedListInstanceID FROM CheckedListInstance WHERE EntityID = 29000 AND Notes = '(Mobile)'"))
+        Dim detail = CheckedListService.ListDetailsByCheckedListInstanceID(instance).Single()
+        Assert.Equal(9D, detail.NumericAnswer)
+        Assert.Equal("Call the engineer", Sql($"SELECT Title FROM CheckedListInstanceCorrectiveAction WHERE CheckedListInstanceCorrectiveActionID = {detail.CheckedListInstanceCorrectiveActionID}"))
     End Sub
 
 End Class

@@ -9,14 +9,17 @@ Namespace Global.Brinofen.Data
             ByVal description As String,
             ByVal reportLinkName As String,
             ByVal active As Boolean,
-            ByVal checkedListID As Long,
+            ByRef checkedListID As Long,
             Optional ByVal transaction As SqlTransaction = Nothing) As Integer
-            Return DataUtility.ExecuteNonQuery("qryMMSCheckedList_Insert", {
+            Dim checkedListIDParameter As New SqlParameter("@checkedListID", checkedListID) With {.Direction = ParameterDirection.InputOutput}
+            Dim result As Integer = DataUtility.ExecuteNonQuery("qryMMSCheckedList_Insert", {
                 New SqlParameter("@title", title),
                 New SqlParameter("@description", description),
                 New SqlParameter("@reportLinkName", reportLinkName),
                 New SqlParameter("@active", active),
-                New SqlParameter("@checkedListID", checkedListID)}, Nothing, transaction)
+                checkedListIDParameter}, Nothing, transaction)
+            checkedListID = If(IsDBNull(checkedListIDParameter.Value), 0, CLng(checkedListIDParameter.Value))
+            Return result
         End Function
 
         Public Shared Function qryMMSCheckedList_List_Reader(Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader
@@ -87,7 +90,7 @@ Namespace Global.Brinofen.Data
             ByVal canAssignUser As Boolean,
             ByRef identity As Nullable(Of Integer),
             Optional ByVal transaction As SqlTransaction = Nothing) As Integer
-            Dim identityParameter As New SqlParameter("@identity", identity) With {.Direction = ParameterDirection.Output}
+            Dim identityParameter As New SqlParameter("@identity", SqlDbType.Int) With {.Direction = ParameterDirection.Output}
             Dim result As Integer = DataUtility.ExecuteNonQuery("qryMMSCheckedListDetail_Insert", {
                 New SqlParameter("@checkedListID", checkedListID),
                 New SqlParameter("@title", title),
@@ -250,9 +253,10 @@ Namespace Global.Brinofen.Data
             ByVal notes As String,
             ByVal reportLinkName As String,
             ByVal entityID As Long,
-            ByVal checkedListInstanceID As Long,
+            ByRef checkedListInstanceID As Long,
             Optional ByVal transaction As SqlTransaction = Nothing) As Integer
-            Return DataUtility.ExecuteNonQuery("qryMMSCheckedListInstance_Insert", {
+            Dim checkedListInstanceIDParameter As New SqlParameter("@checkedListInstanceID", checkedListInstanceID) With {.Direction = ParameterDirection.InputOutput}
+            Dim result As Integer = DataUtility.ExecuteNonQuery("qryMMSCheckedListInstance_Insert", {
                 New SqlParameter("@actionItemInstanceID", actionItemInstanceID),
                 New SqlParameter("@title", title),
                 New SqlParameter("@description", description),
@@ -262,7 +266,9 @@ Namespace Global.Brinofen.Data
                 New SqlParameter("@notes", notes),
                 New SqlParameter("@reportLinkName", reportLinkName),
                 New SqlParameter("@entityID", entityID),
-                New SqlParameter("@checkedListInstanceID", checkedListInstanceID)}, Nothing, transaction)
+                checkedListInstanceIDParameter}, Nothing, transaction)
+            checkedListInstanceID = If(IsDBNull(checkedListInstanceIDParameter.Value), 0, CLng(checkedListInstanceIDParameter.Value))
+            Return result
         End Function
 
         Public Shared Function qryMMSCheckedListInstance_ListAuthorisingGroups_Reader(
@@ -309,7 +315,7 @@ Namespace Global.Brinofen.Data
             ByVal assignedTaskUserID As Long,
             ByRef identity As Nullable(Of Integer),
             Optional ByVal transaction As SqlTransaction = Nothing) As Integer
-            Dim identityParameter As New SqlParameter("@identity", identity) With {.Direction = ParameterDirection.Output}
+            Dim identityParameter As New SqlParameter("@identity", SqlDbType.Int) With {.Direction = ParameterDirection.Output}
             Dim result As Integer = DataUtility.ExecuteNonQuery("qryMMSCheckedListInstanceCorrectiveAction_Insert", {
                 New SqlParameter("@checkedListInstanceID", checkedListInstanceID),
                 New SqlParameter("@title", title),
@@ -356,7 +362,7 @@ Namespace Global.Brinofen.Data
             ByVal completedByUserID As Long,
             ByRef identity As Nullable(Of Integer),
             Optional ByVal transaction As SqlTransaction = Nothing) As Integer
-            Dim identityParameter As New SqlParameter("@identity", identity) With {.Direction = ParameterDirection.Output}
+            Dim identityParameter As New SqlParameter("@identity", SqlDbType.Int) With {.Direction = ParameterDirection.Output}
             Dim result As Integer = DataUtility.ExecuteNonQuery("qryMMSCheckedListInstanceDetail_Insert", {
                 New SqlParameter("@checkedListInstanceID", checkedListInstanceID),
                 New SqlParameter("@title", title),

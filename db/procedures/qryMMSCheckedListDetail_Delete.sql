@@ -1,0 +1,2 @@
+CREATE PROCEDURE qryMMSCheckedListDetail_Delete(IN checkedListDetailID BIGINT)
+DELETE FROM CheckedListDetail WHERE CheckedListDetail.CheckedListDetailID = checkedListDetailID;

@@ -1,0 +1,21 @@
+CREATE TABLE IF NOT EXISTS CheckedListDetail (
+  CheckedListDetailID INT AUTO_INCREMENT PRIMARY KEY,
+  CheckedListID INT NOT NULL,
+  Title VARCHAR(200),
+  SortOrder INT NOT NULL DEFAULT 0,
+  AnswerType VARCHAR(50),
+  AllowedValues VARCHAR(1000),
+  MinScore DECIMAL(18,4) NOT NULL DEFAULT 0,
+  MaxScore DECIMAL(18,4) NOT NULL DEFAULT 0,
+  MinAcceptable DECIMAL(18,4) NOT NULL DEFAULT 0,
+  MaxAcceptable DECIMAL(18,4) NOT NULL DEFAULT 0,
+  Weight DECIMAL(18,4) NOT NULL DEFAULT 0,
+  Standard VARCHAR(1000),
+  CheckedListCorrectiveActionID BIGINT,
+  Question VARCHAR(1000),
+  Help VARCHAR(1000),
+  IsOptional BOOLEAN NOT NULL DEFAULT 0,
+  CheckedListDetailCategoryID BIGINT,
+  CheckedListDetailSubCategoryID BIGINT,
+  CanAssignUser BOOLEAN NOT NULL DEFAULT 0
+);

@@ -1,0 +1,5 @@
+CREATE TABLE IF NOT EXISTS CheckedListGroup (
+  GroupID BIGINT NOT NULL,
+  CheckedListID INT NOT NULL,
+  PRIMARY KEY (GroupID, CheckedListID)
+);

@@ -1,0 +1,10 @@
+CREATE TABLE IF NOT EXISTS TransactionCheckList (
+  TransactionCheckListID BIGINT AUTO_INCREMENT PRIMARY KEY,
+  CheckListType VARCHAR(50) NOT NULL,
+  LinkID BIGINT NOT NULL,
+  EntityID BIGINT NOT NULL,
+  StatusValue INT NOT NULL DEFAULT 0,
+  Comment VARCHAR(1000),
+  CheckedBy VARCHAR(100),
+  CheckedDate DATETIME
+);
