@@ -131,4 +131,19 @@ Public Class WorkflowJobTests
         Assert.Equal("Call the engineer", Sql($"SELECT Title FROM CheckedListInstanceCorrectiveAction WHERE CheckedListInstanceCorrectiveActionID = {detail.CheckedListInstanceCorrectiveActionID}"))
     End Sub
 
+    <Fact>
+    Public Sub ActionItemIsSavedItsDaysGeneratedAndAnInstanceCompletedWithItsWorkflowTask()
+        Sql(Store & "DELETE FROM ActionItemInstance WHERE EntityID = 29000; DELETE FROM ActionItem WHERE EntityID = 29000; DELETE FROM WorkFlowTasksStatus WHERE WorkFlowStatusID = 29020")
+        Dim item As New ActionItem With {.ActionTypeID = ActionItem.ActionType.CheckedList, .EntityID = 29000, .Title = "Temperature round", .IsActive = True, .InjectWorkFlow = True,
+            .Pattern = New DatePattern With {.Frequency = 2, .Interval = 1, .DaysOfWeek = "1#3", .StartDate = #12/14/2026#}}
+        ActionItemService.SaveActionItem(item)
+        Dim days = ActionItemService.GenerateInstances(New ActionItemFilterArguments With {.EntityID = 29000, .StartDate = #12/14/2026#, .EndDate = #12/17/2026#})
+        Assert.Equal({"14 Temperature round", "15 ", "16 Temperature round", "17 "}, days.Select(Function(d) $"{d.Key.Day} {String.Join(",", d.Value.Select(Function(i) i.Title))}"))
+        Sql($"INSERT INTO ActionItemInstance (ActionItemInstanceID, ActionItemID, EntityID, ActionItemDate, OriginalDate, Title) VALUES (29020, {item.ActionItemID}, 29000, '2026-12-14', '2026-12-14', 'Temperature round');" &
+            "INSERT INTO WorkFlowTasksStatus (WorkFlowStatusID, TaskID, InstanceID, StatusID, ActionItemID) VALUES (29020, 29020, 29020, 1, 29020)")
+        ActionItemService.MarkActionItemInstanceComplete(29020)
+        Assert.Equal(ActionItemInstance.StatusType.Complete, ActionItemService.GetInstanceById(29020).Status)
+        Assert.Equal(4, CInt(Sql("SELECT StatusID FROM WorkFlowTasksStatus WHERE WorkFlowStatusID = 29020")))
+    End Sub
+
 End Class
