@@ -1,11 +1,14 @@
+Imports System.Messaging
 Imports Brinofen.BusinessObjects
 Imports Brinofen.BusinessObjects.Enums
 Imports Brinofen.BusinessObjects.Mobile
 Imports Brinofen.Common
+Imports Brinofen.MessageQueuing
 Imports Brinofen.MessageQueuing.Interfaces
 Imports Brinofen.MessageQueuing.Queues
 Imports Brinofen.Services.BaseSystem.Queues
 Imports Brinofen.Services.Interfaces
+Imports Brinofen.Services.Interfaces.ClientSpecific.QUAREBEX
 
 ' Jobs of the workflow, pending-task, checklist and action-item services; seeded ids: entities 29000-29099, others 29000-29999.
 Public Class WorkflowJobTests
@@ -144,6 +147,74 @@ Public Class WorkflowJobTests
         ActionItemService.MarkActionItemInstanceComplete(29020)
         Assert.Equal(ActionItemInstance.StatusType.Complete, ActionItemService.GetInstanceById(29020).Status)
         Assert.Equal(4, CInt(Sql("SELECT StatusID FROM WorkFlowTasksStatus WHERE WorkFlowStatusID = 29020")))
+    End Sub
+
+    ''' <summary>The service task's controller, which names the zones of the stores to send day messages for.</summary>
+    Public Class ZoneTaskController
+        Inherits TaskController
+        Public Property ZoneList As String
+    End Class
+
+    Private Shared Function SendDayMessages(ByVal zones As String) As List(Of DataRow)
+        Sql("REPLACE INTO Entity (EntityID, Entity) VALUES (29020, 'Day Messages Store'); DELETE FROM EntityZone WHERE EntityID = 29020; REPLACE INTO ZoneType (ZoneTypeID, ZoneType) VALUES (29000, 'Workflow zones');" &
+            "REPLACE INTO Zone (ZoneID, Zone, ZoneTypeID) VALUES (29020, 'Day message zone', 29000); INSERT INTO EntityZone (EntityID, ZoneID) VALUES (29020, 29020);" &
+            "DELETE FROM PollConfiguration WHERE EntityID = 29020; INSERT INTO PollConfiguration (EntityID, POSSystem) VALUES (29020, '3')")
+        Dim rows As New List(Of DataRow)
+        Using queue = MessageUtility.OpenQueue(New MxMessageQueue(Of mxPolledData_Message)(MxQueueType.Standard).QueueName)
+            queue.Formatter = New XmlMessageFormatter(New Type() {GetType(mxPolledData_Message)})
+            Try
+                Do
+                    queue.Receive(TimeSpan.Zero)
+                Loop
+            Catch ex As MessageQueueException
+            End Try
+            IoC.Resolve(Of IDayOpenDayCloseMessageService)().SendMessages(New ZoneTaskController With {.ZoneList = zones})
+            Try
+                Do
+                    rows.AddRange(DirectCast(queue.Receive(TimeSpan.FromSeconds(3)).Body, mxPolledData_Message).GetTransaction().Tables(0).Rows.Cast(Of DataRow))
+                Loop
+            Catch ex As MessageQueueException
+            End Try
+        End Using
+        Return rows
+    End Function
+
+    <Fact>
+    Public Sub DayCloseAndDayOpenAreQueuedForTheStoresOfTheTasksZones()
+        Dim rows = SendDayMessages("29020")
+        Assert.Equal({"H DayClose 29020", "C DayClose 29020", "H DayOpen 29020", "C DayOpen 29020"}, rows.Select(Function(r) $"{r("RecordType")} {r("RecordSubType")} {r("EntityId")}"))
+        Assert.Equal(Date.Today.AddHours(5).ToString("yyyy-MM-dd HH:mm:ss"), CDate(rows.Last()("PollDate")).ToString("yyyy-MM-dd HH:mm:ss"))
+    End Sub
+
+    <Fact>
+    Public Sub DayMessagesTaskWithNoZonesSendsNothing()
+        Assert.Empty(SendDayMessages(Nothing))
+    End Sub
+
+    Private Shared Sub SeedOrderingZones()
+        Sql("REPLACE INTO Entity (EntityID, Entity) VALUES (29030, 'Suggested Store'), (29031, 'Usage Store'); DELETE FROM EntityZone WHERE EntityID IN (29030, 29031);" &
+            "DELETE FROM Zone WHERE Zone IN ('Suggested Ordering', 'Usage Ordering'); REPLACE INTO ZoneType (ZoneTypeID, ZoneType) VALUES (29030, 'Ordering Type');" &
+            "INSERT INTO Zone (ZoneID, Zone, ZoneTypeID) VALUES (29030, 'Suggested Ordering', 29030), (29031, 'Usage Ordering', 29030); INSERT INTO EntityZone (EntityID, ZoneID) VALUES (29030, 29030), (29031, 29031);" &
+            "DELETE FROM EntityItem WHERE EntityID IN (29030, 29031); INSERT INTO EntityItem (EntityID, ItemID, AutoOrderTypeID) VALUES (29030, 29030, NULL), (29031, 29030, 3)")
+    End Sub
+
+    Private Shared Function AutoOrderTypes() As String
+        Return CStr(Sql("SELECT GROUP_CONCAT(CONCAT(EntityID, ':', COALESCE(AutoOrderTypeID, '-')) ORDER BY EntityID) FROM EntityItem WHERE EntityID IN (29030, 29031)"))
+    End Function
+
+    <Fact>
+    Public Sub StoresOfTheOrderingZonesTakeTheirZonesAutoOrderType()
+        SeedOrderingZones()
+        DirectCast(IoC.GetObjectFromType(GetType(SyncAutoOrderTypeService)), SyncAutoOrderTypeService).AutoSyncAutoOrderType(New TaskController())
+        Assert.Equal($"29030:{CInt(OrderType.OrderTypes.SuggestedOrder)},29031:{CInt(OrderType.OrderTypes.AutoUpTo)}", AutoOrderTypes())
+    End Sub
+
+    <Fact>
+    Public Sub MissingOrderingZoneIsSkipped()
+        SeedOrderingZones()
+        Sql("DELETE FROM Zone WHERE ZoneID = 29031")
+        DirectCast(IoC.GetObjectFromType(GetType(SyncAutoOrderTypeService)), SyncAutoOrderTypeService).AutoSyncAutoOrderType(New TaskController())
+        Assert.Equal($"29030:{CInt(OrderType.OrderTypes.SuggestedOrder)},29031:{CInt(OrderType.OrderTypes.AutoProjected)}", AutoOrderTypes())
     End Sub
 
 End Class
