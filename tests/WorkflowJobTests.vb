@@ -217,4 +217,30 @@ Public Class WorkflowJobTests
         Assert.Equal($"29030:{CInt(OrderType.OrderTypes.SuggestedOrder)},29031:{CInt(OrderType.OrderTypes.AutoProjected)}", AutoOrderTypes())
     End Sub
 
+    Private Shared Function ReceiveVendorCodes() As List(Of String)
+        Using queue = MessageUtility.OpenQueue($"{MessageUtility.QueuePath(MxQueueType.MobileClient)}-1")
+            queue.Formatter = New BinaryMessageFormatter()
+            Return DirectCast(queue.Receive(TimeSpan.FromSeconds(10)).Body, MobileClientVendorItemRuleChange).MobileVendorItemRuleHeader.VendorCodes
+        End Using
+    End Function
+
+    <Fact>
+    Public Sub VendorsOfExpiredExclusionsAndOfClearedZoneRulesAreQueuedForTheMobiles()
+        Sql("DELETE FROM Vendor WHERE VendorID BETWEEN 29040 AND 29042; INSERT INTO Vendor (VendorID, VendorName, VendorCode) VALUES (29040, 'Dairy', 'V29040'), (29041, 'Farm', 'V29041'), (29042, 'Bakery', 'V29042');" &
+            "DELETE FROM VendorItemEntityRule WHERE VendorID BETWEEN 29040 AND 29042; DELETE FROM VendorItemZoneRule WHERE VendorID BETWEEN 29040 AND 29042;" &
+            "REPLACE INTO ZoneType (ZoneTypeID, ZoneType) VALUES (29000, 'Workflow zones'); REPLACE INTO Zone (ZoneID, Zone, ZoneTypeID) VALUES (29040, 'Order guide zone', 29000);" &
+            "INSERT INTO VendorItemEntityRule (VendorID, VendorItemCode, EntityID, Excluded, StartDate, EndDate, ApplyDate) VALUES (29040, 'MILK', 29000, 1, '2026-01-01', '2026-06-30', '2026-01-01'), " &
+            "(29042, 'BREAD', 29000, 1, '2026-01-01', '2099-12-31', '2026-01-01');" &
+            "INSERT INTO VendorItemZoneRule (VendorID, VendorItemCode, ZoneID, Excluded, StartDate, EndDate, ApplyDate) VALUES (29041, 'EGGS', 29040, 0, '2026-01-01', '2099-12-31', '2026-01-01')")
+        QueueMessageJobTests.Drain(MxQueueType.MobileClient, 1)
+        Dim service As New ReIntroduceDiscontinuedItemsService()
+        service.QueueMessagesForExpiredExludedRules()
+        Dim codes = ReceiveVendorCodes()
+        Assert.Contains("V29040", codes)
+        Assert.DoesNotContain("V29041", codes)
+        Assert.DoesNotContain("V29042", codes)
+        service.ClearApplyDate_ForVendorItemZoneRule(29040, 29000, True)
+        Assert.Contains("V29041", ReceiveVendorCodes())
+    End Sub
+
 End Class

@@ -1,5 +1,6 @@
 Namespace Global.Brinofen.BusinessObjects
 
+    <Serializable()>
     Public Class MobileVendorItemRuleHeader
 
         Public Property ApplyDate As DateTime

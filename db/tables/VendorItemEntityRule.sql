@@ -1,0 +1,10 @@
+CREATE TABLE IF NOT EXISTS VendorItemEntityRule (
+  VendorItemEntityRuleID BIGINT AUTO_INCREMENT PRIMARY KEY,
+  VendorID BIGINT NOT NULL,
+  VendorItemCode VARCHAR(50),
+  EntityID BIGINT NOT NULL,
+  Excluded BOOLEAN NOT NULL DEFAULT 0,
+  StartDate DATETIME,
+  EndDate DATETIME,
+  ApplyDate DATETIME
+);
