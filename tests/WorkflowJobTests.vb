@@ -243,4 +243,32 @@ Public Class WorkflowJobTests
         Assert.Contains("V29041", ReceiveVendorCodes())
     End Sub
 
+    Private Shared Function ProcessLabourMessage(ByVal status As Integer) As String
+        Dim setting = CInt(ConfigurationEnum.TimeandAttendancePayProcessing)
+        Sql($"DELETE FROM ConfigurationSettingValue WHERE ConfigurationTemplateID = 29050; DELETE FROM ConfigurationEntityTemplate WHERE ConfigurationTemplateID = 29050;" &
+            $"INSERT IGNORE INTO ConfigurationSetting (ConfigurationSettingID, ConfigurationEnum, Value) VALUES (29050, {setting}, '0');" &
+            $"INSERT INTO ConfigurationSettingValue (ConfigurationSettingID, ConfigurationTemplateID, Value) SELECT ConfigurationSettingID, 29050, '1' FROM ConfigurationSetting WHERE ConfigurationEnum = {setting};" &
+            "INSERT INTO ConfigurationEntityTemplate (ConfigurationTemplateID, EntityID) VALUES (29050, 29050); DELETE FROM LabourPay WHERE EntityID = 29050;" &
+            "DELETE FROM PayCycle WHERE EntityID = 29050; INSERT INTO PayCycle (EntityID, StartDate, EndDate) VALUES (29050, '2041-03-01', '2041-03-14');" &
+            "DELETE FROM AttendShift WHERE EntityID = 29050; INSERT INTO AttendShift (EntityID, EmployeeID, JobID, LabourDay, PayStartTime, PayEndTime, PayRate) VALUES " &
+            "(29050, 29050, 29050, '2041-03-02', '2041-03-02 06:00', '2041-03-02 10:00', 20), (29050, 29051, 29050, '2041-03-03', '2041-03-03 08:00', '2041-03-03 09:30', 30);" &
+            $"DELETE FROM LabourPayAllocationStatus WHERE EntityId = 29050; INSERT INTO LabourPayAllocationStatus (EntityId, PayAllocationStatus) VALUES (29050, {status})")
+        ConfigurationService.ClearConfigurationCache(ConfigurationEnum.TimeandAttendancePayProcessing)
+        Dim message As New BaseSystem.Queues.MxMessages.LabourProcessEntityMessage(29050, 0, 0, #3/1/2041#, #3/7/2041#)
+        QueueMessageJobTests.Drain(MxQueueType.Data, message.QueueNumber)
+        Assert.True(message.Send())
+        Assert.Equal(CType(0, ActionResult), QueueMessageJobTests.Process(MxQueueType.Data, message.QueueNumber))
+        Return $"{Sql("SELECT PayAllocationStatus FROM LabourPayAllocationStatus WHERE EntityId = 29050")} {Sql("SELECT GROUP_CONCAT(CONCAT(EmployeeID, ':', ROUND(ActualCost)) ORDER BY EmployeeID) FROM LabourPay WHERE EntityID = 29050")}"
+    End Function
+
+    <Fact>
+    Public Sub LabourPayOfTheStoresEmployeesIsProcessedFromItsQueuedMessage()
+        Assert.Equal("0 29050:80,29051:45", ProcessLabourMessage(0))
+    End Sub
+
+    <Fact>
+    Public Sub LabourMessageForAStoreAlreadyProcessingDoesNothing()
+        Assert.Equal("1 ", ProcessLabourMessage(1))
+    End Sub
+
 End Class
