@@ -39,9 +39,11 @@ Public Class ReportDataJobTests
         Assert.Equal("Coffee=12.5;Tea=3;", IO.File.ReadAllText(stored.OutputFile))
         Dim again = CachedReportService.CreateReports(New List(Of IReportProvider) From {Sales(definition)}, Ann, False).Single()
         Assert.Equal(first.CachedReportID, again.CachedReportID)
+        Sql("INSERT INTO CachedReport (ReportFile, XsltManagerId) VALUES ('Other 270010', 270010)")
         Dim refreshed = CachedReportService.CreateReports(New List(Of IReportProvider) From {Sales(definition)}, Ann, True).Single()
         Assert.NotEqual(first.CachedReportID, refreshed.CachedReportID)
         Assert.Null(CachedReportService.GetCachedReportByID(first.CachedReportID))
+        Assert.Equal(1L, Sql("SELECT COUNT(*) FROM CachedReport WHERE ReportFile = 'Other 270010'"))
     End Sub
 
     <Fact>

@@ -1,3 +1,3 @@
 -- with updateDate, only an entry not generated again since then
 CREATE PROCEDURE qryRENVATECCachedReport_Delete(IN cachedReportID BIGINT, IN updateDate DATETIME)
-  DELETE FROM CachedReport WHERE CachedReportID = cachedReportID AND (updateDate IS NULL OR GeneratedOn <= updateDate);
+  DELETE c FROM CachedReport c WHERE c.CachedReportID = cachedReportID AND (updateDate IS NULL OR c.GeneratedOn <= updateDate);
