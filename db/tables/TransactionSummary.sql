@@ -17,5 +17,6 @@ CREATE TABLE TransactionSummary (
   IsPolled BOOLEAN NOT NULL DEFAULT TRUE,
   InOutDel INT,
   AccountTransaction INT,
-  Voucher DECIMAL(19,4)
+  Voucher DECIMAL(19,4),
+  ClerkID BIGINT
 );

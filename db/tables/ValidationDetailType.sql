@@ -1,7 +1,10 @@
 CREATE TABLE ValidationDetailType (
-  ValidationDetailTypeID BIGINT PRIMARY KEY,
+  ValidationDetailTypeID BIGINT AUTO_INCREMENT PRIMARY KEY,
+  PollPOSID BIGINT,
   Code VARCHAR(50) NOT NULL,
   ValidationCode VARCHAR(50),
   Description VARCHAR(200),
-  Visible BOOLEAN
+  DisplayOrder INT NOT NULL DEFAULT 0,
+  Visible BOOLEAN,
+  CreateDate DATETIME
 );

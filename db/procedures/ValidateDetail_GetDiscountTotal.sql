@@ -1,0 +1,4 @@
+DROP PROCEDURE IF EXISTS ValidateDetail_GetDiscountTotal;
+CREATE PROCEDURE ValidateDetail_GetDiscountTotal(IN EntityID BIGINT, IN DayOpen DATETIME, IN DayClose DATETIME)
+SELECT IFNULL(SUM(x.Amount), 0) AS Amount, IFNULL(SUM(x.Quantity), 0) AS Quantity
+FROM TransactionSummary s JOIN TransactionDiscount x ON x.TransactionSummaryID = s.TransactionSummaryID WHERE s.EntityID = EntityID AND s.TransactionDate >= DayOpen AND s.TransactionDate < DayClose;

@@ -1,0 +1,4 @@
+DROP PROCEDURE IF EXISTS ValidateDetail_GetGrossSalesTotal;
+CREATE PROCEDURE ValidateDetail_GetGrossSalesTotal(IN EntityID BIGINT, IN DayOpen DATETIME, IN DayClose DATETIME)
+SELECT IFNULL(SUM(s.GrossSales), 0) AS Amount, COUNT(s.TransactionSummaryID) AS Quantity
+FROM TransactionSummary s WHERE s.EntityID = EntityID AND s.TransactionDate >= DayOpen AND s.TransactionDate < DayClose;
