@@ -1,0 +1,3 @@
+DROP PROCEDURE IF EXISTS qryMMSXSLTManager_SelectAll;
+CREATE PROCEDURE qryMMSXSLTManager_SelectAll()
+SELECT m.* FROM XSLTManager m ORDER BY m.Name;
