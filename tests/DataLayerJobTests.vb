@@ -66,4 +66,18 @@ Public Class DataLayerJobTests
         Assert.Equal(CInt(ValidationStatus.QUAREBEXCheckSumFailed) & " No Validation Result.", Sql("SELECT CONCAT(Status, ' ', Notes) FROM Validation WHERE ValidationID = 355023"))
     End Sub
 
+    <Fact>
+    Public Sub PosDetailTypeIsAddedOnceAndItsDetailIsStoredThenUpdated()
+        Sql("DELETE FROM ValidationDetail WHERE ValidationID = 355024; DELETE FROM ValidationDetailType WHERE PollPOSID = 355025")
+        Assert.Null(ValidationDetailTypeService.TranslateType(355025, "GiftCards", "Gift cards"))
+        Dim typeID = ValidationDetailTypeService.TranslateType(355025, "GiftCards", "Gift cards").ValidationDetailTypeID.Value
+        Assert.Equal("Gift cards", ValidationDetailTypeService.GetByID(typeID).Description)
+        Assert.True(ValidationDetailService.Insert(New ValidationDetail With {.ValidationDetailID = 355024, .ValidationID = 355024, .ValidationDetailTypeID = typeID, .ExpectedAmount = 30D, .ExpectedQuantity = 3D}))
+        Assert.Equal(1, ValidationDetailService.Update(New ValidationDetail With {.ValidationDetailID = 355024, .ValidationID = 355024, .ValidationDetailTypeID = typeID, .ExpectedAmount = 30D, .ExpectedQuantity = 3D, .Amount = 25D, .Quantity = 2D}))
+        Assert.Equal(1, ValidationDetailService.UpdateStatus(355024, CShort(Validation.StatusEnum.Invalid)))
+        Dim detail = ValidationDetailService.GetDetailsByValidationIdDetailTypeId(355024, CInt(typeID))
+        Assert.Equal("GiftCards 25 2 Invalid", String.Format("{0} {1:0} {2:0} {3}", detail.Code, detail.Amount, detail.Quantity, detail.Status))
+        Assert.Single(ValidationDetailService.ListValidationDetails(355024))
+    End Sub
+
 End Class

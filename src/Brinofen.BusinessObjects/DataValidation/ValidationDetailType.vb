@@ -10,6 +10,9 @@ Namespace Global.Brinofen.BusinessObjects.DataValidation
         Public Property DisplayOrder As Integer
         Public Property Visible As Boolean
 
+        Private Sub New()
+        End Sub
+
         Public Sub New(ByVal validationDetailTypeID As Long?, ByVal pollPOSID As Long, ByVal code As String, ByVal description As String,
                        ByVal validationCode As String, ByVal displayOrder As Integer, ByVal visible As Boolean)
             Me.ValidationDetailTypeID = validationDetailTypeID
