@@ -353,4 +353,86 @@ Public Class CashBankingJobTests
         Assert.Equal({"42 6.50 300.00"}, TransactionCashDetailService.GetCashDetailListByDate_MYOB(34192, #12/1/2026#, #12/31/2026#).Tables(0).Rows.Cast(Of DataRow).Select(Function(r) $"{r("CustomerCount")} {r("GST_Amount"):0.00} {r("CashDeposit"):0.00}"))
     End Sub
 
+    <Fact>
+    Public Sub StoreTakesItsFloatCountSettingItsRegisterFloatsAreMovedAndItsFloatBagsConfirmed()
+        Sql("DELETE FROM EntityFloatCountSettings WHERE EntityID = 35010; REPLACE INTO FloatCountSettings (FloatCountSettingsID, Description) VALUES (35001, 'Float 35001'); " &
+            "DELETE FROM RegisterFloatMovement WHERE EntityID = 35010; DELETE FROM RegisterConfirmation WHERE BankingFloatCountId = 350101; DELETE FROM BankingFloatCount WHERE EntityID = 35010; " &
+            "INSERT INTO BankingFloatCount (EntityID, FloatDate, `Float`, Total) VALUES (35010, '2026-12-13 07:00', 500, 480), (35010, '2026-12-14 07:00', 0, 900), (35010, '2026-12-16 07:00', 600, 610)")
+        Assert.Null(BankingFloatCountService.FloatCountSettings_GetByEntityID(35010))
+        Assert.Equal(1, BankingFloatCountService.InsertEntityFloatCountSetting(35001, 35010))
+        Assert.NotNull(BankingFloatCountService.FloatCountSettings_GetByEntityID(35010))
+        Assert.NotNull(BankingFloatCountService.GetByDescription("Float 35001"))
+        Assert.NotNull(BankingFloatCountService.FloatCountSettings_GetByID(35001))
+        Assert.Equal(1, BankingFloatCountService.DeleteEntityFloatCountSetting(35001, 35010))
+        Assert.Null(BankingFloatCountService.FloatCountSettings_GetByEntityID(35010))
+        Assert.Equal(480D, BankingFloatCountService.GetChangeFundBalanceByEntityDate(35010, #12/15/2026#))
+        Assert.Equal(1, Global.Brinofen.Services.CashManagement.RegisterFloatMovementService.RegisterFloatMovementAdd(35010, 1, #12/14/2026 6:00:00 AM#, #12/14/2026#, 1, 200D, 200D, 200D, 0D, 350102, 350103, 0))
+        Global.Brinofen.Services.CashManagement.RegisterFloatMovementService.RegisterFloatMovementAdd(35010, 1, #12/14/2026 6:00:00 AM#, #12/14/2026#, 2, 150D, 150D, 150D, 0D, 350102, 350103, 0)
+        Global.Brinofen.Services.CashManagement.RegisterFloatMovementService.RegisterFloatMovementAdd(35010, 4, #12/14/2026 2:00:00 PM#, #12/14/2026#, 2, 150D, 150D, 150D, 0D, 350102, 350103, 0)
+        Assert.Equal({2}, Global.Brinofen.Services.CashManagement.RegisterFloatMovementService.GetFloatsNotInUse(35010, #12/14/2026#).Tables(0).Select().Select(Function(r) CInt(r("FloatNumber"))))
+        Assert.Equal(2, Global.Brinofen.Services.CashManagement.RegisterFloatMovementService.GetAvailableFloatsList(35010, #12/14/2026#).Count)
+        Dim bags As New RegisterConfirmationList From {New RegisterConfirmation With {.FloatNumber = 1, .Confirmed = True}, New RegisterConfirmation With {.FloatNumber = 2, .Confirmed = True}}
+        Global.Brinofen.Services.CashManagement.RegisterConfirmationService.SaveMutliple(bags, New FloatCount With {.FloatCountID = 350101, .EntityID = 35010})
+        Assert.Equal({"1 True", "2 True"}, Global.Brinofen.Services.CashManagement.RegisterConfirmationService.ListByBankingFloatCountId(350101).Select(Function(b) $"{b.FloatNumber} {b.Confirmed}"))
+    End Sub
+
+    <Fact>
+    Public Sub BankingWithFinalCountTakesTheDaysDropsAndSkimsOnce()
+        Sql("DELETE FROM Banking WHERE EntityID = 35020; DELETE FROM BankingFloatCount WHERE EntityID = 35020; " &
+            "INSERT INTO BankingFloatCount (EntityID, FloatDate, FinalDrop, Skims) VALUES (35020, '2026-12-14 22:00', 300, 120), (35020, '2026-12-15 22:00', 999, 0)")
+        Dim banking = BankingService.CreateWithFinalCountInclSkims(35020, #12/14/2026#, 50, "2026", 3).Tables(0).Rows(0)
+        Assert.Equal("420.0000 50 2026", $"{banking("CashDropsTotal")} {banking("PeriodNo")} {banking("FiscalYear")}")
+        Assert.Equal(banking("BankingID"), BankingService.CreateWithFinalCountInclSkims(35020, #12/14/2026#, 50, "2026", 3).Tables(0).Rows(0)("BankingID"))
+    End Sub
+
+    <Fact>
+    Public Sub AchPartsOfTheDaysDepositsAreListed()
+        Sql("DELETE d FROM BankingDeposit d JOIN Banking b USING (BankingID) WHERE b.EntityID = 35030; DELETE FROM Banking WHERE EntityID = 35030; " &
+            "INSERT INTO Banking (BankingID, EntityID, TransactionDate, BankingTypeID) VALUES (350301, 35030, '2026-12-14', 3), (350302, 35030, '2026-12-15', 3); " &
+            "INSERT INTO BankingDeposit (BankingID, BagNo, AchAmount) VALUES (350301, 'A1', 75), (350301, 'A2', 0), (350302, 'A3', 40)")
+        Dim ach = BankingDepositService.ListAchDetailsByEntityIdBusinessDay(35030, #12/14/2026#)
+        Assert.Equal({"A1 75.0000"}, ach.Select().Select(Function(r) $"{r("BagNo")} {r("AchAmount")}"))
+    End Sub
+
+    <Fact>
+    Public Sub PettyCashDepositIsLockedOnceBanked()
+        Sql("DELETE FROM BankingTransaction WHERE EntityID = 35035; INSERT INTO BankingTransaction (BankingTransactionID, EntityID, TransactionPettyCashID) VALUES (350351, 35035, 350352)")
+        Assert.False(BankingTransactionService.CheckPettyCashDeposit(350352))
+        Sql("UPDATE BankingTransaction SET BankingID = 350353 WHERE BankingTransactionID = 350351")
+        Assert.True(BankingTransactionService.CheckPettyCashDeposit(350352))
+    End Sub
+
+    <Fact>
+    Public Sub ReimbursablePettyCashLineIsDeletedThroughItsServiceAndAudited()
+        Dim reimbursable = CInt(ConfigurationEnum.ReimbursablePettyCashGLAccountNumber)
+        Sql($"DELETE FROM TransactionPettyCash WHERE EntityId = 35040; DELETE FROM Audit WHERE EventEntityID = 35040; DELETE FROM ConfigurationSetting WHERE ConfigurationEnum = {reimbursable}; " &
+            "DELETE FROM ConfigurationSettingValue WHERE ConfigurationSettingID = 350401; DELETE FROM ConfigurationEntityTemplate WHERE ConfigurationTemplateID = 350401; " &
+            $"INSERT INTO ConfigurationSetting (ConfigurationSettingID, ConfigurationEnum, Value) VALUES (350401, {reimbursable}, ''); INSERT INTO ConfigurationSettingValue (ConfigurationSettingID, ConfigurationTemplateID, Value) VALUES (350401, 350401, '9935'); " &
+            "INSERT INTO ConfigurationEntityTemplate (ConfigurationTemplateID, EntityID) VALUES (350401, 35040); " &
+            "INSERT INTO TransactionPettyCash (TransactionpettyCashId, EntityId, Transactiondate, GLAccountNumber, TotalAmount) VALUES (350402, 35040, '2026-12-14 11:00', '9935', 18)")
+        ConfigurationService.ClearConfigurationCache(ConfigurationEnum.ReimbursablePettyCashGLAccountNumber)
+        Assert.Equal(1, PettyCashService.Delete(350402))
+        Assert.Equal(0L, Sql("SELECT COUNT(*) FROM TransactionPettyCash WHERE EntityId = 35040"))
+        Assert.Equal(1L, Sql("SELECT COUNT(*) FROM Audit WHERE EventEntityID = 35040"))
+    End Sub
+
+    <Fact>
+    Public Sub ShiftCloseDepositTakesItsRegistersSalesOfTheShift()
+        Sql("DELETE FROM TransactionCashDeposit WHERE EntityID = 35050; DELETE FROM TransactionSummary WHERE EntityID = 35050; INSERT IGNORE INTO Entity (EntityID) VALUES (35050); " &
+            "REPLACE INTO MXShift (MXShiftID, EntityID, ShiftNumber, ShiftOpen, ShiftClose, BusinessDay, ClerkID, ClerkName) VALUES (350501, 35050, 1, '2026-12-14 06:00', '2026-12-14 14:00', '2026-12-14', 350502, 'Ann'); " &
+            "INSERT INTO TransactionSummary (EntityID, TransactionDate, NetSales, RegisterNumber, FiscalYear) VALUES (35050, '2026-12-14 09:00', 40, 3, '2026'), (35050, '2026-12-14 12:00', 25, 3, '2026'), " &
+            "(35050, '2026-12-14 12:00', 70, 4, '2026'), (35050, '2026-12-14 15:00', 90, 3, '2026')")
+        Dim close = IoC.Resolve(Of Interfaces.ITransactionCashDepositService)().CreateShiftCloseDeposit(350501, 35050, 1, 700, #12/7/2026#, #12/13/2026#, 50, "2026", 3, 350502, "Ann", #12/14/2026 2:00:00 PM#, "350502 Ann", 1)
+        Assert.True(close.Result)
+        Assert.Equal("3 65.0000", Sql($"SELECT CONCAT(RegisterNumber, ' ', RegisterSales) FROM TransactionCashDeposit WHERE TransactionCashDepositID = {close.CashDepositId}"))
+    End Sub
+
+    <Fact>
+    Public Sub RegistersControlInfoIsListedByFinancialGroupForTheCashup()
+        SeedCashierShift(35060)
+        Sql("UPDATE TransactionControlInfo SET RegisterNumber = 2 WHERE EntityID = 35060; INSERT INTO TransactionControlInfo (EntityID, TransactionDate, ControlInfoAmount, RegisterNumber, ControlInfoID) VALUES (35060, '2026-12-14 11:00', 80, 5, 350605)")
+        Dim rows = TransactionControlInfoService.ListAlternateByRegisterNumberForCashup(2, 35060, #12/14/2026 6:00:00 AM#, #12/14/2026 2:00:00 PM#, 2).Tables(0).Select()
+        Assert.Equal({"Cash sales 35060 320.0000"}, rows.Select(Function(r) $"{r("FinancialGroup")} {r("ControlInfoAmount")}"))
+    End Sub
+
 End Class

@@ -16,11 +16,12 @@ Namespace Global.Brinofen.Data
 
         Public Function qryRENVATECBankingTransaction_CheckPettyCashUpdate(
             ByVal transactionPettyCashID As Long,
-            ByVal count As Boolean,
+            ByRef count As Boolean,
             Optional ByVal transaction As SqlTransaction = Nothing) As Integer
-            Return DataUtility.ExecuteNonQuery("qryRENVATECBankingTransaction_CheckPettyCashUpdate", {
-                New SqlParameter("@transactionPettyCashID", transactionPettyCashID),
-                New SqlParameter("@count", count)}, Nothing, transaction)
+            Dim countParameter As New SqlParameter("@count", count) With {.Direction = ParameterDirection.Output}
+            Dim result As Integer = DataUtility.ExecuteNonQuery("qryRENVATECBankingTransaction_CheckPettyCashUpdate", {New SqlParameter("@transactionPettyCashID", transactionPettyCashID), countParameter}, Nothing, transaction)
+            count = If(IsDBNull(countParameter.Value), Nothing, countParameter.Value)
+            Return result
         End Function
 
         Public Function qryRENVATECBankingTransaction_DeleteByBankingTransaction(

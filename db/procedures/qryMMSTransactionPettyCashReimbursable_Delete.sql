@@ -1,0 +1,2 @@
+CREATE PROCEDURE qryMMSTransactionPettyCashReimbursable_Delete(IN transactionPettyCashID BIGINT)
+DELETE FROM TransactionPettyCash WHERE TransactionPettyCash.TransactionpettyCashId = transactionPettyCashID;

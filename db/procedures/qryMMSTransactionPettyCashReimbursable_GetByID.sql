@@ -1,0 +1,2 @@
+CREATE PROCEDURE qryMMSTransactionPettyCashReimbursable_GetByID(IN transactionPettyCashId BIGINT)
+SELECT p.TransactionpettyCashId AS TransactionPettyCashID FROM TransactionPettyCash p WHERE p.TransactionpettyCashId = transactionPettyCashId;

@@ -1,0 +1,2 @@
+CREATE PROCEDURE qryRENVATECEntityFloatCountSettings_DeleteEntityFloatCountSetting(IN floatCountSettingsID INT, IN entityID BIGINT)
+DELETE FROM EntityFloatCountSettings WHERE EntityFloatCountSettings.FloatCountSettingsID = floatCountSettingsID AND EntityFloatCountSettings.EntityID = entityID;

@@ -1,0 +1,2 @@
+CREATE PROCEDURE qryRENVATECFloatCountSettings_GetByID(IN floatCountSettingsID INT)
+SELECT s.* FROM FloatCountSettings s WHERE s.FloatCountSettingsID = floatCountSettingsID;

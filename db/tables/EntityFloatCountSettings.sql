@@ -1,0 +1,4 @@
+CREATE TABLE EntityFloatCountSettings (
+  FloatCountSettingsID INT NOT NULL,
+  EntityID BIGINT NOT NULL PRIMARY KEY
+);
