@@ -56,6 +56,8 @@ Public Class ForecastingJobTests
         Assert.Equal(7, TransactionBudgetDetailService.UpdateForWeekWithAlgorithm(34220, 1, "2094", "SetWeeklyBudget", "", 700D))
         Assert.Equal(7, TransactionBudgetDetailService.UpdateWithAlgorithm(34220, "2094", "2093", "LastYearSalesAdjustedPercentage", "", 50D, 0D, 2, 2, False))
         Assert.Equal({"1 700 70", "2 105 70"}, TransactionBudgetDetailService.GetWeeklyInfo(34220, "2094", "2093").Select(Function(w) $"{w.PeriodNo} {w.Budget:0} {w.Sales_Prev1:0}"))
+        Dim day = TransactionBudgetService.TransactionBudgetDetailByDate(34220, #1/9/2094#)
+        Assert.Equal("15 10", $"{day.Budget:0} {day.Sales_Prev1:0}")
     End Sub
 
     <Fact>
