@@ -3,7 +3,7 @@ Imports Brinofen.Data
 
 ' Import types as the task server runs them (see FileImportJobTests): the test writes the file, ImportService
 ' picks it up and DataImportClassSet maps, validates and imports each record. Seeded rows use entity ids
-' 24000-24999, other ids 240000-249999.
+' 24000-24999, other ids 240000-249999; those of the tests after them (task 330000) entity ids 33000-33999, other ids 330000-339999.
 Public Class ImportJobTests
 
     Private Function RunTask(ByVal importType As ImportService.ImportType, ByVal fileText As String, Optional ByVal fileName As String = "import.csv") As String
@@ -119,6 +119,70 @@ Public Class ImportJobTests
         Sql("DELETE FROM EntitySalesItemCost WHERE EntityID = 24006")
         RunTask(ImportService.ImportType.EntitySalesItemCost, "StoreNumber,CostDate,ItemCode,SalesCost,CostType" & vbLf & "S24006,2026-12-14,SI240110,1.10,Standard" & vbLf)
         Assert.Equal("240110 2026-12-14 1.1000", Sql("SELECT GROUP_CONCAT(SalesItemID, ' ', DATE_FORMAT(CostDate, '%Y-%m-%d'), ' ', SalesCost) FROM EntitySalesItemCost WHERE EntityID = 24006"))
+    End Sub
+
+    Private Function RunTask3(ByVal importType As ImportService.ImportType, ByVal fileText As String, Optional ByVal fileName As String = "import.csv", Optional ByVal setUp As Action(Of DataImportTask) = Nothing) As String
+        Return RunImportTask(330000, "Import 330000", importType, fileText, fileName, setUp)
+    End Function
+
+    <Fact>
+    Public Sub InventoryItemMasterFileAddsTheItemWithItsExpiryInHours()
+        Sql("DELETE FROM Item WHERE ItemCode = '330200'; DELETE FROM UnitOfMeasure WHERE UomName = 'EA330'; INSERT INTO UnitOfMeasure (UomName) VALUES ('EA330')")
+        RunTask3(ImportService.ImportType.InventoryItemMaster, "ItemCode,Description,InventoryUnit,ExpiryTimeDays,ExpiryTimeHours,Status" & vbLf & "330200,Flour,EA330,2,5,A" & vbLf)
+        Assert.Equal("Flour EA330 53.0000", Sql("SELECT CONCAT(Description, ' ', InventoryUnit, ' ', ExpiryTime) FROM Item WHERE ItemCode = '330200'"))
+    End Sub
+
+    <Fact>
+    Public Sub InventoryItemMasterRowWithALetteredCodeIsRefused()
+        Sql("DELETE FROM Item WHERE ItemCode = 'X330201'")
+        Dim log = RunTask3(ImportService.ImportType.InventoryItemMaster, "ItemCode,Description,InventoryUnit" & vbLf & "X330201,Sugar,EA330" & vbLf)
+        Assert.Contains("'X330201' is not a valid ItemCode", log)
+        Assert.Equal(0L, Sql("SELECT COUNT(*) FROM Item WHERE ItemCode = 'X330201'"))
+    End Sub
+
+    <Fact>
+    Public Sub QuarebexGoLiveFileSetsTheStoresGoLiveForNextMondayWithItsChangeAmount()
+        Sql("REPLACE INTO Entity (EntityID, StoreNumber) VALUES (33010, '33010'); DELETE FROM CFAGoLive WHERE EntityID = 33010")
+        RunTask3(ImportService.ImportType.QUAREBEXGoLiveImport, "LOCATION_NUM,CHANGE_AMT" & vbLf & "33010,150.00" & vbLf)
+        Dim monday = Date.Today.AddDays(If(Date.Today.DayOfWeek = DayOfWeek.Sunday, 1, 8 - CInt(Date.Today.DayOfWeek)))
+        Assert.Equal(monday.ToString("yyyy-MM-dd") & " 150.0000", Sql("SELECT CONCAT(DATE_FORMAT(GoLiveDate, '%Y-%m-%d'), ' ', ChangeAmount) FROM CFAGoLive WHERE EntityID = 33010"))
+    End Sub
+
+    <Fact>
+    Public Sub QuarebexCustomerFileReplacesTheImportedCustomers()
+        Sql("REPLACE INTO Entity (EntityID, StoreNumber) VALUES (33011, '33011'); INSERT INTO CFACustomerImport (EntityID, CUSTOMER_ID) VALUES (33011, 'OLD330110')")
+        RunTask3(ImportService.ImportType.QUAREBEXCustomerImport, "LOCATION_NUM,CUSTOMER_ID,CUSTOMER_NAME,CONTACT_NAME,PHONE,CELL_PHONE,BILL_TO_ADDRESS_1,BILL_TO_ADDRESS_2,BILL_TO_CITY,BILL_TO_STATE,BILL_TO_ZIP_CODE,FAX,EMAIL_ADDRESS,STATUS_CODE,CUSTOMER_NOTE" & vbLf &
+            "33011,C330110,Harbour School,Ann Lee,555-0100,,1 Quay St,,Portsmouth,NH,03801,,office@school.example,A,Net 30" & vbLf)
+        Assert.Equal("33011 C330110 Harbour School Portsmouth A", Sql("SELECT GROUP_CONCAT(EntityID, ' ', CUSTOMER_ID, ' ', CUSTOMER_NAME, ' ', BILL_TO_CITY, ' ', STATUS_CODE) FROM CFACustomerImport WHERE EntityID = 33011"))
+    End Sub
+
+    <Fact>
+    Public Sub QuarebexOnAccountSalesFileStoresEachSaleWithItsCustomerBalanceEvent()
+        Sql("REPLACE INTO Entity (EntityID, StoreNumber) VALUES (33012, '33012'); DELETE FROM CFACustomerBalanceEvent WHERE EntityID = 33012; DELETE FROM CFAOnAccountSale WHERE EntityID = 33012")
+        RunTask3(ImportService.ImportType.QUAREBEXOnAccountSalesImport, "LOCATION_NUM,TRANSACTION_ID,CUSTOMER_ID,CUSTOMER_NAME,CASHIER_NAME,SHIFT,BUSINESS_DATE,INVOICE_NUM,SALE_AMT,SALES_TAX,ALLOCATED,UNCOLLECTIBLE,OUTSIDE_SALE_TYPE,TAXEXEMPT_SALE_TYPE" & vbLf &
+            "33012,T1,C330120,Harbour School,Bo,1,2026-12-14,INV-1,40.00,2.50,N,N,N,N" & vbLf & "33012,T2,C330121,Quay Club,Bo,1,2026-12-14,INV-2,10.00,0,N,N,N,N" & vbLf)
+        Assert.Equal("C330120 INV-1 2026-12-14 42.5000,C330121 INV-2 2026-12-14 10.0000", Sql("SELECT GROUP_CONCAT(s.CustomerID, ' ', s.InvoiceNumber, ' ', DATE_FORMAT(e.EventDate, '%Y-%m-%d'), ' ', e.Amount ORDER BY s.CustomerID) " &
+            "FROM CFAOnAccountSale s JOIN CFACustomerBalanceEvent e ON e.CFAOnAccountSaleID = s.CFAOnAccountSaleID WHERE s.EntityID = 33012"))
+    End Sub
+
+    Private Shared Sub MappedFrom(ByVal sourceSystemId As Long, ByVal importEntityId As Long, ByVal task As DataImportTask)
+        task.ImportMapSourceSystemID = sourceSystemId
+        task.ImportEntityID = importEntityId
+    End Sub
+
+    <Fact>
+    Public Sub CustomerItemGroupFileAddsTheGroupAndMapsItsSourceId()
+        Sql("DELETE FROM ItemGroup WHERE ItemGroup = 'IG330300'; DELETE FROM ImportMapSourceItemGroup WHERE ImportMapSourceID = 330300")
+        RunTask3(ImportService.ImportType.Customer_ItemGroup, "ExternalLinkID,Name,Description" & vbLf & "EXT330300,IG330300,Sauces" & vbLf, setUp:=Sub(t) MappedFrom(330300, 330301, t))
+        Assert.Equal("Sauces EXT330300", Sql("SELECT GROUP_CONCAT(g.Description, ' ', m.SourceItemGroupID) FROM ItemGroup g JOIN ImportMapSourceItemGroup m ON m.ItemGroupID = g.ItemGroupID AND m.ImportMapSourceID = 330300 AND m.ImportEntityID = 330301 WHERE g.ItemGroup = 'IG330300'"))
+    End Sub
+
+    <Fact>
+    Public Sub CustomerItemGroupWithTheNameOfAnotherGroupIsRefused()
+        Sql("DELETE FROM ItemGroup WHERE ItemGroup = 'IG330310'; INSERT INTO ItemGroup (ItemGroup, Description) VALUES ('IG330310', 'Dry')")
+        Dim log = RunTask3(ImportService.ImportType.Customer_ItemGroup, "ExternalLinkID,Name,Description" & vbLf & "EXT330310,IG330310,Wet" & vbLf, setUp:=Sub(t) MappedFrom(330310, 330311, t))
+        Assert.Contains("Item Group 'IG330310' already exists", log)
+        Assert.Equal("Dry", Sql("SELECT GROUP_CONCAT(Description) FROM ItemGroup WHERE ItemGroup = 'IG330310'"))
     End Sub
 
 End Class
