@@ -248,6 +248,19 @@ Public Class SalesItemJobTests
     End Sub
 
     <Fact>
+    Public Sub RecipeTreeCostsItsItemsAndItsBomPerYield()
+        Sql("DELETE FROM SalesItemRecipe WHERE SalesItemID = 340230; DELETE FROM SalesItem WHERE SalesItemID = 340230; DELETE FROM ItemBOM WHERE BOMID = 340232;
+             INSERT INTO SalesItem (SalesItemID, ItemCode, Description, SalesUnitPrice) VALUES (340230, 'SI340230', 'Burger meal', 12);
+             REPLACE INTO Item (ItemID, ItemCode, Description, ItemType, InventoryUnit, InventoryUnitCost, BOMQty) VALUES (340231, 'I340231', 'Bun', 'Regular', 'EA', 0.5, NULL), (340232, 'I340232', 'Patty mix', 'BOM', 'EA', 0, 2), (340233, 'I340233', 'Mince', 'Regular', 'EA', 8, NULL);
+             INSERT INTO ItemBOM (BOMID, ItemID, InventoryUnit, InventoryUnitAmount) VALUES (340232, 340233, 'EA', 1);
+             INSERT INTO SalesItemRecipe (SalesItemID, `Type`, TypeID, TypeDescription, SalesUnit, SalesUnitAmount, ZoneID, ServiceTypeID) VALUES (340230, 'Item', 340231, 'Bun', 'EA', 1, -2147483648, 9), (340230, 'Item', 340232, 'Patty mix', 'EA', 1, -2147483648, 9)")
+        Assert.Equal({"Patty mix", "Mince"}, SalesItemRecipeService.BOMTreeViewList(340232, Integer.MinValue, 9).Select(Function(b) b.ItemDesc))
+        Dim tree = SalesItemRecipeService.RecipeTree(340230, 0, Integer.MinValue, 9).Tables(0)
+        Assert.Equal(4.5, CDbl(tree.Rows(0)("Cost")), 4)
+        Assert.Contains("Mince", tree.Rows.Cast(Of DataRow).Select(Function(r) CStr(r("ItemDesc"))))
+    End Sub
+
+    <Fact>
     Public Sub RecipeLineIsAddedAndTheRecipeCopiedToAnotherSalesItem()
         Sql("DELETE FROM SalesItemRecipe WHERE SalesItemID IN (200500, 200501); DELETE FROM SalesItem WHERE SalesItemID = 200500; DELETE FROM EntitySalesItem WHERE SalesItemID = 200500;
              INSERT INTO SalesItem (SalesItemID, ItemCode, Description, SalesUnitPrice) VALUES (200500, 'SI200500', 'Toastie', 5);
