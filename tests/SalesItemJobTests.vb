@@ -248,7 +248,7 @@ Public Class SalesItemJobTests
     End Sub
 
     <Fact>
-    Public Sub RecipeTreeCostsItsItemsAndItsBomPerYield()
+    Public Sub RecipeTreeCostsItsBomPerYieldAndTheRecipeIsInTheRecipesXml()
         Sql("DELETE FROM SalesItemRecipe WHERE SalesItemID = 340230; DELETE FROM SalesItem WHERE SalesItemID = 340230; DELETE FROM ItemBOM WHERE BOMID = 340232;
              INSERT INTO SalesItem (SalesItemID, ItemCode, Description, SalesUnitPrice) VALUES (340230, 'SI340230', 'Burger meal', 12);
              REPLACE INTO Item (ItemID, ItemCode, Description, ItemType, InventoryUnit, InventoryUnitCost, BOMQty) VALUES (340231, 'I340231', 'Bun', 'Regular', 'EA', 0.5, NULL), (340232, 'I340232', 'Patty mix', 'BOM', 'EA', 0, 2), (340233, 'I340233', 'Mince', 'Regular', 'EA', 8, NULL);
@@ -258,6 +258,8 @@ Public Class SalesItemJobTests
         Dim tree = SalesItemRecipeService.RecipeTree(340230, 0, Integer.MinValue, 9).Tables(0)
         Assert.Equal(4.5, CDbl(tree.Rows(0)("Cost")), 4)
         Assert.Contains("Mince", tree.Rows.Cast(Of DataRow).Select(Function(r) CStr(r("ItemDesc"))))
+        Dim recipe = System.Xml.Linq.XDocument.Parse(SalesItemRecipeService.GetAllRecipesXML()).Root.Elements("Recipe").Single(Function(e) e.@SalesItemID = "340230")
+        Assert.Equal({"Bun", "Patty mix"}, recipe.Elements("Line").Select(Function(e) e.@Description))
     End Sub
 
     <Fact>
