@@ -7,5 +7,7 @@ CREATE TABLE IF NOT EXISTS ItemQty (
   MinLevel_qty DOUBLE,
   MaxLevel_qty DOUBLE,
   ReorderLevel_qty DOUBLE,
+  AuthorisedBy VARCHAR(100),
+  fCommitted_qty DOUBLE NOT NULL DEFAULT 0,
   PRIMARY KEY (EntityID, ItemID)
 );
