@@ -3,6 +3,7 @@ Imports Brinofen.BusinessObjects
 Imports Brinofen.BusinessObjects.Enums
 Imports Brinofen.BusinessObjects.Mobile
 Imports Brinofen.Common
+Imports Brinofen.Inventory.BusinessObjects
 Imports Brinofen.MessageQueuing
 Imports Brinofen.MessageQueuing.Interfaces
 Imports Brinofen.MessageQueuing.Queues
@@ -269,6 +270,33 @@ Public Class WorkflowJobTests
     <Fact>
     Public Sub LabourMessageForAStoreAlreadyProcessingDoesNothing()
         Assert.Equal("1 ", ProcessLabourMessage(1))
+    End Sub
+
+    ''' <summary>Sends the inventory message on the IV_Sale queue as its caller does, takes it off as the task server does and runs it; the balances of store 29060 after.</summary>
+    Private Shared Function AdjustInventory(ByVal message As InventoryMessageBase) As String
+        Sql("DELETE FROM InventoryTransaction WHERE EntityID = 29060; DELETE FROM DailyStockBalance WHERE EntityID = 29060; DELETE FROM EntityItemDailyStockBalance WHERE EntityID = 29060;" &
+            "INSERT INTO InventoryTransaction (EntityID, ItemID, TransactionTime, TransactionType, Quantity) VALUES (29060, 29060, '2026-12-13 08:00', 'Purchase', 10), " &
+            "(29060, 29060, '2026-12-14 09:00', 'Sale', -3), (29060, 29061, '2026-12-14 09:30', 'Purchase', 4);" &
+            "INSERT INTO DailyStockBalance (EntityID, ItemID, BusinessDay, ClosingQty) VALUES (29060, 29060, '2026-12-14', 0), (29060, 29060, '2026-12-15', 0)")
+        QueueMessageJobTests.Drain(MxQueueType.IV_Sale, message.QueueNumber)
+        Assert.True(message.Send())
+        Assert.Equal(ActionResult.Succeeded, QueueMessageJobTests.Process(MxQueueType.IV_Sale, message.QueueNumber, New XmlMessageFormatter(New Type() {message.GetType()})))
+        Return CStr(Sql("SELECT GROUP_CONCAT(CONCAT(ItemID, ' ', DAY(BusinessDay), ':', ClosingQty) ORDER BY ItemID, BusinessDay) FROM DailyStockBalance WHERE EntityID = 29060"))
+    End Function
+
+    <Fact>
+    Public Sub InventoryAdjustMessageRecalculatesTheItemsBalancesFromItsDay()
+        Assert.Equal("29060 14:7,29060 15:7", AdjustInventory(New InventoryAdjustMessage(29060, 29060, #12/14/2026 10:00:00 AM#, InventoryAdjustType.EndOfDay, False)))
+    End Sub
+
+    <Fact>
+    Public Sub InventoryDailyAdjustMessageStoresTheDaysBalanceOfEveryItem()
+        Assert.Equal("29060 14:7,29060 15:0,29061 14:4", AdjustInventory(New InventoryDailyAdjustMessage(29060, #12/14/2026#, InventoryAdjustType.EndOfDay, False)))
+    End Sub
+
+    <Fact>
+    Public Sub InventoryEntityDailyAdjustMessageStoresTheDaysBalanceOfOneItem()
+        Assert.Equal("29060 13:10,29060 14:0,29060 15:0", AdjustInventory(New InventoryEntityDailyAdjustMessage(29060, 29060, #12/13/2026#, InventoryAdjustType.EndOfDay, False)))
     End Sub
 
 End Class
