@@ -299,4 +299,18 @@ Public Class WorkflowJobTests
         Assert.Equal("29060 13:10,29060 14:0,29060 15:0", AdjustInventory(New InventoryEntityDailyAdjustMessage(29060, 29060, #12/13/2026#, InventoryAdjustType.EndOfDay, False)))
     End Sub
 
+    <Fact>
+    Public Sub BusinessDayChangedMovesTheDaysStockMovementsInsideItsHoursAndRebalancesTheDay()
+        Sql("DELETE FROM MXDay WHERE EntityID = 29070; INSERT INTO MXDay (EntityID, DayOpen, DayClose, CalendarDay) VALUES (29070, '2026-12-14 06:00', '2026-12-15 02:00', '2026-12-14');" &
+            "DELETE FROM InventoryTransaction WHERE EntityID = 29070; DELETE FROM DailyStockBalance WHERE EntityID = 29070; DELETE FROM EntityItemDailyStockBalance WHERE EntityID = 29070;" &
+            "INSERT INTO InventoryTransaction (EntityID, ItemID, TransactionTime, StartDate, EndDate, TransactionType, Quantity) VALUES " &
+            "(29070, 29070, '2026-12-14 05:30', '2026-12-14 05:00', '2026-12-15 01:00', 'Purchase', 5), (29070, 29070, '2026-12-14 12:00', '2026-12-14 05:00', '2026-12-15 01:00', 'Sale', -2)")
+        Dim message As New BusinessDayChangedMessage(29070, #12/14/2026#)
+        QueueMessageJobTests.Drain(MxQueueType.BusinessDayChanged, message.QueueNumber)
+        Assert.True(message.Send())
+        Assert.Equal(ActionResult.Success, QueueMessageJobTests.Process(MxQueueType.BusinessDayChanged, message.QueueNumber))
+        Assert.Equal("06:00 06:00 02:00,12:00 06:00 02:00", Sql("SELECT GROUP_CONCAT(CONCAT_WS(' ', TIME_FORMAT(TransactionTime, '%H:%i'), TIME_FORMAT(StartDate, '%H:%i'), TIME_FORMAT(EndDate, '%H:%i')) ORDER BY TransactionTime) FROM InventoryTransaction WHERE EntityID = 29070"))
+        Assert.Equal(3.0, CDbl(Sql("SELECT ClosingQty FROM DailyStockBalance WHERE EntityID = 29070 AND ItemID = 29070 AND BusinessDay = '2026-12-14'")))
+    End Sub
+
 End Class
