@@ -1,5 +1,6 @@
 Imports System.Messaging
 Imports Brinofen.BusinessObjects
+Imports Brinofen.BusinessObjects.BaseSystem.Rules
 Imports Brinofen.BusinessObjects.Enums
 Imports Brinofen.BusinessObjects.Mobile
 Imports Brinofen.Common
@@ -311,6 +312,18 @@ Public Class WorkflowJobTests
         Assert.Equal(ActionResult.Success, QueueMessageJobTests.Process(MxQueueType.BusinessDayChanged, message.QueueNumber))
         Assert.Equal("06:00 06:00 02:00,12:00 06:00 02:00", Sql("SELECT GROUP_CONCAT(CONCAT_WS(' ', TIME_FORMAT(TransactionTime, '%H:%i'), TIME_FORMAT(StartDate, '%H:%i'), TIME_FORMAT(EndDate, '%H:%i')) ORDER BY TransactionTime) FROM InventoryTransaction WHERE EntityID = 29070"))
         Assert.Equal(3.0, CDbl(Sql("SELECT ClosingQty FROM DailyStockBalance WHERE EntityID = 29070 AND ItemID = 29070 AND BusinessDay = '2026-12-14'")))
+    End Sub
+
+    <Fact>
+    Public Sub SafetyStockOfAnAutoCalculatedItemTakesTheRuleOfItsUsage()
+        Sql("REPLACE INTO Entity (EntityID, Entity, StoreNumber) VALUES (29080, 'Safety Store', 'WF29080'); DELETE FROM Item WHERE ItemID = 29080; INSERT INTO Item (ItemID, InventoryUnit, PurchaseUnit) VALUES (29080, 'Each', 'Each');" &
+            "DELETE FROM EntityItem WHERE EntityID = 29080; INSERT INTO EntityItem (EntityID, ItemID, DisplayUnit, SafetyStockAutoCalc, UPTQty, SafetyStockNumber, SafetyStockUnit) VALUES (29080, 29080, 'Each', 1, 12, 0, 0)")
+        IoC.Resolve(Of IRuleService)().Save(New LabourRulesetBase With {.RuleModule = RuleModule.ItemSafetyStock, .EntityID = 29080, .RuleGroups = New RuleGroupCollection From {
+            New SafetyStockRuleGroup With {.Name = "SafetyStockRule", .SafetyStockRules = New SafetyStockRuleList From {
+                New SafetyStockRule With {.UPTConditionValue = Conditions.GreaterThan, .UPTQuantity = 10, .SafetyStockNumber = 4},
+                New SafetyStockRule With {.UPTConditionValue = Conditions.GreaterThan, .UPTQuantity = 20, .SafetyStockNumber = 9}}}}})
+        SafetyStockService.UpdateSafetyStockFromUPTForAllEntities()
+        Assert.Equal(4.0, CDbl(Sql("SELECT SafetyStockNumber FROM EntityItem WHERE EntityID = 29080 AND ItemID = 29080")))
     End Sub
 
 End Class
