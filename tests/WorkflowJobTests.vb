@@ -326,4 +326,16 @@ Public Class WorkflowJobTests
         Assert.Equal(4.0, CDbl(Sql("SELECT SafetyStockNumber FROM EntityItem WHERE EntityID = 29080 AND ItemID = 29080")))
     End Sub
 
+    <Fact>
+    Public Sub BatchOfLoyaltyCardsIsActivatedForTheStoreFromItsQueuedMessage()
+        Sql("REPLACE INTO RewardsCustomerCards (CardNumber) VALUES ('WF29090'), ('WF29091'); DELETE FROM LoyaltyBatchActivationCard WHERE LoyaltyBatchActivationID = 29090")
+        Dim message As New LoyaltyBatchActivationMessage(New LoyaltyBatchActivation With {.BatchID = 29090, .LoyaltyBatchActivationID = 29090, .ActivationDate = #12/14/2026#},
+            New LoyaltyBatchActivationCardsList From {New LoyaltyBatchActivationCards With {.CardNumber = "WF29090"}, New LoyaltyBatchActivationCards With {.CardNumber = "WF29091"}}, 29000, True)
+        QueueMessageJobTests.Drain(MxQueueType.Data, message.QueueNumber)
+        Assert.True(message.Send())
+        Assert.Equal(ActionResult.Success, QueueMessageJobTests.Process(MxQueueType.Data, message.QueueNumber))
+        Assert.Equal("WF29090 0 29000,WF29091 0 29000", Sql("SELECT GROUP_CONCAT(CONCAT_WS(' ', CardNumber, ActualStatus, EntityID) ORDER BY CardNumber) FROM RewardsCustomerCards WHERE CardNumber IN ('WF29090', 'WF29091')"))
+        Assert.Equal(2L, CLng(Sql("SELECT COUNT(*) FROM LoyaltyBatchActivationCard WHERE LoyaltyBatchActivationID = 29090")))
+    End Sub
+
 End Class
