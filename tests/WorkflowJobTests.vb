@@ -338,4 +338,18 @@ Public Class WorkflowJobTests
         Assert.Equal(2L, CLng(Sql("SELECT COUNT(*) FROM LoyaltyBatchActivationCard WHERE LoyaltyBatchActivationID = 29090")))
     End Sub
 
+    <Fact>
+    Public Sub DeliveryReturnedWholeFromAMobileReturnsEachReceivedLineToTheVendor()
+        Sql("DELETE FROM TransactionSupplyOrderDetail WHERE iTransaction_num = 29100; DELETE FROM TransactionSupplyOrder WHERE iTransaction_num = 29100; DELETE FROM InventoryTransaction WHERE EntityID = 29100;" &
+            "REPLACE INTO Vendor (VendorID, VendorName) VALUES (29100, 'Return Dairy'); INSERT INTO TransactionSupplyOrder (iTransaction_num, EntityID, sVendor_cd, iEntry_dt, iApply_dt, sStatus) VALUES (29100, 29100, '29100', '2026-12-10', '2026-12-11 09:00', 'Invoiced');" &
+            "INSERT INTO TransactionSupplyOrderDetail (iTransaction_num, ItemID, fOrdered_qty, fShipped_qty, fReturned_qty, mUnitPrice_amt) VALUES (29100, 29100, 10, 10, 4, 2), (29100, 29101, 3, 3, 3, 5)")
+        Dim message As New MobileClientDeliveryReturnAllMessage(29100, New MobileDelivery With {.Id = 29100, .RequestUser = "mobile29100"})
+        QueueMessageJobTests.Drain(MxQueueType.MobileClient, message.QueueNumber)
+        message.Compress()
+        Assert.True(message.Send())
+        Assert.Equal(ActionResult.Completed, QueueMessageJobTests.Process(MxQueueType.MobileClient, message.QueueNumber))
+        Assert.Equal("29100 10,29101 3", Sql("SELECT GROUP_CONCAT(CONCAT(ItemID, ' ', ROUND(fReturned_qty)) ORDER BY ItemID) FROM TransactionSupplyOrderDetail WHERE iTransaction_num = 29100"))
+        Assert.Equal("29100 -6", Sql("SELECT GROUP_CONCAT(CONCAT(ItemID, ' ', ROUND(Quantity))) FROM InventoryTransaction WHERE EntityID = 29100"))
+    End Sub
+
 End Class
