@@ -352,4 +352,21 @@ Public Class WorkflowJobTests
         Assert.Equal("29100 -6", Sql("SELECT GROUP_CONCAT(CONCAT(ItemID, ' ', ROUND(Quantity))) FROM InventoryTransaction WHERE EntityID = 29100"))
     End Sub
 
+    <Fact>
+    Public Sub DeliveryLineReturnedFromAMobileIsTakenFromItsReceiptsInTurn()
+        Sql("DELETE FROM TransactionSupplyOrderDetail WHERE iTransaction_num = 29101; DELETE FROM TransactionSupplyOrder WHERE iTransaction_num = 29101; DELETE FROM InventoryTransaction WHERE EntityID = 29101;" &
+            "REPLACE INTO Vendor (VendorID, VendorName) VALUES (29100, 'Return Dairy'); INSERT INTO TransactionSupplyOrder (iTransaction_num, EntityID, sVendor_cd, iEntry_dt, iApply_dt, sStatus) VALUES (29101, 29101, '29100', '2026-12-10', '2026-12-11 09:00', 'Received');" &
+            "INSERT INTO TransactionSupplyOrderDetail (iTransaction_num, ItemID, fOrdered_qty, fShipped_qty, fReturned_qty, mUnitPrice_amt) VALUES (29101, 29102, 10, 10, 0, 2)")
+        Dim line As Long = CLng(Sql("SELECT TransactionSupplyOrderDetailID FROM TransactionSupplyOrderDetail WHERE iTransaction_num = 29101"))
+        Sql($"DELETE FROM TransactionReceiveLog WHERE EntityID = 29101; INSERT INTO TransactionReceiveLog (TransactionSupplyOrderDetailID, EntityID, PurchaseAmt, ApplyDate) VALUES ({line}, 29101, 4, '2026-12-11 09:00'), ({line}, 29101, 6, '2026-12-12 09:00')")
+        Dim message As New MobileClientDeliveryReturnMessage(29101, New MobileDelivery With {.Id = 29101, .RequestUser = "mobile29101", .ApplyTime = #12/14/2026 10:00:00 AM#,
+            .Details = New List(Of MobileDeliveryDetail) From {New MobileDeliveryDetail With {.Id = line, .ReturnedQuantity = 5, .Price = 2}}})
+        QueueMessageJobTests.Drain(MxQueueType.MobileClient, message.QueueNumber)
+        message.Compress()
+        Assert.True(message.Send())
+        Assert.Equal(ActionResult.Completed, QueueMessageJobTests.Process(MxQueueType.MobileClient, message.QueueNumber))
+        Assert.Equal(5.0, CDbl(Sql($"SELECT fReturned_qty FROM TransactionSupplyOrderDetail WHERE TransactionSupplyOrderDetailID = {line}")))
+        Assert.Equal("11 -4,12 -1", Sql("SELECT GROUP_CONCAT(CONCAT(DAY(TransactionTime), ' ', ROUND(Quantity)) ORDER BY TransactionTime) FROM InventoryTransaction WHERE EntityID = 29101"))
+    End Sub
+
 End Class
