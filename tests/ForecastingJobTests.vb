@@ -20,6 +20,47 @@ Public Class ForecastingJobTests
     End Sub
 
     <Fact>
+    Public Sub StoresFirstBudgetReadOfAYearCreatesItsDaysWhoseChangeMakesThePeriodsBudget()
+        Sql("DELETE FROM PeriodDetail WHERE sFiscalyear = '2094'; INSERT INTO PeriodDetail (sFiscalyear, PeriodNo, iPeriodBegin_dt, iPeriodEnd_dt) VALUES ('2094', 1, '2094-01-01', '2094-01-07 23:59:59'), ('2094', 2, '2094-01-08', '2094-01-14 23:59:59');
+             DELETE FROM TransactionBudgetDetail WHERE EntityID = 34100; DELETE FROM TransactionBudget WHERE EntityID = 34100; REPLACE INTO Entity (EntityID, EntityTypeID, OwnerEntityID) VALUES (34100, 3, 34101)")
+        Dim days = TransactionBudgetDetailService.GetByStartDateEndDateInsertIfNotExist(34100, "2094", #1/8/2094#, #1/9/2094#)
+        Assert.Equal({#1/8/2094#, #1/9/2094#}, days.Select(Function(d) d.BudgetDate))
+        Assert.Equal(14, TransactionBudgetDetailService.ExistsForYear(34100, "2094", "Sales").Count)
+        days(1).Budget = 70D
+        days(1).Comment = "Fair"
+        Assert.Equal(1, TransactionBudgetDetailService.UpdateWithComment(days(1)))
+        TransactionBudgetService.UpdateFromBudgetDetail(34100, #1/8/2094#, #1/9/2094#)
+        Assert.Equal("2 70.0000", Sql("SELECT CONCAT(PeriodNo, ' ', Budget) FROM TransactionBudget WHERE EntityID = 34100 AND FiscalYear = '2094'"))
+    End Sub
+
+    <Fact>
+    Public Sub AnnualSalesItemBudgetIsSharedByQuantityThenAdjustedAndReadForADay()
+        Sql("DELETE FROM PeriodDetail WHERE sFiscalyear = '2094'; INSERT INTO PeriodDetail (sFiscalyear, PeriodNo, iPeriodBegin_dt, iPeriodEnd_dt) VALUES ('2094', 1, '2094-01-01', '2094-01-07 23:59:59'), ('2094', 2, '2094-01-08', '2094-01-14 23:59:59');
+             DELETE FROM SalesItemBudget WHERE EntityID = 34110; DELETE FROM SalesItem WHERE SalesItemID IN (340110, 340111);
+             INSERT INTO SalesItem (SalesItemID, ItemCode, Description, GroupID) VALUES (340110, 'SI340110', 'Pie', 340112), (340111, 'SI340111', 'Pasty', 340112);
+             INSERT INTO SalesItemBudget (EntityID, `Date`, SalesItemID, BudgetAmount, BudgetQuantity) VALUES (34110, '2094-01-03', 340110, 0, 3), (34110, '2094-01-03', 340111, 0, 1), (34110, '2093-01-04', 340110, 50, 0)")
+        SalesItemBudgetService.UpdateWithAlgorithm(34110, 340112, "2094", "SetAnnualBudget", "Quantity", 0, 400D, #1/1/2094#, #1/14/2094#, False)
+        SalesItemBudgetService.UpdateWithAlgorithm(34110, 340112, "2094", "AdjustCurrentBudget", "", 10, 0D, #1/1/2094#, #1/14/2094#, False)
+        Assert.Equal({"340110 330"}, SalesItemBudgetService.GetSalesItemBudgetByEntityDateSalesItemGroup(34110, #1/3/2094#, #1/4/2093#, 340112, "Pi").Select(Function(b) $"{b.SalesItemID} {b.BudgetAmount:0}"))
+        Assert.Equal(440D, SalesItemBudgetService.GetTotalSalesItemBudgetByEntityDateSalesItemGroup(34110, #1/3/2094#, #1/4/2093#, 340112, "").BudgetAmount)
+    End Sub
+
+    <Fact>
+    Public Sub WeeksBudgetIsSetAnotherWeekTakesLastYearsSalesAndBothAreReadByWeek()
+        Sql("DELETE FROM PeriodDetail WHERE sFiscalyear IN ('2093', '2094'); INSERT INTO PeriodDetail (sFiscalyear, PeriodNo, iPeriodBegin_dt, iPeriodEnd_dt) VALUES
+             ('2094', 1, '2094-01-01', '2094-01-07 23:59:59'), ('2094', 2, '2094-01-08', '2094-01-14 23:59:59'), ('2093', 1, '2093-01-02', '2093-01-08 23:59:59'), ('2093', 2, '2093-01-09', '2093-01-15 23:59:59');
+             DELETE FROM TransactionBudgetDetail WHERE EntityID = 34220")
+        TransactionBudgetDetailService.Insert(34220, 3, 34221, "2093", "Sales")
+        TransactionBudgetDetailService.Insert(34220, 3, 34221, "2094", "Sales")
+        Sql("UPDATE TransactionBudgetDetail SET Actual = 10 WHERE EntityID = 34220 AND FiscalYear = 2093")
+        Assert.Equal(7, TransactionBudgetDetailService.UpdateForWeekWithAlgorithm(34220, 1, "2094", "SetWeeklyBudget", "", 700D))
+        Assert.Equal(7, TransactionBudgetDetailService.UpdateWithAlgorithm(34220, "2094", "2093", "LastYearSalesAdjustedPercentage", "", 50D, 0D, 2, 2, False))
+        Assert.Equal({"1 700 70", "2 105 70"}, TransactionBudgetDetailService.GetWeeklyInfo(34220, "2094", "2093").Select(Function(w) $"{w.PeriodNo} {w.Budget:0} {w.Sales_Prev1:0}"))
+        Dim day = TransactionBudgetService.TransactionBudgetDetailByDate(34220, #1/9/2094#)
+        Assert.Equal("15 10", $"{day.Budget:0} {day.Sales_Prev1:0}")
+    End Sub
+
+    <Fact>
     Public Sub DayBudgetIsSavedThenReplacedThroughTheService()
         Sql("DELETE FROM TransactionBudgetDetail WHERE EntityID = 20032")
         Dim service = IoC.Resolve(Of ITransactionBudgetDetailService)()

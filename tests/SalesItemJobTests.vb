@@ -92,6 +92,24 @@ Public Class SalesItemJobTests
     End Sub
 
     <Fact>
+    Public Sub StoresSalesItemsAreSearchedPricedForThePosAndCopiedToAnotherStore()
+        Sql("REPLACE INTO Entity (EntityID) VALUES (34060), (34061); DELETE FROM EntitySalesItem WHERE EntityID IN (34060, 34061); DELETE FROM EntitySalesItemTaxCode WHERE EntityID = 34060;
+             DELETE FROM SalesItem WHERE SalesItemID BETWEEN 340060 AND 340062; DELETE FROM TaxCode WHERE TaxCodeID = 340063;
+             INSERT INTO SalesItem (SalesItemID, ItemCode, Description, `Type`, GroupID) VALUES (340060, 'Q340060', 'Flat white', 'Standard', 340064), (340061, 'Q340061', 'Flat bread', 'Combo', 340064), (340062, 'Q340062', 'Flan', 'Standard', 340065);
+             INSERT INTO EntitySalesItem (EntityID, SalesItemID, SalesUnitPrice, InUse) VALUES (34060, 340060, 4, TRUE), (34060, 340061, 6, FALSE), (34060, 340062, 5, TRUE);
+             INSERT INTO TaxCode (TaxCodeID, Tax) VALUES (340063, 0.1); INSERT INTO EntitySalesItemTaxCode (EntityID, SalesItemID, TaxCodeID) VALUES (34060, 340060, 340063)")
+        Assert.Equal({340061L, 340060L}, EntitySalesItemService.ListByEntityIDBySearchTopNumber(34060, 0, 0, "Flat", 2).Select(Function(i) i.SalesItemID))
+        Assert.Equal({340060L}, EntitySalesItemService.ListByEntityIDBySearchTopNumber(34060, 1, 0, "Flat", 2).Select(Function(i) i.SalesItemID))
+        Assert.Equal({"Q340061"}, EntitySalesItemService.ListByGroupSearchType(34060, 340064, "Q34006", "Combo").Tables(0).Rows.Cast(Of DataRow).Select(Function(r) r("ItemCode")))
+        Assert.True(EntitySalesItemService.UpdateSalesUnitPrice(34060, 340060, 4.2D))
+        Dim pos = EntitySalesItemService.GetByEntityIdSalesItemIdForPOS(34060, 340060)
+        Assert.Equal("4.2 0.1", $"{pos.SalesUnitPrice:0.0#} {pos.GST:0.0#}")
+        EntitySalesItemService.SetEntitySalesItemDefault(34060, "34061")
+        EntitySalesItemService.SetEntitySalesItemTaxCodeDefault(34060, "34061")
+        Assert.Equal("3 1", Sql("SELECT CONCAT(COUNT(*), ' ', (SELECT COUNT(*) FROM EntitySalesItemTaxCode WHERE EntityID = 34061)) FROM EntitySalesItem WHERE EntityID = 34061"))
+    End Sub
+
+    <Fact>
     Public Sub SalesItemIsReadWithItsPollingInfo()
         Sql("DELETE FROM SalesItem WHERE SalesItemID = 200070; INSERT INTO SalesItem (SalesItemID, ItemCode, Description, SalesUnit, SalesUnitAmount, InventoryLinkID) VALUES (200070, 'SI200070', 'Cola', 'can', 0.33, 200071)")
         Dim service As New SalesItemServiceWrapper(Nothing)
@@ -99,6 +117,20 @@ Public Class SalesItemJobTests
         Dim info = service.GetPollingInfo(200070)
         Assert.Equal("Cola can 0.33 200071", $"{info.Description} {info.SalesUnit} {info.SalesUnitAmount:0.##} {info.InventoryLinkID}")
         Assert.Null(service.GetPollingInfo(209999))
+    End Sub
+
+    <Fact>
+    Public Sub LinkedSalesItemsComponentsAreTheItemsOfItsBom()
+        Sql("DELETE FROM ItemBOM WHERE BOMID = 340000; DELETE FROM SalesItem WHERE SalesItemID IN (340001, 340002);
+             INSERT INTO SalesItem (SalesItemID, ItemCode, Description, SalesUnit, SalesUnitAmount, InventoryLinkID) VALUES (340001, 'SI340001', 'Club', 'EA', 1, 340000), (340002, 'SI340002', 'Tea', 'EA', 1, NULL);
+             REPLACE INTO Item (ItemID, ItemType, InventoryUnit, BOMQty, InventoryUpdateMethod) VALUES (340000, 'BOM', 'EA', 1, 'Sales'), (340003, 'Regular', 'KG', NULL, NULL), (340004, 'Regular', 'EA', NULL, NULL);
+             INSERT INTO ItemBOM (BOMID, ItemID, InventoryUnit, InventoryUnitAmount) VALUES (340000, 340003, 'KG', 0.25), (340000, 340004, 'EA', 2);
+             REPLACE INTO EntityItem (EntityID, ItemID, InventoryUnit, InventoryUnitCost, YieldCorrectionFactor) VALUES (34000, 340003, 'KG', 8, 1), (34000, 340004, 'EA', 0.5, 1)")
+        Dim service = Global.Brinofen.Common.IoC.Resolve(Of Global.Brinofen.Services.Interfaces.ISalesItemsService)()
+        Dim week As New Global.Brinofen.BusinessObjects.MxPeriod With {.FiscalYear = "2026", .PeriodNo = 51, .StartDate = #12/14/2026#, .EndDate = #12/20/2026#}
+        Dim components = service.GetSalesItemComponentList(34000, 340001, Global.Brinofen.BusinessObjects.MxEnums.PosServiceType.All, #12/14/2026 12:00:00 PM#, week, False)
+        Assert.Equal("340003:0.25 KG,340004:2 EA", String.Join(",", components.Select(Function(c) $"{c.ItemID}:{c.InventoryUnitAmount} {c.InventoryUnit}")))
+        Assert.Null(service.GetSalesItemComponentList(34000, 340002, Global.Brinofen.BusinessObjects.MxEnums.PosServiceType.All, #12/14/2026 12:00:00 PM#, week, False))
     End Sub
 
     <Fact>
@@ -112,6 +144,16 @@ Public Class SalesItemJobTests
         Assert.Equal(1, CategoryService.InsertSalesItemDept("SD200202", "Bakery"))
         Assert.Equal("Bakery", Sql("SELECT Description FROM SalesItemDept WHERE SalesItemDept = 'SD200202'"))
         Assert.True(CategoryService.CheckSalesItemDeptExists("SD200202"))
+    End Sub
+
+    <Fact>
+    Public Sub ItemSalesCategoryIsPutUnderAKpiCategoryAndListedWithItUnderItsDepartment()
+        Sql("DELETE FROM ItemSalesCategory WHERE ItemSalesCategoryID = 340071; DELETE FROM KPICategory WHERE KPICategoryID = 340070;
+             INSERT INTO KPICategory (KPICategoryID, KPICategory) VALUES (340070, 'Beverages 340070');
+             INSERT INTO ItemSalesCategory (ItemSalesCategoryID, ItemSalesCategory, SalesItemDeptID) VALUES (340071, 'ISC340071', 340072)")
+        Assert.Equal(1, CategoryService.UpdateAllItemSalesCategory(340071, "P71", "ISC340071", "Juices", 1, 340070, 340072))
+        Assert.Equal("Juices Beverages 340070", CategoryService.GetListByDeptWithKPI(340072).Tables(0).Rows.Cast(Of DataRow).Select(Function(r) $"{r("Description")} {r("KPICategory")}").Single())
+        Assert.Equal(340071L, ItemSalesCategoryService.GetItemSalesCategoryByItemSalesCategory("ISC340071").ItemSalesCategoryID)
     End Sub
 
     <Fact>
@@ -138,6 +180,86 @@ Public Class SalesItemJobTests
             Assert.True(ComboRecognitionService.InsertComboRecognition(New Global.Brinofen.BusinessObjects.ComboRecognition With {.ComboMappingID = replaceId, .ComboPartPLU = plu, .ComboPartDescription = plu, .Quantity = 1}) > 0)
         Next
         Assert.Equal({"P200413"}, ComboRecognitionService.GetMatchedComboItems(replaceId, "P200499,P200413").Select(Function(c) c.ComboPartPLU))
+    End Sub
+
+    <Fact>
+    Public Sub ComboLinesAreChangedCopiedAndCostedAndDeleted()
+        Sql("DELETE FROM SalesItemCombo WHERE ComboItemID IN (340020, 340021); DELETE FROM SalesItem WHERE SalesItemID BETWEEN 340020 AND 340023; DELETE FROM EntityZone WHERE EntityID = 34020;
+             INSERT INTO SalesItem (SalesItemID, ItemCode, Description, SalesUnitCost) VALUES (340020, 'SI340020', 'Meal', 0), (340021, 'SI340021', 'Meal copy', 0), (340022, 'SI340022', 'Burger', 2), (340023, 'SI340023', 'Fries', 0.5);
+             INSERT INTO EntityZone (EntityID, ZoneID) VALUES (34020, 34021)")
+        Dim allZones = Integer.MinValue
+        SalesItemComboService.ComboInsert(340020, 340022, 1, allZones, 9)
+        SalesItemComboService.ComboInsert(340020, 340023, 1, 34022, 9)
+        Assert.Equal(1, SalesItemComboService.ComboUpdateByComboItemIDAndSalesItemID(340020, 340023, 2, 34021, 9, 9, 34022))
+        Assert.Equal(2, SalesItemComboService.CopyComboFromAnotherSalesItem(340020, 340021))
+        Assert.Equal({"Burger", "Fries"}, SalesItemComboService.ListZonesServiceTypes(340021, 34020, 3).Tables(0).Rows.Cast(Of DataRow).Select(Function(r) r("Description")))
+        SalesItemComboService.UpdateCostByComboID(340021)
+        Assert.Equal(2D, CDec(Sql("SELECT SalesUnitCost FROM SalesItem WHERE SalesItemID = 340021")))
+        Assert.Equal({340020L, 340021L}, SalesItemComboService.ListBySalesItemID(340023).Tables(0).Rows.Cast(Of DataRow).Select(Function(r) CLng(r("ComboItemID"))))
+        Assert.Equal(2.0, CDbl(SalesItemComboService.SelectByComboItemIDAndSalesItemID(340021, 340023, 9, 34021).Tables(0).Rows(0)("SalesUnitAmount")))
+        Assert.Equal(1, SalesItemComboService.ComboDeleteByComboItemIDAndSalesItemID(340021, 340023, 9, 34021))
+        Assert.Equal(2, SalesItemComboService.ComboDeleteAllForSalesItem(340020))
+        Assert.Equal(1L, Sql("SELECT COUNT(*) FROM SalesItemCombo WHERE ComboItemID IN (340020, 340021)"))
+    End Sub
+
+    <Fact>
+    Public Sub ReplaceItemsAreCopiedToAnotherTranslationAndRecognisedOnlyWhenAllTheirPartsAreSold()
+        Sql("DELETE c FROM ComboRecognition c JOIN ComboReplaceItem r ON r.ComboReplaceItemID = c.ComboMappingID WHERE r.PolledDataTranslationID IN (340030, 340032);
+             DELETE FROM ComboReplaceItem WHERE PolledDataTranslationID IN (340030, 340032);
+             REPLACE INTO PolledDataTranslation (PolledDataTranslationID, SalesItemID, PosConfigID) VALUES (340030, 340031, 34030), (340032, 340033, 34031)")
+        Dim replaceId = ComboReplaceItemService.InsertComboReplaceItem(New Global.Brinofen.BusinessObjects.ComboReplaceItem With {.PLUToReplace = "P340030", .Description = "Meal 340030", .PolledDataTranslationID = 340030})
+        For Each plu In {"P340034", "P340035"}
+            ComboRecognitionService.InsertComboRecognition(New Global.Brinofen.BusinessObjects.ComboRecognition With {.ComboMappingID = replaceId, .ComboPartPLU = plu, .ComboPartDescription = plu, .Quantity = 1})
+        Next
+        Assert.Equal(2, ComboRecognitionService.GetComboTree(340031, 34030).Tables(0).Rows.Count)
+        ComboReplaceItemService.CopyFromExisting(340031, 34030, 340032)
+        Assert.Equal({"P340030"}, ComboReplaceItemService.ListBySalesItemPosConfig(340033, 34031).Select(Function(r) r.PLUToReplace))
+        Assert.Equal({340032L}, ComboReplaceItemService.GetCombo("P340099,P340035,P340034", 34031).Select(Function(r) r.PolledDataTranslationID))
+        Assert.Empty(ComboReplaceItemService.GetCombo("P340034", 34031))
+        Assert.Equal(3, ComboReplaceItemService.DeleteByPolledDatatranslation(340032))
+        Assert.Empty(ComboReplaceItemService.ListBySalesItemPosConfig(340033, 34031))
+    End Sub
+
+    <Fact>
+    Public Sub AddInItemIsListedUnderItsTranslationUntilDeleted()
+        Sql("DELETE FROM ComboAddInItem WHERE PolledDataTranslationID = 340040")
+        Assert.Equal(1, ComboAddInItemService.InsertAddInItem(New Global.Brinofen.BusinessObjects.ComboAddInItem With {.AddInItemPLU = "P340041", .Description = "Extra cheese", .PolledDataTranslationID = 340040}))
+        Dim added = ComboAddInItemService.GetByPolledDataTranslation(340040).Single()
+        Assert.Equal("P340041 Extra cheese", $"{added.AddInItemPLU} {added.Description}")
+        Assert.Equal(1, ComboAddInItemService.DeleteByComboAddInItemID(added.ComboAddInItemID))
+        Assert.Empty(ComboAddInItemService.GetByPolledDataTranslation(340040))
+    End Sub
+
+    <Fact>
+    Public Sub RecipeLineIsMovedToAZoneCostedAtItsItemsCostAndAppliesOnlyWhereTheStoreHasTheZone()
+        Sql("DELETE FROM SalesItemRecipe WHERE SalesItemID = 340080; DELETE FROM SalesItem WHERE SalesItemID = 340080; DELETE FROM EntityZone WHERE EntityID IN (34080, 34081);
+             INSERT INTO SalesItem (SalesItemID, ItemCode, Description) VALUES (340080, 'SI340080', 'Salad'); REPLACE INTO Item (ItemID, ItemCode, Description, InventoryUnit, InventoryUnitCost) VALUES (340081, 'I340081', 'Lettuce', 'KG', 4);
+             INSERT INTO EntityZone (EntityID, ZoneID) VALUES (34080, 34082)")
+        SalesItemRecipeService.RecipeInsert(340080, "Item", 340081, "Lettuce")
+        Assert.True(SalesItemRecipeService.CheckExists(340080, "Item", 340081, 0, 0))
+        Assert.Equal(1, SalesItemRecipeService.RecipeUpdateBySalesItemIDAndItemID(340080, "Item", 340081, 1, "KG", 0.25, "Veg", 0, 0, 34082, 3, 0, 0))
+        Assert.False(SalesItemRecipeService.CheckExists(340080, "Item", 340081, 0, 0))
+        Assert.Equal(1, SalesItemRecipeService.UpdateItemCost(340080, 340081, 3))
+        Assert.Equal(1.0, CDbl(SalesItemRecipeService.ListBySalesItemIDAndItemID("Item", 340080, 340081, 3, 34082).Tables(0).Rows(0)("SalesUnitCost")))
+        Assert.Single(SalesItemRecipeService.ListZonesServiceTypes_Reader(340080, 34080, 3))
+        Assert.Empty(SalesItemRecipeService.ListZonesServiceTypes_Reader(340080, 34081, 3))
+        Assert.Equal({"Salad"}, ManageRecipesServices.SalesItem_SelectByInventoryItem(34080, 340081).Tables(0).Rows.Cast(Of DataRow).Select(Function(r) r("Description")))
+        Assert.Equal(1, SalesItemRecipeService.RecipeDeleteBySalesItemIDAndItemID("Item", 340080, 340081, 3, 34082))
+    End Sub
+
+    <Fact>
+    Public Sub RecipeTreeCostsItsBomPerYieldAndTheRecipeIsInTheRecipesXml()
+        Sql("DELETE FROM SalesItemRecipe WHERE SalesItemID = 340230; DELETE FROM SalesItem WHERE SalesItemID = 340230; DELETE FROM ItemBOM WHERE BOMID = 340232;
+             INSERT INTO SalesItem (SalesItemID, ItemCode, Description, SalesUnitPrice) VALUES (340230, 'SI340230', 'Burger meal', 12);
+             REPLACE INTO Item (ItemID, ItemCode, Description, ItemType, InventoryUnit, InventoryUnitCost, BOMQty) VALUES (340231, 'I340231', 'Bun', 'Regular', 'EA', 0.5, NULL), (340232, 'I340232', 'Patty mix', 'BOM', 'EA', 0, 2), (340233, 'I340233', 'Mince', 'Regular', 'EA', 8, NULL);
+             INSERT INTO ItemBOM (BOMID, ItemID, InventoryUnit, InventoryUnitAmount) VALUES (340232, 340233, 'EA', 1);
+             INSERT INTO SalesItemRecipe (SalesItemID, `Type`, TypeID, TypeDescription, SalesUnit, SalesUnitAmount, ZoneID, ServiceTypeID) VALUES (340230, 'Item', 340231, 'Bun', 'EA', 1, -2147483648, 9), (340230, 'Item', 340232, 'Patty mix', 'EA', 1, -2147483648, 9)")
+        Assert.Equal({"Patty mix", "Mince"}, SalesItemRecipeService.BOMTreeViewList(340232, Integer.MinValue, 9).Select(Function(b) b.ItemDesc))
+        Dim tree = SalesItemRecipeService.RecipeTree(340230, 0, Integer.MinValue, 9).Tables(0)
+        Assert.Equal(4.5, CDbl(tree.Rows(0)("Cost")), 4)
+        Assert.Contains("Mince", tree.Rows.Cast(Of DataRow).Select(Function(r) CStr(r("ItemDesc"))))
+        Dim recipe = System.Xml.Linq.XDocument.Parse(SalesItemRecipeService.GetAllRecipesXML()).Root.Elements("Recipe").Single(Function(e) e.@SalesItemID = "340230")
+        Assert.Equal({"Bun", "Patty mix"}, recipe.Elements("Line").Select(Function(e) e.@Description))
     End Sub
 
     <Fact>

@@ -1,0 +1,17 @@
+CREATE PROCEDURE qryMMSAccountExport_CompanyTransfer(IN exportEntityID BIGINT, IN accSystemID BIGINT, IN startDate DATETIME, IN endDate DATETIME, IN entityID BIGINT)
+SELECT t.ReceiveDate AS receiveDate, (SELECT COALESCE(SUM(d.TransferCost), 0) FROM TransactionTransferDetail d WHERE d.TransactionTransferID = t.TransactionTransferID) AS TransferCost,
+       f.eCompanyNumber AS from_eCompanyNumber, f.eCountryCode AS from_eCountryCode, f.eBrandID AS from_eBrandID, f.eCostCenter AS from_eCostCenter, a.glCompanyTransferAccountNumber AS from_glCompanyTransferAccountNumber,
+       o.eCompanyNumber AS To_eCompanyNumber, o.eCountryCode AS To_eCountryCode, o.eBrandID AS To_eBrandID, o.eCostCenter AS To_eCostCenter, a.glCompanyTransferAccountNumber AS To_glCompanyTransferAccountNumber
+FROM TransactionTransfer t
+JOIN (SELECT x.EntityID, MAX(CASE WHEN k.AccountClass = 'Company' THEN x.AccountCode END) AS eCompanyNumber, MAX(CASE WHEN k.AccountClass = 'Country' THEN x.AccountCode END) AS eCountryCode, MAX(CASE WHEN k.AccountClass = 'Brand' THEN x.AccountCode END) AS eBrandID, MAX(CASE WHEN k.AccountClass = 'CostCentre' THEN x.AccountCode END) AS eCostCenter
+      FROM ExportEntityAccSystemAccountClass x JOIN AccountClass k ON k.AccountClassID = x.AccountClassID
+      WHERE x.ExportEntityID = exportEntityID AND x.AccSystemID = accSystemID GROUP BY x.EntityID) f ON f.EntityID = t.FromEntityID
+JOIN (SELECT x.EntityID, MAX(CASE WHEN k.AccountClass = 'Company' THEN x.AccountCode END) AS eCompanyNumber, MAX(CASE WHEN k.AccountClass = 'Country' THEN x.AccountCode END) AS eCountryCode, MAX(CASE WHEN k.AccountClass = 'Brand' THEN x.AccountCode END) AS eBrandID, MAX(CASE WHEN k.AccountClass = 'CostCentre' THEN x.AccountCode END) AS eCostCenter
+      FROM ExportEntityAccSystemAccountClass x JOIN AccountClass k ON k.AccountClassID = x.AccountClassID
+      WHERE x.ExportEntityID = exportEntityID AND x.AccSystemID = accSystemID GROUP BY x.EntityID) o ON o.EntityID = t.ToEntityID
+CROSS JOIN (SELECT MAX(CASE WHEN m.AccountMapping = 'CompanyTransfer' THEN a.AccountNumber END) AS glCompanyTransferAccountNumber
+      FROM EntityAccSystemAccountMapping a JOIN AccountMapping m ON m.AccountMappingID = a.AccountMappingID
+      WHERE a.ExportEntityID = exportEntityID AND a.AccSystemID = accSystemID) a
+WHERE t.Status = 2 AND COALESCE(f.eCompanyNumber, '') = COALESCE(o.eCompanyNumber, '') AND t.ReceiveDate >= startDate AND t.ReceiveDate < DATE_ADD(DATE(endDate), INTERVAL 1 DAY)
+  AND (entityID = 0 OR entityID IN (t.FromEntityID, t.ToEntityID))
+ORDER BY t.ReceiveDate, t.TransactionTransferID;
