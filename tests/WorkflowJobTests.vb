@@ -1,8 +1,10 @@
 Imports System.Messaging
 Imports Brinofen.BusinessObjects
+Imports Brinofen.BusinessObjects.BaseSystem.Rules
 Imports Brinofen.BusinessObjects.Enums
 Imports Brinofen.BusinessObjects.Mobile
 Imports Brinofen.Common
+Imports Brinofen.Inventory.BusinessObjects
 Imports Brinofen.MessageQueuing
 Imports Brinofen.MessageQueuing.Interfaces
 Imports Brinofen.MessageQueuing.Queues
@@ -269,6 +271,102 @@ Public Class WorkflowJobTests
     <Fact>
     Public Sub LabourMessageForAStoreAlreadyProcessingDoesNothing()
         Assert.Equal("1 ", ProcessLabourMessage(1))
+    End Sub
+
+    ''' <summary>Sends the inventory message on the IV_Sale queue as its caller does, takes it off as the task server does and runs it; the balances of store 29060 after.</summary>
+    Private Shared Function AdjustInventory(ByVal message As InventoryMessageBase) As String
+        Sql("DELETE FROM InventoryTransaction WHERE EntityID = 29060; DELETE FROM DailyStockBalance WHERE EntityID = 29060; DELETE FROM EntityItemDailyStockBalance WHERE EntityID = 29060;" &
+            "INSERT INTO InventoryTransaction (EntityID, ItemID, TransactionTime, TransactionType, Quantity) VALUES (29060, 29060, '2026-12-13 08:00', 'Purchase', 10), " &
+            "(29060, 29060, '2026-12-14 09:00', 'Sale', -3), (29060, 29061, '2026-12-14 09:30', 'Purchase', 4);" &
+            "INSERT INTO DailyStockBalance (EntityID, ItemID, BusinessDay, ClosingQty) VALUES (29060, 29060, '2026-12-14', 0), (29060, 29060, '2026-12-15', 0)")
+        QueueMessageJobTests.Drain(MxQueueType.IV_Sale, message.QueueNumber)
+        Assert.True(message.Send())
+        Assert.Equal(ActionResult.Succeeded, QueueMessageJobTests.Process(MxQueueType.IV_Sale, message.QueueNumber, New XmlMessageFormatter(New Type() {message.GetType()})))
+        Return CStr(Sql("SELECT GROUP_CONCAT(CONCAT(ItemID, ' ', DAY(BusinessDay), ':', ClosingQty) ORDER BY ItemID, BusinessDay) FROM DailyStockBalance WHERE EntityID = 29060"))
+    End Function
+
+    <Fact>
+    Public Sub InventoryAdjustMessageRecalculatesTheItemsBalancesFromItsDay()
+        Assert.Equal("29060 14:7,29060 15:7", AdjustInventory(New InventoryAdjustMessage(29060, 29060, #12/14/2026 10:00:00 AM#, InventoryAdjustType.EndOfDay, False)))
+    End Sub
+
+    <Fact>
+    Public Sub InventoryDailyAdjustMessageStoresTheDaysBalanceOfEveryItem()
+        Assert.Equal("29060 14:7,29060 15:0,29061 14:4", AdjustInventory(New InventoryDailyAdjustMessage(29060, #12/14/2026#, InventoryAdjustType.EndOfDay, False)))
+    End Sub
+
+    <Fact>
+    Public Sub InventoryEntityDailyAdjustMessageStoresTheDaysBalanceOfOneItem()
+        Assert.Equal("29060 13:10,29060 14:0,29060 15:0", AdjustInventory(New InventoryEntityDailyAdjustMessage(29060, 29060, #12/13/2026#, InventoryAdjustType.EndOfDay, False)))
+    End Sub
+
+    <Fact>
+    Public Sub BusinessDayChangedMovesTheDaysStockMovementsInsideItsHoursAndRebalancesTheDay()
+        Sql("DELETE FROM MXDay WHERE EntityID = 29070; INSERT INTO MXDay (EntityID, DayOpen, DayClose, CalendarDay) VALUES (29070, '2026-12-14 06:00', '2026-12-15 02:00', '2026-12-14');" &
+            "DELETE FROM InventoryTransaction WHERE EntityID = 29070; DELETE FROM DailyStockBalance WHERE EntityID = 29070; DELETE FROM EntityItemDailyStockBalance WHERE EntityID = 29070;" &
+            "INSERT INTO InventoryTransaction (EntityID, ItemID, TransactionTime, StartDate, EndDate, TransactionType, Quantity) VALUES " &
+            "(29070, 29070, '2026-12-14 05:30', '2026-12-14 05:00', '2026-12-15 01:00', 'Purchase', 5), (29070, 29070, '2026-12-14 12:00', '2026-12-14 05:00', '2026-12-15 01:00', 'Sale', -2)")
+        Dim message As New BusinessDayChangedMessage(29070, #12/14/2026#)
+        QueueMessageJobTests.Drain(MxQueueType.BusinessDayChanged, message.QueueNumber)
+        Assert.True(message.Send())
+        Assert.Equal(ActionResult.Success, QueueMessageJobTests.Process(MxQueueType.BusinessDayChanged, message.QueueNumber))
+        Assert.Equal("06:00 06:00 02:00,12:00 06:00 02:00", Sql("SELECT GROUP_CONCAT(CONCAT_WS(' ', TIME_FORMAT(TransactionTime, '%H:%i'), TIME_FORMAT(StartDate, '%H:%i'), TIME_FORMAT(EndDate, '%H:%i')) ORDER BY TransactionTime) FROM InventoryTransaction WHERE EntityID = 29070"))
+        Assert.Equal(3.0, CDbl(Sql("SELECT ClosingQty FROM DailyStockBalance WHERE EntityID = 29070 AND ItemID = 29070 AND BusinessDay = '2026-12-14'")))
+    End Sub
+
+    <Fact>
+    Public Sub SafetyStockOfAnAutoCalculatedItemTakesTheRuleOfItsUsage()
+        Sql("REPLACE INTO Entity (EntityID, Entity, StoreNumber) VALUES (29080, 'Safety Store', 'WF29080'); DELETE FROM Item WHERE ItemID = 29080; INSERT INTO Item (ItemID, InventoryUnit, PurchaseUnit) VALUES (29080, 'Each', 'Each');" &
+            "DELETE FROM EntityItem WHERE EntityID = 29080; INSERT INTO EntityItem (EntityID, ItemID, DisplayUnit, SafetyStockAutoCalc, UPTQty, SafetyStockNumber, SafetyStockUnit) VALUES (29080, 29080, 'Each', 1, 12, 0, 0)")
+        IoC.Resolve(Of IRuleService)().Save(New LabourRulesetBase With {.RuleModule = RuleModule.ItemSafetyStock, .EntityID = 29080, .RuleGroups = New RuleGroupCollection From {
+            New SafetyStockRuleGroup With {.Name = "SafetyStockRule", .SafetyStockRules = New SafetyStockRuleList From {
+                New SafetyStockRule With {.UPTConditionValue = Conditions.GreaterThan, .UPTQuantity = 10, .SafetyStockNumber = 4},
+                New SafetyStockRule With {.UPTConditionValue = Conditions.GreaterThan, .UPTQuantity = 20, .SafetyStockNumber = 9}}}}})
+        SafetyStockService.UpdateSafetyStockFromUPTForAllEntities()
+        Assert.Equal(4.0, CDbl(Sql("SELECT SafetyStockNumber FROM EntityItem WHERE EntityID = 29080 AND ItemID = 29080")))
+    End Sub
+
+    <Fact>
+    Public Sub BatchOfLoyaltyCardsIsActivatedForTheStoreFromItsQueuedMessage()
+        Sql("REPLACE INTO RewardsCustomerCards (CardNumber) VALUES ('WF29090'), ('WF29091'); DELETE FROM LoyaltyBatchActivationCard WHERE LoyaltyBatchActivationID = 29090")
+        Dim message As New LoyaltyBatchActivationMessage(New LoyaltyBatchActivation With {.BatchID = 29090, .LoyaltyBatchActivationID = 29090, .ActivationDate = #12/14/2026#},
+            New LoyaltyBatchActivationCardsList From {New LoyaltyBatchActivationCards With {.CardNumber = "WF29090"}, New LoyaltyBatchActivationCards With {.CardNumber = "WF29091"}}, 29000, True)
+        QueueMessageJobTests.Drain(MxQueueType.Data, message.QueueNumber)
+        Assert.True(message.Send())
+        Assert.Equal(ActionResult.Success, QueueMessageJobTests.Process(MxQueueType.Data, message.QueueNumber))
+        Assert.Equal("WF29090 0 29000,WF29091 0 29000", Sql("SELECT GROUP_CONCAT(CONCAT_WS(' ', CardNumber, ActualStatus, EntityID) ORDER BY CardNumber) FROM RewardsCustomerCards WHERE CardNumber IN ('WF29090', 'WF29091')"))
+        Assert.Equal(2L, CLng(Sql("SELECT COUNT(*) FROM LoyaltyBatchActivationCard WHERE LoyaltyBatchActivationID = 29090")))
+    End Sub
+
+    <Fact>
+    Public Sub DeliveryReturnedWholeFromAMobileReturnsEachReceivedLineToTheVendor()
+        Sql("DELETE FROM TransactionSupplyOrderDetail WHERE iTransaction_num = 29100; DELETE FROM TransactionSupplyOrder WHERE iTransaction_num = 29100; DELETE FROM InventoryTransaction WHERE EntityID = 29100;" &
+            "REPLACE INTO Vendor (VendorID, VendorName) VALUES (29100, 'Return Dairy'); INSERT INTO TransactionSupplyOrder (iTransaction_num, EntityID, sVendor_cd, iEntry_dt, iApply_dt, sStatus) VALUES (29100, 29100, '29100', '2026-12-10', '2026-12-11 09:00', 'Invoiced');" &
+            "INSERT INTO TransactionSupplyOrderDetail (iTransaction_num, ItemID, fOrdered_qty, fShipped_qty, fReturned_qty, mUnitPrice_amt) VALUES (29100, 29100, 10, 10, 4, 2), (29100, 29101, 3, 3, 3, 5)")
+        Dim message As New MobileClientDeliveryReturnAllMessage(29100, New MobileDelivery With {.Id = 29100, .RequestUser = "mobile29100"})
+        QueueMessageJobTests.Drain(MxQueueType.MobileClient, message.QueueNumber)
+        message.Compress()
+        Assert.True(message.Send())
+        Assert.Equal(ActionResult.Completed, QueueMessageJobTests.Process(MxQueueType.MobileClient, message.QueueNumber))
+        Assert.Equal("29100 10,29101 3", Sql("SELECT GROUP_CONCAT(CONCAT(ItemID, ' ', ROUND(fReturned_qty)) ORDER BY ItemID) FROM TransactionSupplyOrderDetail WHERE iTransaction_num = 29100"))
+        Assert.Equal("29100 -6", Sql("SELECT GROUP_CONCAT(CONCAT(ItemID, ' ', ROUND(Quantity))) FROM InventoryTransaction WHERE EntityID = 29100"))
+    End Sub
+
+    <Fact>
+    Public Sub DeliveryLineReturnedFromAMobileIsTakenFromItsReceiptsInTurn()
+        Sql("DELETE FROM TransactionSupplyOrderDetail WHERE iTransaction_num = 29101; DELETE FROM TransactionSupplyOrder WHERE iTransaction_num = 29101; DELETE FROM InventoryTransaction WHERE EntityID = 29101;" &
+            "REPLACE INTO Vendor (VendorID, VendorName) VALUES (29100, 'Return Dairy'); INSERT INTO TransactionSupplyOrder (iTransaction_num, EntityID, sVendor_cd, iEntry_dt, iApply_dt, sStatus) VALUES (29101, 29101, '29100', '2026-12-10', '2026-12-11 09:00', 'Received');" &
+            "INSERT INTO TransactionSupplyOrderDetail (iTransaction_num, ItemID, fOrdered_qty, fShipped_qty, fReturned_qty, mUnitPrice_amt) VALUES (29101, 29102, 10, 10, 0, 2)")
+        Dim line As Long = CLng(Sql("SELECT TransactionSupplyOrderDetailID FROM TransactionSupplyOrderDetail WHERE iTransaction_num = 29101"))
+        Sql($"DELETE FROM TransactionReceiveLog WHERE EntityID = 29101; INSERT INTO TransactionReceiveLog (TransactionSupplyOrderDetailID, EntityID, PurchaseAmt, ApplyDate) VALUES ({line}, 29101, 4, '2026-12-11 09:00'), ({line}, 29101, 6, '2026-12-12 09:00')")
+        Dim message As New MobileClientDeliveryReturnMessage(29101, New MobileDelivery With {.Id = 29101, .RequestUser = "mobile29101", .ApplyTime = #12/14/2026 10:00:00 AM#,
+            .Details = New List(Of MobileDeliveryDetail) From {New MobileDeliveryDetail With {.Id = line, .ReturnedQuantity = 5, .Price = 2}}})
+        QueueMessageJobTests.Drain(MxQueueType.MobileClient, message.QueueNumber)
+        message.Compress()
+        Assert.True(message.Send())
+        Assert.Equal(ActionResult.Completed, QueueMessageJobTests.Process(MxQueueType.MobileClient, message.QueueNumber))
+        Assert.Equal(5.0, CDbl(Sql($"SELECT fReturned_qty FROM TransactionSupplyOrderDetail WHERE TransactionSupplyOrderDetailID = {line}")))
+        Assert.Equal("11 -4,12 -1", Sql("SELECT GROUP_CONCAT(CONCAT(DAY(TransactionTime), ' ', ROUND(Quantity)) ORDER BY TransactionTime) FROM InventoryTransaction WHERE EntityID = 29101"))
     End Sub
 
 End Class
