@@ -1,2 +1,2 @@
 CREATE PROCEDURE qryMMSXSLTTradingDayExportStatus_DeleteByEntityDay(IN entityID BIGINT, IN calendarDay DATETIME)
-DELETE FROM XSLTTradingDayExportStatus WHERE XSLTTradingDayExportStatus.EntityID = entityID AND CalendarDay = DATE(calendarDay);
+DELETE FROM XSLTTradingDayExportStatus WHERE XSLTTradingDayExportStatus.EntityID = entityID AND XSLTTradingDayExportStatus.CalendarDay = DATE(calendarDay);
