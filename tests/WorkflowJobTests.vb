@@ -322,6 +322,8 @@ Public Class WorkflowJobTests
             New SafetyStockRuleGroup With {.Name = "SafetyStockRule", .SafetyStockRules = New SafetyStockRuleList From {
                 New SafetyStockRule With {.UPTConditionValue = Conditions.GreaterThan, .UPTQuantity = 10, .SafetyStockNumber = 4},
                 New SafetyStockRule With {.UPTConditionValue = Conditions.GreaterThan, .UPTQuantity = 20, .SafetyStockNumber = 9}}}}})
+        ' every open store is gone over: one without a ruleset of its own takes the global one, which must stand
+        If IoC.Resolve(Of IRuleService)().LoadByEntityId(RuleModule.ItemSafetyStock, 0) Is Nothing Then IoC.Resolve(Of IRuleService)().Save(New LabourRulesetBase With {.RuleModule = RuleModule.ItemSafetyStock, .RuleGroups = New RuleGroupCollection})
         SafetyStockService.UpdateSafetyStockFromUPTForAllEntities()
         Assert.Equal(4.0, CDbl(Sql("SELECT SafetyStockNumber FROM EntityItem WHERE EntityID = 29080 AND ItemID = 29080")))
     End Sub
