@@ -185,4 +185,82 @@ Public Class ImportJobTests
         Assert.Equal("Dry", Sql("SELECT GROUP_CONCAT(Description) FROM ItemGroup WHERE ItemGroup = 'IG330310'"))
     End Sub
 
+    <Fact>
+    Public Sub AllocationFileAllocatesTheVendorItemToTheStore()
+        Sql("REPLACE INTO Entity (EntityID, StoreNumber) VALUES (33020, 'S33020'); REPLACE INTO Vendor (VendorID, VendorName) VALUES (330200, 'Dairy 330200'); DELETE FROM VendorItem WHERE VendorCode = 'VI330200'; INSERT INTO VendorItem (VendorID, ItemID, VendorCode) VALUES (330200, 330200, 'VI330200'); DELETE FROM Allocation WHERE EntityID = 33020")
+        RunTask3(ImportService.ImportType.AllocationImport, "StoreNumber,VendorItemCode,AllocationQuantity,AllocationFrequency,AllocationStart,AllocationEnd" & vbLf & "S33020,VI330200,12,7,2026-12-01,2026-12-31" & vbLf)
+        Assert.Equal("VI330200 12 7 2026-12-01 2026-12-31", Sql("SELECT GROUP_CONCAT(VendorItemCode, ' ', AllocationQuantity, ' ', AllocationFrequency, ' ', DATE_FORMAT(AllocationStart, '%Y-%m-%d'), ' ', DATE_FORMAT(AllocationEnd, '%Y-%m-%d')) FROM Allocation WHERE EntityID = 33020"))
+    End Sub
+
+    <Fact>
+    Public Sub AllocationOfAnUnknownVendorItemIsRefused()
+        Sql("REPLACE INTO Entity (EntityID, StoreNumber) VALUES (33021, 'S33021'); DELETE FROM VendorItem WHERE VendorCode = 'VI330219'; DELETE FROM Allocation WHERE EntityID = 33021")
+        Dim log = RunTask3(ImportService.ImportType.AllocationImport, "StoreNumber,VendorItemCode,AllocationQuantity,AllocationFrequency,AllocationStart,AllocationEnd" & vbLf & "S33021,VI330219,12,7,2026-12-01,2026-12-31" & vbLf)
+        Assert.Contains("VendorItemCode: VI330219 does not exist.", log)
+        Assert.Equal(0L, Sql("SELECT COUNT(*) FROM Allocation WHERE EntityID = 33021"))
+    End Sub
+
+    Private Shared Sub SeedVendorAndItem(ByVal id As Long)
+        Sql($"REPLACE INTO Vendor (VendorID, VendorCode, VendorName) VALUES ({id}, 'V-{id}', 'Mill {id}'); REPLACE INTO Item (ItemID, ItemCode, InventoryUnit) VALUES ({id}, '{id}', 'EA330'); " &
+            $"DELETE FROM UnitOfMeasure WHERE UomName = 'EA330'; INSERT INTO UnitOfMeasure (UomName) VALUES ('EA330'); DELETE FROM VendorEntityItem WHERE VendorID = {id}; DELETE FROM VendorItem WHERE VendorID = {id}")
+    End Sub
+
+    <Fact>
+    Public Sub VendorItemWithAnUnknownPurchaseUnitIsRefused()
+        SeedVendorAndItem(330221)
+        Dim log = RunTask3(ImportService.ImportType.VendorItem, "VendorCode,ItemCode,VendorItemCode,VendorDescription,PurchaseUnit,VendorPrice" & vbLf & "V-330221,330221,VI330221,Flour,BAG330,12.50" & vbLf)
+        Assert.Contains("PurchaseUnit 'BAG330' does not exist.", log)
+        Assert.Equal(0L, Sql("SELECT COUNT(*) FROM VendorItem WHERE VendorID = 330221"))
+    End Sub
+
+    <Fact>
+    Public Sub VendorEntityItemFileAddsTheStoresVendorItem()
+        SeedVendorAndItem(330230)
+        Sql("REPLACE INTO Entity (EntityID, StoreNumber) VALUES (33023, 'S33023'); INSERT INTO VendorItem (VendorID, ItemID, VendorCode, PurchaseUnit, VendorPrice) VALUES (330230, 330230, 'VI330230', 'EA330', 12.5)")
+        RunTask3(ImportService.ImportType.VendorEntityItem, "VendorCode,VendorItemCode,ItemCode,StoreNumber,PurchaseUnit,VendorDescription,VendorPrice" & vbLf & "V-330230,VI330230,330230,S33023,EA330,Flour 25kg,11.75" & vbLf)
+        Assert.Equal("330230 VI330230 EA330 11.7500", Sql("SELECT GROUP_CONCAT(ItemID, ' ', VendorCode, ' ', PurchaseUnit, ' ', PurchasePrice) FROM VendorEntityItem WHERE VendorID = 330230 AND EntityID = 33023"))
+    End Sub
+
+    <Fact>
+    Public Sub VendorEntityItemOfACodeTheVendorDoesNotListIsRefused()
+        SeedVendorAndItem(330231)
+        Sql("REPLACE INTO Entity (EntityID, StoreNumber) VALUES (33023, 'S33023')")
+        Dim log = RunTask3(ImportService.ImportType.VendorEntityItem, "VendorCode,VendorItemCode,ItemCode,StoreNumber,PurchaseUnit,VendorPrice" & vbLf & "V-330231,VI330231,330231,S33023,EA330,11.75" & vbLf)
+        Assert.Contains("Vendor Item Code VI330231 does not exist in Vendor Item", log)
+        Assert.Equal(0L, Sql("SELECT COUNT(*) FROM VendorEntityItem WHERE VendorID = 330231"))
+    End Sub
+
+    <Fact>
+    Public Sub ExternalItemSummaryFileStoresTheMappedItemsDay()
+        Sql("REPLACE INTO Entity (EntityID, StoreNumber) VALUES (33040, 'S33040'); DELETE FROM ExternalItemSummary WHERE EntityID = 33040; DELETE FROM ImportMapSourceItem WHERE ImportMapSourceID = 330400; " &
+            "INSERT INTO ImportMapSourceItem (ImportMapSourceID, ImportEntityID, SourceItemID, ItemID) VALUES (330400, 330401, '77', 330400)")
+        RunTask3(ImportService.ImportType.ExternalItemSummary, "StoreNumber,BusinessDay,ExternalLinkID,UnitType,BeginQuantity,EndQuantity,ActualCost" & vbLf & "S33040,2026-12-14,77,EA,10,4,12.50" & vbLf,
+                 setUp:=Sub(t)
+                            MappedFrom(330400, 330401, t)
+                            t.ImportMapItem = True
+                        End Sub)
+        Assert.Equal("330400 2026-12-14 EA 10.0000 4.0000 12.5000", Sql("SELECT GROUP_CONCAT(ItemID, ' ', DATE_FORMAT(BusinessDay, '%Y-%m-%d'), ' ', UnitType, ' ', BeginQuantity, ' ', EndQuantity, ' ', ActualCost) FROM ExternalItemSummary WHERE EntityID = 33040"))
+    End Sub
+
+    <Fact>
+    Public Sub ExternalItemSummaryOfAnUnmappedItemIsRefused()
+        Sql("REPLACE INTO Entity (EntityID, StoreNumber) VALUES (33041, 'S33041'); DELETE FROM ExternalItemSummary WHERE EntityID = 33041; DELETE FROM ImportMapSourceItem WHERE ImportMapSourceID = 330410")
+        Dim log = RunTask3(ImportService.ImportType.ExternalItemSummary, "StoreNumber,BusinessDay,ExternalLinkID,UnitType,EndQuantity" & vbLf & "S33041,2026-12-14,78,EA,4" & vbLf,
+                           setUp:=Sub(t)
+                                      MappedFrom(330410, 330411, t)
+                                      t.ImportMapItem = True
+                                  End Sub)
+        Assert.Contains("Item 78 is not mapped", log)
+        Assert.Equal(0L, Sql("SELECT COUNT(*) FROM ExternalItemSummary WHERE EntityID = 33041"))
+    End Sub
+
+    <Fact>
+    Public Sub ItemTransferFileRecordsTheReceivedTransferToTheOtherStore()
+        Sql("REPLACE INTO Entity (EntityID, StoreNumber) VALUES (33050, 'S33050'), (33051, 'S33051'); REPLACE INTO Item (ItemID, ItemCode, InventoryUnit) VALUES (330500, 'II330500', 'EA'); " &
+            "DELETE d FROM TransactionTransferDetail d JOIN TransactionTransfer t ON t.TransactionTransferID = d.TransactionTransferID WHERE t.FromEntityID = 33050; DELETE FROM TransactionTransfer WHERE FromEntityID = 33050")
+        RunTask3(ImportService.ImportType.ItemTransfer, "StoreNumber,BusinessDay,TransferStore,Action,ItemCode,Quantity,Unit,User,Reason,TotalCost" & vbLf & "S33050,2026-12-14,S33051,Out,II330500,3,EA,ann,Short,7.50" & vbLf,
+                 setUp:=Sub(t) MappedFrom(330500, 330501, t))
+        Assert.Equal("33051 Short 330500 3", Sql("SELECT GROUP_CONCAT(t.ToEntityID, ' ', t.Comment, ' ', d.ItemID, ' ', ROUND(d.TransferQty)) FROM TransactionTransfer t JOIN TransactionTransferDetail d ON d.TransactionTransferID = t.TransactionTransferID WHERE t.FromEntityID = 33050"))
+    End Sub
+
 End Class

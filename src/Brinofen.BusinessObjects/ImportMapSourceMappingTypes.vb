@@ -12,8 +12,8 @@ Namespace Global.Brinofen.BusinessObjects
         SalesItemDepartment = 8
         SalesItemCategory = 9
         EntityGroup = 10
-        Item = 11
-        Store = 12
+        Item = InventoryItem
+        Store = Entity
     End Enum
 
 End Namespace

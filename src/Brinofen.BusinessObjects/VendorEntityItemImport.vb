@@ -24,9 +24,9 @@ Namespace Global.Brinofen.BusinessObjects
         Public Property ItemID As Long?
         Public Property VendorDescription As String
         Public Property VendorPrice As Decimal
-        Public Property PerformStockCount As Boolean
+        Public Property PerformStockCount As String
         Public Property StockTakeInnerID As Long?
-        Public Property SetCostToLastPurchasePrice As Boolean
+        Public Property SetCostToLastPurchasePrice As String
         Public Property MaxOrderQty As Decimal
         Public Property MinOrderQty As Decimal
         Public Property IntroductionDate As DateTime
@@ -59,9 +59,9 @@ Namespace Global.Brinofen.BusinessObjects
             ItemID = Field(Of Long?)("ItemID")
             VendorDescription = Field(Of String)("VendorDescription")
             VendorPrice = Field(Of Decimal)("VendorPrice")
-            PerformStockCount = Field(Of Boolean)("PerformStockCount")
+            PerformStockCount = Field(Of String)("PerformStockCount")
             StockTakeInnerID = Field(Of Long?)("StockTakeInnerID")
-            SetCostToLastPurchasePrice = Field(Of Boolean)("SetCostToLastPurchasePrice")
+            SetCostToLastPurchasePrice = Field(Of String)("SetCostToLastPurchasePrice")
             MaxOrderQty = Field(Of Decimal)("MaxOrderQty")
             MinOrderQty = Field(Of Decimal)("MinOrderQty")
             IntroductionDate = Field(Of DateTime)("IntroductionDate")

@@ -12,9 +12,9 @@ Namespace Global.Brinofen.BusinessObjects
         Public Property StockTakeInnerID As Long?
         Public Property IntroductionDate As DateTime
         Public Property DiscontinueDate As DateTime
-        Public Property AutoUpdateEntityPrice As Boolean
-        Public Property AutoUpdateEntityUnit As Boolean
-        Public Property SetCostToLastPurchasePrice As Boolean
+        Public Property AutoUpdateEntityPrice As String
+        Public Property AutoUpdateEntityUnit As String
+        Public Property SetCostToLastPurchasePrice As String
         Public Property InsertVendorEntityItem_VendorItemCode As Boolean
         Public Property AddUOMMapping_PurchaseUnit As Boolean
         Public Property DefaultToReportingUnit_PurchaseUnit As Boolean
@@ -36,7 +36,7 @@ Namespace Global.Brinofen.BusinessObjects
         Public Property MinOrderQty As Double
         Public Property VendorDescription As String
         Public Property VendorPrice As Decimal
-        Public Property PerformStockCount As Boolean
+        Public Property PerformStockCount As String
         Public Property VendorDistributionCenterCode As String
         Public Property EntityDiscontinueDateOverrideEnabled As String
         Public Property EntityDiscontinueDateOverridden As Integer
@@ -50,9 +50,9 @@ Namespace Global.Brinofen.BusinessObjects
             StockTakeInner = Field(Of String)("StockTakeInner")
             IntroductionDate = Field(Of DateTime)("IntroductionDate")
             DiscontinueDate = Field(Of DateTime)("DiscontinueDate")
-            AutoUpdateEntityPrice = Field(Of Boolean)("AutoUpdateEntityPrice")
-            AutoUpdateEntityUnit = Field(Of Boolean)("AutoUpdateEntityUnit")
-            SetCostToLastPurchasePrice = Field(Of Boolean)("SetCostToLastPurchasePrice")
+            AutoUpdateEntityPrice = Field(Of String)("AutoUpdateEntityPrice")
+            AutoUpdateEntityUnit = Field(Of String)("AutoUpdateEntityUnit")
+            SetCostToLastPurchasePrice = Field(Of String)("SetCostToLastPurchasePrice")
             PurchaseUnit = Field(Of String)("PurchaseUnit")
             ReplacedVendorItemCode = Field(Of String)("ReplacedVendorItemCode")
             Operation = Field(Of String)("Operation")
@@ -61,7 +61,7 @@ Namespace Global.Brinofen.BusinessObjects
             MinOrderQty = Field(Of Double)("MinOrderQty")
             VendorDescription = Field(Of String)("VendorDescription")
             VendorPrice = Field(Of Decimal)("VendorPrice")
-            PerformStockCount = Field(Of Boolean)("PerformStockCount")
+            PerformStockCount = Field(Of String)("PerformStockCount")
             VendorDistributionCenterCode = Field(Of String)("VendorDistributionCenterCode")
             EntityDiscontinueDateOverrideEnabled = Field(Of String)("EntityDiscontinueDateOverrideEnabled")
             EntityDiscontinueDateOverridden = Field(Of Integer)("EntityDiscontinueDateOverridden")
