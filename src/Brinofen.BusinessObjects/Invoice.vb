@@ -133,6 +133,7 @@ Namespace Global.Brinofen.BusinessObjects
             TotalAmountTax = Field(Of Decimal)("TotalAmountTax")
             TotalAmountGross = Field(Of Decimal)("TotalAmountGross")
             InvoiceComments = Field(Of String)("InvoiceComments")
+            VendorID = Long.MinValue
         End Sub
 
         Public Overrides Function GetEntityID() As Long?

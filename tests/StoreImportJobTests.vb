@@ -1,0 +1,50 @@
+Imports Brinofen.BusinessObjects
+Imports Brinofen.Data
+
+' More import types as the task server runs them (see FileImportJobTests): loyalty cards, stock adjustments,
+' supplier invoices and the like. Seeded rows use entity ids 33000-33999, other ids 330000-339999.
+Public Class StoreImportJobTests
+
+    Private Function RunTask(ByVal importType As ImportService.ImportType, ByVal fileText As String, Optional ByVal fileName As String = "import.csv") As String
+        Return RunImportTask(330001, "Import 330001", importType, fileText, fileName)
+    End Function
+
+    <Fact>
+    Public Sub RegularCardFileAddsALiveCardInItsCurrency()
+        Sql("DELETE FROM RewardsCustomerCards WHERE CardNumber = 'RC330600'; DELETE FROM Currency WHERE CurrencyCode = 'QZX'; INSERT INTO Currency (CurrencyID, CurrencyCode) VALUES (330600, 'QZX')")
+        RunTask(ImportService.ImportType.RegularCard, "CardNumber,PINCode,CurrencyCode" & vbLf & "RC330600,4321,QZX" & vbLf)
+        Dim card = RewardsCustomerCardsService.GetRewardsCustomerCardsByCardNumber("RC330600")
+        Assert.Equal({"Live", "4321", "330600"}, {card.ActualStatus.ToString(), card.PINCode, CStr(card.CurrencyID)})
+    End Sub
+
+    <Fact>
+    Public Sub RegularCardWithAnUnknownCurrencyIsRefused()
+        Sql("DELETE FROM RewardsCustomerCards WHERE CardNumber = 'RC330601'; DELETE FROM Currency WHERE CurrencyCode = 'QZY'")
+        Dim log = RunTask(ImportService.ImportType.RegularCard, "CardNumber,PINCode,CurrencyCode" & vbLf & "RC330601,4321,QZY" & vbLf)
+        Assert.Contains("The currency 'QZY' does not exist", log)
+        Assert.Null(RewardsCustomerCardsService.GetRewardsCustomerCardsByCardNumber("RC330601"))
+    End Sub
+
+    <Fact>
+    Public Sub InventoryAdjustmentFileRecordsTheStoresAdjustment()
+        Sql("REPLACE INTO Entity (EntityID, StoreNumber) VALUES (33061, 'S33061'); REPLACE INTO Item (ItemID, ItemCode, InventoryUnit) VALUES (330610, 'II330610', 'EA'); DELETE FROM TransactionStockAdjust WHERE EntityID = 33061")
+        RunTask(ImportService.ImportType.InventoryAdjustments, "StoreNumber,ItemCode,AdjustmentDate,AdjustmentType,Reason,Quantity,Unit" & vbLf & "S33061,II330610,2026-12-14,Waste,Dropped,2,EA" & vbLf)
+        Assert.Equal("330610 Waste Dropped 2 EA 2026-12-14", Sql("SELECT GROUP_CONCAT(ItemID, ' ', AdjustType, ' ', Reason, ' ', StockAdjust_qty, ' ', StockUnit1, ' ', DATE_FORMAT(ApplyDate, '%Y-%m-%d')) FROM TransactionStockAdjust WHERE EntityID = 33061"))
+    End Sub
+
+    <Fact>
+    Public Sub SupplierInvoiceFileStoresTheInvoiceForTheStoreAndVendor()
+        Sql("REPLACE INTO Entity (EntityID, StoreNumber) VALUES (33062, 'S33062'); REPLACE INTO Vendor (VendorID, VendorCode, VendorName) VALUES (330620, 'V-330620', 'Dairy 330620'); DELETE FROM InvoiceReconciliation WHERE EntityID = 33062")
+        RunTask(ImportService.ImportType.InvoiceRecon, "VendorCode,StoreNumber,InvoiceDate,InvoiceNumber,OrderNumber,TotalAmountNet,TotalAmountTax,TotalAmountGross" & vbLf & "V-330620,S33062,2026-12-14,INV330620,330621,100.00,10.00,110.00" & vbLf)
+        Assert.Equal("330620 INV330620 110.0000", Sql("SELECT GROUP_CONCAT(VendorID, ' ', InvoiceNumber, ' ', TotalAmountGross) FROM InvoiceReconciliation WHERE EntityID = 33062"))
+    End Sub
+
+    <Fact>
+    Public Sub SupplierInvoiceOfAnUnknownVendorIsRefused()
+        Sql("REPLACE INTO Entity (EntityID, StoreNumber) VALUES (33063, 'S33063'); DELETE FROM Vendor WHERE VendorCode = 'V-330639'; DELETE FROM InvoiceReconciliation WHERE EntityID = 33063")
+        Dim log = RunTask(ImportService.ImportType.InvoiceRecon, "VendorCode,StoreNumber,InvoiceDate,InvoiceNumber,OrderNumber,TotalAmountNet,TotalAmountTax,TotalAmountGross" & vbLf & "V-330639,S33063,2026-12-14,INV330630,330631,100.00,10.00,110.00" & vbLf)
+        Assert.Contains("VendorCode V-330639 does not exist", log)
+        Assert.Equal(0L, Sql("SELECT COUNT(*) FROM InvoiceReconciliation WHERE EntityID = 33063"))
+    End Sub
+
+End Class
