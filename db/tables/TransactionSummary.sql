@@ -7,11 +7,15 @@ CREATE TABLE TransactionSummary (
   NetSales DECIMAL(19,4),
   Discounts DECIMAL(19,4),
   CustomerCount INT,
+  CustomerName VARCHAR(100),
   RegisterNumber INT,
   FullName VARCHAR(100),
   FiscalYear VARCHAR(10),
   StartDate DATETIME,
   EndDate DATETIME,
   PeriodNo INT,
-  IsPolled BOOLEAN NOT NULL DEFAULT TRUE
+  IsPolled BOOLEAN NOT NULL DEFAULT TRUE,
+  InOutDel INT,
+  AccountTransaction INT,
+  Voucher DECIMAL(19,4)
 );
