@@ -206,6 +206,13 @@ Public Class ImportJobTests
     End Sub
 
     <Fact>
+    Public Sub VendorItemFileAddsTheVendorsCodeAndPriceForTheItem()
+        SeedVendorAndItem(330220)
+        RunTask3(ImportService.ImportType.VendorItem, "VendorCode,ItemCode,VendorItemCode,VendorDescription,PurchaseUnit,VendorPrice" & vbLf & "V-330220,330220,VI330220,Flour 25kg,EA330,12.50" & vbLf)
+        Assert.Equal("330220 VI330220 Flour 25kg EA330 12.5000", Sql("SELECT GROUP_CONCAT(v.ItemID, ' ', v.VendorCode, ' ', v.VendorDescription, ' ', u.UomName, ' ', v.VendorPrice) FROM VendorItem v JOIN UnitOfMeasure u ON u.UnitOfMeasureID = v.PurchaseUnitID WHERE v.VendorID = 330220"))
+    End Sub
+
+    <Fact>
     Public Sub VendorItemWithAnUnknownPurchaseUnitIsRefused()
         SeedVendorAndItem(330221)
         Dim log = RunTask3(ImportService.ImportType.VendorItem, "VendorCode,ItemCode,VendorItemCode,VendorDescription,PurchaseUnit,VendorPrice" & vbLf & "V-330221,330221,VI330221,Flour,BAG330,12.50" & vbLf)
