@@ -47,4 +47,25 @@ Public Class StoreImportJobTests
         Assert.Equal(0L, Sql("SELECT COUNT(*) FROM InvoiceReconciliation WHERE EntityID = 33063"))
     End Sub
 
+    ' ImportService's task run takes ImportType only, so the overflow type is run as DataImportClassSet sets it up, a record at a time.
+    Private Shared Function ImportSecurityGroupRecord(ByVal employeeNumber As String, ByVal group As String, ByVal action As String) As ImportRecordResult
+        Dim classSet As New DataImportClassSet(ImportService.ImportTypeOverflow.EmployeeSecurityGroup, New TaskController())
+        Dim record = classSet.ImportMapProvider.CreateRecord(New Hashtable From {{"EmployeeNumber", employeeNumber}, {"SecurityGroup", group}, {"Action", action}})
+        Return ImportService.ImportRecord(classSet.ImportProvider, record, New Global.Brinofen.BusinessObjects.DataImports.ImportRecordArgs With {.Validator = classSet.Validator})
+    End Function
+
+    <Fact>
+    Public Sub SecurityGroupRecordAddsTheEmployeeToTheGroup()
+        Sql("REPLACE INTO `Group` (GroupID, GroupName) VALUES (330700, 'Import Cashiers 330700'); REPLACE INTO Users (UserID, UserName, EntityID, EmployeeID, EmployeeNumber) VALUES (330700, 'sg330700', 33070, 330700, 'E330700'); DELETE FROM GroupUser WHERE UserID = 330700")
+        Assert.True(ImportSecurityGroupRecord("E330700", "Import Cashiers 330700", "Add").ImportSuccessfull)
+        Assert.Equal("330700", Sql("SELECT GROUP_CONCAT(GroupID) FROM GroupUser WHERE UserID = 330700"))
+    End Sub
+
+    <Fact>
+    Public Sub SecurityGroupRecordOfAnUnknownGroupIsRefused()
+        Sql("REPLACE INTO Users (UserID, UserName, EntityID, EmployeeID, EmployeeNumber) VALUES (330701, 'sg330701', 33070, 330701, 'E330701'); DELETE FROM GroupUser WHERE UserID = 330701")
+        Assert.False(ImportSecurityGroupRecord("E330701", "Nonesuch 330701", "Add").ImportSuccessfull)
+        Assert.Equal(0L, Sql("SELECT COUNT(*) FROM GroupUser WHERE UserID = 330701"))
+    End Sub
+
 End Class
