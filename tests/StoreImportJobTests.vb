@@ -68,4 +68,12 @@ Public Class StoreImportJobTests
         Assert.Equal(0L, Sql("SELECT COUNT(*) FROM GroupUser WHERE UserID = 330701"))
     End Sub
 
+    <Fact>
+    Public Sub FormStructureXmlFileStoresTheStoresFormDataForTheDay()
+        Sql("REPLACE INTO Entity (EntityID, StoreNumber) VALUES (33080, 'S33080'); DELETE FROM EntityDateFormStructuredData WHERE EntityID = 33080")
+        RunTask(ImportService.ImportType.FormStructureData, "<MxDataImport><FormStructureData><StoreNumber>S33080</StoreNumber><DateKey>2026-12-14T00:00:00</DateKey><ExtraKey>Checklist</ExtraKey>" &
+            "<XmlData><Checklist><Done>fridge</Done></Checklist></XmlData></FormStructureData></MxDataImport>", "forms.xml")
+        Assert.Contains("<Done>fridge</Done>", BaseSystem.Forms.FormService.GetEntityDateFormStructuredData(33080, #12/14/2026#, "Checklist").Contents)
+    End Sub
+
 End Class

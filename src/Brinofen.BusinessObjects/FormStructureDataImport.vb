@@ -11,6 +11,8 @@ Namespace Global.Brinofen.BusinessObjects
         Public Sub New(ByVal values As IDictionary)
             MyBase.New(values)
             StoreNumber = Field(Of String)("StoreNumber")
+            DateKey = Field(Of String)("DateKey")
+            ExtraKey = Field(Of String)("ExtraKey")
             XmlData = Field(Of String)("XmlData")
         End Sub
 
