@@ -127,7 +127,7 @@ Public Class ImportJobTests
 
     <Fact>
     Public Sub InventoryItemMasterFileAddsTheItemWithItsExpiryInHours()
-        Sql("DELETE FROM Item WHERE ItemCode = '330200'; DELETE FROM UnitOfMeasure WHERE UomName = 'EA330'; INSERT INTO UnitOfMeasure (UomName) VALUES ('EA330')")
+        Sql("DELETE FROM Item WHERE ItemCode = '330200'; INSERT INTO UnitOfMeasure (UomName) SELECT 'EA330' FROM DUAL WHERE NOT EXISTS (SELECT 1 FROM UnitOfMeasure WHERE UomName = 'EA330')")
         RunTask3(ImportService.ImportType.InventoryItemMaster, "ItemCode,Description,InventoryUnit,ExpiryTimeDays,ExpiryTimeHours,Status" & vbLf & "330200,Flour,EA330,2,5,A" & vbLf)
         Assert.Equal("Flour EA330 53.0000", Sql("SELECT CONCAT(Description, ' ', InventoryUnit, ' ', ExpiryTime) FROM Item WHERE ItemCode = '330200'"))
     End Sub
@@ -202,7 +202,7 @@ Public Class ImportJobTests
 
     Private Shared Sub SeedVendorAndItem(ByVal id As Long)
         Sql($"REPLACE INTO Vendor (VendorID, VendorCode, VendorName) VALUES ({id}, 'V-{id}', 'Mill {id}'); REPLACE INTO Item (ItemID, ItemCode, InventoryUnit) VALUES ({id}, '{id}', 'EA330'); " &
-            $"DELETE FROM UnitOfMeasure WHERE UomName = 'EA330'; INSERT INTO UnitOfMeasure (UomName) VALUES ('EA330'); DELETE FROM VendorEntityItem WHERE VendorID = {id}; DELETE FROM VendorItem WHERE VendorID = {id}")
+            $"INSERT INTO UnitOfMeasure (UomName) SELECT 'EA330' FROM DUAL WHERE NOT EXISTS (SELECT 1 FROM UnitOfMeasure WHERE UomName = 'EA330'); DELETE FROM VendorEntityItem WHERE VendorID = {id}; DELETE FROM VendorItem WHERE VendorID = {id}")
     End Sub
 
     <Fact>
