@@ -107,4 +107,23 @@ Public Class LoyaltyJobTests
         Assert.Equal({#11/1/2026#, #12/1/2026#}, SubscriptionService.GetSubscriptionByMembership(200140).Tables(0).Rows.Cast(Of DataRow).Select(Function(r) CDate(r("StartDate"))))
     End Sub
 
+    <Fact>
+    Public Sub BenefitPointsMessageAddsToTheCustomersSchemeBalance()
+        Sql("DELETE FROM LoyaltySchemeCustomerBalance WHERE CustomerInformationID = 360001")
+        For Each points In {10D, 2.5D}
+            Dim message As New Brinofen.Services.BaseSystem.Queues.LoyaltyBenefitPointsMessage(New LoyaltySchemeCustomerBalanceClass With {.CustomerInformationID = 360001, .BenefitPoints = points, .Reason = "Birthday"})
+            Assert.Equal(Brinofen.MessageQueuing.Interfaces.ActionResult.Success, message.PerformAction())
+        Next
+        Assert.Equal("12.50 Birthday", Sql("SELECT CONCAT(BenefitPoints, ' ', Reason) FROM LoyaltySchemeCustomerBalance WHERE CustomerInformationID = 360001"))
+    End Sub
+
+    <Fact>
+    Public Sub BenefitAllocationIsGrantedForItsBatchThenApplied()
+        Sql("DELETE FROM LoyaltyBenefitAllocation WHERE BenefitAllocationID = 36002; INSERT INTO LoyaltyBenefitAllocation (BenefitAllocationID) VALUES (36002)")
+        Assert.Equal(Brinofen.MessageQueuing.Interfaces.ActionResult.Completed, New LoyaltyBenefitAllocationGrantMessage(36002, 36003).PerformAction())
+        Assert.Equal("36003 1 0", Sql("SELECT CONCAT(BatchID, ' ', GrantedDate IS NOT NULL, ' ', AppliedDate IS NOT NULL) FROM LoyaltyBenefitAllocation WHERE BenefitAllocationID = 36002"))
+        Assert.Equal(Brinofen.MessageQueuing.Interfaces.ActionResult.Completed, New LoyaltyBenefitAllocationApplyMessage(36002).PerformAction())
+        Assert.Equal(1L, Sql("SELECT COUNT(*) FROM LoyaltyBenefitAllocation WHERE BenefitAllocationID = 36002 AND AppliedDate IS NOT NULL"))
+    End Sub
+
 End Class

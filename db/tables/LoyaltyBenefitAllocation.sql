@@ -1,0 +1,6 @@
+CREATE TABLE IF NOT EXISTS LoyaltyBenefitAllocation (
+  BenefitAllocationID INT PRIMARY KEY,
+  BatchID INT,
+  GrantedDate DATETIME,
+  AppliedDate DATETIME
+);
