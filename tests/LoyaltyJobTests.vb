@@ -126,4 +126,15 @@ Public Class LoyaltyJobTests
         Assert.Equal(1L, Sql("SELECT COUNT(*) FROM LoyaltyBenefitAllocation WHERE BenefitAllocationID = 36002 AND AppliedDate IS NOT NULL"))
     End Sub
 
+    <Fact>
+    Public Sub ExtendedCustomerIsAddedAndItsNameCountedForTheStore()
+        Sql("DELETE FROM CustomerInformation WHERE EntityID = 36010")
+        Dim service = Global.Brinofen.Common.IoC.Resolve(Of Global.Brinofen.Services.Interfaces.ICustomerService)()
+        Dim id = service.AddCustomerInformationExtended(New CustomerInformationExtended With {.EntityID = 36010, .TenantID = 36011})
+        Assert.Equal("36010 36011", Sql($"SELECT CONCAT(EntityID, ' ', TenantID) FROM CustomerInformation WHERE CustomerInformationID = {id}"))
+        Sql($"UPDATE CustomerInformation SET CustomerName = 'Ann 36010' WHERE CustomerInformationID = {id}")
+        Assert.Equal(1, service.CheckForUniqueCustomerName(36010, "Ann 36010"))
+        Assert.Equal(0, service.CheckForUniqueCustomerName(36010, "Bob 36010"))
+    End Sub
+
 End Class

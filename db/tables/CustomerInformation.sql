@@ -4,5 +4,6 @@ CREATE TABLE CustomerInformation (
   CustomerPassword VARCHAR(100),
   TenantID BIGINT NOT NULL DEFAULT 0,
   CustomerName VARCHAR(200),
-  Active BOOLEAN NOT NULL DEFAULT TRUE
+  Active BOOLEAN NOT NULL DEFAULT TRUE,
+  EmployeeNumber VARCHAR(50)
 );
