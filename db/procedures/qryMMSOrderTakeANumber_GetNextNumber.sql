@@ -1,0 +1,7 @@
+DELIMITER //
+CREATE PROCEDURE qryMMSOrderTakeANumber_GetNextNumber()
+BEGIN
+  INSERT INTO OrderTakeANumber () VALUES ();
+  SELECT LAST_INSERT_ID();
+END//
+DELIMITER ;
