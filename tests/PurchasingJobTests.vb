@@ -223,4 +223,17 @@ Public Class PurchasingJobTests
         Assert.Equal({150009L}, Inventory.InventoryItems.VendorGenericItemService.GetVendorGenericItemByConcreteItem(item.VendorItemID).Select(Function(g) g.GenericVendorItemId))
     End Sub
 
+    <Fact>
+    Public Sub InvoiceNumberOfAnotherVendorIsThePrefixAndTheNextTakeANumber()
+        Dim prefixed = ConfigurationEnum.SOUseDefaultInvoiceNoPrefix
+        Sql($"DELETE FROM ConfigurationSetting WHERE ConfigurationEnum = {CInt(prefixed)}; DELETE FROM ConfigurationSettingValue WHERE ConfigurationSettingID = 36030; DELETE FROM ConfigurationEntityTemplate WHERE ConfigurationTemplateID = 36030;
+             INSERT INTO ConfigurationSetting (ConfigurationSettingID, ConfigurationEnum, Value) VALUES (36030, {CInt(prefixed)}, '0'); INSERT INTO ConfigurationSettingValue (ConfigurationSettingID, ConfigurationTemplateID, Value) VALUES (36030, 36030, '1');
+             INSERT INTO ConfigurationEntityTemplate (ConfigurationTemplateID, EntityID) VALUES (36030, 36030)")
+        ConfigurationService.ClearConfigurationCache(prefixed)
+        Dim first = TransactionSalesOrderService.GenerateInvoiceNo(36030, 36031, "S"c)
+        Dim second = TransactionSalesOrderService.GenerateInvoiceNo(36030, 36031, "S"c)
+        Assert.Matches("^S[1-9][0-9]*$", first)
+        Assert.Equal(CLng(first.Substring(1)) + 1, CLng(second.Substring(1)))
+    End Sub
+
 End Class
