@@ -254,4 +254,33 @@ Public Class OrderingJobTests
         Assert.Equal({-3D}, IoC.Resolve(Of Global.Brinofen.Ordering.Services.Interfaces.ITransactionReceiveLogService)().ListReturnForReverse(lineId).Select(Function(l) l.PurchaseAmt))
     End Sub
 
+    <Fact>
+    Public Sub SuggestedOrderOrdersUpToTheMaximumTheItemsAtOrBelowTheirReorderLevel()
+        Sql("DELETE FROM TransactionSalesOrderDetail WHERE EntityID = 32020; DELETE FROM TransactionSalesOrder WHERE EntityID = 32020; DELETE FROM EntityItem WHERE EntityID = 32020; DELETE FROM VendorEntityItem WHERE EntityID = 32020; " &
+            "DELETE FROM InventoryTransaction WHERE EntityID = 32020; DELETE FROM ItemQty WHERE EntityID = 32020; REPLACE INTO Item (ItemID, ItemCode, Description, InventoryUnit) VALUES (320201, 'T320201', 'Milk', 'EA'), (320202, 'T320202', 'Cream', 'EA'); " &
+            "INSERT INTO EntityItem (EntityID, ItemID, InUse, ReorderLevel_qty, MaxLevel_qty) VALUES (32020, 320201, 1, 5, 20), (32020, 320202, 1, 5, 20); INSERT INTO ItemQty (EntityID, ItemID, fOnOrder_qty) VALUES (32020, 320201, 1); " &
+            "INSERT INTO VendorEntityItem (VendorID, EntityID, ItemID, VendorCode, PurchaseUnit, PurchasePrice) VALUES (32020, 32020, 320201, 'M1', 'EA', 2), (32020, 32020, 320202, 'C1', 'EA', 3); " &
+            "INSERT INTO InventoryTransaction (EntityID, ItemID, TransactionTime, TransactionType, Quantity) VALUES (32020, 320201, '2026-12-01', 'Purchase', 4), (32020, 320202, '2026-12-01', 'Purchase', 15)")
+        Dim orderId = TransactionSalesOrderService.CreateSuggestedOrderTemplate(32020, "Dairy", "", 32020, 0, True, "Ann")
+        Assert.Equal("320201 4 1 15 15.0000", Sql($"SELECT GROUP_CONCAT(CONCAT_WS(' ', ItemID, OnHandQty, OnOrderQty, SuggestedQty, fOrdered_qty)) FROM TransactionSalesOrderDetail WHERE TransactionSalesOrderID = {orderId}"))
+    End Sub
+
+    <Fact>
+    Public Sub ScheduledDeliveriesOfADayAreTheOrdersDeliveredThatDayAfterTheirOffset()
+        Sql("DELETE FROM ActionItemInstance WHERE ActionItemID = 32021; REPLACE INTO ActionItem (ActionItemID, ActionTypeID, EntityID, VendorID) VALUES (32021, 2, 32021, 32021); " &
+            "INSERT INTO ActionItemInstance (ActionItemID, EntityID, ActionItemDate, DerivedItemOffset, Title) VALUES (32021, 32021, '2026-12-01 22:00', 240, 'late order'), (32021, 32021, '2026-12-02 23:00', 120, 'next day')")
+        Dim deliveries = IoC.Resolve(Of Interfaces.IOrderService)().GetScheduledDeliveriesForDay(#12/2/2026#)
+        Assert.Equal({"late order"}, deliveries.Where(Function(i) i.ActionItemID = 32021).Select(Function(i) i.Title))
+    End Sub
+
+    <Fact>
+    Public Sub GenericOrderLineKeepsItsOwnFieldsAndDates()
+        Sql("DELETE FROM TransactionSupplyOrderDetail WHERE iTransaction_num = 320230; DELETE FROM TransactionSupplyOrder WHERE iTransaction_num = 320230; " &
+            "INSERT INTO TransactionSupplyOrder (iTransaction_num, EntityID, sVendor_cd, iEntry_dt, iRequired_dt) VALUES (320230, 32022, '32022', '2026-12-01', '2026-12-03')")
+        Dim line As New TransactionSupplyOrderDetail With {.iTransaction_num = 320230, .EntityID = 32022, .ItemID = 320231, .sItem_cd = "R1", .sDescription = "Rye", .fOrdered_qty = 3, .fConversionRate = 1, .SortOrder = 7, .iEntry_dt = #12/2/2026#}
+        Assert.Equal(1, IoC.Resolve(Of Interfaces.ITransactionSupplyOrderDetailService)().InsertGeneric(line, #12/3/2026#))
+        Dim stored = TransactionSupplyOrderDetailService.ListByOrderID(320230).Single()
+        Assert.Equal({"R1", "3", "7", "2026-12-02", "2026-12-03"}, {stored.sItem_cd, CStr(CInt(stored.fOrdered_qty)), CStr(stored.SortOrder), stored.iEntry_dt.ToString("yyyy-MM-dd"), stored.SupplyOrderDate.ToString("yyyy-MM-dd")})
+    End Sub
+
 End Class
