@@ -6,5 +6,5 @@ SELECT b.EntityID, b.ItemID, fiscalYear, periodNo, startDate, endDate,
     AND t.TransactionTime >= startDate AND t.TransactionTime < DATE(endDate) + INTERVAL 1 DAY), 0),
   IFNULL((SELECT SUM(ABS(t.Quantity) * t.Cost) FROM InventoryTransaction t WHERE t.EntityID = b.EntityID AND t.ItemID = b.ItemID AND t.TransactionType = 'TransferIn'
     AND t.TransactionTime >= startDate AND t.TransactionTime < DATE(endDate) + INTERVAL 1 DAY), 0)
-FROM (SELECT DISTINCT EntityID, ItemID FROM ItemBalance WHERE EntityID = entityID AND FiscalYear = fiscalYear AND StartDate >= startDate AND EndDate <= endDate) b
+FROM (SELECT DISTINCT ib.EntityID, ib.ItemID FROM ItemBalance ib WHERE ib.EntityID = entityID AND ib.FiscalYear = fiscalYear AND ib.StartDate >= startDate AND ib.EndDate <= endDate) b
 ON DUPLICATE KEY UPDATE StartDate = VALUES(StartDate), EndDate = VALUES(EndDate), TransferInQty = VALUES(TransferInQty), TransferInAmount = VALUES(TransferInAmount);

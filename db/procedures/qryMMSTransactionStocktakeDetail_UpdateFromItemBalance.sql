@@ -4,5 +4,5 @@ INSERT INTO TransactionStocktakeDetail (EntityID, ItemID, FiscalYear, StartDate,
 SELECT b.EntityID, b.ItemID, fiscalYear, startDate, endDate,
   IFNULL((SELECT SUM(t.Quantity) FROM InventoryTransaction t WHERE t.EntityID = b.EntityID AND t.ItemID = b.ItemID AND t.TransactionTime < startDate), 0),
   IFNULL((SELECT SUM(t.Quantity) FROM InventoryTransaction t WHERE t.EntityID = b.EntityID AND t.ItemID = b.ItemID AND t.TransactionTime < DATE(endDate) + INTERVAL 1 DAY), 0)
-FROM (SELECT DISTINCT EntityID, ItemID FROM ItemBalance WHERE EntityID = entityID AND FiscalYear = fiscalYear AND StartDate >= startDate AND EndDate <= endDate) b
+FROM (SELECT DISTINCT ib.EntityID, ib.ItemID FROM ItemBalance ib WHERE ib.EntityID = entityID AND ib.FiscalYear = fiscalYear AND ib.StartDate >= startDate AND ib.EndDate <= endDate) b
 ON DUPLICATE KEY UPDATE FiscalYear = VALUES(FiscalYear), OpeningQty = VALUES(OpeningQty), ClosingQty = VALUES(ClosingQty);

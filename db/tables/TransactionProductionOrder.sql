@@ -3,5 +3,12 @@ CREATE TABLE IF NOT EXISTS TransactionProductionOrder (
   TransactionFulfillmentOrderID BIGINT NOT NULL,
   EntityID BIGINT NOT NULL,
   Quantity DOUBLE NOT NULL DEFAULT 0,
-  RequiredDate DATETIME
+  RequiredDate DATETIME,
+  TransactionFulfillmentOrderDetailID BIGINT,
+  ItemID BIGINT,
+  Status VARCHAR(20) NOT NULL DEFAULT 'Open',
+  CreateDate DATETIME,
+  CreatedBy VARCHAR(100),
+  ProducedDate DATETIME,
+  ProducedBy VARCHAR(100)
 );
