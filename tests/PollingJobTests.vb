@@ -39,6 +39,13 @@ Public Class PollingJobTests
     End Sub
 
     <Fact>
+    Public Sub TransactionsSalesItemsAreCopiedInBulkUnderNewIds()
+        Sql("DELETE FROM TransactionSalesItem WHERE EntityID = 45000; INSERT INTO TransactionSalesItem (EntityID, SalesItemID, Sales_Incl_GST, TransactionTime, SequenceNo, ClerkIDName) VALUES (45000, 450001, 5.5, '2026-12-14 12:00', 1, '7 Ann'), (45000, 450002, 0.25, '2026-12-14 12:00', 2, NULL)")
+        TransactionSalesItemService.BulkInsert(TransactionSalesItemService.ListByEntityIDTransactionTime(45000, #12/14/2026 12:00:00 PM#))
+        Assert.Equal("450001 5.5000 7 Ann|450001 5.5000 7 Ann|450002 0.2500 -|450002 0.2500 -", Sql("SELECT GROUP_CONCAT(CONCAT(SalesItemID, ' ', Sales_Incl_GST, ' ', IFNULL(ClerkIDName, '-')) ORDER BY SalesItemID, TransactionSalesItemID SEPARATOR '|') FROM TransactionSalesItem WHERE EntityID = 45000 AND TransactionTime = '2026-12-14 12:00'"))
+    End Sub
+
+    <Fact>
     Public Sub OffsiteLocationOfAnotherStoreIsUnknown()
         Sql("DELETE FROM OffsiteSalesLocation WHERE OffsiteSalesLocationID = 160035; INSERT INTO OffsiteSalesLocation (OffsiteSalesLocationID, EntityID, Description) VALUES (160035, 16035, 'Stadium kiosk')")
         Assert.True(Sales.OffsiteSalesLocationService.CheckLocationExists(160035, 16035))

@@ -19,8 +19,9 @@ Namespace Global.Brinofen.BusinessObjects
         Private ReadOnly _columns As New DataTable()
 
         Public Sub New(ByVal reader As IDataReader)
+            ' a decimal column of a DataTable carries no scale, which a table-valued parameter would take as 0: those travel as Double
             For i As Integer = 0 To reader.FieldCount - 1
-                _columns.Columns.Add(reader.GetName(i), reader.GetFieldType(i))
+                _columns.Columns.Add(reader.GetName(i), If(reader.GetFieldType(i) Is GetType(Decimal), GetType(Double), reader.GetFieldType(i)))
             Next
             While reader.Read()
                 Add(New TransactionSalesItemBulk(reader))

@@ -8,7 +8,7 @@ Namespace Global.Brinofen.Data
             ByVal Reader As Object,
             ByVal nextID As Object,
             Optional ByVal transaction As SqlTransaction = Nothing) As Integer
-            Return DataUtility.ExecuteNonQuery("BulkInsertTransactionSalesItem", {New SqlParameter("@Reader", Reader), New SqlParameter("@nextID", nextID)}, Nothing, transaction)
+            Return DataUtility.ExecuteNonQuery("BulkInsertTransactionSalesItem", {New SqlParameter("@Reader", SqlDbType.Structured) With {.Value = Reader}, New SqlParameter("@nextID", nextID)}, Nothing, transaction)
         End Function
     End Class
 

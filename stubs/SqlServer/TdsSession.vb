@@ -205,7 +205,19 @@ Friend Class TdsSession
                 End If
             Next
             command.CommandText = If(sets.Count > 0, "SET " & String.Join(", ", sets) & "; ", "") & "CALL `" & name & "`(" & String.Join(", ", args) & ")"
-            Results(command, &HFF)
+            Dim tables As List(Of Parameter) = parameters.Where(Function(p) p.Type.Code = TdsType.Tvp).ToList()
+            For Each table As Parameter In tables
+                TemporaryTable(table)
+                Dim index As Integer = declared.FindIndex(Function(d) String.Equals(d(0), table.Name.TrimStart("@"c), StringComparison.OrdinalIgnoreCase))
+                If index >= 0 Then command.Parameters("@_p" & index).Value = DBNull.Value
+            Next
+            Try
+                Results(command, &HFF)
+            Finally
+                For Each table As Parameter In tables
+                    Execute("DROP TEMPORARY TABLE IF EXISTS `" & table.Name.TrimStart("@"c).Replace("`", "") & "`")
+                Next
+            End Try
         End Using
         If fromVariables.Count = 0 Then Return
         Using command As New MySqlCommand("SELECT " & String.Join(", ", fromVariables.Values), db)
@@ -216,6 +228,22 @@ Friend Class TdsSession
                 Next
             End Using
         End Using
+    End Sub
+
+    ''' <summary>A table-valued parameter becomes a temporary table of its name (without "@"), its columns c1, c2, ... in the order sent.</summary>
+    Private Sub TemporaryTable(ByVal table As Parameter)
+        Dim name As String = "`" & table.Name.TrimStart("@"c).Replace("`", "") & "`"
+        Dim columns As List(Of TdsType) = table.Type.Columns
+        Execute("DROP TEMPORARY TABLE IF EXISTS " & name)
+        Execute("CREATE TEMPORARY TABLE " & name & " (" & String.Join(", ", columns.Select(Function(c, i) "c" & (i + 1) & " " & c.SqlTypeName())) & ")")
+        For Each row As Object() In DirectCast(table.Value, List(Of Object()))
+            Using command As New MySqlCommand("INSERT INTO " & name & " VALUES (" & String.Join(", ", row.Select(Function(v, i) "@v" & i)) & ")", db)
+                For i As Integer = 0 To row.Length - 1
+                    command.Parameters.AddWithValue("@v" & i, row(i))
+                Next
+                command.ExecuteNonQuery()
+            End Using
+        Next
     End Sub
 
     ''' <summary>Writes every result set (COLMETADATA, ROWs, DONE/DONEINPROC), then the rows changed.</summary>

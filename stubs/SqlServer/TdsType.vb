@@ -7,7 +7,7 @@ Friend Class TdsType
     Public Const IntN As Byte = &H26, BitN As Byte = &H68, FloatN As Byte = &H6D, DecimalN As Byte = &H6A,
         NumericN As Byte = &H6C, MoneyN As Byte = &H6E, DateTimeN As Byte = &H6F, DateN As Byte = &H28,
         Guid As Byte = &H24, NVarChar As Byte = &HE7, NChar As Byte = &HEF, VarChar As Byte = &HA7,
-        [Char] As Byte = &HAF, VarBinary As Byte = &HA5, Binary As Byte = &HAD, Xml As Byte = &HF1
+        [Char] As Byte = &HAF, VarBinary As Byte = &HA5, Binary As Byte = &HAD, Xml As Byte = &HF1, Tvp As Byte = &HF3, DateTime2 As Byte = &H2A
 
     Private Shared ReadOnly BaseDate As New DateTime(1900, 1, 1)
     Private Shared ReadOnly Latin1 As Encoding = Encoding.GetEncoding(28591)
@@ -16,6 +16,8 @@ Friend Class TdsType
     ''' <summary>Fixed value length, or the maximum byte length of a variable type (&amp;HFFFF: PLP, "max").</summary>
     Public Size As Integer
     Public Precision, Scale As Byte
+    ''' <summary>A table-valued parameter's columns (their names are not sent).</summary>
+    Public Columns As List(Of TdsType)
 
     Private ReadOnly Property IsVariable As Boolean
         Get
@@ -62,6 +64,8 @@ Friend Class TdsType
                 type.Scale = reader.ReadByte()
             Case DateN
                 type.Size = 3
+            Case DateTime2
+                type.Scale = reader.ReadByte()
             Case NVarChar, NChar, VarChar, [Char]
                 type.Size = reader.ReadUInt16()
                 reader.ReadBytes(5)
@@ -70,6 +74,25 @@ Friend Class TdsType
             Case Xml
                 reader.ReadByte()
                 type.Size = &HFFFF
+            Case Tvp
+                For i As Integer = 1 To 3
+                    reader.ReadBytes(2 * reader.ReadByte())
+                Next
+                Dim count As Integer = reader.ReadUInt16()
+                type.Columns = New List(Of TdsType)
+                If count = &HFFFF Then count = 0
+                For i As Integer = 1 To count
+                    reader.ReadBytes(6)
+                    type.Columns.Add(Read(reader))
+                    reader.ReadBytes(2 * reader.ReadByte())
+                Next
+                Do
+                    Select Case reader.ReadByte()
+                        Case 0 : Exit Do
+                        Case &H10 : reader.ReadBytes(3 * reader.ReadUInt16())
+                        Case &H11 : reader.ReadBytes(2 * reader.ReadUInt16())
+                    End Select
+                Loop
             Case Else
                 Throw New NotSupportedException("TDS type 0x" & type.Code.ToString("X2"))
         End Select
@@ -78,6 +101,13 @@ Friend Class TdsType
 
     Public Function ReadValue(ByVal reader As BinaryReader) As Object
         Dim data As Byte()
+        If Code = Tvp Then
+            Dim rows As New List(Of Object())
+            While reader.ReadByte() = 1
+                rows.Add(Columns.Select(Function(column) column.ReadValue(reader)).ToArray())
+            End While
+            Return rows
+        End If
         If IsPlp Then
             Dim total As ULong = reader.ReadUInt64()
             If total = ULong.MaxValue Then Return DBNull.Value
@@ -118,10 +148,31 @@ Friend Class TdsType
                 If data.Length = 4 Then Return BaseDate.AddDays(BitConverter.ToUInt16(data, 0)).AddMinutes(BitConverter.ToUInt16(data, 2))
                 Return BaseDate.AddDays(BitConverter.ToInt32(data, 0)).AddMilliseconds(Math.Round(BitConverter.ToUInt32(data, 4) * 10 / 3.0))
             Case DateN : Return DateTime.MinValue.AddDays(data(0) Or (CInt(data(1)) << 8) Or (CInt(data(2)) << 16))
+            Case DateTime2
+                Dim units As Long = 0
+                For i As Integer = data.Length - 4 To 0 Step -1
+                    units = (units << 8) Or data(i)
+                Next
+                Dim days As Integer = data(data.Length - 3) Or (CInt(data(data.Length - 2)) << 8) Or (CInt(data(data.Length - 1)) << 16)
+                Return DateTime.MinValue.AddDays(days).AddTicks(units * CLng(10 ^ (7 - Scale)))
             Case Guid : Return New System.Guid(data)
             Case VarChar, [Char] : Return Latin1.GetString(data)
             Case VarBinary, Binary : Return data
             Case Else : Return Encoding.Unicode.GetString(data).TrimStart(ChrW(&HFEFF))
+        End Select
+    End Function
+
+    ''' <summary>The MariaDB column type that holds this type's values.</summary>
+    Public Function SqlTypeName() As String
+        Select Case Code
+            Case IntN : Return "BIGINT"
+            Case BitN : Return "BOOLEAN"
+            Case FloatN : Return "DOUBLE"
+            Case DecimalN, NumericN : Return "DECIMAL(" & Math.Min(CInt(Precision), 65) & "," & Math.Min(CInt(Scale), 30) & ")"
+            Case MoneyN : Return "DECIMAL(19,4)"
+            Case DateTimeN, DateN, DateTime2 : Return "DATETIME(3)"
+            Case VarBinary, Binary : Return "LONGBLOB"
+            Case Else : Return "LONGTEXT"
         End Select
     End Function
 
