@@ -2,9 +2,7 @@ CREATE PROCEDURE qryMMSAccountExport_DebtorsClearing(IN exportEntityID BIGINT, I
 SELECT DATE(t.TransactionDate) AS transactionDate, SUM(COALESCE(t.TotalAmount, 0)) AS Sales_Incl_GST_EXCL, SUM(COALESCE(t.Voucher, 0)) AS Voucher,
        c.debtorAccountNumber, c.eCompanyNumber, c.eCountryCode, c.eBrandID, a.glDebtorClearingAccountNumber
 FROM TransactionCustomerCharge t
-JOIN (SELECT x.EntityID, MAX(CASE WHEN k.AccountClass = 'Debtor' THEN x.AccountCode END) AS debtorAccountNumber, MAX(CASE WHEN k.AccountClass = 'Company' THEN x.AccountCode END) AS eCompanyNumber, MAX(CASE WHEN k.AccountClass = 'Country' THEN x.AccountCode END) AS eCountryCode, MAX(CASE WHEN k.AccountClass = 'Brand' THEN x.AccountCode END) AS eBrandID
-      FROM ExportEntityAccSystemAccountClass x JOIN AccountClass k ON k.AccountClassID = x.AccountClassID
-      WHERE x.ExportEntityID = exportEntityID AND x.AccSystemID = accSystemID GROUP BY x.EntityID) c ON c.EntityID = t.EntityID
+JOIN ExportEntityAccSystemAccountClassCode c ON c.ExportEntityID = exportEntityID AND c.AccSystemID = accSystemID AND c.EntityID = t.EntityID
 CROSS JOIN (SELECT MAX(CASE WHEN m.AccountMapping = 'DebtorClearing' THEN a.AccountNumber END) AS glDebtorClearingAccountNumber
       FROM EntityAccSystemAccountMapping a JOIN AccountMapping m ON m.AccountMappingID = a.AccountMappingID
       WHERE a.ExportEntityID = exportEntityID AND a.AccSystemID = accSystemID) a

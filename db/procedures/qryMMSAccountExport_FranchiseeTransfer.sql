@@ -5,12 +5,8 @@ SELECT t.ReceiveDate AS receiveDate, (SELECT COALESCE(SUM(d.TransferCost), 0) FR
        o.eCompanyNumber AS To_eCompanyNumber, o.eCountryCode AS To_eCountryCode, o.eBrandID AS To_eBrandID, o.eCostCenter AS To_eCostCenter,
        a.glCompanyTransferAccountNumber AS To_glCompanyTransferAccountNumber, a.glFranchiseeTransferCrAccountNumber AS To_glFranchiseeTransferCrAccountNumber, a.glFranchiseeTransferTaxAccountNumber AS To_glFranchiseeTransferTaxAccountNumber
 FROM TransactionTransfer t
-JOIN (SELECT x.EntityID, MAX(CASE WHEN k.AccountClass = 'Company' THEN x.AccountCode END) AS eCompanyNumber, MAX(CASE WHEN k.AccountClass = 'Country' THEN x.AccountCode END) AS eCountryCode, MAX(CASE WHEN k.AccountClass = 'Brand' THEN x.AccountCode END) AS eBrandID, MAX(CASE WHEN k.AccountClass = 'CostCentre' THEN x.AccountCode END) AS eCostCenter, MAX(CASE WHEN k.AccountClass = 'State' THEN x.AccountCode END) AS eStateCode
-      FROM ExportEntityAccSystemAccountClass x JOIN AccountClass k ON k.AccountClassID = x.AccountClassID
-      WHERE x.ExportEntityID = exportEntityID AND x.AccSystemID = accSystemID GROUP BY x.EntityID) f ON f.EntityID = t.FromEntityID
-JOIN (SELECT x.EntityID, MAX(CASE WHEN k.AccountClass = 'Company' THEN x.AccountCode END) AS eCompanyNumber, MAX(CASE WHEN k.AccountClass = 'Country' THEN x.AccountCode END) AS eCountryCode, MAX(CASE WHEN k.AccountClass = 'Brand' THEN x.AccountCode END) AS eBrandID, MAX(CASE WHEN k.AccountClass = 'CostCentre' THEN x.AccountCode END) AS eCostCenter
-      FROM ExportEntityAccSystemAccountClass x JOIN AccountClass k ON k.AccountClassID = x.AccountClassID
-      WHERE x.ExportEntityID = exportEntityID AND x.AccSystemID = accSystemID GROUP BY x.EntityID) o ON o.EntityID = t.ToEntityID
+JOIN ExportEntityAccSystemAccountClassCode f ON f.ExportEntityID = exportEntityID AND f.AccSystemID = accSystemID AND f.EntityID = t.FromEntityID
+JOIN ExportEntityAccSystemAccountClassCode o ON o.ExportEntityID = exportEntityID AND o.AccSystemID = accSystemID AND o.EntityID = t.ToEntityID
 CROSS JOIN (SELECT MAX(CASE WHEN m.AccountMapping = 'CompanyTransfer' THEN a.AccountNumber END) AS glCompanyTransferAccountNumber, MAX(CASE WHEN m.AccountMapping = 'FranchiseeTransferDr' THEN a.AccountNumber END) AS glFranchiseeTransferDrAccountNumber, MAX(CASE WHEN m.AccountMapping = 'FranchiseeTransferCr' THEN a.AccountNumber END) AS glFranchiseeTransferCrAccountNumber, MAX(CASE WHEN m.AccountMapping = 'FranchiseeTransferTax' THEN a.AccountNumber END) AS glFranchiseeTransferTaxAccountNumber
       FROM EntityAccSystemAccountMapping a JOIN AccountMapping m ON m.AccountMappingID = a.AccountMappingID
       WHERE a.ExportEntityID = exportEntityID AND a.AccSystemID = accSystemID) a

@@ -3,9 +3,7 @@ SELECT p.TransactionDate AS PettyCashTransactionDate, p.ReconInvoiceNumber AS Pe
        p.AmountDeposit AS PettyCashTotalAmount, p.GST AS PettyCashGST,
        c.eCompanyNumber, c.eCountryCode, c.eBrandID, c.eCostCenter, c.eStateCode, a.glPettyCashGSTAccountNumber, a.glPettyCashClearingAccountNumber
 FROM BankingPettyCashRecon p
-JOIN (SELECT x.EntityID, MAX(CASE WHEN k.AccountClass = 'Company' THEN x.AccountCode END) AS eCompanyNumber, MAX(CASE WHEN k.AccountClass = 'Country' THEN x.AccountCode END) AS eCountryCode, MAX(CASE WHEN k.AccountClass = 'Brand' THEN x.AccountCode END) AS eBrandID, MAX(CASE WHEN k.AccountClass = 'CostCentre' THEN x.AccountCode END) AS eCostCenter, MAX(CASE WHEN k.AccountClass = 'State' THEN x.AccountCode END) AS eStateCode
-      FROM ExportEntityAccSystemAccountClass x JOIN AccountClass k ON k.AccountClassID = x.AccountClassID
-      WHERE x.ExportEntityID = exportEntityID AND x.AccSystemID = accSystemID GROUP BY x.EntityID) c ON c.EntityID = p.EntityID
+JOIN ExportEntityAccSystemAccountClassCode c ON c.ExportEntityID = exportEntityID AND c.AccSystemID = accSystemID AND c.EntityID = p.EntityID
 CROSS JOIN (SELECT MAX(CASE WHEN m.AccountMapping = 'PettyCashGST' THEN a.AccountNumber END) AS glPettyCashGSTAccountNumber, MAX(CASE WHEN m.AccountMapping = 'PettyCashClearing' THEN a.AccountNumber END) AS glPettyCashClearingAccountNumber
       FROM EntityAccSystemAccountMapping a JOIN AccountMapping m ON m.AccountMappingID = a.AccountMappingID
       WHERE a.ExportEntityID = exportEntityID AND a.AccSystemID = accSystemID) a

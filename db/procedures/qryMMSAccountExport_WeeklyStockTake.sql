@@ -4,9 +4,7 @@ SELECT s.ApplyDate AS TransactionDate, SUM(d.StockCount * COALESCE(ei.InventoryU
 FROM TransactionStockCountLocation s
 JOIN TransactionStockCountLocationDetail d ON d.TransactionStockCountLocationID = s.TransactionStockCountLocationID
 LEFT JOIN EntityItem ei ON ei.EntityID = s.EntityID AND ei.ItemID = d.ItemID
-JOIN (SELECT x.EntityID, MAX(CASE WHEN k.AccountClass = 'Company' THEN x.AccountCode END) AS eCompanyNumber, MAX(CASE WHEN k.AccountClass = 'Country' THEN x.AccountCode END) AS eCountryCode, MAX(CASE WHEN k.AccountClass = 'Brand' THEN x.AccountCode END) AS eBrandID, MAX(CASE WHEN k.AccountClass = 'CostCentre' THEN x.AccountCode END) AS eCostCenter
-      FROM ExportEntityAccSystemAccountClass x JOIN AccountClass k ON k.AccountClassID = x.AccountClassID
-      WHERE x.ExportEntityID = exportEntityID AND x.AccSystemID = accSystemID GROUP BY x.EntityID) c ON c.EntityID = s.EntityID
+JOIN ExportEntityAccSystemAccountClassCode c ON c.ExportEntityID = exportEntityID AND c.AccSystemID = accSystemID AND c.EntityID = s.EntityID
 CROSS JOIN (SELECT MAX(CASE WHEN m.AccountMapping = 'Inventory' THEN a.AccountNumber END) AS glInventoryAccountNumber, MAX(CASE WHEN m.AccountMapping = 'StockMovement' THEN a.AccountNumber END) AS glStockMovementAccountNumber
       FROM EntityAccSystemAccountMapping a JOIN AccountMapping m ON m.AccountMappingID = a.AccountMappingID
       WHERE a.ExportEntityID = exportEntityID AND a.AccSystemID = accSystemID) a
