@@ -265,6 +265,40 @@ Public Class ReportDataJobTests
         Assert.Equal({"Acme Charity", "Zed School"}, exempt.Select(Function(t) t.CustomerName))
     End Sub
 
+    ' J302 (ids 42000-42999): a report-measure message as its caller sends it (its own Send, queue Data-1), taken off the queue as the task server does.
+    Private Shared Sub ProcessOwn(Of T As Brinofen.MessageQueuing.Interfaces.IMxMessage)(ByVal own As Func(Of T, Boolean))
+        Using queue = MessageUtility.OpenQueue($"{MessageUtility.QueuePath(MxQueueType.Data)}-1")
+            queue.Formatter = New BinaryMessageFormatter()
+            Do
+                Dim message = queue.Receive(TimeSpan.FromSeconds(10))
+                If TypeOf message.Body Is T AndAlso own(DirectCast(message.Body, T)) Then
+                    DirectCast(message.Body, T).PerformAction(message, New TaskController())
+                    Return
+                End If
+            Loop
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ReportMeasureMessageMakesTheStoresMeasureOfTheRequestedDay()
+        Sql("DELETE FROM TransactionSummary WHERE EntityID = 42010; DELETE FROM ReportMeasure WHERE EntityID = 42010;
+             INSERT INTO TransactionSummary (EntityID, TransactionDate, NetSales, CustomerCount) VALUES (42010, '2085-05-02 12:00', 100, 10), (42010, '2085-05-02 18:00', 20, 2), (42010, '2085-05-03 12:00', 999, 99)")
+        Assert.True(New MxMessages.ReportMeasureMessage(42010, 42001, 42002) With {.RequestedDate = #5/2/2085 3:00:00 PM#}.Send())
+        ProcessOwn(Of MxMessages.ReportMeasureMessage)(Function(m) m.EntityId = 42010)
+        Assert.Equal("120 12 42002 2085-05-02", CStr(Sql("SELECT GROUP_CONCAT(FORMAT(NetSales, 0), ' ', Customers, ' ', ParentID, ' ', DATE(MeasureDate)) FROM ReportMeasure WHERE EntityID = 42010 AND TypeID = 42001")))
+    End Sub
+
+    <Fact>
+    Public Sub ReportMeasureAggregationMessageRollsTheStoresMeasuresUpTheEntityTree()
+        Sql("DELETE FROM ReportMeasure WHERE EntityID BETWEEN 42010 AND 42013; DELETE FROM Entity WHERE EntityID BETWEEN 42010 AND 42013;
+             INSERT INTO Entity (EntityID, Entity, OwnerEntityID) VALUES (42010, 'Store 42010', 42012), (42011, 'Store 42011', 42012), (42012, 'Area 42012', 42013), (42013, 'Region 42013', NULL);
+             INSERT INTO ReportMeasure (EntityID, TypeID, ParentID, MeasureDate, NetSales, Customers) VALUES (42010, 42001, 42002, '2085-05-02', 120, 12), (42011, 42001, 42002, '2085-05-02', 50, 5)")
+        Dim aggregation As New MxMessages.ReportMeasureAggregationMessage()
+        Assert.True(aggregation.Send())
+        ProcessOwn(Of MxMessages.ReportMeasureAggregationMessage)(Function(m) m.PolledDate = aggregation.PolledDate)
+        Assert.Equal("42012 170 17, 42013 170 17", CStr(Sql("SELECT GROUP_CONCAT(EntityID, ' ', FORMAT(NetSales, 0), ' ', Customers ORDER BY EntityID SEPARATOR ', ') FROM ReportMeasure WHERE EntityID IN (42012, 42013) AND TypeID = 42001")))
+    End Sub
+
     <Fact>
     Public Sub UnknownCachedReportIsNothing()
         Assert.Null(CachedReportService.GetCachedReportByID(279999))

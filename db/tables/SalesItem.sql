@@ -23,5 +23,6 @@ CREATE TABLE IF NOT EXISTS SalesItem (
   Flavour_Model VARCHAR(100),
   ItemSize VARCHAR(50),
   BrandID BIGINT,
-  SeasonID INT
+  SeasonID INT,
+  Colour VARCHAR(50)
 );

@@ -3,7 +3,7 @@ Namespace Global.Brinofen.BusinessObjects
     Public Class SalesStatistics
 
         Public Property TotalCheck As Decimal
-        Public Property ActivateReload As Boolean
+        Public Property ActivateReload As Integer
         Public Property ZeroSaleChecks As Integer
         Public Property VoidClosedChecks As Integer
         Public Property UncountedChecks As Integer

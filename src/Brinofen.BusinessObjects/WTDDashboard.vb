@@ -4,14 +4,14 @@ Namespace Global.Brinofen.BusinessObjects
 
     Public Class WTDDashboard
 
-        Public Property FormatDate As DateTime
+        Public Property FormatDate As String
         Public Property ShowDetails As Boolean
 
         Public Sub New()
         End Sub
 
         Public Sub New(ByVal row As DataRow, Optional ByVal includeLinkedObjectData As Boolean = False)
-            FormatDate = MxDataUtility.TryGetValueFromRow(Of DateTime)(row, "FormatDate", Nothing)
+            FormatDate = MxDataUtility.TryGetValueFromRow(Of String)(row, "FormatDate", Nothing)
             ShowDetails = MxDataUtility.TryGetValueFromRow(Of Boolean)(row, "ShowDetails", Nothing)
         End Sub
 

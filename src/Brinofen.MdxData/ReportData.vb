@@ -25,13 +25,13 @@ Namespace Global.Brinofen.MdxData
             ByVal endDate As DateTime,
             ByVal days As Integer,
             ByVal minimumSalesPercentage As Double) As DataSet
-            Dim entityIDsParameter As New SqlParameter("@entityIDs", entityIDs) With {.Direction = ParameterDirection.Output}
+            Dim entityIDsParameter As New SqlParameter("@entityIDs", SqlDbType.NVarChar, -1) With {.Direction = ParameterDirection.InputOutput, .Value = String.Join(",", entityIDs)}
             Dim result As DataSet = DataUtility.ExecuteDataSet("GetWeeklysOp_TallaVex", {
                 entityIDsParameter,
                 New SqlParameter("@endDate", endDate),
                 New SqlParameter("@days", days),
                 New SqlParameter("@minimumSalesPercentage", minimumSalesPercentage)})
-            entityIDs = If(IsDBNull(entityIDsParameter.Value), Nothing, entityIDsParameter.Value)
+            entityIDs = If(IsDBNull(entityIDsParameter.Value), New List(Of Long), General.GetIdList(CStr(entityIDsParameter.Value), ","c))
             Return result
         End Function
 
@@ -39,9 +39,9 @@ Namespace Global.Brinofen.MdxData
             ByRef entityIDs As List(Of Long),
             ByVal endDate As DateTime,
             ByVal days As Integer) As DataSet
-            Dim entityIDsParameter As New SqlParameter("@entityIDs", entityIDs) With {.Direction = ParameterDirection.Output}
+            Dim entityIDsParameter As New SqlParameter("@entityIDs", SqlDbType.NVarChar, -1) With {.Direction = ParameterDirection.InputOutput, .Value = String.Join(",", entityIDs)}
             Dim result As DataSet = DataUtility.ExecuteDataSet("GetWeeklysOpTrend_TallaVex", {entityIDsParameter, New SqlParameter("@endDate", endDate), New SqlParameter("@days", days)})
-            entityIDs = If(IsDBNull(entityIDsParameter.Value), Nothing, entityIDsParameter.Value)
+            entityIDs = If(IsDBNull(entityIDsParameter.Value), New List(Of Long), General.GetIdList(CStr(entityIDsParameter.Value), ","c))
             Return result
         End Function
 

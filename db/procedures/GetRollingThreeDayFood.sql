@@ -1,0 +1,2 @@
+CREATE PROCEDURE GetRollingThreeDayFood(IN entityID BIGINT, IN tradingDate DATETIME)
+CALL GetRollingThreeDayFoodSales(entityID, tradingDate, FALSE);

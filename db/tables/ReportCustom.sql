@@ -1,0 +1,7 @@
+CREATE TABLE IF NOT EXISTS ReportCustom (
+  ReportCustomID BIGINT AUTO_INCREMENT PRIMARY KEY,
+  ReportName VARCHAR(200) NOT NULL,
+  Version VARCHAR(50),
+  ZoneID BIGINT,
+  CustomReportName VARCHAR(200)
+);

@@ -1,0 +1,4 @@
+CREATE TABLE IF NOT EXISTS ReportGroup (
+  ReportGroupID INT PRIMARY KEY,
+  ReportGroup VARCHAR(100) NOT NULL
+);
