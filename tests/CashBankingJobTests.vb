@@ -435,4 +435,48 @@ Public Class CashBankingJobTests
         Assert.Equal({"Cash sales 35060 320.0000"}, rows.Select(Function(r) $"{r("FinancialGroup")} {r("ControlInfoAmount")}"))
     End Sub
 
+    ' Seeded rows of the queued stored-value, data-correction and on-account messages and sales adjustment import: 37000-37999.
+    Private Shared Function SendAndProcess(ByVal queueType As MessageQueuing.Queues.MxQueueType, ByVal send As Func(Of Boolean)) As MessageQueuing.Interfaces.ActionResult
+        QueueMessageJobTests.Drain(queueType, 1)
+        Assert.True(send())
+        Return QueueMessageJobTests.Process(queueType, 1)
+    End Function
+
+    <Fact>
+    Public Sub StoredValueMessageReconcilesTheActivityOntoItsCard()
+        Sql("DELETE FROM StoredValueActivity WHERE CardNumber = '37001'; REPLACE INTO StoredValueCard (CardNumber, Balance) VALUES ('37001', 10); INSERT INTO StoredValueActivity (CardNumber, Amount) VALUES ('37001', 25), ('37001', -5)")
+        Dim activity As New StoredValuePollingInformationList From {New StoredValuePollingInformation()}
+        Assert.Equal(MessageQueuing.Interfaces.ActionResult.Success, SendAndProcess(MessageQueuing.Queues.MxQueueType.RetailStoreData, Function() New Services.BaseSystem.Queues.StoredValueMessage(activity, 37000, #12/14/2026#, 37001).Send()))
+        Assert.Equal("30.0000 0", Sql("SELECT CONCAT(c.Balance, ' ', COUNT(a.StoredValueActivityID)) FROM StoredValueCard c LEFT JOIN StoredValueActivity a ON a.CardNumber = c.CardNumber AND NOT a.Reconciled WHERE c.CardNumber = '37001' GROUP BY c.Balance"))
+    End Sub
+
+    <Fact>
+    Public Sub DataCorrectionMessagePutsTheNetSalesRight()
+        Sql("DELETE FROM TransactionSummary WHERE EntityID = 37002; INSERT INTO TransactionSummary (EntityID, TransactionDate, GrossSales, Tax, NetSales) VALUES (37002, '2026-12-14 12:00', 110, 10, 90)")
+        Dim result = SendAndProcess(MessageQueuing.Queues.MxQueueType.Unknown, Function() New Services.BaseSystem.Queues.DataCorrectionMessage(New TransactionDataCorrection(), 37002).Send())
+        Assert.NotEqual(MessageQueuing.Interfaces.ActionResult.Failure, result)
+        Assert.Equal(100D, CDec(Sql("SELECT NetSales FROM TransactionSummary WHERE EntityID = 37002")))
+    End Sub
+
+    <Fact>
+    Public Sub OnAccountSaleMessageSavesTheCustomerWithTheSaleOnItsBalance()
+        Sql("DELETE FROM CFACustomerBalanceEvent WHERE EntityID = 37003; DELETE FROM CFACustomer WHERE EntityID = 37003; DELETE FROM CFAOnAccountSale WHERE EntityID = 37003; " &
+            "INSERT INTO CFAOnAccountSale (CFAOnAccountSaleID, EntityID, TransactionID, CustomerID, CustomerName, BusinessDate, SaleAmount, SalesTax) VALUES (37031, 37003, '37031', 'C37', 'Acme Catering', '2026-12-14', 100, 8), (37032, 37003, '37032', 'C37', 'Acme Catering', '2026-12-14', 50, 4); " &
+            "INSERT INTO CFACustomerBalanceEvent (CFAOnAccountSaleID, EntityID, CustomerID, EventDate, Amount) VALUES (37032, 37003, 'C37', '2026-12-14', 54)")
+        Dim sale As New QUAREBEX.BusinessObjects.OnAccountSalePolling With {.EntityId = 37003, .TransactionTime = #12/14/2026 12:30:00 PM#, .PosTransactionId = 37031}
+        Assert.Equal(MessageQueuing.Interfaces.ActionResult.Success, SendAndProcess(MessageQueuing.Queues.MxQueueType.OnAccountSales, Function() New Services.BaseSystem.Queues.OnAccountSalesMessage(sale).Send()))
+        Assert.Equal("Acme Catering 162.0000 2", Sql("SELECT CONCAT(c.CustomerName, ' ', c.Balance, ' ', (SELECT COUNT(*) FROM CFACustomerBalanceEvent e WHERE e.EntityID = 37003)) FROM CFACustomer c WHERE c.EntityID = 37003"))
+    End Sub
+
+    <Fact>
+    Public Sub SalesAdjustmentFileIsStoredOnceAnHourAfterTheDayOpens()
+        Sql("REPLACE INTO Entity (EntityID, StoreNumber) VALUES (37004, 'S37004'); DELETE FROM TransactionSummary WHERE EntityID = 37004; DELETE FROM MXDay WHERE EntityID = 37004; DELETE FROM PeriodDetail WHERE PeriodName = 'W37004'; " &
+            "INSERT INTO MXDay (EntityID, DayOpen, DayClose, CalendarDay) VALUES (37004, '2026-12-14 06:00', '2026-12-14 23:00', '2026-12-14'); REPLACE INTO AdjustmentReason (AdjustmentReasonID, AdjustmentReason) VALUES (37005, 'Adjustment'); " &
+            "INSERT INTO PeriodDetail (sFiscalyear, PeriodNo, PeriodName, iPeriodBegin_dt, iPeriodEnd_dt) VALUES ('2026', 50, 'W37004', '2026-12-08', '2026-12-14')")
+        Dim file = "StoreNumber,BusinessDay,GrossSales,Tax,Discounts,TransactionCount" & vbLf & "S37004,2026-12-14,110,10,5,3" & vbLf
+        RunImportTask(37006, "Import 37006", ImportService.ImportType.SalesAdjustment, file)
+        RunImportTask(37006, "Import 37006", ImportService.ImportType.SalesAdjustment, file)
+        Assert.Equal("2026-12-14 07:00:00 110.0000 100.0000 3", Sql("SELECT GROUP_CONCAT(CONCAT(TransactionDate, ' ', GrossSales, ' ', NetSales, ' ', CustomerCount)) FROM TransactionSummary WHERE EntityID = 37004"))
+    End Sub
+
 End Class

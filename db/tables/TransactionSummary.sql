@@ -18,5 +18,6 @@ CREATE TABLE TransactionSummary (
   InOutDel INT,
   AccountTransaction INT,
   Voucher DECIMAL(19,4),
-  ClerkID BIGINT
+  ClerkID BIGINT,
+  AdjustmentReasonID INT
 );

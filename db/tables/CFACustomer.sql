@@ -1,0 +1,8 @@
+CREATE TABLE IF NOT EXISTS CFACustomer (
+  EntityID BIGINT NOT NULL,
+  CustomerID VARCHAR(50) NOT NULL,
+  CustomerName VARCHAR(200),
+  Balance DECIMAL(19,4) NOT NULL DEFAULT 0,
+  UserID BIGINT,
+  PRIMARY KEY (EntityID, CustomerID)
+);
