@@ -479,4 +479,10 @@ Public Class CashBankingJobTests
         Assert.Equal("2026-12-14 07:00:00 110.0000 100.0000 3", Sql("SELECT GROUP_CONCAT(CONCAT(TransactionDate, ' ', GrossSales, ' ', NetSales, ' ', CustomerCount)) FROM TransactionSummary WHERE EntityID = 37004"))
     End Sub
 
+    <Fact>
+    Public Sub SalesAdjustmentRowOfAnUnknownStoreIsRefused()
+        Dim log = RunImportTask(37006, "Import 37006", ImportService.ImportType.SalesAdjustment, "StoreNumber,BusinessDay,GrossSales,Tax,Discounts,TransactionCount" & vbLf & "S37999X,2026-12-14,110,10,5,3" & vbLf)
+        Assert.Contains("The Store Number S37999X is invalid", log)
+    End Sub
+
 End Class
