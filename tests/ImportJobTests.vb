@@ -270,4 +270,19 @@ Public Class ImportJobTests
         Assert.Equal("33051 Short 330500 3", Sql("SELECT GROUP_CONCAT(t.ToEntityID, ' ', t.Comment, ' ', d.ItemID, ' ', ROUND(d.TransferQty)) FROM TransactionTransfer t JOIN TransactionTransferDetail d ON d.TransactionTransferID = t.TransactionTransferID WHERE t.FromEntityID = 33050"))
     End Sub
 
+    <Fact>
+    Public Sub TransfersXmlFilePostsTheTransferOutAndInAndTheSameTransferAgainIsRefused()
+        Sql("REPLACE INTO Entity (EntityID, StoreNumber) VALUES (39010, 'S39010'), (39011, 'S39011'); REPLACE INTO Item (ItemID, ItemCode, InventoryUnit) VALUES (39100, 'II39100', 'EA'); " &
+            "DELETE FROM EntityItem WHERE ItemID = 39100; INSERT INTO EntityItem (EntityID, ItemID, InventoryUnit) VALUES (39010, 39100, 'EA'); DELETE FROM InventoryTransaction WHERE ItemID = 39100; " &
+            "DELETE d FROM TransactionTransferDetail d JOIN TransactionTransfer t ON t.TransactionTransferID = d.TransactionTransferID WHERE t.FromEntityID = 39010; DELETE FROM TransactionTransfer WHERE FromEntityID = 39010")
+        Dim file = "<MxDataImport><Transfer><FromStoreNumber>S39010</FromStoreNumber><ToStoreNumber>S39011</ToStoreNumber><TransferDate>2026-12-14T10:00:00</TransferDate><ReceivedDate>2026-12-14T12:00:00</ReceivedDate>" &
+            "<Comment>Short</Comment><Items><Item><ItemCode>II39100</ItemCode><InventoryUnitQty>3</InventoryUnitQty><UnitCost>2.5</UnitCost></Item></Items></Transfer></MxDataImport>"
+        RunImportTask(39000, "Import 39000", ImportService.ImportType.Transfers, file, "transfers.xml")
+        Dim line = GeneralTransactionService.GetTransferDetailByTransferID(CLng(Sql("SELECT MAX(TransactionTransferID) FROM TransactionTransfer WHERE FromEntityID = 39010 AND ToEntityID = 39011 AND Comment = 'Short'"))).Tables(0).Rows(0)
+        Assert.Equal({"II39100", "3", "7.5"}, {CStr(line("ItemCode")), CStr(line("TransferQty")), CDec(line("TransferCost")).ToString("0.##")})
+        Assert.Equal({-3.0, 3.0}, {ItemQtyService.GetItemOnHandQty(39010, 39100), ItemQtyService.GetItemOnHandQty(39011, 39100)})
+        Assert.Contains("The Transfer already exists from store S39010", RunImportTask(39000, "Import 39000", ImportService.ImportType.Transfers, file, "transfers.xml"))
+        Assert.Equal(1L, Sql("SELECT COUNT(*) FROM TransactionTransfer WHERE FromEntityID = 39010"))
+    End Sub
+
 End Class

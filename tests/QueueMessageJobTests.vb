@@ -224,4 +224,18 @@ Public Class QueueMessageJobTests
         Assert.NotEmpty(CStr(Sql("SELECT Comment FROM TaskQueueMessage WHERE TaskQueueMessageID = 250004")))
     End Sub
 
+    <Fact>
+    Public Sub DlpsCalculationMessageSetsTheDaysProductionFromTheForecastThenOneIntervalAndDropsEarlierDays()
+        Sql("DELETE FROM ForecastingCache WHERE EntityID = 39000; DELETE FROM DLPSProduction WHERE EntityID = 39000; " &
+            "INSERT INTO ForecastingCache (EntityID, IntervalStart, SalesItemID, ItemID, AdjustedForecastQuantity) VALUES (39000, '2026-12-14 11:00', 39001, 0, 2.4), (39000, '2026-12-14 11:30', 39001, 0, 1), (39000, '2026-12-14 11:30', 0, 39002, 7); " &
+            "INSERT INTO DLPSProduction (EntityID, BusinessDate, IntervalStart, SalesItemID, Quantity) VALUES (39000, '2026-12-13', '2026-12-13 11:00', 39001, 4)")
+        Drain(MxQueueType.DLPSQueue, 1)
+        Assert.True(New DLPSCalculationMessage With {.EntityId = 39000, .BusinessDate = #12/14/2026#, .InvalidateCache = True, .RaiseEvents = False}.Send())
+        Assert.Equal(ActionResult.Unknown, Process(MxQueueType.DLPSQueue, 1))
+        Sql("UPDATE ForecastingCache SET AdjustedForecastQuantity = 5 WHERE EntityID = 39000 AND SalesItemID = 39001")
+        Assert.True(New DLPSCalculationMessage With {.EntityId = 39000, .BusinessDate = #12/14/2026#, .Interval = 11.5, .IsLastForEntity = True}.Send())
+        Assert.Equal(ActionResult.Unknown, Process(MxQueueType.DLPSQueue, 1))
+        Assert.Equal("11:00 3 0,11:30 5 1", Sql("SELECT GROUP_CONCAT(DATE_FORMAT(IntervalStart, '%H:%i'), ' ', ROUND(Quantity), ' ', Notify ORDER BY IntervalStart) FROM DLPSProduction WHERE EntityID = 39000"))
+    End Sub
+
 End Class

@@ -1,0 +1,10 @@
+CREATE TABLE IF NOT EXISTS DLPSProduction (
+  EntityID BIGINT NOT NULL,
+  BusinessDate DATETIME NOT NULL,
+  IntervalStart DATETIME NOT NULL,
+  SalesItemID BIGINT NOT NULL,
+  Quantity DECIMAL(19,4) NOT NULL DEFAULT 0,
+  Notify BOOLEAN NOT NULL DEFAULT FALSE,
+  CalculatedDate DATETIME,
+  PRIMARY KEY (EntityID, IntervalStart, SalesItemID)
+);

@@ -1,0 +1,7 @@
+CREATE TABLE IF NOT EXISTS SalesItemInventoryItemQuantity (
+  SalesItemID BIGINT NOT NULL,
+  ItemID BIGINT NOT NULL,
+  EntityID BIGINT NOT NULL,
+  Quantity DOUBLE NOT NULL DEFAULT 0,
+  PRIMARY KEY (SalesItemID, ItemID, EntityID)
+);
