@@ -4,6 +4,7 @@ Namespace Global.Brinofen.BusinessObjects
     ''' What every import record shares: the field values read from the source by name, the record's
     ''' number and errors, and validation by the import's validator.
     ''' </summary>
+    <Serializable()>
     Public MustInherit Class ImportRecordBase
         Implements IImportable, IValidatable
 
@@ -14,7 +15,15 @@ Namespace Global.Brinofen.BusinessObjects
         Public Property RecordNumber As Integer Implements IImportable.RecordNumber
         Public Property RecordImported As Boolean Implements IImportable.RecordImported
         Public Property FieldCountCorrect As Boolean = True Implements IImportable.FieldCountCorrect
+        <NonSerialized()> Private _externalValidator As IValidator
         Public Property ExternalValidator As IValidator Implements IImportable.ExternalValidator
+            Get
+                Return _externalValidator
+            End Get
+            Set(ByVal value As IValidator)
+                _externalValidator = value
+            End Set
+        End Property
         Public Property ValidationErrors As New MxEventList Implements IImportable.ValidationErrors
         Public Property Translations As Dictionary(Of String, String) Implements IImportable.Translations
 

@@ -1,5 +1,6 @@
 Namespace Global.Brinofen.BusinessObjects
 
+    <Serializable()>
     Public Class MxEventList
         Inherits List(Of MxEvent)
 

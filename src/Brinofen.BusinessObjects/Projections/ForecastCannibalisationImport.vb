@@ -1,5 +1,6 @@
 Namespace Global.Brinofen.BusinessObjects.Projections
 
+    <Serializable()>
     Public Class ForecastCannibalisationImport
         Inherits ImportRecordBase
 
