@@ -282,7 +282,9 @@ Public Class ImportJobTests
             "DELETE FROM ForecastingIntroduceItem WHERE ForecastingIntroduceItemID = 41010; INSERT INTO ForecastingIntroduceItem (ForecastingIntroduceItemID, Name) VALUES (41010, 'Promo 41010')")
         Dim message As ForecastAdjustmentMessage
         Using queue = MessageUtility.OpenQueue($"{MessageUtility.QueuePath(MxQueueType.ForecastAdjustment)}-1")
-            RunImportTask(41010, "Import 41010", ImportService.ImportType.ForecastCannibalisation, "PromotionName,CannibalisedSalesItem,AdjustmentPercentage,MirrorStartDate,MirrorEndDate" & vbLf & "Promo 41010,SI41010,12.5,2026-12-07,2026-12-13" & vbLf)
+            Dim log = RunImportTask(41010, "Import 41010", ImportService.ImportType.ForecastCannibalisation, "PromotionName,CannibalisedSalesItem,AdjustmentPercentage,MirrorStartDate,MirrorEndDate" & vbLf &
+                                    "Promo 41010,SI41010,12.5,2026-12-07,2026-12-13" & vbLf & "Promo 41010,SI41999,5,2026-12-07,2026-12-13" & vbLf)
+            Assert.Contains("Import Record #2: Sales item 'SI41999' does not exist", log)
             Do ' the messages that other jobs queued come first
                 Dim received = queue.Receive(TimeSpan.FromSeconds(10))
                 received.Formatter = New Messaging.XmlMessageFormatter({GetType(ForecastAdjustmentMessage)})

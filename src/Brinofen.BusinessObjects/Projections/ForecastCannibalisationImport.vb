@@ -4,9 +4,9 @@ Namespace Global.Brinofen.BusinessObjects.Projections
     Public Class ForecastCannibalisationImport
         Inherits ImportRecordBase
 
-        Public Property CannibalisedSalesItemID As Long
-        Public Property ActualMirrorStartDate As DateTime
-        Public Property ActualAdjustmentPercentage As Decimal
+        Public Property CannibalisedSalesItemID As Long?
+        Public Property ActualMirrorStartDate As DateTime?
+        Public Property ActualAdjustmentPercentage As Decimal?
         Public Property PromotionName As String
         Public Property CannibalisedSalesItem As String
         Public Property AdjustmentPercentage As String
