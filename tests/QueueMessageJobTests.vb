@@ -12,7 +12,7 @@ Imports Brinofen.Services.BaseSystem.Queues
 ' Seeded ids: entities 25000-25999, others 250000-259999; queue number 25 where the test chooses one.
 Public Class QueueMessageJobTests
 
-    Private Const Mails As String = "/tmp/brinofen-services/mail" ' stubs/Smtp's MailDirectory
+    Friend Const Mails As String = "/tmp/brinofen-services/mail" ' stubs/Smtp's MailDirectory
 
     Public Sub New()
         If IO.Directory.Exists(Mails) Then Array.ForEach(IO.Directory.GetFiles(Mails), AddressOf IO.File.Delete)
@@ -24,7 +24,7 @@ Public Class QueueMessageJobTests
         Sql($"INSERT INTO AutoNotification (NoticeType, EntityID, EmailAddress) VALUES ({CInt(noticeType)}, {entityId}, '{address}')")
     End Sub
 
-    Private Shared Function MailText() As String
+    Friend Shared Function MailText() As String
         Return String.Concat(IO.Directory.GetFiles(Mails).Select(AddressOf IO.File.ReadAllText))
     End Function
 

@@ -3,6 +3,7 @@ Imports MMS.Utilities
 Namespace Global.Brinofen.BusinessObjects
 
     ''' <summary>A supply order line as listed for receiving. Its columns are kept in Items; the properties read and write them there.</summary>
+    <Serializable()>
     Public Class TransactionSupplyOrder
         Inherits EntityBase
 

@@ -2,6 +2,7 @@ Imports MMS.Utilities
 
 Namespace Global.Brinofen.BusinessObjects
 
+    <Serializable()>
     Public Class TransactionSupplyOrderDetail
 
         Public Property ItemID As Long

@@ -1,5 +1,6 @@
 Namespace Global.Brinofen.BusinessObjects
 
+    <Serializable()>
     Public Class TransactionSupplyOrderDetailList
         Inherits List(Of TransactionSupplyOrderDetail)
 

@@ -374,6 +374,7 @@ Namespace BaseSystem.Queues
     ''' Queue message for an order created on a mobile device. The order is added inside a single
     ''' database transaction.
     ''' </summary>
+    <Serializable()>
     Public Class MobileClientCreateOrderMessage
         Implements IMxMessage, IMxMobileMessage
 

@@ -127,6 +127,7 @@ Namespace BaseSystem.Queues.MxMessages
                 Return _messageTypeDescription
             End Get
         End Property
+        <XmlIgnore()> _
         Public ReadOnly Property DataSource As IList Implements IMxMessage.DataSource
             Get
                 Dim allData As New List(Of StmProductExportMessageInfo)
