@@ -75,4 +75,19 @@ Public Class ExportsQueueJobTests
         Assert.Equal("0 7900", Sql("SELECT CONCAT(Status, ' ', LongKey) FROM XSLTQueueExport WHERE TaskXSLTExportID = 7901 AND EntityID = 790"))
     End Sub
 
+    <Fact>
+    Public Sub ExportRaisedByItsTaskIsQueuedAtOnceForItsStores()
+        Using queue = OpenQueue()
+            Assert.True(EventDrivenHandlerService.RaiseExportQueueEvent(7901, New ExportQueueParameter(), True))
+            Assert.Equal(ActionResult.Success, Process(queue))
+        End Using
+        Assert.Equal("Export 7900", IO.File.ReadAllText(IO.Path.Combine(_folder, "export00790.xml")))
+        Assert.Equal(CLng(TaskQueueMessageStatus.Processed), CLng(Sql("SELECT Status FROM XSLTQueueExport WHERE TaskXSLTExportID = 7901 AND EntityID = 790")))
+    End Sub
+
+    <Fact>
+    Public Sub ExportRaisedForAnUnknownTaskQueuesNothing()
+        Assert.False(EventDrivenHandlerService.RaiseExportQueueEvent(7999, New ExportQueueParameter(), True))
+    End Sub
+
 End Class

@@ -1,6 +1,7 @@
 Imports System.Messaging
 Imports Brinofen.BusinessObjects
 Imports Brinofen.BusinessObjects.AutoNotification
+Imports Brinofen.BusinessObjects.BaseSystem.Rules
 Imports Brinofen.BusinessObjects.Mobile
 Imports Brinofen.MessageQueuing
 Imports Brinofen.MessageQueuing.Interfaces
@@ -8,7 +9,7 @@ Imports Brinofen.MessageQueuing.Queues
 Imports Brinofen.Services.BaseSystem.Queues
 Imports Brinofen.Services.BaseSystem.Queues.MxMessages
 
-' The order messages (mobile orders, backups, supply order post-send, STM product export), each sent through its
+' The order messages (mobile orders, backups, supply order post-send, STM product export) and the T/A punch, each sent through its
 ' real queue and taken off it as the task server does, then its PerformAction. Seeded ids: 44000-44999; queue 44
 ' where the test chooses one.
 Public Class OrderQueueJobTests
@@ -65,12 +66,19 @@ Public Class OrderQueueJobTests
     End Sub
 
     <Fact>
-    Public Sub SentSupplyOrderMailsItsFailureNoticeAndThePurchaseOrder()
+    Public Sub SentSupplyOrderMailsItsNoticeAndPurchaseOrderAndSetsMinMaxFromItsLastOrders()
         Sql("REPLACE INTO Vendor (VendorID, VendorName) VALUES (44000, 'Dairy 44000'); REPLACE INTO Users (UserID, UserName, FirstName, LastName, EntityID) VALUES (44000, 'orders44000', 'Olive', 'Order', 44000);" &
-            "INSERT INTO TransactionSupplyOrder (iTransaction_num, EntityID, sVendor_cd, iEntry_dt, sStatus) VALUES (44003, 44000, '44000', '2026-12-13', 'Sent');" &
-            "INSERT INTO TransactionSupplyOrderDetail (iTransaction_num, ItemID, sItem_cd, sDescription, fOrdered_qty) VALUES (44003, 44003, 'M44003', 'Milk 44003', 4);" &
+            "INSERT INTO TransactionSupplyOrder (iTransaction_num, EntityID, sVendor_cd, iEntry_dt, sStatus) VALUES (44001, 44000, '44000', '2026-12-11', 'Received'), (44002, 44000, '44000', '2026-12-12', 'Received'), (44003, 44000, '44000', '2026-12-13', 'Sent');" &
+            "INSERT INTO TransactionSupplyOrderDetail (iTransaction_num, ItemID, sItem_cd, sDescription, fOrdered_qty) VALUES (44001, 44003, 'M44003', 'Milk 44003', 2), (44002, 44003, 'M44003', 'Milk 44003', 6), (44003, 44003, 'M44003', 'Milk 44003', 4);" &
+            "DELETE FROM VendorEntityItem WHERE EntityID = 44000; INSERT INTO VendorEntityItem (VendorID, EntityID, ItemID, VendorCode) VALUES (44000, 44000, 44003, 'M44003');" &
             $"INSERT INTO AutoNotification (NoticeType, EntityID, EmailAddress) VALUES ({CInt(AutoNotificationType.OrderFailure)}, 44000, 'failures44000@example.com');" &
-            $"INSERT INTO AutoNotification (NoticeType, VendorID, EmailAddress) VALUES ({CInt(AutoNotificationType.OrderNotConfirmed)}, 44000, 'vendor44000@example.com')")
+            $"INSERT INTO AutoNotification (NoticeType, VendorID, EmailAddress) VALUES ({CInt(AutoNotificationType.OrderNotConfirmed)}, 44000, 'vendor44000@example.com');" &
+            $"DELETE FROM ConfigurationSetting WHERE ConfigurationEnum = {CInt(ConfigurationEnum.CalculateOrderValues)}; DELETE FROM ConfigurationSettingValue WHERE ConfigurationSettingID = 44000; DELETE FROM ConfigurationEntityTemplate WHERE ConfigurationTemplateID = 44000;" &
+            $"INSERT INTO ConfigurationSetting (ConfigurationSettingID, ConfigurationEnum, Value) VALUES (44000, {CInt(ConfigurationEnum.CalculateOrderValues)}, '0'); INSERT INTO ConfigurationSettingValue (ConfigurationSettingID, ConfigurationTemplateID, Value) VALUES (44000, 44000, '1');" &
+            "INSERT INTO ConfigurationEntityTemplate (ConfigurationTemplateID, EntityID) VALUES (44000, 44000)")
+        ConfigurationService.ClearConfigurationCache(ConfigurationEnum.CalculateOrderValues)
+        Common.IoC.Resolve(Of Interfaces.IRuleService)().Save(New LabourRulesetBase With {.RuleModule = RuleModule.MinMaxOrder, .EntityID = 44000,
+            .RuleGroups = New RuleGroupCollection From {New MinMaxRuleGroup With {.Name = "MinMaxRule", .TotalOrders = 2, .TotalStandardDeviations = 1}}})
         Dim message As New SupplyOrderMessage(New TransactionSupplyOrder With {.EntityID = 44000, .iTransaction_num = 44003, .TransactionSalesOrderID = 44004, .sVendor_cd = "44000"}, 44000, "orders44000", True, "Vendor 44000 did not answer", True, False)
         QueueMessageJobTests.Drain(MxQueueType.Transaction, message.QueueNumber)
         Assert.True(message.Send())
@@ -81,6 +89,7 @@ Public Class OrderQueueJobTests
         Assert.Contains("vendor44000@example.com", mail)
         Assert.Contains("Purchase order 44003 (sales order 44004) placed by", mail)
         Assert.Contains("PurchaseOrder_44003_44000.csv", mail)
+        Assert.Equal("4-6", Sql("SELECT CONCAT(ROUND(MinOrderQty), '-', ROUND(MaxOrderQty)) FROM VendorEntityItem WHERE EntityID = 44000"))
     End Sub
 
     <Fact>
@@ -104,6 +113,21 @@ Public Class OrderQueueJobTests
             DirectCast(message.Body, IMxMessage).PerformAction(message, New TaskController())
         End Using
         Assert.Equal("P44000|Wrap" & vbLf, IO.File.ReadAllText(file))
+    End Sub
+
+    <Fact>
+    Public Sub AttendancePunchTravelsAndIsTransformedToItsStore()
+        Dim punch As New mxPolledData_TA_Message("Radiant", 3, 44000, mxPolledData_TA_Message.StartShift, 44005, "Clerk 44005", 2, #12/14/2026 8:00:00 AM#, 44006, 12.5, "J44", "R44", "EXT44006", mxPolledData_TA_Message.PunchActionType.PunchUpdate, 7.5D)
+        QueueMessageJobTests.Drain(MxQueueType.Standard, 44)
+        punch.Compress()
+        Assert.True(MessageUtility.Send(punch, MxQueueType.Standard, 44))
+        Using queue = MessageUtility.OpenQueue($"{MessageUtility.QueuePath(MxQueueType.Standard)}-44")
+            queue.Formatter = New BinaryMessageFormatter()
+            Dim received = DirectCast(queue.Receive(TimeSpan.FromSeconds(10)).Body, mxPolledData_TA_Message)
+            received.TransformEntityId(44001)
+            Assert.Equal("44001 S 44005 EXT44006 PunchUpdate 7.5 [entity 44000 transformed to 44001]", $"{received.EntityId} {received.AttendanceType} {received.ClerkId} {received.ExternalReference} {received.PunchAction} {received.PunchHours} {received.UserInfo}")
+            Assert.Equal(MessageUtility.Database, received.DatabaseName)
+        End Using
     End Sub
 
 End Class
