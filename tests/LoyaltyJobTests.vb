@@ -112,7 +112,9 @@ Public Class LoyaltyJobTests
         Sql("DELETE FROM LoyaltySchemeCustomerBalance WHERE CustomerInformationID = 360001")
         For Each points In {10D, 2.5D}
             Dim message As New Brinofen.Services.BaseSystem.Queues.LoyaltyBenefitPointsMessage(New LoyaltySchemeCustomerBalanceClass With {.CustomerInformationID = 360001, .BenefitPoints = points, .Reason = "Birthday"})
-            Assert.Equal(Brinofen.MessageQueuing.Interfaces.ActionResult.Success, message.PerformAction())
+            QueueMessageJobTests.Drain(Brinofen.MessageQueuing.Queues.MxQueueType.Default, 1)
+            Assert.True(message.Send(Of Brinofen.Services.BaseSystem.Queues.LoyaltyBenefitPointsMessage)())
+            Assert.Equal(Brinofen.MessageQueuing.Interfaces.ActionResult.Success, QueueMessageJobTests.Process(Brinofen.MessageQueuing.Queues.MxQueueType.Default, 1))
         Next
         Assert.Equal("12.50 Birthday", Sql("SELECT CONCAT(BenefitPoints, ' ', Reason) FROM LoyaltySchemeCustomerBalance WHERE CustomerInformationID = 360001"))
     End Sub
