@@ -110,10 +110,9 @@ Public Class LoyaltyJobTests
     <Fact>
     Public Sub BenefitPointsMessageAddsToTheCustomersSchemeBalance()
         Sql("DELETE FROM LoyaltySchemeCustomerBalance WHERE CustomerInformationID = 360001")
+        QueueMessageJobTests.Drain(Brinofen.MessageQueuing.Queues.MxQueueType.Default, 1)
         For Each points In {10D, 2.5D}
-            Dim message As New Brinofen.Services.BaseSystem.Queues.LoyaltyBenefitPointsMessage(New LoyaltySchemeCustomerBalanceClass With {.CustomerInformationID = 360001, .BenefitPoints = points, .Reason = "Birthday"})
-            QueueMessageJobTests.Drain(Brinofen.MessageQueuing.Queues.MxQueueType.Default, 1)
-            Assert.True(message.Send(Of Brinofen.Services.BaseSystem.Queues.LoyaltyBenefitPointsMessage)())
+            Assert.True(New Brinofen.Services.BaseSystem.Queues.LoyaltyBenefitPointsMessage(New LoyaltySchemeCustomerBalanceClass With {.CustomerInformationID = 360001, .BenefitPoints = points, .Reason = "Birthday"}).Send(Of Brinofen.Services.BaseSystem.Queues.LoyaltyBenefitPointsMessage)())
             Assert.Equal(Brinofen.MessageQueuing.Interfaces.ActionResult.Success, QueueMessageJobTests.Process(Brinofen.MessageQueuing.Queues.MxQueueType.Default, 1))
         Next
         Assert.Equal("12.50 Birthday", Sql("SELECT CONCAT(BenefitPoints, ' ', Reason) FROM LoyaltySchemeCustomerBalance WHERE CustomerInformationID = 360001"))
@@ -122,9 +121,12 @@ Public Class LoyaltyJobTests
     <Fact>
     Public Sub BenefitAllocationIsGrantedForItsBatchThenApplied()
         Sql("DELETE FROM LoyaltyBenefitAllocation WHERE BenefitAllocationID = 36002; INSERT INTO LoyaltyBenefitAllocation (BenefitAllocationID) VALUES (36002)")
-        Assert.Equal(Brinofen.MessageQueuing.Interfaces.ActionResult.Completed, New LoyaltyBenefitAllocationGrantMessage(36002, 36003).PerformAction())
+        QueueMessageJobTests.Drain(Brinofen.MessageQueuing.Queues.MxQueueType.PrivateNormal, 3) ' Send gives its priority (Normal, 3) as the queue number
+        Call New LoyaltyBenefitAllocationGrantMessage(36002, 36003).Send(Of LoyaltyBenefitAllocationGrantMessage)()
+        Assert.Equal(Brinofen.MessageQueuing.Interfaces.ActionResult.Completed, QueueMessageJobTests.Process(Brinofen.MessageQueuing.Queues.MxQueueType.PrivateNormal, 3))
         Assert.Equal("36003 1 0", Sql("SELECT CONCAT(BatchID, ' ', GrantedDate IS NOT NULL, ' ', AppliedDate IS NOT NULL) FROM LoyaltyBenefitAllocation WHERE BenefitAllocationID = 36002"))
-        Assert.Equal(Brinofen.MessageQueuing.Interfaces.ActionResult.Completed, New LoyaltyBenefitAllocationApplyMessage(36002).PerformAction())
+        Call New LoyaltyBenefitAllocationApplyMessage(36002).Send(Of LoyaltyBenefitAllocationApplyMessage)()
+        Assert.Equal(Brinofen.MessageQueuing.Interfaces.ActionResult.Completed, QueueMessageJobTests.Process(Brinofen.MessageQueuing.Queues.MxQueueType.PrivateNormal, 3))
         Assert.Equal(1L, Sql("SELECT COUNT(*) FROM LoyaltyBenefitAllocation WHERE BenefitAllocationID = 36002 AND AppliedDate IS NOT NULL"))
     End Sub
 

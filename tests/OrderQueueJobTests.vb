@@ -109,7 +109,7 @@ Public Class OrderQueueJobTests
         Assert.True(New StmProductExportMessage(44000, {44000L}).Send(MxQueueType.Default, , queueName))
         Using queue = MessageUtility.OpenQueue(queueName)
             queue.Formatter = New XmlMessageFormatter(New Type() {GetType(StmProductExportMessage)})
-            Dim message = queue.Receive(TimeSpan.FromSeconds(10))
+            Dim message = QueueMessageJobTests.ReceiveOwn(queue)
             DirectCast(message.Body, IMxMessage).PerformAction(message, New TaskController())
         End Using
         Assert.Equal("P44000|Wrap" & vbLf, IO.File.ReadAllText(file))

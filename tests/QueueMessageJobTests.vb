@@ -44,9 +44,18 @@ Public Class QueueMessageJobTests
     Friend Shared Function Process(ByVal queueType As MxQueueType, ByVal number As Integer, Optional ByVal formatter As IMessageFormatter = Nothing) As ActionResult
         Using queue = MessageUtility.OpenQueue($"{MessageUtility.QueuePath(queueType)}-{number}")
             queue.Formatter = If(formatter, New BinaryMessageFormatter())
-            Dim message = queue.Receive(TimeSpan.FromSeconds(10))
+            Dim message = ReceiveOwn(queue)
             Return DirectCast(message.Body, IMxMessage).PerformAction(message, New TaskController())
         End Using
+    End Function
+
+    ''' <summary>The next message but the cache-clear control messages (XML, Highest priority) that services send meanwhile.</summary>
+    Friend Shared Function ReceiveOwn(ByVal queue As MessageQueue) As Message
+        Dim message As Message
+        Do
+            message = queue.Receive(TimeSpan.FromSeconds(10))
+        Loop While message.Label.StartsWith("Control:")
+        Return message
     End Function
 
     ''' <summary>Sends the message as MessageUtility.Send does for a caller that picks the queue, and processes it.</summary>

@@ -39,7 +39,9 @@ Public Class SalesJobTests
     <Fact>
     Public Sub MovedCardBelongsToTheNewCustomerOnTheNewScheme()
         Sql("DELETE FROM RewardsCustomerCards WHERE CardNumber = 'SJ8010'; DELETE FROM LoyaltySchemeCustomer WHERE CustomerInformationID = 8011; INSERT INTO RewardsCustomerCards (CardNumber, CustomerInformationID, EntityID) VALUES ('SJ8010', 8010, 800)")
-        Assert.Equal(ActionResult.Success, New LoyaltyMoveCustomerMessage(8011, 8010, "SJ8010", #12/14/2026#, 800, 8012).PerformAction(Nothing, New TaskController()))
+        QueueMessageJobTests.Drain(MessageQueuing.Queues.MxQueueType.Finalisation, 1)
+        Assert.True(New LoyaltyMoveCustomerMessage(8011, 8010, "SJ8010", #12/14/2026#, 800, 8012).Send())
+        Assert.Equal(ActionResult.Success, QueueMessageJobTests.Process(MessageQueuing.Queues.MxQueueType.Finalisation, 1))
         Assert.Equal(8011L, RewardsCustomerCardsService.GetByCardNumber("SJ8010"))
         Assert.Equal(8012L, Common.IoC.Resolve(Of Loyalty.Interfaces.ILoyaltyCustomerSchemeService)().GetByCustomerID(8011).NewLoyaltySchemeID)
     End Sub
