@@ -62,9 +62,13 @@ Public Class InventoryJobTests
         Dim day = #12/14/2026#
         Dim id = TransactionTransferService.Insert(510, 511, TransactionTransferService.TransferStatus.Pending, day, day, "", "", day, day, "Ann")
         TransactionTransferService.InsertDetail(id, 5100, 4, 8D, "EA", Nothing, Nothing, 4, 0, 0, 2D)
-        Dim perform = Function(direction As String) New BaseSystem.Queues.MobileClientStockTransfer(New Global.Brinofen.BusinessObjects.Mobile.MobileTransferHeader With {
-            .Id = id, .FromEntityId = 510, .ToEntityId = 511, .UserName = "Ann", .TransferStatus = "Pending", .TransferDirection = direction,
-            .ApplyDate = day.AddHours(If(direction = "TransferIn", 9, 8)), .TransferFromStoreDate = day.AddHours(8), .TransferToStoreDate = day.AddHours(9)}, Nothing).PerformAction(Nothing, Nothing)
+        QueueMessageJobTests.Drain(MessageQueuing.Queues.MxQueueType.MobileClient, 1)
+        Dim perform = Function(direction As String)
+                          Assert.True(New BaseSystem.Queues.MobileClientStockTransfer(New Global.Brinofen.BusinessObjects.Mobile.MobileTransferHeader With {
+                              .Id = id, .FromEntityId = 510, .ToEntityId = 511, .UserName = "Ann", .TransferStatus = "Pending", .TransferDirection = direction,
+                              .ApplyDate = day.AddHours(If(direction = "TransferIn", 9, 8)), .TransferFromStoreDate = day.AddHours(8), .TransferToStoreDate = day.AddHours(9)}, Nothing).Send())
+                          Return QueueMessageJobTests.Process(MessageQueuing.Queues.MxQueueType.MobileClient, 1, New System.Messaging.XmlMessageFormatter({GetType(BaseSystem.Queues.MobileClientStockTransfer)}))
+                      End Function
         Assert.Equal(ActionResult.RetryMe, perform("TransferIn"))
         Assert.Equal(ActionResult.Completed, perform("TransferOut"))
         Assert.Contains("store511@example.com", IO.File.ReadAllText(IO.Directory.GetFiles(mails).Single()))
