@@ -7,7 +7,8 @@ Namespace Global.Brinofen.Data
         Public Shared Function qryMMSSalesItem_UpdateDetails(
             ByVal salesItem As Global.Brinofen.Inventory.BusinessObjects.SalesItem,
             Optional ByVal transaction As SqlTransaction = Nothing) As Integer
-            Return DataUtility.ExecuteNonQuery("qryMMSSalesItem_UpdateDetails", RepositoryMapper.Parameters("salesItem", salesItem), Nothing, transaction)
+            Return DataUtility.ExecuteNonQuery("qryMMSSalesItem_UpdateDetails", {New SqlParameter("@salesItemID", salesItem.SalesItemID),
+                New SqlParameter("@productCostClassification", If(salesItem.SalesItemProductCostClassification?.ProductCostClassification?.Name, CObj(DBNull.Value)))}, Nothing, transaction)
         End Function
 
     End Class

@@ -1,0 +1,4 @@
+CREATE TABLE IF NOT EXISTS SalesItemProductCostClassification (
+  SalesItemID BIGINT PRIMARY KEY,
+  ProductCostClassificationID BIGINT NOT NULL
+);
