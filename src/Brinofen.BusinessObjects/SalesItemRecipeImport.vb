@@ -48,6 +48,8 @@ Namespace Global.Brinofen.BusinessObjects
             RecipeUOM = Text(values, "RecipeUOM")
             Classification = Text(values, "Classification")
             WastePercentage = Text(values, "WastePercentage")
+            ZoneID = ComboItemImport.IntValue(values, "ZoneID")
+            ServiceTypeID = ComboItemImport.IntValue(values, "ServiceTypeID")
         End Sub
 
         Protected Shared Function Text(ByVal values As Dictionary(Of String, Object), ByVal name As String) As String

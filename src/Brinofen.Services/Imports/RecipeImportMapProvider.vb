@@ -44,6 +44,8 @@ Public Class RecipeImportMapProvider
             .Append("      <RecipeUOM MapsTo=""RecipeUOM"" NodeType=""Element"" ElementType=""Simple"" DataType=""String"" />")
             .Append("      <Classification MapsTo=""Classification"" NodeType=""Element"" ElementType=""Simple"" DataType=""String"" />")
             .Append("      <WastePercentage MapsTo=""WastePercentage"" NodeType=""Element"" ElementType=""Simple"" DataType=""String"" />")
+            .Append("      <ZoneID MapsTo=""ZoneID"" NodeType=""Element"" ElementType=""Simple"" DataType=""String"" />")
+            .Append("      <ServiceTypeID MapsTo=""ServiceTypeID"" NodeType=""Element"" ElementType=""Simple"" DataType=""String"" />")
             .Append("   </RecipeItems>")
             .Append("   <BOMItems MapsTo=""BOMItems"" NodeType=""Element"" ElementType=""Complex"" DataType=""List (Of BOMItemImport)"">")
             .Append("      <ItemCode MapsTo=""ItemCode"" NodeType=""Element"" ElementType=""Simple"" DataType=""String"" />")
