@@ -275,4 +275,22 @@ Public Class SalesItemJobTests
         Assert.Equal(5.5D, CDec(ManageRecipesServices.SalesItem_SelectBySalesItem(20050, 200500).Tables(0).Rows(0)("SalesUnitPrice")))
     End Sub
 
+    <Fact>
+    Public Sub RecipeFileReplacesABomsAndASalesItemsLinesAndRefusesALineWithoutAUnitConversion()
+        Sql("DELETE FROM ItemBOM WHERE BOMID IN (40100, 40104); DELETE FROM SalesItemRecipe WHERE SalesItemID = 40105; REPLACE INTO SalesItem (SalesItemID, ItemCode, Description) VALUES (40105, 'SI40105', 'Pasta');
+             REPLACE INTO Item (ItemID, ItemCode, Description, ItemType, InventoryUnit) VALUES (40100, 'I40100', 'Sauce', 'BOM', 'EA'), (40101, 'I40101', 'Tomato', 'Regular', 'KG'), (40102, 'I40102', 'Salt', 'Regular', 'EA'), (40104, 'I40104', 'Dip', 'BOM', 'EA');
+             INSERT INTO ItemBOM (BOMID, ItemID, InventoryUnitAmount) VALUES (40100, 40102, 9)")
+        Dim recipe = Function(type As String, code As String, lines As String) $"<Recipe><RecordType>{type}</RecordType><ItemCode>{code}</ItemCode><RecordHash>h{code}</RecordHash>{lines}</Recipe>"
+        Dim line = Function(unit As String) $"<BOMItems><ItemCode>I40101</ItemCode><RecipeUOM>{unit}</RecipeUOM><InventoryUnit>KG</InventoryUnit><Quantity>0.5</Quantity><ServiceTypeID>9</ServiceTypeID></BOMItems>"
+        Dim log = RunImportTask(40100, "Import 40100", ImportService.ImportType.Recipes, "<MxDataImport>" & recipe("BOM", "I40100", line("KG")) & recipe("BOM", "I40104", line("X40104")) &
+            recipe("SalesItem", "SI40105", "<RecipeItems><ItemCode>I40100</ItemCode><Description>Sauce</Description><Quantity>2</Quantity><RecipeUOM>EA</RecipeUOM><ServiceTypeID>9</ServiceTypeID></RecipeItems>") & "</MxDataImport>", "recipes.xml")
+        Assert.Contains("BOM Item Updated: (BOM Item:40100)", log)
+        Assert.Equal({"40101 0.5"}, ItemBOMService.ListByBOMID_Reader(40100).Select(Function(b) $"{b.ItemID} {b.InventoryUnitAmount}"))
+        Assert.Equal("hI40100", ItemService.GetByItemID_Reader(40100, Nothing).BOMImportHash)
+        Assert.Empty(ItemBOMService.ListByBOMID_Reader(40104))
+        Assert.Contains("Invalid Unit of Measure Conversion between RecipeUOM 'X40104' and InventoryUnit 'KG'", log)
+        Assert.Equal({"Sauce 2"}, SalesItemRecipeService.ListBySalesItemIDZoneIDServiceTypeID(40105, Integer.MinValue, 9).Tables(0).Rows.Cast(Of DataRow).Select(Function(r) $"{r("TypeDescription")} {r("SalesUnitAmount")}"))
+        Assert.Single(SalesItemRecipeService.ListIngredientsWithCache(40105, 40100, 3))
+    End Sub
+
 End Class
