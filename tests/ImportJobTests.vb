@@ -271,8 +271,8 @@ Public Class ImportJobTests
         Assert.Equal("33051 Short 330500 3", Sql("SELECT GROUP_CONCAT(t.ToEntityID, ' ', t.Comment, ' ', d.ItemID, ' ', ROUND(d.TransferQty)) FROM TransactionTransfer t JOIN TransactionTransferDetail d ON d.TransactionTransferID = t.TransactionTransferID WHERE t.FromEntityID = 33050"))
     End Sub
 
-    Private Function RunTask4(ByVal importType As ImportService.ImportType, ByVal fileText As String, Optional ByVal setUp As Action(Of DataImportTask) = Nothing) As String
-        Return RunImportTask(43000, "Import 43000", importType, fileText, setUp:=setUp)
+    Private Function RunTask4(ByVal importType As ImportService.ImportType, ByVal fileText As String, Optional ByVal fileName As String = "import.csv", Optional ByVal setUp As Action(Of DataImportTask) = Nothing) As String
+        Return RunImportTask(43000, "Import 43000", importType, fileText, fileName, setUp)
     End Function
 
     ' Characteristic id named name, with the values North (id) and South (id + 1).
@@ -337,6 +337,39 @@ Public Class ImportJobTests
                  ",V-43050,2026-12-14 10:00,2026-12-16,2026-12-15 14:00,S43050,4,1" & vbLf & ",,,,,S43051,2,0" & vbLf, setUp:=Sub(t) t.ImportSourceType = ImportService.ImportSourceType.DelimitedCrossTab)
         Assert.Equal("43050/43050=4 43050/43051=1 43051/43050=2 43051/43051=0", Sql("SELECT GROUP_CONCAT(d.EntityID, '/', d.ItemID, '=', CAST(d.Quantity AS SIGNED) ORDER BY d.EntityID, d.ItemID SEPARATOR ' ') " &
             "FROM EnterpriseOrder e JOIN EnterpriseOrderDetail d ON d.EnterpriseOrderID = e.EnterpriseOrderID WHERE e.VendorID = 43050 AND e.DeliveryDate = '2026-12-16'"))
+    End Sub
+
+    <Fact>
+    Public Sub LoyaltyEmployeeFileSetsTheLeaversCardInactiveWithTheComment()
+        Sql("REPLACE INTO Entity (EntityID, StoreNumber) VALUES (43060, 'S43060'); REPLACE INTO Users (UserID, UserName, EntityID, EmployeeID, EmployeeNumber) VALUES (43060, 'ij43060', 43060, 43060, 'E43060'); " &
+            "DELETE FROM RewardsCustomerCards WHERE CardNumber = 'LE43060'; INSERT INTO RewardsCustomerCards (CardNumber, CustomerInformationID, ActualStatus, ActualStatusReason) VALUES ('LE43060', 43060, 0, 1)")
+        RunTask4(ImportService.ImportType.LoyaltyEmployee, "CardNumber,EmployeeNumber,EmploymentStatus,CardComment" & vbLf & "LE43060,E43060,Left,Left#in May" & vbLf)
+        Dim card = RewardsCustomerCardsService.GetRewardsCustomerCardsByCardNumber("LE43060")
+        Assert.Equal({"Inactive", "NO_LONGER_EMPLOYED", "Left" & vbCrLf & "in May"}, {card.ActualStatus.ToString(), card.ActualStatusReason.ToString(), card.Comment})
+    End Sub
+
+    <Fact>
+    Public Sub CustomerSalesItemXmlFileAddsTheItemUnderItsMappedGroupDepartmentAndCategoryAndMapsItsSourceId()
+        Sql("REPLACE INTO Entity (EntityID, StoreNumber) VALUES (43070, 'S43070'); DELETE FROM SalesItem WHERE ItemCode = 'SI43070'; DELETE FROM ImportMapSourceSalesItem WHERE ImportMapSourceID = 43070; " &
+            "REPLACE INTO ImportMapSourceSalesItemGroup (ImportMapSourceID, ImportEntityID, SourceGroupID, SalesItemGroupID) VALUES (43070, 43071, '71', 43071); " &
+            "REPLACE INTO ImportMapSourceSalesItemDepartment (ImportMapSourceID, ImportEntityID, SourceDepartmentID, SalesItemDeptID) VALUES (43070, 43071, '72', 43072); " &
+            "REPLACE INTO ImportMapSourceSalesItemCategory (ImportMapSourceID, ImportEntityID, SourceCategoryID, ItemSalesCategoryID) VALUES (43070, 43071, '73', 43073)")
+        RunTask4(ImportService.ImportType.Customer_SalesItem, "<MxDataImport><SalesItem StoreNumber=""S43070"" Name=""SI43070"" Description=""Latte"" SalesPrice=""3.20"" ExternalID=""70"" ExternalGroupID=""71"" ExternalDepartmentID=""72"" ExternalCategoryID=""73"" /></MxDataImport>", "import.xml",
+                 Sub(t)
+                     MappedFrom(43070, 43071, t)
+                     t.ImportMapSalesItem = True : t.ImportMapSalesItemGroup = True : t.ImportMapSalesItemDepartment = True : t.ImportMapSalesItemCategory = True
+                 End Sub)
+        Dim item = SalesItemService.GetBySalesItemCode("SI43070", Nothing)
+        Assert.Equal("Latte 3.20 43071 43072 43073", $"{item.Description} {item.SalesUnitPrice:0.00} {item.GroupID} {item.SalesItemDeptID} {item.SalesCategoryID}")
+        Assert.Equal(item.SalesItemID, ImportMapSourceSalesItemService.ListBySourceIDImportEntityID(43070, 43071).GetSalesItemIDByExternalID("70"))
+    End Sub
+
+    <Fact>
+    Public Sub CustomerSalesItemFileOfATaskWithoutItsMappingTypesIsRefused()
+        Sql("DELETE FROM SalesItem WHERE ItemCode = 'SI43080'")
+        Dim log = RunTask4(ImportService.ImportType.Customer_SalesItem, "<MxDataImport><SalesItem StoreNumber=""S43070"" Name=""SI43080"" ExternalID=""80"" /></MxDataImport>", "import.xml", Sub(t) MappedFrom(43080, 43081, t))
+        Assert.Contains("Sales Item Import missing required source mapping type SalesItem.", log)
+        Assert.Equal(0L, Sql("SELECT COUNT(*) FROM SalesItem WHERE ItemCode = 'SI43080'"))
     End Sub
 
 End Class
