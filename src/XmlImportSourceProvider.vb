@@ -507,7 +507,7 @@ Public Class XmlImportSourceProvider
         ' This assigns rather than combines. Any earlier clearing of _valid is overwritten
         ' here, so later checks that can clear it must run after this line.
         _valid = sourceCheck AndAlso schemaCheck
-        If _valid Then
+        If _valid AndAlso _masterAudit IsNot Nothing Then
             ImportService.LogEvent(String.Format("Source File {0} successfully validated", Path), String.Format("Data Import on {0}", DateTime.UtcNow.ToString), ImportService.ImportEvent.Information, _processLog, _logLevel, _taskController, New AuditDataImport(0, _masterAudit.AuditID, 0, 2, 1, 1, String.Format("Source File(s) successfully validated")), _auditLog, ImportService.ImportLoggingLevel.Basic, "")
         End If
     End Sub

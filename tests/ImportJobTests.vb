@@ -372,4 +372,14 @@ Public Class ImportJobTests
         Assert.Equal(0L, Sql("SELECT COUNT(*) FROM SalesItem WHERE ItemCode = 'SI43080'"))
     End Sub
 
+    <Fact>
+    Public Sub EdiInvoiceFileOrdersItsLinesOnTheStoresHeldOrderForTheVendor()
+        Sql("DELETE d FROM TransactionSupplyOrderDetail d JOIN TransactionSupplyOrder o ON o.iTransaction_num = d.iTransaction_num WHERE o.EntityID = 43090; DELETE FROM TransactionSupplyOrder WHERE EntityID = 43090; " &
+            "REPLACE INTO Entity (EntityID, StoreNumber) VALUES (43090, 'S43090'); REPLACE INTO Vendor (VendorID, VendorCode, VendorName) VALUES (43090, 'V-43090', 'Bakery 43090'); REPLACE INTO Item (ItemID, ItemCode, Description, InventoryUnit) VALUES (43090, 'II43090', 'Rolls', 'EA'); " &
+            "DELETE FROM VendorEntityItem WHERE VendorEntityItemID = 43090; INSERT INTO VendorEntityItem (VendorEntityItemID, VendorID, EntityID, ItemID, VendorCode, PurchaseUnit, PurchasePrice) VALUES (43090, 43090, 43090, 43090, 'VI43090', 'EA', 2)")
+        RunTask4(ImportService.ImportType.PurchaseOrder, "ST*810*0001~BIG*20261214*INV43090~N1*ST*Harbour*92*S43090~N1*VN*Bakery*92*V-43090~DTM*002*20261220~IT1*1*3*EA*2.00**VP*VI43090~SE*7*0001~", "invoice.edi",
+                 Sub(t) t.ImportSourceType = ImportService.ImportSourceType.Edi)
+        Assert.Equal("Hold VI43090 Rolls 3.0000", Sql("SELECT GROUP_CONCAT(o.sStatus, ' ', d.sItem_cd, ' ', d.sDescription, ' ', d.fOrdered_qty) FROM TransactionSupplyOrder o JOIN TransactionSupplyOrderDetail d ON d.iTransaction_num = o.iTransaction_num WHERE o.EntityID = 43090"))
+    End Sub
+
 End Class
