@@ -453,7 +453,7 @@ Public Class CashBankingJobTests
     <Fact>
     Public Sub DataCorrectionMessagePutsTheNetSalesRight()
         Sql("DELETE FROM TransactionSummary WHERE EntityID = 37002; INSERT INTO TransactionSummary (EntityID, TransactionDate, GrossSales, Tax, NetSales) VALUES (37002, '2026-12-14 12:00', 110, 10, 90)")
-        Dim result = SendAndProcess(MessageQueuing.Queues.MxQueueType.Unknown, Function() New Services.BaseSystem.Queues.DataCorrectionMessage(New TransactionDataCorrection(), 37002).Send())
+        Dim result = SendAndProcess(MessageQueuing.Queues.MxQueueType.Unknown, Function() New Services.BaseSystem.Queues.DataCorrectionMessage(New TransactionDataCorrection With {.EntityID = 37002}, 37002).Send())
         Assert.NotEqual(MessageQueuing.Interfaces.ActionResult.Failure, result)
         Assert.Equal(100D, CDec(Sql("SELECT NetSales FROM TransactionSummary WHERE EntityID = 37002")))
     End Sub
