@@ -48,7 +48,7 @@ Public Class OrderQueueJobTests
 
     <Fact>
     Public Sub FailedBackupOfAnElectronicOrderIsMailed()
-        Sql("REPLACE INTO TaskXSLTWebService (TaskXSLTWebServiceID, WebServiceType, EndpointAddress, PartnerId, Password) VALUES (44000, 'OrderBackupDestination', 'http://127.0.0.1:1/orders', 'key44000', 'secret44000');" &
+        Sql("REPLACE INTO TaskXSLTWebService (TaskXSLTWebServiceID, WebServiceType, EndpointAddress, PartnerId, Password) VALUES (44000, 'OrderBackupDestination', 'ftp://127.0.0.1:1/orders', 'key44000', 'secret44000');" &
             $"INSERT INTO AutoNotification (NoticeType, EntityID, EmailAddress) VALUES ({CInt(AutoNotificationType.Backup_Electronic_Order_Transmission_Failed)}, 44000, 'backup44000@example.com')")
         QueueMessageJobTests.Drain(MxQueueType.MobileClient, 44)
         Assert.True(MessageUtility.Send(New MobileClientElectronicOrderMessage With {.EntityId = 44000, .OrderNumber = 44002, .PurchaseOrderXml = "<Order Number=""44002""/>", .FilePath = "44002.xml", .VendorName = "Dairy 44000"}, MxQueueType.MobileClient, 44))
