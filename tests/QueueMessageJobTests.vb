@@ -75,6 +75,34 @@ Public Class QueueMessageJobTests
         Assert.Equal(ActionResult.Fail, Process(MxQueueType.EntityMasterData, 1))
     End Sub
 
+    ' Store 38000 (ids 38000-38999): 10 units used over three days' net sales of 5000; the item not auto-calculated keeps its UPT.
+    <Fact>
+    Public Sub UptCalculationMessageSetsTheAutoCalculatedItemsUnitsPerThousandOfSales()
+        Sql("DELETE FROM EntityItem WHERE EntityID = 38000; INSERT INTO EntityItem (EntityID, ItemID, UPTAutoCalc, UPTQty) VALUES (38000, 380001, 1, 0), (38000, 380002, 0, 5);" &
+            "DELETE FROM DailyStockBalance WHERE EntityID = 38000; INSERT INTO DailyStockBalance (EntityID, ItemID, BusinessDay, ClosingQty) VALUES (38000, 380001, '2026-12-07', 20), (38000, 380001, '2026-12-08', 14), (38000, 380001, '2026-12-09', 30), (38000, 380001, '2026-12-10', 26), (38000, 380002, '2026-12-07', 9), (38000, 380002, '2026-12-08', 1);" &
+            "DELETE FROM TransactionSummary WHERE EntityID = 38000; INSERT INTO TransactionSummary (EntityID, TransactionDate, NetSales) VALUES (38000, '2026-12-07', 700), (38000, '2026-12-08', 1000), (38000, '2026-12-09', 1500), (38000, '2026-12-10', 2500)")
+        Drain(MxQueueType.Inventory, 38)
+        Assert.True(MessageUtility.Send(New UPTCalculationMessage With {.EntityId = 38000}, MxQueueType.Inventory, 38))
+        Assert.Equal(ActionResult.Success, Process(MxQueueType.Inventory, 38))
+        Assert.Equal({2.0, 5.0}, {EntityItemService.GetByEntityIDItemID_Reader(38000, 380001).UPTQty, EntityItemService.GetByEntityIDItemID_Reader(38000, 380002).UPTQty})
+    End Sub
+
+    ' Store 38001: of two auto-calculated items each using 3 units over sales of 1500, only the one of the applied count 380010 is recalculated.
+    <Fact>
+    Public Sub UptFactorTaskOnAStockCountRecalculatesTheCountsItemsOnly()
+        Sql("REPLACE INTO ServiceMethodTask (NameId, TaskName, ServiceMethod, RetriesCount, RetryIntervalSeconds) VALUES (38001, 'Vendor4 UPT', 'CalculateUPTFactorOnStockCountTask', 0, 60); DELETE FROM TaskQueueMessage WHERE TaskNameID = 38001;" &
+            "DELETE FROM EntityItem WHERE EntityID = 38001; INSERT INTO EntityItem (EntityID, ItemID, UPTAutoCalc, UPTQty) VALUES (38001, 380011, 1, 0), (38001, 380012, 1, 7);" &
+            "DELETE FROM DailyStockBalance WHERE EntityID = 38001; INSERT INTO DailyStockBalance (EntityID, ItemID, BusinessDay, ClosingQty) VALUES (38001, 380011, '2026-12-07', 9), (38001, 380011, '2026-12-08', 6), (38001, 380012, '2026-12-07', 9), (38001, 380012, '2026-12-08', 6);" &
+            "DELETE FROM TransactionSummary WHERE EntityID = 38001; INSERT INTO TransactionSummary (EntityID, TransactionDate, NetSales) VALUES (38001, '2026-12-08', 1500);" &
+            "DELETE FROM TransactionStockCountLocationDetail WHERE TransactionStockCountLocationID = 380010; REPLACE INTO TransactionStockCountLocation (TransactionStockCountLocationID, EntityID, Status) VALUES (380010, 38001, 'Applied');" &
+            "INSERT INTO TransactionStockCountLocationDetail (TransactionStockCountLocationID, ItemID) VALUES (380010, 380011)")
+        Dim task As New TaskQueueMessage With {.TaskNameID = 38001, .EventID = 38001, .EntityID = 38001, .LongKey = 380010, .BusinessDay = #12/8/2026#, .EntityEventTime = Date.Now, .ExecutionTime = Date.Now, .Status = TaskQueueMessageStatus.ReadyToProcess}
+        Assert.True(EventTaskQueueService.Insert(task))
+        Assert.True(EventTaskQueueService.ExecuteTask(task, Nothing))
+        Assert.Equal(TaskQueueMessageStatus.Processed, EventTaskQueueService.Select(task.TaskQueueMessageID.Value).Status)
+        Assert.Equal({2.0, 7.0}, {EntityItemService.GetByEntityIDItemID_Reader(38001, 380011).UPTQty, EntityItemService.GetByEntityIDItemID_Reader(38001, 380012).UPTQty})
+    End Sub
+
     <Fact>
     Public Sub ForecastNoticeMessagesMailTheirNotices()
         Notify(AutoNotificationType.Forecast_API_Rejected, 25000, "rejected25000@example.com")

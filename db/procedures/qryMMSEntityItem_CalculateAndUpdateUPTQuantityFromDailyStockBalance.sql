@@ -1,0 +1,3 @@
+CREATE PROCEDURE qryMMSEntityItem_CalculateAndUpdateUPTQuantityFromDailyStockBalance(IN entityId BIGINT)
+-- Every auto-calculated item of the store: qryMMSEntityItem_CalculateAndUpdateUPTQuantityFromDailyStockBalanceOnStockCountApplied without a count (loaded under the short name below)
+CALL qryMMSEntityItem_CalculateAndUpdateUPTQuantityFromDaily_57306507(entityId, NULL);
