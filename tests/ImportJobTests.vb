@@ -121,6 +121,26 @@ Public Class ImportJobTests
         Assert.Equal("240110 2026-12-14 1.1000", Sql("SELECT GROUP_CONCAT(SalesItemID, ' ', DATE_FORMAT(CostDate, '%Y-%m-%d'), ' ', SalesCost) FROM EntitySalesItemCost WHERE EntityID = 24006"))
     End Sub
 
+    ' Vendor 380100's item 380100 at zone 8300's stores 38010 and 38011 (ids 38000-38999, zone 8300-8399); the cost report of the post-import is on.
+    <Fact>
+    Public Sub VendorPricingFileSetsTheZoneStoresPurchaseUnitAndReportsTheItemsLastCosts()
+        Sql("REPLACE INTO Entity (EntityID, StoreNumber) VALUES (38010, 'S38010'), (38011, 'S38011'); REPLACE INTO ZoneType (ZoneTypeID, ZoneType) VALUES (8300, 'ZT8300'); REPLACE INTO Zone (ZoneID, Zone, ZoneTypeID) VALUES (8300, 'Z8300', 8300); DELETE FROM EntityZone WHERE ZoneID = 8300; INSERT INTO EntityZone (EntityID, ZoneID) VALUES (38010, 8300), (38011, 8300);" &
+            "REPLACE INTO Vendor (VendorID, VendorCode, VendorName) VALUES (380100, 'V-380100', 'Pricing 380100'); REPLACE INTO Item (ItemID, ItemCode, Description, PurchaseUnit, InventoryUnit) VALUES (380100, '380100', 'Rye flour', 'CS38', 'EA38');" &
+            "DELETE FROM UnitOfMeasure WHERE UomName IN ('CS38', 'EA38'); INSERT INTO UnitOfMeasure (UomName) VALUES ('CS38'), ('EA38'); DELETE FROM Unit WHERE sFromUnit_cd = 'CS38'; INSERT INTO Unit (sFromUnit_cd, sToUnit_cd, fConversionRate) VALUES ('CS38', 'EA38', 12);" &
+            "DELETE FROM VendorItem WHERE VendorID = 380100; INSERT INTO VendorItem (VendorID, ItemID, VendorCode) VALUES (380100, 380100, 'VI380100'); DELETE FROM VendorEntity WHERE VendorID = 380100; INSERT INTO VendorEntity (VendorID, EntityID) VALUES (380100, 38010), (380100, 38011);" &
+            "DELETE FROM VendorEntityItem WHERE VendorID = 380100; INSERT INTO VendorEntityItem (VendorID, EntityID, ItemID, VendorCode, PurchaseUnit) VALUES (380100, 38010, 380100, 'VI380100', 'BAG'), (380100, 38011, 380100, 'VI380100', 'BAG');" &
+            "DELETE FROM EntityItem WHERE ItemID = 380100; INSERT INTO EntityItem (EntityID, ItemID, InUse, InventoryUnitCost, LastCostUpdate) VALUES (38010, 380100, 1, 2.5, '2026-12-01 10:00'), (38011, 380100, 0, 3, '2026-12-02 10:00');" &
+            "DELETE FROM ConfigurationSetting WHERE ConfigurationEnum = 88; INSERT INTO ConfigurationSetting (ConfigurationSettingID, ConfigurationEnum, Value) VALUES (380001, 88, '1')")
+        ServiceCache.ClearAll(False) ' the post-import settings are read afresh
+        Dim folder As String = Nothing
+        Dim log = RunImportTask(380000, "Import 380000", ImportService.ImportType.VendorPricing, "VendorCode,VendorItemCode,ItemCode,Zone,PurchaseUOM,InventoryUOM,EffectiveFrom" & vbLf &
+                                "V-380100,VI380100,380100,Z8300,CS38,EA38," & vbLf & "V-380100,VI380100,380100,Z8300,XX38,EA38," & vbLf, setUp:=Sub(t) folder = t.SourceFolder)
+        Sql("DELETE FROM ConfigurationSetting WHERE ConfigurationEnum = 88")
+        Assert.Equal({"CS38", "CS38"}, {38010L, 38011L}.Select(Function(e) VendorEntityItemService.GetVendorEntityItemByVendorIDEntityIDVendorCode(380100, e, "VI380100").PurchaseUnit))
+        Assert.Contains("Purchase UOM does not exist", log)
+        Assert.Equal("S38010,380100,Rye flour,2026-12-01 10:00:00,2.5000", IO.File.ReadAllLines(IO.Directory.GetFiles(IO.Path.Combine(folder, "Reports")).Single()).Skip(1).Single())
+    End Sub
+
     Private Function RunTask3(ByVal importType As ImportService.ImportType, ByVal fileText As String, Optional ByVal fileName As String = "import.csv", Optional ByVal setUp As Action(Of DataImportTask) = Nothing) As String
         Return RunImportTask(330000, "Import 330000", importType, fileText, fileName, setUp)
     End Function

@@ -14,5 +14,9 @@ CREATE TABLE IF NOT EXISTS VendorEntityItem (
   PerformStockCount BOOLEAN NOT NULL DEFAULT 0,
   IntroductionDate DATETIME,
   DiscontinueDate DATETIME,
-  RestrictedOrder INT NOT NULL DEFAULT 0
+  RestrictedOrder INT NOT NULL DEFAULT 0,
+  StockCountUnit2ID SMALLINT,
+  UpdateWithLastPurchasePrice TINYINT UNSIGNED NOT NULL DEFAULT 0,
+  DiscontinueDateOverrideEnabled BOOLEAN NOT NULL DEFAULT 0,
+  DiscontinueDateOverridden SMALLINT NOT NULL DEFAULT 0
 );

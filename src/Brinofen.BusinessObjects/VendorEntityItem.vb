@@ -26,7 +26,7 @@ Namespace Global.Brinofen.BusinessObjects
         Public Property DiscontinueDate As Date?
         Public Property DiscontinueDateOverrideEnabled As Boolean
         Public Property RestrictedOrder As Integer
-        Public Property DiscontinueDateOverridden As Boolean
+        Public Property DiscontinueDateOverridden As Short
 
         Public Sub New()
         End Sub

@@ -1,0 +1,2 @@
+CREATE PROCEDURE qryMMSVendorEntityItem_Delete(IN vendorEntityItemID BIGINT)
+DELETE FROM VendorEntityItem WHERE VendorEntityItem.VendorEntityItemID = vendorEntityItemID;
