@@ -12,7 +12,7 @@ Imports Brinofen.Services.BaseSystem.Queues
 ' Seeded ids: entities 25000-25999, others 250000-259999; queue number 25 where the test chooses one.
 Public Class QueueMessageJobTests
 
-    Private Const Mails As String = "/tmp/brinofen-services/mail" ' stubs/Smtp's MailDirectory
+    Friend Const Mails As String = "/tmp/brinofen-services/mail" ' stubs/Smtp's MailDirectory
 
     Public Sub New()
         If IO.Directory.Exists(Mails) Then Array.ForEach(IO.Directory.GetFiles(Mails), AddressOf IO.File.Delete)
@@ -24,7 +24,7 @@ Public Class QueueMessageJobTests
         Sql($"INSERT INTO AutoNotification (NoticeType, EntityID, EmailAddress) VALUES ({CInt(noticeType)}, {entityId}, '{address}')")
     End Sub
 
-    Private Shared Function MailText() As String
+    Friend Shared Function MailText() As String
         Return String.Concat(IO.Directory.GetFiles(Mails).Select(AddressOf IO.File.ReadAllText))
     End Function
 
@@ -44,9 +44,18 @@ Public Class QueueMessageJobTests
     Friend Shared Function Process(ByVal queueType As MxQueueType, ByVal number As Integer, Optional ByVal formatter As IMessageFormatter = Nothing) As ActionResult
         Using queue = MessageUtility.OpenQueue($"{MessageUtility.QueuePath(queueType)}-{number}")
             queue.Formatter = If(formatter, New BinaryMessageFormatter())
-            Dim message = queue.Receive(TimeSpan.FromSeconds(10))
+            Dim message = ReceiveOwn(queue)
             Return DirectCast(message.Body, IMxMessage).PerformAction(message, New TaskController())
         End Using
+    End Function
+
+    ''' <summary>The next message but the cache-clear control messages (XML, Highest priority) that services send meanwhile.</summary>
+    Friend Shared Function ReceiveOwn(ByVal queue As MessageQueue) As Message
+        Dim message As Message
+        Do
+            message = queue.Receive(TimeSpan.FromSeconds(10))
+        Loop While message.Label.StartsWith("Control:")
+        Return message
     End Function
 
     ''' <summary>Sends the message as MessageUtility.Send does for a caller that picks the queue, and processes it.</summary>
@@ -250,6 +259,20 @@ Public Class QueueMessageJobTests
         End Using
         Assert.Equal(CLng(TaskQueueMessageStatus.Failed), CLng(Sql("SELECT Status FROM TaskQueueMessage WHERE TaskQueueMessageID = 250004")))
         Assert.NotEmpty(CStr(Sql("SELECT Comment FROM TaskQueueMessage WHERE TaskQueueMessageID = 250004")))
+    End Sub
+
+    <Fact>
+    Public Sub DlpsCalculationMessageSetsTheDaysProductionFromTheForecastThenOneIntervalAndDropsEarlierDays()
+        Sql("DELETE FROM ForecastingCache WHERE EntityID = 39000; DELETE FROM DLPSProduction WHERE EntityID = 39000; " &
+            "INSERT INTO ForecastingCache (EntityID, IntervalStart, SalesItemID, ItemID, AdjustedForecastQuantity) VALUES (39000, '2026-12-14 11:00', 39001, 0, 2.4), (39000, '2026-12-14 11:30', 39001, 0, 1), (39000, '2026-12-14 11:30', 0, 39002, 7); " &
+            "INSERT INTO DLPSProduction (EntityID, BusinessDate, IntervalStart, SalesItemID, Quantity) VALUES (39000, '2026-12-13', '2026-12-13 11:00', 39001, 4)")
+        Drain(MxQueueType.DLPSQueue, 1)
+        Assert.True(New DLPSCalculationMessage With {.EntityId = 39000, .BusinessDate = #12/14/2026#, .InvalidateCache = True, .RaiseEvents = False}.Send())
+        Assert.Equal(ActionResult.Unknown, Process(MxQueueType.DLPSQueue, 1))
+        Sql("UPDATE ForecastingCache SET AdjustedForecastQuantity = 5 WHERE EntityID = 39000 AND SalesItemID = 39001")
+        Assert.True(New DLPSCalculationMessage With {.EntityId = 39000, .BusinessDate = #12/14/2026#, .Interval = 11.5, .IsLastForEntity = True}.Send())
+        Assert.Equal(ActionResult.Unknown, Process(MxQueueType.DLPSQueue, 1))
+        Assert.Equal("11:00 3 0,11:30 5 1", Sql("SELECT GROUP_CONCAT(DATE_FORMAT(IntervalStart, '%H:%i'), ' ', ROUND(Quantity), ' ', Notify ORDER BY IntervalStart) FROM DLPSProduction WHERE EntityID = 39000"))
     End Sub
 
 End Class
