@@ -98,7 +98,9 @@ Public Class ForecastImportJobTests
         Dim requests As String = "/tmp/brinofen-services/forecast-requests" ' stubs/ForecastApi's RequestDirectory
         Array.ForEach(IO.Directory.GetFiles(requests, "909-*.json"), AddressOf IO.File.Delete)
         Dim message As New SystemForecastGenerationMessage With {.EntityId = 909, .ForecastDate = #12/14/2026#, .ResetManagersForecast = True}
-        Assert.Equal(ActionResult.Success, message.PerformAction(Nothing, Nothing))
+        QueueMessageJobTests.Drain(MessageQueuing.Queues.MxQueueType.ForecastAdjustment, 82) ' no caller here sends it: a forecasting queue, as the task server takes it
+        Assert.True(MessageQueuing.MessageUtility.Send(message, MessageQueuing.Queues.MxQueueType.ForecastAdjustment, 82))
+        Assert.Equal(ActionResult.Success, QueueMessageJobTests.Process(MessageQueuing.Queues.MxQueueType.ForecastAdjustment, 82))
         Dim request As String = IO.File.ReadAllText(IO.Directory.GetFiles(requests, "909-*.json").Single())
         Assert.Contains("""EntityId"":909,""ForecastDate"":""2026-12-14T00:00:00""", request)
         Assert.Contains("""ResetManagerForecast"":true", request)

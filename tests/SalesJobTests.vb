@@ -102,7 +102,9 @@ Public Class SalesJobTests
     <Fact>
     Public Sub UndefinedSalesArePointedAtTheMappedItemUntilNoneAreLeft()
         Sql("DELETE FROM TransactionSalesItem WHERE PollItemID IN (8040, 8041); INSERT INTO TransactionSalesItem (EntityID, PollItemID, SalesItemID) VALUES (800, 8040, NULL), (800, 8040, 0), (800, 8040, 8042), (800, 8041, 0)")
-        Assert.Equal(ActionResult.Success, New UndefinedSalesMessage(8040, 8043, "Brinofen").PerformAction(Nothing, New TaskController()))
+        QueueMessageJobTests.Drain(MessageQueuing.Queues.MxQueueType.Transaction, 71) ' no caller here sends it: the polling server's queue, as the task server takes it
+        Assert.True(MessageQueuing.MessageUtility.Send(New UndefinedSalesMessage(8040, 8043, "Brinofen"), MessageQueuing.Queues.MxQueueType.Transaction, 71))
+        Assert.Equal(ActionResult.Success, QueueMessageJobTests.Process(MessageQueuing.Queues.MxQueueType.Transaction, 71))
         Assert.Equal("8041:0,8040:8042,8040:8043,8040:8043", Sql("SELECT GROUP_CONCAT(PollItemID, ':', SalesItemID ORDER BY PollItemID DESC, SalesItemID) FROM TransactionSalesItem WHERE PollItemID IN (8040, 8041)"))
     End Sub
 
