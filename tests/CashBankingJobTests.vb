@@ -453,8 +453,17 @@ Public Class CashBankingJobTests
     <Fact>
     Public Sub DataCorrectionMessagePutsTheNetSalesRight()
         Sql("DELETE FROM TransactionSummary WHERE EntityID = 37002; INSERT INTO TransactionSummary (EntityID, TransactionDate, GrossSales, Tax, NetSales) VALUES (37002, '2026-12-14 12:00', 110, 10, 90)")
-        Dim result = SendAndProcess(MessageQueuing.Queues.MxQueueType.Unknown, Function() New Services.BaseSystem.Queues.DataCorrectionMessage(New TransactionDataCorrection With {.EntityID = 37002}, 37002).Send())
-        Assert.NotEqual(MessageQueuing.Interfaces.ActionResult.Failure, result)
+        QueueMessageJobTests.Drain(MessageQueuing.Queues.MxQueueType.Unknown, 1)
+        Assert.True(New Services.BaseSystem.Queues.DataCorrectionMessage(New TransactionDataCorrection With {.EntityID = 37002}, 37002).Send())
+        Dim message As Services.BaseSystem.Queues.DataCorrectionMessage
+        Using queue = MessageQueuing.MessageUtility.OpenQueue($"{MessageQueuing.MessageUtility.QueuePath(MessageQueuing.Queues.MxQueueType.Unknown)}-1")
+            queue.Formatter = New Messaging.BinaryMessageFormatter()
+            Do ' other jobs' messages on this shared queue come first
+                Dim received = QueueMessageJobTests.ReceiveOwn(queue)
+                message = If(received.Label = "DataCorrection", TryCast(received.Body, Services.BaseSystem.Queues.DataCorrectionMessage), Nothing)
+            Loop Until message IsNot Nothing AndAlso message.UnCompressedTransactionDataCorrection.EntityID = 37002
+        End Using
+        Assert.NotEqual(MessageQueuing.Interfaces.ActionResult.Failure, message.PerformAction(Nothing, New TaskController()))
         Assert.Equal(100D, CDec(Sql("SELECT NetSales FROM TransactionSummary WHERE EntityID = 37002")))
     End Sub
 
