@@ -195,7 +195,7 @@ Friend Class TdsSession
             For i As Integer = 0 To declared.Count - 1
                 Dim dbName As String = declared(i)(0)
                 Dim match As Parameter = parameters.FirstOrDefault(Function(p) String.Equals(p.Name.TrimStart("@"c), dbName, StringComparison.OrdinalIgnoreCase))
-                command.Parameters.AddWithValue("@_p" & i, If(match Is Nothing, DBNull.Value, match.Value))
+                command.Parameters.AddWithValue("@_p" & i, If(match Is Nothing OrElse match.Type.Code = TdsType.Tvp, DBNull.Value, match.Value))
                 If declared(i)(1) = "IN" Then
                     args.Add("@_p" & i)
                 Else
@@ -205,18 +205,11 @@ Friend Class TdsSession
                 End If
             Next
             command.CommandText = If(sets.Count > 0, "SET " & String.Join(", ", sets) & "; ", "") & "CALL `" & name & "`(" & String.Join(", ", args) & ")"
-            Dim tables As List(Of Parameter) = parameters.Where(Function(p) p.Type.Code = TdsType.Tvp).ToList()
-            For Each table As Parameter In tables
-                TemporaryTable(table)
-                Dim index As Integer = declared.FindIndex(Function(d) String.Equals(d(0), table.Name.TrimStart("@"c), StringComparison.OrdinalIgnoreCase))
-                If index >= 0 Then command.Parameters("@_p" & index).Value = DBNull.Value
-            Next
+            Dim tables As List(Of String) = parameters.Where(Function(p) p.Type.Code = TdsType.Tvp).Select(AddressOf TemporaryTable).ToList()
             Try
                 Results(command, &HFF)
             Finally
-                For Each table As Parameter In tables
-                    Execute("DROP TEMPORARY TABLE IF EXISTS `" & table.Name.TrimStart("@"c).Replace("`", "") & "`")
-                Next
+                tables.ForEach(Sub(table) Execute("DROP TEMPORARY TABLE IF EXISTS " & table))
             End Try
         End Using
         If fromVariables.Count = 0 Then Return
@@ -230,8 +223,8 @@ Friend Class TdsSession
         End Using
     End Sub
 
-    ''' <summary>A table-valued parameter becomes a temporary table of its name (without "@"), its columns c1, c2, ... in the order sent.</summary>
-    Private Sub TemporaryTable(ByVal table As Parameter)
+    ''' <summary>A table-valued parameter becomes a temporary table of its name (without "@"), its columns c1, c2, ... in the order sent; gives that name, quoted.</summary>
+    Private Function TemporaryTable(ByVal table As Parameter) As String
         Dim name As String = "`" & table.Name.TrimStart("@"c).Replace("`", "") & "`"
         Dim columns As List(Of TdsType) = table.Type.Columns
         Execute("DROP TEMPORARY TABLE IF EXISTS " & name)
@@ -244,7 +237,8 @@ Friend Class TdsSession
                 command.ExecuteNonQuery()
             End Using
         Next
-    End Sub
+        Return name
+    End Function
 
     ''' <summary>Writes every result set (COLMETADATA, ROWs, DONE/DONEINPROC), then the rows changed.</summary>
     Private Sub Results(ByVal command As MySqlCommand, ByVal doneToken As Byte)
