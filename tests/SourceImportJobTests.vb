@@ -68,7 +68,7 @@ Public Class SourceImportJobTests
             "DELETE d FROM EnterpriseOrderDetail d JOIN EnterpriseOrder e ON e.EnterpriseOrderID = d.EnterpriseOrderID WHERE e.VendorID = 43050; DELETE FROM EnterpriseOrder WHERE VendorID = 43050")
         Dim tags = {"{M}VendorCode", "{M}OrderDate", "{M}DeliveryDate", "{M}CutoffTime", "{R}StoreNumber", "{D}Quantity"}.Select(Function(t) t & ",,,,,,,")
         RunTask(ImportService.ImportType.EnterpriseOrder, String.Join(vbLf, tags) & vbLf & "{C}ItemCode,,,,,,II43050,II43051" & vbLf & "{C}ItemDescription,,,,,,Flour,Sugar" & vbLf &
-                 ",V-43050,2026-12-14 10:00,2026-12-16,2026-12-15 14:00,S43050,4,1" & vbLf & ",,,,,S43051,2,0" & vbLf, setUp:=Sub(t) t.ImportSourceType = ImportService.ImportSourceType.DelimitedCrossTab)
+                 ",V-43050,2026-12-14 10:30,2026-12-16,2026-12-15 14:00,S43050,4,1" & vbLf & ",,,,,S43051,2,0" & vbLf, setUp:=Sub(t) t.ImportSourceType = ImportService.ImportSourceType.DelimitedCrossTab)
         Assert.Equal("43050/43050=4 43050/43051=1 43051/43050=2 43051/43051=0", Sql("SELECT GROUP_CONCAT(d.EntityID, '/', d.ItemID, '=', CAST(d.Quantity AS SIGNED) ORDER BY d.EntityID, d.ItemID SEPARATOR ' ') " &
             "FROM EnterpriseOrder e JOIN EnterpriseOrderDetail d ON d.EnterpriseOrderID = e.EnterpriseOrderID WHERE e.VendorID = 43050 AND e.DeliveryDate = '2026-12-16'"))
     End Sub
