@@ -299,6 +299,15 @@ Public Class ReportDataJobTests
         Assert.Equal("42012 170 17, 42013 170 17", CStr(Sql("SELECT GROUP_CONCAT(EntityID, ' ', FORMAT(NetSales, 0), ' ', Customers ORDER BY EntityID SEPARATOR ', ') FROM ReportMeasure WHERE EntityID IN (42012, 42013) AND TypeID = 42001")))
     End Sub
 
+    ' TopazRuleGroup has no rule (README), so the paid shifts it is given raise no exception.
+    <Fact>
+    Public Sub TimeAndAttendanceExceptionsAreTheRuleGroupsFindingsOnTheStoresPaidShifts()
+        Sql("DELETE FROM AttendShift WHERE EntityID = 27095; REPLACE INTO Entity (EntityID, OwnerEntityID) VALUES (27095, NULL);
+             INSERT INTO AttendShift (AttendShiftID, EntityID, EmployeeID, StartTime, EndTime, PayStartTime, PayEndTime) VALUES
+               (270951, 27095, 270951, '2077-06-07 09:00', '2077-06-07 17:00', '2077-06-07 09:00', '2077-06-07 17:00'), (270952, 27095, 270952, '2077-06-07 10:00', NULL, '2077-06-07 10:00', NULL)")
+        Assert.Empty(TopazReportingService.GetTimeAndAttendanceExceptionReportData("27095", #6/7/2077#, #6/8/2077#))
+    End Sub
+
     <Fact>
     Public Sub UnknownCachedReportIsNothing()
         Assert.Null(CachedReportService.GetCachedReportByID(279999))
