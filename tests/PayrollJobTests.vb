@@ -26,6 +26,13 @@ Public Class PayrollJobTests
     End Sub
 
     <Fact>
+    Public Sub TimePunchOverrideChecksTheManagersPasswordThroughTheMembershipProvider()
+        Sql("REPLACE INTO Users (UserID, UserName, EntityID) VALUES (190450, 'mgr.zqm', 19001); REPLACE INTO `Group` (GroupID, GroupName, Usage1) VALUES (190450, 'Clock managers', 8); DELETE FROM GroupUser WHERE UserID = 190450; INSERT INTO GroupUser (UserID, GroupID) VALUES (190450, 190450)")
+        Dim override = Function(password As String) AttendShiftService.AttemptTimePunchOverride(19001, 190450, password, 190001, #12/14/2026 8:00:00 AM#, SimpleTimePunchType.ClockIn, False).ErrorType
+        Assert.Equal({TimePunchOverrideErrorType.None, TimePunchOverrideErrorType.InvalidCredentials}, {override("Clock#2026"), override("wrong#2026")})
+    End Sub
+
+    <Fact>
     Public Sub WebServicePunchesOpenAndCloseAShiftPaidAsWorked()
         Sql(Shifts & "REPLACE INTO Users (UserID, EmployeeID, EntityID, UserName, FirstName, LastName) VALUES (190002, 190002, 19001, 'labws', 'Web', 'Punch')")
         Assert.True(AttendShiftService.StartShiftFromWebService(190002, 19001, #12/14/2026 9:00:00 AM#, "web", 5, 10, 190001))

@@ -102,6 +102,17 @@ Public Class SystemJobTests
     End Sub
 
     <Fact>
+    Public Sub EmployeeImportRefusesAPasswordThatBreaksTheProvidersRules()
+        Dim passwordErrors = Function(password As String)
+                                 Dim record As New EmployeeImport(New Hashtable) With {.RecordNumber = 1, .EmployeeNumber = "E1830", .PersonID = 1830, .EntityID = 101, .UserName = "emp.zqp", .Password = password}
+                                 Call New EmployeeImportValidator().Validate(record)
+                                 Return record.ValidationErrors.Where(Function(e) e.Text.Contains("Invalid password")).Select(Function(e) e.Text).ToArray()
+                             End Function
+        Assert.Equal({"Import Record #1: Invalid password provided for employee number E1830. Passwords must contain at least 1 non-alphanumeric characters."}, passwordErrors("longenough1"))
+        Assert.Empty(passwordErrors("Good#2026"))
+    End Sub
+
+    <Fact>
     Public Sub EmployeeNumberIsTakenOnlyByAnotherUserOnceZeroPadded()
         Sql("REPLACE INTO Users (UserID, UserName, EntityID, EmployeeID, EmployeeNumber) VALUES (1003, 'cy', 100, 1004, '000042')")
         Dim users = IoC.Resolve(Of IUserDetailService)()

@@ -321,6 +321,13 @@ Public Class SystemSetupJobTests
     End Sub
 
     <Fact>
+    Public Sub ExternalContactIsFoundOnlyWithThePasswordItsProviderHolds()
+        Sql("DELETE FROM Contact WHERE ContactID = 120002 OR UserName = 'ext.zqx'; INSERT INTO Contact (ContactID, UserName, FirstName) VALUES (120002, 'ext.zqx', 'Esme')")
+        Assert.Equal("Esme", ContactService.GetByUserNameAndPassword("ext.zqx", "Extern#2026").FirstName)
+        Assert.Null(ContactService.GetByUserNameAndPassword("ext.zqx", "Extern#2025"))
+    End Sub
+
+    <Fact>
     Public Sub DocumentIsAddedWithAFormatKeywordsAndANewVersion()
         Sql("DELETE FROM Document WHERE OwnerID = 120000; DELETE FROM LibraryGroup WHERE LibraryGroup = 'Manuals zqx'")
         Assert.Equal(1, LibraryGroupService.Insert("Manuals zqx", 0, 1, 1, 1, True))

@@ -8,9 +8,16 @@ Imports Brinofen.Data
 Public Class UserService
 
     Private Shared Function ReadUser(ByVal reader As IDataReader) As BusinessUser
+        Dim user As BusinessUser
         Using reader
-            Return If(reader.Read(), New BusinessUser(reader), Nothing)
+            user = If(reader.Read(), New BusinessUser(reader), Nothing)
         End Using
+        ' The tasks that the user's groups grant, as HasPermission reads them.
+        If user IsNot Nothing Then
+            Dim permission As Permission = GroupUserService.GetPermissionByUserId(user.UserID)
+            user.PermittedTasks.AddRange(Enumerable.Range(0, permission.Usage.Length * 64).Where(Function(task) permission.HasPermission(CType(task, Permission.Task))))
+        End If
+        Return user
     End Function
 
     Private Shared Function ReadUsers(ByVal reader As IDataReader) As BusinessUserList
