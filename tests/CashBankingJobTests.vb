@@ -77,6 +77,8 @@ Public Class CashBankingJobTests
         Dim linked = IoC.Resolve(Of Interfaces.CashManagement.IFinancialGroupService)().GetLinkedGroupsByCashDeposit(BusinessObjects.CashManagement.FinancialType.Type.CashDeposit, 130061)
         Assert.Equal(250D, linked.Single(Function(g) g.FgID = groupId).Amount)
         Assert.Equal("Safe drop 13006", linked.Single(Function(g) g.FgID = groupId).FgDescription)
+        Sql($"DELETE FROM FinancialGroupMember WHERE PettyCashTypeID = 130062; INSERT INTO FinancialGroupMember (FinancialGroupID, CalculationOptionEnum, PettyCashTypeID) VALUES ({groupId}, 2, 130062)")
+        Assert.Equal(2, IoC.Resolve(Of Interfaces.CashManagement.IFinancialGroupService)().GetFinancialGroupMembersAssociatedWithPettyCashTypeId(BusinessObjects.CashManagement.FinancialType.Type.CashDeposit, 130062).Single().CalculationOptionEnum)
     End Sub
 
     ''' <summary>A cashier shift of Ann (06:00-14:00 on 14 Dec) at the store, with 320 of POS cash sales in a cash-deposit financial group of its own.</summary>
@@ -201,6 +203,7 @@ Public Class CashBankingJobTests
         Dim settings = BankingService.BankingSettings_ListByEntityID(13017)
         Assert.Equal(2, settings.NumberOfDeposits)
         Assert.True(settings.OnlyIncludeCurrentDayTransactions)
+        Assert.Equal("Two bags 13017", BankingService.BankingDepositSettings_ListByEntityID(13017).Description)
         Assert.Equal(1, BankingService.UpdateStoreChangeFund(13017, 250))
         BankingService.UpdateStoreChangeFund(13017, 300)
         Assert.Equal(300D, CDec(BankingService.GetStoreChangeFund(13017)("StoreChangeFund")))
@@ -224,6 +227,8 @@ Public Class CashBankingJobTests
         Dim create = IoC.Resolve(Of Interfaces.CashManagement.IBankingCreateService)()
         Dim banking = create.CreateBanking(13019, #12/14/2026#, 12, "2026", BankingService.BankingType.Night, True)
         Assert.Equal(500D, banking.ExpectedDepositTotal)
+        Assert.Equal(500D, BankingService.CreateBankingSlip(banking.BankingID).ExpectedDepositTotal)
+        Assert.Equal(2L, BankingService.SelectCloseTransactionSummary(#12/14/2026#, #12/15/2026#, 13019).TransactionCount)
         Assert.Equal(banking.BankingID, create.CreateBanking(13019, #12/14/2026#, 12, "2026", BankingService.BankingType.Night, True).BankingID)
         Assert.Equal(2L, Sql("SELECT COUNT(*) FROM BankingTransaction WHERE EntityID = 13019"))
     End Sub
@@ -333,7 +338,8 @@ Public Class CashBankingJobTests
         Assert.Equal(450D, CDec(Sql("SELECT Banked FROM SalesSummary WHERE EntityID = 34190")))
         Assert.Equal(1, BankingVoucherReconService.InsertOrUpdateAmountDeposit(34190, #12/14/2026#, 340190))
         Assert.Equal(35D, CDec(Sql("SELECT Amount FROM BankingVoucherRecon WHERE EntityID = 34190")))
-        Assert.NotNull(BankingService.CloseDetailSelect(#12/14/2026#, #12/20/2026#, 34190, #12/14/2026#, 50, "2026"))
+        Dim detail = BankingService.CloseDetailSelect(#12/14/2026#, #12/20/2026#, 34190, #12/14/2026#, 50, "2026")
+        Assert.Equal("35 700 700", $"{detail.Vouchers:0} {detail.RangeBankedTotal:0} {detail.PeriodBankedTotal:0}")
     End Sub
 
     <Fact>
@@ -362,7 +368,7 @@ Public Class CashBankingJobTests
         Assert.Equal(1, BankingFloatCountService.InsertEntityFloatCountSetting(35001, 35010))
         Assert.NotNull(BankingFloatCountService.FloatCountSettings_GetByEntityID(35010))
         Assert.NotNull(BankingFloatCountService.GetByDescription("Float 35001"))
-        Assert.NotNull(BankingFloatCountService.FloatCountSettings_GetByID(35001))
+        Assert.Equal("Float 35001", BankingFloatCountService.FloatCountSettings_GetByID(35001).Description)
         Assert.Equal(1, BankingFloatCountService.DeleteEntityFloatCountSetting(35001, 35010))
         Assert.Null(BankingFloatCountService.FloatCountSettings_GetByEntityID(35010))
         Assert.Equal(480D, BankingFloatCountService.GetChangeFundBalanceByEntityDate(35010, #12/15/2026#))
@@ -370,7 +376,7 @@ Public Class CashBankingJobTests
         Global.Brinofen.Services.CashManagement.RegisterFloatMovementService.RegisterFloatMovementAdd(35010, 1, #12/14/2026 6:00:00 AM#, #12/14/2026#, 2, 150D, 150D, 150D, 0D, 350102, 350103, 0)
         Global.Brinofen.Services.CashManagement.RegisterFloatMovementService.RegisterFloatMovementAdd(35010, 4, #12/14/2026 2:00:00 PM#, #12/14/2026#, 2, 150D, 150D, 150D, 0D, 350102, 350103, 0)
         Assert.Equal({2}, Global.Brinofen.Services.CashManagement.RegisterFloatMovementService.GetFloatsNotInUse(35010, #12/14/2026#).Tables(0).Select().Select(Function(r) CInt(r("FloatNumber"))))
-        Assert.Equal(2, Global.Brinofen.Services.CashManagement.RegisterFloatMovementService.GetAvailableFloatsList(35010, #12/14/2026#).Count)
+        Assert.Equal({"1 True", "2 False"}, Global.Brinofen.Services.CashManagement.RegisterFloatMovementService.GetAvailableFloatsList(35010, #12/14/2026#).Select(Function(f) $"{f.FloatNumber} {f.Inuse}"))
         Dim bags As New RegisterConfirmationList From {New RegisterConfirmation With {.FloatNumber = 1, .Confirmed = True}, New RegisterConfirmation With {.FloatNumber = 2, .Confirmed = True}}
         Global.Brinofen.Services.CashManagement.RegisterConfirmationService.SaveMutliple(bags, New FloatCount With {.FloatCountID = 350101, .EntityID = 35010})
         Assert.Equal({"1 True", "2 True"}, Global.Brinofen.Services.CashManagement.RegisterConfirmationService.ListByBankingFloatCountId(350101).Select(Function(b) $"{b.FloatNumber} {b.Confirmed}"))

@@ -1,14 +1,16 @@
 Namespace Global.Brinofen.BusinessObjects.CashManagement
 
     Public Class FinancialGroupMemberList
-        Inherits DataTable
+        Inherits List(Of FinancialGroupMember)
 
 
         Public Sub New()
         End Sub
 
         Public Sub New(ByVal reader As IDataReader)
-            Load(reader)
+            While reader.Read()
+                Add(New FinancialGroupMember(reader))
+            End While
         End Sub
 
     End Class

@@ -2,11 +2,15 @@ Namespace Global.Brinofen.BusinessObjects.CashManagement
 
     Public Class RegisterFloat
 
+        Public Property FloatNumber As Integer
+        Public Property Inuse As Boolean
 
         Public Sub New()
         End Sub
 
         Public Sub New(ByVal reader As IDataReader, Optional ByVal includeLinkedObjectData As Boolean = False)
+            FloatNumber = ReadField(reader, "FloatNumber")
+            Inuse = ReadField(reader, "Inuse")
         End Sub
 
     End Class
