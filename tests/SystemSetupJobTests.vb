@@ -50,6 +50,7 @@ Public Class SystemSetupJobTests
         Assert.Equal(1, ConfigurationTemplateService.Insert("Harbour zqx", templateID))
         Assert.Equal(1, ConfigurationSettingValueService.Insert(120002, templateID, "2", valueID))
         Assert.Equal(1, ConfigurationSettingValueService.Update(valueID, "3"))
+        Assert.Equal("3", ConfigurationSettingValueService.GetByID(valueID).Value)
         ConfigurationEntityTemplateService.Insert(New List(Of KeyValuePair(Of Long, Integer)) From {New KeyValuePair(Of Long, Integer)(12002, templateID)})
         Assert.Equal({3, 1}, {ConfigurationService.GetConfigurationInteger(setting, 12002), ConfigurationService.GetConfigurationInteger(setting, 12003)})
     End Sub
@@ -77,7 +78,7 @@ Public Class SystemSetupJobTests
         installation.Synced = True
         Assert.Equal(1, ApplicationInstallationService.ApplicationInstallationUpdateSynced(installation))
         Assert.DoesNotContain(ApplicationInstallationService.ApplicationInstallationListUnsynced(), Function(i) i.ApplicationInstallationId = 120000)
-        Assert.Equal({True, False}, {ClientVersionService.GetClientVersionByName("Till zqx") IsNot Nothing, ClientVersionService.GetClientVersionByName("Drawer zqx") IsNot Nothing})
+        Assert.Equal({"4.2", Nothing}, {ClientVersionService.GetClientVersionByName("Till zqx")?.Version, ClientVersionService.GetClientVersionByName("Drawer zqx")?.Version})
     End Sub
 
     <Fact>
@@ -112,6 +113,7 @@ Public Class SystemSetupJobTests
         Dim period = EntityStatusService.GetCurrentPeriod(12006)
         Assert.Equal({#1/9/2061#, #1/15/2061#}, {period.StartDate, period.EndDate})
         Assert.Equal(2, EntityStatusService.GetStatus(12006).Tables(0).Rows(0)("Status"))
+        Assert.Equal("2061 2", $"{EntityStatusService.getEntityStatusByEntityID(12006).sFiscalYear} {EntityStatusService.getEntityStatusByEntityID(12006).PeriodNo}")
         Assert.Equal({120001L, 120002L}, EntityTypeService.ListByLevel(120001).Tables(0).Rows.Cast(Of DataRow)().Select(Function(r) CLng(r("EntityTypeID"))).Where(Function(id) id >= 120000))
     End Sub
 
@@ -150,11 +152,12 @@ Public Class SystemSetupJobTests
 
     <Fact>
     Public Sub CharacteristicValuesAndASalesItemsValueAreLookedUp()
-        Sql("DELETE FROM CharacteristicValue WHERE CharacteristicID = 120001; INSERT INTO CharacteristicValue (CharacteristicValueID, CharacteristicID, CharacteristicValue) VALUES (120003, 120001, 'Vegan'), (120002, 120001, 'Spicy');
+        Sql("REPLACE INTO Characteristic (CharacteristicID, Name, CharacteristicType) VALUES (120001, 'Taste zqx', 1); DELETE FROM CharacteristicValue WHERE CharacteristicID = 120001; INSERT INTO CharacteristicValue (CharacteristicValueID, CharacteristicID, CharacteristicValue) VALUES (120003, 120001, 'Vegan'), (120002, 120001, 'Spicy');
              DELETE FROM SalesItemCharacteristic WHERE SalesItemID = 120000; INSERT INTO SalesItemCharacteristic (SalesItemID, CharacteristicValueID) VALUES (120000, 120002)")
         Dim characteristics = IoC.Resolve(Of ICharacteristicService)()
         Assert.Equal({"Spicy", "Vegan"}, characteristics.GetCharacteristicValues(120001).Rows.Cast(Of DataRow)().Select(Function(r) CStr(r("CharacteristicValue"))))
         Assert.Equal({True, False}, {characteristics.SalesItemHasCharacteristicValue(120000, 120002), characteristics.SalesItemHasCharacteristicValue(120000, 120003)})
+        Assert.Equal("Taste zqx", characteristics.GetCharacteristicByCharacteristicValueId(120002).Name)
     End Sub
 
     <Fact>
@@ -213,7 +216,7 @@ Public Class SystemSetupJobTests
             ReferenceDataService.ClearCache(ReferenceDataService.ReferenceCacheKey.PettyCashReimburseSubject)
         End Try
         Assert.Equal({"North", "South"}, TerritoryService.GetByCountry("Zqxland").Tables(0).Rows.Cast(Of DataRow)().Select(Function(r) CStr(r("Territory"))))
-        Assert.Equal({True, False}, {RegionalService.GetDateFormats(120002, 12010) IsNot Nothing, RegionalService.GetDateFormats(120003, 12010) IsNot Nothing})
+        Assert.Equal({"d.M.yyyy", Nothing}, {RegionalService.GetDateFormats(120002, 12010)?.ShortDateFormat, RegionalService.GetDateFormats(120003, 12010)?.ShortDateFormat})
     End Sub
 
     <Fact>

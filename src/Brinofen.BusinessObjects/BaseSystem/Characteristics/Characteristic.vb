@@ -3,6 +3,9 @@ Namespace Global.Brinofen.BusinessObjects.BaseSystem.Characteristics
     <Serializable()>
     Public Class Characteristic
 
+        Public Property CharacteristicID As Long
+        Public Property Name As String
+
         Public Enum CharacteristicType
             SalesItem = 1
             ItemPartNumber = 2
