@@ -69,7 +69,7 @@ Public Class ReportCubeJobTests
              INSERT INTO Banking (BankingID, EntityID, TransactionDate, FiscalYear, PeriodNo, ExpectedDepositTotal, ActualDepositTotal) VALUES (280004, 28003, '2081-03-05', 2081, 3, 100, 95), (280005, 28003, '2081-03-13', 2081, 3, 70, 75);
              INSERT INTO TransactionVarianceStatus (TransactionVarianceStatusId, EntityID, FiscalYear, PeriodNo, ItemClassID) VALUES (280002, 28003, '2081', 3, 280002), (280003, 28004, '2081', 3, 280002);
              INSERT INTO TransactionVariance (TransactionVarianceStatusID, TransactionVarianceDetailID, Quantity, Sales) VALUES (280002, 280003, 4, 3), (280003, 280004, 2, 2)")
-        Assert.Equal(2, CashManagement.GarleViaReportService.GetCashVariance("2081", "3", "28003,28004").Count)
+        Assert.Equal({"28003 -3", "28004 1"}, CashManagement.GarleViaReportService.GetCashVariance("2081", "3", "28003,28004").Select(Function(l) $"{l.EntityID} {l.CashVariance:0}"))
         Dim cash = Brinofen.Services.Sales.GarleViaReportService.GetCashVariance("2081", 3, 28004).Tables(0).Rows(0)
         Assert.Equal("1 0 1", $"{cash("CashOver"):0} {cash("CashUnder"):0} {cash("CashVariance"):0}")
         Assert.Equal(2, CashManagement.GarleViaReportService.GetWeeklyBankingMonitor("2081", "3", "28003").Count)
@@ -93,7 +93,7 @@ Public Class ReportCubeJobTests
         Dim reportDate = EntityService.GetLocalEntityTime(28010).Date.AddDays(-1)
         Sql($"INSERT INTO TransactionSummary (EntityID, TransactionDate, NetSales, CustomerCount) VALUES (28010, '{reportDate:yyyy-MM-dd}', 40, 4)")
         Dim stores = SalesReportDataService.GetDailyDashboardByStoreReportData("28011,28010")
-        Assert.Equal({$"Store 28010 {reportDate:d}", $"Store 28011 {reportDate:d}"}, stores.Select(Function(s) $"{s.StoreName} {s.ReportDate:d}"))
+        Assert.Equal({$"Store 28010 {reportDate:d} 40", $"Store 28011 {reportDate:d} 0"}, stores.Select(Function(s) $"{s.StoreName} {s.ReportDate:d} {s.NetSales:0}"))
         Dim week = SalesReportDataService.GetWeeklyDashboardSalesSummaryRalvefen(28010, "2081", 5).Single()
         Assert.Equal("Store 28010 2081-02-07", $"{week.StoreName} {week.WeekEndingDate:yyyy-MM-dd}")
         Assert.Empty(SalesReportDataService.GetWeeklyDashboardSalesSummaryRalvefen(28011, "2081", 4))

@@ -210,7 +210,8 @@ Public Class ReportDataJobTests
 
     <Fact>
     Public Sub CashReconciliationGivesTheStoresBankingsOfThePeriodAndItsDayPerCashierAndBankingType()
-        Sql("DELETE FROM BankingDeposit WHERE BankingID BETWEEN 270700 AND 270799; DELETE FROM Banking WHERE EntityID = 27070; DELETE FROM TransactionCashDeposit WHERE EntityID = 27070;
+        Sql("DELETE FROM BankingDeposit WHERE BankingID BETWEEN 270700 AND 270799; DELETE FROM Banking WHERE EntityID = 27070; DELETE FROM TransactionCashDeposit WHERE EntityID = 27070; DELETE FROM TransactionSummary WHERE EntityID = 27070;
+             INSERT INTO TransactionSummary (EntityID, TransactionDate, GrossSales, NetSales) VALUES (27070, '2075-01-23 12:00', 1100, 1000);
              DELETE FROM PeriodDetail WHERE sFiscalyear = '2075'; INSERT INTO PeriodDetail (sFiscalyear, PeriodNo, iPeriodBegin_dt, iPeriodEnd_dt) VALUES ('2075', 4, '2075-01-22', '2075-01-28');
              INSERT INTO Banking (BankingID, EntityID, TransactionDate, BankingTypeID, ExpectedDepositTotal, ActualDepositTotal) VALUES
                (270700, 27070, '2075-01-23 21:00', 1, 500, 490), (270701, 27070, '2075-01-23 22:00', 2, 80, 80), (270702, 27070, '2075-01-28 21:00', 1, 300, 300), (270703, 27070, '2075-01-29 21:00', 1, 9, 9);
@@ -224,6 +225,10 @@ Public Class ReportDataJobTests
         Assert.Equal({"Ann 1 710 305 405 0", "Bob 2 450 195 250 -5"}, cashiers.Rows.Cast(Of DataRow).Select(Function(r) $"{r("ClerkName")} {r("RegisterNumber")} {r("RegisterSales"):0.##} {r("CashDeposit"):0.##} {r("EFTPOS"):0.##} {r("CashOver"):0.##}"))
         Dim banking = Reporting.DailyReconciliationRSService.GetDailyReconciliationRS_Banking(27070, #1/23/2075#, 1)
         Assert.Equal("500 490 -10 2 490", $"{banking.ExpectedDepositTotal:0.##} {banking.ActualDepositTotal:0.##} {banking.Variance:0.##} {banking.Deposits} {banking.AmountDeposited:0.##}")
+        Dim day = Reporting.DailyReconciliationRSService.GetDailyReconciliationRS_Recon(27070, #1/23/2075#)
+        Assert.Equal("1000 1160 570", $"{day.NetSales:0.##} {day.RegisterSales:0.##} {day.Banked:0.##}")
+        Assert.Equal(1L, Reporting.DailyReconciliationRSService.GetDailyReconciliationRS_Trans(27070, #1/23/2075#).Transactions)
+        Assert.Equal(60D, Reporting.DailyReconciliationRSService.GetDailyReconciliationRS_SalesVs(27070, #1/23/2075#).Difference)
     End Sub
 
     <Fact>

@@ -15,6 +15,10 @@ Namespace Global.Brinofen.BusinessObjects
         Public Property ShowDetails As Boolean
         Public Property IsSales As Integer
         Public Property Entity As String
+        Public Property EntityID As Long
+        Public Property NetSales As Decimal
+        Public Property Customers As Integer
+        Public Property LastYearNetSales As Decimal
         Public Sub New()
         End Sub
 
@@ -30,6 +34,10 @@ Namespace Global.Brinofen.BusinessObjects
             ShowDetails = MxDataUtility.TryGetValueFromRow(Of Boolean)(row, "ShowDetails", Nothing)
             IsSales = MxDataUtility.TryGetValueFromRow(Of Integer)(row, "IsSales", Nothing)
             Entity = MxDataUtility.TryGetValueFromRow(Of String)(row, "Entity", Nothing)
+            EntityID = MxDataUtility.TryGetValueFromRow(Of Long)(row, "EntityID", Nothing)
+            NetSales = MxDataUtility.TryGetValueFromRow(Of Decimal)(row, "NetSales", Nothing)
+            Customers = MxDataUtility.TryGetValueFromRow(Of Integer)(row, "Customers", Nothing)
+            LastYearNetSales = MxDataUtility.TryGetValueFromRow(Of Decimal)(row, "LastYearNetSales", Nothing)
         End Sub
 
     End Class
