@@ -110,6 +110,7 @@ Public Class ItemJobTests
         Assert.Equal(1, EntityLocationItemService.UpdateStockTakeTravelPath(location, 145501, 4))
         Assert.Equal("145500:1,145501:4", travelPath())
         Dim sugar As Long = Sql($"SELECT EntityLocationItemID FROM EntityLocationItem WHERE EntityLocationID = {location} AND ItemID = 145501")
+        Assert.Equal(4, EntityLocationItemService.GetByEntityLocationItemID(sugar).TravelPath)
         Assert.Equal(1, EntityLocationItemService.Delete(14550, sugar))
         Assert.Equal("145500:1", travelPath())
     End Sub
@@ -126,10 +127,10 @@ Public Class ItemJobTests
         purchase(#3/13/2034 9:00:00 AM#, 1)
         Dim counts As Long = Sql("INSERT INTO TransactionStockCountLocation (EntityID, ApplyDate) VALUES (14560, '2034-03-06 06:00'), (14560, '2034-03-09 06:00'); SELECT LAST_INSERT_ID()")
         Dim activity = ItemService.GetActivityByItemId(14560, 145600, #3/6/2034#, #3/12/2034#)
-        Assert.Equal(5, activity.Count)
+        Assert.Equal({"Beginning 10", "Purchase 6", "Waste -2", "Purchase 4", "Ending 18"}, activity.Select(Function(a) $"{a.ActivityType} {a.Quantity}"))
         Assert.Equal("CASE", activity.First().StockTakeUnit1)
-        Assert.Equal(2, ItemService.GetDeliveriesByItemIdAndFiscalPeriod(14560, 145600, "2034", 3).Count)
-        Assert.Single(ItemService.GetWasteByItemIdStockCountId(14560, 145600, counts, counts + 1))
+        Assert.Equal({6.0, 4.0}, ItemService.GetDeliveriesByItemIdAndFiscalPeriod(14560, 145600, "2034", 3).Select(Function(d) d.Quantity))
+        Assert.Equal(2.0, ItemService.GetWasteByItemIdStockCountId(14560, 145600, counts, counts + 1).Single().Quantity)
     End Sub
 
     <Fact>

@@ -11,7 +11,7 @@ Public Class StockJobTests
         Dim week = #12/14/2026#, ends = #12/20/2026#
         InventoryService.AdjustForPurchase(14000, 140000, week.AddHours(9), week, ends, 12, 24D, Date.MinValue, "Ann", 0, 2D, 2D, 0, "", False)
         InventoryService.AdjustForSale(14000, 140000, week.AddHours(13), week, ends, 5, 20D, 10D, Date.MinValue, False)
-        ItemBalanceService.GetOrCreateItemBalanceObject(140000, 14000, "2026", 51, week, ends, False)
+        Assert.Equal(12.0, ItemBalanceService.GetOrCreateItemBalanceObject(140000, 14000, "2026", 51, week, ends, False).PurchaseQty)
         Dim balance = ItemBalanceService.GetItemBalance(140000, 14000, "2026", week, ends)
         Assert.Equal({12.0, 5.0, 7.0}, {CDbl(balance("PurchaseQty")), CDbl(balance("SalesQty")), CDbl(balance("Qty"))})
         Assert.Equal("7,7", Sql("SELECT GROUP_CONCAT(ClosingQty ORDER BY BusinessDay) FROM DailyStockBalance WHERE EntityID = 14000"))
