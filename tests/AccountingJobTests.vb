@@ -119,7 +119,7 @@ Public Class AccountingJobTests
         ConfigurationService.ClearConfigurationCache(ConfigurationEnum.AccSystem)
         Assert.Equal(1, EntityAccountsLinkService.InsertEntityAccSystemAccCode(31010, 31013, "Sales", 4100, "Sale", "A"))
         Assert.Equal("Sales", EntityAccountsLinkService.EntityAccSystemAccCode_ListSaleByAccSystemID(31010, 31013).Tables(0).Rows.Cast(Of DataRow)().Single()("AccCode"))
-        Assert.Equal(2, ChartOfAccountsService.ListAccountsByMxUsageWithDefaults(31010, 1048576).Count)
+        Assert.Equal({"6-1000", "6-1100"}, ChartOfAccountsService.ListAccountsByMxUsageWithDefaults(31010, 1048576).Select(Function(a) a.GLAccountNumber))
         Assert.Equal({"2-3000 - Dairy", "2-3100 - Bakery"}, AccSystemAccCodeService.GetVendorAccountCodeList().Select(Function(v) v.AccountName))
     End Sub
 

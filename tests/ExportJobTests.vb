@@ -7,7 +7,7 @@ Public Class ExportJobTests
         Dim exportLogID As Integer = 0
         ExportLogService.Insert(220001, "Export Tester", ExportLogService.ExportTaskStatus.Started, exportLogID)
         Assert.NotEqual(0, exportLogID)
-        Assert.NotNull(ExportLogService.FindByUserIDStatus(220001, ExportLogService.ExportTaskStatus.Started))
+        Assert.Equal("Export Tester", ExportLogService.FindByUserIDStatus(220001, ExportLogService.ExportTaskStatus.Started).FullName)
 
         Assert.Equal(1, ExportLogService.UpdateStatus(exportLogID, ExportLogService.ExportTaskStatus.Ended))
         Assert.Null(ExportLogService.FindByUserIDStatus(220001, ExportLogService.ExportTaskStatus.Started))

@@ -144,6 +144,7 @@ Public Class PayrollJobTests
         Dim monday = week.Keys.Single(Function(d) d.DayOfWeek = DayOfWeek.Monday)
         Assert.Equal({"9:00 - 17:30", ""}, {week(monday), week(week.Keys.Single(Function(d) d.DayOfWeek = DayOfWeek.Sunday))})
         Assert.Equal(CInt(Sql("SELECT COUNT(*) FROM AbsenceReason")), IoC.Resolve(Of IEmployeeAbsenceService)().ListAbsenceReasons().Count())
+        Assert.Equal("Labour Jury Duty", IoC.Resolve(Of IEmployeeAbsenceService)().ListAbsenceReasons().Single(Function(r) r.AbsenceReasonID = 190001).AbsenceReason)
     End Sub
 
     <Fact>
