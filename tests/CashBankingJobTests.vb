@@ -25,7 +25,7 @@ Public Class CashBankingJobTests
         Dim id As Long = Sql("SELECT TransactionCashAccountabilityID FROM TransactionCashAccountability WHERE EntityID = 13002 AND ReasonID = 130011")
         Assert.Equal(1, TransactionCashAccountabilityService.UpdateAuthorisedBy(id, #12/14/2026#, 130011, "Safe", 1, "EUR", 130022, "Max", #12/14/2026 11:00:00 PM#, "checked", 1))
         Assert.Equal("Max", Sql("SELECT AuthorisedBy FROM TransactionCashAccountability WHERE TransactionCashAccountabilityID = " & id))
-        Assert.Equal(2, TransactionCashAccountabilityService.GetGroupTotals(13002, #12/14/2026#, #12/14/2026#).Count)
+        Assert.Equal({"Drawer 150", "Safe 500"}, TransactionCashAccountabilityService.GetGroupTotals(13002, #12/14/2026#, #12/14/2026#).Select(Function(g) $"{g.ReasonGroup} {g.Total:0}"))
     End Sub
 
     <Fact>

@@ -19,8 +19,10 @@ Public Class JobTests
 
     <Fact>
     Public Sub ConfigurationSettingIsTheFirstOfItsNameAndKey()
-        Sql("DELETE FROM AppSettings WHERE SettingName = 'Mail'; INSERT INTO AppSettings (SettingName, SettingKey, SettingValue) VALUES ('Other', 'Host', 'other'), ('Mail', 'Port', '25'), ('Mail', 'Host', 'first'), ('Mail', 'Host', 'second')")
+        Sql("DELETE FROM AppSettings WHERE SettingName IN ('Mail', 'WebChat', 'WalkMe'); INSERT INTO AppSettings (SettingName, SettingKey, SettingValue) VALUES ('Other', 'Host', 'other'), ('Mail', 'Port', '25'), ('Mail', 'Host', 'first'), ('Mail', 'Host', 'second'),
+             ('WebChat', 'Script', 'chat.js'), ('WalkMe', 'Key', 'wm1')")
         Assert.Equal("first", AppSettingsService.GetAppSettingBySettingNameAndKey("Mail", "Host"))
+        Assert.Equal({"Script chat.js", "Key wm1"}, {AppSettingsService.GetWebChatSettings().Settings.Single(), AppSettingsService.GetWalkMeSettings().Settings.Single()}.Select(Function(s) $"{s.SettingKey} {s.SettingValue}"))
     End Sub
 
     <Fact>

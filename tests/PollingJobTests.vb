@@ -94,7 +94,7 @@ Public Class PollingJobTests
         Assert.True(first > 0)
         Assert.Equal(first, TransactionTrackingDataService.InsertUpdate(16070, #12/14/2026#, "Waste", 12D, "bread and milk"))
         TransactionTrackingDataService.InsertUpdate(16070, #12/21/2026#, "Waste", 3D, "next week")
-        Assert.Single(TransactionTrackingDataService.SelectByEntityIDDateType(16070, #12/20/2026#, "Waste"))
+        Assert.Equal(12D, TransactionTrackingDataService.SelectByEntityIDDateType(16070, #12/20/2026#, "Waste").Single().Amount)
         Assert.Equal("12.0000 bread and milk", Sql("SELECT CONCAT(Amount, ' ', Comments) FROM TransactionTrackingData WHERE EntityID = 16070 AND TransactionDate = '2026-12-14'"))
     End Sub
 

@@ -72,7 +72,7 @@ Public Class ReportCubeJobTests
         Assert.Equal(2, CashManagement.GarleViaReportService.GetCashVariance("2081", "3", "28003,28004").Count)
         Dim cash = Brinofen.Services.Sales.GarleViaReportService.GetCashVariance("2081", 3, 28004).Tables(0).Rows(0)
         Assert.Equal("1 0 1", $"{cash("CashOver"):0} {cash("CashUnder"):0} {cash("CashVariance"):0}")
-        Assert.Equal(2, CashManagement.GarleViaReportService.GetWeeklyBankingMonitor("2081", "3", "28003").Count)
+        Assert.Equal({"-5", "5"}, CashManagement.GarleViaReportService.GetWeeklyBankingMonitor("2081", "3", "28003").Select(Function(l) $"{l.Variance:0}"))
         Assert.Equal(2, Inventory.GarleViaReportService.GetStockVariance("2081", "3", "28003,28004").Count)
         Assert.True(Inventory.GarleViaReportService.GetStockVariance("2081", "3", "All").Count >= 2)
     End Sub
@@ -95,9 +95,10 @@ Public Class ReportCubeJobTests
         Dim stores = SalesReportDataService.GetDailyDashboardByStoreReportData("28011,28010")
         Assert.Equal({$"Store 28010 {reportDate:d}", $"Store 28011 {reportDate:d}"}, stores.Select(Function(s) $"{s.StoreName} {s.ReportDate:d}"))
         Dim week = SalesReportDataService.GetWeeklyDashboardSalesSummaryRalvefen(28010, "2081", 5).Single()
-        Assert.Equal("Store 28010 2081-02-07", $"{week.StoreName} {week.WeekEndingDate:yyyy-MM-dd}")
+        Assert.Equal("Store 28010 2081-02-07 150", $"{week.StoreName} {week.WeekEndingDate:yyyy-MM-dd} {week.NetSales:0}")
         Assert.Empty(SalesReportDataService.GetWeeklyDashboardSalesSummaryRalvefen(28011, "2081", 4))
-        Assert.Equal(2, SalesReportDataService.GetWeeklyDashboardDMReportData("28010,28011", "2081", "5").Count)
+        Assert.Equal({"Store 28010 150", "Store 28011 70"}, SalesReportDataService.GetWeeklyDashboardDMReportData("28010,28011", "2081", "5").Select(Function(d) $"{d.Entity} {d.NetSales:0}"))
+        Assert.Equal(150D, SalesReportDataService.GetWeeklySalesDrilldown_5WeekTrendVsLastYear(28010, "2081", 5, 0).Last().Sales)
     End Sub
 
     <Fact>
@@ -126,11 +127,13 @@ Public Class ReportCubeJobTests
         Sql("DELETE FROM SalesItem WHERE SalesItemID = 280040; DELETE FROM Season WHERE SeasonID IN (28041, 28042); DELETE FROM Brand WHERE BrandID = 28040;
              DELETE FROM InventoryTransaction WHERE EntityID = 28015; DELETE FROM PeriodDetail WHERE PeriodDetailID = 280040;
              INSERT INTO Brand (BrandID, Brand) VALUES (28040, 'Brand 28040'); INSERT INTO Season (SeasonID, BrandID, Name) VALUES (28041, 28040, 'Summer'), (28042, 28040, 'Winter');
-             INSERT INTO SalesItem (SalesItemID, ItemCode, SeasonID, InventoryLinkID) VALUES (280040, 'SI280040', 28041, 280041);
+             INSERT INTO SalesItem (SalesItemID, ItemCode, SeasonID, InventoryLinkID, Colour) VALUES (280040, 'SI280040', 28041, 280041, 'Red 280040');
              INSERT INTO PeriodDetail (PeriodDetailID, sFiscalyear, PeriodNo, iPeriodBegin_dt, iPeriodEnd_dt) VALUES (280040, '2082', 7, '2082-07-01', '2082-07-07');
              INSERT INTO TransactionSalesItem (EntityID, SalesItemID, FiscalYear, PeriodNo, Quantity) VALUES (28015, 280040, '2082', 6, 3), (28015, 280040, '2082', 7, 1);
              INSERT INTO InventoryTransaction (EntityID, ItemID, TransactionTime, TransactionType, Quantity) VALUES (28015, 280041, '2082-06-01', 'Purchase', 10), (28015, 280041, '2082-07-02', 'Sale', -4)")
-        Assert.Single(SalesReportDataService.GetWeeklySellThroughBySeasonReportData("28015", "2082", "7", "Brand 28040", "Summer,Winter"))
+        Dim season = SalesReportDataService.GetWeeklySellThroughBySeasonReportData("28015", "2082", "7", "Brand 28040", "Summer,Winter").Single()
+        Assert.Equal("Summer 4 6 40", $"{season.Season} {season.Sold} {season.OnHand} {season.SellThrough:0}")
+        Assert.Equal(40.0, SalesReportDataService.GetWeeklySellThroughByColourReportData("28015", "2082", "7").Single(Function(c) c.Colour = "Red 280040").SellThrough, 3)
         Assert.Empty(SalesReportDataService.GetWeeklySellThroughBySeasonReportData("28015", "2082", "5", "Brand 28040", "Summer,Winter"))
     End Sub
 

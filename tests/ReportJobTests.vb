@@ -73,7 +73,7 @@ Public Class ReportJobTests
         Assert.Equal("Labour 230022, Old 230021, Sales 230020", names(ReportService.ListReportsByGroup(230024, 1, False, False, 230023)))
         Assert.Equal("Sales 230020", names(ReportService.ListReportsByGroup(230024, 1, True, True, 230023)))
         ReportSecurityService.Update(230022, 230025, 0)
-        Assert.Single(ReportUserService.GetReportsByUserAndEntity(23020, 230023))
+        Assert.Equal("Sales 230020", ReportUserService.GetReportsByUserAndEntity(23020, 230023).Single().ReportName)
         Assert.Empty(ReportUserService.GetReportsByUserAndEntity(23021, 230023))
         Assert.Single(ReportSecurityService.GetByReportId(230022))
     End Sub

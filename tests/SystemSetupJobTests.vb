@@ -85,6 +85,7 @@ Public Class SystemSetupJobTests
         Sql("REPLACE INTO Users (UserID, UserName, SkinId) VALUES (120000, 'skin zqx', 4); DELETE FROM Website WHERE WebsiteID = 120000; INSERT INTO Website (WebsiteID, Name, Url) VALUES (120000, 'Harbour zqx', 'http://127.0.0.1/harbour')")
         Assert.Equal(4S, SiteIdentityService.GetUserSkin(120000))
         Assert.Equal(CInt(Sql("SELECT COUNT(*) FROM Website")), WebSiteService.ListAll().Count)
+        Assert.Equal("http://127.0.0.1/harbour", WebSiteService.ListAll().Single(Function(w) w.WebsiteID = 120000).Url)
     End Sub
 
     <Fact>
@@ -129,6 +130,7 @@ Public Class SystemSetupJobTests
         Dim zones = IoC.Resolve(Of IZoneService)()
         Dim zone = zones.GetZoneById(zoneID)
         Assert.Equal({"Docklands", "Delivery zqx"}, {zone.Zone, zone.ZoneType})
+        Assert.Equal("Docklands", ZoneService.ListZoneTree().Single(Function(z) z.ZoneTypeId = 120000).Zone)
         Assert.Equal(1, ZoneService.DeleteZone(zoneID))
         Assert.Null(zones.GetZoneById(zoneID))
     End Sub

@@ -2,11 +2,17 @@ Namespace Global.Brinofen.BusinessObjects
 
     Public Class TransactionCashAccountability_GroupTotals
 
+        Public Property ReasonGroup As String
+        Public Property Total As Decimal
+        Public Property Count As Long
 
         Public Sub New()
         End Sub
 
         Public Sub New(ByVal reader As IDataReader, Optional ByVal includeLinkedObjectData As Boolean = False)
+            ReasonGroup = ReadField(reader, "ReasonGroup")
+            Total = ReadField(reader, "Total")
+            Count = ReadField(reader, "Count")
         End Sub
 
     End Class

@@ -2,11 +2,17 @@ Namespace Global.Brinofen.BusinessObjects
 
     Public Class WebSite
 
+        Public Property WebsiteID As Integer
+        Public Property Name As String
+        Public Property Url As String
 
         Public Sub New()
         End Sub
 
         Public Sub New(ByVal reader As IDataReader, Optional ByVal includeLinkedObjectData As Boolean = False)
+            WebsiteID = ReadField(reader, "WebsiteID")
+            Name = ReadField(reader, "Name")
+            Url = ReadField(reader, "Url")
         End Sub
 
     End Class

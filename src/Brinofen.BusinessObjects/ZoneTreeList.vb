@@ -2,11 +2,19 @@ Namespace Global.Brinofen.BusinessObjects
 
     Public Class ZoneTree
 
+        Public Property ZoneTypeId As Long
+        Public Property ZoneType As String
+        Public Property ZoneId As Integer
+        Public Property Zone As String
 
         Public Sub New()
         End Sub
 
         Public Sub New(ByVal reader As IDataReader, Optional ByVal includeLinkedObjectData As Boolean = False)
+            ZoneTypeId = ReadField(reader, "ZoneTypeId")
+            ZoneType = ReadField(reader, "ZoneType")
+            ZoneId = ReadField(reader, "ZoneId")
+            Zone = ReadField(reader, "Zone")
         End Sub
 
     End Class
