@@ -1,12 +1,13 @@
 Namespace Global.Brinofen.BusinessObjects
 
     Public Class TransactionStockAdjustExport
-
+        Inherits TransactionStockAdjust
 
         Public Sub New()
         End Sub
 
         Public Sub New(ByVal reader As IDataReader, Optional ByVal includeLinkedObjectData As Boolean = False)
+            MyBase.New(reader, includeLinkedObjectData)
         End Sub
 
     End Class

@@ -2,11 +2,19 @@ Namespace Global.Brinofen.BusinessObjects
 
     Public Class VendorPricingImportDetails
 
+        Public Property AuditDataImportID As Long
+        Public Property AuditID As Long
+        Public Property RecordNumber As Integer
+        Public Property AuditDetails As String
 
         Public Sub New()
         End Sub
 
         Public Sub New(ByVal reader As IDataReader, Optional ByVal includeLinkedObjectData As Boolean = False)
+            AuditDataImportID = ReadField(reader, "AuditDataImportID")
+            AuditID = ReadField(reader, "AuditID")
+            RecordNumber = ReadField(reader, "RecordNumber")
+            AuditDetails = ReadField(reader, "AuditDetails")
         End Sub
 
     End Class

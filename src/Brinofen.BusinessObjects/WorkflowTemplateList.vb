@@ -2,11 +2,19 @@ Namespace Global.Brinofen.BusinessObjects
 
     Public Class WorkflowTemplate
 
+        Public Property TemplateID As Long
+        Public Property TemplateName As String
+        Public Property Description As String
+        Public Property DefaultTemplate As Boolean
 
         Public Sub New()
         End Sub
 
         Public Sub New(ByVal reader As IDataReader, Optional ByVal includeLinkedObjectData As Boolean = False)
+            TemplateID = ReadField(reader, "TemplateID")
+            TemplateName = ReadField(reader, "TemplateName")
+            Description = ReadField(reader, "Description")
+            DefaultTemplate = ReadField(reader, "DefaultTemplate")
         End Sub
 
     End Class
