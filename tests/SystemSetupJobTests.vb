@@ -290,7 +290,7 @@ Public Class SystemSetupJobTests
     Public Sub LiveSyncTokenIsRecordedAndFoundOnlyByAllItsKeys()
         Sql("DELETE FROM LiveSync WHERE EntityID = 12015")
         Assert.True(LiveSyncService.Insert(12015, "StockCount", 120000, "token-a"))
-        Assert.NotNull(LiveSyncService.CheckExists(12015, "StockCount", 120000, "token-a"))
+        Assert.Equal(120000, LiveSyncService.CheckExists(12015, "StockCount", 120000, "token-a").HeaderID)
         Assert.Null(LiveSyncService.CheckExists(12015, "StockCount", 120000, "token-b"))
     End Sub
 
