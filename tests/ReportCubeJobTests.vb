@@ -187,7 +187,7 @@ Public Class ReportCubeJobTests
         Assert.Equal({"Adam 2084-01-19", "Zoe 2084-01-05"}, active.Select(Function(c) $"{c.CustomerName} {c.LastTransactionDate:yyyy-MM-dd}"))
         Assert.Equal("Bob", Customer.Reporting.ReportingService.GetCustomerListingData(28031, 0, Customer.Reporting.ReportingService.CustomerStatusFilter.Inactive).Single().CustomerName)
         Assert.Equal(3, Customer.Reporting.ReportingService.GetCustomerListingData(28031, 0, Customer.Reporting.ReportingService.CustomerStatusFilter.All).Count)
-        Assert.Equal(2, Loyalty.ReportingService.GetMonthlyBenefitsScheme("2084", "1").Count)
+        Assert.Equal({"28030 1 0", "5 0 1"}, Loyalty.ReportingService.GetMonthlyBenefitsScheme("2084", "1").Select(Function(s) $"{s.LoyaltySchemeID} {s.Vouchers} {s.TenVisitCustomers}"))
         Dim tracking = Loyalty.ReportingService.GetMonthlyTracking10Visits(#1/1/2084#, #1/31/2084#, "28032")
         Assert.Equal({"2084-01-07 0", "2084-01-31 1"}, tracking.Select(Function(t) $"{t.AsOfDate:yyyy-MM-dd} {t.RewardYetToEarn}"))
     End Sub
