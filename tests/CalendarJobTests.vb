@@ -28,7 +28,7 @@ Public Class CalendarJobTests
     Public Sub CalendarByNameAndItsWeekAndPeriodForADate()
         Assert.Equal(CalendarID, CalendarService.Calendar_Insert("Users calendar"))
         Assert.Equal(#3/12/2090#, IoC.Resolve(Of ICalendarService)().GetStartOfPeriodWeek(CalendarID, #3/15/2090#))
-        Assert.NotNull(CalendarService.GetPeriodByDate(CalendarID, #3/15/2090#))
+        Assert.Equal("W2", CalendarService.GetPeriodByDate(CalendarID, #3/15/2090#).PeriodName)
         Assert.Equal(#3/5/2090#, CalendarService.GetStartOfPeriodMonth(CalendarID, #3/15/2090#))
     End Sub
 
