@@ -88,7 +88,7 @@ Public Class SecurityJobTests
         SessionPersistenceService.SaveForUser(110003, "grid.columns", "a,b")
         SessionPersistenceService.SaveForUser(110003, "grid.columns", "a,b,c")
         SessionPersistenceService.SaveForUser(110003, "report.store", "11020")
-        Assert.Equal(2, SessionPersistenceService.GetForUser(110003).Count)
+        Assert.Equal({"grid.columns=a,b,c", "report.store=11020"}, SessionPersistenceService.GetForUser(110003).Select(Function(p) $"{p.PersistenceKey}={p.PersistenceValue}"))
         Assert.Equal("a,b,c", Sql("SELECT PersistenceValue FROM SessionPersistence WHERE UserID = 110003 AND PersistenceKey = 'grid.columns'"))
     End Sub
 
