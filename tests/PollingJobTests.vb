@@ -147,7 +147,7 @@ Public Class PollingJobTests
     <Fact>
     Public Sub PosItemCodeTranslatesToItsSystemCodeAndAnUndefinedSaleIsLogged()
         Sql("DELETE FROM PosCodeTranslation WHERE PollPOSID = 160120; DELETE FROM ExceptionLog WHERE EntityID = 16120; INSERT INTO PosCodeTranslation (PollPOSID, POSCodeID, TranslationType, SystemCode, ServiceTypeId) VALUES (160120, 160121, 'Item', 'LATTE', 2), (160120, 160122, 'Media', 'CASH', 0)")
-        Assert.NotNull(PosCodeTranslationService.GetItemTranslation(160120, 160121))
+        Assert.Equal("LATTE", PosCodeTranslationService.GetItemTranslation(160120, 160121).SystemCode)
         Assert.Null(PosCodeTranslationService.GetItemTranslation(160120, 160122))
         Dim systemCode As String = Nothing, serviceTypeId As Integer
         Assert.True(PosCodeTranslationService.GetSystemCodeServiceType(160120, 160121, systemCode, serviceTypeId))
