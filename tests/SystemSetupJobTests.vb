@@ -260,7 +260,7 @@ Public Class SystemSetupJobTests
              INSERT INTO ProductProperty (ProductPropertyTemplateID, Name, SortOrder) VALUES (120000, 'Size', 1), (120000, 'Ice', 2); DELETE FROM SmartSelector WHERE EntityID = 0; INSERT INTO SmartSelector (EntityID, Mode, Settings) VALUES (0, 0, 'stores')")
         Assert.Contains(PrinterService.ListAll().Tables(0).Rows.Cast(Of DataRow)(), Function(r) CStr(r("Printer")) = "Kitchen zqx")
         Assert.Contains(ProductPropertyTemplateService.ListAll().Tables(0).Rows.Cast(Of DataRow)(), Function(r) CStr(r("Name")) = "Drinks zqx")
-        Assert.Equal(2, ProductPropertyTemplateService.ListProductPropertiesByProductPropertyTemplateId(120000).Count)
+        Assert.Equal({"Size", "Ice"}, ProductPropertyTemplateService.ListProductPropertiesByProductPropertyTemplateId(120000).Select(Function(p) p.Name))
         Assert.NotNull(SmartSelectorService.ListDefault())
     End Sub
 
