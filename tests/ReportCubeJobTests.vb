@@ -98,6 +98,11 @@ Public Class ReportCubeJobTests
         Assert.Equal("Store 28010 2081-02-07", $"{week.StoreName} {week.WeekEndingDate:yyyy-MM-dd}")
         Assert.Empty(SalesReportDataService.GetWeeklyDashboardSalesSummaryRalvefen(28011, "2081", 4))
         Assert.Equal(2, SalesReportDataService.GetWeeklyDashboardDMReportData("28010,28011", "2081", "5").Count)
+        Sql($"DELETE FROM TransactionSalesItem WHERE EntityID = 28010; DELETE FROM TransactionPromo WHERE TransactionPromoID = 280090;
+             INSERT INTO TransactionSalesItem (EntityID, SalesItemID, BusinessDay, Quantity, Sales_Excl_GST) VALUES (28010, 280091, '{reportDate:yyyy-MM-dd}', 2, 8);
+             INSERT INTO TransactionPromo (TransactionPromoID, TransactionSummaryID, PromoTypeID, Amount, Quantity) SELECT 280090, TransactionSummaryID, 28, 1.5, 1 FROM TransactionSummary WHERE EntityID = 28010 AND TransactionDate = '{reportDate:yyyy-MM-dd}'")
+        Assert.Equal("280091 2 8", SalesReportDataService.GetDailyDashboard_ProductPerformance_Ralvefen(28010).Select(Function(p) $"{p.SalesItemID} {p.Quantity} {p.NetSales:0}").Single())
+        Assert.Equal("28 1 1.50", SalesReportDataService.GetDailyDashboardPromotionPerformance(28010).Select(Function(p) $"{p.PromoTypeID} {p.Promotions} {p.Amount:0.00}").Single())
     End Sub
 
     <Fact>
@@ -122,7 +127,7 @@ Public Class ReportCubeJobTests
                (28015, 280001, '2082-07-01', 3, 30, 33), (28015, 280002, '2082-07-02', 1, 10, 11), (28015, 280001, '2082-07-03', 1, 10, 11), (28015, 280003, '2082-07-09', 5, 50, 55)")
         Dim discount = SalesReportDataService.GetDetailedDiscounts("2082", "7").Rows.Cast(Of DataRow).Single()
         Assert.Equal("28015 Manager 280010 Staff meal 5", $"{discount("EntityID")} {discount("AuthoriserName")} {discount("Comment")} {discount("Amount"):0}")
-        Assert.Equal(2, SalesReportDataService.ProductMixByEntityByDate(28015, #7/1/2082#, #7/3/2082#).Count)
+        Assert.Equal({"280001 4 40", "280002 1 10"}, SalesReportDataService.ProductMixByEntityByDate(28015, #7/1/2082#, #7/3/2082#).Select(Function(m) $"{m.SalesItemID} {m.Quantity} {m.NetSales:0}"))
         Sql("DELETE FROM SalesItem WHERE SalesItemID = 280040; DELETE FROM Season WHERE SeasonID IN (28041, 28042); DELETE FROM Brand WHERE BrandID = 28040;
              DELETE FROM InventoryTransaction WHERE EntityID = 28015; DELETE FROM PeriodDetail WHERE PeriodDetailID = 280040;
              INSERT INTO Brand (BrandID, Brand) VALUES (28040, 'Brand 28040'); INSERT INTO Season (SeasonID, BrandID, Name) VALUES (28041, 28040, 'Summer'), (28042, 28040, 'Winter');

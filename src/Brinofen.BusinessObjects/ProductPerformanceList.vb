@@ -1,12 +1,14 @@
 Namespace Global.Brinofen.BusinessObjects
 
+    ' The daily dashboard's product performance is the product mix of the day: the same row.
     Public Class ProductPerformance
-
+        Inherits ProductMixByEntityByDate
 
         Public Sub New()
         End Sub
 
         Public Sub New(ByVal row As DataRow, Optional ByVal includeLinkedObjectData As Boolean = False)
+            MyBase.New(row, includeLinkedObjectData)
         End Sub
 
     End Class
