@@ -75,7 +75,7 @@ Public Class ReportJobTests
         ReportSecurityService.Update(230022, 230025, 0)
         Assert.Single(ReportUserService.GetReportsByUserAndEntity(23020, 230023))
         Assert.Empty(ReportUserService.GetReportsByUserAndEntity(23021, 230023))
-        Assert.Single(ReportSecurityService.GetByReportId(230022))
+        Assert.Equal("230025 0", ReportSecurityService.GetByReportId(230022).Select(Function(s) $"{s.GroupID} {s.Active}").Single())
     End Sub
 
     <Fact>

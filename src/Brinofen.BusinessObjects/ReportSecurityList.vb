@@ -2,11 +2,19 @@ Namespace Global.Brinofen.BusinessObjects
 
     Public Class ReportSecurity
 
+        Public Property ReportID As Long
+        Public Property GroupID As Long
+        Public Property GroupName As String
+        Public Property Active As Integer
 
         Public Sub New()
         End Sub
 
         Public Sub New(ByVal reader As IDataReader, Optional ByVal includeLinkedObjectData As Boolean = False)
+            ReportID = ReadField(reader, "ReportID")
+            GroupID = ReadField(reader, "GroupID")
+            GroupName = ReadField(reader, "GroupName")
+            Active = ReadField(reader, "Active")
         End Sub
 
     End Class
