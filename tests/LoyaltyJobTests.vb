@@ -15,6 +15,7 @@ Public Class LoyaltyJobTests
              INSERT INTO RewardsSchemeProductGroupUpsell (RewardsSchemeID, GroupID, UpsellSalesItemID, Message) VALUES (200100, 200104, 200103, 'Add a cookie?')")
         Dim scheme = RewardsSchemeService.GetDefaultScheme("Type 200100")
         Assert.Equal("Beans 200100", scheme("SchemeName"))
+        Assert.Equal("Old 200101", RewardsSchemeService.ListAll().Single(Function(s) s.RewardsSchemeID = 200101).SchemeName)
         Assert.Equal({"Cookie", "Muffin"}, RewardsSchemeProductService.ListByRewardsSchemeID(200100).Tables(0).Rows.Cast(Of DataRow).Select(Function(r) r("Description")))
         Assert.Equal("Add a cookie? Cookie", RewardsSchemeProductGroupUpsellService.ListByRewardsSchemeID(200100).Tables(0).Rows.Cast(Of DataRow).Select(Function(r) $"{r("Message")} {r("UpsellDescription")}").Single())
     End Sub
@@ -48,9 +49,10 @@ Public Class LoyaltyJobTests
         Assert.Equal({"M200120", "20021"}, {created.Card.CardNumber, CStr(created.Customer.EntityID)})
         Dim again = LoyaltyMELMEREXService.CustomerLoginOrCreate("MELMEREX 200120", "M200120", "1234", 20021, "secret")
         Assert.Equal(created.Customer.CustomerInformationID, again.Customer.CustomerInformationID)
+        Sql("UPDATE RewardsBalance SET Points = 42 WHERE RewardsSchemeID = 200120")
         Dim balance = LoyaltyMELMEREXService.GetCustomerRewardsBalance("MELMEREX 200120", "M200120", "1234", "secret")
         Assert.Equal(created.Customer.CustomerInformationID, balance.Customer.CustomerInformationID)
-        Assert.NotNull(balance.Balance)
+        Assert.Equal(42.0, balance.Balance.Points)
     End Sub
 
     <Fact>
