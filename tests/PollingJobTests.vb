@@ -65,11 +65,18 @@ Public Class PollingJobTests
     End Sub
 
     <Fact>
-    Public Sub TillVoidCodeIsStoredOnFirstSightAndFoundAfterwards()
-        Sql("DELETE FROM VoidType WHERE PollPOSID = 160050")
-        Assert.NotNull(Sales.VoidTypeService.TranslateType(160050, "V1", "Manager void"))
-        Assert.NotNull(Sales.VoidTypeService.TranslateType(160050, "V1", "Other text"))
+    Public Sub TillCodesAreStoredOnFirstSightAndFoundAfterwardsUnderTheirIds()
+        Sql("DELETE FROM VoidType WHERE PollPOSID = 160050; DELETE FROM RefundType WHERE PollPOSID = 160050; DELETE FROM PettyCashSubType WHERE PollPOSID = 160050; " &
+            "DELETE FROM PromoType WHERE PollPOSID = 160050; DELETE FROM DiscountType WHERE PollPOSID = 160050; DELETE FROM PaymentType WHERE PollPOSID = 160050")
+        Dim created = Sales.VoidTypeService.TranslateType(160050, "V1", "Manager void")
+        Assert.Equal(created.VoidTypeID, Sales.VoidTypeService.TranslateType(160050, "V1", "Other text").VoidTypeID)
         Assert.Equal("1 Manager void", Sql("SELECT CONCAT(COUNT(*), ' ', MAX(Description)) FROM VoidType WHERE PollPOSID = 160050"))
+        Assert.Equal(Sql("SELECT CONCAT(VoidTypeID, ' V1') FROM VoidType WHERE PollPOSID = 160050"), $"{created.VoidTypeID} {created.Code}")
+        Dim types = {Sales.RefundTypeService.TranslateType(160050, "R1", "Refund").RefundTypeID, Sales.PettyCashSubTypeService.TranslateType(2, 160050, "P1", "Milk").PettyCashSubTypeID,
+                     Sales.PromoTypeService.TranslateType(160050, "M1", "Meal deal").PromoTypeID, Sales.DiscountTypeService.TranslateType(160050, "D1", "Staff").DiscountTypeID,
+                     Sales.PaymentTypeService.TranslateType(160050, "C1", "Cash").PaymentTypeID}
+        Assert.Equal(Sql("SELECT CONCAT_WS(' ', (SELECT RefundTypeID FROM RefundType WHERE PollPOSID = 160050), (SELECT PettyCashSubTypeID FROM PettyCashSubType WHERE PollPOSID = 160050), " &
+            "(SELECT PromoTypeID FROM PromoType WHERE PollPOSID = 160050), (SELECT DiscountTypeID FROM DiscountType WHERE PollPOSID = 160050), (SELECT PaymentTypeID FROM PaymentType WHERE PollPOSID = 160050))"), String.Join(" ", types))
     End Sub
 
     <Fact>

@@ -2,11 +2,19 @@ Namespace Global.Brinofen.BusinessObjects.Sales
 
     Public Class PaymentType
 
+        Public Property PaymentTypeID As Short
+        Public Property PollPOSID As Long
+        Public Property Code As String
+        Public Property Description As String
 
         Public Sub New()
         End Sub
 
         Public Sub New(ByVal reader As IDataReader, Optional ByVal includeLinkedObjectData As Boolean = False)
+            PaymentTypeID = ReadField(reader, "PaymentTypeID")
+            PollPOSID = ReadField(reader, "PollPOSID")
+            Code = ReadField(reader, "Code")
+            Description = ReadField(reader, "Description")
         End Sub
 
     End Class
