@@ -40,7 +40,7 @@ Public Class SalesItemJobTests
         RevenueCentreService.InsertRevenueCentre("RC 200020", False, False, id)
         Assert.Equal(1, RevenueCentreService.UpdateRevenueCentre(id, "RC 200020", True, True))
         Assert.NotNull(RevenueCentreService.GetByID(id))
-        Assert.NotNull(RevenueCentreService.GetByRevenueCentre("RC 200020"))
+        Assert.Equal(id, RevenueCentreService.GetByRevenueCentre("RC 200020").RevenueCentreID)
         Assert.NotNull(RevenueCentreService.GetDefault())
         Assert.Equal("1 1", Sql($"SELECT CONCAT(IsDefault, ' ', ExcludeFromTransactionCount) FROM RevenueCentre WHERE RevenueCentreID = {id}"))
         Assert.Equal(1, RevenueCentreService.DeleteRevenueCentre("RC 200020"))
