@@ -26,8 +26,10 @@ Public Class ArtsExportJobTests
     End Sub
 
     <Fact>
-    Public Sub TheTenderSummaryHasOneRowPerTenderOfTheDay()
-        Assert.Equal(2, Common.IoC.Resolve(Of IArtsTransactionPaymentService)().GetTenderSummaryFromTransactionPayment(30040, #6/1/2026#, 30041, 30040).Count)
+    Public Sub TheTenderSummaryHasOneRowPerTenderOfTheDayAndATransactionsDiscountsAreRead()
+        Assert.Equal({"CASH300 15", "CARD300 15"}, Common.IoC.Resolve(Of IArtsTransactionPaymentService)().GetTenderSummaryFromTransactionPayment(30040, #6/1/2026#, 30041, 30040).Select(Function(p) $"{p.Code} {p.Amount:0}"))
+        Sql("DELETE FROM TransactionDiscount WHERE TransactionSummaryID = 300042; INSERT INTO TransactionDiscount (TransactionSummaryID, DiscountTypeID, Amount, Quantity, Comment) VALUES (300042, 30040, 2, 1, 'Staff 300042')")
+        Assert.Equal("Staff 300042", Common.IoC.Resolve(Of IArtsTransactionDiscountService)().GetArtsTransactionDiscountByTransactionSummaryId(300042).Single().Comment)
     End Sub
 
     <Fact>

@@ -53,15 +53,22 @@ Public Class PollingJobTests
     End Sub
 
     <Fact>
-    Public Sub PolledPaymentsDiscountsAndRefundsAreStoredAgainstTheirTransaction()
-        Sql("DELETE FROM TransactionPayment WHERE TransactionSummaryID = 160040; DELETE FROM TransactionDiscount WHERE TransactionSummaryID = 160040; DELETE FROM TransactionRefund WHERE TransactionSummaryID = 160040")
-        Assert.NotNull(Sales.TransactionPaymentService.InsertAndReturn(160040, 3, 12.5D, 1, 1))
+    Public Sub PolledPaymentsDiscountsRefundsPromosTaxesAndVoidsAreStoredAgainstTheirTransactionAndReadBack()
+        Sql("DELETE FROM TransactionPayment WHERE TransactionSummaryID = 160040; DELETE FROM TransactionDiscount WHERE TransactionSummaryID = 160040; DELETE FROM TransactionRefund WHERE TransactionSummaryID = 160040; " &
+            "DELETE FROM TransactionPromo WHERE TransactionSummaryID = 160040; DELETE FROM TransactionTaxDetail WHERE TransactionSummaryID = 160040; DELETE FROM TransactionSalesItemVoid WHERE TransactionSummaryID = 160040")
+        Assert.Equal(12.5D, Sales.TransactionPaymentService.InsertAndReturn(160040, 3, 12.5D, 1, 1).Amount)
         Dim discountId As Long?
         Assert.True(Sales.TransactionDiscountService.Insert(160040, 4, 1.5D, 1, 2, Nothing, "Staff", discountId))
         Assert.True(discountId > 0)
         Assert.True(Common.IoC.Resolve(Of Interfaces.ITransactionRefundService)().Insert(160040, 5, 160041, "Ann", 160042, Nothing))
         Assert.Equal("3 12.5000|4 1.5000 Staff|5 Ann 160042", Sql("SELECT CONCAT_WS('|', (SELECT CONCAT(PaymentTypeID, ' ', Amount) FROM TransactionPayment WHERE TransactionSummaryID = 160040), " &
             "(SELECT CONCAT(DiscountTypeID, ' ', Amount, ' ', Comment) FROM TransactionDiscount WHERE TransactionSummaryID = 160040), (SELECT CONCAT(RefundTypeID, ' ', AuthoriserName, ' ', ParentPOSTransactionID) FROM TransactionRefund WHERE TransactionSummaryID = 160040))"))
+        Assert.Equal("Staff", Sales.TransactionDiscountService.GetByTransactionSummaryId(160040).Single().Comment)
+        Assert.Equal("Ann", Common.IoC.Resolve(Of Interfaces.ITransactionRefundService)().ListByTransactionSummaryId(160040).AuthoriserName)
+        Assert.Equal("Bob", Sales.TransactionPromoService.InsertAndReturn(160040, 6, 2D, 1, 3, Nothing, 160043, "Bob").AuthoriserName)
+        Assert.Equal(0.75D, Sales.TransactionTaxDetailService.InsertAndReturn(160040, 7, 0.75D).Amount)
+        Assert.True(Sales.TransactionSalesItemVoidService.Insert(160040, 160044, 8, 4D, 1, 4, Nothing, Nothing))
+        Assert.Equal(160044, Sales.TransactionSalesItemVoidService.GetByTransactionSummaryId(160040).Single().SalesItemID)
     End Sub
 
     <Fact>
