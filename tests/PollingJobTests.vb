@@ -55,7 +55,8 @@ Public Class PollingJobTests
     <Fact>
     Public Sub PolledPaymentsDiscountsRefundsPromosTaxesAndVoidsAreStoredAgainstTheirTransactionAndReadBack()
         Sql("DELETE FROM TransactionPayment WHERE TransactionSummaryID = 160040; DELETE FROM TransactionDiscount WHERE TransactionSummaryID = 160040; DELETE FROM TransactionRefund WHERE TransactionSummaryID = 160040; " &
-            "DELETE FROM TransactionPromo WHERE TransactionSummaryID = 160040; DELETE FROM TransactionTaxDetail WHERE TransactionSummaryID = 160040; DELETE FROM TransactionSalesItemVoid WHERE TransactionSummaryID = 160040")
+            "DELETE FROM TransactionPromo WHERE TransactionSummaryID = 160040; DELETE FROM TransactionTaxDetail WHERE TransactionSummaryID = 160040; DELETE FROM TransactionSalesItemVoid WHERE TransactionSummaryID = 160040; " &
+            "DELETE FROM TaxDetailType WHERE Code = 'T160045'; INSERT INTO TaxDetailType (Code, Description) VALUES ('T160045', 'GST 160045')")
         Assert.Equal(12.5D, Sales.TransactionPaymentService.InsertAndReturn(160040, 3, 12.5D, 1, 1).Amount)
         Dim discountId As Long?
         Assert.True(Sales.TransactionDiscountService.Insert(160040, 4, 1.5D, 1, 2, Nothing, "Staff", discountId))
@@ -66,7 +67,9 @@ Public Class PollingJobTests
         Assert.Equal("Staff", Sales.TransactionDiscountService.GetByTransactionSummaryId(160040).Single().Comment)
         Assert.Equal("Ann", Common.IoC.Resolve(Of Interfaces.ITransactionRefundService)().ListByTransactionSummaryId(160040).AuthoriserName)
         Assert.Equal("Bob", Sales.TransactionPromoService.InsertAndReturn(160040, 6, 2D, 1, 3, Nothing, 160043, "Bob").AuthoriserName)
-        Assert.Equal(0.75D, Sales.TransactionTaxDetailService.InsertAndReturn(160040, 7, 0.75D).Amount)
+        Dim taxType = Sales.TransactionTaxDetailService.GetByCode("T160045")
+        Assert.Equal("GST 160045", taxType.Description)
+        Assert.Equal(0.75D, Sales.TransactionTaxDetailService.InsertAndReturn(160040, taxType.TaxDetailTypeID, 0.75D).Amount)
         Assert.True(Sales.TransactionSalesItemVoidService.Insert(160040, 160044, 8, 4D, 1, 4, Nothing, Nothing))
         Assert.Equal(160044, Sales.TransactionSalesItemVoidService.GetByTransactionSummaryId(160040).Single().SalesItemID)
     End Sub
