@@ -53,23 +53,40 @@ Public Class PollingJobTests
     End Sub
 
     <Fact>
-    Public Sub PolledPaymentsDiscountsAndRefundsAreStoredAgainstTheirTransaction()
-        Sql("DELETE FROM TransactionPayment WHERE TransactionSummaryID = 160040; DELETE FROM TransactionDiscount WHERE TransactionSummaryID = 160040; DELETE FROM TransactionRefund WHERE TransactionSummaryID = 160040")
-        Assert.NotNull(Sales.TransactionPaymentService.InsertAndReturn(160040, 3, 12.5D, 1, 1))
+    Public Sub PolledPaymentsDiscountsRefundsPromosTaxesAndVoidsAreStoredAgainstTheirTransactionAndReadBack()
+        Sql("DELETE FROM TransactionPayment WHERE TransactionSummaryID = 160040; DELETE FROM TransactionDiscount WHERE TransactionSummaryID = 160040; DELETE FROM TransactionRefund WHERE TransactionSummaryID = 160040; " &
+            "DELETE FROM TransactionPromo WHERE TransactionSummaryID = 160040; DELETE FROM TransactionTaxDetail WHERE TransactionSummaryID = 160040; DELETE FROM TransactionSalesItemVoid WHERE TransactionSummaryID = 160040; " &
+            "DELETE FROM TaxDetailType WHERE Code = 'T160045'; INSERT INTO TaxDetailType (Code, Description) VALUES ('T160045', 'GST 160045')")
+        Assert.Equal(12.5D, Sales.TransactionPaymentService.InsertAndReturn(160040, 3, 12.5D, 1, 1).Amount)
         Dim discountId As Long?
         Assert.True(Sales.TransactionDiscountService.Insert(160040, 4, 1.5D, 1, 2, Nothing, "Staff", discountId))
         Assert.True(discountId > 0)
         Assert.True(Common.IoC.Resolve(Of Interfaces.ITransactionRefundService)().Insert(160040, 5, 160041, "Ann", 160042, Nothing))
         Assert.Equal("3 12.5000|4 1.5000 Staff|5 Ann 160042", Sql("SELECT CONCAT_WS('|', (SELECT CONCAT(PaymentTypeID, ' ', Amount) FROM TransactionPayment WHERE TransactionSummaryID = 160040), " &
             "(SELECT CONCAT(DiscountTypeID, ' ', Amount, ' ', Comment) FROM TransactionDiscount WHERE TransactionSummaryID = 160040), (SELECT CONCAT(RefundTypeID, ' ', AuthoriserName, ' ', ParentPOSTransactionID) FROM TransactionRefund WHERE TransactionSummaryID = 160040))"))
+        Assert.Equal("Staff", Sales.TransactionDiscountService.GetByTransactionSummaryId(160040).Single().Comment)
+        Assert.Equal("Ann", Common.IoC.Resolve(Of Interfaces.ITransactionRefundService)().ListByTransactionSummaryId(160040).AuthoriserName)
+        Assert.Equal("Bob", Sales.TransactionPromoService.InsertAndReturn(160040, 6, 2D, 1, 3, Nothing, 160043, "Bob").AuthoriserName)
+        Dim taxType = Sales.TransactionTaxDetailService.GetByCode("T160045")
+        Assert.Equal("GST 160045", taxType.Description)
+        Assert.Equal(0.75D, Sales.TransactionTaxDetailService.InsertAndReturn(160040, taxType.TaxDetailTypeID, 0.75D).Amount)
+        Assert.True(Sales.TransactionSalesItemVoidService.Insert(160040, 160044, 8, 4D, 1, 4, Nothing, Nothing))
+        Assert.Equal(160044, Sales.TransactionSalesItemVoidService.GetByTransactionSummaryId(160040).Single().SalesItemID)
     End Sub
 
     <Fact>
-    Public Sub TillVoidCodeIsStoredOnFirstSightAndFoundAfterwards()
-        Sql("DELETE FROM VoidType WHERE PollPOSID = 160050")
-        Assert.NotNull(Sales.VoidTypeService.TranslateType(160050, "V1", "Manager void"))
-        Assert.NotNull(Sales.VoidTypeService.TranslateType(160050, "V1", "Other text"))
+    Public Sub TillCodesAreStoredOnFirstSightAndFoundAfterwardsUnderTheirIds()
+        Sql("DELETE FROM VoidType WHERE PollPOSID = 160050; DELETE FROM RefundType WHERE PollPOSID = 160050; DELETE FROM PettyCashSubType WHERE PollPOSID = 160050; " &
+            "DELETE FROM PromoType WHERE PollPOSID = 160050; DELETE FROM DiscountType WHERE PollPOSID = 160050; DELETE FROM PaymentType WHERE PollPOSID = 160050")
+        Dim created = Sales.VoidTypeService.TranslateType(160050, "V1", "Manager void")
+        Assert.Equal(created.VoidTypeID, Sales.VoidTypeService.TranslateType(160050, "V1", "Other text").VoidTypeID)
         Assert.Equal("1 Manager void", Sql("SELECT CONCAT(COUNT(*), ' ', MAX(Description)) FROM VoidType WHERE PollPOSID = 160050"))
+        Assert.Equal(Sql("SELECT CONCAT(VoidTypeID, ' V1') FROM VoidType WHERE PollPOSID = 160050"), $"{created.VoidTypeID} {created.Code}")
+        Dim types = {Sales.RefundTypeService.TranslateType(160050, "R1", "Refund").RefundTypeID, Sales.PettyCashSubTypeService.TranslateType(2, 160050, "P1", "Milk").PettyCashSubTypeID,
+                     Sales.PromoTypeService.TranslateType(160050, "M1", "Meal deal").PromoTypeID, Sales.DiscountTypeService.TranslateType(160050, "D1", "Staff").DiscountTypeID,
+                     Sales.PaymentTypeService.TranslateType(160050, "C1", "Cash").PaymentTypeID}
+        Assert.Equal(Sql("SELECT CONCAT_WS(' ', (SELECT RefundTypeID FROM RefundType WHERE PollPOSID = 160050), (SELECT PettyCashSubTypeID FROM PettyCashSubType WHERE PollPOSID = 160050), " &
+            "(SELECT PromoTypeID FROM PromoType WHERE PollPOSID = 160050), (SELECT DiscountTypeID FROM DiscountType WHERE PollPOSID = 160050), (SELECT PaymentTypeID FROM PaymentType WHERE PollPOSID = 160050))"), String.Join(" ", types))
     End Sub
 
     <Fact>
@@ -147,7 +164,7 @@ Public Class PollingJobTests
     <Fact>
     Public Sub PosItemCodeTranslatesToItsSystemCodeAndAnUndefinedSaleIsLogged()
         Sql("DELETE FROM PosCodeTranslation WHERE PollPOSID = 160120; DELETE FROM ExceptionLog WHERE EntityID = 16120; INSERT INTO PosCodeTranslation (PollPOSID, POSCodeID, TranslationType, SystemCode, ServiceTypeId) VALUES (160120, 160121, 'Item', 'LATTE', 2), (160120, 160122, 'Media', 'CASH', 0)")
-        Assert.NotNull(PosCodeTranslationService.GetItemTranslation(160120, 160121))
+        Assert.Equal("LATTE", PosCodeTranslationService.GetItemTranslation(160120, 160121).SystemCode)
         Assert.Null(PosCodeTranslationService.GetItemTranslation(160120, 160122))
         Dim systemCode As String = Nothing, serviceTypeId As Integer
         Assert.True(PosCodeTranslationService.GetSystemCodeServiceType(160120, 160121, systemCode, serviceTypeId))
@@ -212,6 +229,7 @@ Public Class PollingJobTests
         Sql("DELETE FROM SessionCommandResponse WHERE EntityID = 16001; DELETE FROM SessionCommand WHERE EntityID = 16001; DELETE FROM Session WHERE MachineID = '160001'; " &
             "REPLACE INTO PollConfiguration (EntityID, POSSystem, AllowPOSStaffUpdate) VALUES (16001, '1', TRUE)")
         Assert.NotNull(SessionService.CreateLease("160001", "LiveLink", "K160001", 30, "127.0.0.1", "5.1"))
+        Assert.Equal("K160001", SessionService.GetLeaseStatus("160001", "LiveLink").SessionKey)
         SessionService.ActivateService("160001", SessionServiceType.LiveLink, 16001)
         Assert.Equal(1, SessionService.SendPosCommand(16001, SessionService.IposCommandType.iPOSStaffUpdate.ToString(), 0))
         Dim message = SessionService.RetrieveMessage("160001", "LiveLink").Tables(0).Rows.Cast(Of DataRow)().Single()
