@@ -116,7 +116,7 @@ Public Class ItemJobTests
     End Sub
 
     <Fact>
-    Public Sub ItemsActivityDeliveriesAndWasteAreListedForTheDatesPeriodOrCounts()
+    Public Sub ItemsActivityDeliveriesWasteTransfersAndRecipeUsageAreListedForTheDatesPeriodOrCounts()
         Sql("DELETE FROM InventoryTransaction WHERE EntityID = 14560; DELETE FROM TransactionStockCountLocation WHERE EntityID = 14560; DELETE FROM PeriodDetail WHERE sFiscalyear = '2034'; " &
             "INSERT INTO PeriodDetail (sFiscalyear, PeriodNo, iPeriodBegin_dt, iPeriodEnd_dt) VALUES ('2034', 3, '2034-03-06', '2034-03-12'); REPLACE INTO Item (ItemID, StocktakeUnit1) VALUES (145600, 'CASE')")
         Dim purchase = Sub(time As Date, quantity As Double) InventoryService.AddPurchase(14560, 145600, time, time.Date, time.Date, quantity, 2D * quantity, "Ann", 0, 2D, 2D, "")
@@ -125,12 +125,16 @@ Public Class ItemJobTests
         InventoryService.DeductWaste(14560, 145600, #3/8/2034 1:00:00 PM#, #3/8/2034#, #3/8/2034#, 2, 4D)
         purchase(#3/12/2034 3:00:00 PM#, 4)
         purchase(#3/13/2034 9:00:00 AM#, 1)
+        InventoryService.TransferIn(14560, 145600, #3/13/2034 10:00:00 AM#, #3/13/2034#, #3/13/2034#, 3, 6D, 2D, 2D)
+        InventoryService.TransferOut(14560, 145600, #3/13/2034 11:00:00 AM#, #3/13/2034#, #3/13/2034#, 1.5, 3D)
+        InventoryService.DeductSale(14560, 145600, #3/13/2034 12:00:00 PM#, #3/13/2034#, #3/13/2034#, 2.5, 10D, 5D)
         Dim counts As Long = Sql("INSERT INTO TransactionStockCountLocation (EntityID, ApplyDate) VALUES (14560, '2034-03-06 06:00'), (14560, '2034-03-09 06:00'); SELECT LAST_INSERT_ID()")
         Dim activity = ItemService.GetActivityByItemId(14560, 145600, #3/6/2034#, #3/12/2034#)
         Assert.Equal({"Beginning 10", "Purchase 6", "Waste -2", "Purchase 4", "Ending 18"}, activity.Select(Function(a) $"{a.ActivityType} {a.Quantity}"))
         Assert.Equal("CASE", activity.First().StockTakeUnit1)
         Assert.Equal({6.0, 4.0}, ItemService.GetDeliveriesByItemIdAndFiscalPeriod(14560, 145600, "2034", 3).Select(Function(d) d.Quantity))
         Assert.Equal(2.0, ItemService.GetWasteByItemIdStockCountId(14560, 145600, counts, counts + 1).Single().Quantity)
+        Assert.Equal({3.0, 1.5, 2.5}, {ItemService.GetTransferInByItemId(14560, 145600, #3/13/2034#, #3/13/2034#).Single().Quantity, ItemService.GetTransferOutByItemId(14560, 145600, #3/13/2034#, #3/13/2034#).Single().Quantity, ItemService.GetRecipeUsageByItemId(14560, 145600, #3/13/2034#, #3/13/2034#).Single().Quantity})
     End Sub
 
     <Fact>

@@ -2,7 +2,7 @@ Imports MMS.Utilities
 
 Namespace Global.Brinofen.BusinessObjects
 
-    ''' <summary>One inventory transaction of an item, as the item's delivery and waste lists read it.</summary>
+    ''' <summary>One inventory transaction of an item, as the item's delivery, waste, transfer and recipe usage lists read it.</summary>
     Public MustInherit Class ItemInventoryTransaction
 
         Public Property InventoryTransactionID As Long
