@@ -48,7 +48,8 @@ Public Class ReportCubeJobTests
              INSERT INTO TransactionSalesItem (TransactionSalesItemID, EntityID, FiscalYear, PeriodNo, Quantity, Sales_Excl_GST) VALUES (280001, 28001, '2081', 3, 2, 100), (280002, 28002, '2081', 3, 1, 40);
              INSERT INTO TransactionSalesItemCost (TransactionSalesItemID, SalesCost) VALUES (280001, 30), (280002, 10);
              INSERT INTO TransactionDiscount (TransactionDiscountID, TransactionSummaryID, DiscountTypeID, Amount, Quantity) VALUES (280001, 280001, 1, 5, 1), (280002, 280002, 2, 3, 1), (280003, 280005, 1, 4, 1)")
-        Assert.Equal(2, Brinofen.Services.Sales.GarleViaReportService2.GetSales("2081", "3", "28001,28002").Count)
+        Assert.Equal({"28001 Store 28001 150 120", "28002 Store 28002 80 0"}, Brinofen.Services.Sales.GarleViaReportService2.GetSales("2081", "3", "28001,28002").Select(Function(l) $"{l.EntityID} {l.Entity} {l.NetSales:0} {l.LastYearNetSales:0}"))
+        Assert.Equal({"28001 2 150", "28002 1 80"}, CashManagement.GarleViaReportService.GetStatistics("2081", "3", "28001,28002").Select(Function(l) $"{l.EntityID} {l.Transactions} {l.NetSales:0}"))
         Sql($"INSERT INTO Customisation (CustomisationFunction, EntityID, CustomisationValue) VALUES ({LikeStores}, 0, 1)")
         Try
             Assert.Single(Brinofen.Services.Sales.GarleViaReportService2.GetSales("2081", "3", "28001,28002"))
@@ -73,7 +74,7 @@ Public Class ReportCubeJobTests
         Dim cash = Brinofen.Services.Sales.GarleViaReportService.GetCashVariance("2081", 3, 28004).Tables(0).Rows(0)
         Assert.Equal("1 0 1", $"{cash("CashOver"):0} {cash("CashUnder"):0} {cash("CashVariance"):0}")
         Assert.Equal(2, CashManagement.GarleViaReportService.GetWeeklyBankingMonitor("2081", "3", "28003").Count)
-        Assert.Equal(2, Inventory.GarleViaReportService.GetStockVariance("2081", "3", "28003,28004").Count)
+        Assert.Equal({"28003 4 3 1", "28004 2 2 0"}, Inventory.GarleViaReportService.GetStockVariance("2081", "3", "28003,28004").Select(Function(l) $"{l.EntityID} {l.ActualUsage} {l.IdealUsage} {l.Variance}"))
         Assert.True(Inventory.GarleViaReportService.GetStockVariance("2081", "3", "All").Count >= 2)
     End Sub
 
@@ -102,13 +103,20 @@ Public Class ReportCubeJobTests
 
     <Fact>
     Public Sub SpeedOfServiceIsListedByDayForAStoreAndByHourForAnArea()
-        Sql("DELETE FROM TransactionServiceTime WHERE EntityID = 28012; DELETE FROM TransactionSummary WHERE EntityID = 28012; DELETE FROM Entity WHERE EntityID IN (28012, 28013, 28014);
+        Sql("DELETE FROM TransactionServiceTime WHERE EntityID = 28012; DELETE FROM TransactionSummary WHERE EntityID = 28012; DELETE FROM Entity WHERE EntityID IN (28012, 28013, 28014); DELETE FROM PeriodDetail WHERE PeriodDetailID = 280010;
              INSERT INTO Entity (EntityID, Entity, OwnerEntityID, CountryCode) VALUES (28012, 'Store 28012', 28014, 'NZ'), (28014, 'Area 28014', 28013, 'NZ'), (28013, 'Territory 28013', NULL, 'NZ');
-             INSERT INTO TransactionSummary (TransactionSummaryID, EntityID, TransactionDate, FiscalYear, PeriodNo) VALUES (280010, 28012, '2081-02-10', '2081', 6), (280011, 28012, '2081-02-11', '2081', 6);
+             INSERT INTO PeriodDetail (PeriodDetailID, sFiscalyear, PeriodNo, MonthPeriodNo, iPeriodBegin_dt, iPeriodEnd_dt) VALUES (280010, '2081', 6, 2, '2081-02-08', '2081-02-14');
+             INSERT INTO TransactionSummary (TransactionSummaryID, EntityID, TransactionDate, FiscalYear, PeriodNo, RegisterNumber) VALUES (280010, 28012, '2081-02-10', '2081', 6, 3), (280011, 28012, '2081-02-11', '2081', 6, 3);
              INSERT INTO TransactionServiceTime (TransactionSummaryID, EntityID, ServiceTime, ServiceEvent, Value) VALUES
                (280010, 28012, '2081-02-10 12:05', 'Order', 30), (280010, 28012, '2081-02-10 12:40', 'Order', 50), (280010, 28012, '2081-02-10 13:10', 'Pay', 20), (280011, 28012, '2081-02-11 09:00', 'Order', 40)")
-        Assert.Equal(3, SalesReportDataService.GetSOSByStoreByDay(28012, "2081", "6").Count)
-        Assert.Equal(2, SalesReportDataService.GetSOSByAreaByHour("NZ", "Territory 28013", "Area 28014", #2/10/2081#).Count)
+        Assert.Equal({"2081-02-10 Order 2 40", "2081-02-10 Pay 1 20", "2081-02-11 Order 1 40"},
+                     SalesReportDataService.GetSOSByStoreByDay(28012, "2081", "6").Select(Function(s) $"{s.TradingDate:yyyy-MM-dd} {s.ServiceEvent} {s.Services} {s.AverageTime:0}"))
+        Assert.Equal({"12 Order 2 40", "13 Pay 1 20"}, SalesReportDataService.GetSOSByAreaByHour("NZ", "Territory 28013", "Area 28014", #2/10/2081#).Select(Function(s) $"{s.TradingHour} {s.ServiceEvent} {s.Services} {s.AverageTime:0}"))
+        Assert.Equal("13 Pay 20", SalesReportDataService.GetSOSByStoreByHour(28012, #2/10/2081#).Select(Function(s) $"{s.TradingHour} {s.ServiceEvent} {s.AverageTime:0}").Last())
+        Assert.Equal("6 Order 3 40", SalesReportDataService.GetSOSByStoreByWeek(28012, "2081", "2").Select(Function(s) $"{s.FiscalWeek} {s.ServiceEvent} {s.Services} {s.AverageTime:0}").First())
+        Assert.Equal("Store 28012 2081-02-11 Order 1", SalesReportDataService.GetSOSByAreaByDay("NZ", "Territory 28013", "Area 28014", "2081", "6").Select(Function(s) $"{s.Entity} {s.TradingDate:yyyy-MM-dd} {s.ServiceEvent} {s.Services}").Last())
+        Assert.Equal("28012 6 Pay 20", SalesReportDataService.GetSOSByAreaByWeek("NZ", "Territory 28013", "Area 28014", "2081", "2").Select(Function(s) $"{s.EntityID} {s.FiscalWeek} {s.ServiceEvent} {s.AverageTime:0}").Last())
+        Assert.Equal("Store 28012 3 Order 2 40", SalesReportDataService.GetSOSByAreaByTimeAndRegister("NZ", "Territory 28013", "Area 28014", #2/10/2081#, "12:00", "12:59").Select(Function(s) $"{s.Entity} {s.RegisterNumber} {s.ServiceEvent} {s.Services} {s.AverageTime:0}").Single())
         Assert.Single(SalesReportDataService.GetSOSByAreaByHour("NZ", "Territory 28013", "Area 28014", #2/12/2081#))
     End Sub
 

@@ -2,11 +2,23 @@ Namespace Global.Brinofen.BusinessObjects
 
     Public Class SOSByAreaByDay
 
+        Public Property EntityID As Long
+        Public Property Entity As String
+        Public Property TradingDate As DateTime
+        Public Property ServiceEvent As String
+        Public Property Services As Long
+        Public Property AverageTime As Decimal
 
         Public Sub New()
         End Sub
 
         Public Sub New(ByVal row As DataRow, Optional ByVal includeLinkedObjectData As Boolean = False)
+            EntityID = ReadField(row, "EntityID")
+            Entity = ReadField(row, "Entity")
+            TradingDate = ReadField(row, "TradingDate")
+            ServiceEvent = ReadField(row, "ServiceEvent")
+            Services = ReadField(row, "Services")
+            AverageTime = ReadField(row, "AverageTime")
         End Sub
 
     End Class

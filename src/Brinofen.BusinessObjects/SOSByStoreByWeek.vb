@@ -2,11 +2,19 @@ Namespace Global.Brinofen.BusinessObjects
 
     Public Class SOSByStoreByWeek
 
+        Public Property FiscalWeek As Integer
+        Public Property ServiceEvent As String
+        Public Property Services As Long
+        Public Property AverageTime As Decimal
 
         Public Sub New()
         End Sub
 
         Public Sub New(ByVal row As DataRow, Optional ByVal includeLinkedObjectData As Boolean = False)
+            FiscalWeek = ReadField(row, "FiscalWeek")
+            ServiceEvent = ReadField(row, "ServiceEvent")
+            Services = ReadField(row, "Services")
+            AverageTime = ReadField(row, "AverageTime")
         End Sub
 
     End Class
