@@ -444,8 +444,8 @@ Public Class CashBankingJobTests
 
     <Fact>
     Public Sub StoredValueMessageReconcilesTheActivityOntoItsCard()
-        Sql("DELETE FROM StoredValueActivity WHERE CardNumber = '37001'; REPLACE INTO StoredValueCard (CardNumber, Balance) VALUES ('37001', 10); INSERT INTO StoredValueActivity (CardNumber, Amount) VALUES ('37001', 25), ('37001', -5)")
-        Dim activity As New StoredValuePollingInformationList From {New StoredValuePollingInformation()}
+        Sql("DELETE FROM StoredValueActivity WHERE CardNumber = '37001'; REPLACE INTO StoredValueCard (CardNumber, Balance) VALUES ('37001', 10)")
+        Dim activity As New StoredValuePollingInformationList From {New StoredValuePollingInformation With {.CardNumber = "37001", .Amount = 25}, New StoredValuePollingInformation With {.CardNumber = "37001", .Amount = -5}}
         Assert.Equal(MessageQueuing.Interfaces.ActionResult.Success, SendAndProcess(MessageQueuing.Queues.MxQueueType.RetailStoreData, Function() New Services.BaseSystem.Queues.StoredValueMessage(activity, 37000, #12/14/2026#, 37001).Send()))
         Assert.Equal("30.0000 0", Sql("SELECT CONCAT(c.Balance, ' ', COUNT(a.StoredValueActivityID)) FROM StoredValueCard c LEFT JOIN StoredValueActivity a ON a.CardNumber = c.CardNumber AND NOT a.Reconciled WHERE c.CardNumber = '37001' GROUP BY c.Balance"))
     End Sub
