@@ -262,7 +262,7 @@ Public Class ReportDataJobTests
         Dim periods = Services.Sales.Reporting.ReportingService.GetSalesBudgetReportData(27090, "2078")
         Assert.Equal({"1 1000 1100 800 100", "2 1200 1300 0 100"}, periods.Select(Function(p) $"{p.PeriodNo} {p.Budget:0.##} {p.Sales:0.##} {p.LastYearSales:0.##} {p.Variance:0.##}"))
         Dim exempt = New Services.Sales.Reporting.ReportingService().GetTaxExemptReportData(27090, #3/1/2078#, #3/31/2078#)
-        Assert.Equal({"Acme Charity", "Zed School"}, exempt.Select(Function(t) t.CustomerName))
+        Assert.Equal({"Acme Charity 30", "Zed School 50"}, exempt.Select(Function(t) $"{t.CustomerName} {t.NetSales:0}"))
     End Sub
 
     ' J302 (ids 42000-42999): a report-measure message as its caller sends it (its own Send, queue Data-1), taken off the queue as the task server does.

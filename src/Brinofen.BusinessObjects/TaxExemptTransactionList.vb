@@ -2,7 +2,12 @@ Namespace Global.Brinofen.BusinessObjects
 
     Public Class TaxExemptTransaction
 
+        Public Property TransactionSummaryID As Long
+        Public Property TransactionDate As DateTime
         Public Property CustomerName As String
+        Public Property GrossSales As Decimal
+        Public Property NetSales As Decimal
+        Public Property Tax As Decimal
 
     End Class
 
@@ -14,7 +19,8 @@ Namespace Global.Brinofen.BusinessObjects
         End Sub
 
         Public Sub New(ByVal summary As TransactionSummary)
-            Add(New TaxExemptTransaction With {.CustomerName = summary.CustomerName})
+            Add(New TaxExemptTransaction With {.TransactionSummaryID = summary.TransactionSummaryID, .TransactionDate = summary.TransactionDate, .CustomerName = summary.CustomerName,
+                .GrossSales = summary.GrossSales, .NetSales = summary.NetSales, .Tax = summary.Tax})
         End Sub
 
     End Class
