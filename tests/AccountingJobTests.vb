@@ -52,6 +52,8 @@ Public Class AccountingJobTests
         Dim zone As New BusinessObjects.ExportAndImports.AccountExportTaxMapping With {.ExportEntityID = 21004, .AccSystemID = 210004, .ItemMappingLevel = 1, .ItemMappingID = 210005, .TaxZoneDesc = "Acct zone 21004", .AccountName = "GST", .AccountNumber = "2-1004", .TaxTypeID = 210006, .TaxRate = 0.1D, .TaxMappingTypeID = 1}
         Assert.Equal(1, Services.ExportAndImports.TaxZoneService.InsertTaxZone(zone))
         Assert.Equal(1, Services.ExportAndImports.TaxZoneService.CheckTaxZoneExists("Acct zone 21004"))
+        Assert.Equal("GST 2-1004 0.1", Services.ExportAndImports.TaxZoneService.GetTaxZonesByExportEntityAccSystemItemMapping(21004, 210004, "1", 1).Select(Function(z) $"{z.AccountName} {z.AccountNumber} {z.TaxRate:0.0#}").Single())
+        Assert.Contains(AccountingService.ListTaxMappingsByMappingType("1", AccountingService.TaxMappingType.Sales), Function(m) m.TaxZoneDesc = "Acct zone 21004" AndAlso m.TaxMappingTypeID = 1)
     End Sub
 
     <Fact>

@@ -79,7 +79,7 @@ Public Class CalendarJobTests
     Public Sub SameStoreSalesDateIsFoundOnlyForADayOfTheCalendar()
         Sql("DELETE FROM CalendarFiscalDay WHERE CalendarID = 34180; INSERT INTO CalendarFiscalDay (CalendarID, sFiscalYear, DayDate, PeriodNo) VALUES
              (34180, '2025', '2025-01-06', 1), (34180, '2025', '2025-01-07', 1), (34180, '2026', '2026-01-05', 1), (34180, '2026', '2026-01-06', 1)")
-        Assert.NotNull(CalendarService.GetSameStoreSalesReportDate(#1/6/2026#, 1, 34180))
+        Assert.Equal(#1/7/2025#, CalendarService.GetSameStoreSalesReportDate(#1/6/2026#, 1, 34180).PrevYearDate)
         Assert.Null(CalendarService.GetSameStoreSalesReportDate(#1/9/2026#, 1, 34180))
     End Sub
 

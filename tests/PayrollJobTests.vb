@@ -152,8 +152,9 @@ Public Class PayrollJobTests
             "INSERT INTO AttendShift (EntityID, EmployeeID, RostStartTime, RostEndTime) VALUES (19006, 190011, '2026-12-15 08:00', '2026-12-15 16:00'), (19006, 190011, '2026-12-16 08:00', '2026-12-16 12:00'), (19007, 190011, '2026-12-16 13:00', '2026-12-16 17:00');" &
             "INSERT INTO Schedule (EntityID) VALUES (19006);" &
             "INSERT INTO ScheduleTimeBarsBreaks (ScheduleTimeBarID, BreakStartTime, BreakEndTime) VALUES (190001, '2026-12-15 10:00', '2026-12-15 10:15'), (190001, '2026-12-15 12:00', '2026-12-15 12:30')")
-        Assert.Equal(2, ScheduleService.GetScheduleInfo(19006, 190011).Count)
+        Assert.Equal({"12-15 16:00", "12-16 12:00"}, ScheduleService.GetScheduleInfo(19006, 190011).Select(Function(s) $"{s.RostEndTime:MM-dd HH:mm}"))
         Assert.Equal(1, ScheduleService.UpdateTargetLabourTime(19006, 120.5, 40, 80.5))
+        Assert.Equal(120.5, ScheduleService.ListByEntity(19006).TargetLabourTime)
         Assert.Equal("120.5 40 80.5", Sql("SELECT CONCAT(TargetLabourTime, ' ', TotalManagementHours, ' ', TotalCrewHours) FROM Schedule WHERE EntityID = 19006"))
         Assert.Equal(2, ScheduleTimeBarsService.CopyScheduleTimeBarsBreaks(190001, 190002))
         Assert.Equal("12:00", Sql("SELECT TIME_FORMAT(MAX(BreakStartTime), '%H:%i') FROM ScheduleTimeBarsBreaks WHERE ScheduleTimeBarID = 190002"))

@@ -212,7 +212,8 @@ Public Class PollingJobTests
         Sql("DELETE FROM SessionCommandResponse WHERE EntityID = 16001; DELETE FROM SessionCommand WHERE EntityID = 16001; DELETE FROM Session WHERE MachineID = '160001'; " &
             "REPLACE INTO PollConfiguration (EntityID, POSSystem, AllowPOSStaffUpdate) VALUES (16001, '1', TRUE)")
         Assert.NotNull(SessionService.CreateLease("160001", "LiveLink", "K160001", 30, "127.0.0.1", "5.1"))
-        SessionService.ActivateService("160001", SessionServiceType.LiveLink, 16001)
+        Dim status = SessionService.ActivateService("160001", SessionServiceType.LiveLink, 16001)
+        Assert.Equal("16001 K160001 True", $"{status.EntityID} {status.SessionKey} {status.Active}")
         Assert.Equal(1, SessionService.SendPosCommand(16001, SessionService.IposCommandType.iPOSStaffUpdate.ToString(), 0))
         Dim message = SessionService.RetrieveMessage("160001", "LiveLink").Tables(0).Rows.Cast(Of DataRow)().Single()
         Assert.Equal("iPOSStaffUpdate", message("CommandType"))

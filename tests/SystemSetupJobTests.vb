@@ -261,7 +261,7 @@ Public Class SystemSetupJobTests
         Assert.Contains(PrinterService.ListAll().Tables(0).Rows.Cast(Of DataRow)(), Function(r) CStr(r("Printer")) = "Kitchen zqx")
         Assert.Contains(ProductPropertyTemplateService.ListAll().Tables(0).Rows.Cast(Of DataRow)(), Function(r) CStr(r("Name")) = "Drinks zqx")
         Assert.Equal(2, ProductPropertyTemplateService.ListProductPropertiesByProductPropertyTemplateId(120000).Count)
-        Assert.NotNull(SmartSelectorService.ListDefault())
+        Assert.Equal("stores", SmartSelectorService.ListDefault().Settings)
     End Sub
 
     <Fact>

@@ -2,11 +2,21 @@ Namespace Global.Brinofen.BusinessObjects
 
     Public Class SalesTarget
 
+        Public Property WeekStart As DateTime
+        Public Property ReportDate As DateTime
+        Public Property NetSales As Decimal
+        Public Property Customers As Decimal
+        Public Property LastYearNetSales As Decimal
 
         Public Sub New()
         End Sub
 
         Public Sub New(ByVal row As DataRow, Optional ByVal includeLinkedObjectData As Boolean = False)
+            WeekStart = ReadField(row, "WeekStart")
+            ReportDate = ReadField(row, "ReportDate")
+            NetSales = ReadField(row, "NetSales")
+            Customers = ReadField(row, "Customers")
+            LastYearNetSales = ReadField(row, "LastYearNetSales")
         End Sub
 
     End Class
