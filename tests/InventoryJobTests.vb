@@ -32,7 +32,7 @@ Public Class InventoryJobTests
         Dim add = Function(type As StockAdjustType) TransactionStockAdjustService.Insert(500, 5000, "2026", day, day.AddDays(1), 50, 1, "Ann", type, day.AddHours(10), 2D, 1, 0, 0, 0, 0, "", "", "", "", "dropped", 0, day, 0, "")
         Dim id = add(StockAdjustType.TRX_SPOILAGE_TYPE)
         add(StockAdjustType.TRX_INTERNAL_USE_TYPE)
-        Assert.Equal(1, StockAdjustService.GetAdjustedStock(500, day, Global.Brinofen.BusinessObjects.StockAdjustmentType.IV_SPOILAGE, True).Count)
+        Assert.Equal("dropped", StockAdjustService.GetAdjustedStock(500, day, Global.Brinofen.BusinessObjects.StockAdjustmentType.IV_SPOILAGE, True).Single().TransactionStockAdjust.Reason)
         Assert.Single(IoC.Resolve(Of Interfaces.ITransactionStockAdjustService)().GetTransactionStockAdjustById(id))
     End Sub
 
