@@ -43,6 +43,12 @@ Public Class CashBankingJobTests
     End Sub
 
     <Fact>
+    Public Sub ChequesBankedWithACashDepositAreListedByIt()
+        Sql("DELETE FROM TransactionCheque WHERE TransactionCashDepositID = 130281; INSERT INTO TransactionCheque (TransactionCashDepositID, Bank, ChequeNumber, TotalAmount) VALUES (130281, 'Bank', '77', 20)")
+        Assert.Equal("77", TransactionChequeService.ListByTransactionCashDepositID(130281).Single().ChequeNumber)
+    End Sub
+
+    <Fact>
     Public Sub PosControlInfoOfAnUnknownCodeIsDefinedOnceAndListedForTheDaysCashup()
         Sql("DELETE FROM TransactionControlInfo WHERE EntityID = 13004; DELETE FROM ControlInfo WHERE ControlInfoSystemCode = 'C13004'")
         Dim id = ControlInfoService.GetUndefinedId("No Sale", "C13004")

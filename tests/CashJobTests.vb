@@ -63,13 +63,15 @@ Public Class CashJobTests
 
     <Fact>
     Public Sub CashCountIsSavedWithItsDenominations()
-        Sql("DELETE d FROM TransactionCashCountDetail d JOIN TransactionCashCount c USING (TransactionCashCountID) WHERE c.EntityID = 707; DELETE FROM TransactionCashCount WHERE EntityID = 707")
+        Sql("DELETE d FROM TransactionCashCountDetail d JOIN TransactionCashCount c USING (TransactionCashCountID) WHERE c.EntityID = 707; DELETE FROM TransactionCashCount WHERE EntityID = 707; " &
+            "REPLACE INTO Currency (CurrencyID, CurrencyCode) VALUES (707, 'QCC'); REPLACE INTO Entity (EntityID, CurrencyID) VALUES (707, 707)")
         Dim count As New CashCount With {.EntityID = 707, .Total = 65, .ClerkName = "Ann", .TimeStamp = #12/14/2026 10:00:00 PM#, .BusinessDay = #12/14/2026#}
         count.Details.Add(New CashCountDetail With {.DenominationCode = "50", .Loose = 1, .Total = 50D})
         count.Details.Add(New CashCountDetail With {.DenominationCode = "5", .Loose = 3, .Total = 15D})
         Dim id = TransactionCashCountService.SaveCount(count, count.Details, Nothing)
         Assert.True(id > 0)
         Assert.Equal({"50", "5"}, TransactionCashCountDetailService.GetTransactionCashCountDetailList(id).Select(Function(d) d.DenominationCode))
+        Assert.Equal("Ann", TransactionCashCountService.GetCashCountWithDenominations(id).ClerkName)
     End Sub
 
     <Fact>

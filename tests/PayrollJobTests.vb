@@ -45,6 +45,7 @@ Public Class PayrollJobTests
         Assert.Equal(1, AttendShiftService.Update(19001, id, 190004, #12/14/2026 8:00:00 AM#, #12/14/2026 4:00:00 PM#, #12/14/2026 8:00:00 AM#, #12/14/2026 3:30:00 PM#, #12/14/2026 8:00:00 AM#, #12/14/2026 4:00:00 PM#, 1, True, 190001, 0, origin))
         Assert.True(AttendShiftLogService.LogAction(id, before, "labedit", AttendShiftLogService.ActionType.Authorise) > 0)
         Assert.Equal(1, AttendShiftBreakService.InsertStartEndBreak(New AttendShiftBreak With {.AttendShiftID = id, .BreakStartTime = #12/14/2026 12:00:00 PM#, .BreakEndTime = #12/14/2026 12:30:00 PM#, .BreakPayStartTime = #12/14/2026 12:00:00 PM#, .BreakPayEndTime = #12/14/2026 12:30:00 PM#, .Deduct = True}, UserService.GetByEmployeeID(190004), 19001))
+        Assert.Equal(#12/14/2026 12:00:00 PM#, AttendShiftBreakService.ListAttendShiftBreaksByAttendShiftID(id).Single().BreakStartTime)
         Assert.Equal("15:30 1 1 190004 15:30", Sql("SELECT CONCAT(TIME_FORMAT(s.PayEndTime, '%H:%i'), ' ', s.Authorised, ' ', COUNT(b.AttendShiftBreakID), ' ', b.EmployeeID, ' ', TIME_FORMAT(MAX(l.NewPayEndTime), '%H:%i')) FROM AttendShift s JOIN AttendShiftBreak b ON b.AttendShiftID = s.AttendShiftID JOIN AttendShiftLog l ON l.AttendShiftID = s.AttendShiftID WHERE s.AttendShiftID = " & id))
         Assert.True(AttendShiftService.Delete(id, origin) > 0)
         Assert.Null(AttendShiftService.ListByAttendShiftID_Reader(id))
@@ -72,6 +73,7 @@ Public Class PayrollJobTests
         Dim details = PayrollEmployeesDetailService.ListByEmployeeID(id)
         details.Tables(0).Rows(0)("OvertimeRate") = 32.25D
         Assert.Equal(1, PayrollEmployeesDetailService.UpdateByEmployeeID(id, details))
+        Assert.Equal({"12345678", "32.25"}, {PayrollEmployeesService.GetPayrollEmployeeBySystemEmployeeID(id).AccountNumber, PayrollEmployeesDetailService.GetPayrollEmployeeDetailsByEmployeeID(id).OvertimeRate.ToString("0.00")})
         Assert.Equal("Pay Roll 12345678 21.50 32.25", Sql("SELECT CONCAT(p.EmployeeName, ' ', p.AccountNumber, ' ', FORMAT(d.HourlyRate, 2), ' ', FORMAT(d.OvertimeRate, 2)) FROM PayrollEmployees p JOIN PayrollEmployeesDetail d ON d.SystemEmployeeID = p.SystemEmployeeID WHERE p.SystemEmployeeID = " & id))
         Assert.Equal("InsertPayrollEmployee", Sql("SELECT AuditType FROM AuditLog WHERE AuditNote LIKE '%employeeNumber: " & number & ",%' ORDER BY AuditLogID DESC LIMIT 1"))
     End Sub

@@ -721,7 +721,7 @@ Namespace Global.Brinofen.Data
         Public Function qryRENVATECAttendShiftBreak_ListByAttendShiftID_Reader(
             ByVal id As Long,
             Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader
-            Return DataUtility.ExecuteReader("qryRENVATECAttendShiftBreak_ListByAttendShiftID", {New SqlParameter("@id", id)}, Nothing, transaction)
+            Return DataUtility.ExecuteReader("qryRENVATECAttendShiftBreak_ListByAttendShiftID", {New SqlParameter("@attendShiftID", id)}, Nothing, transaction)
         End Function
 
         Public Function qryRENVATECAttendShiftBreak_SelectByAttendShiftBreakID_Reader(

@@ -16,8 +16,7 @@ Namespace Global.Brinofen.Data
                 New SqlParameter("@entityID", entityID),
                 New SqlParameter("@businessDay", businessDay),
                 New SqlParameter("@itemID", itemID),
-                tmpIdParameter,
-                New SqlParameter("@value5", value5)}, Nothing, transaction)
+                tmpIdParameter}, Nothing, transaction)
             tmpId = If(IsDBNull(tmpIdParameter.Value), Nothing, tmpIdParameter.Value)
             Return result
         End Function

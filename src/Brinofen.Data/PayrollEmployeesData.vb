@@ -32,7 +32,7 @@ Namespace Global.Brinofen.Data
         Public Shared Function qryMMSPayrollEmployeesDetail_ListBySystemID_Reader(
             ByVal systemEmployeeID As Long,
             Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader
-            Return DataUtility.ExecuteReader("qryMMSPayrollEmployeesDetail_ListBySystemID", {New SqlParameter("@systemEmployeeID", systemEmployeeID)}, Nothing, transaction)
+            Return DataUtility.ExecuteReader("qryMMSPayrollEmployeesDetail_ListBySystemID", {New SqlParameter("@employeeID", systemEmployeeID)}, Nothing, transaction)
         End Function
 
         Public Shared Function qryMMSPayrollEmployeesDetail_Update(
@@ -467,7 +467,7 @@ Namespace Global.Brinofen.Data
         Public Shared Function qryRENVATECPayrollEmployees_ListBySystemID_Reader(
             ByVal systemEmployeeID As Long,
             Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader
-            Return DataUtility.ExecuteReader("qryRENVATECPayrollEmployees_ListBySystemID", {New SqlParameter("@systemEmployeeID", systemEmployeeID)}, Nothing, transaction)
+            Return DataUtility.ExecuteReader("qryRENVATECPayrollEmployees_ListBySystemID", {New SqlParameter("@employeeID", systemEmployeeID)}, Nothing, transaction)
         End Function
 
         Public Shared Function qryRENVATECPayrollEmployees_UpdateBankingDetails(

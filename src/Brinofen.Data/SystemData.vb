@@ -23,8 +23,7 @@ Namespace Global.Brinofen.Data
                 New SqlParameter("@endDateExclusive", endDateExclusive),
                 New SqlParameter("@deleteSales", deleteSales),
                 New SqlParameter("@deletePettyCash", deletePettyCash),
-                New SqlParameter("@deleteWaste", deleteWaste),
-                New SqlParameter("@value7", value7)}, Nothing, transaction)
+                New SqlParameter("@deleteWaste", deleteWaste)}, Nothing, transaction)
         End Function
 
         Public Shared Function qryRENVATECSystem_Get_Reader(Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader

@@ -65,8 +65,6 @@ Namespace Global.Brinofen.Data
             Return DataUtility.ExecuteDataSet("qryMMSTransactionBudgetDetail_GetByStartDateEndDate", {
                 New SqlParameter("@entityId", entityId),
                 New SqlParameter("@fiscalYear", fiscalYear),
-                New SqlParameter("@value3", value3),
-                New SqlParameter("@value4", value4),
                 New SqlParameter("@startDate", startDate),
                 New SqlParameter("@endDate", endDate)}, tableName, connection, transaction, timeout)
         End Function

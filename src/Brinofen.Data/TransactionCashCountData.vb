@@ -191,7 +191,7 @@ Namespace Global.Brinofen.Data
         Public Shared Function qryRENVATECTransactionCashCount_Select_Reader(
             ByVal countId As Long,
             Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader
-            Return DataUtility.ExecuteReader("qryRENVATECTransactionCashCount_Select", {New SqlParameter("@countId", countId)}, Nothing, transaction)
+            Return DataUtility.ExecuteReader("qryRENVATECTransactionCashCount_Select", {New SqlParameter("@transactionCashCountID", countId)}, Nothing, transaction)
         End Function
 
         Public Shared Function qryRENVATECTransactionCashCount_Update(

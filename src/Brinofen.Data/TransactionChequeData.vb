@@ -70,7 +70,7 @@ Namespace Global.Brinofen.Data
         Public Shared Function qryRENVATECTransactionCheque_ListByTransactionCashDepositID_Reader(
             ByVal transactionCashDeposit As Long,
             Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader
-            Return DataUtility.ExecuteReader("qryRENVATECTransactionCheque_ListByTransactionCashDepositID", {New SqlParameter("@transactionCashDeposit", transactionCashDeposit)}, Nothing, transaction)
+            Return DataUtility.ExecuteReader("qryRENVATECTransactionCheque_ListByTransactionCashDepositID", {New SqlParameter("@transactionCashDepositID", transactionCashDeposit)}, Nothing, transaction)
         End Function
 
         Public Shared Function qryRENVATECTransactionCheque_Update(
