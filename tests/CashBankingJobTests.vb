@@ -40,6 +40,9 @@ Public Class CashBankingJobTests
         Dim rows = BankingDepositService.ListUnconfirmedByEntityId(13003, #12/14/2026#, #12/14/2026#, False).Tables(0).Rows
         Assert.Equal({"B1", "B2"}, rows.Cast(Of DataRow).Select(Function(r) CStr(r("BagNo"))))
         Assert.Equal({415D, -5D}, {CDec(rows(0)("AmountCollected")), CDec(rows(0)("Variance"))})
+        Dim exists As Short
+        BankingDepositService.CheckBankingDepositExists("S13003", #12/14/2026#, "B1", exists)
+        Assert.Equal(1S, exists)
     End Sub
 
     <Fact>

@@ -101,13 +101,16 @@ Namespace Global.Brinofen.Data
             ByVal storeNumber As String,
             ByVal transactionDate As Date,
             ByVal bagNo As String,
-            ByVal result As Short,
+            ByRef result As Short,
             Optional ByVal transaction As SqlTransaction = Nothing) As Integer
-            Return DataUtility.ExecuteNonQuery("qryRENVATECBankingDeposit_CheckBankingDepositExists", {
+            Dim resultParameter As New SqlParameter("@result", result) With {.Direction = ParameterDirection.InputOutput}
+            Dim status As Integer = DataUtility.ExecuteNonQuery("qryRENVATECBankingDeposit_CheckBankingDepositExists", {
                 New SqlParameter("@storeNumber", storeNumber),
                 New SqlParameter("@transactionDate", transactionDate),
                 New SqlParameter("@bagNo", bagNo),
-                New SqlParameter("@result", result)}, Nothing, transaction)
+                resultParameter}, Nothing, transaction)
+            result = If(IsDBNull(resultParameter.Value), Nothing, resultParameter.Value)
+            Return status
         End Function
 
         Public Shared Function qryRENVATECBankingDeposit_GetForWebService(
