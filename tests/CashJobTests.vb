@@ -75,6 +75,13 @@ Public Class CashJobTests
     End Sub
 
     <Fact>
+    Public Sub CashCountIsSavedWithTheFloatCountItUpdates()
+        Sql("DELETE FROM TransactionCashCount WHERE EntityID = 719; DELETE FROM BankingFloatCount WHERE EntityID = 719; INSERT INTO BankingFloatCount (FloatCountID, EntityID, FloatDate) VALUES (7190, 719, '2026-12-14')")
+        Dim id = TransactionCashCountService.SaveCountAndFloat(New CashCount With {.EntityID = 719, .Total = 180, .ClerkName = "Ann", .TimeStamp = #12/14/2026 6:00:00 AM#, .BusinessDay = #12/14/2026#}, 7190)
+        Assert.Equal($"{id} 180", Sql("SELECT CONCAT(FloatCountRefID, ' ', ROUND(Total)) FROM BankingFloatCount WHERE FloatCountID = 7190"))
+    End Sub
+
+    <Fact>
     Public Sub ClerksDepositsOfTheDayAreListed()
         Sql("DELETE FROM TransactionCashDeposit WHERE EntityID = 709; INSERT INTO TransactionCashDeposit (EntityID, `Type`, BusinessDay, StartDate, EndDate, ClerkName, ClerkID) VALUES " &
             "(709, 1, '2026-12-14', '2026-12-14 06:00', '2026-12-14 14:00', 'Ann', 7011), (709, 1, '2026-12-14', '2026-12-14 14:00', '2026-12-14 22:00', 'Bob', 7012), (709, 1, '2026-12-15', '2026-12-15 06:00', '2026-12-15 14:00', 'Ann', 7011)")

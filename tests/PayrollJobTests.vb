@@ -47,6 +47,8 @@ Public Class PayrollJobTests
         Assert.Equal(1, AttendShiftBreakService.InsertStartEndBreak(New AttendShiftBreak With {.AttendShiftID = id, .BreakStartTime = #12/14/2026 12:00:00 PM#, .BreakEndTime = #12/14/2026 12:30:00 PM#, .BreakPayStartTime = #12/14/2026 12:00:00 PM#, .BreakPayEndTime = #12/14/2026 12:30:00 PM#, .Deduct = True}, UserService.GetByEmployeeID(190004), 19001))
         Assert.Equal(#12/14/2026 12:00:00 PM#, AttendShiftBreakService.ListAttendShiftBreaksByAttendShiftID(id).Single().BreakStartTime)
         Assert.Equal("15:30 1 1 190004 15:30", Sql("SELECT CONCAT(TIME_FORMAT(s.PayEndTime, '%H:%i'), ' ', s.Authorised, ' ', COUNT(b.AttendShiftBreakID), ' ', b.EmployeeID, ' ', TIME_FORMAT(MAX(l.NewPayEndTime), '%H:%i')) FROM AttendShift s JOIN AttendShiftBreak b ON b.AttendShiftID = s.AttendShiftID JOIN AttendShiftLog l ON l.AttendShiftID = s.AttendShiftID WHERE s.AttendShiftID = " & id))
+        Assert.Equal(1, AttendShiftService.UpdatePayRate(id, 15.5, origin))
+        Assert.Equal("PayRate 15.5000", Sql("SELECT CONCAT(t.AuditField, ' ', t.NewValue) FROM AuditAttendance t ORDER BY t.AuditAttendanceID DESC LIMIT 1"))
         Assert.True(AttendShiftService.Delete(id, origin) > 0)
         Assert.Null(AttendShiftService.ListByAttendShiftID_Reader(id))
     End Sub

@@ -1,4 +1,4 @@
--- the customer's store and tenant; a tenant's customer (EntityID sent as the lowest BIGINT) keeps its store, its external entity being linked apart
+-- the customer's store and tenant; a tenant's customer (EntityID sent as NULL, the lowest BIGINT) keeps its store, its external entity being linked apart
 CREATE PROCEDURE qryMMSCustomerInformationExtended_Update(IN customerInformationID BIGINT, IN entityID BIGINT, IN tenantID BIGINT)
-  UPDATE CustomerInformation c SET c.EntityID = IF(entityID = -9223372036854775808, c.EntityID, entityID), c.TenantID = tenantID
+  UPDATE CustomerInformation c SET c.EntityID = COALESCE(entityID, c.EntityID), c.TenantID = tenantID
   WHERE c.CustomerInformationID = customerInformationID;

@@ -4,7 +4,7 @@ CREATE PROCEDURE qryMMSItem_MultiStoreSetup(IN applyToItems TEXT, IN applyToEnti
   IN safetyStockUnit INT, IN uptQty DOUBLE, IN uptAutoCalc INT, IN taxableFlag SMALLINT, IN taxCodeID SMALLINT, IN taxEffectiveFromDate DATETIME, IN taxDiscontinueFrom DATETIME)
 BEGIN
   -- Each item listed at each store listed (comma-separated ids): the store item is added when missing, then takes every setting given;
-  -- a setting left at its type's lowest value (a date: none) stays as it is.
+  -- a setting left at its type's lowest value (a date or a Double: NULL) stays as it is.
   DECLARE noInt INT DEFAULT -2147483648;
   INSERT IGNORE INTO EntityItem (EntityID, ItemID, InUse, IntroductionDate)
   SELECT e.EntityID, i.ItemID, FALSE, NOW()
@@ -21,10 +21,10 @@ BEGIN
     x.PerformStockCount = IF(performStockCount = noInt, x.PerformStockCount, performStockCount = 1),
     x.EasyOrderFlag = IF(easyOrderFlag = noInt, x.EasyOrderFlag, easyOrderFlag = 1),
     x.AutoOrderTypeID = IF(autoOrderTypeId = noInt, x.AutoOrderTypeID, autoOrderTypeId),
-    x.SafetyStockNumber = IF(safetyStockNumber = -1.7976931348623157E308, x.SafetyStockNumber, safetyStockNumber),
+    x.SafetyStockNumber = COALESCE(safetyStockNumber, x.SafetyStockNumber),
     x.SafetyStockAutoCalc = IF(safetyStockAutoCalc = noInt, x.SafetyStockAutoCalc, safetyStockAutoCalc = 1),
     x.SafetyStockUnit = IF(safetyStockUnit = noInt, x.SafetyStockUnit, safetyStockUnit),
-    x.UPTQty = IF(uptQty = -1.7976931348623157E308, x.UPTQty, uptQty),
+    x.UPTQty = COALESCE(uptQty, x.UPTQty),
     x.UPTAutoCalc = IF(uptAutoCalc = noInt, x.UPTAutoCalc, uptAutoCalc = 1),
     x.TaxableFlag = IF(taxableFlag = -32768, x.TaxableFlag, taxableFlag),
     x.TaxCodeID = IF(taxCodeID = -32768, x.TaxCodeID, taxCodeID),

@@ -5,5 +5,5 @@ FROM POSSTMSalesItem p
 JOIN SalesItem si ON si.SalesItemID = p.SalesItemID
 JOIN EntitySalesItem es ON es.EntityID = entityID AND es.SalesItemID = p.SalesItemID
 LEFT JOIN POSSTMSalesItemEntity e ON e.EntityID = entityID AND e.SalesItemID = p.SalesItemID
-WHERE (salesItemID < 0 OR p.SalesItemID = salesItemID)
+WHERE (salesItemID IS NULL OR salesItemID < 0 OR p.SalesItemID = salesItemID)
 ORDER BY p.ProductCode, p.SalesItemID;

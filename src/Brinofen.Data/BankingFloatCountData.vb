@@ -98,7 +98,7 @@ Namespace Global.Brinofen.Data
             ByVal bottomSafe As Double,
             ByVal topSafeCountRefID As Long,
             ByVal bottomSafeCountRefID As Long,
-            ByVal pettyCash As Double,
+            ByVal pettyCash As Object,
             ByVal floatcountID As Long,
             Optional ByVal transaction As SqlTransaction = Nothing) As Integer
             Return DataUtility.ExecuteNonQuery("qryRENVATECBankingFloatCount_Update", {

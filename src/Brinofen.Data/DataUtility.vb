@@ -124,6 +124,8 @@ Namespace Global.Brinofen.Data
                 If parameter.Value Is Nothing AndAlso parameter.Direction = ParameterDirection.Input Then parameter.Value = DBNull.Value
                 ' Date.MinValue (a date not set) is below SQL Server's datetime range: it is stored as NULL, which reads back as Date.MinValue.
                 If parameter.Direction = ParameterDirection.Input AndAlso TypeOf parameter.Value Is Date AndAlso CDate(parameter.Value) = Date.MinValue Then parameter.Value = DBNull.Value
+                ' Long.MinValue and Double.MinValue (a number not set) go as NULL the same way.
+                If parameter.Direction = ParameterDirection.Input AndAlso ((TypeOf parameter.Value Is Long AndAlso CLng(parameter.Value) = Long.MinValue) OrElse (TypeOf parameter.Value Is Double AndAlso CDbl(parameter.Value) = Double.MinValue)) Then parameter.Value = DBNull.Value
                 command.Parameters.Add(parameter)
             Next
         End Sub
