@@ -139,6 +139,15 @@ Public Class PayrollJobTests
     End Sub
 
     <Fact>
+    Public Sub LabourWeekLimitsAreTheOpenAndCloseOfThePeriodsLabourDays()
+        Sql("DELETE FROM PeriodDetail WHERE sFiscalyear = '2193'; INSERT INTO PeriodDetail (sFiscalyear, PeriodNo, iPeriodBegin_dt, iPeriodEnd_dt) VALUES ('2193', 1, '2193-01-07', '2193-01-13');" &
+            "DELETE FROM LabourDay WHERE EntityID = 19012; INSERT INTO LabourDay (EntityID, StartTime, EndTime, LiteralTime) VALUES (19012, '2193-01-07 06:00', '2193-01-08 02:00', '2193-01-07'), (19012, '2193-01-13 06:00', '2193-01-14 02:00', '2193-01-13')")
+        Dim weekOpen, weekClose As Date
+        Assert.True(LabourDayService.GetWeekLimits(19012, "2193", 1, weekOpen, weekClose))
+        Assert.Equal({#1/7/2193 6:00:00 AM#, #1/14/2193 2:00:00 AM#}, {weekOpen, weekClose})
+    End Sub
+
+    <Fact>
     Public Sub AvailabilityFillsTheWeekdaysOfThePeriodAndAbsenceReasonsAreListed()
         Sql("DELETE FROM PeriodDetail WHERE sFiscalyear = '2191'; INSERT INTO PeriodDetail (sFiscalyear, PeriodNo, iPeriodBegin_dt, iPeriodEnd_dt) VALUES ('2191', 1, '2191-01-07', '2191-01-13');" &
             "REPLACE INTO Users (UserID, EmployeeID, EntityID, UserName) VALUES (190010, 190010, 19005, 'labavail'); DELETE FROM EmployeeAvailability WHERE EmployeeID = 190010;" &
