@@ -145,6 +145,7 @@ Public Class SystemSetupJobTests
              INSERT INTO CharacteristicValue (CharacteristicValueID, CharacteristicID, CharacteristicValue) VALUES (120000, 120000, 'Coastal'), (120001, 120000, 'Inland');
              DELETE FROM EntityCharacteristic WHERE EntityID = 12007; INSERT INTO EntityCharacteristic (EntityID, CharacteristicValueID) VALUES (12007, 120001); DELETE FROM EntityZone WHERE EntityID = 12007")
         ZoneTypeService.CreateZoneTypeByCharacteristic(120000, "Site kind zqx")
+        Assert.True(ZoneTypeService.CheckExist_AutoZoneType("Site kind zqx"))
         Assert.Equal("Site kind zqx Inland", Sql("SELECT CONCAT(t.ZoneType, ' ', z.Zone) FROM EntityZone ez JOIN Zone z ON z.ZoneID = ez.ZoneID JOIN ZoneType t ON t.ZoneTypeID = z.ZoneTypeID WHERE ez.EntityID = 12007"))
     End Sub
 

@@ -144,8 +144,8 @@ Namespace Global.Brinofen.Data
 
         Public Shared Function qryRENVATEC_CheckExist_AutoZoneType_Scalar(
             ByVal zoneType As String,
-            Optional ByVal transaction As SqlTransaction = Nothing) As Boolean
-            Return CBool(DataUtility.ExecuteScalar("qryRENVATEC_CheckExist_AutoZoneType", {New SqlParameter("@zoneType", zoneType)}, Nothing, transaction))
+            Optional ByVal transaction As SqlTransaction = Nothing) As Integer
+            Return CInt(DataUtility.ExecuteScalar("qryRENVATEC_CheckExist_AutoZoneType", {New SqlParameter("@zoneType", zoneType)}, Nothing, transaction))
         End Function
 
         Public Shared Function qryRENVATEC_Create_Zone(
