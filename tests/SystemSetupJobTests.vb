@@ -45,13 +45,15 @@ Public Class SystemSetupJobTests
     Public Sub TemplateValueAssignedToAnEntityOverridesTheSetting()
         Dim setting = ConfigurationEnum.GapTargetLevel
         SeedSetting(setting, 120002, "1")
-        Sql("DELETE FROM ConfigurationTemplate WHERE Name = 'Harbour zqx'; DELETE FROM ConfigurationEntityTemplate WHERE EntityID = 12002")
+        Sql("DELETE FROM ConfigurationTemplate WHERE Name = 'Harbour zqx'; DELETE FROM ConfigurationEntityTemplate WHERE EntityID = 12002; DELETE FROM ConfigurationZoneTemplate WHERE ZoneID = 120090; REPLACE INTO EntityZone (EntityID, ZoneID) VALUES (12090, 120090)")
         Dim templateID, valueID As Integer
         Assert.Equal(1, ConfigurationTemplateService.Insert("Harbour zqx", templateID))
         Assert.Equal(1, ConfigurationSettingValueService.Insert(120002, templateID, "2", valueID))
         Assert.Equal(1, ConfigurationSettingValueService.Update(valueID, "3"))
         ConfigurationEntityTemplateService.Insert(New List(Of KeyValuePair(Of Long, Integer)) From {New KeyValuePair(Of Long, Integer)(12002, templateID)})
         Assert.Equal({3, 1}, {ConfigurationService.GetConfigurationInteger(setting, 12002), ConfigurationService.GetConfigurationInteger(setting, 12003)})
+        ConfigurationZoneTemplateService.Insert(New List(Of KeyValuePair(Of Long, Integer)) From {New KeyValuePair(Of Long, Integer)(120090, templateID)})
+        Assert.Equal(3, ConfigurationService.GetConfigurationInteger(setting, 12090))
     End Sub
 
     <Fact>
