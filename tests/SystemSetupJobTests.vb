@@ -225,6 +225,7 @@ Public Class SystemSetupJobTests
         Assert.Equal(1, DropDownListService.Insert(120000, "Sunny"))
         DropDownListService.Insert(120000, "Rain")
         Assert.Equal({"Rain", "Sunny"}, DropDownListService.ListByListID(CType(120000, DropDownListService.ListType)).Tables(0).Rows.Cast(Of DataRow)().Select(Function(r) CStr(r("ListItem"))))
+        Assert.Equal({"Rain", "Sunny"}, DropDownListService.LocalisedListByListId(CType(120000, DropDownListService.ListType)).Tables(0).Rows.Cast(Of DataRow)().Select(Function(r) CStr(r("LocalisedListItem"))))
     End Sub
 
     <Fact>
