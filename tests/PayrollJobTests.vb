@@ -52,7 +52,10 @@ Public Class PayrollJobTests
         Assert.Equal(1, AttendShiftService.Update(19001, id, 190004, #12/14/2026 8:00:00 AM#, #12/14/2026 4:00:00 PM#, #12/14/2026 8:00:00 AM#, #12/14/2026 3:30:00 PM#, #12/14/2026 8:00:00 AM#, #12/14/2026 4:00:00 PM#, 1, True, 190001, 0, origin))
         Assert.True(AttendShiftLogService.LogAction(id, before, "labedit", AttendShiftLogService.ActionType.Authorise) > 0)
         Assert.Equal(1, AttendShiftBreakService.InsertStartEndBreak(New AttendShiftBreak With {.AttendShiftID = id, .BreakStartTime = #12/14/2026 12:00:00 PM#, .BreakEndTime = #12/14/2026 12:30:00 PM#, .BreakPayStartTime = #12/14/2026 12:00:00 PM#, .BreakPayEndTime = #12/14/2026 12:30:00 PM#, .Deduct = True}, UserService.GetByEmployeeID(190004), 19001))
+        Assert.Equal(#12/14/2026 12:00:00 PM#, AttendShiftBreakService.ListAttendShiftBreaksByAttendShiftID(id).Single().BreakStartTime)
         Assert.Equal("15:30 1 1 190004 15:30", Sql("SELECT CONCAT(TIME_FORMAT(s.PayEndTime, '%H:%i'), ' ', s.Authorised, ' ', COUNT(b.AttendShiftBreakID), ' ', b.EmployeeID, ' ', TIME_FORMAT(MAX(l.NewPayEndTime), '%H:%i')) FROM AttendShift s JOIN AttendShiftBreak b ON b.AttendShiftID = s.AttendShiftID JOIN AttendShiftLog l ON l.AttendShiftID = s.AttendShiftID WHERE s.AttendShiftID = " & id))
+        Assert.Equal(1, AttendShiftService.UpdatePayRate(id, 15.5, origin))
+        Assert.Equal("PayRate 15.5000", Sql("SELECT CONCAT(t.AuditField, ' ', t.NewValue) FROM AuditAttendance t ORDER BY t.AuditAttendanceID DESC LIMIT 1"))
         Assert.True(AttendShiftService.Delete(id, origin) > 0)
         Assert.Null(AttendShiftService.ListByAttendShiftID_Reader(id))
     End Sub
@@ -79,6 +82,7 @@ Public Class PayrollJobTests
         Dim details = PayrollEmployeesDetailService.ListByEmployeeID(id)
         details.Tables(0).Rows(0)("OvertimeRate") = 32.25D
         Assert.Equal(1, PayrollEmployeesDetailService.UpdateByEmployeeID(id, details))
+        Assert.Equal({"12345678", "32.25"}, {PayrollEmployeesService.GetPayrollEmployeeBySystemEmployeeID(id).AccountNumber, PayrollEmployeesDetailService.GetPayrollEmployeeDetailsByEmployeeID(id).OvertimeRate.ToString("0.00")})
         Assert.Equal("Pay Roll 12345678 21.50 32.25", Sql("SELECT CONCAT(p.EmployeeName, ' ', p.AccountNumber, ' ', FORMAT(d.HourlyRate, 2), ' ', FORMAT(d.OvertimeRate, 2)) FROM PayrollEmployees p JOIN PayrollEmployeesDetail d ON d.SystemEmployeeID = p.SystemEmployeeID WHERE p.SystemEmployeeID = " & id))
         Assert.Equal("InsertPayrollEmployee", Sql("SELECT AuditType FROM AuditLog WHERE AuditNote LIKE '%employeeNumber: " & number & ",%' ORDER BY AuditLogID DESC LIMIT 1"))
     End Sub
@@ -139,6 +143,15 @@ Public Class PayrollJobTests
         Assert.Equal("Labour Shift Lead", tree.SelectSingleNode("//PromotionPath[@PromotionPathID='190001']/Job/@Name").Value)
         Assert.Equal(1, Global.Brinofen.Services.Labour.PromotionPathService.InsertEmployeePromotionHistory(New Global.Brinofen.BusinessObjects.BaseSystem.EmployeePromotionHistory With {.SystemEmployeeID = 190009, .EffectiveDate = #12/1/2026#, .Action = "Promote", .ToJobID = 190003, .AuthorisedBy = "labmanager"}))
         Assert.Equal(190003L, Global.Brinofen.Services.Labour.PromotionPathService.GetPromotionHistoryForUser(190009).Single().ToJobID)
+    End Sub
+
+    <Fact>
+    Public Sub LabourWeekLimitsAreTheOpenAndCloseOfThePeriodsLabourDays()
+        Sql("DELETE FROM PeriodDetail WHERE sFiscalyear = '2193'; INSERT INTO PeriodDetail (sFiscalyear, PeriodNo, iPeriodBegin_dt, iPeriodEnd_dt) VALUES ('2193', 1, '2193-01-07', '2193-01-13');" &
+            "DELETE FROM LabourDay WHERE EntityID = 19012; INSERT INTO LabourDay (EntityID, StartTime, EndTime, LiteralTime) VALUES (19012, '2193-01-07 06:00', '2193-01-08 02:00', '2193-01-07'), (19012, '2193-01-13 06:00', '2193-01-14 02:00', '2193-01-13')")
+        Dim weekOpen, weekClose As Date
+        Assert.True(LabourDayService.GetWeekLimits(19012, "2193", 1, weekOpen, weekClose))
+        Assert.Equal({#1/7/2193 6:00:00 AM#, #1/14/2193 2:00:00 AM#}, {weekOpen, weekClose})
     End Sub
 
     <Fact>

@@ -45,7 +45,7 @@ Public Class SystemSetupJobTests
     Public Sub TemplateValueAssignedToAnEntityOverridesTheSetting()
         Dim setting = ConfigurationEnum.GapTargetLevel
         SeedSetting(setting, 120002, "1")
-        Sql("DELETE FROM ConfigurationTemplate WHERE Name = 'Harbour zqx'; DELETE FROM ConfigurationEntityTemplate WHERE EntityID = 12002")
+        Sql("DELETE FROM ConfigurationTemplate WHERE Name = 'Harbour zqx'; DELETE FROM ConfigurationEntityTemplate WHERE EntityID = 12002; DELETE FROM ConfigurationZoneTemplate WHERE ZoneID = 120090; REPLACE INTO EntityZone (EntityID, ZoneID) VALUES (12090, 120090)")
         Dim templateID, valueID As Integer
         Assert.Equal(1, ConfigurationTemplateService.Insert("Harbour zqx", templateID))
         Assert.Equal(1, ConfigurationSettingValueService.Insert(120002, templateID, "2", valueID))
@@ -53,6 +53,8 @@ Public Class SystemSetupJobTests
         Assert.Equal("3", ConfigurationSettingValueService.GetByID(valueID).Value)
         ConfigurationEntityTemplateService.Insert(New List(Of KeyValuePair(Of Long, Integer)) From {New KeyValuePair(Of Long, Integer)(12002, templateID)})
         Assert.Equal({3, 1}, {ConfigurationService.GetConfigurationInteger(setting, 12002), ConfigurationService.GetConfigurationInteger(setting, 12003)})
+        ConfigurationZoneTemplateService.Insert(New List(Of KeyValuePair(Of Long, Integer)) From {New KeyValuePair(Of Long, Integer)(120090, templateID)})
+        Assert.Equal(3, ConfigurationService.GetConfigurationInteger(setting, 12090))
     End Sub
 
     <Fact>
@@ -149,6 +151,7 @@ Public Class SystemSetupJobTests
              INSERT INTO CharacteristicValue (CharacteristicValueID, CharacteristicID, CharacteristicValue) VALUES (120000, 120000, 'Coastal'), (120001, 120000, 'Inland');
              DELETE FROM EntityCharacteristic WHERE EntityID = 12007; INSERT INTO EntityCharacteristic (EntityID, CharacteristicValueID) VALUES (12007, 120001); DELETE FROM EntityZone WHERE EntityID = 12007")
         ZoneTypeService.CreateZoneTypeByCharacteristic(120000, "Site kind zqx")
+        Assert.True(ZoneTypeService.CheckExist_AutoZoneType("Site kind zqx"))
         Assert.Equal("Site kind zqx Inland", Sql("SELECT CONCAT(t.ZoneType, ' ', z.Zone) FROM EntityZone ez JOIN Zone z ON z.ZoneID = ez.ZoneID JOIN ZoneType t ON t.ZoneTypeID = z.ZoneTypeID WHERE ez.EntityID = 12007"))
     End Sub
 
@@ -227,6 +230,7 @@ Public Class SystemSetupJobTests
         Assert.Equal(1, DropDownListService.Insert(120000, "Sunny"))
         DropDownListService.Insert(120000, "Rain")
         Assert.Equal({"Rain", "Sunny"}, DropDownListService.ListByListID(CType(120000, DropDownListService.ListType)).Tables(0).Rows.Cast(Of DataRow)().Select(Function(r) CStr(r("ListItem"))))
+        Assert.Equal({"Rain", "Sunny"}, DropDownListService.LocalisedListByListId(CType(120000, DropDownListService.ListType)).Tables(0).Rows.Cast(Of DataRow)().Select(Function(r) CStr(r("LocalisedListItem"))))
     End Sub
 
     <Fact>
