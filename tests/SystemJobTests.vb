@@ -135,6 +135,17 @@ Public Class SystemJobTests
     Public Sub CurrencyLabelTakesTheSymbolsOfTheEntitysCurrency()
         Sql("REPLACE INTO Currency (CurrencyID, CurrencyCode, Symbol, MinorSymbol) VALUES (1000, 'ISK', 'kr', 'aur'); REPLACE INTO Entity (EntityID, CurrencyID) VALUES (102, 1000)")
         Assert.Equal("kr5 or 50aur", LocalisationService.FormatCurrencyLabel("$5 or 50_", 102L))
+        Sql($"DELETE FROM ConfigurationSetting WHERE ConfigurationEnum = {CInt(ConfigurationEnum.ReversedMonthCultures)}")
+        ConfigurationService.ClearConfigurationCache(ConfigurationEnum.ReversedMonthCultures)
+        Dim before = {Threading.Thread.CurrentThread.CurrentCulture, Threading.Thread.CurrentThread.CurrentUICulture}
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("en-GB")
+        Threading.Thread.CurrentThread.CurrentUICulture = New Globalization.CultureInfo("en-GB")
+        Try
+            Assert.Equal("06-Jan-2031", LocalisationService.GetLocalisedDateText(#1/6/2031#)) ' no reversed-month cultures set
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = before(0)
+            Threading.Thread.CurrentThread.CurrentUICulture = before(1)
+        End Try
     End Sub
 
     <Fact>

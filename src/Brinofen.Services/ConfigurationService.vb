@@ -19,7 +19,7 @@ Public Class ConfigurationService
     End Function
 
     Public Shared Function GetConfigurationString(ByVal configurationEnum As ConfigurationEnum, Optional ByVal entityID As Long = 0) As String
-        Return GetValue(configurationEnum, entityID)
+        Return If(GetValue(configurationEnum, entityID), String.Empty)
     End Function
 
     Public Shared Function GetConfigurationBoolean(ByVal configurationEnum As ConfigurationEnum, Optional ByVal entityID As Long = 0) As Boolean
