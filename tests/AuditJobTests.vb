@@ -41,6 +41,8 @@ Public Class AuditJobTests
             "('2026-03-09 22:10', 11, 121, 'Deposit created', 'Users store 11030', 11030), ('2026-03-12 22:00', 11, 134, 'Banking closed', 'Users store 11030 later', 11030)")
         Dim report = AuditService.GetBankingAuditReportData("11030", #3/9/2026#, #3/10/2026#)
         Assert.Equal({"Users store 11030"}, report.Select(Function(a) a.AuditDetails))
+        AuditService.AuditCashDepositAction(AuditItem.AuditEvent.CashierMgmt_TransactionCashDeposit_Update_CashDetails, "Users store 11030 recount", Nothing, 11030, New AuditItemCashDepositList())
+        Assert.Equal({"Users store 11030 recount"}, AuditService.GetCashierManagementAuditReportData("11030", Date.UtcNow.AddHours(-1), Date.UtcNow.AddHours(1)).Select(Function(a) a.AuditDetails))
     End Sub
 
     <Fact>
@@ -79,10 +81,12 @@ Public Class AuditJobTests
         Sql("DELETE FROM Audit WHERE EventEntityID = 34150; DELETE FROM AttendShift WHERE AttendShiftID IN (340150, 340151);
              INSERT INTO AttendShift (AttendShiftID, EntityID, EmployeeID, StartTime, EndTime) VALUES (340150, 34150, 340152, '2031-03-04 09:00', '2031-03-04 17:00'), (340151, 34150, 340153, '2031-03-04 10:00', '2031-03-04 15:30');
              INSERT INTO Audit (AuditDateTime, AuditCategoryID, AuditEventID, AuditDetails, EventEntityID) VALUES
-               ('2031-03-04 09:01', 3, 1, 'For Ann Smith - PunchIn (Username:ann, EmployeeNumber: E340152). Shift Started 2031-03-04 09:00:00 (AttendShiftID: 340150)', 34150),
-               ('2031-03-04 10:01', 3, 1, 'For Bob Jones - PunchIn (Username:bob, EmployeeNumber: E340153). Shift Started 2031-03-04 10:00:00 (WorkedShiftId: 340151).', 34150)")
+               ('2031-03-04 09:01', 1, 1, 'For Ann Smith - PunchIn (Username:ann, EmployeeNumber: E340152). Shift Started 2031-03-04 09:00:00 (AttendShiftID: 340150)', 34150),
+               ('2031-03-04 10:01', 1, 1, 'For Bob Jones - PunchIn (Username:bob, EmployeeNumber: E340153). Shift Started 2031-03-04 10:00:00 (WorkedShiftId: 340151).', 34150)")
         Dim report = AuditService.GetTimeAttendanceAuditReportData(#3/4/2031#, #3/5/2031#)
         Assert.Equal({"Ann Smith 17:00", "Bob Jones 15:30"}, report.Select(Function(a) $"{a.PartnerFullName} {a.EndTime:HH:mm}"))
+        AuditService.AuditAttendanceAction(AuditItem.AuditEvent.RENVATECAttendanceOps_PunchIN, New AttendShift With {.AttendShiftID = 340150, .EmployeeID = 340152, .StartTime = #3/4/2031 9:00:00 AM#}, New AuditActionOriginator("Users clock"), 34150, Nothing)
+        Assert.Equal({"For  (Username:, EmployeeNumber: ). Shift Started " & #3/4/2031 9:00:00 AM#.ToString() & " (AttendShiftID: 340150)"}, AuditService.GetAuditAttendanceMgmtReportData("34150", Date.UtcNow.AddHours(-1), Date.UtcNow.AddHours(1)).Select(Function(a) a.AuditDetails))
     End Sub
 
     <Fact>

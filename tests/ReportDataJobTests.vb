@@ -133,9 +133,9 @@ Public Class ReportDataJobTests
         Sql("DELETE FROM AuditCashDeposit WHERE AuditID BETWEEN 270200 AND 270299; DELETE FROM Audit WHERE AuditID BETWEEN 270200 AND 270299; DELETE FROM MXDay WHERE EntityID = 27020;
              INSERT INTO MXDay (MXDayID, EntityID, DayOpen, DayClose, CalendarDay) VALUES (270200, 27020, '2026-12-08 06:00', '2026-12-09 05:59', '2026-12-08'), (270201, 27020, '2026-12-09 06:00', '2026-12-10 05:59', '2026-12-09');
              INSERT INTO Audit (AuditID, AuditDateTime, AuditCategoryID, AuditEventID, UserName, FullName, EventEntityID, EventEntityLocalDateTime) VALUES
-               (270200, '2026-12-08 12:00', 12, 122, 'ann', 'Ann Cash', 27020, '2026-12-08 12:00'), (270201, '2026-12-10 02:00', 12, 122, 'ann', 'Ann Cash', 27020, '2026-12-10 02:00'),
-               (270202, '2026-12-09 09:00', 12, 128, 'bob', 'Bob Till', 27020, '2026-12-09 09:00'), (270203, '2026-12-10 07:00', 12, 122, 'ann', 'Ann Cash', 27020, '2026-12-10 07:00'),
-               (270204, '2026-12-09 09:00', 12, 122, 'ann', 'Ann Cash', 27021, '2026-12-09 09:00');
+               (270200, '2026-12-08 12:00', 11, 122, 'ann', 'Ann Cash', 27020, '2026-12-08 12:00'), (270201, '2026-12-10 02:00', 11, 122, 'ann', 'Ann Cash', 27020, '2026-12-10 02:00'),
+               (270202, '2026-12-09 09:00', 11, 128, 'bob', 'Bob Till', 27020, '2026-12-09 09:00'), (270203, '2026-12-10 07:00', 11, 122, 'ann', 'Ann Cash', 27020, '2026-12-10 07:00'),
+               (270204, '2026-12-09 09:00', 11, 122, 'ann', 'Ann Cash', 27021, '2026-12-09 09:00');
              INSERT INTO AuditCashDeposit (AuditID, AuditField, OldValue, NewValue) VALUES (270200, 'CashCounted', '100.00', '95.50'), (270201, 'CashCounted', '40', '42'),
                (270202, 'FloatCount', '150', '150.25'), (270203, 'CashCounted', '10', '99'), (270204, 'CashCounted', '10', '99')")
         Dim report = BaseSystem.AuditLogs.Reporting.ReportingService.GetCashierAdjustmentSummaryData(#12/8/2026#, #12/9/2026#, 27020)

@@ -60,9 +60,9 @@ Namespace Global.Brinofen.BusinessObjects
         End Enum
 
         Public Enum AuditCategory
-            CalendarEvents = 1
+            CalendarEvents = 3
             SystemTask = 2
-            AttendanceMgmt = 3
+            AttendanceMgmt = 1
             Uniforms = 4
             ChangeOps = 5
             Security = 6
@@ -70,8 +70,8 @@ Namespace Global.Brinofen.BusinessObjects
             Costing = 8
             UserMgmt = 9
             SecurityGroup = 10
-            Ordering = 11
-            CashierMgmt = 12
+            Ordering = 12
+            CashierMgmt = 11
             SalesMgmt = 13
             Accounts = 14
             Inventory = 15
