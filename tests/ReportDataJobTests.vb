@@ -126,6 +126,14 @@ Public Class ReportDataJobTests
             Assert.Contains("<Value>7</Value>", text(archive.Entries(1)))
             Assert.Equal("ok27003.txt", text(archive.Entries(2)))
         End Using
+        Dim broken = Manager(270015, "bad<storeNum>.xml", script:="<xsl:value-of select=""(""/>")
+        Dim parts As New List(Of IReportProvider) From {New SimpleXsltReportProvider(27003, "27003", broken, New List(Of KeyValuePair(Of String, Decimal)), #12/14/2026#, Nothing)}
+        Dim acknowledgements = {New AcknowledgementReportProvider("27003", 27003, "ok<storeNum>.txt", #12/14/2026#, parts, AcknowledgementReportProvider.AcknowledgementType.SuccessFile),
+                                New AcknowledgementReportProvider("27003", 27003, "failed<storeNum>.txt", #12/14/2026#, parts, AcknowledgementReportProvider.AcknowledgementType.ErrorFile)}
+        Dim failedZip = CachedReportService.CreateReports(New List(Of IReportProvider) From {New ZipReportCombiner("Stores", "stores.zip", parts.Concat(acknowledgements).ToList(), True, False)}, Ann, True).Single()
+        Using archive As New IO.Compression.ZipArchive(IO.File.OpenRead(failedZip.OutputFile))
+            Assert.Equal({"failed27003.txt"}, archive.Entries.Select(Function(e) e.FullName)) ' the failed part writes the error acknowledgement only
+        End Using
     End Sub
 
     <Fact>

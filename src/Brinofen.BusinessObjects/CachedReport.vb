@@ -17,7 +17,7 @@ Namespace Global.Brinofen.BusinessObjects
             Completed = 5
             NotFound = 6
             [Error] = 7
-            ExceptionCreatingReport = 8
+            ExceptionCreatingReport = [Error]
             Deleted = 9
             Hidden = 256
         End Enum
