@@ -263,6 +263,9 @@ Public Class OrderingJobTests
             "INSERT INTO InventoryTransaction (EntityID, ItemID, TransactionTime, TransactionType, Quantity) VALUES (32020, 320201, '2026-12-01', 'Purchase', 4), (32020, 320202, '2026-12-01', 'Purchase', 15)")
         Dim orderId = TransactionSalesOrderService.CreateSuggestedOrderTemplate(32020, "Dairy", "", 32020, 0, True, "Ann")
         Assert.Equal("320201 4 1 15 15.0000", Sql($"SELECT GROUP_CONCAT(CONCAT_WS(' ', ItemID, OnHandQty, OnOrderQty, SuggestedQty, fOrdered_qty)) FROM TransactionSalesOrderDetail WHERE TransactionSalesOrderID = {orderId}"))
+        Sql("UPDATE ItemQty SET BuildToLevel_qty = 30 WHERE EntityID = 32020 AND ItemID = 320201")
+        Dim buildToId = TransactionSalesOrderService.CreateBuildToLevelTemplate(32020, "Dairy", "", 32020, 0, #12/20/2026#, #12/20/2026#, "Ann")
+        Assert.Equal("26.0000", CStr(Sql($"SELECT fOrdered_qty FROM TransactionSalesOrderDetail WHERE TransactionSalesOrderID = {buildToId} AND ItemID = 320201"))) ' not multi-order: the whole need, 30 less 4 on hand
     End Sub
 
     <Fact>

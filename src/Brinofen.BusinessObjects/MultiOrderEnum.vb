@@ -1,7 +1,7 @@
 Namespace Global.Brinofen.BusinessObjects
 
     Public Enum MultiOrderEnum
-        Enabled = 0
+        Enabled = 1
     End Enum
 
 End Namespace
