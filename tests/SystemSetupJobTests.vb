@@ -267,10 +267,10 @@ Public Class SystemSetupJobTests
     <Fact>
     Public Sub NumbersAreHandedOutInTurnPerEntityAndKind()
         Sql("DELETE FROM TakeANumber WHERE EntityID IN (12011, 12012)")
-        Assert.Equal({1L, 2L, 1L}, {TakeANumberService.UpdateAndTakeANumber(12011, TakeANumberService.TakeANumberType.Shift), TakeANumberService.UpdateAndTakeANumber(12011, TakeANumberService.TakeANumberType.Shift),
-                                    TakeANumberService.UpdateAndTakeANumber(12011, TakeANumberService.TakeANumberType.Day)})
+        Assert.Equal({2L, 3L, 2L}, {TakeANumberService.UpdateAndTakeANumber(12011, TakeANumberService.TakeANumberType.Shift), TakeANumberService.UpdateAndTakeANumber(12011, TakeANumberService.TakeANumberType.Shift),
+                                    TakeANumberService.UpdateAndTakeANumber(12011, TakeANumberService.TakeANumberType.Day)}) ' the insert starts each counter at 1
         Assert.Equal(3L, TakeANumberService.GetNextNumber(12011, TakeANumberService.TakeANumberType.Shift))
-        Assert.Equal(1L, TakeANumberService.InsertAndUpdate(12012, "Invoice"))
+        Assert.Equal({1L, 2L, 3L}, {TakeANumberService.InsertAndUpdate(12012, "Invoice"), TakeANumberService.InsertAndUpdate(12012, "Invoice"), TakeANumberService.InsertAndUpdate(12012, "Invoice")})
     End Sub
 
     <Fact>

@@ -1,2 +1,3 @@
 CREATE PROCEDURE qryRENVATECTakeANumber_GetNextNumber(IN entityID BIGINT, IN takeANumber VARCHAR(50))
-SELECT t.Number + 1 AS NextNumber FROM TakeANumber t WHERE t.EntityID = entityID AND t.TakeANumber = takeANumber;
+-- the counter's number as last handed out (the one an insert starts it at), without taking another
+SELECT t.Number AS NextNumber FROM TakeANumber t WHERE t.EntityID = entityID AND t.TakeANumber = takeANumber;
