@@ -412,6 +412,21 @@ Public Class SystemSetupJobTests
     End Sub
 
     <Fact>
+    Public Sub NumericAndDateReadingsAreLoggedOnlyPastTheStoredOne()
+        Sql("REPLACE INTO Entity (EntityID, Status) VALUES (12040, 2); DELETE FROM tbEntityMonitorRaw WHERE EntityId = 12040")
+        For Each reading In {"40", "30", "45"}
+            MonitorService.LogData(12040, "Polling", "Most zqx", reading, MonitorService.LogMethod.OnlyIfGreaterNumeric)
+            MonitorService.LogData(12040, "Polling", "Least zqx", reading, MonitorService.LogMethod.OnlyIfLesserNumeric)
+        Next
+        For Each reading In {"2026-12-15 10:00:00", "2026-12-14 09:00:00", "2026-12-16 08:30:00"}
+            MonitorService.LogData(12040, "Polling", "Latest zqx", reading, MonitorService.LogMethod.OnlyIfGreaterDateTime)
+            MonitorService.LogData(12040, "Polling", "Earliest zqx", reading, MonitorService.LogMethod.OnlyIfLesserDateTime)
+        Next
+        Assert.Equal("Earliest zqx 14-Dec-2026 09:00:00,Latest zqx 16-Dec-2026 08:30:00,Least zqx 30,Most zqx 45",
+                     Sql("SELECT GROUP_CONCAT(CONCAT_WS(' ', ServiceFunction, RawData) ORDER BY ServiceFunction) FROM tbEntityMonitorRaw WHERE EntityId = 12040"))
+    End Sub
+
+    <Fact>
     Public Sub TextIsTranslatedForTheUsersCultureElseTheDefaultIsKept()
         Sql("DELETE FROM LocalisationData WHERE ResourceType = 'Messages zqx'; INSERT INTO LocalisationData (CultureCode, ResourceType, ResourceKey, ResourceValue, SpecialType) VALUES ('en-GB', 'Messages zqx', 'Hello', 'Hiya', 0)")
         Dim before = Threading.Thread.CurrentThread.CurrentUICulture

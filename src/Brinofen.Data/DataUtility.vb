@@ -90,10 +90,10 @@ Namespace Global.Brinofen.Data
             Return result
         End Function
 
-        ''' <summary>Runs a procedure and returns the rows it changed.</summary>
-        Public Shared Function ExecuteNonQuery(ByVal procedureName As String, ByVal parameters As SqlParameter(), Optional ByVal connection As SqlConnection = Nothing, Optional ByVal transaction As SqlTransaction = Nothing, Optional ByVal timeout As Integer = 0) As Integer
+        ''' <summary>Runs a procedure (or, with CommandType.Text, the text given) and returns the rows it changed.</summary>
+        Public Shared Function ExecuteNonQuery(ByVal procedureName As String, ByVal parameters As SqlParameter(), Optional ByVal connection As SqlConnection = Nothing, Optional ByVal transaction As SqlTransaction = Nothing, Optional ByVal timeout As Integer = 0, Optional ByVal commandType As CommandType = CommandType.StoredProcedure) As Integer
             Dim result As Integer
-            Run(procedureName, parameters, connection, transaction, timeout, Sub(command) result = command.ExecuteNonQuery())
+            Run(procedureName, parameters, connection, transaction, timeout, Sub(command) result = command.ExecuteNonQuery(), commandType)
             Return result
         End Function
 
@@ -103,13 +103,13 @@ Namespace Global.Brinofen.Data
             End Using
         End Sub
 
-        Private Shared Sub Run(ByVal procedureName As String, ByVal parameters As SqlParameter(), ByVal connection As SqlConnection, ByVal transaction As SqlTransaction, ByVal timeout As Integer, ByVal action As Action(Of SqlCommand))
+        Private Shared Sub Run(ByVal procedureName As String, ByVal parameters As SqlParameter(), ByVal connection As SqlConnection, ByVal transaction As SqlTransaction, ByVal timeout As Integer, ByVal action As Action(Of SqlCommand), Optional ByVal commandType As CommandType = CommandType.StoredProcedure)
             Dim ownConnection As Boolean = connection Is Nothing AndAlso transaction Is Nothing
             If transaction IsNot Nothing Then connection = transaction.Connection
             If ownConnection Then connection = CreateSqlConnection()
             Try
                 If connection.State <> ConnectionState.Open Then connection.Open()
-                Using command As SqlCommand = CreateCommand(procedureName, connection, transaction, timeout)
+                Using command As SqlCommand = CreateCommand(procedureName, connection, transaction, timeout, commandType)
                     AddParameters(command, parameters)
                     action(command)
                 End Using

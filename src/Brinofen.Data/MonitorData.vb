@@ -22,12 +22,11 @@ Namespace Global.Brinofen.Data
             ByVal serviceFunction As String,
             ByVal rawData As String,
             Optional ByVal transaction As SqlTransaction = Nothing) As Integer
-            Return DataUtility.ExecuteNonQuery("Log", {
-                New SqlParameter("@updateSQL", updateSQL),
+            Return DataUtility.ExecuteNonQuery(updateSQL, {
                 New SqlParameter("@entityId", entityId),
                 New SqlParameter("@serviceType", serviceType),
                 New SqlParameter("@serviceFunction", serviceFunction),
-                New SqlParameter("@rawData", rawData)}, Nothing, transaction)
+                New SqlParameter("@rawData", rawData)}, Nothing, transaction, 0, CommandType.Text)
         End Function
 
         Public Shared Function qryRENVATECEntityMonitor_CheckAlarmSettingExists_Scalar(

@@ -121,7 +121,7 @@ Friend Class TdsSession
         Dim skip As Integer = BitConverter.ToInt32(payload, 0)
         Dim text As String = Encoding.Unicode.GetString(payload, skip, payload.Length - skip)
         Try
-            Using command As New MySqlCommand(text, db)
+            Using command As New MySqlCommand(TSql.Translate(text), db)
                 Results(command, &HFD)
             End Using
             reply.Done(&HFD, 0, 0)
@@ -130,7 +130,7 @@ Friend Class TdsSession
         End Try
     End Sub
 
-    ''' <summary>RPC: a procedure by name becomes a CALL; sp_executesql (id 10) runs its text with its parameters.</summary>
+    ''' <summary>RPC: a procedure by name becomes a CALL; sp_executesql (id 10) runs its text (T-SQL forms translated, TSql) with its parameters.</summary>
     Private Sub Rpc(ByVal payload As Byte())
         Try
             Dim reader As BinaryReader = AfterHeaders(payload)
@@ -146,7 +146,7 @@ Friend Class TdsSession
             End While
             Dim outputs As New Dictionary(Of Parameter, Object)
             If name = "#10" Then
-                Using command As New MySqlCommand(CStr(parameters(0).Value), db)
+                Using command As New MySqlCommand(TSql.Translate(CStr(parameters(0).Value)), db)
                     For Each parameter As Parameter In parameters.Skip(2)
                         command.Parameters.AddWithValue(parameter.Name, parameter.Value)
                     Next
