@@ -126,6 +126,14 @@ Public Class ReportDataJobTests
             Assert.Contains("<Value>7</Value>", text(archive.Entries(1)))
             Assert.Equal("ok27003.txt", text(archive.Entries(2)))
         End Using
+        Dim broken = Manager(270015, "bad<storeNum>.xml", script:="<xsl:value-of select=""(""/>")
+        Dim parts As New List(Of IReportProvider) From {New SimpleXsltReportProvider(27003, "27003", broken, New List(Of KeyValuePair(Of String, Decimal)), #12/14/2026#, Nothing)}
+        Dim acknowledgements = {New AcknowledgementReportProvider("27003", 27003, "ok<storeNum>.txt", #12/14/2026#, parts, AcknowledgementReportProvider.AcknowledgementType.SuccessFile),
+                                New AcknowledgementReportProvider("27003", 27003, "failed<storeNum>.txt", #12/14/2026#, parts, AcknowledgementReportProvider.AcknowledgementType.ErrorFile)}
+        Dim failedZip = CachedReportService.CreateReports(New List(Of IReportProvider) From {New ZipReportCombiner("Stores", "stores.zip", parts.Concat(acknowledgements).ToList(), True, False)}, Ann, True).Single()
+        Using archive As New IO.Compression.ZipArchive(IO.File.OpenRead(failedZip.OutputFile))
+            Assert.Equal({"failed27003.txt"}, archive.Entries.Select(Function(e) e.FullName)) ' the failed part writes the error acknowledgement only
+        End Using
     End Sub
 
     <Fact>
@@ -133,9 +141,9 @@ Public Class ReportDataJobTests
         Sql("DELETE FROM AuditCashDeposit WHERE AuditID BETWEEN 270200 AND 270299; DELETE FROM Audit WHERE AuditID BETWEEN 270200 AND 270299; DELETE FROM MXDay WHERE EntityID = 27020;
              INSERT INTO MXDay (MXDayID, EntityID, DayOpen, DayClose, CalendarDay) VALUES (270200, 27020, '2026-12-08 06:00', '2026-12-09 05:59', '2026-12-08'), (270201, 27020, '2026-12-09 06:00', '2026-12-10 05:59', '2026-12-09');
              INSERT INTO Audit (AuditID, AuditDateTime, AuditCategoryID, AuditEventID, UserName, FullName, EventEntityID, EventEntityLocalDateTime) VALUES
-               (270200, '2026-12-08 12:00', 12, 122, 'ann', 'Ann Cash', 27020, '2026-12-08 12:00'), (270201, '2026-12-10 02:00', 12, 122, 'ann', 'Ann Cash', 27020, '2026-12-10 02:00'),
-               (270202, '2026-12-09 09:00', 12, 128, 'bob', 'Bob Till', 27020, '2026-12-09 09:00'), (270203, '2026-12-10 07:00', 12, 122, 'ann', 'Ann Cash', 27020, '2026-12-10 07:00'),
-               (270204, '2026-12-09 09:00', 12, 122, 'ann', 'Ann Cash', 27021, '2026-12-09 09:00');
+               (270200, '2026-12-08 12:00', 11, 122, 'ann', 'Ann Cash', 27020, '2026-12-08 12:00'), (270201, '2026-12-10 02:00', 11, 122, 'ann', 'Ann Cash', 27020, '2026-12-10 02:00'),
+               (270202, '2026-12-09 09:00', 11, 128, 'bob', 'Bob Till', 27020, '2026-12-09 09:00'), (270203, '2026-12-10 07:00', 11, 122, 'ann', 'Ann Cash', 27020, '2026-12-10 07:00'),
+               (270204, '2026-12-09 09:00', 11, 122, 'ann', 'Ann Cash', 27021, '2026-12-09 09:00');
              INSERT INTO AuditCashDeposit (AuditID, AuditField, OldValue, NewValue) VALUES (270200, 'CashCounted', '100.00', '95.50'), (270201, 'CashCounted', '40', '42'),
                (270202, 'FloatCount', '150', '150.25'), (270203, 'CashCounted', '10', '99'), (270204, 'CashCounted', '10', '99')")
         Dim report = BaseSystem.AuditLogs.Reporting.ReportingService.GetCashierAdjustmentSummaryData(#12/8/2026#, #12/9/2026#, 27020)

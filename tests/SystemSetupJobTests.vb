@@ -276,10 +276,10 @@ Public Class SystemSetupJobTests
     <Fact>
     Public Sub NumbersAreHandedOutInTurnPerEntityAndKind()
         Sql("DELETE FROM TakeANumber WHERE EntityID IN (12011, 12012)")
-        Assert.Equal({1L, 2L, 1L}, {TakeANumberService.UpdateAndTakeANumber(12011, TakeANumberService.TakeANumberType.Shift), TakeANumberService.UpdateAndTakeANumber(12011, TakeANumberService.TakeANumberType.Shift),
-                                    TakeANumberService.UpdateAndTakeANumber(12011, TakeANumberService.TakeANumberType.Day)})
+        Assert.Equal({2L, 3L, 2L}, {TakeANumberService.UpdateAndTakeANumber(12011, TakeANumberService.TakeANumberType.Shift), TakeANumberService.UpdateAndTakeANumber(12011, TakeANumberService.TakeANumberType.Shift),
+                                    TakeANumberService.UpdateAndTakeANumber(12011, TakeANumberService.TakeANumberType.Day)}) ' the insert starts each counter at 1
         Assert.Equal(3L, TakeANumberService.GetNextNumber(12011, TakeANumberService.TakeANumberType.Shift))
-        Assert.Equal(1L, TakeANumberService.InsertAndUpdate(12012, "Invoice"))
+        Assert.Equal({1L, 2L, 3L}, {TakeANumberService.InsertAndUpdate(12012, "Invoice"), TakeANumberService.InsertAndUpdate(12012, "Invoice"), TakeANumberService.InsertAndUpdate(12012, "Invoice")})
     End Sub
 
     <Fact>
@@ -425,6 +425,21 @@ Public Class SystemSetupJobTests
         Assert.False(MonitorService.LogData("till-zqx", "Polling", "Latest Data", "5"))
         Assert.False(MonitorService.LogData(12021, "Polling", "Latest Data", "many", MonitorService.LogMethod.OnlyIfGreaterNumeric))
         Assert.Equal(0L, Sql("SELECT COUNT(*) FROM tbEntityMonitorRaw WHERE EntityId = 12021"))
+    End Sub
+
+    <Fact>
+    Public Sub NumericAndDateReadingsAreLoggedOnlyPastTheStoredOne()
+        Sql("REPLACE INTO Entity (EntityID, Status) VALUES (12040, 2); DELETE FROM tbEntityMonitorRaw WHERE EntityId = 12040")
+        For Each reading In {"40", "30", "45"}
+            MonitorService.LogData(12040, "Polling", "Most zqx", reading, MonitorService.LogMethod.OnlyIfGreaterNumeric)
+            MonitorService.LogData(12040, "Polling", "Least zqx", reading, MonitorService.LogMethod.OnlyIfLesserNumeric)
+        Next
+        For Each reading In {"2026-12-15 10:00:00", "2026-12-14 09:00:00", "2026-12-16 08:30:00"}
+            MonitorService.LogData(12040, "Polling", "Latest zqx", reading, MonitorService.LogMethod.OnlyIfGreaterDateTime)
+            MonitorService.LogData(12040, "Polling", "Earliest zqx", reading, MonitorService.LogMethod.OnlyIfLesserDateTime)
+        Next
+        Assert.Equal("Earliest zqx 14-Dec-2026 09:00:00,Latest zqx 16-Dec-2026 08:30:00,Least zqx 30,Most zqx 45",
+                     Sql("SELECT GROUP_CONCAT(CONCAT_WS(' ', ServiceFunction, RawData) ORDER BY ServiceFunction) FROM tbEntityMonitorRaw WHERE EntityId = 12040"))
     End Sub
 
     <Fact>
