@@ -214,6 +214,15 @@ Public Class OrderingJobTests
     End Sub
 
     <Fact>
+    Public Sub InvoiceEnteredForAnOrderWithoutReconciliationCreatesOneAndLinksTheOrderToIt()
+        SeedOrders("(6131, 600, '6000', '2026-12-01', NULL, 'Received', 0, NULL)")
+        Sql("DELETE FROM InvoiceReconciliationStatus WHERE iTransaction_num = 6131; DELETE FROM InvoiceReconciliation WHERE OrderNumber = '6131'")
+        TransactionSupplyOrderCreditNoteService.UpdateInvoicesAndCredits(6131, "CONS-6131", "INV-6131", 120D, 20D, 0D, "ok", 0, #12/12/2026#, "Invoice", False, 120D, 20D, False, False)
+        Assert.Equal("INV-6131 100.00 120.00 1", Sql("SELECT CONCAT(r.InvoiceNumber, ' ', ROUND(r.TotalAmountNet, 2), ' ', ROUND(r.TotalAmountGross, 2), ' ', COUNT(s.InvoiceReconciliationStatusID)) FROM InvoiceReconciliation r JOIN InvoiceReconciliationStatus s ON s.InvoiceReconciliationID = r.InvoiceReconciliationID AND s.iTransaction_num = 6131 WHERE r.OrderNumber = '6131' GROUP BY r.InvoiceReconciliationID"))
+        Assert.Equal("Invoiced", TransactionSupplyOrderService.GetSupplyOrder(6131).sStatus)
+    End Sub
+
+    <Fact>
     Public Sub NewRequiredDateOfAFulfilledOrderMovesItsPickPackDispatchAndProductionDates()
         SeedOrders("(6121, 604, '6000', '2026-12-01', NULL, 'Open', 0, NULL)")
         Sql("UPDATE TransactionSupplyOrder SET iRequired_dt = '2026-12-20 08:00' WHERE iTransaction_num = 6121; REPLACE INTO FulfillmentCentre (FulfillmentCentreID, EntityID, VendorID, DefaultPickLeadTime, DefaultPackLeadTime, DefaultDispatchLeadTime) VALUES (6000, 699, 6000, 1800, 1800, 3600); " &

@@ -82,7 +82,7 @@ Namespace Global.Brinofen.BusinessObjects
             Me.VendorName = vendorName
             Me.EntityName = entityName
             Me.PayAmount = payAmount
-            Me.LineItems = lineItems
+            Me.LineItems = If(lineItems, New InvoiceReconciliationDetailList())
             Me.ExpectedAmountGross = expectedAmountGross
             Me.ExpectedAmountTax = expectedAmountTax
             Me.ParentInvoiceReconciliationID = parentInvoiceReconciliationID
