@@ -133,7 +133,7 @@ Public Class PurchasingJobTests
     <Fact>
     Public Sub RejectedFulfillmentOrderRejectsItsLinesAndCancelsItsSupplyOrder()
         Sql("REPLACE INTO Vendor (VendorID, VendorName) VALUES (150000, 'Dairy 150000'); REPLACE INTO Entity (EntityID, Entity) VALUES (15000, 'Store 15000'); " &
-            "DELETE FROM FulfillmentSettings; INSERT INTO FulfillmentSettings (IncludePick, IncludePack) VALUES (1, 1); REPLACE INTO FulfillmentCentre (FulfillmentCentreID, EntityID, VendorID) VALUES (150000, 15999, 150000); DELETE FROM TransactionSupplyOrder WHERE iTransaction_num = 150030; " &
+            "REPLACE INTO FulfillmentCentre (FulfillmentCentreID, EntityID, VendorID) VALUES (150000, 15999, 150000); DELETE FROM TransactionSupplyOrder WHERE iTransaction_num = 150030; " &
             "INSERT INTO TransactionSupplyOrder (iTransaction_num, EntityID, sVendor_cd, iEntry_dt, iRequired_dt, sStatus) VALUES (150030, 15000, '150000', '2026-12-14', '2026-12-16', 'Open'); " &
             "DELETE FROM TransactionFulfillmentOrderDetail WHERE TransactionFulfillmentOrderID = 150010; DELETE FROM TransactionFulfillmentOrder WHERE TransactionFulfillmentOrderID = 150010; " &
             "INSERT INTO TransactionFulfillmentOrder (TransactionFulfillmentOrderID, FulfillmentCentreID, TransactionSupplyOrderID, EntityID, FulfillmentStatus) VALUES (150010, 150000, 150030, 15000, 0); " &

@@ -4,3 +4,4 @@ CREATE TABLE IF NOT EXISTS FulfillmentSettings (
   IncludePack BOOLEAN NOT NULL DEFAULT 0,
   OrderQuickFilterList VARCHAR(500)
 );
+INSERT INTO FulfillmentSettings (FulfillmentSettingsID, IncludePick, IncludePack, OrderQuickFilterList) VALUES (1, 0, 0, '');
