@@ -131,6 +131,21 @@ Public Class PurchasingJobTests
     End Sub
 
     <Fact>
+    Public Sub AllocationCommitsStockToTheLineItNamesAndTakesItOffTheCentresAvailableStock()
+        Sql("REPLACE INTO Entity (EntityID, Entity) VALUES (15000, 'Store 15000'); REPLACE INTO FulfillmentCentre (FulfillmentCentreID, EntityID, VendorID) VALUES (150002, 15998, 150000); REPLACE INTO Item (ItemID, ItemCode, InventoryUnit) VALUES (150051, 'BREAD', 'EA'), (150052, 'BUNS', 'EA'); " &
+            "DELETE FROM InventoryTransaction WHERE EntityID = 15998; DELETE FROM ItemQty WHERE EntityID = 15998; INSERT INTO ItemQty (EntityID, ItemID) VALUES (15998, 150052); " &
+            "INSERT INTO InventoryTransaction (EntityID, ItemID, TransactionTime, TransactionType, Quantity) VALUES (15998, 150052, '2026-12-14 08:00', 'Production', 4); " &
+            "DELETE FROM TransactionFulfillmentOrderDetail WHERE TransactionFulfillmentOrderID = 150012; DELETE FROM TransactionFulfillmentOrder WHERE TransactionFulfillmentOrderID = 150012; " &
+            "INSERT INTO TransactionFulfillmentOrder (TransactionFulfillmentOrderID, FulfillmentCentreID, TransactionSupplyOrderID, EntityID, FulfillmentStatus) VALUES (150012, 150002, 150032, 15000, 1); " &
+            "INSERT INTO TransactionFulfillmentOrderDetail (TransactionFulfillmentOrderDetailID, TransactionFulfillmentOrderID, ItemID, OrderPurchaseUnitCode, FulfillmentDetailStatus, OrderQty, BackorderQty) VALUES (150012, 150012, 150051, 'EA', 5, 2, 2), (150013, 150012, 150052, 'EA', 5, 3, 3)")
+        Assert.Equal(4.0, FulfillmentService.GetAvailableQty(15998, 150052))
+        Dim allocation As New FulfillmentOrderDetailList From {New FulfillmentOrderDetail With {.TransactionFulfillmentOrderID = 150012, .TransactionFulfillmentOrderDetailID = 150013, .AllocateQty = 3}}
+        FulfillmentService.ProcessOrderDetailAllocationConfirm(allocation, New BusinessUser With {.UserID = 150000, .EntityID = 15000, .FullName = "Ann Allocate"}, #12/14/2026 10:00:00 AM#, 150002)
+        Assert.Equal("150051 5 0 2, 150052 4 3 0", Sql("SELECT GROUP_CONCAT(CONCAT_WS(' ', ItemID, FulfillmentDetailStatus, ROUND(CommitedQty), ROUND(BackorderQty)) ORDER BY TransactionFulfillmentOrderDetailID SEPARATOR ', ') FROM TransactionFulfillmentOrderDetail WHERE TransactionFulfillmentOrderID = 150012"))
+        Assert.Equal(1.0, FulfillmentService.GetAvailableQty(15998, 150052))
+    End Sub
+
+    <Fact>
     Public Sub RejectedFulfillmentOrderRejectsItsLinesAndCancelsItsSupplyOrder()
         Sql("REPLACE INTO Vendor (VendorID, VendorName) VALUES (150000, 'Dairy 150000'); REPLACE INTO Entity (EntityID, Entity) VALUES (15000, 'Store 15000'); " &
             "REPLACE INTO FulfillmentCentre (FulfillmentCentreID, EntityID, VendorID) VALUES (150000, 15999, 150000); DELETE FROM TransactionSupplyOrder WHERE iTransaction_num = 150030; " &

@@ -26,7 +26,7 @@ Namespace Global.Brinofen.BusinessObjects
         Public Property RequiredPickDate As DateTime
         Public Property RequiredPackDate As DateTime
         Public Property RequiredDispatchDate As DateTime
-        Public Property CurrentFulfillmentOrderDetailID As Integer
+        Public Property CurrentFulfillmentOrderDetailID As Long
         Public Property FulfillmentOrderDetailCollection As FulfillmentOrderDetailCollection
 
         ''' <summary>The workflow state, kept as FulfillmentStatus so that a state-engine transition is what gets saved.</summary>

@@ -1,7 +1,10 @@
+Imports System.Collections.ObjectModel
+
 Namespace Global.Brinofen.BusinessObjects
 
+    ''' <summary>Fulfilment order lines, found by their TransactionFulfillmentOrderDetailID.</summary>
     Public Class FulfillmentOrderDetailCollection
-        Inherits List(Of FulfillmentOrderDetail)
+        Inherits KeyedCollection(Of Long, FulfillmentOrderDetail)
 
 
         Public Sub New()
@@ -12,6 +15,10 @@ Namespace Global.Brinofen.BusinessObjects
                 Add(New FulfillmentOrderDetail(reader))
             End While
         End Sub
+
+        Protected Overrides Function GetKeyForItem(ByVal item As FulfillmentOrderDetail) As Long
+            Return item.TransactionFulfillmentOrderDetailID
+        End Function
 
     End Class
 
