@@ -104,6 +104,10 @@ Public Class OrderingJobTests
         Dim unknown As New OrderConfirmationImport(New Hashtable From {{"PurchaseOrderNumber", 6999L}})
         Assert.False(New OrderConfirmationImportValidator().Validate(unknown))
         Assert.Single(unknown.ValidationErrors)
+        Dim lineId As Long = Sql("REPLACE INTO Item (ItemID, ItemCode) VALUES (6061, 'T6061'); INSERT INTO TransactionSupplyOrderDetail (iTransaction_num, ItemID, sItem_cd, fOrdered_qty) VALUES (6061, 6061, 'DAIRY-6061', 4); SELECT LAST_INSERT_ID()")
+        Dim confirmed = DirectCast(New OrderConfirmationImportMapProvider().CreateRecord(New Hashtable From {{"PurchaseOrderNumber", 6061L}, {"ItemCode", "T6061"}, {"ConfirmedQuantity", 5.0}}), OrderConfirmationImport)
+        Assert.Equal(lineId, confirmed.TransactionSupplyOrderDetailID)
+        Assert.True(New OrderConfirmationImportValidator().Validate(confirmed))
     End Sub
 
     <Fact>
