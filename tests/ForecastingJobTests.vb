@@ -11,12 +11,15 @@ Public Class ForecastingJobTests
         Sql("DELETE FROM PeriodDetail WHERE sFiscalyear = '2091'; INSERT INTO PeriodDetail (sFiscalyear, PeriodNo, iPeriodBegin_dt, iPeriodEnd_dt) VALUES ('2091', 1, '2091-01-01', '2091-01-28 23:59:59');
              DELETE FROM TransactionBudgetDetail WHERE EntityID IN (20030, 20031); DELETE FROM TransactionBudget WHERE EntityID IN (20030, 20031)")
         For Each budgetDay In {#1/5/2091#, #1/6/2091#}
-            TransactionBudgetDetailService.InsertTransactionDetailBudgetRecord(New TransactionBudgetDetail With {.EntityID = 20030, .BudgetDate = budgetDay, .BudgetType = 1, .Budget = If(budgetDay.Day = 5, 100D, 50D)})
+            TransactionBudgetDetailService.InsertTransactionDetailBudgetRecord(New TransactionBudgetDetail With {.EntityID = 20030, .BudgetDate = budgetDay, .BudgetType = 0, .Budget = If(budgetDay.Day = 5, 100D, 50D)})
         Next
+        TransactionBudgetDetailService.InsertTransactionDetailBudgetRecord(New TransactionBudgetDetail With {.EntityID = 20030, .BudgetDate = #1/6/2091#, .BudgetType = 1, .Budget = 45D})
         Assert.Equal("150.0000 1", Sql("SELECT CONCAT(Budget, ' ', PeriodNo) FROM TransactionBudget WHERE EntityID = 20030 AND FiscalYear = '2091' AND BudgetType = 'Sales'"))
         Dim period As New DateRangeInfo With {.FiscalYear = "2091", .PeriodNumber = 1}
         TransactionBudgetService.TransferBetweenEntitiesByDateRange(20030, 20031, period, period, True)
         Assert.Equal("0.0000 150.0000", Sql("SELECT GROUP_CONCAT(Budget ORDER BY EntityID SEPARATOR ' ') FROM TransactionBudget WHERE EntityID IN (20030, 20031) AND FiscalYear = '2091'"))
+        TransactionBudgetService.UpdateFromBudgetDetail(20031, #1/1/2091#, #1/28/2091#)
+        Assert.Equal("150.0000", Sql("SELECT Budget FROM TransactionBudget WHERE EntityID = 20031 AND FiscalYear = '2091' AND BudgetType = 'Sales'"))
     End Sub
 
     <Fact>
