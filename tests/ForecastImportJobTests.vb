@@ -56,7 +56,7 @@ Public Class ForecastImportJobTests
         Dim id As Long = Sql("SELECT ForecastingIntroduceItemID FROM ForecastingIntroduceItem WHERE Name = 'Promo 9010'")
         Dim message As New ForecastAdjustmentMessage(ForecastMessage.ForecastAction.InsertIntroduceItemsAndImpactsToCacheForEntities, New List(Of Long) From {id}, New List(Of Long) From {910})
         Assert.Equal(ActionResult.Succeeded, message.PerformAction(Nothing, Nothing))
-        Dim hours = ForecastingService.GetSalesSummaryProjectionsPerGivenIntervalForDateRange(910, #12/14/2026#, #12/15/2026#, 60, Nothing, True, -1)
+        Dim hours = ForecastingService.GetProjectionsPerGivenInterval(910, #12/14/2026#, 9100, -1, 60, Nothing, True)
         Assert.Equal({"Promo 9010", "120"}, {introduced.Name, String.Join(",", hours.Select(Function(h) h.AdjustedForecastAmount.ToString("0.##")))})
     End Sub
 

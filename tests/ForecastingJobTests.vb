@@ -96,7 +96,8 @@ Public Class ForecastingJobTests
     <Fact>
     Public Sub StoresProjectionsAreSummedPerDayOfTheRange()
         Sql("DELETE FROM ForecastingCache WHERE EntityID = 20050; INSERT INTO ForecastingCache (EntityID, IntervalStart, ItemID, ForecastAmount, AdjustedForecastAmount) VALUES
-             (20050, '2091-01-05 10:00', 0, 40, 40), (20050, '2091-01-05 10:15', 0, 60, 60), (20050, '2091-01-06 11:00', 0, 25, 25), (20050, '2091-01-08 11:00', 0, 99, 99)")
+             (20050, '2091-01-05 10:00', 0, 40, 40), (20050, '2091-01-05 10:15', 0, 60, 60), (20050, '2091-01-06 11:00', 0, 25, 25), (20050, '2091-01-08 11:00', 0, 99, 99);
+             INSERT INTO ForecastingCache (EntityID, IntervalStart, SalesItemID, ItemID, ForecastAmount, AdjustedForecastAmount) VALUES (20050, '2091-01-05 10:00', 200051, 0, 18, 18), (20050, '2091-01-06 11:00', 200051, 0, 18, 18)")
         Dim days = IoC.Resolve(Of IForecastingService)().GetProjectionsPerDayForDateRange(20050, #1/5/2091#, #1/6/2091#, -1, -1)
         Assert.Equal({100D, 25D}, days.Select(Function(d) d.AdjustedForecastAmount))
     End Sub
