@@ -44,11 +44,12 @@ Public Class FileImportJobTests
 
     <Fact>
     Public Sub StockCountXmlFileIsEnteredAsAnAppliedCountAtTheStoresDefaultLocation()
-        Sql("REPLACE INTO Entity (EntityID, StoreNumber) VALUES (351, 'S351'); REPLACE INTO Item (ItemID, ItemCode, InventoryUnit) VALUES (3050, 'FI3050', 'EA'); DELETE FROM EntityLocation WHERE EntityID = 351; " &
+        Sql("REPLACE INTO Entity (EntityID, StoreNumber) VALUES (351, 'S351'); REPLACE INTO Item (ItemID, ItemCode, InventoryUnit) VALUES (3050, 'FI3050', 'U3050'); DELETE FROM EntityLocation WHERE EntityID = 351; " &
+            "DELETE FROM UnitOfMeasure WHERE UomName = 'U3050'; INSERT INTO UnitOfMeasure (UomName, Description) VALUES ('U3050', 'Each 3050'); " &
             "INSERT INTO EntityLocation (EntityLocationID, EntityID, LocationType) VALUES (3050, 351, 'SystemDefault'); DELETE d FROM TransactionStockCountLocationDetail d JOIN TransactionStockCountLocation l ON l.TransactionStockCountLocationID = d.TransactionStockCountLocationID WHERE l.EntityID = 351; DELETE FROM TransactionStockCountLocation WHERE EntityID = 351")
         RunTask(ImportService.ImportType.StockCount, "<MxDataImport><StockCount StoreNumber=""S351"" StockCountApplyDateTime=""2026-12-14T22:00:00"" StockCountType=""Daily"">" &
             "<StockCountItem><ItemCode>FI3050</ItemCode><InventoryUnitQty>12</InventoryUnitQty></StockCountItem></StockCount></MxDataImport>", "count.xml")
-        Assert.Equal("Applied Daily 3050 3050 EA", Sql("SELECT CONCAT(l.Status, ' ', l.StockCountType, ' ', d.ItemID, ' ', d.LocationID, ' ', d.StockUnit3) FROM TransactionStockCountLocation l JOIN TransactionStockCountLocationDetail d ON d.TransactionStockCountLocationID = l.TransactionStockCountLocationID WHERE l.EntityID = 351"))
+        Assert.Equal("Applied Daily 3050 3050 U3050 12", Sql("SELECT CONCAT(l.Status, ' ', l.StockCountType, ' ', d.ItemID, ' ', d.LocationID, ' ', d.StockUnit3, ' ', ROUND(d.StockOnHand3)) FROM TransactionStockCountLocation l JOIN TransactionStockCountLocationDetail d ON d.TransactionStockCountLocationID = l.TransactionStockCountLocationID WHERE l.EntityID = 351"))
     End Sub
 
     <Fact>

@@ -23,6 +23,7 @@ Namespace Global.Brinofen.BusinessObjects
             InnerQty = Quantity(values, "InnerQty")
             Unit4Qty = Quantity(values, "Unit4Qty")
             InventoryUnitQty = Quantity(values, "InventoryUnitQty")
+            InventoryUnit = Global.Brinofen.Services.ItemService.GetByItemCode_Reader(ItemCode)?.InventoryUnit
         End Sub
 
         Public Sub New(ByVal itemID As Long, ByVal inventoryUnitQty As Double, ByVal inventoryUnit As String)
