@@ -61,7 +61,8 @@ Public Class SalesJobTests
     Public Sub GoldCardImportSavesTheOrdersCardOnTheCustomersSchemeAndRegistersIt()
         Sql("DELETE FROM RewardsCustomerCards WHERE CardNumber = 'SJ8080'; DELETE FROM CustomerInformation WHERE CustomerInformationID = 8080; DELETE FROM LoyaltySchemeCustomer WHERE CustomerInformationID = 8080; DELETE FROM WebOrder WHERE WebOrderID = 'W8080';
              INSERT INTO CustomerInformation (CustomerInformationID, EntityID) VALUES (8080, 802); INSERT INTO LoyaltySchemeCustomer VALUES (8080, 8081, NULL); INSERT INTO WebOrder VALUES ('W8080', 8080, 8082, NULL)")
-        Dim line As New GoldCardOrderLineItem(New Hashtable From {{"CardNumber", "SJ8080"}, {"WebOrderID", "W8080"}}) With {.CustomerInformationID = 8080, .PINCode = "1234", .DateIssued = #12/14/2026#}
+        Dim line = DirectCast(New GoldCardImportMapProvider().CreateRecord(New Hashtable From {{"CustomerInformationID", "8080"}, {"CardNumber", "SJ8080"}, {"PINCode", "1234"}, {"DateIssued", "2026-12-14"}, {"WebOrderID", "W8080"}}), GoldCardOrderLineItem)
+        Assert.True(New GoldCardImportValidator().Validate(line))
         Dim provider As New GoldCardImportProvider(ImportService.ImportLoggingLevel.Silent, Nothing) With {.MasterAudit = New AuditItem}
         provider.Import(line)
         Dim card = RewardsCustomerCardsService.GetRewardsCustomerCardsByCardNumber("SJ8080")

@@ -11,7 +11,10 @@ Namespace Global.Brinofen.BusinessObjects
         Public Sub New(ByVal values As IDictionary)
             MyBase.New(values)
             CardNumber = Field(Of String)("CardNumber")
+            CustomerInformationID = Field(Of Long?)("CustomerInformationID")
+            DateIssued = Field(Of Date)("DateIssued")
             WebOrderID = Field(Of String)("WebOrderID")
+            PINCode = Field(Of String)("PINCode")
         End Sub
 
     End Class
