@@ -104,6 +104,10 @@ Public Class OrderingJobTests
         Dim unknown As New OrderConfirmationImport(New Hashtable From {{"PurchaseOrderNumber", 6999L}})
         Assert.False(New OrderConfirmationImportValidator().Validate(unknown))
         Assert.Single(unknown.ValidationErrors)
+        Dim lineId As Long = Sql("REPLACE INTO Item (ItemID, ItemCode) VALUES (6061, 'T6061'); INSERT INTO TransactionSupplyOrderDetail (iTransaction_num, ItemID, sItem_cd, fOrdered_qty) VALUES (6061, 6061, 'DAIRY-6061', 4); SELECT LAST_INSERT_ID()")
+        Dim confirmed = DirectCast(New OrderConfirmationImportMapProvider().CreateRecord(New Hashtable From {{"PurchaseOrderNumber", 6061L}, {"ItemCode", "T6061"}, {"ConfirmedQuantity", 5.0}}), OrderConfirmationImport)
+        Assert.Equal(lineId, confirmed.TransactionSupplyOrderDetailID)
+        Assert.True(New OrderConfirmationImportValidator().Validate(confirmed))
     End Sub
 
     <Fact>
@@ -211,6 +215,15 @@ Public Class OrderingJobTests
         Assert.Equal(1, TransactionSupplyOrderCreditNoteService.UpdateInvoices(6111, "CONS-9", "INV-1", 110D, 10D, ". matched"))
         Dim order = TransactionSupplyOrderService.GetSupplyOrder(6111)
         Assert.Equal({"Invoiced", "110", "checked. matched"}, {order.sStatus, order.InvoiceAmount.ToString("0"), PurchaseOrderService.SelectByOrderNumber(6111).Comment})
+    End Sub
+
+    <Fact>
+    Public Sub InvoiceEnteredForAnOrderWithoutReconciliationCreatesOneAndLinksTheOrderToIt()
+        SeedOrders("(6131, 600, '6000', '2026-12-01', NULL, 'Received', 0, NULL)")
+        Sql("DELETE FROM InvoiceReconciliationStatus WHERE iTransaction_num = 6131; DELETE FROM InvoiceReconciliation WHERE OrderNumber = '6131'")
+        TransactionSupplyOrderCreditNoteService.UpdateInvoicesAndCredits(6131, "CONS-6131", "INV-6131", 120D, 20D, 0D, "ok", 0, #12/12/2026#, "Invoice", False, 120D, 20D, False, False)
+        Assert.Equal("INV-6131 100.00 120.00 1", Sql("SELECT CONCAT(r.InvoiceNumber, ' ', ROUND(r.TotalAmountNet, 2), ' ', ROUND(r.TotalAmountGross, 2), ' ', COUNT(s.InvoiceReconciliationStatusID)) FROM InvoiceReconciliation r JOIN InvoiceReconciliationStatus s ON s.InvoiceReconciliationID = r.InvoiceReconciliationID AND s.iTransaction_num = 6131 WHERE r.OrderNumber = '6131' GROUP BY r.InvoiceReconciliationID"))
+        Assert.Equal("Invoiced", TransactionSupplyOrderService.GetSupplyOrder(6131).sStatus)
     End Sub
 
     <Fact>
