@@ -27,8 +27,10 @@ Public Class StoreImportJobTests
 
     <Fact>
     Public Sub InventoryAdjustmentFileRecordsTheStoresAdjustment()
-        Sql("REPLACE INTO Entity (EntityID, StoreNumber) VALUES (33061, 'S33061'); REPLACE INTO Item (ItemID, ItemCode, InventoryUnit) VALUES (330610, 'II330610', 'EA'); DELETE FROM TransactionStockAdjust WHERE EntityID = 33061")
-        RunTask(ImportService.ImportType.InventoryAdjustments, "StoreNumber,ItemCode,AdjustmentDate,AdjustmentType,Reason,Quantity,Unit" & vbLf & "S33061,II330610,2026-12-14,Waste,Dropped,2,EA" & vbLf)
+        Sql($"REPLACE INTO Entity (EntityID, StoreNumber) VALUES (33061, 'S33061'); REPLACE INTO Item (ItemID, ItemCode, InventoryUnit) VALUES (330610, 'II330610', 'EA'); DELETE FROM TransactionStockAdjust WHERE EntityID = 33061;" &
+            $"DELETE FROM DropDownList WHERE ListID = {CLng(DropDownListService.ListType.Reason_Waste)}; INSERT INTO DropDownList (ListID, ListItem) VALUES ({CLng(DropDownListService.ListType.Reason_Waste)}, 'Dropped'), ({CLng(DropDownListService.ListType.Reason_Waste)}, 'Burnt')")
+        Dim log = RunTask(ImportService.ImportType.InventoryAdjustments, "StoreNumber,ItemCode,AdjustmentDate,AdjustmentType,Reason,Quantity,Unit" & vbLf & "S33061,II330610,2026-12-14,Waste,Dropped,2,EA" & vbLf & "S33061,II330610,2026-12-14,Waste,Stolen,3,EA" & vbLf)
+        Assert.Contains("'Stolen' is not a valid reason for a(n) 'Waste' adjustment", log)
         Assert.Equal("330610 Waste Dropped 2 EA 2026-12-14", Sql("SELECT GROUP_CONCAT(ItemID, ' ', AdjustType, ' ', Reason, ' ', StockAdjust_qty, ' ', StockUnit1, ' ', DATE_FORMAT(ApplyDate, '%Y-%m-%d')) FROM TransactionStockAdjust WHERE EntityID = 33061"))
     End Sub
 

@@ -56,5 +56,7 @@ Public Class InventoryAdjustmentImportMapProvider
         Dim record As InventoryAdjustmentImport = DirectCast(importRecord, InventoryAdjustmentImport)
         record.EntityID = EntityService.GetEntityIDByStoreNumber(record.StoreNumber)
         record.ItemID = ItemService.GetItemIDByItemCode(record.ItemCode)
+        Dim reasonType As DropDownListService.ListType
+        If [Enum].TryParse("Reason_" & record.AdjustmentType, True, reasonType) Then record.ReasonTypeId = reasonType
     End Sub
 End Class
