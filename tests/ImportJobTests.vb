@@ -59,8 +59,10 @@ Public Class ImportJobTests
 
     <Fact>
     Public Sub StoreCalendarFileAddsTheCalendarAndItsPeriod()
+        Sql("DELETE d FROM CalendarFiscalDay d JOIN Calendar c ON c.CalendarID = d.CalendarID WHERE c.Calendar = 'Cal 240050'; DELETE p FROM CalendarFiscalPeriod p JOIN Calendar c ON c.CalendarID = p.CalendarID WHERE c.Calendar = 'Cal 240050'")
         RunTask(ImportService.ImportType.StoreCalendar, "Calendar,FiscalYear,WeekPeriodNo,WeekStartDate,WeekEndDate,WeekPeriodName,QuarterNo,MonthPeriodName,MonthPeriodNo,Sequence" & vbLf & "Cal 240050,FY2405,1,2026-01-05,2026-01-11,Week 1,1,Jan,1,1" & vbLf)
         Assert.Equal(1L, Sql("SELECT COUNT(*) FROM Calendar WHERE Calendar = 'Cal 240050'"))
+        Assert.Equal("7 2026-01-05 2026-01-11", Sql("SELECT CONCAT(COUNT(*), ' ', DATE_FORMAT(MIN(d.DayDate), '%Y-%m-%d'), ' ', DATE_FORMAT(MAX(d.DayDate), '%Y-%m-%d')) FROM CalendarFiscalDay d JOIN Calendar c ON c.CalendarID = d.CalendarID WHERE c.Calendar = 'Cal 240050' AND d.PeriodNo = 1"))
     End Sub
 
     <Fact>
