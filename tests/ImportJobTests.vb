@@ -235,8 +235,9 @@ Public Class ImportJobTests
     <Fact>
     Public Sub VendorItemFileAddsTheVendorsCodeAndPriceForTheItem()
         SeedVendorAndItem(330220)
-        RunTask3(ImportService.ImportType.VendorItem, "VendorCode,ItemCode,VendorItemCode,VendorDescription,PurchaseUnit,VendorPrice" & vbLf & "V-330220,330220,VI330220,Flour 25kg,EA330,12.50" & vbLf)
+        Dim log = RunTask3(ImportService.ImportType.VendorItem, "VendorCode,ItemCode,VendorItemCode,VendorDescription,PurchaseUnit,VendorPrice" & vbLf & "V-330220,330220,VI330220,Flour 25kg,EA330,12.50" & vbLf)
         Assert.Equal("330220 VI330220 Flour 25kg EA330 12.5000", Sql("SELECT GROUP_CONCAT(v.ItemID, ' ', v.VendorCode, ' ', v.VendorDescription, ' ', u.UomName, ' ', v.VendorPrice) FROM VendorItem v JOIN UnitOfMeasure u ON u.UnitOfMeasureID = v.PurchaseUnitID WHERE v.VendorID = 330220"))
+        Assert.Contains($"Vendor Item Inserted: (VendorItemID:{Sql("SELECT VendorItemID FROM VendorItem WHERE VendorID = 330220")})", log)
     End Sub
 
     <Fact>

@@ -4,15 +4,17 @@ CREATE PROCEDURE qryMMSVendorItem_InsertVendorItemForImport(IN vendorID BIGINT, 
   IN introductionDate DATETIME, IN discontinueDate DATETIME, IN billingVendorID BIGINT, IN purchaseUnitTranslation VARCHAR(50), IN newVendorItemComment VARCHAR(500),
   IN entityDiscontinueDateOverrideEnabled BOOLEAN, IN entityDiscontinueDateOverridden BOOLEAN, IN setCostToLastPurchasePrice BOOLEAN, IN performStockCount BOOLEAN,
   IN insertVendorEntityItem_VendorItemCode BOOLEAN, IN updateEntityItem_PurchaseUnit BOOLEAN, IN updateEntityItem_StockTakeInner BOOLEAN, IN defaultToReportingUnit_PurchaseUnit BOOLEAN,
-  IN vendorItemID BIGINT)
+  INOUT vendorItemID BIGINT)
 BEGIN
   -- An imported vendor item, as qryMMSVendorItem_InsertVendorItem adds it, and its store items at every store where the item is in use and the vendor has none yet:
   -- under the vendor code when insertVendorEntityItem_VendorItemCode, at the vendor price, counted as performStockCount says, with the vendor item's discontinue date
   -- unless the stores' own dates override it. Those stores' items then take the vendor price as cost, the purchase unit (also as reporting unit) and the inner unit as
   -- stocktake unit, each when asked.
   DECLARE unitName VARCHAR(20) DEFAULT (SELECT u.UomName FROM UnitOfMeasure u WHERE u.UnitOfMeasureID = purchaseUnitID);
+  SET vendorItemID = IF(vendorItemID > 0 AND NOT EXISTS (SELECT 1 FROM VendorItem x WHERE x.VendorItemID = vendorItemID), vendorItemID, NULL);
   CALL qryMMSVendorItem_InsertVendorItem(vendorID, itemID, vendorPrice, vendorCode, vendorBin, vendorDescription, purchaseUnitID, innerUnitID, minOrderQty, maxOrderQty, restrictedOrder,
     NULLIF(introductionDate, '0001-01-01'), NULLIF(discontinueDate, '0001-01-01'), billingVendorID, purchaseUnitTranslation, newVendorItemComment, vendorItemID);
+  SET vendorItemID = COALESCE(vendorItemID, LAST_INSERT_ID());
   INSERT INTO VendorEntityItem (VendorID, EntityID, ItemID, VendorCode, VendorDescription, PurchaseUnit, PurchasePrice, MinOrderQty, MaxOrderQty, PerformStockCount, IntroductionDate,
     DiscontinueDate, RestrictedOrder)
   SELECT vendorID, ei.EntityID, itemID, IF(insertVendorEntityItem_VendorItemCode, vendorCode, NULL), vendorDescription, unitName, vendorPrice, minOrderQty, maxOrderQty, performStockCount,

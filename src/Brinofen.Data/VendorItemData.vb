@@ -236,9 +236,10 @@ Namespace Global.Brinofen.Data
             ByVal updateEntityItem_PurchaseUnit As Boolean,
             ByVal updateEntityItem_StockTakeInner As Boolean,
             ByVal defaultToReportingUnit_PurchaseUnit As Boolean,
-            ByVal vendorItemID As Long,
+            ByRef vendorItemID As Long,
             Optional ByVal transaction As SqlTransaction = Nothing) As Integer
-            Return DataUtility.ExecuteNonQuery("qryMMSVendorItem_InsertVendorItemForImport", {
+            Dim vendorItemIDParameter As New SqlParameter("@vendorItemID", vendorItemID) With {.Direction = ParameterDirection.InputOutput}
+            Dim result As Integer = DataUtility.ExecuteNonQuery("qryMMSVendorItem_InsertVendorItemForImport", {
                 New SqlParameter("@vendorID", vendorID),
                 New SqlParameter("@itemID", itemID),
                 New SqlParameter("@vendorPrice", vendorPrice),
@@ -263,7 +264,9 @@ Namespace Global.Brinofen.Data
                 New SqlParameter("@updateEntityItem_PurchaseUnit", updateEntityItem_PurchaseUnit),
                 New SqlParameter("@updateEntityItem_StockTakeInner", updateEntityItem_StockTakeInner),
                 New SqlParameter("@defaultToReportingUnit_PurchaseUnit", defaultToReportingUnit_PurchaseUnit),
-                New SqlParameter("@vendorItemID", vendorItemID)}, Nothing, transaction)
+                vendorItemIDParameter}, Nothing, transaction)
+            vendorItemID = If(IsDBNull(vendorItemIDParameter.Value), 0, CLng(vendorItemIDParameter.Value))
+            Return result
         End Function
 
         Public Shared Function qryMMSVendorItem_ListAllForExport_Reader(Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader
