@@ -322,7 +322,7 @@ Public Class ContactService
         Try
             Using reader As IDataReader = qryMMSZoneContact_ByEntityListContactTypeId_Reader(contactTypeId, _
                     General.SplitIds(entityIDList, ","), Nothing)
-                If reader.Read Then
+                If reader IsNot Nothing Then
                     cl = New ContactList(reader)
                 End If
             End Using

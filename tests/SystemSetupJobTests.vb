@@ -309,6 +309,8 @@ Public Class SystemSetupJobTests
         Assert.Equal(1, ContactService.Update(contact))
         Assert.Equal(1, ContactService.InsertZoneContact(contact))
         Assert.Equal({"Hull"}, ContactService.GetContactListByZoneAndType(120005, 120000).Select(Function(c) c.City))
+        Sql("DELETE FROM EntityZone WHERE EntityID = 12039; INSERT INTO EntityZone (EntityID, ZoneID) VALUES (12039, 120005)")
+        Assert.Equal({"Dana Fox"}, ContactService.ListZoneContactByEntityListContactTypeId(120000, New List(Of Long) From {12039}).Select(Function(c) c.ContactName))
         Assert.True(ContactService.ValidateUser("dana.zqx", "pw1"))
         Assert.True(ContactService.Delete(contact) > 0)
         Assert.Null(ContactService.GetByContactId(120000))
