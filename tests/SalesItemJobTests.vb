@@ -61,6 +61,7 @@ Public Class SalesItemJobTests
         Assert.Equal(0.15, EntitySalesItemTaxCodeService.GetTaxRateFromCache(20000, 200040, 1, Nothing), 4)
         EntitySalesItemTaxCodeService.AlterTaxCode(20000, "200031")
         Assert.Equal(0.05, EntitySalesItemTaxCodeService.GetTaxRateFromCache(20000, 200041, Nothing, Nothing), 4)
+        Assert.Equal(0.05, EntitySalesItemTaxCodeService.GetTaxRateFromCache(20000, 200040, 1, Nothing), 4)
     End Sub
 
     <Fact>
