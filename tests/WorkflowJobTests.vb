@@ -330,14 +330,15 @@ Public Class WorkflowJobTests
 
     <Fact>
     Public Sub BatchOfLoyaltyCardsIsActivatedForTheStoreFromItsQueuedMessage()
-        Sql("REPLACE INTO RewardsCustomerCards (CardNumber) VALUES ('WF29090'), ('WF29091'); DELETE FROM LoyaltyBatchActivationCard WHERE LoyaltyBatchActivationID = 29090")
+        Sql("REPLACE INTO RewardsCustomerCards (CardNumber) VALUES ('WF29090'), ('WF29091'); DELETE FROM RewardsCustomerCards WHERE CardNumber = 'WF29092'; DELETE FROM LoyaltyBatchActivationCard WHERE LoyaltyBatchActivationID = 29090")
         Dim message As New LoyaltyBatchActivationMessage(New LoyaltyBatchActivation With {.BatchID = 29090, .LoyaltyBatchActivationID = 29090, .ActivationDate = #12/14/2026#},
-            New LoyaltyBatchActivationCardsList From {New LoyaltyBatchActivationCards With {.CardNumber = "WF29090"}, New LoyaltyBatchActivationCards With {.CardNumber = "WF29091"}}, 29000, True)
+            New LoyaltyBatchActivationCardsList From {New LoyaltyBatchActivationCards With {.CardNumber = "WF29090"}, New LoyaltyBatchActivationCards With {.CardNumber = "WF29091"}, New LoyaltyBatchActivationCards With {.CardNumber = "WF29092"}}, 29000, True)
         QueueMessageJobTests.Drain(MxQueueType.Data, message.QueueNumber)
         Assert.True(message.Send())
         Assert.Equal(ActionResult.Success, QueueMessageJobTests.Process(MxQueueType.Data, message.QueueNumber))
         Assert.Equal("WF29090 0 29000,WF29091 0 29000", Sql("SELECT GROUP_CONCAT(CONCAT_WS(' ', CardNumber, ActualStatus, EntityID) ORDER BY CardNumber) FROM RewardsCustomerCards WHERE CardNumber IN ('WF29090', 'WF29091')"))
-        Assert.Equal(2L, CLng(Sql("SELECT COUNT(*) FROM LoyaltyBatchActivationCard WHERE LoyaltyBatchActivationID = 29090")))
+        Assert.Equal("WF29090 2026-12-14,WF29091 2026-12-14", Sql("SELECT GROUP_CONCAT(CONCAT_WS(' ', CardNumber, DATE_FORMAT(ActivationDate, '%Y-%m-%d')) ORDER BY CardNumber) FROM RewardsCustomerCards WHERE CardNumber IN ('WF29090', 'WF29091')"))
+        Assert.Equal("WF29090 2026-12-14,WF29091 2026-12-14", Sql("SELECT GROUP_CONCAT(CONCAT_WS(' ', CardNumber, DATE_FORMAT(ActivatedDate, '%Y-%m-%d')) ORDER BY CardNumber) FROM LoyaltyBatchActivationCard WHERE LoyaltyBatchActivationID = 29090"))
     End Sub
 
     <Fact>

@@ -9,12 +9,14 @@ Namespace Global.Brinofen.Data
             ByVal cardNumber As String,
             ByVal entityId As Integer,
             ByVal tenantId As Object,
+            ByVal activationDate As Date,
             Optional ByVal transaction As SqlTransaction = Nothing) As Integer
             Return DataUtility.ExecuteNonQuery("qryRENVATECLoyaltyBatchActivation_ActivateCard", {
                 New SqlParameter("@loyaltyBatchActivationID", loyaltyBatchActivationID),
                 New SqlParameter("@cardNumber", cardNumber),
                 New SqlParameter("@entityId", entityId),
-                New SqlParameter("@tenantId", tenantId)}, Nothing, transaction)
+                New SqlParameter("@tenantId", tenantId),
+                New SqlParameter("@activationDate", activationDate)}, Nothing, transaction)
         End Function
 
         Public Shared Function qryRENVATECLoyaltyBenefitAllocation_Apply(

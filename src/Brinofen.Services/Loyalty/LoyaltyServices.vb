@@ -37,7 +37,7 @@ Namespace Loyalty
         ''' <summary>Activates each card of the batch at the store.</summary>
         Public Sub ProcessBatchActivateCards(ByVal batchActivation As LoyaltyBatchActivation, ByVal batchActivationCards As LoyaltyBatchActivationCardsList, ByVal entityId As Integer) Implements Loyalty.Interfaces.ILoyaltyCardService.ProcessBatchActivateCards
             For Each card In batchActivationCards
-                LoyaltyData.qryRENVATECLoyaltyBatchActivation_ActivateCard(batchActivation.LoyaltyBatchActivationID, card.CardNumber, entityId, TenantId)
+                LoyaltyData.qryRENVATECLoyaltyBatchActivation_ActivateCard(batchActivation.LoyaltyBatchActivationID, card.CardNumber, entityId, TenantId, batchActivation.ActivationDate)
             Next
         End Sub
 
