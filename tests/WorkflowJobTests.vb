@@ -322,8 +322,10 @@ Public Class WorkflowJobTests
             New SafetyStockRuleGroup With {.Name = "SafetyStockRule", .SafetyStockRules = New SafetyStockRuleList From {
                 New SafetyStockRule With {.UPTConditionValue = Conditions.GreaterThan, .UPTQuantity = 10, .SafetyStockNumber = 4},
                 New SafetyStockRule With {.UPTConditionValue = Conditions.GreaterThan, .UPTQuantity = 20, .SafetyStockNumber = 9}}}}})
-        ' every open store is gone over: one without a ruleset of its own takes the global one, which must stand
-        If IoC.Resolve(Of IRuleService)().LoadByEntityId(RuleModule.ItemSafetyStock, 0) Is Nothing Then IoC.Resolve(Of IRuleService)().Save(New LabourRulesetBase With {.RuleModule = RuleModule.ItemSafetyStock, .RuleGroups = New RuleGroupCollection})
+        ' every open store is gone over: store 29081 has no ruleset of its own and there is no global one
+        Sql("REPLACE INTO Entity (EntityID, Entity, StoreNumber) VALUES (29081, 'Safety Store 2', 'WF29081'); DELETE FROM EntityItem WHERE EntityID = 29081; INSERT INTO EntityItem (EntityID, ItemID, DisplayUnit, SafetyStockAutoCalc, UPTQty) VALUES (29081, 29080, 'Each', 1, 12);" &
+            $"DELETE g FROM RuleGroup g JOIN Ruleset r ON r.RulesetID = g.RulesetID WHERE r.RuleModule = {CInt(RuleModule.ItemSafetyStock)} AND r.EntityID IN (0, 29081); DELETE FROM Ruleset WHERE RuleModule = {CInt(RuleModule.ItemSafetyStock)} AND EntityID IN (0, 29081)")
+        Global.Brinofen.Services.BaseSystem.Rules.RuleService.InvalidateCache()
         SafetyStockService.UpdateSafetyStockFromUPTForAllEntities()
         Assert.Equal(4.0, CDbl(Sql("SELECT SafetyStockNumber FROM EntityItem WHERE EntityID = 29080 AND ItemID = 29080")))
     End Sub

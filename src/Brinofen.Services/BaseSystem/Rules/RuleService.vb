@@ -56,10 +56,11 @@ Namespace BaseSystem.Rules
             Return LoadByEntityId(ruleModule, 0, cacheResult, useNewArchitectureOverride)
         End Function
 
-        ''' <summary>The entity's ruleset for the module, else the global one.</summary>
+        ''' <summary>The entity's ruleset for the module, else the global one, else an empty global one (its callers read its RuleGroups).</summary>
         Public Shared Function LoadByEntityId(ByVal ruleModule As RuleModule, ByVal entityId As Long, ByVal cacheResult As Boolean, ByVal useNewArchitectureOverride As Boolean?) As LabourRulesetBase
             Dim ruleset = Load(String.Format("M{0}E{1}", CInt(ruleModule), entityId), cacheResult, Function() Read(RuleData.qryMMSRuleset_GetByModuleEntityID_Reader(CInt(ruleModule), entityId)))
             If ruleset Is Nothing AndAlso entityId <> 0 Then ruleset = LoadByEntityId(ruleModule, 0, cacheResult, useNewArchitectureOverride)
+            If ruleset Is Nothing AndAlso entityId = 0 Then ruleset = New LabourRulesetBase With {.RuleModule = ruleModule, .RuleGroups = New RuleGroupCollection}
             Return ruleset
         End Function
 
