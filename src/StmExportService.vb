@@ -90,7 +90,7 @@ Public Class StmExportService
         ' Example: entity 42, root C:\stm, Products and MSPROD give
         ' C:\stm\42\Products\MSPROD.dat. The separators in the format string are literal
         ' backslashes.
-        Return Path.Combine(rootPath, String.Format("{0}\{1}\{2}.dat", entityId, fileType, fileName))
+        Return Path.Combine(rootPath, String.Format("{0}\{1}\{2}.dat", entityId, fileType, fileName).Replace("\"c, Path.DirectorySeparatorChar))
 
     End Function
 

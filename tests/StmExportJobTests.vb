@@ -26,7 +26,7 @@ Public Class StmExportJobTests
     End Sub
 
     Private Shared Function ReadStmFile(ByVal folder As String, ByVal type As String, ByVal name As String) As String
-        Return IO.File.ReadAllText(IO.Path.Combine(folder, $"30030\{type}\{name}.dat"))
+        Return IO.File.ReadAllText(IO.Path.Combine(folder, "30030", type, name & ".dat"))
     End Function
 
     <Fact>
@@ -48,6 +48,9 @@ Public Class StmExportJobTests
         StmExportService.ExportProducts(30030)
 
         Assert.Equal("P30|Burger|5.5000|101" & vbLf & "P31|Fries|2.2500|000" & vbLf, ReadStmFile(DataFolder, "Products", "MSPROD"))
+        ' a real file of a real folder, whether or not MONO_IOMAP maps backslashes (.ci/test sets it, a host need not)
+        Assert.Equal({IO.Path.Combine(DataFolder, "30030", "Products", "MSPROD.dat")}, IO.Directory.GetFiles(IO.Path.Combine(DataFolder, "30030", "Products")))
+        Assert.Empty(IO.Directory.GetFiles(DataFolder))
     End Sub
 
     <Fact>
