@@ -120,6 +120,15 @@ Public Class BusinessDayJobTests
     End Sub
 
     <Fact>
+    Public Sub MissingMarkersAreAddedForEveryMissingDayBeforeTheBusinessDay()
+        Sql("DELETE FROM MXDayRules WHERE EntityID = 11012; DELETE FROM MXDayShiftMarker WHERE EntityID = 11012; DELETE s FROM MXDayShift s JOIN MXDay d ON d.MXDayID = s.MXDayID WHERE d.EntityID = 11012; DELETE FROM MXDay WHERE EntityID = 11012;" &
+            "INSERT INTO MXDayRules (EntityID, Type, ShiftNames, PopulateMissingMarkers, PriorDaysToFix, MarkerType, MarkerOffset) VALUES (11012, 1, 'Day', 1, 3, 0, 6);" &
+            "INSERT INTO MXDay (EntityID, DayOpen, DayClose, CalendarDay, DayType) VALUES (11012, '2026-03-07 06:00', '2026-03-08 05:59:59', '2026-03-07', 0), (11012, '2026-03-08 06:00', '2026-03-09 05:59:59', '2026-03-08', 0), (11012, '2026-03-12 06:00', '2026-03-13 05:59:59', '2026-03-12', 0)")
+        DayShiftMarkerService.PopulateMissingMarkers(11012, #3/12/2026#, #3/12/2026 6:00:00 AM#, MxDayRule.DayType.BusinessDay)
+        Assert.Equal("2026-03-09,2026-03-10,2026-03-11", Sql("SELECT GROUP_CONCAT(DATE_FORMAT(PosCalendarDay, '%Y-%m-%d') ORDER BY PosCalendarDay) FROM MXDayShiftMarker WHERE EntityID = 11012 AND Description = 'AutoMarker'"))
+    End Sub
+
+    <Fact>
     Public Sub WorkflowDayCloseAddsANextBusinessDayMarker()
         Sql("DELETE FROM MXDayRules WHERE EntityID = 11008; DELETE FROM MXDayShiftMarker WHERE EntityID = 11008; DELETE FROM MXDay WHERE EntityID = 11008;" &
             "INSERT INTO MXDay (EntityID, DayOpen, DayClose, CalendarDay, Title, DayType) VALUES (11008, '2026-03-09 06:00', '2026-03-10 05:59:59', '2026-03-09', 'Mon', 0)")
