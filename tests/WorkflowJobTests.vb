@@ -322,22 +322,25 @@ Public Class WorkflowJobTests
             New SafetyStockRuleGroup With {.Name = "SafetyStockRule", .SafetyStockRules = New SafetyStockRuleList From {
                 New SafetyStockRule With {.UPTConditionValue = Conditions.GreaterThan, .UPTQuantity = 10, .SafetyStockNumber = 4},
                 New SafetyStockRule With {.UPTConditionValue = Conditions.GreaterThan, .UPTQuantity = 20, .SafetyStockNumber = 9}}}}})
-        ' every open store is gone over: one without a ruleset of its own takes the global one, which must stand
-        If IoC.Resolve(Of IRuleService)().LoadByEntityId(RuleModule.ItemSafetyStock, 0) Is Nothing Then IoC.Resolve(Of IRuleService)().Save(New LabourRulesetBase With {.RuleModule = RuleModule.ItemSafetyStock, .RuleGroups = New RuleGroupCollection})
+        ' every open store is gone over: store 29081 has no ruleset of its own and there is no global one
+        Sql("REPLACE INTO Entity (EntityID, Entity, StoreNumber) VALUES (29081, 'Safety Store 2', 'WF29081'); DELETE FROM EntityItem WHERE EntityID = 29081; INSERT INTO EntityItem (EntityID, ItemID, DisplayUnit, SafetyStockAutoCalc, UPTQty) VALUES (29081, 29080, 'Each', 1, 12);" &
+            $"DELETE g FROM RuleGroup g JOIN Ruleset r ON r.RulesetID = g.RulesetID WHERE r.RuleModule = {CInt(RuleModule.ItemSafetyStock)} AND r.EntityID IN (0, 29081); DELETE FROM Ruleset WHERE RuleModule = {CInt(RuleModule.ItemSafetyStock)} AND EntityID IN (0, 29081)")
+        Global.Brinofen.Services.BaseSystem.Rules.RuleService.InvalidateCache()
         SafetyStockService.UpdateSafetyStockFromUPTForAllEntities()
         Assert.Equal(4.0, CDbl(Sql("SELECT SafetyStockNumber FROM EntityItem WHERE EntityID = 29080 AND ItemID = 29080")))
     End Sub
 
     <Fact>
     Public Sub BatchOfLoyaltyCardsIsActivatedForTheStoreFromItsQueuedMessage()
-        Sql("REPLACE INTO RewardsCustomerCards (CardNumber) VALUES ('WF29090'), ('WF29091'); DELETE FROM LoyaltyBatchActivationCard WHERE LoyaltyBatchActivationID = 29090")
+        Sql("REPLACE INTO RewardsCustomerCards (CardNumber) VALUES ('WF29090'), ('WF29091'); DELETE FROM RewardsCustomerCards WHERE CardNumber = 'WF29092'; DELETE FROM LoyaltyBatchActivationCard WHERE LoyaltyBatchActivationID = 29090")
         Dim message As New LoyaltyBatchActivationMessage(New LoyaltyBatchActivation With {.BatchID = 29090, .LoyaltyBatchActivationID = 29090, .ActivationDate = #12/14/2026#},
-            New LoyaltyBatchActivationCardsList From {New LoyaltyBatchActivationCards With {.CardNumber = "WF29090"}, New LoyaltyBatchActivationCards With {.CardNumber = "WF29091"}}, 29000, True)
+            New LoyaltyBatchActivationCardsList From {New LoyaltyBatchActivationCards With {.CardNumber = "WF29090"}, New LoyaltyBatchActivationCards With {.CardNumber = "WF29091"}, New LoyaltyBatchActivationCards With {.CardNumber = "WF29092"}}, 29000, True)
         QueueMessageJobTests.Drain(MxQueueType.Data, message.QueueNumber)
         Assert.True(message.Send())
         Assert.Equal(ActionResult.Success, QueueMessageJobTests.Process(MxQueueType.Data, message.QueueNumber))
         Assert.Equal("WF29090 0 29000,WF29091 0 29000", Sql("SELECT GROUP_CONCAT(CONCAT_WS(' ', CardNumber, ActualStatus, EntityID) ORDER BY CardNumber) FROM RewardsCustomerCards WHERE CardNumber IN ('WF29090', 'WF29091')"))
-        Assert.Equal(2L, CLng(Sql("SELECT COUNT(*) FROM LoyaltyBatchActivationCard WHERE LoyaltyBatchActivationID = 29090")))
+        Assert.Equal("WF29090 2026-12-14,WF29091 2026-12-14", Sql("SELECT GROUP_CONCAT(CONCAT_WS(' ', CardNumber, DATE_FORMAT(ActivationDate, '%Y-%m-%d')) ORDER BY CardNumber) FROM RewardsCustomerCards WHERE CardNumber IN ('WF29090', 'WF29091')"))
+        Assert.Equal("WF29090 2026-12-14,WF29091 2026-12-14", Sql("SELECT GROUP_CONCAT(CONCAT_WS(' ', CardNumber, DATE_FORMAT(ActivatedDate, '%Y-%m-%d')) ORDER BY CardNumber) FROM LoyaltyBatchActivationCard WHERE LoyaltyBatchActivationID = 29090"))
     End Sub
 
     <Fact>
