@@ -1,24 +1,14 @@
 Namespace Global.Brinofen.BusinessObjects
 
+    ''' <summary>A store's week on the district manager's dashboard: the same row as a head office sales report line.</summary>
     Public Class WeeklyDashboardDMReportData
-
-        Public Property EntityID As Long
-        Public Property Entity As String
-        Public Property NetSales As Decimal
-        Public Property GrossSales As Decimal
-        Public Property Customers As Integer
-        Public Property LastYearNetSales As Decimal
+        Inherits Sales.SalesReportLine
 
         Public Sub New()
         End Sub
 
         Public Sub New(ByVal row As DataRow, Optional ByVal includeLinkedObjectData As Boolean = False)
-            EntityID = ReadField(row, "EntityID")
-            Entity = ReadField(row, "Entity")
-            NetSales = ReadField(row, "NetSales")
-            GrossSales = ReadField(row, "GrossSales")
-            Customers = ReadField(row, "Customers")
-            LastYearNetSales = ReadField(row, "LastYearNetSales")
+            MyBase.New(row)
         End Sub
 
     End Class

@@ -1,26 +1,14 @@
 Namespace Global.Brinofen.BusinessObjects
 
+    ''' <summary>A sales item's week on the dashboard: the same row as the product mix.</summary>
     Public Class WeeklyDashboardProductPerformance
-
-        Public Property SalesItemID As Long
-        Public Property ItemCode As String
-        Public Property Description As String
-        Public Property Quantity As Double
-        Public Property NetSales As Decimal
-        Public Property GrossSales As Decimal
-        Public Property MixPercent As Double
+        Inherits ProductMixByEntityByDate
 
         Public Sub New()
         End Sub
 
         Public Sub New(ByVal row As DataRow, Optional ByVal includeLinkedObjectData As Boolean = False)
-            SalesItemID = ReadField(row, "SalesItemID")
-            ItemCode = ReadField(row, "ItemCode")
-            Description = ReadField(row, "Description")
-            Quantity = ReadField(row, "Quantity")
-            NetSales = ReadField(row, "NetSales")
-            GrossSales = ReadField(row, "GrossSales")
-            MixPercent = ReadField(row, "MixPercent")
+            MyBase.New(row)
         End Sub
 
     End Class
