@@ -498,6 +498,7 @@ Public Class CashBankingJobTests
             "INSERT INTO MXDay (EntityID, DayOpen, DayClose, CalendarDay) VALUES (37004, '2026-12-14 06:00', '2026-12-14 23:00', '2026-12-14'); REPLACE INTO AdjustmentReason (AdjustmentReasonID, AdjustmentReason) VALUES (37005, 'Adjustment'); " &
             "INSERT INTO PeriodDetail (sFiscalyear, PeriodNo, PeriodName, iPeriodBegin_dt, iPeriodEnd_dt) VALUES ('2026', 50, 'W37004', '2026-12-08', '2026-12-14')")
         ReferenceDataService.ClearCache(ReferenceDataService.ReferenceCacheKey.AdjustmentReason) ' the reasons that an earlier test cached lack this one
+        ServiceCache.RemovePeriodsByDate() ' an earlier test may have cached the day as in no period
         Dim file = "StoreNumber,BusinessDay,GrossSales,Tax,Discounts,TransactionCount" & vbLf & "S37004,2026-12-14,110,10,5,3" & vbLf
         RunImportTask(37006, "Import 37006", ImportService.ImportType.SalesAdjustment, file)
         RunImportTask(37006, "Import 37006", ImportService.ImportType.SalesAdjustment, file)
