@@ -88,8 +88,8 @@ Public Class StmExportService
     Private Shared Function MakeExportFileName(ByVal entityId As Long, ByVal rootPath As String, ByVal fileType As StmFileType, ByVal fileName As StmFileName) As String
 
         ' Example: entity 42, root C:\stm, Products and MSPROD give
-        ' C:\stm\42\Products\MSPROD.dat. The separators in the format string are literal
-        ' backslashes.
+        ' C:\stm\42\Products\MSPROD.dat. The format's backslashes become the platform's
+        ' separator.
         Return Path.Combine(rootPath, String.Format("{0}\{1}\{2}.dat", entityId, fileType, fileName).Replace("\"c, Path.DirectorySeparatorChar))
 
     End Function
