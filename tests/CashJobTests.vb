@@ -82,6 +82,14 @@ Public Class CashJobTests
     End Sub
 
     <Fact>
+    Public Sub CashCountKeepsTheSafesAndPettyCashOfTheFloatCountItUpdates()
+        Sql("DELETE FROM TransactionCashCount WHERE EntityID = 720; DELETE FROM BankingFloatCount WHERE EntityID = 720; " &
+            "INSERT INTO BankingFloatCount (FloatCountID, EntityID, FloatDate, TopSafe, BottomSafe, TopSafeCountRefID, BottomSafeCountRefID, PettyCash) VALUES (7200, 720, '2026-12-14', 500, 120, 7201, 7202, 30)")
+        Dim id = TransactionCashCountService.SaveCountAndFloat(New CashCount With {.EntityID = 720, .Total = 180, .ClerkName = "Ann", .TimeStamp = #12/14/2026 6:00:00 AM#, .BusinessDay = #12/14/2026#}, 7200)
+        Assert.Equal($"{id} 180 500 120 7201 7202 30", Sql("SELECT CONCAT_WS(' ', FloatCountRefID, ROUND(Total), ROUND(TopSafe), ROUND(BottomSafe), TopSafeCountRefID, BottomSafeCountRefID, ROUND(PettyCash)) FROM BankingFloatCount WHERE FloatCountID = 7200"))
+    End Sub
+
+    <Fact>
     Public Sub ClerksDepositsOfTheDayAreListed()
         Sql("DELETE FROM TransactionCashDeposit WHERE EntityID = 709; INSERT INTO TransactionCashDeposit (EntityID, `Type`, BusinessDay, StartDate, EndDate, ClerkName, ClerkID) VALUES " &
             "(709, 1, '2026-12-14', '2026-12-14 06:00', '2026-12-14 14:00', 'Ann', 7011), (709, 1, '2026-12-14', '2026-12-14 14:00', '2026-12-14 22:00', 'Bob', 7012), (709, 1, '2026-12-15', '2026-12-15 06:00', '2026-12-15 14:00', 'Ann', 7011)")

@@ -138,6 +138,19 @@ Public Class ItemJobTests
     End Sub
 
     <Fact>
+    Public Sub ItemsActivityCostsItsOnHandWithOutgoingMovementsTakenOff()
+        Sql("DELETE FROM InventoryTransaction WHERE EntityID = 14561")
+        Dim purchase = Sub(time As Date, quantity As Double) InventoryService.AddPurchase(14561, 145610, time, time.Date, time.Date, quantity, 3D * quantity, "Ann", 0, 3D, 3D, "")
+        purchase(#3/5/2034 9:00:00 AM#, 8)
+        purchase(#3/7/2034 9:00:00 AM#, 5)
+        InventoryService.DeductWaste(14561, 145610, #3/8/2034 1:00:00 PM#, #3/8/2034#, #3/8/2034#, 1.5, 4.5D)
+        purchase(#3/9/2034 9:00:00 AM#, 7)
+        InventoryService.DeductWaste(14561, 145610, #3/10/2034 1:00:00 PM#, #3/10/2034#, #3/10/2034#, 2, 6D)
+        Dim activity = ItemService.GetActivityByItemId(14561, 145610, #3/6/2034#, #3/12/2034#)
+        Assert.Equal({"Beginning 8 24", "Ending 16.5 49.5"}, activity.Where(Function(a) a.ActivityType.EndsWith("ing")).Select(Function(a) $"{a.ActivityType} {a.Quantity} {a.Cost:0.##}"))
+    End Sub
+
+    <Fact>
     Public Sub ItemsAreSetUpAtSeveralStoresKeepingWhatIsNotGivenAndTheStoresBomCostFollows()
         Sql("REPLACE INTO Entity (EntityID, EntityTypeID) VALUES (14570, 0), (14571, 0); DELETE FROM EntityItem WHERE EntityID IN (14570, 14571); DELETE FROM ItemQty WHERE EntityID IN (14570, 14571); " &
             "DELETE FROM ItemBOM WHERE BOMID = 145702; REPLACE INTO Item (ItemID, ItemType, BOMQty) VALUES (145700, 'Regular', NULL), (145701, 'Regular', NULL), (145702, 'BOM', 2); " &
