@@ -43,13 +43,16 @@ Public Class FileImportJobTests
     End Sub
 
     <Fact>
-    Public Sub StockCountXmlFileIsEnteredAsAnAppliedCountAtTheStoresDefaultLocation()
-        Sql("REPLACE INTO Entity (EntityID, StoreNumber) VALUES (351, 'S351'); REPLACE INTO Item (ItemID, ItemCode, InventoryUnit) VALUES (3050, 'FI3050', 'U3050'); DELETE FROM EntityLocation WHERE EntityID = 351; " &
-            "DELETE FROM UnitOfMeasure WHERE UomName = 'U3050'; INSERT INTO UnitOfMeasure (UomName, Description) VALUES ('U3050', 'Each 3050'); " &
+    Public Sub StockCountXmlFileIsEnteredAsAnAppliedCountAtTheStoresDefaultLocationAndPosted()
+        Sql("REPLACE INTO Entity (EntityID, StoreNumber) VALUES (351, 'S351'); REPLACE INTO Item (ItemID, ItemCode, InventoryUnit) VALUES (3050, 'FI3050', 'U3050'), (3051, 'FI3051', 'U3050'); DELETE FROM EntityLocation WHERE EntityID = 351; " &
+            "DELETE FROM UnitOfMeasure WHERE UomName = 'U3050'; INSERT INTO UnitOfMeasure (UomName, Description) VALUES ('U3050', 'Each 3050'); DELETE FROM InventoryTransaction WHERE EntityID = 351; " &
             "INSERT INTO EntityLocation (EntityLocationID, EntityID, LocationType) VALUES (3050, 351, 'SystemDefault'); DELETE d FROM TransactionStockCountLocationDetail d JOIN TransactionStockCountLocation l ON l.TransactionStockCountLocationID = d.TransactionStockCountLocationID WHERE l.EntityID = 351; DELETE FROM TransactionStockCountLocation WHERE EntityID = 351")
-        RunTask(ImportService.ImportType.StockCount, "<MxDataImport><StockCount StoreNumber=""S351"" StockCountApplyDateTime=""2026-12-14T22:00:00"" StockCountType=""Daily"">" &
-            "<StockCountItem><ItemCode>FI3050</ItemCode><InventoryUnitQty>12</InventoryUnitQty></StockCountItem></StockCount></MxDataImport>", "count.xml")
-        Assert.Equal("Applied Daily 3050 3050 U3050 12", Sql("SELECT CONCAT(l.Status, ' ', l.StockCountType, ' ', d.ItemID, ' ', d.LocationID, ' ', d.StockUnit3, ' ', ROUND(d.StockOnHand3)) FROM TransactionStockCountLocation l JOIN TransactionStockCountLocationDetail d ON d.TransactionStockCountLocationID = l.TransactionStockCountLocationID WHERE l.EntityID = 351"))
+        Dim log = RunImportTask(3000, "File import 3000", ImportService.ImportType.StockCount, "<MxDataImport><StockCount StoreNumber=""S351"" StockCountApplyDateTime=""2026-12-14T22:00:00"" StockCountType=""Daily"">" &
+            "<StockCountItem><ItemCode>FI3050</ItemCode><InventoryUnitQty>8</InventoryUnitQty></StockCountItem><StockCountItem><ItemCode>FI3051</ItemCode><InventoryUnitQty>3.5</InventoryUnitQty></StockCountItem></StockCount></MxDataImport>",
+            "count.xml", Sub(t) t.AuditLogLevel = ImportService.ImportLoggingLevel.Detailed)
+        Assert.Equal("Applied Daily 3050 3050 U3050 8", Sql("SELECT CONCAT(l.Status, ' ', l.StockCountType, ' ', d.ItemID, ' ', d.LocationID, ' ', d.StockUnit3, ' ', ROUND(d.StockOnHand3)) FROM TransactionStockCountLocation l JOIN TransactionStockCountLocationDetail d ON d.TransactionStockCountLocationID = l.TransactionStockCountLocationID WHERE l.EntityID = 351 AND d.ItemID = 3050"))
+        Assert.Equal("3050:8,3051:3.5", Sql("SELECT GROUP_CONCAT(ItemID, ':', OnHand ORDER BY ItemID) FROM (SELECT ItemID, SUM(Quantity) AS OnHand FROM InventoryTransaction WHERE EntityID = 351 GROUP BY ItemID) o"))
+        Assert.Contains("2 items counted, 0 items skipped", log)
     End Sub
 
     <Fact>

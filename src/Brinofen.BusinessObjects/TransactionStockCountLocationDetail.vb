@@ -39,7 +39,7 @@ Namespace Global.Brinofen.BusinessObjects
         Public Sub New()
         End Sub
 
-        ''' <summary>The count's own fields, then its other fields; of those only the count time (the second) is kept.</summary>
+        ''' <summary>The count's own fields, then its other fields; of those only the count time (the second) is kept. The line holds its counted quantities, so it is to be applied and ready to apply.</summary>
         Public Sub New(ByVal itemID As Long, ByVal stockCount As Decimal, ByVal stockOnHand1 As Decimal, ByVal stockOnHand2 As Decimal,
                        ByVal stockOnHand3 As Decimal, ByVal stockOnHand4 As Decimal, ByVal stockUnit1 As String, ByVal stockUnit2 As String,
                        ByVal stockUnit3 As String, ByVal stockUnit4 As String, ByVal entityID As Long, ByVal applyDate As DateTime?,
@@ -62,6 +62,8 @@ Namespace Global.Brinofen.BusinessObjects
             Me.LocationID = locationID
             Me.Outcome = outcome
             Me.Complete = complete
+            Apply = True
+            ReadyToApply = True
             If otherFields.Length > 1 AndAlso otherFields(1) IsNot Nothing Then CountTime = CDate(otherFields(1))
             CreateDate = Date.Now
         End Sub
