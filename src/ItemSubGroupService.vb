@@ -106,7 +106,7 @@ Public Class ItemSubGroupService
                    ' Update passes the ID first, but Insert passes it last. Each call must keep
                    ' the argument order of its own procedure.
                    returnValue = ItemSubGroupData.qryRENVATECItemSubGroup_Update( _
-                       .ItemSubGroupID, .ItemSubGroup, .Description)
+                       .ItemSubGroupID, .ItemSubGroup, .Description, .GroupID)
                End With
 
            Catch ex As Exception
@@ -126,7 +126,7 @@ Public Class ItemSubGroupService
 
                With subGroup
                    returnValue = ItemSubGroupData.qryRENVATECItemSubGroup_Insert( _
-                       .ItemSubGroup, .Description, .ItemSubGroupID)
+                       .ItemSubGroup, .Description, .ItemSubGroupID, .GroupID)
                End With
 
            Catch ex As Exception

@@ -50,14 +50,14 @@ Public Class ForecastImportJobTests
         SeedForecast(910, "(910, '2026-12-07 10:00', 0, 100, 100), (910, '2026-12-08 10:00', 0, 70, 70)")
         Sql("UPDATE ForecastingCache SET SalesItemID = 9101 WHERE EntityID = 910")
         Dim promotion As New ForecastAdjustmentImport(New Hashtable From {{"AdjustmentName", "Promo 9010"}, {"AdjustmentType", "1"}, {"BaseEntityID", 910L}, {"PromotionSalesItemID", 9100L}, {"PromotionMirrorItemID", 9101L},
-            {"ActualAdjustmentPercentage", 0.2D}, {"ActualAdjustmentStartDate", #12/14/2026#}, {"ActualAdjustmentEndDate", #12/14/2026#}, {"ActualMirrorStartDate", #12/7/2026#}, {"ActualMirrorEndDate", #12/8/2026#}}) With {.ZoneID = 9010}
+            {"ActualAdjustmentPercentage", 0.2D}, {"ActualAdjustmentStartDate", #12/14/2026#}, {"ActualAdjustmentEndDate", #12/14/2026#}, {"ActualMirrorStartDate", #12/7/2026#}, {"ActualMirrorEndDate", #12/8/2026#}, {"ReverseOut", "Y"}, {"LimitedTimeOffer", "Y"}, {"AboveStore", "N"}}) With {.ZoneID = 9010}
         Assert.True(ImportRecord(Audited(New ForecastAdjustmentImportProvider(ImportService.ImportLoggingLevel.Basic, Nothing)), promotion, New ForecastAdjustmentImportValidator))
         Dim introduced = IoC.Resolve(Of Interfaces.IForecastingAdjustmentService)().GetIntroduceItemsByEntityIDDate(910, #12/14/2026#).Single()
         Dim id As Long = Sql("SELECT ForecastingIntroduceItemID FROM ForecastingIntroduceItem WHERE Name = 'Promo 9010'")
         Dim message As New ForecastAdjustmentMessage(ForecastMessage.ForecastAction.InsertIntroduceItemsAndImpactsToCacheForEntities, New List(Of Long) From {id}, New List(Of Long) From {910})
         Assert.Equal(ActionResult.Succeeded, message.PerformAction(Nothing, Nothing))
         Dim hours = ForecastingService.GetProjectionsPerGivenInterval(910, #12/14/2026#, 9100, -1, 60, Nothing, True)
-        Assert.Equal({"Promo 9010", "120"}, {introduced.Name, String.Join(",", hours.Select(Function(h) h.AdjustedForecastAmount.ToString("0.##")))})
+        Assert.Equal({"Promo 9010", "120", "Y Y N"}, {introduced.Name, String.Join(",", hours.Select(Function(h) h.AdjustedForecastAmount.ToString("0.##"))), $"{introduced.ReverseOut} {introduced.LimitedTimeOffer} {introduced.AboveStore}"})
     End Sub
 
     <Fact>

@@ -23,10 +23,13 @@ Public Class ImportJobTests
     End Sub
 
     <Fact>
-    Public Sub InventoryItemSubGroupFileAddsTheSubGroupUnderItsGroup()
-        Sql("DELETE FROM ItemSubGroup WHERE ItemSubGroup = 'SG240010'; DELETE FROM ItemGroup WHERE ItemGroupID = 240010; INSERT INTO ItemGroup (ItemGroupID, ItemGroup, Description) VALUES (240010, 'IG240010', 'Frozen')")
+    Public Sub InventoryItemSubGroupFileAddsTheSubGroupUnderItsGroupAndMovesIt()
+        Sql("DELETE FROM ItemSubGroup WHERE ItemSubGroup = 'SG240010'; DELETE FROM ItemGroup WHERE ItemGroupID IN (240010, 240011); INSERT INTO ItemGroup (ItemGroupID, ItemGroup, Description) VALUES (240010, 'IG240010', 'Frozen'), (240011, 'IG240011', 'Chilled')")
         RunTask(ImportService.ImportType.InventoryItemSubGroup, "ItemSubGroupCode,Description,ItemGroupCode" & vbLf & "SG240010,Ice cream,IG240010" & vbLf)
-        Assert.Equal("Ice cream", Sql("SELECT GROUP_CONCAT(Description) FROM ItemSubGroup WHERE ItemSubGroup = 'SG240010'"))
+        Assert.Equal("Ice cream 240010", Sql("SELECT GROUP_CONCAT(Description, ' ', GroupID) FROM ItemSubGroup WHERE ItemSubGroup = 'SG240010'"))
+        RunTask(ImportService.ImportType.InventoryItemSubGroup, "ItemSubGroupCode,Description,ItemGroupCode" & vbLf & "SG240010,Gelato,IG240011" & vbLf)
+        Assert.Equal("Gelato 240011", Sql("SELECT GROUP_CONCAT(Description, ' ', GroupID) FROM ItemSubGroup WHERE ItemSubGroup = 'SG240010'"))
+        Assert.Equal("Gelato", ItemSubGroupService.GetByItemSubGroupGroupID("SG240010", 240011)("Description"))
     End Sub
 
     <Fact>

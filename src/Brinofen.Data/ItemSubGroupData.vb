@@ -53,11 +53,13 @@ Namespace Global.Brinofen.Data
             ByVal itemSubGroup As Object,
             ByVal description As Object,
             ByVal itemSubGroupID As Object,
+            ByVal groupID As Object,
             Optional ByVal transaction As SqlTransaction = Nothing) As Integer
             Return DataUtility.ExecuteNonQuery("qryRENVATECItemSubGroup_Insert", {
                 New SqlParameter("@itemSubGroup", itemSubGroup),
                 New SqlParameter("@description", description),
-                New SqlParameter("@itemSubGroupID", itemSubGroupID)}, Nothing, transaction)
+                New SqlParameter("@itemSubGroupID", itemSubGroupID),
+                New SqlParameter("@groupID", groupID)}, Nothing, transaction)
         End Function
 
         Public Shared Function qryRENVATECItemSubGroup_ListAll_Reader(Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader
@@ -68,11 +70,13 @@ Namespace Global.Brinofen.Data
             ByVal itemSubGroupID As Object,
             ByVal itemSubGroup As Object,
             ByVal description As Object,
+            ByVal groupID As Object,
             Optional ByVal transaction As SqlTransaction = Nothing) As Integer
             Return DataUtility.ExecuteNonQuery("qryRENVATECItemSubGroup_Update", {
                 New SqlParameter("@itemSubGroupID", itemSubGroupID),
                 New SqlParameter("@itemSubGroup", itemSubGroup),
-                New SqlParameter("@description", description)}, Nothing, transaction)
+                New SqlParameter("@description", description),
+                New SqlParameter("@groupID", groupID)}, Nothing, transaction)
         End Function
     End Class
 
