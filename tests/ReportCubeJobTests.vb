@@ -44,10 +44,12 @@ Public Class ReportCubeJobTests
     Public Sub HeadOfficeReportsAcrossStoresGiveALinePerStoreOrDiscountType()
         SeedPeriodSales()
         Sql("DELETE FROM TransactionSalesItemCost WHERE TransactionSalesItemID IN (280001, 280002); DELETE FROM TransactionSalesItem WHERE EntityID IN (28001, 28002);
-             DELETE FROM TransactionDiscount WHERE TransactionDiscountID IN (280001, 280002, 280003);
-             INSERT INTO TransactionSalesItem (TransactionSalesItemID, EntityID, FiscalYear, PeriodNo, Quantity, Sales_Excl_GST) VALUES (280001, 28001, '2081', 3, 2, 100), (280002, 28002, '2081', 3, 1, 40);
-             INSERT INTO TransactionSalesItemCost (TransactionSalesItemID, SalesCost) VALUES (280001, 30), (280002, 10);
-             INSERT INTO TransactionDiscount (TransactionDiscountID, TransactionSummaryID, DiscountTypeID, Amount, Quantity) VALUES (280001, 280001, 1, 5, 1), (280002, 280002, 2, 3, 1), (280003, 280005, 1, 4, 1)")
+             DELETE FROM TransactionDiscount WHERE TransactionDiscountID IN (280001, 280002, 280003); DELETE FROM TransactionWaste WHERE EntityID IN (28001, 28002); DELETE FROM TransactionServiceTime WHERE EntityID IN (28001, 28002);
+             INSERT INTO TransactionSalesItem (TransactionSalesItemID, EntityID, SalesItemID, FiscalYear, PeriodNo, Quantity, Sales_Excl_GST) VALUES (280001, 28001, 280001, '2081', 3, 2, 120), (280002, 28002, 280001, '2081', 3, 1, 40);
+             INSERT INTO TransactionSalesItemCost (TransactionSalesItemID, SalesCost) VALUES (280001, 20), (280002, 10); INSERT INTO TransactionWaste (EntityID, FiscalYear, PeriodNo, WasteCost) VALUES (28001, '2081', 3, 4);
+             INSERT INTO TransactionDiscount (TransactionDiscountID, TransactionSummaryID, DiscountTypeID, Amount, Quantity) VALUES (280001, 280001, 1, 7, 1), (280002, 280002, 2, 2.5, 1), (280003, 280005, 1, 3, 1);
+             INSERT INTO TransactionServiceTime (TransactionSummaryID, EntityID, ServiceTime, ServiceEvent, Value) VALUES
+               (280001, 28001, '2081-03-05 12:00', 'Order', 30), (280001, 28001, '2081-03-05 12:30', 'Order', 50), (280002, 28001, '2081-03-06 12:00', 'Pay', 20), (280005, 28002, '2081-03-05 12:00', 'Order', 60)")
         Assert.Equal({"28001 Store 28001 150 120", "28002 Store 28002 80 0"}, Brinofen.Services.Sales.GarleViaReportService2.GetSales("2081", "3", "28001,28002").Select(Function(l) $"{l.EntityID} {l.Entity} {l.NetSales:0} {l.LastYearNetSales:0}"))
         Assert.Equal({"28001 2 150", "28002 1 80"}, CashManagement.GarleViaReportService.GetStatistics("2081", "3", "28001,28002").Select(Function(l) $"{l.EntityID} {l.Transactions} {l.NetSales:0}"))
         Sql($"INSERT INTO Customisation (CustomisationFunction, EntityID, CustomisationValue) VALUES ({LikeStores}, 0, 1)")
@@ -56,21 +58,6 @@ Public Class ReportCubeJobTests
         Finally
             Sql($"DELETE FROM Customisation WHERE CustomisationFunction = {LikeStores}")
         End Try
-        Assert.Equal(2, Brinofen.Services.Sales.GarleViaReportService2.GetAchievedMargin("2081", "3", "28001,28002").Count)
-        Assert.Equal(3, Brinofen.Services.Sales.GarleViaReportService2.GetDiscounts("2081", "3", "28001,28002").Count)
-        Assert.Equal(2, Brinofen.Services.Sales.GarleViaReportService2.GetDiscounts("2081", "3", "28001").Count)
-    End Sub
-
-    <Fact>
-    Public Sub HeadOfficeReportLinesAcrossStoresCarryTheirFigures()
-        SeedPeriodSales()
-        Sql("DELETE FROM TransactionSalesItemCost WHERE TransactionSalesItemID IN (280001, 280002); DELETE FROM TransactionSalesItem WHERE EntityID IN (28001, 28002);
-             DELETE FROM TransactionDiscount WHERE TransactionDiscountID IN (280001, 280002, 280003); DELETE FROM TransactionWaste WHERE EntityID IN (28001, 28002); DELETE FROM TransactionServiceTime WHERE EntityID IN (28001, 28002);
-             INSERT INTO TransactionSalesItem (TransactionSalesItemID, EntityID, SalesItemID, FiscalYear, PeriodNo, Quantity, Sales_Excl_GST) VALUES (280001, 28001, 280001, '2081', 3, 2, 120), (280002, 28002, 280001, '2081', 3, 1, 40);
-             INSERT INTO TransactionSalesItemCost (TransactionSalesItemID, SalesCost) VALUES (280001, 20), (280002, 10); INSERT INTO TransactionWaste (EntityID, FiscalYear, PeriodNo, WasteCost) VALUES (28001, '2081', 3, 4);
-             INSERT INTO TransactionDiscount (TransactionDiscountID, TransactionSummaryID, DiscountTypeID, Amount, Quantity) VALUES (280001, 280001, 1, 7, 1), (280002, 280002, 2, 2.5, 1), (280003, 280005, 1, 3, 1);
-             INSERT INTO TransactionServiceTime (TransactionSummaryID, EntityID, ServiceTime, ServiceEvent, Value) VALUES
-               (280001, 28001, '2081-03-05 12:00', 'Order', 30), (280001, 28001, '2081-03-05 12:30', 'Order', 50), (280002, 28001, '2081-03-06 12:00', 'Pay', 20), (280005, 28002, '2081-03-05 12:00', 'Order', 60)")
         Dim stores = "28001,28002"
         Assert.Equal({"28001 Store 28001 96", "28002 Store 28002 30"}, Brinofen.Services.Sales.GarleViaReportService2.GetAchievedMargin("2081", "3", stores).Select(Function(l) $"{l.EntityID} {l.Entity} {l.AchievedMargin:0}"))
         Assert.Equal({"28001 1 7.00", "28001 2 2.50", "28002 1 3.00"}, Brinofen.Services.Sales.GarleViaReportService2.GetDiscounts("2081", "3", stores).Select(Function(l) $"{l.EntityID} {l.DiscountTypeID} {l.Amount:0.00}"))
@@ -80,6 +67,7 @@ Public Class ReportCubeJobTests
         Assert.Equal(10D, Brinofen.Services.Sales.GarleViaReportService2.GetSellingSkills("2081", "3", stores).Last().SalesPerCustomer)
         Assert.Equal("28001 Order 2 40", Brinofen.Services.Sales.GarleViaReportService2.GetSpeedOfService("2081", "3", stores).Select(Function(l) $"{l.EntityID} {l.ServiceEvent} {l.Services} {l.AverageTime:0}").First())
         Assert.Equal(80D, Brinofen.Services.Sales.GarleViaReportService2.GetSpeedOfServicePerc("2081", "3", stores).First().PercentOfTime)
+        Assert.Equal(2, Brinofen.Services.Sales.GarleViaReportService2.GetDiscounts("2081", "3", "28001").Count)
     End Sub
 
     <Fact>
