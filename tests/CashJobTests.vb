@@ -75,18 +75,11 @@ Public Class CashJobTests
     End Sub
 
     <Fact>
-    Public Sub CashCountIsSavedWithTheFloatCountItUpdates()
-        Sql("DELETE FROM TransactionCashCount WHERE EntityID = 719; DELETE FROM BankingFloatCount WHERE EntityID = 719; INSERT INTO BankingFloatCount (FloatCountID, EntityID, FloatDate) VALUES (7190, 719, '2026-12-14')")
+    Public Sub CashCountIsSavedWithTheFloatCountItUpdatesKeepingItsSafesAndPettyCash()
+        Sql("DELETE FROM TransactionCashCount WHERE EntityID = 719; DELETE FROM BankingFloatCount WHERE EntityID = 719; " &
+            "INSERT INTO BankingFloatCount (FloatCountID, EntityID, FloatDate, TopSafe, BottomSafe, TopSafeCountRefID, BottomSafeCountRefID, PettyCash) VALUES (7190, 719, '2026-12-14', 500, 120, 7191, 7192, 30)")
         Dim id = TransactionCashCountService.SaveCountAndFloat(New CashCount With {.EntityID = 719, .Total = 180, .ClerkName = "Ann", .TimeStamp = #12/14/2026 6:00:00 AM#, .BusinessDay = #12/14/2026#}, 7190)
-        Assert.Equal($"{id} 180", Sql("SELECT CONCAT(FloatCountRefID, ' ', ROUND(Total)) FROM BankingFloatCount WHERE FloatCountID = 7190"))
-    End Sub
-
-    <Fact>
-    Public Sub CashCountKeepsTheSafesAndPettyCashOfTheFloatCountItUpdates()
-        Sql("DELETE FROM TransactionCashCount WHERE EntityID = 720; DELETE FROM BankingFloatCount WHERE EntityID = 720; " &
-            "INSERT INTO BankingFloatCount (FloatCountID, EntityID, FloatDate, TopSafe, BottomSafe, TopSafeCountRefID, BottomSafeCountRefID, PettyCash) VALUES (7200, 720, '2026-12-14', 500, 120, 7201, 7202, 30)")
-        Dim id = TransactionCashCountService.SaveCountAndFloat(New CashCount With {.EntityID = 720, .Total = 180, .ClerkName = "Ann", .TimeStamp = #12/14/2026 6:00:00 AM#, .BusinessDay = #12/14/2026#}, 7200)
-        Assert.Equal($"{id} 180 500 120 7201 7202 30", Sql("SELECT CONCAT_WS(' ', FloatCountRefID, ROUND(Total), ROUND(TopSafe), ROUND(BottomSafe), TopSafeCountRefID, BottomSafeCountRefID, ROUND(PettyCash)) FROM BankingFloatCount WHERE FloatCountID = 7200"))
+        Assert.Equal($"{id} 180 500 120 7191 7192 30", Sql("SELECT CONCAT_WS(' ', FloatCountRefID, ROUND(Total), ROUND(TopSafe), ROUND(BottomSafe), TopSafeCountRefID, BottomSafeCountRefID, ROUND(PettyCash)) FROM BankingFloatCount WHERE FloatCountID = 7190"))
     End Sub
 
     <Fact>

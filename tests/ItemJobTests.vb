@@ -130,24 +130,11 @@ Public Class ItemJobTests
         InventoryService.DeductSale(14560, 145600, #3/13/2034 12:00:00 PM#, #3/13/2034#, #3/13/2034#, 2.5, 10D, 5D)
         Dim counts As Long = Sql("INSERT INTO TransactionStockCountLocation (EntityID, ApplyDate) VALUES (14560, '2034-03-06 06:00'), (14560, '2034-03-09 06:00'); SELECT LAST_INSERT_ID()")
         Dim activity = ItemService.GetActivityByItemId(14560, 145600, #3/6/2034#, #3/12/2034#)
-        Assert.Equal({"Beginning 10", "Purchase 6", "Waste -2", "Purchase 4", "Ending 18"}, activity.Select(Function(a) $"{a.ActivityType} {a.Quantity}"))
+        Assert.Equal({"Beginning 10 20", "Purchase 6 12", "Waste -2 4", "Purchase 4 8", "Ending 18 36"}, activity.Select(Function(a) $"{a.ActivityType} {a.Quantity} {a.Cost:0.##}"))
         Assert.Equal("CASE", activity.First().StockTakeUnit1)
         Assert.Equal({6.0, 4.0}, ItemService.GetDeliveriesByItemIdAndFiscalPeriod(14560, 145600, "2034", 3).Select(Function(d) d.Quantity))
         Assert.Equal(2.0, ItemService.GetWasteByItemIdStockCountId(14560, 145600, counts, counts + 1).Single().Quantity)
         Assert.Equal({3.0, 1.5, 2.5}, {ItemService.GetTransferInByItemId(14560, 145600, #3/13/2034#, #3/13/2034#).Single().Quantity, ItemService.GetTransferOutByItemId(14560, 145600, #3/13/2034#, #3/13/2034#).Single().Quantity, ItemService.GetRecipeUsageByItemId(14560, 145600, #3/13/2034#, #3/13/2034#).Single().Quantity})
-    End Sub
-
-    <Fact>
-    Public Sub ItemsActivityCostsItsOnHandWithOutgoingMovementsTakenOff()
-        Sql("DELETE FROM InventoryTransaction WHERE EntityID = 14561")
-        Dim purchase = Sub(time As Date, quantity As Double) InventoryService.AddPurchase(14561, 145610, time, time.Date, time.Date, quantity, 3D * quantity, "Ann", 0, 3D, 3D, "")
-        purchase(#3/5/2034 9:00:00 AM#, 8)
-        purchase(#3/7/2034 9:00:00 AM#, 5)
-        InventoryService.DeductWaste(14561, 145610, #3/8/2034 1:00:00 PM#, #3/8/2034#, #3/8/2034#, 1.5, 4.5D)
-        purchase(#3/9/2034 9:00:00 AM#, 7)
-        InventoryService.DeductWaste(14561, 145610, #3/10/2034 1:00:00 PM#, #3/10/2034#, #3/10/2034#, 2, 6D)
-        Dim activity = ItemService.GetActivityByItemId(14561, 145610, #3/6/2034#, #3/12/2034#)
-        Assert.Equal({"Beginning 8 24", "Ending 16.5 49.5"}, activity.Where(Function(a) a.ActivityType.EndsWith("ing")).Select(Function(a) $"{a.ActivityType} {a.Quantity} {a.Cost:0.##}"))
     End Sub
 
     <Fact>
