@@ -146,6 +146,11 @@ Partial Public Class AccountingExportService
     Private Shared Function AddToErrorStocktake(ByVal ds As DataSet, ByRef entityName As String) As String
         Dim sb As New System.Text.StringBuilder
 
+        If ds Is Nothing Then
+            entityName = String.Empty
+            Return sb.ToString
+        End If
+
         For Each row As DataRow In ds.Tables(0).Rows
 
             sb.AppendFormat("{0}, {1}, {2}, {3}", row.Item("Entity"), row.Item("ItemID"), row.Item("ItemCode"), row.Item("Description"))
