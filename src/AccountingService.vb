@@ -503,7 +503,8 @@ Public Class AccountingService
 			If Not String.IsNullOrEmpty(accSystemName) Then
 				' When several exports use the same account system name, the first one listed
 				' wins.
-				Dim export = ListAllExportEntityAccSystems(userid).Where(Function(n) n.AccSystem = accSystemName).FirstOrDefault()
+				Dim exports = ListAllExportEntityAccSystems(userid)
+				Dim export = If(exports Is Nothing, Nothing, exports.Where(Function(n) n.AccSystem = accSystemName).FirstOrDefault())
 				If export IsNot Nothing Then
 					Dim vendorMap = GetVendorMapping(export.ExportEntityID, export.AccSystemID, vendorId)
 					If vendorMap IsNot Nothing Then
