@@ -90,7 +90,7 @@ Public Class AcknowledgementReportProvider
 		sb.Append("<Parameters>")
 		sb.AppendFormat("<Parameter name=""Title"" value=""{0}""/>", XMLEncode(Me.Title))
 		sb.AppendFormat("<Parameter name=""AcknowledgementType"" value=""{0}""/>", _type)
-		sb.AppendFormat("<Parameter name=""DownloadFile"" value=""{0}""/>", DownloadFileName)
+		sb.AppendFormat("<Parameter name=""DownloadFile"" value=""{0}""/>", XMLEncode(DownloadFileName))
 		sb.AppendFormat("<Parameter name=""TimeStamp"" value=""{0}""/>", Date.UtcNow)
 		sb.Append("</Parameters>")
 		Return sb.ToString
