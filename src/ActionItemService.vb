@@ -320,7 +320,13 @@ Public Class ActionItemService
         End With
 
         generatedInstances = GetAllInstances(filterArguments, False)
-        BuildDerivedInstances(generatedInstances, filterArguments.StartDate, filterArguments.EndDate)
+        Dim derivedItems As Dictionary(Of Date, ActionItemInstanceList) =
+            BuildDerivedInstances(generatedInstances, filterArguments.StartDate, filterArguments.EndDate)
+        For Each derivedList As ActionItemInstanceList In derivedItems.Values
+            For Each derivedInstance As ActionItemInstance In derivedList
+                generatedInstances(derivedInstance.ActionItemDate.Date).Add(derivedInstance)
+            Next
+        Next
 
         ' With a lookahead of zero or less, only dateToGet's own instances are returned.
         If lookaheadDays > 0 Then
@@ -1153,7 +1159,7 @@ Public Class ActionItemService
         orderInstance.Status = ActionItemInstance.StatusType.Ordered
         orderInstance.TransactionSalesOrderID = transactionSalesOrderID
 
-        SaveInstance(orderInstance)
+        SaveInstance(orderInstance, orderInstance.ActionItemDate)
 
     End Sub
 
