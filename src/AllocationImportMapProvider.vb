@@ -85,7 +85,7 @@ Public Class AllocationImportMapProvider
         With xmlString
             .Append("   <Allocation MapsTo=""Allocation"" NodeType=""Element"" ElementType=""Complex"" DataType=""AllocationImport"">")
             .Append("   <StoreNumber MapsTo=""StoreNumber"" NodeType=""Element"" ElementType=""Simple"" DataType=""String"" />")
-            .Append("   <VendorItemCode MapsTo=""VendorItemCode"" NodeType=""Element"" ElementType=""Simple"" DataType=""DateTime"" />")
+            .Append("   <VendorItemCode MapsTo=""VendorItemCode"" NodeType=""Element"" ElementType=""Simple"" DataType=""String"" />")
             .Append("   <AllocationQuantity MapsTo=""AllocationQuantity"" NodeType=""Element"" ElementType=""Simple"" DataType=""String"" />")
             .Append("   <AllocationFrequency MapsTo=""AllocationFrequency"" NodeType=""Element"" ElementType=""Simple"" DataType=""Decimal"" />")
             .Append("   <AllocationStart MapsTo=""AllocationStart"" NodeType=""Element"" ElementType=""Simple"" DataType=""DateTime"" />")
