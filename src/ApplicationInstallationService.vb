@@ -21,12 +21,13 @@ Public Class ApplicationInstallationService
             Dim returnValue As ApplicationInstallationList = Nothing
 
             Try
-                Dim rdr As IDataReader = ApplicationInstallationData.qryRENVATECApplicationInstallations_ListUnsynced_Reader()
-                ' The list constructor does all the reading. A null reader is skipped rather than
-                ' passed on.
-                If Not rdr Is Nothing Then
-                    returnValue = New ApplicationInstallationList(rdr)
-                End If
+                Using rdr As IDataReader = ApplicationInstallationData.qryRENVATECApplicationInstallations_ListUnsynced_Reader()
+                    ' The list constructor does all the reading. A null reader is skipped rather than
+                    ' passed on.
+                    If Not rdr Is Nothing Then
+                        returnValue = New ApplicationInstallationList(rdr)
+                    End If
+                End Using
 
             Catch ex As Exception
                 If ExceptionPolicy.HandleException(ex, "Service Policy") Then
@@ -47,10 +48,11 @@ Public Class ApplicationInstallationService
             Dim returnValue As ApplicationInstallationList = Nothing
 
             Try
-                Dim rdr As IDataReader = ApplicationInstallationData.qryRENVATECApplicationInstallations_ListAll_Reader()
-                If Not rdr Is Nothing Then
-                    returnValue = New ApplicationInstallationList(rdr)
-                End If
+                Using rdr As IDataReader = ApplicationInstallationData.qryRENVATECApplicationInstallations_ListAll_Reader()
+                    If Not rdr Is Nothing Then
+                        returnValue = New ApplicationInstallationList(rdr)
+                    End If
+                End Using
 
             Catch ex As Exception
                 If ExceptionPolicy.HandleException(ex, "Service Policy") Then
@@ -71,10 +73,11 @@ Public Class ApplicationInstallationService
             Dim returnValue As ApplicationInstallationList = Nothing
 
             Try
-                Dim rdr As IDataReader = ApplicationInstallationData.qryRENVATECApplicationInstallations_ListByApplicationId_Reader(applicationId)
-                If Not rdr Is Nothing Then
-                    returnValue = New ApplicationInstallationList(rdr)
-                End If
+                Using rdr As IDataReader = ApplicationInstallationData.qryRENVATECApplicationInstallations_ListByApplicationId_Reader(applicationId)
+                    If Not rdr Is Nothing Then
+                        returnValue = New ApplicationInstallationList(rdr)
+                    End If
+                End Using
 
             Catch ex As Exception
                 If ExceptionPolicy.HandleException(ex, "Service Policy") Then
@@ -95,10 +98,11 @@ Public Class ApplicationInstallationService
             Dim returnValue As ApplicationInstallationList = Nothing
 
             Try
-                Dim rdr As IDataReader = ApplicationInstallationData.qryRENVATECApplicationInstallations_ListByEntityId_Reader(entityId)
-                If Not rdr Is Nothing Then
-                    returnValue = New ApplicationInstallationList(rdr)
-                End If
+                Using rdr As IDataReader = ApplicationInstallationData.qryRENVATECApplicationInstallations_ListByEntityId_Reader(entityId)
+                    If Not rdr Is Nothing Then
+                        returnValue = New ApplicationInstallationList(rdr)
+                    End If
+                End Using
 
             Catch ex As Exception
                 If ExceptionPolicy.HandleException(ex, "Service Policy") Then
