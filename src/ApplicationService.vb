@@ -19,10 +19,11 @@ Public Class ApplicationService
             Dim returnValue As ClientApplicationCollection = Nothing
 
             Try
-                Dim rdr As IDataReader = ApplicationData.qryRENVATECApplications_List_Reader()
-                If Not rdr Is Nothing Then
-                    returnValue = New ClientApplicationCollection(rdr)
-                End If
+                Using rdr As IDataReader = ApplicationData.qryRENVATECApplications_List_Reader()
+                    If Not rdr Is Nothing Then
+                        returnValue = New ClientApplicationCollection(rdr)
+                    End If
+                End Using
 
             Catch ex As Exception
                 If ExceptionPolicy.HandleException(ex, "Service Policy") Then
@@ -62,10 +63,11 @@ Public Class ApplicationService
             Dim returnValue As ApplicationEntityCollection = Nothing
 
             Try
-                Dim rdr As IDataReader = ApplicationEntityData.qryRENVATECApplicationEntities_List_Reader()
-                If Not rdr Is Nothing Then
-                    returnValue = New ApplicationEntityCollection(rdr)
-                End If
+                Using rdr As IDataReader = ApplicationEntityData.qryRENVATECApplicationEntities_List_Reader()
+                    If Not rdr Is Nothing Then
+                        returnValue = New ApplicationEntityCollection(rdr)
+                    End If
+                End Using
 
             Catch ex As Exception
                 If ExceptionPolicy.HandleException(ex, "Service Policy") Then
@@ -86,10 +88,11 @@ Public Class ApplicationService
             Dim returnValue As ApplicationEntityCollection = Nothing
 
             Try
-                Dim rdr As IDataReader = ApplicationEntityData.qryRENVATECApplicationEntities_ListByEntityId_Reader(entityId)
-                If Not rdr Is Nothing Then
-                    returnValue = New ApplicationEntityCollection(rdr)
-                End If
+                Using rdr As IDataReader = ApplicationEntityData.qryRENVATECApplicationEntities_ListByEntityId_Reader(entityId)
+                    If Not rdr Is Nothing Then
+                        returnValue = New ApplicationEntityCollection(rdr)
+                    End If
+                End Using
 
             Catch ex As Exception
                 If ExceptionPolicy.HandleException(ex, "Service Policy") Then
@@ -110,10 +113,11 @@ Public Class ApplicationService
             Dim returnValue As ApplicationEntityCollection = Nothing
 
             Try
-                Dim rdr As IDataReader = ApplicationEntityData.qryRENVATECApplicationEntities_ListByApplicationId_Reader(applicationId)
-                If Not rdr Is Nothing Then
-                    returnValue = New ApplicationEntityCollection(rdr)
-                End If
+                Using rdr As IDataReader = ApplicationEntityData.qryRENVATECApplicationEntities_ListByApplicationId_Reader(applicationId)
+                    If Not rdr Is Nothing Then
+                        returnValue = New ApplicationEntityCollection(rdr)
+                    End If
+                End Using
 
             Catch ex As Exception
                 If ExceptionPolicy.HandleException(ex, "Service Policy") Then
