@@ -1065,6 +1065,9 @@ Public Class AttendShiftService
 
     Private Shared Sub TryAdjustShift(ByVal attendshiftId As Int64)
         Dim shift As AttendShift = ListByAttendShiftID_Reader(attendshiftId)
+        If shift Is Nothing Then
+            Return
+        End If
         Dim oldShift As New AttendShift(shift)
 
         TryAdjustShift(shift)
