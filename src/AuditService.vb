@@ -649,6 +649,7 @@ Public Class AuditService
             ' exception is absorbed and execution continues below.
             If ExceptionPolicy.HandleException(ex, "Service Policy") Then Throw
         End Try
+        If auditItemList Is Nothing Then auditItemList = New AuditItemList()
         'NOTE: MXD-2094 added the following so the 'Ou>1<' becomes 'Ou> 1<' so that it can have its values replaced for linkable properties
         For Each auditItem In auditItemList
             If auditItem.AuditDetails IsNot Nothing Then
@@ -917,17 +918,16 @@ Public Class AuditService
             .EventEntityID = eventEntityID
             ' An unknown entity stores an empty name but keeps the given EventEntityID.
             .EventEntity = If(eventEntity IsNot Nothing, eventEntity.Entity, String.Empty)
-            ' The local time is converted from the AuditDateTime already on the item, before
-            ' the optional override below. It therefore reflects the moment the item was
-            ' built, not the auditDateTime argument.
-            .EventEntityLocalDateTime = EntityService.ConvertUTCTimeToStoreTime(.EventEntityID, auditItem.AuditDateTime, transaction)
-
             ' An omitted auditDateTime arrives as Date.MinValue, since Nothing is the default
             ' for Date. The stamp is replaced whenever the argument differs from
             ' MxConstants.DATETIME_NULL.
             If Not auditDateTime.Equals(MxConstants.DATETIME_NULL) Then
                 .AuditDateTime = auditDateTime
             End If
+
+            ' The local time is converted from the AuditDateTime on the item, after the
+            ' optional override above, so it matches the stored stamp.
+            .EventEntityLocalDateTime = EntityService.ConvertUTCTimeToStoreTime(.EventEntityID, auditItem.AuditDateTime, transaction)
         End With
     End Sub
 
@@ -1029,6 +1029,7 @@ Public Class AuditService
         Catch ex As Exception
             If ExceptionPolicy.HandleException(ex, "Service Policy") Then Throw
         End Try
+        If auditItemList Is Nothing Then auditItemList = New AuditItemList()
         'NOTE: MXD-2094 added the following so the 'Ou>1<' becomes 'Ou> 1<' so that it can have its values replaced for linkable properties
         For Each auditItem In auditItemList
             If auditItem.AuditDetails IsNot Nothing Then
@@ -1052,6 +1053,7 @@ Public Class AuditService
         Catch ex As Exception
             If ExceptionPolicy.HandleException(ex, "Service Policy") Then Throw
         End Try
+        If auditItemList Is Nothing Then auditItemList = New AuditItemList()
 
 
         ' The list is sorted ascending by AuditDateTime in memory. LINQ Order By is stable, so
