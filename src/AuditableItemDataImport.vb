@@ -63,19 +63,19 @@ Public Class AuditableItemDataImport
     End Property
 
     ''' <summary>
-    ''' Columns 3 to 5 hold numeric codes that are turned into enum descriptions. CByte throws
+    ''' Columns 1 to 3 hold numeric codes that are turned into enum descriptions. CByte throws
     ''' on text that is not a number or is outside 0–255. Every other column passes through
     ''' unchanged.
     ''' </summary>
     Public Overrides Function FormatCellData(rawData As String, ByVal columnIndex As Integer) As String
 
         Select Case columnIndex
-            Case 3
+            Case 1
                 Return EnumUtils(Of ImportService.DataImportType).GetDescription(CByte(rawData))
-            Case 4
+            Case 2
                 Return EnumUtils(Of ImportService.DataImportEventType).GetDescription(
                         CByte(rawData))
-            Case 5
+            Case 3
                 Return EnumUtils(Of ImportService.ImportOperation).GetDescription(CByte(rawData))
             Case Else
 
