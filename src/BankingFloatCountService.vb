@@ -78,7 +78,7 @@ Public Class BankingFloatCountService
         Try
             returnValue = qryRENVATECBankingFloatCount_Update(floatCountRefID, count.AmountToCompare, count.Total, count.Variance, _
                                                          Double.MinValue, Double.MinValue, Long.MinValue, Long.MinValue, _
-                                                         Long.MinValue, floatcountID, transaction)
+                                                         Double.MinValue, floatcountID, transaction)
         Catch ex As Exception
             If ExceptionPolicy.HandleException(ex, "Service Policy") Then
                 Throw
@@ -287,7 +287,8 @@ Public Class BankingFloatCountService
         Dim returnValue As Integer = -1
         ' Clears the cached settings of all entities, not just this one, so later lookups reload
         ' from the database.
-        ServiceCache.GetFloatCountSettings("").Clear()
+        Dim settingsCache As IDictionary(Of Long, FloatCountSettings) = ServiceCache.GetFloatCountSettings("")
+        If settingsCache IsNot Nothing Then settingsCache.Clear()
         Try
             returnValue = qryRENVATECEntityFloatCountSettings_DeleteEntityFloatCountSetting(floatCountSettingsID, _
                                                                                     entityID, _
@@ -306,7 +307,8 @@ Public Class BankingFloatCountService
     Public Shared Function InsertEntityFloatCountSetting(floatCountSettingsID As Int32, entityID As Int64, Optional transaction As SqlTransaction = Nothing) As Integer
         Dim returnValue As Integer = -1
         ' Same whole-cache clear as on delete.
-        ServiceCache.GetFloatCountSettings("").Clear()
+        Dim settingsCache As IDictionary(Of Long, FloatCountSettings) = ServiceCache.GetFloatCountSettings("")
+        If settingsCache IsNot Nothing Then settingsCache.Clear()
         Try
             returnValue = qryRENVATECEntityFloatCountSettings_InsertEntityFloatCountSetting(floatCountSettingsID, _
                                                                                     entityID, _
