@@ -41,9 +41,10 @@ Public Class AlertService
                         .EntityId, _
                         newAlertID)
                 ' The new key comes back through the output parameter, not the return value. If it
-                ' is Nothing, .Value throws and the catch below rolls back. The return value stays
-                ' in alertID and is what this function returns.
+                ' is Nothing, .Value throws and the catch below rolls back. alertID then takes the
+                ' new key, which is what this function returns.
                 .AlertID = newAlertID.Value
+                alertID = .AlertID
             End With
 
             ' This must run after AlertID is set, because every recipient insert keys on
