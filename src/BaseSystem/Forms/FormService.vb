@@ -108,6 +108,7 @@ Namespace BaseSystem.Forms
             If (formInstance Is Nothing) Then
                 ' Instance not found. Return latest instance
                 Dim form As Form = GetForm(formID)
+                If form Is Nothing Then Return Nothing
                 ' The current Version from the form record is passed so the fallback lookup is
                 ' tied to the layout version now in use.
                 formInstance = GetLatestEntityDateFormInstance(entityID, formID, form.Version)
@@ -189,6 +190,7 @@ Namespace BaseSystem.Forms
             If (formInstance Is Nothing) Then
                 ' Instance not found. Return new instance with the form's layout
                 Dim form As Form = GetForm(formID)
+                If form Is Nothing Then Return Nothing
                 ' A new item instance gets ID 0, version 1 and the form's current Contents, and is
                 ' not saved until SaveItemFormInstance is called.
                 formInstance = New ItemFormInstance(0, itemID, formID, 1, form.Contents, form.Name, form.ZoomFactor)
@@ -288,28 +290,26 @@ Namespace BaseSystem.Forms
                 If ExceptionPolicy.HandleException(ex, "Service Policy") Then Throw
             End Try
 
+            If list Is Nothing Then Return list
+
             ' Inclusive day count. For example, 1 to 7 March gives 6 + 1 = 7. CInt rounds
             ' TotalDays, so time-of-day parts in the keys can shift the count by one.
             daysInRange = CInt((endDateKey - startDateKey).TotalDays) + 1
             ' Nothing is added when the query already returned as many rows as there are days, or
             ' more.
             If list.Count < daysInRange Then
-                Dim missingDays As Integer = daysInRange - list.Count
+                Dim returnedCount As Integer = list.Count
                 Dim day As DateTime
 
-                ' With no rows, padding starts from the day before startDateKey, so the first
-                ' padded entry is startDateKey itself.
-                If list.Count = 0 Then
-                    day = startDateKey.AddDays(-1)
-                Else
-                    ' Padding continues after the last row's DateKey, which assumes rows come back
-                    ' in ascending date order with no gaps. For example, rows for 1 to 3 March in
-                    ' a 1 to 7 March range give four padded days, 4 to 7 March.
-                    day = list(list.Count - 1).DateKey
-                End If
+                ' Candidate days start from the day before startDateKey, so the first candidate
+                ' is startDateKey itself. Every day in the range that no returned row covers is
+                ' padded. For example, rows for 1 to 3 March in a 1 to 7 March range give four
+                ' padded days, 4 to 7 March.
+                day = startDateKey.AddDays(-1)
 
 
-                For i As Integer = 1 To missingDays
+                For i As Integer = 1 To daysInRange
+                    If ContainsDateKey(list, returnedCount, day.AddDays(i)) Then Continue For
                     ' Padded entries exist only in the returned list and are never saved.
                     Dim emptyDataForm As New EntityDateFormScalarData
                     emptyDataForm.EntityID = entityID
@@ -327,6 +327,13 @@ Namespace BaseSystem.Forms
             End If
 
             Return list
+        End Function
+
+        Private Shared Function ContainsDateKey(list As EntityDateFormScalarDataList, count As Integer, day As DateTime) As Boolean
+            For j As Integer = 0 To count - 1
+                If list(j).DateKey.Date = day.Date Then Return True
+            Next
+            Return False
         End Function
 
 
