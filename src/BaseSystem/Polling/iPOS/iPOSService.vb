@@ -47,9 +47,11 @@ Namespace BaseSystem.Polling.iPOS
 					Throw
 				End If
 			End Try
-			For Each iposStaff As Staff In staffData
-				iposStaff.SetPosSecurityDetailFields()
-			Next
+			If staffData IsNot Nothing Then
+				For Each iposStaff As Staff In staffData
+					iposStaff.SetPosSecurityDetailFields()
+				Next
+			End If
 			Return staffData
 		End Function 'ListStaff
 
@@ -85,6 +87,10 @@ Namespace BaseSystem.Polling.iPOS
 					Throw
 				End If
 			End Try
+
+			If staff Is Nothing Then
+				Return staff
+			End If
 
 			If staff.Count = 0 Then
 				Dim newStaff As New Staff
@@ -321,7 +327,7 @@ Namespace BaseSystem.Polling.iPOS
 
 			product = GetIposProductBySalesItemId(salesItemID)
 			targetCharList = New List(Of Integer)
-			If product.Target IsNot Nothing Then
+			If product IsNot Nothing AndAlso product.Target IsNot Nothing Then
 
 				Dim tmp() As String = product.Target.Split(",")
 
