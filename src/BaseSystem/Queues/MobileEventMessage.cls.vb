@@ -92,8 +92,8 @@ Namespace BaseSystem.Queues
 
         ''' <summary>
         ''' Starts as failure and becomes success only if RaiseQueueEvent returns without throwing.
-        ''' Exceptions are swallowed unlogged, so the returned result is the only sign that raising
-        ''' failed.
+        ''' Exceptions are traced and then swallowed, so the returned result is the only sign to the
+        ''' caller that raising failed.
         ''' </summary>
         Public Function PerformAction(ByVal message As System.Messaging.Message, taskController As RENVATEC.Utilities.ITaskController) As ActionResult Implements IMxMessage.PerformAction
             Dim toReturn As ActionResult = ActionResult.ActionResultFailure
@@ -112,6 +112,7 @@ Namespace BaseSystem.Queues
                                                           IntegerKey, LongKey, StringKey, isReversal, 0, IntegerKeyType, LongKeyType, StringKeyType)
                 toReturn = ActionResult.ActionResultSuccess
             Catch ex As Exception
+                System.Diagnostics.Trace.TraceError(ex.ToString())
             End Try
 
             Return toReturn
