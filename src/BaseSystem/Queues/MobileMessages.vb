@@ -192,6 +192,7 @@ Namespace BaseSystem.Queues
         Public Overrides Function PerformAction(ByVal message As System.Messaging.Message, ByVal taskController As RENVATEC.Utilities.ITaskController) As MessageQueuing.Interfaces.ActionResult
 
             Dim result As MessageQueuing.Interfaces.ActionResult = ActionResult.Completed
+            Dim committed As Boolean = False
 
             Try
                 If IsCompressed Then
@@ -231,6 +232,7 @@ Namespace BaseSystem.Queues
                     Next
 
                     DataUtility.CommitTransaction(transaction)
+                    committed = True
 
                     Dim supplyOrderOut As TransactionSupplyOrder = TransactionSupplyOrderService.GetSupplyOrder(deliveryDTO.Id, Nothing)
 
@@ -244,7 +246,7 @@ Namespace BaseSystem.Queues
                         End If
                     End If
                 Catch ex As Exception
-                    DataUtility.RollbackTransaction(transaction)
+                    If Not committed Then DataUtility.RollbackTransaction(transaction)
                     Throw
                 End Try
             Catch ex As Exception
@@ -252,7 +254,7 @@ Namespace BaseSystem.Queues
                     description:="Delivery Return", _
                     appendFormat:="Error occurred receiving delivery return (ID:{0}). Exception: {1}", formatParameters:={UnCompressed.Id, ex.ToString()})
 
-                result = ActionResult.RetryMe
+                If Not committed Then result = ActionResult.RetryMe
             End Try
 
             Return result
@@ -302,6 +304,9 @@ Namespace BaseSystem.Queues
                                                           BusinessObjects.Enums.EventDrivenKeyType.Task)
                 result = ActionResult.Completed
             Catch ex As Exception
+                MxLogger.LogError(MxLogger.LogCategory.Exceptions, MxLogger.EventId.ApplyOrder, _
+                    description:="Forecast Export", _
+                    appendFormat:="Error occurred raising forecast export event (ForecastID:{0}). Exception: {1}", formatParameters:={ForecastId, ex.ToString()})
             End Try
 
             Return result
