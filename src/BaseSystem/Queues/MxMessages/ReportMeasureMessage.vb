@@ -241,8 +241,8 @@ Namespace BaseSystem.Queues.MxMessages
 
         Public Function PerformAction(ByVal message As System.Messaging.Message, taskController As RENVATEC.Utilities.ITaskController) As Brinofen.MessageQueuing.Interfaces.ActionResult Implements Brinofen.MessageQueuing.Interfaces.IMxMessage.PerformAction
 
-            ' Both paths return Nothing, so the queue receives the same result whether the create
-            ' command succeeded or failed. Errors reach only the Reporting log.
+            ' Success returns Nothing. A failed create command is logged to the Reporting log and
+            ' returned as Error, so the queue does not treat the message as handled.
             Try
 
                 DashboardReportCommandService.CreateMeasuresForStoreForDay(EntityId, TypeId, ParentId, RequestedDate)
@@ -250,7 +250,7 @@ Namespace BaseSystem.Queues.MxMessages
 
             Catch ex As Exception
                 MxLogger.LogError(MxLogger.LogCategory.Reporting, MxLogger.EventId.Error, 0, "Report Measure Message", Nothing, "Error occurred sending the create command to DashboardReportCommandService. Exception: {0}", ex.ToString)
-                Return Nothing
+                Return ActionResult.Error
 
             End Try
 
