@@ -64,8 +64,9 @@ Namespace BaseSystem.Queues
                 ' Message does not have a Direct Data Source representation
                 result = ActionResult.Success
             Catch ex As Exception
-                ' Nothing is logged here; the failure is reported only through the returned
+                ' The failure is logged here and reported through the returned
                 ' result.
+                RENVATEC.Utilities.MxLogger.LogError(RENVATEC.Utilities.MxLogger.LogCategory.MessageQueuing, RENVATEC.Utilities.MxLogger.EventId.Error, 0, "System Forecast Generation Message", Nothing, "System forecast generation failed for entity {0}, date {1}. Exception: {2}", EntityId, ForecastDate, ex.ToString)
                 result = ActionResult.Exception
             End Try
 
