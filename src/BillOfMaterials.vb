@@ -546,7 +546,7 @@ Public Class BillOfMaterials
                     bomcomponent.ItemID = Me.itemID
                     bomcomponent.InventoryUnitAmount = 0
                     bomcomponent.InventoryUnit = Me.bomUnit
-                    bomcomponent.ItemDescription = bomInventoryItem.ItemDescription
+                    bomcomponent.ItemDescription = If(bomInventoryItem IsNot Nothing, bomInventoryItem.ItemDescription, Nothing)
                     bomcomponent.Cost = 0
                     bomcomponent.ZoneId = Me._componentZoneId
                     bomcomponent.ServiceTypeId = Me._componentServiceTypeId
@@ -612,6 +612,7 @@ Public Class BillOfMaterials
                 newBomItem.ParentInventoryUpdateMethod = BomItem.ParentInventoryUpdateMethod
                 newBomItem.ZoneID = BomItem.ZoneID
                 newBomItem.ServiceTypeID = BomItem.ServiceTypeID
+                newBomItem.WastePercent = BomItem.WastePercent
                 ' Compared as text against the enum name, so renaming InventoryUpdateType members
                 ' changes which rows are kept here and at the check below.
                 If newBomItem.ParentInventoryUpdateMethod = InventoryUpdateType.Sales.ToString() Then
@@ -850,8 +851,8 @@ Public Class BillOfMaterials
                                                      ByVal countTime As Date, _
                                                      ByVal transaction As SqlTransaction) As Boolean Implements Brinofen.Services.Interfaces.Inventory.InventoryItems.IInventoryItem.UpdateInventory_StockCountChange
         If Not bomInventoryItem Is Nothing Then
-            bomInventoryItem.UpdateInventory_StockCountChange(transactionStockCountLocationId, clerkId, clerkName, stockOnHand1, stockOnHand2, stockOnHand3, stockOnHand4, countTime, transaction)
             PeriodCloseService.PeriodCloseException(entityID, transactionDate, Nothing)
+            bomInventoryItem.UpdateInventory_StockCountChange(transactionStockCountLocationId, clerkId, clerkName, stockOnHand1, stockOnHand2, stockOnHand3, stockOnHand4, countTime, transaction)
         End If
     End Function
 
