@@ -66,6 +66,13 @@ Public Class BusinessCalendarService
 
            ' Only the first row is read. Any further rows in the data set are ignored.
            Dim row As DataRow = ServicesUtility.GetFirstRow(dataSet)
+           If row Is Nothing Then
+               data.Add("SequenceCode", 0)
+               data.Add("PeriodNo", 0)
+               data.Add("PeriodEndDate", MxDataUtility.DateTimeValue(DBNull.Value))
+               data.Add("FiscalYear", String.Empty)
+               Return data
+           End If
            data.Add("SequenceCode", MxDataUtility.IntegerValue(row("SequenceCode"), 0))
            data.Add("PeriodNo", MxDataUtility.IntegerValue(row("PeriodNo"), 0))
            ' Source column names differ from the keys: iPeriodEnd_dt maps to PeriodEndDate and
