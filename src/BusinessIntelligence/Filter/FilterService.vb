@@ -158,6 +158,8 @@ Public Class FilterService
 
         Catch ex As Exception
 
+            filterGroup.FilterGroupId = 0
+
             If ExceptionPolicy.HandleException(ex, "Service Policy") Then
                 Throw
             End If
@@ -236,7 +238,7 @@ Public Class FilterService
 
         ' Runs after the root is inserted or updated, so the root's FilterGroupId is set before
         ' its children take it as their parent ID.
-        SaveFilterRecursive(rootFilterGroup)
+        If rootFilterGroup.FilterGroupId > 0 Then SaveFilterRecursive(rootFilterGroup)
 
     End Sub
 
@@ -263,7 +265,7 @@ Public Class FilterService
 
                     ' Every child group is inserted as a new row, whatever ID it already carries.
                     AddFilterGroup(groupToAdd)
-                    SaveFilterRecursive(groupToAdd)
+                    If groupToAdd.FilterGroupId > 0 Then SaveFilterRecursive(groupToAdd)
 
                 ElseIf TypeOf child Is FilterCondition Then
                     Dim conditionToAdd As FilterCondition = DirectCast(child, FilterCondition)
