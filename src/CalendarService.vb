@@ -71,7 +71,8 @@ Public Class CalendarService
     Public Shared Function GetStartOfPeriodMonthByEntityID(ByVal entityID As Long, ByVal storeDate As DateTime) As DateTime
         ' An entity without a calendar falls back to PeriodDetailService instead of returning
         ' DateTime.MinValue.
-        Dim calendarID As Integer? = EntityService.GetEntityByEntityID(entityID, True).CalendarID
+        Dim entity As Entity = EntityService.GetEntityByEntityID(entityID, True)
+        Dim calendarID As Integer? = If(entity IsNot Nothing, entity.CalendarID, Nothing)
         If calendarID.HasValue Then
             Return GetStartOfPeriodMonth(calendarID.Value, storeDate)
         Else
@@ -90,7 +91,8 @@ Public Class CalendarService
     Public Shared Function GetStartOfPeriodWeekByEntityID(ByVal entityID As Long, ByVal storeDate As DateTime) As DateTime
         ' Same fallback as the month version, but for weeks, through
         ' PeriodDetailService.GetBeginningOfWeek.
-        Dim calendarID As Integer? = EntityService.GetEntityByEntityID(entityID, True).CalendarID
+        Dim entity As Entity = EntityService.GetEntityByEntityID(entityID, True)
+        Dim calendarID As Integer? = If(entity IsNot Nothing, entity.CalendarID, Nothing)
         If calendarID.HasValue Then
             Return GetStartOfPeriodWeek(calendarID.Value, storeDate)
         Else
@@ -590,6 +592,7 @@ Public Class CalendarService
 
 
                 info.FiscalYear = givenPeriod.sFiscalYear
+                info.PeriodNo = givenPeriod.PeriodNo
                 info.MonthNo = givenPeriod.MonthNo
 
                 'parse the end date from the passed fiscal year period
@@ -924,7 +927,7 @@ Public Class CalendarService
             If ExceptionPolicy.HandleException(ex, "Service Policy") Then Throw
         End Try
 
-        If dsResults.Tables.Count > 0 AndAlso dsResults.Tables(0).Rows.Count > 0 Then
+        If dsResults IsNot Nothing AndAlso dsResults.Tables.Count > 0 AndAlso dsResults.Tables(0).Rows.Count > 0 Then
             Dim r As DataRow = ServicesUtility.GetFirstRow(dsResults)
             ' Only the first row is read. 0 and String.Empty are the fallbacks given for each
             ' column.
