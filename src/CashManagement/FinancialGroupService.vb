@@ -97,6 +97,7 @@ Public Class FinancialGroupService
             DataUtility.CommitTransaction(transaction)
         Catch ex As Exception
             DataUtility.RollbackTransaction(transaction)
+            result = False
         End Try
         Return result
     End Function
@@ -136,6 +137,7 @@ Public Class FinancialGroupService
             DataUtility.CommitTransaction(transaction)
         Catch ex As Exception
             DataUtility.RollbackTransaction(transaction)
+            result = False
         End Try
 
         Return result
@@ -154,23 +156,26 @@ Public Class FinancialGroupService
 
         '02.19.14
         ' Added transaction object
-        Dim transaction = DataUtility.BeginTransaction()
 
         ' When either member is Nothing, nothing is written and the method still returns True.
         If financialTypeMember1 IsNot Nothing AndAlso financialTypeMember2 IsNot Nothing Then
+            Dim transaction = DataUtility.BeginTransaction()
             'switch sortOrder, then update each group
             Dim temp As Int16 = financialTypeMember1.SortOrder
-            ' The swap is made on the caller's objects, so they keep the exchanged values even if
-            ' an update then fails. For example, sort orders 10 and 20 become 20 and 10.
+            ' The swap is made on the caller's objects and is undone if an update then fails.
+            ' For example, sort orders 10 and 20 become 20 and 10.
             financialTypeMember1.SortOrder = financialTypeMember2.SortOrder
             financialTypeMember2.SortOrder = temp
 
             Try
-                UpdateFinancialTypeMember(financialTypeMember1)
-                UpdateFinancialTypeMember(financialTypeMember2)
+                UpdateFinancialTypeMember(financialTypeMember1, transaction)
+                UpdateFinancialTypeMember(financialTypeMember2, transaction)
                 DataUtility.CommitTransaction(transaction)
             Catch ex As Exception
                 DataUtility.RollbackTransaction(transaction)
+                financialTypeMember2.SortOrder = financialTypeMember1.SortOrder
+                financialTypeMember1.SortOrder = temp
+                result = False
             End Try
         End If
 
