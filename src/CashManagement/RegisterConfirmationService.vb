@@ -59,8 +59,9 @@ Namespace CashManagement
                 If createdTransaction Then
                     DataUtility.RollbackTransaction(transaction)
                 End If
+                Throw
             End Try
-            ' The notice is sent after the transaction ends, whether it committed or rolled back.
+            ' The notice is sent only after every save has succeeded.
             ' It lists every bag in the list, confirmed or not.
             If hasUnconfirmedBag Then
                 SendMissingBagNotification(registerConfirmationList, bankingFloatCount)
