@@ -79,8 +79,8 @@ Public Class CashupService
 	Public Shared Function AddStoreFloat(ByVal entityID As Long) As Integer
 		Dim RetVal As Integer = -1
 
-		' If the policy swallows the exception, RetVal stays -1 and the audit entry below is
-		' still written. CInt(entityID) in the audit call throws OverflowException above
+		' If the policy swallows the exception, RetVal stays -1 and no audit entry is
+		' written. CInt(entityID) in the audit call throws OverflowException above
 		' Int32.MaxValue.
 		Try
 			RetVal = CashupData.qryMMSCashup_AddStoreFloat(entityID, Nothing, 0, False)
@@ -89,6 +89,7 @@ Public Class CashupService
 			If ExceptionPolicy.HandleException(ex, "Service Policy") Then
 				Throw
 			End If
+			Return RetVal
 		End Try
 
 		'Audit
@@ -107,7 +108,7 @@ Public Class CashupService
 		Dim RetVal As Integer = -1
 		Dim Comments As String
 
-		' As in AddStoreFloat, a swallowed failure returns -1 but still writes the removal
+		' As in AddStoreFloat, a swallowed failure returns -1 and writes no removal
 		' audit entry.
 		Try
 			RetVal = CashupData.qryMMSCashup_RemoveStoreFloat(calendarDay, entityID, floatNumber, Nothing, 0, False)
@@ -116,6 +117,7 @@ Public Class CashupService
 			If ExceptionPolicy.HandleException(ex, "Service Policy") Then
 				Throw
 			End If
+			Return RetVal
 		End Try
 
 
