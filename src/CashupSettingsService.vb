@@ -44,6 +44,8 @@ Public Class CashupSettingsService
 
 			DataUtility.CommitTransaction(transaction)
 
+			ClearCache()
+
 		Catch ex As Exception
 			' Rollback comes before the policy call, so the transaction is closed even when
 			' the exception is rethrown. If the policy swallows it, -1 is returned.
@@ -63,6 +65,7 @@ Public Class CashupSettingsService
 
 		Try
 			RetVal = CashUpSettingsData.qryMMSCashUpSettings_DeleteByCashupSettingsID(cashupSettingsID, Nothing, 0, False)
+			ClearCache()
 
 		Catch ex As Exception
 			If ExceptionPolicy.HandleException(ex, "Service Policy") Then
@@ -112,6 +115,7 @@ Public Class CashupSettingsService
 
 		' Stores with no settings are cached too, as a Nothing entry. Later calls then return
 		' Nothing without querying again until the cache is cleared.
+		SyncLock cacheDictionary
 		If cacheDictionary.ContainsKey(currentKey) Then
 			cashUpSettings = cacheDictionary.Item(currentKey)
 		Else
@@ -131,6 +135,7 @@ Public Class CashupSettingsService
 				End If
 			End Try
 		End If
+		End SyncLock
 
 		Return cashUpSettings
 
@@ -144,7 +149,9 @@ Public Class CashupSettingsService
 		If cacheDictionary IsNot Nothing Then
 			' The cache is cleared before the data call. It is refreshed on the next lookup
 			' even if the delete then fails.
-			cacheDictionary.Clear()
+			SyncLock cacheDictionary
+				cacheDictionary.Clear()
+			End SyncLock
 		End If
 
 		Try
@@ -169,7 +176,9 @@ Public Class CashupSettingsService
 		' Inserting a mapping changes which settings a store resolves to, so every cached
 		' entry is dropped, not just this entity's.
 		If cacheDictionary IsNot Nothing Then
-			cacheDictionary.Clear()
+			SyncLock cacheDictionary
+				cacheDictionary.Clear()
+			End SyncLock
 		End If
 
 		Try
@@ -260,6 +269,15 @@ Public Class CashupSettingsService
 		Return cashupSettings
 	End Function
 
+	Private Shared Sub ClearCache()
+		Dim cacheDictionary As Dictionary(Of Long, CashUpSettings) = ServiceCache.GetCashupSettings("")
+		If cacheDictionary IsNot Nothing Then
+			SyncLock cacheDictionary
+				cacheDictionary.Clear()
+			End SyncLock
+		End If
+	End Sub
+
 	Public Shared Function CheckAllowPosIDAsRegisterNumberAndIsPollPosRegister(ByVal cd As TransactionCashDeposit) As Boolean
 		' A missing deposit gives False rather than an exception.
 		If cd Is Nothing Then Return False
@@ -271,6 +289,7 @@ Public Class CashupSettingsService
 		' CInt throws OverflowException for an entityId outside the Int32 range. The
 		' poll-register check runs only when the store setting allows POS IDs as register
 		' numbers.
-		Return ListByEntityID(CInt(entityId), Nothing).AllowPosIDAsRegisterNumber AndAlso PollPOSRegisterService.IsPollPosRegister(entityId, registerNumber)
+		Dim settings As CashUpSettings = ListByEntityID(CInt(entityId), Nothing)
+		Return settings IsNot Nothing AndAlso settings.AllowPosIDAsRegisterNumber AndAlso PollPOSRegisterService.IsPollPosRegister(entityId, registerNumber)
 	End Function
 End Class
