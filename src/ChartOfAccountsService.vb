@@ -23,7 +23,7 @@ Public Class ChartOfAccountsService
                 Throw
             End If
         End Try
-        Return list.ToList()
+        Return If(list Is Nothing, New List(Of GLAccount)(), list.ToList())
     End Function
 
     Public Shared Function ListAccountsByMxUsageWithDefaultsByEntityId(entityId As Integer, mxAccountUsageMask As Integer) As List(Of GLAccount)
@@ -37,7 +37,7 @@ Public Class ChartOfAccountsService
                 Throw
             End If
         End Try
-        Return list.ToList()
+        Return If(list Is Nothing, New List(Of GLAccount)(), list.ToList())
     End Function
 End Class
 
