@@ -103,6 +103,7 @@ Public Class CheckedListService
 
     Public Shared Function GetAllListsForMobile() As MobileCheckedListList
         Dim checkedLists As CheckedListList = ListAllActiveCheckedLists(), mobileLists As New MobileCheckedListList, mobileList As MobileCheckedList
+        If checkedLists Is Nothing Then Return Nothing
 
         For Each item As CheckedList In checkedLists
             mobileList = GetListForMobile(item.CheckedListID)
