@@ -179,6 +179,10 @@ Public Class ControlInfoService
         Dim aRet As Integer = 0
         Try
             aRet = qryMMSControlInfo_Update(controlInfoID, sortOrder, inCashUp, Nothing, 0, False)
+            Dim allInfos As IDictionary(Of Long, ControlInfo) = ServiceCache.GetControlInfoData("")
+            If (allInfos IsNot Nothing) Then
+                allInfos.Remove(controlInfoID)
+            End If
         Catch ex As Exception
             If ExceptionPolicy.HandleException(ex, "Service Policy") Then
                 Throw
@@ -203,6 +207,10 @@ Public Class ControlInfoService
         Dim aRet As Integer = 0
         Try
             aRet = qryMMSControlInfo_Delete(controlInfoID, Nothing, 0, False)
+            Dim allInfos As IDictionary(Of Long, ControlInfo) = ServiceCache.GetControlInfoData("")
+            If (allInfos IsNot Nothing) Then
+                allInfos.Remove(controlInfoID)
+            End If
         Catch ex As Exception
             If ExceptionPolicy.HandleException(ex, "Service Policy") Then
                 Throw
