@@ -65,9 +65,9 @@ Public Class DataUploadService
     End Function
 
     Public Shared Function CheckValueInInvalidDataList(ByRef row As DataRow, idx As Integer, currentLine As Integer, invalidList As List(Of String)) As Boolean
-        ' The match is exact and case-sensitive on the untrimmed cell text. Values trimmed in
-        ' GetInvalidValues may therefore not match here.
-        If invalidList.Contains(row(idx).ToString()) Then
+        ' The match is exact and case-sensitive on the trimmed cell text, trimmed as in
+        ' GetInvalidValues.
+        If invalidList.Contains(row(idx).ToString().Trim()) Then
             Return False
         Else
             Return True
