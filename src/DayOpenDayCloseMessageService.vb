@@ -22,8 +22,8 @@ Public Class DayOpenDayCloseMessageService
     Private _mySalesQueue As MxMessageQueue(Of mxPolledData_Message)
     Const _posType As String = "Radiant"
     ''' <summary>
-    ''' Set once from the first store processed and never reset, so every later message from this
-    ''' instance carries that same poll POS id.
+    ''' Set from each store before its messages are sent, so every message carries the poll POS id
+    ''' of its own store.
     ''' </summary>
     Dim _pollPosId As Int32 = 0
 
@@ -40,9 +40,9 @@ Public Class DayOpenDayCloseMessageService
         End If
         ' The business day sent is the current server date with the time part at midnight.
         Dim yesterday = DateTime.Now.Date
-        ' ZoneList is read by reflection from the controller's runtime type. The controller must
-        ' not be Nothing and must have a public ZoneList property, or this throws.
-        Dim zoneIds = GetPropertyValue(taskController, "ZoneList")
+        ' ZoneList is read by reflection from the controller's runtime type. With no controller no
+        ' zones are read; otherwise it must have a public ZoneList property, or this throws.
+        Dim zoneIds = If(taskController Is Nothing, Nothing, GetPropertyValue(taskController, "ZoneList"))
         If zoneIds Is Nothing Then
             MxLogger.LogMessage(MxLogger.LogCategory.System, MxLogger.EventId.DayOpenDayCloseTask, MxLogger.LogPriority.None, TraceEventType.Error, "DayOpenDayCloseGeneration", Nothing, "No Zones are assigned to the Service Task")
             Exit Sub
@@ -59,10 +59,8 @@ Public Class DayOpenDayCloseMessageService
 
             For Each entityId In entityList
 
-                If _pollPosId = 0 Then
-                    Dim pos = PollPOSService.GetPollPOSByEntityID(entityId, Nothing)
-                    _pollPosId = pos.PollPOSID
-                End If
+                Dim pos = PollPOSService.GetPollPOSByEntityID(entityId, Nothing)
+                _pollPosId = pos.PollPOSID
 
                 SendMessage(entityId, yesterday)
                 ' Cancellation is checked only after a store's DayClose/DayOpen pair has been
@@ -120,7 +118,7 @@ Public Class DayOpenDayCloseMessageService
         ' fails.
         newRow("EntityId") = entityId
         ' The PollDate column is typed String, so the DateTime is stored as text.
-        newRow("PollDate") = pollDate
+        newRow("PollDate") = pollDate.ToString(DatabaseNeutralDateFormatWithSecond, System.Globalization.CultureInfo.InvariantCulture)
         newRow("PollAmount") = 0
         newRow("PollCount") = 0
         ' id comes from Random.Next, so it is at most Int32.MaxValue; as a Long, id + 1 (for
