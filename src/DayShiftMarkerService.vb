@@ -375,7 +375,7 @@ Partial Public Class DayShiftMarkerService
                         ' A marker later than the limit is split in two. A converted open
                         ' marker keeps the original time, and this marker moves back to the
                         ' default time and is labelled with fixingMarkerDescription.
-                        If dayShiftMarker.MarkerDateTime > defaultConvertedMarkerDateTime.AddHours(maxGraceMinutes) Then
+                        If dayShiftMarker.MarkerDateTime > defaultConvertedMarkerDateTime.AddMinutes(maxGraceMinutes) Then
 
                             ' change the original day marker (PosCalendarDay day close marker) to a
                             ' non-trading day/shift next open day marker and override the type option 
