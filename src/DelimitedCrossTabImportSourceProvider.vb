@@ -475,7 +475,7 @@ Public Class DelimitedCrossTabImportSourceProvider
         Else
             rowStart = 0
             y = 0
-            While GetCell(0, y) = ""
+            While GetCell(0, y) IsNot Nothing AndAlso GetCell(0, y) = ""
                 y += 1
             End While
         End If
@@ -613,8 +613,13 @@ Public Class DelimitedCrossTabImportSourceProvider
                 'While we are in a text field a text quote means there ae two possibilities 
                 'One that we have met the quote at the end of the text field so it gets closed
                 'or there is an quote in the text and it has been escaped by doubling the quote. 
-                inTextField = False
-                charCanBeFieldQuote = True
+                If i + 1 < row.Length AndAlso row(i + 1) = fieldQuote Then
+                    field.Append(c)
+                    i += 1
+                Else
+                    inTextField = False
+                    charCanBeFieldQuote = True
+                End If
             ElseIf inTextField Then
                 'If we are in a text field all the characters are just appended
                 'Note that delimiters are ignored inside the text field
