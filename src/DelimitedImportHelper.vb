@@ -31,7 +31,7 @@ Friend Class DelimitedImportHelper
                 ' check if the column heading name is the form: Name {Directive}. If yes extract the Directive and the name and
                 ' populate in the externalValidator class.
                 If (externalValidator IsNot Nothing) Then
-                    Dim tr As Match = Regex.Match(Trim(columnHeadingValue), "\G\{.*\}")
+                    Dim tr As Match = Regex.Match(Trim(columnHeadingValue), "\{.*\}")
                     ' One directive is added per heading, empty or not, so directive N stays
                     ' aligned with column N.
                     externalValidator.ValidationDirective.Add(New ValidationDirective(Regex.Replace(Trim(columnHeadingValue), "\{.*\}", ""), tr.Value, Nothing))
@@ -53,12 +53,14 @@ Friend Class DelimitedImportHelper
                 columnHeadingValue = Regex.Replace(columnHeadingValue, "/", "_")
 
                 ' Callers build mapping with OrdinalIgnoreCase, so headings that differ only
-                ' by case count as duplicates. Only one "_1" is appended. A third "Qty"
-                ' becomes "Qty_1" again, Add throws ArgumentException, and the Catch below
-                ' logs it and rethrows.
-                If mapping.ContainsKey(columnHeadingValue) Then
-                    columnHeadingValue = columnHeadingValue + "_1"
-                End If
+                ' by case count as duplicates. A second "Qty" becomes "Qty_1", a third
+                ' becomes "Qty_2", and so on.
+                Dim baseHeading As String = columnHeadingValue
+                Dim suffix As Integer = 1
+                While mapping.ContainsKey(columnHeadingValue)
+                    columnHeadingValue = baseHeading + "_" + suffix.ToString()
+                    suffix += 1
+                End While
                 mapping.Add(columnHeadingValue, pos)
 
                 pos += 1
@@ -185,6 +187,19 @@ Friend Class DelimitedImportHelper
                     row = (row + (vbCr + (vbLf + streamReader.ReadLine)))
                 End If
                 pos += 1
+
+            ElseIf quoted AndAlso currentChar = fieldQuote AndAlso pos + 1 < row.Length AndAlso row.Chars(pos + 1) = fieldQuote Then
+                ' doubled quote inside a quoted field stands for one quote character
+                field.Append(currentChar)
+                fieldTerminated = False
+                pos += 2
+                ' check if end of row and read a new line from source. If it is the end of source, throw error.
+                If (pos = row.Length AndAlso streamReader IsNot Nothing) Then
+                    If (streamReader.EndOfStream) Then
+                        Throw New InvalidOperationException("End of file reached with open quoted value.")
+                    End If
+                    row = (row + (vbCr + (vbLf + streamReader.ReadLine)))
+                End If
 
             ElseIf quoted AndAlso currentChar = fieldQuote Then
                 ' end quote
