@@ -320,8 +320,9 @@ Public Class DelimitedImportSourceProvider
                 Me._currentObject.RecordNumber = (Me._recordCounter)
             Catch ex As Exception
                 ImportService.LogEvent(String.Format("Error reading next record with message : {0}. Returning an empty Object instead.", ex.Message), String.Format("Data Import on {0}", DateTime.UtcNow.ToString), ImportService.ImportEvent.Error, _processLog, _logLevel, _taskController, New AuditDataImport(0, _masterAudit.AuditID, 0, AuditDataImport.eImportCategory.Unknown, AuditDataImport.eImportAuditStatus.Error, AuditDataImport.eImportStage.Unknown, String.Format("Error reading next record with message : {0}. Returning an empty Object instead.", ex.Message)), _auditLog, ImportService.ImportLoggingLevel.Basic, "")
-                ' Records created after an exception do not set FieldCountCorrect here.
+                ' Records created after an exception are marked with a wrong field count.
                 Me._currentObject = (_importSourceMapper.CreateEmptyRecord)
+                Me._currentObject.FieldCountCorrect = False
                 Me._recordCounter += 1
                 Me._currentObject.RecordNumber = (Me._recordCounter)
             Finally
