@@ -324,7 +324,9 @@ Public Class EmployeeImportMapProvider
             End If
         Else
             Dim entity = EntityService.GetEntityByEntityID(record.EntityID)
-            record.EntityTypeID = entity.EntityTypeID
+            If entity IsNot Nothing Then
+                record.EntityTypeID = entity.EntityTypeID
+            End If
         End If
 
         'Employee Number
@@ -369,7 +371,7 @@ Public Class EmployeeImportMapProvider
             record.EmployeeID = employee.EmployeeID
             record.UserID = employee.UserID
             ' A user with no default store gets Long.MinValue rather than Nothing.
-            record.UserEntityID = If(employee.EntityUserList.GetDefaultEntityID Is Nothing, Long.MinValue,
+            record.UserEntityID = If(employee.EntityUserList Is Nothing OrElse employee.EntityUserList.GetDefaultEntityID Is Nothing, Long.MinValue,
                                      employee.EntityUserList.GetDefaultEntityID)
             record.UserEntityList = employee.EntityUserList
             record.OperatorId = employee.PersonId
