@@ -46,25 +46,26 @@ Public Class EmployeeSecurityGroupImportProvider
                 Case "delete"
                     ' The delete call takes the group first and the user ID second, the
                     ' opposite order from the insert call.
-                    EmployeeService.DeleteUserSecurityGroups(impESG.SecurityGroup, impESG.UserId, Nothing)
+                    EmployeeService.DeleteUserSecurityGroups(impESG.SecurityGroup, impESG.UserId, masterTr)
                     ' Delete is audited with NO_CHANGE for both event types, while add uses
                     ' NO_CHANGE and LOAD.
                     ImportService.LogEvent(String.Format("Record #{0} : Employee (Employee #{1}) security group updated", impESG.RecordNumber, impESG.EmployeeNumber), String.Format("Employee Data Import on {0}", DateTime.UtcNow.ToString), ImportService.ImportEvent.UserUpdate, _processLog, _logLevel, _taskController, New AuditDataImport(0, _masterAudit.AuditID, impESG.RecordNumber, AuditData.AuditTypes.UserUpdate, AuditData.AuditEventTypes.NO_CHANGE, AuditData.AuditEventTypes.NO_CHANGE, String.Format("Record #{0} : Employee (Employee #{1}) security group deleted", impESG.RecordNumber, impESG.EmployeeNumber)), _auditLog, ImportService.ImportLoggingLevel.DETAIL, "")
                 Case "add"
-                    EmployeeService.InsertEmployeeSecurityGroups(impESG.UserId, impESG.SecurityGroup, Nothing)
+                    EmployeeService.InsertEmployeeSecurityGroups(impESG.UserId, impESG.SecurityGroup, masterTr)
                     ImportService.LogEvent(String.Format("Record #{0} : Employee (Employee #{1}) security group updated", impESG.RecordNumber, impESG.EmployeeNumber), String.Format("Employee Data Import on {0}", DateTime.UtcNow.ToString), ImportService.ImportEvent.UserUpdate, _processLog, _logLevel, _taskController, New AuditDataImport(0, _masterAudit.AuditID, impESG.RecordNumber, AuditData.AuditTypes.UserUpdate, AuditData.AuditEventTypes.NO_CHANGE, AuditData.AuditEventTypes.LOAD, String.Format("Record #{0} : Employee (Employee #{1}) security group added", impESG.RecordNumber, impESG.EmployeeNumber)), _auditLog, ImportService.ImportLoggingLevel.DETAIL, "")
             End Select
 
 
             ' Runs for every record, even when no group changed. It reads _masterAudit, as
             ' both branches above do, so MasterAudit must be set before Import is called.
-            LogUserEvent(impESG.UserId, BusinessObjects.Labour.UserEvent.EventTypeEnum.LastModified)
+            LogUserEvent(impESG.UserId, BusinessObjects.Labour.UserEvent.EventTypeEnum.LastModified, masterTr)
 
             masterTr.Commit()
         Catch ex As Exception
-            ' The exception is not rethrown or logged, so the caller sees no error for a
+            ' The exception is rethrown after the rollback, so the caller sees the error for a
             ' record that was rolled back.
             masterTr.Rollback()
+            Throw
         End Try
 
         impESG = Nothing
@@ -109,7 +110,7 @@ Public Class EmployeeSecurityGroupImportProvider
     End Property
 
     ''' <summary>
-    ''' The transaction defaults to Nothing, and Import calls this without passing one.
+    ''' The transaction defaults to Nothing, and Import passes its own transaction.
     ''' </summary>
     Private Sub LogUserEvent(ByVal userID As Int64, ByVal eventEnum As BusinessObjects.Labour.UserEvent.EventTypeEnum, Optional ByVal transaction As SqlClient.SqlTransaction = Nothing)
         ' Log User Event
