@@ -14,7 +14,7 @@ Public Class EntityItemImportValidator
 
         If Not CheckCreateUOMConversion("StockTakeOuter", entityItemImport.StockTakeOuter, entityItemImport.InventoryUnit) Then
             valid = False
-            entityItemImport.ValidationErrors.Add(New MxEvent(MxEvent.EventType.Error, $"Import Record <{entityItemImport.RecordNumber}>: StockTakeOuter '{entityItemImport.StockTakeOuter}' conversion to inventory unit '{entityItemImport.InventoryUnit}' does not exist"))
+            entityItemImport.ValidationErrors.Add(New MxEvent(MxEvent.EventType.Error, $"Import Record <{entityItemImport.RecordIdentifier}>: StockTakeOuter '{entityItemImport.StockTakeOuter}' conversion to inventory unit '{entityItemImport.InventoryUnit}' does not exist"))
         End If
 
         If Not CheckCreateUOMConversion("StockTakeInner", entityItemImport.StockTakeInner, entityItemImport.InventoryUnit) Then
