@@ -64,9 +64,9 @@ Public Class EntityLocationItemService
       If travelPath <> 0 AndAlso travelPath <> -1 Then
         itemTravelPath = travelPath
       ElseIf travelPath = -1 Then
-        ' The shift runs without the transaction passed in, so it is not rolled back with the
+        ' The shift runs within the transaction passed in, so it is rolled back with the
         ' insert.
-        UpdateIncreaseTravelPath(entityLocationID, 0)
+        qryMMSEntityLocationItem_UpdateIncreaseTravelPath(entityLocationID, 0, transaction, 0, False)
         itemTravelPath = 0
       End If
 
