@@ -24,6 +24,7 @@ Public Class EntitySalesItemService
         Dim returnCode As Integer = -1
         Try
             returnCode = EntitySalesItemData.qryRENVATEC_EntitySalesItem_ClonePOSDepartmentIDandSalesPrice(EntityIDFrom, EntityIDTo, Nothing, 0, False)
+            ClearEntitySalesItemCache()
 
         Catch ex As Exception
             ' we want to rethrow the exception so that the presentation layer knows about it.
@@ -86,7 +87,7 @@ Public Class EntitySalesItemService
     Public Shared Function ListByEntityIDSalesItemID(ByVal entityID As Long, ByVal salesItemID As Long, Optional ByVal transaction As SqlTransaction = Nothing) As DataSet
         Dim ds As DataSet = Nothing
         Try
-            ds = EntitySalesItemData.qryRENVATECEntitySalesItem_ListByEntityIDItemID(entityID, salesItemID, "table0", Nothing, Nothing, 0, False)
+            ds = EntitySalesItemData.qryRENVATECEntitySalesItem_ListByEntityIDItemID(entityID, salesItemID, "table0", Nothing, transaction, 0, False)
         Catch ex As Exception
             ' we want to rethrow the exception so that the presentation layer knows about it.
             If ExceptionPolicy.HandleException(ex, "Service Policy") Then Throw
@@ -405,8 +406,8 @@ Public Class EntitySalesItemService
         Dim currentPeriod As BusinessObjects.MxPeriod = PeriodDetailService.GetPeriodForDate_MXPeriod(now, Nothing)
 
         Try
-            ' Any exception, and a missing item, both give Decimal.Zero. A real zero cost and
-            ' a failure look the same to callers.
+            ' A missing item gives Decimal.Zero. Exceptions go through the Service Policy and
+            ' are rethrown when it asks for that.
             Dim salesItem = SalesItemFactory.CreateSalesItem(
                 entityId, salesItemId, now, currentPeriod, 1, Decimal.Zero, 0, 9, Today, Nothing)
 
@@ -415,7 +416,9 @@ Public Class EntitySalesItemService
             Else
                 Return Decimal.Zero
             End If
-        Catch
+        Catch ex As Exception
+            ' we want to rethrow the exception so that the presentation layer knows about it.
+            If ExceptionPolicy.HandleException(ex, "Service Policy") Then Throw
             Return Decimal.Zero
         End Try
     End Function
@@ -424,12 +427,15 @@ Public Class EntitySalesItemService
         ' The repository is resolved from the IoC container outside the Try, so a resolution
         ' failure is not passed through the Service Policy.
         Dim salesItemRepository = Brinofen.Common.IoC.Resolve(Of Brinofen.Inventory.Data.Interfaces.ISalesItemRepository)()
+        Dim returnCode As Integer = -1
         Try
             salesItemRepository.UpdateWaste()
+            returnCode = 0
         Catch ex As Exception
             ' we want to rethrow the exception so that the presentation layer knows about it.
             If ExceptionPolicy.HandleException(ex, "Service Policy") Then Throw
         End Try
+        Return returnCode
     End Function
 
     ''' <summary>
