@@ -156,7 +156,7 @@ Public Class EntityZoneService
             Audit(AuditItem.AuditEvent.DeleteStoreFromZone,
                   String.Format("Entity {0} deleted from zone {1}", e.Entity, zone.Zone),
                   String.Format("Entity {0} ({1}) deleted from zone {2} ({3}) in zone type {4} ({5})", e.Entity, e.EntityID, zone.Zone, zone.ZoneId, zoneType.ZoneType, zoneType.ZoneTypeId),
-                  e)
+                  e, transaction)
 
         Catch ex As Exception
             If ExceptionPolicy.HandleException(ex, "Service Policy") Then
@@ -387,7 +387,11 @@ Public Class EntityZoneService
     ''' Loads all zones for the entity and filters them in memory, so each call runs the full query.
     ''' </summary>
     Public Shared Function GetAllZonesForEntityAndZoneTypeId(ByVal entityID As Long, ByVal zoneTypeId As Integer) As List(Of Zone)
-        Return GetAllZonesForEntity(entityID).Where(Function(x) x.ZoneTypeId = zoneTypeId).ToList()
+        Dim zones As ZoneList = GetAllZonesForEntity(entityID)
+        If zones Is Nothing Then
+            Return New List(Of Zone)
+        End If
+        Return zones.Where(Function(x) x.ZoneTypeId = zoneTypeId).ToList()
     End Function
 
     ''' <summary>
