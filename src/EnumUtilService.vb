@@ -126,7 +126,7 @@ Public Class EnumUtilService
         For Each item As String In names
             Dim enumType As TEnum = DirectCast(System.Enum.Parse(GetType(TEnum), item), TEnum)
             Dim desc As EnumDescription = GetEnumDescriptionAttribute(Of TEnum)(enumType)
-            values.Add(desc.Description)
+            values.Add(desc.ExtendedDescription)
         Next
         Return values
     End Function
