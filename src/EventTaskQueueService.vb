@@ -199,7 +199,7 @@ Public Class EventTaskQueueService
         Dim success As Boolean = True
         Dim methodTask As ServiceMethodTask = GetEventDrivenServiceMethodTaskById(queueTask.TaskNameID)
         If taskController IsNot Nothing Then
-            taskController.SetStatusMsg($"Executing task {methodTask.TaskName}")
+            taskController.SetStatusMsg($"Executing task {methodTask?.TaskName}")
         End If
         Try
             Dim task As IEventDrivenTask = IoC.ResolveByName(Of IEventDrivenTask)(methodTask.ServiceMethod)
@@ -218,7 +218,7 @@ Public Class EventTaskQueueService
             queueTask.CompleteTime = Date.MinValue
             ' Fails once RetryCount reaches RetriesCount. With RetriesCount 3, failures at
             ' RetryCount 0, 1 and 2 are retried and the one at 3 is final.
-            If methodTask.RetriesCount <= queueTask.RetryCount Then
+            If methodTask Is Nothing OrElse methodTask.RetriesCount <= queueTask.RetryCount Then
                 'Fail
                 queueTask.Status = TaskQueueMessageStatus.Failed
                 success = False
@@ -234,7 +234,7 @@ Public Class EventTaskQueueService
                 success = True
             End If
             If taskController IsNot Nothing Then
-                taskController.SetStatusMsg($"Failed executed task {methodTask.TaskName}")
+                taskController.SetStatusMsg($"Failed executed task {methodTask?.TaskName}")
             End If
         Finally
             ' Runs on success and on failure, so the row always reflects the outcome.
@@ -254,11 +254,11 @@ Public Class EventTaskQueueService
                     queueTask.Status = TaskQueueMessageStatus.ReadyToProcess
                     Update(queueTask)
                     Dim newTaskMessage As New TaskMessage(queueTask)
-                    newTaskMessage.Send(methodTask.QueueNumber, MessagePriority.Normal)
+                    newTaskMessage.Send(If(methodTask.QueueNumber > 1, methodTask.QueueNumber, 1), MessagePriority.Normal)
                 Catch ex As Exception
                     queueTask.Comment = $"{ex.Message} {If(ex.InnerException Is Nothing, String.Empty, ex.InnerException.Message)}"
                     queueTask.CompleteTime = Date.MinValue
-                    If methodTask.RetriesCount <= queueTask.RetryCount Then
+                    If methodTask Is Nothing OrElse methodTask.RetriesCount <= queueTask.RetryCount Then
                         'Fail
                         queueTask.Status = TaskQueueMessageStatus.Failed
                     Else
