@@ -17,8 +17,8 @@ End Sub
 
         With CType(target, ForecastAdjustmentImport)
 
-            ' BaseEntityID and ZoneID must have values, or .Value throws.
-            If Not EntityZoneService.IsEntityInZone(.BaseEntityID.Value, .ZoneID.Value) Then
+            ' BaseEntityID and ZoneID must have values, or .Value throws; an empty one fails this check.
+            If Not .BaseEntityID.HasValue OrElse Not .ZoneID.HasValue OrElse Not EntityZoneService.IsEntityInZone(.BaseEntityID.Value, .ZoneID.Value) Then
                 .ValidationErrors.Add(New BusinessObjects.MxEvent(BusinessObjects.MxEvent.EventType.Warning, String.Format("Import Record #{0}: The base store '{1}' is not in the zone '{2}'", .RecordNumber, .BaseStoreNumber, .Zone)))
                 valid = False
             End If
