@@ -310,6 +310,7 @@ Public Class FulfillmentService
             End With
 
             DataUtility.CommitTransaction(transaction)
+            Return True
 
         Catch ex As Exception
             DataUtility.RollbackTransaction(transaction)
@@ -1258,9 +1259,9 @@ Public Class FulfillmentService
         transaction = DataUtility.BeginTransaction(, IsolationLevel.RepeatableRead)
         Try
             fOrder = GetFulfillmentOrderWithDetailList_ByTransactionFulfillmentOrderID(transactionFulfillmentOrderID, transaction)
-            fulfillmentCentre = GetFulfillmentCentre(fOrder.FulfillmentCentreID) 'do this here once before processing orderdetail, to increase performance
 
             If Not fOrder Is Nothing Then
+                fulfillmentCentre = GetFulfillmentCentre(fOrder.FulfillmentCentreID) 'do this here once before processing orderdetail, to increase performance
                 executionStatus = UpdateOrderAndTransitionState(fOrder, extractedOrder, actionName, currentUser, applyDate, fulfillmentCentre)
                 If executionStatus.ExecutionCode = ExecutionStatusCode.StateTransitioned Then
                     executionStatusList = processFunction.Invoke(fOrder, extractedOrderDetailCollection, currentUser, applyDate, fulfillmentCentre, itemList, transaction)
@@ -1484,6 +1485,7 @@ Public Class FulfillmentService
         If Not (fOrder Is Nothing) Then
             For Each ofd As FulfillmentOrderDetail In fOrder.FulfillmentOrderDetailCollection
                 If ofd.FulfillmentDetailStatus = FulfillmentState.Backorder Then
+                    committedQty = 0
                     If ofd.BackorderQty > 0 Then
                         committedQty = CommitAvailableStock(fulfillmentCentre.EntityID, ofd, ofd.BackorderQty, transaction)
                         ofd.CommitedQty += committedQty
@@ -2085,8 +2087,8 @@ Public Class FulfillmentService
             If Not sAction = String.Empty Then
                 If stateEngine.ContainsStateTransition(fOrder.State, sAction) Then
                     stateEngine.PerformStateTransition(fOrder, sAction)
-                    ApplyTimeAndUserStamp(fOrder, sAction, currentUser, applyDate, executionStatus, transaction)
                     executionStatus = GetOrderExecutionStatus(ExecutionStatusCode.StateTransitioned, fOrder)
+                    ApplyTimeAndUserStamp(fOrder, sAction, currentUser, applyDate, executionStatus, transaction)
                     AuditOrderUpdateEvent(fOrder, currentUser, fulfillmentCentre)
                 End If
             End If
