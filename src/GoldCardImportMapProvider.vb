@@ -33,7 +33,7 @@ Public Class GoldCardImportMapProvider
         ' to look up the customer and scheme.
         mapping.Add("OrderID", "CustomerInformationID")
         mapping.Add("CardNumber", "CardNumber")
-        mapping.Add("PinNumber", "PinNumber")
+        mapping.Add("PinNumber", "PINCode")
         mapping.Add("DateShipped", "DateIssued")
         mapping.Add("WebOrderID", "WebOrderID")
 
