@@ -241,6 +241,7 @@ Public Class TransfersImportProvider
     Public Overrides Sub Import(ByVal importRecord As Brinofen.BusinessObjects.IImportable)
         Dim impItemRecord As Brinofen.BusinessObjects.TransactionTransferImport = importRecord
         Dim transaction As System.Data.SqlClient.SqlTransaction = Data.DataUtility.BeginTransaction("", System.Data.IsolationLevel.ReadCommitted)
+        Dim committed As Boolean = False
         Try
             '...Transfer Header
             Dim objTransfer As New BusinessObjects.TransactionTransfer
@@ -293,10 +294,11 @@ Public Class TransfersImportProvider
             ' Inventory processing runs only after the header and details are committed. It
             ' does not take the transaction.
             Data.DataUtility.CommitTransaction(transaction)
+            committed = True
             InventoryProcessing.TransferOut(iTransferID, objTransfer.TransferFromEntityID, objTransfer.TransferDate, objTransfer.TransferedBy, objTransfer.TransferStoreDateTime, objTransfer.Comment)
             InventoryProcessing.TransferIn(iTransferID, objTransfer.TransferToEntityID, objTransfer.ReceiveDate, objTransfer.TransferedBy, objTransfer.ReceiveStoreDateTime)
         Catch ex As Exception
-            Data.DataUtility.RollbackTransaction(transaction)
+            If Not committed Then Data.DataUtility.RollbackTransaction(transaction)
             ImportService.LogEvent(String.Format("Record #{0} : Failed to add records with error:{1}", impItemRecord.RecordNumber, ex.Message), String.Format("Transfers Import on {0}", DateTime.UtcNow.ToString), ImportService.ImportEvent.ErrorEvent, _processLog, _logLevel, _taskController _
                 , New BusinessObjects.AuditDataImport(0, _masterAudit.AuditID, impItemRecord.RecordNumber, BusinessObjects.AuditDataImport.RecordType.Transfer, BusinessObjects.AuditDataImport.Action.Add, BusinessObjects.AuditDataImport.Result.Fail, String.Format("Record #{0} : Failed to add records with error:{1}", impItemRecord.RecordNumber, ex.Message)) _
                 , _auditLog, ImportService.ImportLoggingLevel.Basic, "")
