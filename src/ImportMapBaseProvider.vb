@@ -10,6 +10,7 @@ Public MustInherit Class ImportMapBaseProvider
     Private _importEntityID As Long = Long.MinValue
     Private _importMapFields As List(Of ImportMapSourceMappingTypes) = New List(Of ImportMapSourceMappingTypes)
     Private _dataImportMappedDetails As DataImportMappedDetails
+    Private Shared ReadOnly _serializerCache As New Dictionary(Of Type, XmlSerializer)
 
     Public Sub New()
         ' Runs on every construction, before MappingDetails can be set, so it cannot use
@@ -60,7 +61,13 @@ Public MustInherit Class ImportMapBaseProvider
         Dim oImportRecord As IImportable = importRecordDictionary.FirstOrDefault.Value.FirstOrDefault()
         xOverride.Add(oImportRecord.GetType, "ExternalValidator", xOverrideAttributes)
 
-        Dim oSerializer As New XmlSerializer(oImportRecord.GetType, xOverride)
+        Dim oSerializer As XmlSerializer = Nothing
+        SyncLock _serializerCache
+            If Not _serializerCache.TryGetValue(oImportRecord.GetType, oSerializer) Then
+                oSerializer = New XmlSerializer(oImportRecord.GetType, xOverride)
+                _serializerCache.Add(oImportRecord.GetType, oSerializer)
+            End If
+        End SyncLock
 
         Dim oSettings As New XmlWriterSettings
         ' The stream holds only the MxDataImport element, with the records inside it in
