@@ -140,8 +140,8 @@ Public Class ImportMapSourceService
             count = InsertMapSourceInstanceForMultipleEntities(importMapSourceID, importEntityID, entityIds, tran)
             DataUtility.CommitTransaction(tran)
         Catch ex As Exception
-            ' Rollback only happens when an exception reaches this Catch; the private overload
-            ' applies the policy first and may swallow it, in which case the commit still runs.
+            ' Rollback happens when an exception reaches this Catch; the private overload
+            ' rethrows every failure so the commit does not run.
             DataUtility.RollbackTransaction(tran)
             If ExceptionPolicy.HandleException(ex, "Service Policy") Then
                 Throw
@@ -190,12 +190,11 @@ Public Class ImportMapSourceService
                 ImportMapSourceInstance.ImportMapSourceID = importMapSourceID
                 ImportMapSourceInstance.ImportEntityID = importEntityID
                 ImportMapSourceInstance.EntityID = entityId
-                count += InsertMapSourceInstance(ImportMapSourceInstance, tran)
+                count += qryRENVATECImportMapSourceInstance_Insert(ImportMapSourceInstance.ImportMapSourceID, ImportMapSourceInstance.ImportEntityID, ImportMapSourceInstance.EntityID, tran)
             Next
         Catch ex As Exception
-            If ExceptionPolicy.HandleException(ex, "Service Policy") Then
-                Throw
-            End If
+            ' The callers own the transaction; they roll it back and apply the policy.
+            Throw
         End Try
 
         Return count
@@ -207,9 +206,8 @@ Public Class ImportMapSourceService
         Try
             count = qryRENVATECImportMapSourceInstance_Delete(importMapSourceID, importEntityID, tran)
         Catch ex As Exception
-            If ExceptionPolicy.HandleException(ex, "Service Policy") Then
-                Throw
-            End If
+            ' The caller owns the transaction; it rolls it back and applies the policy.
+            Throw
         End Try
 
         Return count
