@@ -141,11 +141,11 @@ Public Class ImportService
                     ' dictionaries. The exception text replaces the record listing only when the
                     ' failed notice type has no XSLT support. Execution then goes on to flush, so
                     ' the normal notifications also go out afterwards.
-                    GenerateAutoNotifications(importClassSet, importSource, args.SuccessImportRecordDict,
+                    GenerateAutoNotifications(importClassSet, importSource, args.FailedImportRecordDict,
                                               AutoNotificationType.DataImportTaskFailed, dataImportTask, executingUser,
                                               String.Format("Task threw exception {0}", ex))
                     LogEvent(String.Format("Task threw exception {0}", ex), args.ImportReference, ImportEvent.ErrorEvent, args.ProcessLog, logLevel, taskController,
-                    New AuditDataImport(0, importSource.MasterAudit.AuditID, 0, 3, 1, ImportOperation.Start, startImportMessageText),
+                    New AuditDataImport(0, importSource.MasterAudit.AuditID, 0, 3, DataImportEventType.ErrorEvent, ImportOperation.Add, String.Format("Task threw exception {0}", ex)),
                     importSource.AuditLog, ImportLoggingLevel.Basic)
                 End Try
 
@@ -155,7 +155,7 @@ Public Class ImportService
 
                 ' Paths gathered here reach RunPostImport through _newSourceFilePaths in
                 ' ExecuteDataImport.
-                If Not String.IsNullOrEmpty(importSource.NewPath) Then
+                If Not String.IsNullOrEmpty(importSource.NewPath) AndAlso newSourceFilePaths IsNot Nothing Then
                     Dim newSourceFilePath As String = importSource.NewPath
                     newSourceFilePaths.Add(newSourceFilePath)
                 End If
@@ -284,7 +284,7 @@ Public Class ImportService
             'into the task controller.
             Dim validationMessage As New MxEvent(MxEvent.EventType.Failure, String.Format("<E: Record Import Failed with error :E> {0}", ex.Message))
 
-            LogEvent(validationMessage, args.ImportReference, args.ProcessLog, args.LogLevel, args.TaskController, provider.MasterAudit.AuditID, record.RecordNumber, DataImportType.Import, ImportOperation.Add, provider.AuditLog, ImportLoggingLevel.Basic)
+            LogEvent(validationMessage, args.ImportReference, args.ProcessLog, args.LogLevel, args.TaskController, provider.MasterAudit.AuditID, record.RecordNumber, DataImportType.Import, ImportOperation.Add, provider.AuditLog, ImportLoggingLevel.Basic, auditLogFilePath)
 
             ' The exception becomes a Failure event on the record. That lets it appear in the
             ' notification text, and it also keeps the record in ImportRecordList through the
@@ -1136,7 +1136,7 @@ Public Class ImportService
         Dim messageText As New Text.StringBuilder
 
         If noticeType = AutoNotificationType.DataImportTaskFailed Then
-            GenerateReprocessMessageText(dataImportTask)
+            messageText.Append(GenerateReprocessMessageText(dataImportTask))
         End If
 
         messageText.Append(GenerateImportRecordMessageText(importRecordList, noticeType))
