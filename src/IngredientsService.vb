@@ -57,9 +57,6 @@ Public Class IngredientsService
                     Dim recipes As IEnumerable(Of IIngredients) = IngredientsListFactory.CreateIngredientsList(dr, type)
                     If (recipes IsNot Nothing) Then ingredientsCache = New IngredientsCache(True, recipes, type)
 
-                    ' Insert the ingredient cache into cache.
-                    ingredientsCacheValue(id) = ingredientsCache
-
                     ' Iterate the ingredients and determine if default only recipes are being returned, in which case we do not have
                     ' to filter the recipe ingredients.
                     If ingredientsCache IsNot Nothing Then
@@ -75,6 +72,9 @@ Public Class IngredientsService
                             End If
                         Next
                     End If
+
+                    ' Insert the ingredient cache into cache.
+                    ingredientsCacheValue(id) = ingredientsCache
                 End Using
             End If
 
@@ -83,7 +83,7 @@ Public Class IngredientsService
                 ' Zones are looked up on every call, but only when the entry needs filtering.
                 Dim zones As List(Of Integer) = EntityZoneService.GetRecipeZonesForStore(entityID, transaction)
                 ingredients = FilterIngredients(ingredientsCache, serviceTypeID, zones)
-            Else
+            ElseIf ingredientsCache IsNot Nothing Then
                 ingredients = ingredientsCache.IngredientsList
             End If
         Catch e As Exception
