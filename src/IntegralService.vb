@@ -22,19 +22,23 @@ Public Class IntegralService
         Return IResult
     End Function
 
+    Private Shared ReadOnly authorizationCacheLock As New Object()
+
     Public Shared Sub AddAuthorizationToServiceCache(ByVal intAuth As IntegralAuthorization)
         ' All authorizations share one dictionary, cached under the empty key and keyed by the
         ' token's string form.
-        Dim dictionary = ServiceCache.GetIntegralAuthorizations(String.Empty)
-        If dictionary Is Nothing Then
-            dictionary = New Dictionary(Of String, IntegralAuthorization)
-            ServiceCache.InsertIntegralAuthorizations(dictionary, String.Empty)
-        End If
-        ' An existing token is left untouched, so the first authorization added for a token is
-        ' the one kept.
-        If Not dictionary.ContainsKey(intAuth.token.ToString()) Then
-            dictionary.Add(intAuth.token.ToString(), intAuth)
-        End If
+        SyncLock authorizationCacheLock
+            Dim dictionary = ServiceCache.GetIntegralAuthorizations(String.Empty)
+            If dictionary Is Nothing Then
+                dictionary = New Dictionary(Of String, IntegralAuthorization)
+                ServiceCache.InsertIntegralAuthorizations(dictionary, String.Empty)
+            End If
+            ' An existing token is left untouched, so the first authorization added for a token is
+            ' the one kept.
+            If Not dictionary.ContainsKey(intAuth.token.ToString()) Then
+                dictionary.Add(intAuth.token.ToString(), intAuth)
+            End If
+        End SyncLock
     End Sub
 
     ''' <summary>
