@@ -194,7 +194,7 @@ Public Class InventoryItemMasterImportMapProvider
       .Append("   <Size MapsTo=""Size"" NodeType=""Element"" ElementType=""Simple"" DataType=""String"" />")
       .Append("   <ExpiryTimeDays MapsTo=""ExpiryTimeDays"" NodeType=""Element"" ElementType=""Simple"" DataType=""Integer"" />")
       .Append("   <ExpiryTimeHours MapsTo=""ExpiryTimeHours"" NodeType=""Element"" ElementType=""Simple"" DataType=""Integer"" />")
-      .Append("   <Brand MapsTo=""Brand"" NodeType=""Element"" ElementType=""Simple"" DataType=""Integer"" />")
+      .Append("   <Brand MapsTo=""Brand"" NodeType=""Element"" ElementType=""Simple"" DataType=""String"" />")
       .Append("   <OuterBarcode MapsTo=""OuterBarcode"" NodeType=""Element"" ElementType=""Simple"" DataType=""String"" />")
       .Append("   <LowVariance MapsTo=""LowVariance"" NodeType=""Element"" ElementType=""Simple"" DataType=""Decimal"" />")
       .Append("   <HighVariance MapsTo=""HighVariance"" NodeType=""Element"" ElementType=""Simple"" DataType=""Decimal"" />")
