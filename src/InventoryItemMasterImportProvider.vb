@@ -394,7 +394,7 @@ Public Class InventoryItemMasterImportProvider
       If importRecord.InsertMissingProductCostClassifications AndAlso
         Not String.IsNullOrEmpty(importRecord.ProductCostClassificationDescription) AndAlso
         Not ProductCostClassificationService.NameExists(importRecord.ProductCostClassificationDescription) Then
-        ' A failure here is caught, so the item's link steps below still run.
+        ' A failure here is logged as an error and rethrown, so the item's link steps below do not run.
         Try
           Dim newProductCostClassification As New Brinofen.Inventory.BusinessObjects.ProductCostClassification With {
             .Name = importRecord.ProductCostClassificationDescription,
@@ -404,21 +404,23 @@ Public Class InventoryItemMasterImportProvider
           ProductCostClassificationService.Save(newProductCostClassification)
 
         Catch ex As Exception
-          ImportService.LogEvent(String.Format("Import Record #{0}: Item ProductCostClassification Inserted: (ItemID:{1}, ItemCode:{2}, Description:{3}, ProductCostClassification:{4})",
+          ImportService.LogEvent(String.Format("Import Record #{0}: Error occured inserting the ProductCostClassification: (ItemID:{1}, ItemCode:{2}, Description:{3}, ProductCostClassification:{4}). Error: {5}.",
                                                importRecord.RecordNumber,
                                                itm.ItemID,
                                                itm.ItemCode,
                                                itm.Description,
-                                               importRecord.ProductCostClassificationDescription),
-                                 "ItemMasterImport",
-                                 ImportService.ImportEvent.Info,
+                                               importRecord.ProductCostClassificationDescription,
+                                               ex.Message),
+                                 "InventoryItemMasterImport",
+                                 ImportService.ImportEvent.Error,
                                  _processLog,
                                  _logLevel,
                                  _taskController,
-                                 New AuditDataImport(0, _masterAudit.AuditID, importRecord.RecordNumber, AuditField.InventoryItem, AuditChangeResult.Success, AuditChangeAction.Updated, String.Format("Import Record #{0}: Sales Item ProductCostClassification Updated: (SalesItemID:{1}, ItemCode:{2}, Description:{3}, ProductCostClassification:{4})", importRecord.RecordNumber, itm.ItemID, itm.ItemCode, itm.Description, importRecord.ProductCostClassificationDescription)),
+                                 New AuditDataImport(0, _masterAudit.AuditID, importRecord.RecordNumber, AuditField.InventoryItem, AuditChangeResult.Fail, AuditChangeAction.Inserted, String.Format("Import Record #{0}: Error occured inserting the ProductCostClassification: (ItemID:{1}, ItemCode:{2}, Description:{3}, ProductCostClassification:{4}). Error: {5}.", importRecord.RecordNumber, itm.ItemID, itm.ItemCode, itm.Description, importRecord.ProductCostClassificationDescription, ex.Message)),
                                  _auditLog,
                                  ImportService.ImportLoggingLevel.Basic,
                                  "")
+          Throw
         End Try
       End If
 
