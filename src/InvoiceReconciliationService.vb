@@ -17,8 +17,15 @@ Public Class InvoiceReconciliationService
     ''' caller owns the transaction. The result is the header count plus each line item's count.
     ''' </summary>
     Public Shared Function InsertWithTransation(invoiceReconciliation As Invoice, transaction As SqlClient.SqlTransaction) As Integer
+        Return InsertWithTransation(invoiceReconciliation, transaction, True)
+    End Function
+
+    ''' <summary>
+    ''' Insert passes False for auditCreation: it writes the creation entry itself after its commit.
+    ''' </summary>
+    Private Shared Function InsertWithTransation(invoiceReconciliation As Invoice, transaction As SqlClient.SqlTransaction, auditCreation As Boolean) As Integer
         Dim RecordsAffected As Integer = -1
-        RecordsAffected = InvoiceReconciliationService.InsertHeader(invoiceReconciliation, transaction)
+        RecordsAffected = InvoiceReconciliationService.InsertHeader(invoiceReconciliation, auditCreation, transaction)
         For Each reconciliationDetail As Brinofen.BusinessObjects.InvoiceReconciliationDetail In invoiceReconciliation.LineItems
             reconciliationDetail.InvoiceReconciliationID = invoiceReconciliation.InvoiceReconciliationID
             RecordsAffected += InvoiceReconciliationDetailService.Insert(reconciliationDetail, transaction)
@@ -35,7 +42,7 @@ Public Class InvoiceReconciliationService
         Dim RecordsAffected As Integer = -1
         Dim transaction As SqlClient.SqlTransaction = Brinofen.Data.DataUtility.BeginTransaction(String.Empty)
         Try
-            RecordsAffected = InvoiceReconciliationService.InsertWithTransation(invoiceReconciliation, transaction)
+            RecordsAffected = InvoiceReconciliationService.InsertWithTransation(invoiceReconciliation, transaction, False)
             Brinofen.Data.DataUtility.CommitTransaction(transaction)
             With invoiceReconciliation
                 ' A creation entry is logged only when at least one row was written.
@@ -58,15 +65,16 @@ Public Class InvoiceReconciliationService
     ''' If the policy swallows the exception, this returns -1 and the caller's transaction carries
     ''' on.
     ''' </summary>
-    Private Shared Function InsertHeader(invoiceReconciliation As Invoice, Optional transaction As SqlClient.SqlTransaction = Nothing) As Integer
+    Private Shared Function InsertHeader(invoiceReconciliation As Invoice, auditCreation As Boolean, Optional transaction As SqlClient.SqlTransaction = Nothing) As Integer
         'comments and duedate need to be provided
         Dim RecordsAffected As Integer = -1
         Try
             With invoiceReconciliation
                 RecordsAffected = qryMMSInvoiceReconciliation_Insert(.InvoiceDate, .OrderNumber, .ConsolidatedInvoiceNumber, .InvoiceNumber, .VendorCode, .VendorID, .EntityID, .StoreNumber, .TotalAmountNet, .TotalAmountTax, .TotalAmountGross, .IsMatched, .InvoiceComments, .DueDate, .IsExternal, .CreateDate, .AccountsLinkID, .ExpectedAmountGross, .ExpectedAmountTax, .InvoiceReconciliationID, transaction)
-                If RecordsAffected > 0 Then
+                If RecordsAffected > 0 AndAlso auditCreation Then
                     ' The audit write has its own handler, so a swallowed audit failure still
-                    ' returns the header insert count.
+                    ' returns the header insert count. Insert passes False and writes the
+                    ' creation entry itself after its commit.
                     Try
                         Dim auditText As String = String.Format("- Invoice Reconciliation ID - {0}, Invoice Date - {1}, Order Number - {2}, Total Amount Gross - {3}.", .InvoiceReconciliationID, .InvoiceDate, .OrderNumber, LocalisationService.FormatCurrencyValueNoSymbol(.TotalAmountGross, .EntityID))
                         InvoiceReconciliationService.LogAuditAdjustment(DateTime.Now, AuditItem.AuditEvent.InvoiceCreation, auditText, .EntityID)
