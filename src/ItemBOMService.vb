@@ -584,9 +584,10 @@ Public Class ItemBOMService
 		)
 
 
-		Dim entityCount As Integer = If(entities Is Nothing, entities.Count(), 0)
+		Dim entityCount As Integer = If(entities Is Nothing, 0, entities.Count())
 
 		Dim returnList As New Brinofen.BusinessObjects.ItemBOMList
+		If entityCount = 0 Then Return returnList
 
 		' Rows of type "BOM" are skipped, so only leaf items are returned. Each kept row is
 		' copied into a new object, so the scaling below changes only the copies and not the
@@ -602,7 +603,7 @@ Public Class ItemBOMService
 				returnItem.BomInventoryUnit = item.BomInventoryUnit
 				returnItem.ItemLevel = item.ItemLevel
 				returnItem.ParentItemBomID = item.ParentItemBomID
-				returnItem.ItemBomID = item.ParentItemBomID
+				returnItem.ItemBomID = item.ItemBomID
 				returnItem.ParentInventoryUpdateMethod = item.ParentInventoryUpdateMethod
 				returnItem.ZoneID = item.ZoneID
 				returnItem.ServiceTypeID = item.ServiceTypeID
