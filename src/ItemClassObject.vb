@@ -90,6 +90,7 @@ Public Class ItemClassObject
 			If txDetailId > 0 Then
 				' The sales amount is passed as a Double, not a Decimal.
 				TransactionVarianceService.Update(txStatusId, txDetailId, Me.salesQuantity, CType(Me.salesAmount, Double), Me.salesUnitAmount, transaction)
+				Return True
 			End If
 		End If
 	End Function
