@@ -92,7 +92,9 @@ Public Class ItemGroupImportProvider
         If record.ItemGroupID > 0 Then
             ItemGroupService.Update(itemGroup)
         Else
-            ItemGroupService.Insert(itemGroup)
+            If ItemGroupService.Insert(itemGroup) = -1 Then
+                Throw New ApplicationException(String.Format("Import Record #{0}: item group could not be inserted.", importRecord.RecordNumber))
+            End If
 
             ' This relies on Insert having filled itemGroup.ItemGroupID, so the mapping row must
             ' be written after Insert.
