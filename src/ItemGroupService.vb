@@ -45,8 +45,9 @@ Public Class ItemGroupService
     Public Shared Function GetItemGroupBOM() As ItemGroupList
         Dim retVal As ItemGroupList = Nothing
         Try
-            Dim rdr As IDataReader = ItemGroupData.qryRENVATECItemGroup_BOMListAll_Reader
-            retVal = New ItemGroupList(rdr)
+            Using rdr As IDataReader = ItemGroupData.qryRENVATECItemGroup_BOMListAll_Reader
+                retVal = New ItemGroupList(rdr)
+            End Using
         Catch ex As Exception
             If Microsoft.Practices.EnterpriseLibrary.ExceptionHandling.ExceptionPolicy.HandleException(ex, "Service Policy") Then
                 Throw
