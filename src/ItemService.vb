@@ -326,6 +326,8 @@ Public Class ItemService
                     .InventoryUpdateMethod = Nothing
                 End If
 
+                Dim previousItem As Item = GetByItemID_Reader(.ItemID, transaction)
+
                 returnvalue = ItemData.qryMMSItem_Update(.ItemID, _
                                                          .ItemCode, _
                                                          .Description, _
@@ -406,9 +408,12 @@ Public Class ItemService
                                                          .BOMImportHash, _
                                                          .NewItemComment, _
                                                          transaction)
-                ' Drops the cached Item for the code now on the object, so GetByItemCode_Reader
-                ' reloads it on its next call.
+                ' Drops the cached Item for the code now on the object and for the code stored
+                ' before this save, so GetByItemCode_Reader reloads it on its next call.
                 ServiceCache.RemoveItem(item.ItemCode)
+                If previousItem IsNot Nothing AndAlso previousItem.ItemCode <> item.ItemCode Then
+                    ServiceCache.RemoveItem(previousItem.ItemCode)
+                End If
 
             End With
 
@@ -1051,7 +1056,7 @@ Public Class ItemService
         Dim ts As SqlTransaction = DataUtility.BeginTransaction(String.Empty, IsolationLevel.RepeatableRead)
         Try
 
-            SetupMultiStores(applyToItems, applyToEntities, inventoryUnitCost, inUse, countDefault, countSpecific, applyCount, waste, varianceCheck, performStockCount, easyOrderFlag, autoOrderTypeId, safetyStockNumber, safetyStockAutoCalc, safetyStockUnit, UPTQty, UPTAutoCalc, taxableFlag, taxCodeID, taxEffectiveFromDate, taxDiscontinueFrom, ts)
+            returnvalue = SetupMultiStores(applyToItems, applyToEntities, inventoryUnitCost, inUse, countDefault, countSpecific, applyCount, waste, varianceCheck, performStockCount, easyOrderFlag, autoOrderTypeId, safetyStockNumber, safetyStockAutoCalc, safetyStockUnit, UPTQty, UPTAutoCalc, taxableFlag, taxCodeID, taxEffectiveFromDate, taxDiscontinueFrom, ts)
             ' Runs after SetupMultiStores in the same transaction; a failure in either one rolls
             ' back both.
             SetupMultiStoresItemQty(applyToItems, applyToEntities, BuildToLevelQty, MinLevelQty, MaxLevelQty, ReorderLevelQty, ts)
@@ -1448,6 +1453,7 @@ Public Class ItemService
         ' the description/code swap. Any other value leaves the text as the query built it.
         Dim DisplayItemDescriptionAndCode As Boolean = CustomisationService.GetCustomisation(MxCustomisation.CustomisationFunction.PurchaseProductSelection, entityID) = 1
 
+        If (ServicesUtility.DataSetValid(ds)) Then
         For Each row As DataRow In ds.Tables(0).Rows
             ' DBNull texts are left as they are. Every other text first gets the optional swap,
             ' then has each double quote replaced by two single quotes, e.g. 12" Pan becomes 12''
@@ -1459,6 +1465,7 @@ Public Class ItemService
                 row("ListItemText") = row("ListItemText").ToString.Replace(Chr(34), "''")
             End If
         Next
+        End If
 
         If (ServicesUtility.DataSetValid(ds)) Then
             Return ds
@@ -1508,7 +1515,7 @@ Public Class ItemService
         Dim ds As DataSet = ListInventoryUnit(itemId)
 
         Dim inventoryUnitID As Integer = 0
-        If ds.Tables(0).Rows.Count > 0 Then
+        If ds IsNot Nothing AndAlso ds.Tables(0).Rows.Count > 0 Then
             ' Only the first row's UnitOfMeasureID is used. With no rows the ID stays 0, and
             ' LoadConvertibleUnits is asked for unit 0.
             inventoryUnitID = CInt(ds.Tables(0).Rows(0).Item("UnitOfMeasureID"))
@@ -1764,7 +1771,7 @@ Public Class ItemService
             ' Compares against the values stored in the database, not the object being edited.
             Dim confirmItem As Item = ItemService.GetByItemID_Reader(itemId) ' Prior values from the database.
             ' CR #2904: Not allow to update this "BOM" item if it is used as ingredient in other BOM
-            If confirmItem.ItemType = ItemService.BomString Then
+            If confirmItem IsNot Nothing AndAlso confirmItem.ItemType = ItemService.BomString Then
                 ' A change to either value is enough to trigger the usage check.
                 If newItemType <> confirmItem.ItemType OrElse newInvUpdateMethod <> confirmItem.InventoryUpdateMethod Then
                     If ItemService.IsBomUsedInAnotherBomOrHavingBomChildren(itemId) Then
