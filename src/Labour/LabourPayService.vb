@@ -19,9 +19,9 @@ Public Class LabourPayService
         Dim affectedRows As Integer
         Try
             ' If the Service Policy handles an exception without asking for a rethrow, the failure
-            ' is swallowed. The caller then gets the same return value as after an update that
-            ' ran.
-            qryMMSLabourPay_UpdateLabourPay(entityId, tradingDay, employeeId, jobId, actualCost)
+            ' is swallowed. The caller then gets 0, the same return value as after an update that
+            ' changed no rows.
+            affectedRows = qryMMSLabourPay_UpdateLabourPay(entityId, tradingDay, employeeId, jobId, actualCost)
         Catch ex As Exception
             If ExceptionPolicy.HandleException(ex, "Service Policy") Then
                 Throw
