@@ -261,11 +261,12 @@ Public Class LocalisationService
         Dim info As CurrencyInfo = Nothing
 
         Try
-            Dim reader As IDataReader = LocalisationData.qryRENVATECRegional_FindCurrencyInfoByCurrencyCode_Reader(currencyCode)
+            Using reader As IDataReader = LocalisationData.qryRENVATECRegional_FindCurrencyInfoByCurrencyCode_Reader(currencyCode)
             ' Only the first row is used. With no row, the result is Nothing.
             If reader.Read() Then
                 info = New CurrencyInfo(reader)
             End If
+            End Using
         Catch ex As Exception
             If ExceptionPolicy.HandleException(ex, "Service Policy") Then
                 Throw
@@ -739,6 +740,7 @@ Public Class LocalisationService
                 Throw
             End If
         End Try
+        ClearResourceTranslationCache()
     End Sub
 
     ''' <summary>
@@ -831,11 +833,12 @@ Public Class LocalisationService
         Dim Result As Localisation = Nothing
 
         Try
-            Dim dataReader As IDataReader = LocalisationData.qryRENVATECLocalisation_GetLocalisationByCultureName_Reader(cultureName)
+            Using dataReader As IDataReader = LocalisationData.qryRENVATECLocalisation_GetLocalisationByCultureName_Reader(cultureName)
             ' Nothing is returned when no culture has this name.
             If (dataReader.Read() = True) Then
                 Result = New Localisation(dataReader, True)
             End If
+            End Using
         Catch ex As Exception
             If ExceptionPolicy.HandleException(ex, "Service Policy") Then
                 Throw
@@ -874,7 +877,7 @@ Public Class LocalisationService
             Throw New ArgumentException(String.Format("Value was {0})", specialType), "specialType")
         End If
 
-        Return CStr(GetFirstRow(detailDS).Item("DefaultSubsection"))
+        Return TryCast(GetFirstRow(detailDS).Item("DefaultSubsection"), String)
 
     End Function
 
@@ -884,7 +887,7 @@ Public Class LocalisationService
             Throw New Exception("LocalisationService.DefaultSectionOfType : invalid translation type ID!")
         End If
 
-        Return CStr(GetFirstRow(detailDS).Item("DefaultSectionName"))
+        Return TryCast(GetFirstRow(detailDS).Item("DefaultSectionName"), String)
 
     End Function
 
@@ -910,12 +913,11 @@ Public Class LocalisationService
         If cultureDictionary.TryGetValue(cultureKey, subSectionDictionary) Then
             resultDictionary = cultureDictionary(cultureKey)
         Else
-            ' The empty dictionary is stored under the key before it is loaded. If the load fails
+            ' The dictionary is stored under the key after it is loaded. If the load fails
             ' and the policy swallows the error, the empty entry stays in the cache until
             ' ClearResourceTranslationCache runs.
             subSectionDictionary = New ThreadSafeDictionary(Of String, String)()
 
-            cultureDictionary(cultureKey) = subSectionDictionary
             Dim dataSet As DataSet = Nothing
 
             Try
@@ -952,6 +954,7 @@ Public Class LocalisationService
 
                 resultDictionary = subSectionDictionary
             End If
+            cultureDictionary(cultureKey) = subSectionDictionary
 
         End If
 
