@@ -102,8 +102,7 @@ Public Class LocalisationServiceWrapper
     ''' Private, so it can only be reached through ILocalisationService.
     ''' </summary>
     Private Function GetTranslationSpecial(ByVal cultureCode As String, ByVal resourceType As String, ByVal resourceKey As String, ByVal specialType As Long) As String Implements ILocalisationService.GetTranslationSpecial
-        ' The translation is looked up for the calling thread's current UI culture.
-        Dim currentCulture As CultureInfo = Thread.CurrentThread.CurrentUICulture
-        Return LocalisationService.GetTranslationSpecial(currentCulture.Name, resourceType, resourceKey, specialType)
+        ' The translation is looked up for the requested culture code.
+        Return LocalisationService.GetTranslationSpecial(cultureCode, resourceType, resourceKey, specialType)
     End Function
 End Class
