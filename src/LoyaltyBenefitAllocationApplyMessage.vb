@@ -77,9 +77,7 @@ Public Class LoyaltyBenefitAllocationGrantMessage
     ''' The queueType argument is ignored. Grant messages always go to the private normal queue.
     ''' </summary>
     Public Overrides Function Send(Of T)(Optional queueType As MxQueueType = MxQueueType.Default, Optional priority As MessagePriority = MessagePriority.Normal) As Boolean
-        MessageUtility.Send(Me, MxQueueType.PrivateNormal, priority, MessagePriority.Normal)
-
-        Return Nothing
+        Return MessageUtility.Send(Me, MxQueueType.PrivateNormal, priority, MessagePriority.Normal)
     End Function
 
     Public Overrides ReadOnly Property MessageTypeDescription As String
@@ -154,9 +152,7 @@ Public Class LoyaltyBenefitAllocationApplyMessage
     ''' Routing is fixed as in the grant message, and queueType is ignored.
     ''' </summary>
     Public Overrides Function Send(Of T)(Optional queueType As MxQueueType = MxQueueType.Default, Optional priority As MessagePriority = MessagePriority.Normal) As Boolean
-        MessageUtility.Send(Me, MxQueueType.PrivateNormal, priority, MessagePriority.Normal)
-
-        Return Nothing
+        Return MessageUtility.Send(Me, MxQueueType.PrivateNormal, priority, MessagePriority.Normal)
     End Function
 
     Public Overrides ReadOnly Property MessageTypeDescription As String
