@@ -452,7 +452,7 @@ Public Class MXDayService
     ''' becomes the start plus 24 hours, here 11 March 00:00.
     ''' </summary>
     Public Shared Function GetForCalendarDayWithValidation(ByVal entityID As Int64, ByVal startCalendarDay As DateTime, ByRef startTime As DateTime, ByRef endTime As DateTime) As Integer
-        GetForCalendarDay(entityID, startCalendarDay, startTime, endTime)
+        Dim rowsAffected As Integer = GetForCalendarDay(entityID, startCalendarDay, startTime, endTime)
         If startTime < startCalendarDay.AddDays(-7) Then
             startTime = startCalendarDay.Date
         End If
@@ -462,6 +462,8 @@ Public Class MXDayService
         If endTime > startCalendarDay.AddDays(7) OrElse endTime < startTime Then
             endTime = startTime.AddHours(24)
         End If
+
+        Return rowsAffected
     End Function
 
     Public Shared Function GetShiftDay(mxShiftID As Long) As MxDay
