@@ -388,6 +388,7 @@ Public Class MonitorService
 
             'Perform update (auditsql only performed if there's a corresponding record to update)
             MonitorData.Log(updateSQL.ToString, EntityId, ServiceType, ServiceFunction, RawData, transaction)
+            Return True
 
         Catch ex As Exception
             ' Errors are handled by the policy but never rethrown here.
@@ -398,13 +399,13 @@ Public Class MonitorService
     Public Shared Function LogData(ByVal EntityId As Integer, ByVal ServiceType As MonitorService.ServiceType, ByVal ServiceFunction As MonitorService.ServiceFunction, ByVal RawData As String, Optional ByVal LogMethod As MonitorService.LogMethod = MonitorService.LogMethod.AsIs, Optional ByVal CreateIfRequired As Boolean = True) As Boolean
         ' This passes the mapped names from ServiceTypeToString and ServiceFunctionToString,
         ' and runs without a transaction.
-        LogData(EntityId, ServiceTypeToString(ServiceType), ServiceFunctionToString(ServiceFunction), RawData, LogMethod, CreateIfRequired)
+        Return LogData(EntityId, ServiceTypeToString(ServiceType), ServiceFunctionToString(ServiceFunction), RawData, LogMethod, CreateIfRequired)
     End Function
 
     Public Shared Function LogData(ByVal EntityId As Integer, ByVal ServiceType As String, ByVal ServiceFunction As MonitorService.ServiceFunction, ByVal RawData As String, Optional ByVal LogMethod As MonitorService.LogMethod = MonitorService.LogMethod.AsIs, Optional ByVal CreateIfRequired As Boolean = True) As Boolean
         ' Only the function is mapped, so the service type string must already be in stored
         ' form.
-        LogData(EntityId, ServiceType, ServiceFunctionToString(ServiceFunction), RawData, LogMethod, CreateIfRequired)
+        Return LogData(EntityId, ServiceType, ServiceFunctionToString(ServiceFunction), RawData, LogMethod, CreateIfRequired)
     End Function
 
     Public Shared Function LogData(ByVal UniqueId As String, ByVal ServiceType As MonitorService.ServiceType, ByVal ServiceFunction As MonitorService.ServiceFunction, ByVal RawData As String, Optional ByVal LogMethod As MonitorService.LogMethod = MonitorService.LogMethod.AsIs, Optional ByVal CreateIfRequired As Boolean = True) As Boolean
@@ -412,7 +413,7 @@ Public Class MonitorService
         ' This resolves to the machine-id overload. The enum ToString gives names without
         ' spaces, e.g. "LatestData" rather than "Latest Data", unlike the entity overload
         ' above.
-        LogData(UniqueId, ServiceType.ToString, ServiceFunction.ToString, RawData, LogMethod, CreateIfRequired)
+        Return LogData(UniqueId, ServiceType.ToString, ServiceFunction.ToString, RawData, LogMethod, CreateIfRequired)
     End Function
 
 
@@ -431,11 +432,9 @@ Public Class MonitorService
             ' under another service type does not match.
             entityId = MonitorData.GetEntityIdFromMachineId("SELECT EntityId FROM tbSessionStatus WHERE Machineid = @machineId AND ServiceType = @serviceType", machineId, serviceType, transaction)
 
-            ' True only means the machine was resolved. The outcome of the inner LogData is
-            ' not checked.
+            ' The result is the outcome of the inner LogData once the machine is resolved.
             If entityId > 0 Then
-                LogData(entityId, serviceType.ToString, serviceFunction.ToString, rawData, logMethod, createIfRequired, transaction)
-                Return True
+                Return LogData(entityId, serviceType.ToString, serviceFunction.ToString, rawData, logMethod, createIfRequired, transaction)
             Else
                 'machine id not found - so some source data is corrupt
                 Return False
