@@ -63,8 +63,12 @@ Public Class PartialOrderReceiveDaCheck
         Dim oldCulture As Globalization.CultureInfo = SwapCulture(Globalization.CultureInfo.InvariantCulture)
         ' Distinct keeps each ticket ID once, so a ticket with several unreceived items yields one
         ' data entry.
-        Dim listOfSupplyOrderTicketIds As List(Of String) = TransactionSupplyOrderService.CheckNonReceivedItemsExists(entityId, Range).Distinct().ToList()
-        SwapCulture(oldCulture)
+        Dim listOfSupplyOrderTicketIds As List(Of String) = Nothing
+        Try
+            listOfSupplyOrderTicketIds = TransactionSupplyOrderService.CheckNonReceivedItemsExists(entityId, Range).Distinct().ToList()
+        Finally
+            SwapCulture(oldCulture)
+        End Try
 
         ' No tickets means success. The same Boolean is passed as both the value and the success
         ' flag.
