@@ -217,6 +217,7 @@ Public Class PayrollEmployeesService
 
         intKey = 0
         Dim myDataRow As DataRow = ServicesUtility.GetFirstRow(ds)
+        If myDataRow Is Nothing Then Return intKey
         Try
             If Not myDataRow Is Nothing Then
                 ' CLng throws on DBNull or a non-numeric value. The catch turns that into 0.
