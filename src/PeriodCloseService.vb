@@ -692,7 +692,7 @@ Public Class PeriodCloseService
       End Using
     Catch ex As Exception
       Microsoft.Practices.EnterpriseLibrary.ExceptionHandling.ExceptionPolicy.HandleException(ex, "Service Policy")
-      Return False
+      Throw
     End Try
     Return periodCloseRecords.Any(Function(x) x.LockedBy <> "")
   End Function
@@ -717,7 +717,10 @@ Public Class PeriodCloseService
 
   Public Shared Function GetMaxPeriodClosedDateForEntity(ByVal entityId As Long, Optional ByVal transaction As SqlClient.SqlTransaction = Nothing) As Nullable(Of Date)
     Dim maxPeriodClosedForEntityTime As Nullable(Of Date) = ServiceCache.GetPeriodClose(entityId.ToString)
-    If maxPeriodClosedForEntityTime.HasValue Then Return maxPeriodClosedForEntityTime
+    If maxPeriodClosedForEntityTime.HasValue Then
+      If maxPeriodClosedForEntityTime.Value = Date.MinValue Then Return Nothing
+      Return maxPeriodClosedForEntityTime
+    End If
 
     maxPeriodClosedForEntityTime = PeriodCloseRepository.GetMaxPeriodCloseDateForEntity_Scalar(entityId, 0, transaction)
 
