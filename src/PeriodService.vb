@@ -120,6 +120,7 @@ Public Class PeriodService
             Dim period As Period = GetPeriodFromReader(reader)
 
             result.FiscalYear = period.sFiscalYear
+            result.PeriodNo = period.PeriodNo
             result.MonthNo = period.MonthNo
             result.EndDate1 = (period).iPeriodEnd_dt
             ' Relies on consecutive sequence codes. For sequence 120, EndDate2-4 come from
@@ -128,6 +129,7 @@ Public Class PeriodService
             result.EndDate3 = GetPeriodEndDateBySequence(period.SequenceCode - 2)
             result.EndDate4 = GetPeriodEndDateBySequence(period.SequenceCode - 3)
 
+            reader.Close()
             reader = PeriodData.qryRENVATECPeriod_GetPreviousFiscalYear_Reader(result.FiscalYear)
             reader.Read()
             Dim prevYearPeriod As New Period(reader, True)
@@ -246,22 +248,26 @@ Public Class PeriodService
             result.EndDate = datePair.iPeriodEnd_dt
 
             ' use a rs to get first period of fiscal year
+            reader.Close()
             reader = PeriodData.qryRENVATECPeriodDetail_GetByFiscalYearPeriodNo_Reader(fiscalYear, 1)
             period = GetPeriodFromReader(reader)
             result.YTDStartDate = (period).iPeriodBegin_dt
 
             ' use a rs to get previous fiscal year
+            reader.Close()
             reader = PeriodData.qryRENVATECPeriod_GetPreviousFiscalYear_Reader(fiscalYear)
             period = GetPeriodFromReader(reader)
             Dim prevFiscalYear As String = period.sFiscalYear
 
             ' use a rs to get min and max dates from previous fiscal year in the same month
+            reader.Close()
             reader = PeriodData.qryRENVATECPeriodDetail_GetMinMaxDateByFiscalYearMonthNo_Reader(prevFiscalYear, monthNo)
             datePair = GetDatePairFromReader(reader)
             result.PrevStartDate = (datePair).iPeriodBegin_dt
             result.PrevEndDate = datePair.iPeriodEnd_dt
 
             ' use a rs to get first period from previous fiscal year
+            reader.Close()
             reader = PeriodData.qryRENVATECPeriodDetail_GetByFiscalYearPeriodNo_Reader(prevFiscalYear, 1)
             period = GetPeriodFromReader(reader)
             result.YTDPrevStartDate = (period).iPeriodBegin_dt
@@ -370,9 +376,10 @@ Public Class PeriodService
 
             ElseIf detailFrequency = "Monthly" Then
 
-                ' periodNo is passed as the month argument here, unlike the Daily branch,
+                ' The month number is looked up from periodNo here, unlike the Daily branch,
                 ' which uses month.
-                Dim weekStartingDays = PeriodDetailService.GetPeriodsByFiscalYearAndMonth(fiscalYear, periodNo)
+                Dim monthNo As Integer = GetSinglePeriod(fiscalYear, periodNo).MonthNo
+                Dim weekStartingDays = PeriodDetailService.GetPeriodsByFiscalYearAndMonth(fiscalYear, monthNo)
 
                 ' Min and Max throw if the month has no periods.
                 Dim start As Date = weekStartingDays.Min(Function(x) x.iPeriodBegin_dt)
