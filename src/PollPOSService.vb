@@ -56,9 +56,13 @@ Public Class PollPOSService
          End If
       End Try
       ' Only the first row is read. Any further matches for the register type are ignored.
-      If reader.Read Then
-         pos = New PollPos(reader)
+      If reader IsNot Nothing Then
+         Using reader
+            If reader.Read Then
+               pos = New PollPos(reader)
 
+            End If
+         End Using
       End If
       Return pos
    End Function
@@ -81,8 +85,12 @@ Public Class PollPOSService
 
       ' The registerType argument is passed to the title query. Only the first matching row is
       ' used.
-      If reader.Read Then
-         pos = New PollPos(reader)
+      If reader IsNot Nothing Then
+         Using reader
+            If reader.Read Then
+               pos = New PollPos(reader)
+            End If
+         End Using
       End If
 
       Return pos
@@ -166,8 +174,12 @@ Public Class PollPOSService
             Throw
          End If
       End Try
-      If reader.Read Then
-         rec = New PollPos(reader)
+      If reader IsNot Nothing Then
+         Using reader
+            If reader.Read Then
+               rec = New PollPos(reader)
+            End If
+         End Using
       End If
 
       Return rec
