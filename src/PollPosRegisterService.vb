@@ -14,8 +14,8 @@ Imports Microsoft.Practices.EnterpriseLibrary.ExceptionHandling
 ''' </summary>
 Public Class PollPOSRegisterService
     ''' <summary>
-    ''' This key holds one Hashtable in HttpRuntime.Cache that maps RegisterId to register entity
-    ''' id. The table is shared by every caller in the application domain.
+    ''' This key holds one Hashtable in HttpRuntime.Cache that maps PollPosId and RegisterId to
+    ''' register entity id. The table is shared by every caller in the application domain.
     ''' </summary>
     Private Const PollPosRegisterHashTableKey As String = "PollPosRegisterEntityId"
 
@@ -56,9 +56,9 @@ Public Class PollPOSRegisterService
                 System.Web.HttpRuntime.Cache.Insert(PollPosRegisterHashTableKey, regEntities, Nothing, DateAdd(DateInterval.Minute, 15, System.DateTime.Now), System.Web.Caching.Cache.NoSlidingExpiration)
             End If
 
-            ' The key is RegisterId alone. PollPosId is used only in the database query below, so
-            ' two polls with the same RegisterId share one cache entry.
-            regValue = regEntities.Item(RegisterId)
+            ' The key combines PollPosId and RegisterId, so two polls with the same RegisterId
+            ' keep separate cache entries.
+            regValue = regEntities.Item(PollPosId & ":" & RegisterId)
             If regValue IsNot Nothing Then
                 regEntityId = CInt(regValue)
             Else
@@ -70,7 +70,11 @@ Public Class PollPOSRegisterService
 
                 ' Only positive ids are stored, so a register with no entity is queried again on
                 ' every call.
-                If regEntityId > 0 Then regEntities.Item(RegisterId) = regEntityId
+                If regEntityId > 0 Then
+                    SyncLock regEntities.SyncRoot
+                        regEntities.Item(PollPosId & ":" & RegisterId) = regEntityId
+                    End SyncLock
+                End If
                 ' Re-inserting on every miss restarts the 15 minute expiry. For example, a table
                 ' created at minute 0 with a miss at minute 10 now expires at minute 25.
                 System.Web.HttpRuntime.Cache.Insert(PollPosRegisterHashTableKey, regEntities, Nothing, DateAdd(DateInterval.Minute, 15, System.DateTime.Now), System.Web.Caching.Cache.NoSlidingExpiration)
