@@ -94,7 +94,7 @@ Public Class ForecastingRuleService
         ' applies.
         Dim forecastingRuleEntityList = GetRuleEntityByEntities(entityId.ToString, entityId = 0)
         Dim rule As ForecastingRule = Nothing
-        If forecastingRuleEntityList.Count > 0 Then
+        If forecastingRuleEntityList IsNot Nothing AndAlso forecastingRuleEntityList.Count > 0 Then
             rule = GetRuleById(forecastingRuleEntityList(0).ForecastingRuleID)
         End If
         Return rule
