@@ -134,11 +134,15 @@ Friend Class ReportCreator
 	End Sub
 	''' <summary> Handles the end of reportProviderList asynchronous creation. </summary>
 	Private Sub AsyncReportEnd(ByVal asyncResult As IAsyncResult)
-		' EndInvoke completes the BeginInvoke call and rethrows here any exception from
-		' CreateAllReports.
+		' EndInvoke completes the BeginInvoke call and rethrows any exception from
+		' CreateAllReports, which is traced here.
 		Dim ar As System.Runtime.Remoting.Messaging.AsyncResult = asyncResult
 		Dim del As AsyncReportDelegate = ar.AsyncDelegate
-		del.EndInvoke(asyncResult)
+		Try
+			del.EndInvoke(asyncResult)
+		Catch ex As Exception
+			System.Diagnostics.Trace.TraceError(ex.ToString())
+		End Try
 	End Sub
 
 	Public Delegate Sub AsyncCombinedReportDelegate(ByVal reportCombinerList As List(Of IReportCombiner), ByVal hide As Boolean)
