@@ -60,8 +60,8 @@ Namespace Sales.Reporting
 			periodList.Sort(Function(x, y) y.iPeriodBegin_dt.CompareTo(x.iPeriodBegin_dt))
 			Dim index As Integer = periodList.FindIndex(Function(p) p.sFiscalYear = fiscalYear)
 			' The oldest year has no predecessor, so it yields an empty string. An unmatched year
-			' gives index -1, so the newest entry is returned.
-			If index + 1 >= periodList.Count Then
+			' gives index -1 and also yields an empty string.
+			If index < 0 OrElse index + 1 >= periodList.Count Then
 				returnFiscalYear = String.Empty
 			Else
 				returnFiscalYear = periodList.ElementAt(index + 1).sFiscalYear
