@@ -229,8 +229,10 @@ Public Class TransactionTLDService
 
                         'Consolidate all the .tldout files
                         Dim tldOutDir As String = FilePath(entityId, businessDay, Nothing, FileExtensions.tldout)
-                        Dim tldOutSubDirs As String() = Directory.GetDirectories(tldOutDir, "?", SearchOption.TopDirectoryOnly)
-                        CompressAndCombineAllTLDFiles(tldOutDir, tldOutSubDirs, entityId, businessDay, FileExtensions.tldout, taskController)
+                        If Directory.Exists(tldOutDir) Then
+                            Dim tldOutSubDirs As String() = Directory.GetDirectories(tldOutDir, "?", SearchOption.TopDirectoryOnly)
+                            CompressAndCombineAllTLDFiles(tldOutDir, tldOutSubDirs, entityId, businessDay, FileExtensions.tldout, taskController)
+                        End If
 
                     End Using
 
@@ -254,9 +256,9 @@ Public Class TransactionTLDService
 
     Private Shared Sub ConvertServicePointFile(ByVal tldInFile As String, ByVal entityId As Integer, ByVal businessDay As Date, ByVal statistics As TLDStatistics)
         ' This is declared outside the Try so the catch can name the .err file. If parsing fails
-        ' before transeq is read, it is still 0. That gives "{entity}_0.err" in subdirectory "0",
-        ' replacing any earlier one.
+        ' before transeq is read, the file keeps its own name and only its extension becomes .err.
         Dim posTransactionId As Long
+        Dim posTransactionIdParsed As Boolean = False
         Try
             'Read the file creation date
             Dim fileCreationDate = File.GetCreationTimeUtc(tldInFile)
@@ -266,6 +268,7 @@ Public Class TransactionTLDService
 
             Dim transactionId = Long.Parse(xmlFileContent.Attribute("id").Value)
             posTransactionId = Long.Parse(xmlFileContent.Attribute("transeq").Value)
+            posTransactionIdParsed = True
             Dim version = Integer.Parse(xmlFileContent.Attribute("ver").Value)
 
             ' Single requires exactly one data element; none or several throws and the file goes
@@ -298,7 +301,11 @@ Public Class TransactionTLDService
             statistics.ErrorCount += 1
             'Throw away all the failed transactions so that they won't prevent the "no-latency" transactions in the same BusinessDay
             '  from exporting.
-            RenameFile(tldInFile, entityId, businessDay, posTransactionId, FileExtensions.err)
+            If posTransactionIdParsed Then
+                RenameFile(tldInFile, entityId, businessDay, posTransactionId, FileExtensions.err)
+            Else
+                RenameFile(tldInFile, FileExtensions.err)
+            End If
             MxLogger.LogError(MxLogger.LogCategory.MMS_Service, MxLogger.EventId.TLDConversion, 1, "Error converting Service Point TLD file", Nothing, "File: [{0}]. Exception: {1}", tldInFile, ex)
         End Try
     End Sub
@@ -618,6 +625,7 @@ Public Class TransactionTLDService
                     numTries += 1
 
                     Using lockStream = fileInfo.Open(FileMode.OpenOrCreate, FileAccess.Write, FileShare.None)
+                        allTldFiles.Clear()
                         For Each subDir In subDirectories
                             Dim files As String() = Directory.GetFiles(subDir, String.Format("{0}_*.{1}", entityId, extension))
                             If files.Length > 0 Then
