@@ -57,8 +57,8 @@ Public Class SalesAdjustmentImportMapProvider
         mapping.Add("Discounts", 4)
         mapping.Add("TransactionCount", 5)
         mapping.Add("AdjustmentReason", 6)
-        mapping.Add("DaySegment", 6)
-        mapping.Add("ServiceType", 7)
+        mapping.Add("DaySegment", 7)
+        mapping.Add("ServiceType", 8)
     End Sub
 
     Public Overrides Sub InitialiseXmlMapping(ByRef mapping As System.Xml.XmlDocument)
