@@ -31,11 +31,16 @@ Public Class SalesDaCheck
         ' Both lookups run under the invariant culture, and the previous culture is restored
         ' afterwards.
         Dim originalCulture = SwapCulture(Globalization.CultureInfo.InvariantCulture)
-        Dim currentDate = EntityService.GetEntityCurrentTradingDay(entityId, True)
-        Dim mdays = MXDayService.GetMXDayListByEntityDateRange(entityId, Range.Start, Range.End)
-        SwapCulture(originalCulture)
+        Dim currentDate As Date
+        Dim mdays As MxDayList
+        Try
+            currentDate = EntityService.GetEntityCurrentTradingDay(entityId, True)
+            mdays = MXDayService.GetMXDayListByEntityDateRange(entityId, Range.Start, Range.End)
+        Finally
+            SwapCulture(originalCulture)
+        End Try
 
-        If mdays IsNot Nothing And mdays.Any Then
+        If mdays IsNot Nothing AndAlso mdays.Any Then
             ' A range whose first day falls after the current trading day has not been traded
             ' yet, so it passes without a sales lookup.
             If (mdays.FirstOrDefault().CalendarDay.Date > currentDate.Date) Then
