@@ -84,12 +84,12 @@ Public Class SalesItemCategoryImportMapProvider
           ' LoadXml throws XmlException unless the joined text is well-formed, so every element
           ' must stay inside the single SalesItemCategory root.
           .Append("   <SalesItemCategory MapsTo=""SalesItemCategory"" NodeType=""Element"" ElementType=""Complex"" DataType="""">")
-          .Append("   <FromUnitName MapsTo=""FromUnitName"" NodeType=""Element"" ElementType=""Simple"" DataType=""String"" />")
-          .Append("   <FromUnitDescription MapsTo=""FromUnitDescription"" NodeType=""Element"" ElementType=""Simple"" DataType=""String"" />")
-          .Append("   <ToUnitName MapsTo=""ToUnitName"" NodeType=""Element"" ElementType=""Simple"" DataType=""String"" />")
-          .Append("   <ToUnitDescription MapsTo=""ToUnitDescription"" NodeType=""Element"" ElementType=""Simple"" DataType=""String"" />")
-          .Append("   <ToUnitDescription MapsTo=""ToUnitDescription"" NodeType=""Element"" ElementType=""Simple"" DataType=""String"" />")
-          .Append("   <ToUnitDescription MapsTo=""ToUnitDescription"" NodeType=""Element"" ElementType=""Simple"" DataType=""String"" />")
+          .Append("   <SalesItemCategoryCode MapsTo=""SalesItemCategoryCode"" NodeType=""Element"" ElementType=""Simple"" DataType=""String"" />")
+          .Append("   <Description MapsTo=""Description"" NodeType=""Element"" ElementType=""Simple"" DataType=""String"" />")
+          .Append("   <SalesItemDeptCode MapsTo=""SalesItemDeptCode"" NodeType=""Element"" ElementType=""Simple"" DataType=""String"" />")
+          .Append("   <PosDepartmentCode MapsTo=""PosDepartmentCode"" NodeType=""Element"" ElementType=""Simple"" DataType=""String"" />")
+          .Append("   <SortCode MapsTo=""SortCode"" NodeType=""Element"" ElementType=""Simple"" DataType=""String"" />")
+          .Append("   <Status MapsTo=""Status"" NodeType=""Element"" ElementType=""Simple"" DataType=""String"" />")
           .Append("   </SalesItemCategory>")
       End With
 
