@@ -571,9 +571,11 @@ Public Class SalesItemRecipeService
 
         ' The DataTable overload of GetBOMCost is used here, so the costs are written directly
         ' into dsBom.
-        For Each dr In dsBom.Tables(0).Select("UniqueParentID IS NULL")
-            dr("Cost") = GetBOMCost(dr("UniqueID"), dsBom.Tables(0), 1.0)
-        Next
+        If dsBom IsNot Nothing Then
+            For Each dr In dsBom.Tables(0).Select("UniqueParentID IS NULL")
+                dr("Cost") = GetBOMCost(dr("UniqueID"), dsBom.Tables(0), 1.0)
+            Next
+        End If
 
         Return dsBom
     End Function
@@ -685,6 +687,9 @@ Public Class SalesItemRecipeService
                         subItemList = BOMTreeViewList(itemID, zoneIDFilter, serviceTypeIDFilter)
                     Else
                         subItemList = BOMTreeViewListByEntityID(itemID, entityID, zoneIDFilter, serviceTypeIDFilter)
+                    End If
+                    If subItemList Is Nothing OrElse subItemList.Count = 0 Then
+                        Continue For
                     End If
                     ' Sorting ascending by UniqueID leaves the largest shifted ID on the last
                     ' item, and that ID becomes the next maxID.
