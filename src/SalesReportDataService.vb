@@ -127,6 +127,8 @@ Public Class SalesReportDataService
                     Throw
                 End If
             End Try
+        Else
+            weeklyOpsReportCollection = New WeeklyOpsReportCollection()
         End If
 
         Dim returnValue As New WeeklyOpsReportList()
@@ -722,18 +724,20 @@ Public Class SalesReportDataService
                 result(0).ReportDate = reportDate
 
                 'we retrieve forecast data from the forecasting service
-                Dim salesProjections As SalesProjectionList = ForecastingService.GetProjectionsPerDayForDateRange(
-                                                                        entityID,
-                                                                        period.StartDate,
-                                                                        period.EndDate,
-                                                                        -1L,
-                                                                        -1L,
-                                                                        New ForecastMeasures() {ForecastMeasures.Sales},
-                                                                        False
-                                                                        )
-                If salesProjections.Count > 0 Then
-                    ' Only the first entry of TotalProjections is read.
-                    result(0).Forecast = salesProjections.TotalProjections(0).AdjustedForecastAmount
+                If period IsNot Nothing Then
+                    Dim salesProjections As SalesProjectionList = ForecastingService.GetProjectionsPerDayForDateRange(
+                                                                            entityID,
+                                                                            period.StartDate,
+                                                                            period.EndDate,
+                                                                            -1L,
+                                                                            -1L,
+                                                                            New ForecastMeasures() {ForecastMeasures.Sales},
+                                                                            False
+                                                                            )
+                    If salesProjections.Count > 0 Then
+                        ' Only the first entry of TotalProjections is read.
+                        result(0).Forecast = salesProjections.TotalProjections(0).AdjustedForecastAmount
+                    End If
                 End If
 
             End If
