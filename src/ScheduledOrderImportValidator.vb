@@ -7,6 +7,7 @@ Public Class ScheduledOrderImportValidator
 
     Public Overrides Function Validate(ByVal target As Brinofen.BusinessObjects.IValidatable) As Boolean
 
+        isValid = True
         Dim errorString As String = String.Empty
         Dim importObject As ScheduledOrderImport = DirectCast(target, ScheduledOrderImport)
 
@@ -31,9 +32,9 @@ Public Class ScheduledOrderImportValidator
             Dim args As ActionItemFilterArguments = New ActionItemFilterArguments With {.ActionTypeID = 2}
 
             With args
-                .StartDate = .StartDate
+                .StartDate = importObject.OrderDate
                 .VendorID = .VendorID
-                .EntityID = .EntityID
+                .EntityID = importObject.EntityID
             End With
 
             Dim ordersFound = ActionItemService.ListActionItemsByEntity(args)
