@@ -428,9 +428,10 @@ Partial Public Class ServiceCache
                     PolledDataTranslationService.ClearTranslationsByCodeCacheSpecific(CLng(specificKey))
                 Case MakeCacheKey(CacheKeys.TranslationsByTitle, "")
                     PolledDataTranslationService.ClearTranslationsByTitleCacheSpecific(specificKey)
-                ' This Case has no body. Visual Basic cases do not fall through, so this key
-                ' is matched and nothing is cleared here.
+                ' Visual Basic cases do not fall through, so each case clears only its own
+                ' entries.
                 Case MakeCacheKey(CacheKeys.EntityDailyStockBalanceCache, "")
+                    EntityDailyStockBalanceService.ClearEntityDailyStockBalanceCacheSpecific(CLng(specificKey))
                 Case allForecastingCacheKeysJoined
                     Projections.ForecastingCacheService.RemoveCaches(CLng(specificKey))
             End Select
