@@ -50,13 +50,14 @@ Public Class ServiceMethodTaskService
         Dim methodName = String.Empty
         Dim serviceMethod As Reflection.MethodInfo = Nothing
 
-        ' With a colon, the text before the first colon is the type name and the text after it
-        ' the method name; anything after a second colon is ignored.
+        ' With a colon, the text before the first colon is the assembly (and namespace) name and
+        ' the text after it is ClassName.MethodName; anything after a second colon is ignored.
         If cmdText.Contains(":") Then
             Dim assemblyAndClassName = cmdText.Split(New Char() {":"c})
+            Dim classAndMethodName = CStr(assemblyAndClassName.Cast(Of Object)().ElementAtOrDefault(1)).Split(New Char() {"."c})
 
-            assemblyClass = CStr(assemblyAndClassName.Cast(Of Object)().ElementAtOrDefault(0))
-            methodName = CStr(assemblyAndClassName.Cast(Of Object)().ElementAtOrDefault(1))
+            assemblyClass = String.Format("{0}.{1},{0}", assemblyAndClassName.Cast(Of Object)().ElementAtOrDefault(0), classAndMethodName.Cast(Of Object)().ElementAtOrDefault(0))
+            methodName = CStr(classAndMethodName.Cast(Of Object)().ElementAtOrDefault(1))
         Else
             ' Without a colon the class is looked up in the Brinofen.Services namespace and
             ' assembly, e.g. "SystemBatchService.SetBatchStatus" gives type
