@@ -59,8 +59,9 @@ Public Class SessionService
             Data.SessionData.qryRENVATECSession_SetCurrentPriority(machineId, serviceType, CByte(priority))
         Catch ex As Exception
             If Microsoft.Practices.EnterpriseLibrary.ExceptionHandling.ExceptionPolicy.HandleException(ex, "Service Policy") Then
-                Return False
+                Throw
             End If
+            Return False
         End Try
 
         Return True
@@ -71,8 +72,9 @@ Public Class SessionService
             Data.SessionData.qryRENVATECSession_SetBackoffTime(machineId, serviceType, minutes)
         Catch ex As Exception
             If Microsoft.Practices.EnterpriseLibrary.ExceptionHandling.ExceptionPolicy.HandleException(ex, "Service Policy") Then
-                Return False
+                Throw
             End If
+            Return False
         End Try
 
         Return True
