@@ -69,7 +69,7 @@ Public Class StandardLinkedSalesItem
 			PeriodCloseService.PeriodCloseException(_entityID, _transactionDate, Nothing)
 			' The sales item ID is passed along with the waste ID, so the linked item knows
 			' which sales item the waste came from.
-			_linkedItem.UpdateInventory_Waste(clerkID, clerkName, reason, salesItemID, transactionWasteID, comment, Nothing)
+			_linkedItem.UpdateInventory_Waste(clerkID, clerkName, reason, salesItemID, transactionWasteID, comment, transaction)
 		End If
 	End Sub
 
@@ -99,7 +99,7 @@ Public Class StandardLinkedSalesItem
 											   Optional transaction As SqlClient.SqlTransaction = Nothing) As Int32 Implements ISalesItem.UpdateInventory_Production
 		If _linkedItem IsNot Nothing Then
 			PeriodCloseService.PeriodCloseException(_entityID, _transactionDate, Nothing)
-			_linkedItem.UpdateInventory_Production(batchNo, batchDate, clerkIDName, transactionItemBOMMakeID, transaction)
+			Return _linkedItem.UpdateInventory_Production(batchNo, batchDate, clerkIDName, transactionItemBOMMakeID, transaction)
 		End If
 	End Function
 
@@ -108,14 +108,14 @@ Public Class StandardLinkedSalesItem
 			PeriodCloseService.PeriodCloseException(_entityID, _transactionDate, Nothing)
 			' Long.MinValue is the same "not given" default that the systemTransactionID
 			' parameters below use.
-			_linkedItem.UpdateInventory_StockCount(clerkID, clerkname, countTime, Nothing, Nothing, Nothing, Long.MinValue, transaction)
+			Return _linkedItem.UpdateInventory_StockCount(clerkID, clerkname, countTime, Nothing, Nothing, Nothing, Long.MinValue, transaction)
 		End If
 	End Function
 
 	Public Function CreateInventory_StockCount(clerkID As Long, clerkname As String, Optional transaction As SqlClient.SqlTransaction = Nothing) As Boolean Implements ISalesItem.CreateInventory_StockCount
 		If _linkedItem IsNot Nothing Then
 			PeriodCloseService.PeriodCloseException(_entityID, _transactionDate, Nothing)
-			_linkedItem.CreateInventory_StockCount(clerkID, clerkname, transaction)
+			Return _linkedItem.CreateInventory_StockCount(clerkID, clerkname, transaction)
 		End If
 	End Function
 
