@@ -108,7 +108,7 @@ Public Class StmExportService
         ExportStmFile(entityID, ds, XsltEmployeeTransform_SDEMPD, StmFileType.Employees, StmFileName.SDEMPD, MxAppSettings.StmDataFileExportPath)
         ' Copy gives the second write its own DataSet, so it does not share the instance
         ' passed to the first write.
-        Dim ds2 As DataSet = ds.Copy
+        Dim ds2 As DataSet = If(ds IsNot Nothing, ds.Copy, Nothing)
         ExportStmFile(entityID, ds2, XsltEmployeeTransform_SDEMPD, StmFileType.Employees, StmFileName.SDEMPD, MxAppSettings.StmDataFilePath)
 
         ' SDEMXD - Employee Exempt
@@ -116,13 +116,13 @@ Public Class StmExportService
         ' ds is reused for each file type. The order is SDEMPD, SDEMXD, BADGE, and each goes
         ' to both paths.
         ExportStmFile(entityID, ds, XsltEmployeeTransform_SDEMXD, StmFileType.Employees, StmFileName.SDEMXD, MxAppSettings.StmDataFileExportPath)
-        ds2 = ds.Copy
+        ds2 = If(ds IsNot Nothing, ds.Copy, Nothing)
         ExportStmFile(entityID, ds2, XsltEmployeeTransform_SDEMXD, StmFileType.Employees, StmFileName.SDEMXD, MxAppSettings.StmDataFilePath)
 
         ' BADGE 
         ds = GetBADGEDataForExport(entityID, userID)
         ExportStmFile(entityID, ds, XsltEmployeeTransform_BADGE, StmFileType.Employees, StmFileName.BADGE, MxAppSettings.StmDataFileExportPath)
-        ds2 = ds.Copy
+        ds2 = If(ds IsNot Nothing, ds.Copy, Nothing)
         ExportStmFile(entityID, ds2, XsltEmployeeTransform_BADGE, StmFileType.Employees, StmFileName.BADGE, MxAppSettings.StmDataFilePath)
 
     End Sub
@@ -391,7 +391,7 @@ Public Class StmExportService
             End Using
             ' The existing file is deleted first because File.Move fails when the target
             ' exists. Up to three tries are made, 500 ms apart, when the .dat file is busy.
-            ' Only IOException is retried; any other error goes to the outer handler.
+            ' Only IOException is retried; the last one and any other error go to the outer handler.
             For Attempt As Integer = 1 To 3
                 Try
                     If IO.File.Exists(filePlusPath) Then
@@ -399,7 +399,7 @@ Public Class StmExportService
                     End If
                     IO.File.Move(tempFlatFilePlusPath, filePlusPath)
                     Exit For
-                Catch ex As IO.IOException
+                Catch ex As IO.IOException When Attempt < 3
                     ' wait a moment then try again
                     Threading.Thread.Sleep(500)
                 End Try
