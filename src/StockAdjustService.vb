@@ -134,9 +134,9 @@ Public Class StockAdjustService
     Private Shared Function GetStockAdjustType(ByVal adjustType As StockAdjustmentType) As StockAdjustType
         Select Case adjustType
 
-            ' Inventory spoilage and sales item waste both map to TRX_SPOILAGE_TYPE, so the two
-            ' share one transaction type.
-            Case StockAdjustmentType.IV_SPOILAGE
+            ' Inventory spoilage, schedule spoilage and sales item waste all map to
+            ' TRX_SPOILAGE_TYPE, so they share one transaction type.
+            Case StockAdjustmentType.IV_SPOILAGE, StockAdjustmentType.SCH_SPOILAGE
                 ' inventory invoice spoilage
                 Return StockAdjustType.TRX_SPOILAGE_TYPE
 
