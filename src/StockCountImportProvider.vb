@@ -173,7 +173,7 @@ Public Class StockCountImportProvider
                                    _logLevel,
                                    _taskController,
                                    New AuditDataImport(0, MasterAudit.AuditID, 0, AuditDataImport.DataAction.Insert, AuditDataImport.DataTag.ProcessMessage, AuditDataImport.DataTagAction.Add, message),
-                                   _auditLog,
+                                   AuditLog,
                                    ImportService.ImportLoggingLevel.Detailed,
                                    "")
         Next
