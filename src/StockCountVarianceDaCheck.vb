@@ -112,8 +112,12 @@ Public Class StockCountVarianceDaCheck
         ' The service call runs under the invariant culture, and the caller's culture is restored
         ' right after.
         Dim oldCulture As Globalization.CultureInfo = SwapCulture(Globalization.CultureInfo.InvariantCulture)
-        Dim StockCountsWithVariance As List(Of InvTransactionStockCountView) = TransactionStockCountService.CheckVarianceExceedTolerance(entityId, Range, toleranceCount, StockCountTypeEnum.Actual).ToList()
-        SwapCulture(oldCulture)
+        Dim StockCountsWithVariance As List(Of InvTransactionStockCountView) = Nothing
+        Try
+            StockCountsWithVariance = TransactionStockCountService.CheckVarianceExceedTolerance(entityId, Range, toleranceCount, StockCountTypeEnum.Actual).ToList()
+        Finally
+            SwapCulture(oldCulture)
+        End Try
         Dim result As Boolean = Not StockCountsWithVariance.Any()
 
         Dim data As New List(Of KeyValuePair(Of Object, Object))
