@@ -94,21 +94,26 @@ Public Class SystemService
     Public Shared Function [Get]() As MxSystem
 
         Dim mxSystem As MxSystem = Nothing
+        Dim reader As IDataReader = Nothing
 
         Try
 
-            Dim reader As IDataReader = SystemData.qryRENVATECSystem_Get_Reader(Nothing)
+            reader = SystemData.qryRENVATECSystem_Get_Reader(Nothing)
 
             ' Only the first row is used. With no row, the method returns Nothing rather than
             ' throwing.
             If (reader.Read) Then
-                ' reader will be disposed when object is disposed because we told the constructor to own it
+                ' The constructor reads every field, so the reader is disposed in Finally.
                 mxSystem = New MxSystem(reader, True)
             End If
 
         Catch ex As Exception
             If ExceptionPolicy.HandleException(ex, "Service Policy") Then
                 Throw
+            End If
+        Finally
+            If reader IsNot Nothing Then
+                reader.Dispose()
             End If
         End Try
 
