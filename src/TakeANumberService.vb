@@ -103,7 +103,7 @@ Public Class TakeANumberService
 
         If result = 0 Then
             ' if no row exists then add it
-            If (Insert(entityID, takeANumber) <> 0) Then
+            If (Insert(entityID, takeANumber, transaction) <> 0) Then
                 result = GetNextNumber(entityID, takeANumber, transaction)
             End If
         End If
