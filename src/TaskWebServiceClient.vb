@@ -87,9 +87,12 @@ Public Class TaskWebServiceClient
         Dim storeNumber = EntityService.GetStoreNumberByEntityID(entityId)
         Dim client As RESTClient = New AWSRestClient(AddStoreNumberToUrl(url, storeNumber), region, accessToken, secretKey, True)
         ' On an empty response or an error, this returns Nothing after auditing, and
-        ' ImportForecast is still called with it.
+        ' the import is skipped.
         Dim forecastWithVersion = GetForecastData(entityId, AddStoreNumberToUrl(url, storeNumber), targetFolder, fileName, client)
         PerfMon.StopTimer("Retrieve Forecast Duration")
+        If forecastWithVersion Is Nothing Then
+            Return
+        End If
 
         PerfMon.StartTimer("Import Forecast Duration")
         ImportForecast(entityId, storeNumber, forecastWithVersion)
@@ -311,6 +314,7 @@ Public Class TaskWebServiceClient
             Else
                 AddWebServiceAudit($"Duration: {getForecastStatusTimer.Elapsed} JSON Response from {url} is null or empty", entityId)
                 ' An empty array returns Nothing rather than an empty dictionary.
+                PerfMon.StopTimer("Get Forecast Status Duration")
                 Return Nothing
             End If
 
@@ -392,19 +396,19 @@ Public Class TaskWebServiceClient
     End Sub
 
     ''' <summary>
-    ''' localTime here is the server clock, not the entity's local time. Each ToString and
-    ''' reassignment pair truncates to midnight through the implicit String-to-Date conversion,
-    ''' which parses with the current culture. Example: offset 1 and 7 days, run on day D, gives
+    ''' localTime here is the server clock, not the entity's local time. Each date is
+    ''' truncated to midnight through its Date property, independent of the current culture.
+    ''' Example: offset 1 and 7 days, run on day D, gives
     ''' startDate D+1 00:00 and endDate D+8 00:00.
     ''' </summary>
     Private Shared Sub AssignStartDateAndEndDate(forecastingNumOfDays As Integer, forecastingOffsetDays As Integer, entityId As Long, ByRef localTime As Date, ByRef startDate As Date, ByRef endDate As Date)
         localTime = DateTime.Now
 
         startDate = localTime.AddDays(forecastingOffsetDays)
-        startDate = startDate.ToString("MM-dd-yyyy")
+        startDate = startDate.Date
 
         endDate = startDate.AddDays(forecastingNumOfDays)
-        endDate = endDate.ToString("MM-dd-yyyy")
+        endDate = endDate.Date
     End Sub
 
     Private Sub ProcessForAws(ByVal url As String, ByVal accessToken As String, ByVal secretKey As String, ByVal region As String, ByVal zoneId As Integer, ByVal targetFolder As String, ByVal fileName As String)
@@ -594,7 +598,7 @@ Public Class TaskWebServiceClient
                 ' business day and its value is the generation time. Any further pairs are
                 ' ignored. An empty object, an unparsable value or a repeated business day
                 ' throws, and the outer Catch then drops every status for this entity.
-                statusDictionary.Add(Date.Parse(status.FirstOrDefault().Key), Date.Parse(status.FirstOrDefault().Value, Nothing, DateTimeStyles.AdjustToUniversal))
+                statusDictionary.Add(DateTime.ParseExact(status.FirstOrDefault().Key, "MM-dd-yyyy", CultureInfo.InvariantCulture), Date.Parse(status.FirstOrDefault().Value, Nothing, DateTimeStyles.AdjustToUniversal))
             Next
 
             ' The dictionary is rebuilt from the key-ordered sequence, and the loop below
