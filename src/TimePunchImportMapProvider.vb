@@ -164,7 +164,7 @@ Public Class TimePunchImportMapProvider
                     ' share the name, the first one in the list is used.
                     Dim employee = employees.Where(Function(x) x.FirstandLastName = .EmployeeName).FirstOrDefault
 
-                    .EmployeeId = employee.EmployeeID
+                    If employee IsNot Nothing Then .EmployeeId = employee.EmployeeID
 
                 End If
 
@@ -174,7 +174,7 @@ Public Class TimePunchImportMapProvider
             ' Sources are tried in order: job code, job name, POS job code. Int32.MinValue
             ' marks a job code that was not supplied. Only the first branch taken sets
             ' LaborJobTypeId, and later sources are ignored.
-            If (.JobCode <> Int32.MinValue) AndAlso .JobCode = 0 Then
+            If (.JobCode <> Int32.MinValue) AndAlso .JobCode <> 0 Then
                 .LaborJobTypeId = JobService.GetJobById(.JobCode).Value
             ElseIf (Not String.IsNullOrEmpty(.JobName)) Then
                 .LaborJobTypeId = CInt(JobService.GetJobIdByName(.JobName).Value)
@@ -184,7 +184,7 @@ Public Class TimePunchImportMapProvider
 
             ' Same precedence as the job lookup: role code first, then role name. If neither
             ' is taken, LaborRoleId is left as it was.
-            If (.RoleCode <> Int32.MinValue AndAlso .RoleCode = 0) Then
+            If (.RoleCode <> Int32.MinValue AndAlso .RoleCode <> 0) Then
                 .LaborRoleId = RoleService.GetRoleIdById(.RoleCode).Value
             ElseIf Not String.IsNullOrEmpty(.RoleName) Then
                 .LaborRoleId = RoleService.GetRoleIdByName(.RoleName).Value
