@@ -16,7 +16,7 @@ Public Class TrafficDataService
         Dim rsData As TrafficDataImportList = GetTrafficDataByEntityIDBusinessDayReadingTime(entityID, businessDay, readingMinutes)
         ' Any matching row counts as existing. A count of zero means this entity, day and reading
         ' time have no stored count yet.
-        If rsData.Count > 0 Then
+        If rsData IsNot Nothing AndAlso rsData.Count > 0 Then
             Return True
         Else
             Return False
