@@ -167,10 +167,10 @@ Public Class TransactionBudgetDetailService
             GetByStartDateEndDateInsertIfNotExist = GetByStartDateEndDate2(entityID, fiscalYearCurrent, startDate, endDate)
             ' An empty range triggers creation only when the year has no "Sales" rows at all.
             ' If the year exists but this range has none, the empty list is returned as it is.
-            If GetByStartDateEndDateInsertIfNotExist Is Nothing Or GetByStartDateEndDateInsertIfNotExist.Count = 0 Then
+            If GetByStartDateEndDateInsertIfNotExist Is Nothing OrElse GetByStartDateEndDateInsertIfNotExist.Count = 0 Then
                 Dim registerExists As TransactionBudgetDetailList
                 registerExists = ExistsForYear(entityID, fiscalYearCurrent, "Sales")
-                If registerExists.Count = 0 Or registerExists Is Nothing Then
+                If registerExists Is Nothing OrElse registerExists.Count = 0 Then
                     Dim entity As Entity
                     ' If the entity is not found, nothing is inserted and the first, empty
                     ' result is returned.
@@ -257,10 +257,10 @@ Public Class TransactionBudgetDetailService
         GetWeeklyInfoInsertIfNotExist = Nothing
         Try
             GetWeeklyInfoInsertIfNotExist = GetWeeklyInfo(entityID, fiscalyear, fiscalyear_prev1)
-            If GetWeeklyInfoInsertIfNotExist Is Nothing Or GetWeeklyInfoInsertIfNotExist.Count = 0 Then
+            If GetWeeklyInfoInsertIfNotExist Is Nothing OrElse GetWeeklyInfoInsertIfNotExist.Count = 0 Then
                 Dim registerExists As TransactionBudgetDetailList
                 registerExists = ExistsForYear(entityID, fiscalyear, "Sales")
-                If registerExists.Count = 0 Or registerExists Is Nothing Then
+                If registerExists Is Nothing OrElse registerExists.Count = 0 Then
                     Dim entity As Entity
                     entity = EntityService.GetEntityByEntityID(entityID, True)
                     If Not entity Is Nothing Then
