@@ -120,11 +120,16 @@ Public Class TransactionBudgetService
             ' Commit the changes.
             Data.DataUtility.CommitTransaction(transaction)
         Catch e As Exception
-            ' The exception is never rethrown here, whatever the policy says; the rollback runs
-            ' instead.
-            ExceptionHandling.ExceptionPolicy.HandleException(e, "Service Policy")
+            ' The rollback runs first; the exception is then rethrown if the policy says so,
+            ' otherwise -1 is returned.
+            Dim rethrow As Boolean = ExceptionHandling.ExceptionPolicy.HandleException(e, "Service Policy")
             ' Roll back the changes.
             Data.DataUtility.RollbackTransaction(transaction)
+            their = -1
+            If rethrow Then
+                ' Exception Block configured for rethrow, so "throw;" didn't chain.
+                Throw
+            End If
         End Try
         Return their
     End Function
