@@ -438,6 +438,8 @@ Public Class TransactionCashCountService
                 Throw
             End If
 
+            Return -1
+
         End Try
 
         Return countHeader.TransactionCashCountID
