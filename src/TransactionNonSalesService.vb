@@ -20,7 +20,7 @@ Public Class TransactionNonSalesService
 
         Dim result As Int32 = -1
         Try
-            TransactionNonSalesData.qryRENVATECTransactionNonSales_Insert(transactionSummaryID,
+            result = TransactionNonSalesData.qryRENVATECTransactionNonSales_Insert(transactionSummaryID,
                                      transactionSalesItemID,
                                      salesItemID,
                                      amount,
@@ -31,7 +31,7 @@ Public Class TransactionNonSalesService
                                      False)
         Catch ex As Exception
             ' When the policy does not rethrow, the failure is absorbed and the caller gets
-            ' the usual return value.
+            ' -1 as the return value.
             If ExceptionPolicy.HandleException(ex, "Service Policy") Then Throw
         End Try
         Return result
