@@ -28,7 +28,7 @@ Public Class TransactionSalesItemModifierService
 		Try
 			' parentID is filled in by the data call. If the call fails and the policy
 			' swallows it, the answer rests on the value the caller passed in.
-			TransactionSalesItemModifierData.qryMMSTransactionSalesItemModifier_IsChild(transactionSalesItemID, parentID)
+			TransactionSalesItemModifierData.qryMMSTransactionSalesItemModifier_IsChild(transactionSalesItemID, parentID, transaction)
 		Catch ex As Exception
 			If Microsoft.Practices.EnterpriseLibrary.ExceptionHandling.ExceptionPolicy.HandleException(ex, "Service Policy") Then
 				Throw
