@@ -89,7 +89,7 @@ Public Class TransactionSalesOrderDetailService
         ' dayOfOrder, not startDate, is the start of the range for all three calculations.
         ' Results are appended with build-to lines first, then UPT, then projected.
         orderItems.AddRange(InsertBuildToLevelOrderForItemList(entityID, dayOfOrder, endDate, vendorID, tX_Num, orderClassID, buildToItems, transaction))
-        orderItems.AddRange(InsertUPTOrderForItemList(entityID, dayOfOrder, endDate, vendorID, tX_Num, orderClassID, standingItems))
+        orderItems.AddRange(InsertUPTOrderForItemList(entityID, dayOfOrder, endDate, vendorID, tX_Num, orderClassID, standingItems, transaction))
         ' True makes each item's own auto order type choose between the min/max and plain
         ' calculations.
         orderItems.AddRange(InsertProjectedOrderWithCubeDataForItemList(OrderType.OrderTypes.Projected, True, entityID, dayOfOrder, endDate, vendorID, tX_Num, orderClassID, otherItems, transaction))
@@ -423,7 +423,7 @@ Public Class TransactionSalesOrderDetailService
     Public Shared Function GetByTransActionNumAsTransactionSupplyOrderDataSet(ByVal tX_num As Long, Optional ByVal transaction As SqlClient.SqlTransaction = Nothing) As DataSet
         Dim dataSet As DataSet = Nothing
         Try
-            dataSet = TransactionSalesOrderDetailData.qryMMSTransactionSalesOrderDetail_ListByTX_Num(tX_num, "table0", Nothing, Nothing, 0, False)
+            dataSet = TransactionSalesOrderDetailData.qryMMSTransactionSalesOrderDetail_ListByTX_Num(tX_num, "table0", Nothing, transaction, 0, False)
         Catch ex As Exception
             If ExceptionPolicy.HandleException(ex, "Service Policy") Then
                 Throw
@@ -594,7 +594,7 @@ Public Class TransactionSalesOrderDetailService
             If useEntityItemAutoOrderType Then
                 ' One lookup per projection. A null auto order type falls back to
                 ' AutoProjected.
-                Dim entityItem = EntityItemService.GetByEntityIDItemID_Reader(entityID, item.ItemID, Nothing)
+                Dim entityItem = EntityItemService.GetByEntityIDItemID_Reader(entityID, item.ItemID, transaction)
                 templateType = If(entityItem.AutoOrderTypeID.HasValue, entityItem.AutoOrderTypeID.Value, OrderType.OrderTypes.AutoProjected)
             End If
 
