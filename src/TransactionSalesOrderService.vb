@@ -292,6 +292,7 @@ Public Class TransactionSalesOrderService
             DataUtility.CommitTransaction(transaction)
         Catch
             DataUtility.RollbackTransaction(transaction)
+            sID = 0
         End Try
 
         Return sID
@@ -325,6 +326,7 @@ Public Class TransactionSalesOrderService
         Catch
             ' As above, failures are rolled back and swallowed here.
             DataUtility.RollbackTransaction(transaction)
+            sID = 0
         End Try
 
         Return sID
@@ -373,6 +375,7 @@ Public Class TransactionSalesOrderService
             DataUtility.CommitTransaction(transaction)
         Catch
             DataUtility.RollbackTransaction(transaction)
+            sID = 0
         End Try
 
         Return sID
@@ -621,6 +624,7 @@ Public Class TransactionSalesOrderService
             DataUtility.CommitTransaction(transaction)
         Catch
             DataUtility.RollbackTransaction(transaction)
+            sID = 0
         End Try
 
         Return sID
@@ -683,6 +687,7 @@ Public Class TransactionSalesOrderService
             DataUtility.CommitTransaction(transaction)
         Catch
             DataUtility.RollbackTransaction(transaction)
+            sID = 0
         End Try
 
         Return sID
@@ -716,6 +721,7 @@ Public Class TransactionSalesOrderService
             DataUtility.CommitTransaction(transaction)
         Catch
             DataUtility.RollbackTransaction(transaction)
+            sID = 0
         End Try
 
         Return sID
