@@ -129,7 +129,7 @@ Public Class TransactionStatusService
 
         ' An empty result gives Nothing. When several rows match the week, only the first is
         ' returned.
-        If txnLst.Count = 0 Then
+        If txnLst Is Nothing OrElse txnLst.Count = 0 Then
             Return Nothing
         Else
             Return txnLst(0)
@@ -150,7 +150,7 @@ Public Class TransactionStatusService
         End Try
 
         ' An empty list is turned into Nothing, so callers test for Nothing rather than Count.
-        If lst.Count = 0 Then
+        If lst Is Nothing OrElse lst.Count = 0 Then
             Return Nothing
         Else
             Return lst
