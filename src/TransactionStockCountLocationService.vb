@@ -148,7 +148,7 @@ Public Class TransactionStockCountLocationService
                     ' new lines are added to it. Outside batch mode the lines are added only when
                     ' appendToExistingCount is set.
                     If useBatch Then
-                        UpdateEndTime(stockLocation.TransactionStockCountLocationID, location.EndTime)
+                        UpdateEndTime(stockLocation.TransactionStockCountLocationID, location.EndTime, transaction)
                     ElseIf Not appendToExistingCount Then
 
                         'if already exists then don't insert count
@@ -239,6 +239,7 @@ Public Class TransactionStockCountLocationService
             ' If the policy does not rethrow, execution carries on to the final Return after the
             ' rollback.
             commit = False
+            stockLocation = Nothing
             If ExceptionPolicy.HandleException(ex, "Service Policy") Then
                 Throw
             End If
