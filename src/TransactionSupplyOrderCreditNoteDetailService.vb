@@ -254,16 +254,21 @@ Public Class TransactionSupplyOrderCreditNoteDetailService
                 Next
 
                 'DeleteCreditNoteDetail should be run no matter what, because of InvoiceTransactionSupplyOrderDetailClass.qryMMSTransactionSupplyOrderCreditNoteDetail_Delete
-                DeleteCreditNoteDetail(transactionSupplyOrderCreditNoteDetail, trans)
+                If DeleteCreditNoteDetail(transactionSupplyOrderCreditNoteDetail, trans) = -1 Then
+                    Throw New ApplicationException("The credit note detail could not be deleted.")
+                End If
                 ' If the logs cover less than creditQty, the rest is not reversed, but the line is
                 ' still deleted and committed.
                 DataUtility.CommitTransaction(trans)
                 ' Success here always returns 1, not the delete's row count.
                 returnValue = 1
             Catch ex As Exception
-                ' Any failure rolls back both the reversals and the delete. The exception is not
-                ' rethrown, so the caller only sees a return value of 0.
+                ' Any failure rolls back both the reversals and the delete. The exception goes
+                ' through the policy; if it is not rethrown, the caller sees a return value of 0.
                 DataUtility.RollbackTransaction(trans)
+                If (ExceptionPolicy.HandleException(ex, "Service Policy")) Then
+                    Throw
+                End If
             End Try
         Else
             returnValue = DeleteCreditNoteDetail(transactionSupplyOrderCreditNoteDetail)
