@@ -28,7 +28,8 @@ Public Class TransactionSupplyOrderCreditNoteService
 
         ' The check and the insert run without a shared transaction. The credit note is
         ' created with an empty reason, and only for orders that are already received.
-        If ListByTransactionNum( iTransaction_num, Nothing ).Tables( 0 ).Rows.Count = 0 Then
+        Dim creditNoteDs As DataSet = ListByTransactionNum( iTransaction_num, Nothing )
+        If creditNoteDs IsNot Nothing AndAlso creditNoteDs.Tables( 0 ).Rows.Count = 0 Then
             If TransactionSupplyOrderService.IsOrderReceived( iTransaction_num ) Then
                 Insert( iTransaction_num, "", Nothing )
             End If
@@ -263,7 +264,7 @@ Public Class TransactionSupplyOrderCreditNoteService
                                                                                                                         transaction)
 
             'get model and update accordingly
-            Dim invoiceReconciliationStatusList As InvoiceReconciliationStatusList = InvoiceReconciliationStatusService.SelectByTransactionNo(orderNum)
+            Dim invoiceReconciliationStatusList As InvoiceReconciliationStatusList = InvoiceReconciliationStatusService.SelectByTransactionNo(orderNum, transaction)
             ' Only the value 1 means approved. Any other value, including 0, maps to
             ' UnapprovedForPayment.
             Dim requiredStatus As InvoiceReconciliationStatus.StatusType = If(paymentApproval = 1, _
@@ -424,6 +425,8 @@ Public Class TransactionSupplyOrderCreditNoteService
                             existinginvoiceReconciliation.InvoiceComments = comment
                             existinginvoiceReconciliation.TotalAmountGross = invoiceAmount
                             existinginvoiceReconciliation.TotalAmountTax = invoiceTaxAmount
+                            existinginvoiceReconciliation.TotalAmountNet = invoiceAmount - invoiceTaxAmount
+                            existinginvoiceReconciliation.IsParent = isParent
                             existinginvoiceReconciliation.ExpectedAmountGross = expectedAmountGross
                             existinginvoiceReconciliation.ExpectedAmountTax = expectedAmountTax
                             InvoiceReconciliationService.Update(existinginvoiceReconciliation, transaction)
