@@ -35,10 +35,11 @@ Public Class UnitOfMeasureService
     Public Shared Function DeleteUnitOfMeasure(ByVal uomID As Short) As Integer
         Dim result As Integer = -1
         Try
-            ' Only the list cache is cleared. Name-keyed entries from GetByUomName last until
+            ' The list and reference-data caches are cleared. Name-keyed entries from GetByUomName last until
             ' their one-hour expiry.
             ServiceCache.RemoveUnitsOfMeasure("")
             result = Brinofen.Data.UnitOfMeasureData.qryMMSUnitOfMeasure_Delete(uomID, Nothing, 0, False)
+            ReferenceDataService.ClearCache(ReferenceDataService.ReferenceCacheKey.UnitOfMeasure)
 
         Catch ex As Exception
             If ExceptionPolicy.HandleException(ex, "Service Policy") Then
@@ -58,6 +59,7 @@ Public Class UnitOfMeasureService
             ' GetByUomName caches under.
             ServiceCache.RemoveUOM(name)
             result = Brinofen.Data.UnitOfMeasureData.qryMMSUnitOfMeasure_Update(uomID, name, desc, Nothing, 0, False)
+            ReferenceDataService.ClearCache(ReferenceDataService.ReferenceCacheKey.UnitOfMeasure)
 
         Catch ex As Exception
             If ExceptionPolicy.HandleException(ex, "Service Policy") Then
