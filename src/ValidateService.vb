@@ -86,9 +86,9 @@ Public Class ValidateService
                 If cashier Is Nothing Or Not ValidateCashierDetail(detail, cashier) Then calculatedStatus = Validation.StatusEnum.Invalid
             Next
         Catch ex As Exception
-            ' The status saved after an exception is whatever the loop had reached. If no detail
-            ' had failed yet, that is still Valid.
+            ' The status saved after an exception is always Invalid.
             MxLogger.LogError(MxLogger.LogCategory.DataEntry, MxLogger.EventId.InsufficientData, 0, "Cashier Validation", Nothing, "Exception occurred validating cashier, EntityID ({0}) Transaction Time ({1:yyyy-MMM-dd H:mm:ss}) CashierID ({3}). Exception: {2}", validationSummary.EntityID, validationSummary.TransactionDate, ex.ToString, validationSummary.ClerkID)
+            calculatedStatus = Validation.StatusEnum.Invalid
         Finally
             ValidateRepository.UpdateStatus(validationSummary.ValidationID, calculatedStatus)
         End Try
@@ -135,7 +135,7 @@ Public Class ValidateService
         Catch uex As ValidateDetailUnhandledTypeException
             calculatedStatus = Validation.StatusEnum.ValidationNotDefined
         Catch ex As Exception
-            MxLogger.LogError(MxLogger.LogCategory.DataEntry, MxLogger.EventId.InsufficientData, 0, "Cashier Validation", Nothing, "Exception occurred validating cashier detail, EntityID ({0}) Transaction Time ({1:yyyy-MMM-dd H:mm:ss}) Detail ({2}) CashierID ({4}). Exception: {3}", shift.EntityID, shift.ShiftClose, code, ex.ToString, shift.ClerkID)
+            MxLogger.LogError(MxLogger.LogCategory.DataEntry, MxLogger.EventId.InsufficientData, 0, "Cashier Validation", Nothing, "Exception occurred validating cashier detail, EntityID ({0}) Transaction Time ({1:yyyy-MMM-dd H:mm:ss}) Detail ({2}) CashierID ({4}). Exception: {3}", If(shift Is Nothing, Nothing, CObj(shift.EntityID)), If(shift Is Nothing, Nothing, CObj(shift.ShiftClose)), code, ex.ToString, If(shift Is Nothing, Nothing, CObj(shift.ClerkID)))
             calculatedStatus = Validation.StatusEnum.Invalid
         Finally
             detail.Status = calculatedStatus
@@ -174,6 +174,7 @@ Public Class ValidateService
             Next
         Catch ex As Exception
             MxLogger.LogError(MxLogger.LogCategory.DataEntry, MxLogger.EventId.InsufficientData, 0, "Day Validation", Nothing, "Exception occurred validating day, EntityID ({0}) Business Day ({1:yyyy-MMM-dd}). Exception: {2}", validationSummary.EntityID, validationSummary.BusinessDay, ex.ToString)
+            calculatedStatus = Validation.StatusEnum.Invalid
         Finally
             ValidateRepository.UpdateStatus(validationSummary.ValidationID, calculatedStatus)
         End Try
@@ -237,7 +238,7 @@ Public Class ValidateService
         Catch uex As ValidateDetailUnhandledTypeException
             calculatedStatus = Validation.StatusEnum.ValidationNotDefined
         Catch ex As Exception
-            MxLogger.LogError(MxLogger.LogCategory.DataEntry, MxLogger.EventId.InsufficientData, 0, "Day Validation", Nothing, "Exception occurred validating day detail, EntityID ({0}) Business Day ({1:yyyy-MMM-dd}) Detail ({2}). Exception: {3}", businessDay.EntityID, businessDay.CalendarDay, code, ex.ToString)
+            MxLogger.LogError(MxLogger.LogCategory.DataEntry, MxLogger.EventId.InsufficientData, 0, "Day Validation", Nothing, "Exception occurred validating day detail, EntityID ({0}) Business Day ({1:yyyy-MMM-dd}) Detail ({2}). Exception: {3}", If(businessDay Is Nothing, Nothing, CObj(businessDay.EntityID)), If(businessDay Is Nothing, Nothing, CObj(businessDay.CalendarDay)), code, ex.ToString)
             calculatedStatus = Validation.StatusEnum.Invalid
         Finally
             detail.Status = calculatedStatus
