@@ -272,6 +272,7 @@ Public Class VendorEntityItemImportProvider
                                 ImportService.LogEvent(String.Format("Import Record #{0}: Vendor Entity Item Updat Failed: (VendorEntityItem:{1}) and for EntityID:{2}, VendorID:{3}, ItemID:{4}, VendorCode:{5}", .RecordNumber, vendorEntityItem.VendorEntityItemID, entityID, .VendorID, .ItemID, .VendorItemCode), "VendorEntityItemImport", ImportService.ImportEvent.Error, _processLog, _logLevel, _taskController, New AuditDataImport(0, _masterAudit.AuditID, .RecordNumber, AuditDataImportType.Row, AuditDataImportLevel.Failure, AuditDataLevelType.SubEntity, String.Format("Import Record #{0}: Vendor Entity Item Updat Failed: (VendorEntityItem:{1}) and for EntityID:{2}, VendorID:{3}, ItemID:{4}, VendorCode:{5}", .RecordNumber, vendorEntityItem.VendorEntityItemID, entityID, .VendorID, .ItemID, .VendorItemCode)), _auditLog, ImportService.ImportLoggingLevel.Basic, "")
                                 Throw
                             End If
+                            Exit Sub
                         End Try
                     End If
                     ' if the import data contains a replaced vendor item code, update local vendor status to Active
@@ -424,7 +425,7 @@ Public Class VendorEntityItemImportProvider
     End Function
 
     Private Function UpdateValue(ByRef oldValue As Date?, ByVal newValue As Date?) As Boolean
-        If oldValue = newValue Then
+        If Nullable.Equals(oldValue, newValue) Then
             Return False
         ElseIf oldValue Is Nothing AndAlso newValue IsNot Nothing AndAlso newValue = DateTime.MinValue Then
             Return False
