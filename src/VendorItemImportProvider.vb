@@ -479,10 +479,13 @@ Public Class VendorItemImportProvider
 
             Dim existingVendorItem As VendorItem = VendorItemService.ListByVendorIDVendorCode(.VendorID.Value, .VendorItemCode)
 
-            ' "D" always goes to delete, whether or not a match was found. Any other Operation
-            ' value inserts when there is no match and updates when there is one.
+            ' "D" goes to delete only when a match was found; with no match there is nothing to
+            ' delete. Any other Operation value inserts when there is no match and updates when
+            ' there is one.
             If .Operation = "D" Then
-                DeleteVendorItem(importRecord, existingVendorItem)
+                If existingVendorItem IsNot Nothing Then
+                    DeleteVendorItem(importRecord, existingVendorItem)
+                End If
             ElseIf existingVendorItem Is Nothing Then
                 InsertVendorItem(importRecord)
             Else
