@@ -255,10 +255,16 @@ Partial Public Class VendorPricingImportProvider
                 For Each lastCostUpdateForInUseItemsDetails As LastCostUpdateForInUseItemsDetails In lastCostUpdateForInUseItemsDetailsList
                     ' The columns follow the header order. The date and cost use the current
                     ' culture's default formatting.
+                    ' A description holding a comma, quote or line break is quoted, so it stays in
+                    ' its own column.
+                    Dim itemDescription As String = "" & lastCostUpdateForInUseItemsDetails.ItemDescription
+                    If itemDescription.IndexOfAny({","c, """"c, ControlChars.Cr, ControlChars.Lf}) >= 0 Then
+                        itemDescription = """" & itemDescription.Replace("""", """""") & """"
+                    End If
                     sw.WriteLine(String.Format("{0},{1},{2},{3},{4}",
                                                 lastCostUpdateForInUseItemsDetails.StoreNumber,
                                                 lastCostUpdateForInUseItemsDetails.ItemCode,
-                                                lastCostUpdateForInUseItemsDetails.ItemDescription,
+                                                itemDescription,
                                                 lastCostUpdateForInUseItemsDetails.LastPriceChange,
                                                 lastCostUpdateForInUseItemsDetails.LastCost))
                 Next
