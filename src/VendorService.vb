@@ -539,6 +539,7 @@ Public Class VendorService
   ''' </summary>
   Public Shared Function CheckVendorNameUniqueAmongUserStores(currentUser As BusinessUser, vendorName As String) As Boolean
     Dim vendorList As VendorList = ListVendorsForUser(currentUser)
+    If vendorList Is Nothing Then Return True
     For Each vendor As Vendor In vendorList
       If vendorName = vendor.VendorName Then
 
