@@ -174,9 +174,9 @@ Public Class WorkFlowPendingTasksService
 
         Dim status As Integer = 0
 
-        ' Any colon routes the text to CallServiceMethod, so SQL containing a colon is rejected
-        ' there unless it splits into exactly three parts.
-        If confirmationQuery.Contains(":") Then
+        ' Text starting with the custom indicator is routed to CallServiceMethod; anything else
+        ' runs as SQL.
+        If confirmationQuery.StartsWith(CustomIndicator, StringComparison.InvariantCultureIgnoreCase) Then
             status = CallServiceMethod(confirmationQuery, storeEntityId, storeDate)
         Else
             Brinofen.Data.WorkflowPendingTasksData.qryRENVATECWorkFlowPendingTasks_RunConfirmationQuery(confirmationQuery, storeEntityId, storeDate, status)
