@@ -1064,9 +1064,9 @@ Public Class WorkflowService
 
     ''' <summary>
     ''' Builds one site's workflow run for one trading day inside a single SQL transaction. It
-    ''' returns the new instance ID. It returns Long.MinValue in two cases: no task was
-    ''' scheduled, or any step failed. Exceptions are rolled back and not rethrown, so callers
-    ''' cannot tell those two cases apart.
+    ''' returns the new instance ID. It returns Long.MinValue when no task was scheduled or
+    ''' when a step before the commit failed. Exceptions go to the exception policy; one raised
+    ''' before the commit is rolled back and rethrown when the policy asks for it.
     ''' </summary>
     Private Shared Function CreateWorkFlowInstance(ByVal entityID As Long, ByVal userid As Long, ByVal templateName As String, ByVal todayDateTime As Date, ByVal tradingDay As Date, Optional ByVal templateID As Long = Long.MinValue) As Long
         ' Stays Long.MinValue unless at least one task is processed.
@@ -1075,6 +1075,7 @@ Public Class WorkflowService
 
         ' The transaction is opened before the Try so the Catch can always roll it back.
         transaction = DataUtility.BeginTransaction()
+        Dim committed As Boolean = False
 
         Try
             Dim instanceTasks As WorkflowTaskInstanceList
@@ -1108,6 +1109,7 @@ Public Class WorkflowService
             For Each instanceTask As WorkflowTaskInstance In instanceTasks
                 'track the instance ID
                 instanceID = instanceTask.InstanceID
+                Dim taskDeleted As Boolean = False
 
 
 
@@ -1120,6 +1122,7 @@ Public Class WorkflowService
                 If Not schedule.MatchesDate(tradingDay.Date) Then
                     'The task is not scheduled for today.
                     WorkFlowInstanceData.qryRENVATECWorkFlow_DeleteInstanceTask(instanceTask.WorkFlowStatusID, transaction)
+                    taskDeleted = True
                 Else
                     'Check Zones for the Workflow Task, just in case there are 0 zones
                     Dim requiredZoneFound As Boolean = False
@@ -1145,13 +1148,14 @@ Public Class WorkflowService
                     If requiredZoneFound = False AndAlso workFlowTasksZones.Count > 0 Then
                         'The user is not assigned to any zones required for this task.  Delete the one-zone task that shouldn't apply to the user
                         WorkFlowInstanceData.qryRENVATECWorkFlow_DeleteInstanceTask(instanceTask.WorkFlowStatusID, transaction)
+                        taskDeleted = True
                     End If
                 End If
 
 
-                ' This check runs whether or not the task was deleted above for schedule or
+                ' This check is skipped when the task was deleted above for schedule or
                 ' zone reasons.
-                If instanceTask.isHolder Then
+                If instanceTask.isHolder AndAlso Not taskDeleted Then
 
 
                     'If an activeHolder then find all of the actionItems falling in the timeframe of the holder StartTime/EndTime
@@ -1251,11 +1255,12 @@ Public Class WorkflowService
             ' InstanceID of the last task in the list. The commit must stay after every delete
             ' and insert so the run is stored all or nothing.
             DataUtility.CommitTransaction(transaction)
+            committed = True
 
             ' Auditing comes after the commit, so only committed runs are recorded as started.
             ' CType(entityID, Integer) throws OverflowException for IDs above
-            ' Integer.MaxValue. Because that happens inside this Try, it ends in the Catch,
-            ' which sets the return value to Long.MinValue.
+            ' Integer.MaxValue. Because that happens after the commit, the Catch keeps the
+            ' saved instance and its ID.
             AuditService.Audit( _
                 New AuditableItem(AuditService.GetStandardAuditItem( _
                                       AuditItem.AuditCategory.Workflow, _
@@ -1266,11 +1271,16 @@ Public Class WorkflowService
                                       Nothing)))
 
         Catch ex As Exception
-            ' Rollback Transaction
-            DataUtility.RollbackTransaction(transaction)
+            If Not committed Then
+                ' Rollback Transaction
+                DataUtility.RollbackTransaction(transaction)
 
-            'null this instance to return
-            instanceID = Long.MinValue
+                'null this instance to return
+                instanceID = Long.MinValue
+            End If
+            If ExceptionPolicy.HandleException(ex, "Service Policy") AndAlso Not committed Then
+                Throw
+            End If
         End Try
         '
         Return CType(instanceID, Long)
