@@ -61,7 +61,7 @@ Public Class XSLTReportCombiner
                     ' the last "?>" on the line.
                     xml = Regex.Replace(xml, "<\?xml.*\?>", "", RegexOptions.IgnoreCase)
                     ' The trailing dot takes the closing ">", so "<Root a='1'>" is removed whole.
-                    xml = Regex.Replace(xml, "<Root[^>]*.", "", RegexOptions.IgnoreCase) 'remove the old root element
+                    xml = Regex.Replace(xml, "<Root(?![\w.:-])[^>]*.", "", RegexOptions.IgnoreCase) 'remove the old root element
                     xml = Regex.Replace(xml, "</Root>", "", RegexOptions.IgnoreCase)
                     tempXmlString.Write(xml)
                 End Using
