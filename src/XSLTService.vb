@@ -278,9 +278,9 @@ Public Class XSLTService
                     ServiceCache.RemoveXsltTransformer(script.GetKey)
                 Next
             End If
-            DeleteManager(xsltManagerID, transaction)
-            DeleteDetailsByXSLTManagerID(xsltManagerID, transaction)
-            DeleteScriptByXSLTManagerID(xsltManagerID, transaction)
+            qryMMSXSLTManager_Delete(xsltManagerID, transaction, 0, False)
+            qryMMSXSLTManagerDetails_DeleteByXSLTManagerID(xsltManagerID, transaction, 0, False)
+            qryMMSXSLTManagerScripts_DeleteByXSLTManagerID(xsltManagerID, transaction, 0, False)
             doCommit = True
         Catch ex As Exception
             If ExceptionPolicy.HandleException(ex, "Service Policy") Then
@@ -609,7 +609,7 @@ Public Class XSLTService
         Dim returnList As T
         If serviceMethod.IsStatic() Then
             'Call Static Method directly: 
-            returnList = serviceMethod.Invoke(Nothing, parameterList.ToArray())
+            returnList = serviceMethod.Invoke(Nothing, [paramArray])
         Else
             'Instance method: resolve an instance and call it: 
             Dim classInstance As Object = IoC.GetObjectFromType(serviceMethod.DeclaringType)
@@ -621,7 +621,9 @@ Public Class XSLTService
         'Check for 'UseCustomFileName' as [in,---- possibly updated  ->] Out parameter: 
         If serviceMethod.GetParameters().Any(Function(x) x.Name.ToLower = "usecustomfilename") Then
             useCustomFileName = DirectCast([paramArray](useCustomParamIndex), Boolean)
-            fileNameParameters = CType([paramArray](filenameParamsIndex), List(Of List(Of String)))
+            If serviceMethod.GetParameters().Any(Function(x) x.Name.ToLower = "filenameparams") Then
+                fileNameParameters = CType([paramArray](filenameParamsIndex), List(Of List(Of String)))
+            End If
         End If
 
         Return returnList
@@ -757,7 +759,7 @@ Public Class XSLTService
                 ' A stage result shorter than 5 bytes is not loaded. The next stage then reads
                 ' the new XmlDocument instead of parsing that output.
                 If memStream.Length < 5 Then
-                    xmlData.CreateElement("Root")
+                    xmlData.AppendChild(xmlData.CreateElement("Root"))
                 Else
                     xmlData.Load(memStream)
                 End If
@@ -818,13 +820,13 @@ Public Class XSLTService
 
     ''' <summary>
     ''' A Nothing stream still produces an empty file. The reader detects a byte-order mark and
-    ''' otherwise decodes as UTF-8, while the writer uses the shared _fileEncoding. An existing
+    ''' otherwise decodes with the shared _fileEncoding, which the writer also uses. An existing
     ''' file is overwritten. The caller's stream is closed here and cannot be reused.
     ''' </summary>
     Public Shared Sub WriteStreamToFile(ByVal filename As String, ByVal memoryStream As MemoryStream)
         Dim r As StreamReader = Nothing
         If memoryStream IsNot Nothing Then
-            r = New StreamReader(memoryStream, True)
+            r = New StreamReader(memoryStream, _fileEncoding, True)
         Else
             ' we do this to return an empty stream:
             memoryStream = New MemoryStream()
