@@ -126,7 +126,7 @@ Public Class ZoneTypeService
         Dim list As BusinessObjects.ZoneTypeList = GetAllZoneTypesSortByIDs()
 
         ' With no zone types the customisation value is never read and an empty list is returned.
-        If list.Count = 0 Then
+        If list Is Nothing OrElse list.Count = 0 Then
             Return refinedAuditList
         End If
 
