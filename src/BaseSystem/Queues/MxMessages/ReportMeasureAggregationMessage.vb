@@ -187,8 +187,8 @@ Namespace BaseSystem.Queues.MxMessages
 
         Public Function PerformAction(ByVal message As System.Messaging.Message, taskController As RENVATEC.Utilities.ITaskController) As Brinofen.MessageQueuing.Interfaces.ActionResult Implements Brinofen.MessageQueuing.Interfaces.IMxMessage.PerformAction
 
-            ' Both paths return Nothing, so the queue receives the same result whether aggregation
-            ' succeeded or failed. A failure is visible only in the Reporting log.
+            ' Success returns Nothing. A failed aggregation is logged to the Reporting log and
+            ' returned as Error, so the queue does not treat the message as handled.
             Try
 
                 DashboardReportCommandService.AggregateMeasures()
@@ -196,7 +196,7 @@ Namespace BaseSystem.Queues.MxMessages
 
             Catch ex As Exception
                 MxLogger.LogError(MxLogger.LogCategory.Reporting, MxLogger.EventId.Error, 0, "Report Measure Aggregation Message", Nothing, "Error occurred sending the create command to DashboardReportCommandService. Exception: {0}", ex.ToString)
-                Return Nothing
+                Return ActionResult.Error
 
             End Try
 
