@@ -20,6 +20,9 @@ Public Class ImportJobTests
         Sql("DELETE FROM ItemGroup WHERE ItemGroup = 'IG240000'")
         RunTask(ImportService.ImportType.InventoryItemGroup, "ItemGroupCode,Description" & vbLf & "IG240000,Dry goods" & vbLf)
         Assert.Equal("Dry goods", Sql("SELECT GROUP_CONCAT(Description) FROM ItemGroup WHERE ItemGroup = 'IG240000'"))
+        Sql("DELETE FROM ItemGroup WHERE ItemGroup = 'IG240001'")
+        RunTask(ImportService.ImportType.InventoryItemGroup, "ItemGroupCode,Description" & vbLf & "IG240001,""12"""" plates""" & vbLf)
+        Assert.Equal("12"" plates", Sql("SELECT GROUP_CONCAT(Description) FROM ItemGroup WHERE ItemGroup = 'IG240001'"))
     End Sub
 
     <Fact>
@@ -114,6 +117,8 @@ Public Class ImportJobTests
         Assert.False(DataUploadService.CheckIsValidDate(table.Rows(1), 1, 2))
         Assert.False(DataUploadService.CheckIsNotDuplicate(table, table.Rows(2), 3))
         Assert.True(DataUploadService.CheckIsNotDuplicate(table, table.Rows(1), 2))
+        table.Rows.Add(" S24998X ", "2026/12/13", "9")
+        Assert.False(DataUploadService.CheckValueInInvalidDataList(table.Rows(3), 0, 4, DataUploadService.GetInvalidStoreNumbers(table)))
     End Sub
 
     <Fact>
