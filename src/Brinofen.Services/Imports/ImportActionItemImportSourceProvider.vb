@@ -69,6 +69,7 @@ Public Class ImportActionItemImportSourceProvider
         Catch ex As Exception
             ImportService.LogEvent(String.Format("Error reading action item with message : {0}. Returning an empty Object instead.", ex.Message), String.Format("Data Import on {0}", DateTime.UtcNow.ToString), ImportService.ImportEvent.Error, _processLog, _logLevel, _taskController, New AuditDataImport(0, _masterAudit.AuditID, 0, AuditDataImport.eImportCategory.Unknown, AuditDataImport.eImportAuditStatus.Error, AuditDataImport.eImportStage.Unknown, String.Format("Error reading action item with message : {0}. Returning an empty Object instead.", ex.Message)), _auditLog, ImportService.ImportLoggingLevel.Basic, "")
             _currentObject = _importSourceMapper.CreateEmptyRecord
+            _currentObject.FieldCountCorrect = False
         End Try
         _currentObject.RecordNumber = _position + 1
         Return True
