@@ -12,6 +12,10 @@ Namespace Global.RENVATEC.Utilities
         Inherits Dictionary(Of TKey, TValue)
         Implements IXmlSerializable
 
+        ' A serializer built with a root attribute generates an assembly that is never unloaded, so
+        ' each closed type builds its key and value serializers once.
+        Private Shared ReadOnly _serializers As New Lazy(Of XmlSerializer())(Function() {New XmlSerializer(GetType(TKey), New XmlRootAttribute("key")), New XmlSerializer(GetType(TValue), New XmlRootAttribute("value"))})
+
         Public Sub New()
         End Sub
 
@@ -24,8 +28,8 @@ Namespace Global.RENVATEC.Utilities
         End Function
 
         Public Sub ReadXml(ByVal reader As XmlReader) Implements IXmlSerializable.ReadXml
-            Dim keySerializer As New XmlSerializer(GetType(TKey), New XmlRootAttribute("key"))
-            Dim valueSerializer As New XmlSerializer(GetType(TValue), New XmlRootAttribute("value"))
+            Dim keySerializer As XmlSerializer = _serializers.Value(0)
+            Dim valueSerializer As XmlSerializer = _serializers.Value(1)
             Dim isEmpty As Boolean = reader.IsEmptyElement
             reader.Read()
             If isEmpty Then Return
@@ -39,8 +43,8 @@ Namespace Global.RENVATEC.Utilities
         End Sub
 
         Public Sub WriteXml(ByVal writer As XmlWriter) Implements IXmlSerializable.WriteXml
-            Dim keySerializer As New XmlSerializer(GetType(TKey), New XmlRootAttribute("key"))
-            Dim valueSerializer As New XmlSerializer(GetType(TValue), New XmlRootAttribute("value"))
+            Dim keySerializer As XmlSerializer = _serializers.Value(0)
+            Dim valueSerializer As XmlSerializer = _serializers.Value(1)
             For Each entry As KeyValuePair(Of TKey, TValue) In Me
                 writer.WriteStartElement("item")
                 keySerializer.Serialize(writer, entry.Key)
