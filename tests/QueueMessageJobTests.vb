@@ -259,6 +259,12 @@ Public Class QueueMessageJobTests
         End Using
         Assert.Equal(CLng(TaskQueueMessageStatus.Failed), CLng(Sql("SELECT Status FROM TaskQueueMessage WHERE TaskQueueMessageID = 250004")))
         Assert.NotEmpty(CStr(Sql("SELECT Comment FROM TaskQueueMessage WHERE TaskQueueMessageID = 250004")))
+        ' a task whose service method task is gone fails at once
+        Sql("DELETE FROM ServiceMethodTask WHERE NameId = 250005; DELETE FROM TaskQueueMessage WHERE TaskNameID = 250005")
+        Dim orphan As New TaskQueueMessage With {.TaskNameID = 250005, .EventID = 38, .EntityID = 25000, .BusinessDay = #12/14/2026#, .EntityEventTime = Date.Now, .ExecutionTime = Date.Now, .Status = TaskQueueMessageStatus.ReadyToProcess}
+        Assert.True(EventTaskQueueService.Insert(orphan))
+        Assert.False(EventTaskQueueService.ExecuteTask(orphan, New TaskController()))
+        Assert.Equal(TaskQueueMessageStatus.Failed, EventTaskQueueService.Select(orphan.TaskQueueMessageID.Value).Status)
     End Sub
 
     <Fact>
