@@ -42,6 +42,9 @@ Public Class ForecastImportJobTests
         Assert.True(imported())
         Assert.Equal("900 0.1 2026-12-20 00:00:00,901 0.1 2026-12-20 00:00:00", Sql("SELECT GROUP_CONCAT(EntityID, ' ', Scale, ' ', EndDateTime ORDER BY EntityID) FROM ForecastingAdjustmentScale WHERE Name = 'Lift 9000'"))
         Assert.False(imported()) ' the name is taken now
+        Dim unzoned As New ForecastAdjustmentImport(New Hashtable From {{"AdjustmentName", "Lift 9000 elsewhere"}, {"AdjustmentType", "2"}, {"Zone", "No such zone"}, {"BaseStoreNumber", "900"}, {"BaseEntityID", 900L}})
+        Assert.False(ImportRecord(provider, unzoned, New ForecastAdjustmentImportValidator))
+        Assert.Contains("The base store '900' is not in the zone 'No such zone'", String.Join("; ", unzoned.ValidationErrors.Select(Function(e) e.Text)))
     End Sub
 
     <Fact>
