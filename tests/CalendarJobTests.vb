@@ -41,6 +41,7 @@ Public Class CalendarJobTests
     Public Sub PeriodInfoGivesThePeriodsBeforeAndTheSamePeriodOfTheYearBefore()
         Dim info = PeriodService.GetPeriodInfo("2091", 4)
         Assert.Equal("2091", info.FiscalYear)
+        Assert.Equal(4, info.PeriodNo)
         Assert.Equal(2, info.MonthNo)
         Assert.Equal({#1/28/2091#, #1/21/2091#, #1/14/2091#, #1/7/2091#}, {info.EndDate1, info.EndDate2, info.EndDate3, info.EndDate4})
         Assert.Equal("2090", info.PreviousFiscalYear)
