@@ -190,9 +190,10 @@ Public Class PollingJobTests
 
     <Fact>
     Public Sub RegisterNumberUnknownAtTheStoreIsNotAPollRegister()
-        Sql("DELETE FROM PollPOSRegister WHERE EntityID = 16011; INSERT INTO PollPOSRegister (EntityID, PollPOSID, RegisterID, RegisterNumber) VALUES (16011, 1, 160013, 3)")
+        Sql("DELETE FROM PollPOSRegister WHERE EntityID IN (16011, 16012); INSERT INTO PollPOSRegister (EntityID, PollPOSID, RegisterID, RegisterNumber) VALUES (16011, 1, 160013, 3), (16012, 2, 160013, 3)")
         Assert.True(PollPOSRegisterService.IsPollPosRegister(16011, 3))
         Assert.False(PollPOSRegisterService.IsPollPosRegister(16011, 4))
+        Assert.Equal({16011, 16012}, {PollPOSRegisterService.GetEntityId(1, 160013, True), PollPOSRegisterService.GetEntityId(2, 160013)})
     End Sub
 
     <Fact>
