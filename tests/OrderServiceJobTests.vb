@@ -81,6 +81,7 @@ Public Class OrderServiceJobTests
             "INSERT INTO ScheduledOrderTracker (ScheduledOrderTrackerID, ActionItemInstanceID, OrderDate, Status) VALUES (180002, 180002, " & Today & ", 0)")
         ServiceMethodTaskService.RunServiceMethod("ScheduledOrderCreationService.CreateSalesOrdersFromSchedule", Nothing, New TaskController())
         ServiceMethodTaskService.RunServiceMethod("ScheduledOrderCreationService.CreateSalesOrdersFromSchedule", Nothing, New TaskController())
+        ServiceMethodTaskService.RunServiceMethod("Brinofen.Services:ScheduledOrderCreationService.CreateSalesOrdersFromSchedule", Nothing, New TaskController())
         Dim orderId = CLng(Sql("SELECT TransactionSalesOrderID FROM TransactionSalesOrder WHERE EntityID = 18000"))
         Assert.Equal("180001 Order Service Vendor B Unprocessed", Sql("SELECT CONCAT(VendorID, ' ', VendorName, ' ', sStatus) FROM TransactionSalesOrder WHERE TransactionSalesOrderID = " & orderId))
         Assert.Equal(orderId & " " & CInt(ActionItemInstance.StatusType.Ordered), Sql("SELECT CONCAT(TransactionSalesOrderID, ' ', Status) FROM ActionItemInstance WHERE ActionItemInstanceID = 180002"))
