@@ -44,9 +44,12 @@ Public Class OrderReceiveDaCheck
     Public Overrides Function CheckStore(entityId As Long) As DataAssuranceResult
         Dim originalCulture = SwapCulture(Globalization.CultureInfo.InvariantCulture)
         ' Distinct keeps each order number once, so a later Remove takes out its only copy.
-        Dim supplyOrdersNotReceivedOrderNumberList As List(Of String) =
-            Me.TransactionSupplyOrderService.CheckNonInvoicedOrdersExists(entityId, Range).Distinct.ToList()
-        SwapCulture(originalCulture)
+        Dim supplyOrdersNotReceivedOrderNumberList As List(Of String) = Nothing
+        Try
+            supplyOrdersNotReceivedOrderNumberList = Me.TransactionSupplyOrderService.CheckNonInvoicedOrdersExists(entityId, Range).Distinct.ToList()
+        Finally
+            SwapCulture(originalCulture)
+        End Try
         ' The order of these calls matters. The current-range pass first drops orders whose
         ' cut-off is still after Range.End. The previous-range pass then adds orders whose
         ' cut-off is not before Range.Start. If the calls were swapped, the removal could drop
