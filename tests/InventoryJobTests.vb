@@ -33,6 +33,7 @@ Public Class InventoryJobTests
         Dim id = add(StockAdjustType.TRX_SPOILAGE_TYPE)
         add(StockAdjustType.TRX_INTERNAL_USE_TYPE)
         Assert.Equal("dropped", StockAdjustService.GetAdjustedStock(500, day, Global.Brinofen.BusinessObjects.StockAdjustmentType.IV_SPOILAGE, True).Single().TransactionStockAdjust.Reason)
+        Assert.Equal("dropped", StockAdjustService.GetAdjustedStock(500, day, Global.Brinofen.BusinessObjects.StockAdjustmentType.SCH_SPOILAGE, True).Single().TransactionStockAdjust.Reason)
         Assert.Single(IoC.Resolve(Of Interfaces.ITransactionStockAdjustService)().GetTransactionStockAdjustById(id))
     End Sub
 
