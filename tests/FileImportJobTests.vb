@@ -40,6 +40,11 @@ Public Class FileImportJobTests
         RunTask(ImportService.ImportType.TimePunchImport, "StoreNumber,EmployeeNumber,PunchType,Time,LaborDay,JobName" & vbLf &
             "S350,E3040,ClockIn,2026-12-14 08:00,2026-12-14,Grill 3040" & vbLf & "S350,E3040,ClockOut,2026-12-14 16:00,2026-12-14,Grill 3040" & vbLf)
         Assert.Equal("350 3040 08:00-16:00", Sql("SELECT CONCAT(EntityID, ' ', JobID, ' ', TIME_FORMAT(StartTime, '%H:%i'), '-', TIME_FORMAT(EndTime, '%H:%i')) FROM AttendShift WHERE EmployeeID = 3040"))
+        Sql("REPLACE INTO Users (UserID, UserName, EntityID, EmployeeID, EmployeeNumber) VALUES (3041, 'fi3041', 350, 3041, 'E3041'); " &
+            "REPLACE INTO Job (JobID, Name) VALUES (3041, 'Till 3041'); DELETE FROM AttendShiftBreak WHERE EmployeeID = 3041; DELETE FROM AttendShift WHERE EmployeeID = 3041")
+        RunTask(ImportService.ImportType.TimePunchImport, "StoreNumber,EmployeeNumber,PunchType,Time,LaborDay,JobCode" & vbLf &
+            "S350,E3041,ClockIn,2026-12-14 08:00,2026-12-14,3041" & vbLf & "S350,E3041,ClockOut,2026-12-14 16:00,2026-12-14,3041" & vbLf)
+        Assert.Equal("350 3041 08:00-16:00", Sql("SELECT CONCAT(EntityID, ' ', JobID, ' ', TIME_FORMAT(StartTime, '%H:%i'), '-', TIME_FORMAT(EndTime, '%H:%i')) FROM AttendShift WHERE EmployeeID = 3041"))
     End Sub
 
     <Fact>
