@@ -461,9 +461,9 @@ Public Class RecipeImportProvider
     ''' <param name="newValue">New value replace the <paramref name="oldValue"/></param>
     ''' <returns>True if the <paramref name="oldValue"/> was updated with <paramref name="newValue"/></returns>
     Private Function UpdateValue(ByRef oldValue As Long?, ByVal newValue As Long?) As Boolean
-        ' If either side is Nothing, the comparison yields Nothing, which If treats as False; the
-        ' value is then assigned and True returned even when both are Nothing.
-        If (oldValue = newValue) Then
+        ' Nullable.Equals treats two Nothing values as equal, so an unchanged empty value is no
+        ' change.
+        If Nullable.Equals(oldValue, newValue) Then
             Return False
         End If
 
