@@ -96,6 +96,11 @@ Public Class WorkflowJobTests
     End Sub
 
     <Fact>
+    Public Sub TaskCheckWhoseQueryHoldsAColonRunsAsSql()
+        Assert.Equal(3, IoC.Resolve(Of IWorkFlowPendingTasksService)().RunTaskCheck("SET @status = IF(TIME(@storeDate) < '12:00:00', 3, 0)", #12/14/2026#, 29000))
+    End Sub
+
+    <Fact>
     Public Sub TaskCheckWithAMalformedServiceMethodIsRefused()
         Assert.Throws(Of RENVATEC.Utilities.MxException)(Function() IoC.Resolve(Of IWorkFlowPendingTasksService)().RunTaskCheck("Custom:NoMethod", #12/14/2026#, 29000))
     End Sub
