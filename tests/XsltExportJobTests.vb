@@ -49,4 +49,16 @@ Public Class XsltExportJobTests
         Assert.Equal({"30050 2"}, Pending())
     End Sub
 
+    <Fact>
+    Public Sub FileOfAScriptWithALatin1OutputKeepsItsAccentedText()
+        Dim data As New Xml.XmlDocument()
+        data.LoadXml("<Root><Name>Caf" & ChrW(233) & "</Name></Root>")
+        Dim script = "<xsl:stylesheet version=""1.0"" xmlns:xsl=""http://www.w3.org/1999/XSL/Transform""><xsl:output method=""text"" encoding=""ISO-8859-1""/>" &
+                     "<xsl:template match=""/""><xsl:value-of select=""Root/Name""/></xsl:template></xsl:stylesheet>"
+        Dim result = XSLTService.TransformToStream(New List(Of XsltScript) From {New XsltScript With {.ShouldCache = False, .XmlReader = New Xml.XmlTextReader(New IO.StringReader(script))}}, data)
+        IO.Directory.CreateDirectory(Folder)
+        XSLTService.WriteStreamToFile(IO.Path.Combine(Folder, "latin1.txt"), result)
+        Assert.Equal("Caf" & ChrW(233), IO.File.ReadAllText(IO.Path.Combine(Folder, "latin1.txt"), Text.Encoding.GetEncoding("ISO-8859-1")))
+    End Sub
+
 End Class
