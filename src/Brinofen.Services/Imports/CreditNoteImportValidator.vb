@@ -9,7 +9,7 @@ Public Class CreditNoteImportValidator
         Dim errors As New List(Of String)
         If PurchaseOrderService.SelectByOrderNumber(record.PurchaseOrderNumber, Nothing) Is Nothing Then errors.Add(String.Format("Purchase order {0} does not exist", record.PurchaseOrderNumber))
         If errors.Count = 0 AndAlso Not TransactionSupplyOrderService.IsOrderReceived(record.PurchaseOrderNumber) Then errors.Add(String.Format("Purchase order {0} has not been received", record.PurchaseOrderNumber))
-        If errors.Count = 0 AndAlso TransactionSupplyOrderCreditNoteService.ListByTransactionNum(record.PurchaseOrderNumber, Nothing).Tables(0).Rows.Count > 0 Then errors.Add(String.Format("Purchase order {0} already has a credit note", record.PurchaseOrderNumber))
+        If errors.Count = 0 AndAlso ServicesUtility.DataSetHasRows(TransactionSupplyOrderCreditNoteService.ListByTransactionNum(record.PurchaseOrderNumber, Nothing)) Then errors.Add(String.Format("Purchase order {0} already has a credit note", record.PurchaseOrderNumber))
         For Each text As String In errors
             record.ValidationErrors.Add(New MxEvent(MxEvent.EventType.Error, String.Format("Import Record #{0}: {1}", record.RecordNumber, text)))
         Next
