@@ -500,6 +500,8 @@ Public Class SystemSetupJobTests
         Assert.Equal({140D, 12.5D}, {CDec(scalar.IntegerValue), scalar.MoneyValue})
         Assert.Equal("busy", scalar.StringValue)
         Assert.Equal(3, BaseSystem.Forms.FormService.GetEntityDateFormScalarDataListByRange(12023, #6/1/2026#, #6/3/2026#, "Covers").Count)
+        Assert.Equal(1, BaseSystem.Forms.FormService.SaveEntityDateFormScalarData(New EntityDateFormScalarData With {.EntityID = 12023, .DateKey = #6/3/2026#, .ExtraKey = "Covers", .IntegerValue = 90, .MoneyValue = 8D, .FloatValue = 0.25, .StringValue = "quiet"}))
+        Assert.Equal({#6/1/2026#, #6/2/2026#, #6/3/2026#}, BaseSystem.Forms.FormService.GetEntityDateFormScalarDataListByRange(12023, #6/1/2026#, #6/3/2026#, "Covers").Select(Function(d) d.DateKey.Date).OrderBy(Function(d) d))
         Assert.Equal(1, forms.SaveEntityDateFormStructuredData(New Brinofen.BusinessObjects.BaseSystem.Forms.EntityDateFormStructuredData With {.EntityID = 12023, .DateKey = #6/2/2026#, .ExtraKey = "Checklist", .Contents = "<done/>"}))
         Assert.Equal("<done/>", BaseSystem.Forms.FormService.GetEntityDateFormStructuredData(12023, #6/2/2026#, "Checklist").Contents)
         Assert.Equal(1, forms.DeleteEntityDateFormStructuredData(12023, #6/2/2026#, "Checklist"))
