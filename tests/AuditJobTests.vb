@@ -61,6 +61,8 @@ Public Class AuditJobTests
         AuditDataImportService.InsertAuditDataItem(New AuditDataImport(0, 110002, 1, 1, 1, 1, "Users import later") With {.DataImportType = 110})
         AuditDataImportService.InsertAuditDataItem(New AuditDataImport(0, 110002, 2, 1, 2, 1, "Users import failed") With {.DataImportType = 110})
         Assert.Equal("Users import ok", AuditDataImportService.GetRecentAuditDataItemByImportType(110).AuditDetails)
+        Dim importAudit As New AuditableItemDataImport(Nothing, Nothing)
+        Assert.Equal({"Validation", "Users import ok"}, {importAudit.FormatCellData("2", 1), importAudit.FormatCellData("Users import ok", 4)})
     End Sub
 
     <Fact>
