@@ -131,7 +131,9 @@ Public Class InventoryItemGroupImportProvider
                 ' The log entry is written only after Insert returns, so a failed insert
                 ' leaves no success entry.
                 itemGroup = New ItemGroup(0, .ItemGroupCode, .Description, 0)
-                ItemGroupService.Insert(itemGroup)
+                If ItemGroupService.Insert(itemGroup) = -1 Then
+                    Throw New ApplicationException(String.Format("Import Record #{0}: item group could not be inserted.", .RecordNumber))
+                End If
 
                 'Log
                 ImportService.LogEvent(String.Format("Import Record #{0}: Inventory Item Group Inserted. ", .RecordNumber), _
