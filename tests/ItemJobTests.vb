@@ -24,6 +24,10 @@ Public Class ItemJobTests
         ItemService.UpdateDefaultStoreItemSettings(New DefaultStoreItemSettings With {.ItemID = id, .InventoryUnitCost = 2.5D, .PurchaseUnit = "CASE", .StocktakeUnit1 = "CASE", .ReportingUnitID = 3, .InUse = True, .UpdateEntityItem = True})
         Assert.Equal("CASE", ItemService.GetItemDefaultStoreItemSettings(id).PurchaseUnit)
         Assert.Equal("CASE 2.5000 1", Sql($"SELECT CONCAT_WS(' ', PurchaseUnit, InventoryUnitCost, InUse) FROM EntityItem WHERE EntityID = 14500 AND ItemID = {id}"))
+        Assert.Equal(id, ItemService.GetByItemCode_Reader("T14500").ItemID)
+        item.ItemCode = "T14501"
+        ItemService.Update(item)
+        Assert.Null(ItemService.GetByItemCode_Reader("T14500")) ' a renamed item is no longer found by its old code
     End Sub
 
     <Fact>
