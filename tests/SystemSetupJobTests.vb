@@ -413,7 +413,7 @@ Public Class SystemSetupJobTests
             MonitorService.CreateDeleteMonitorRecords("Polling", "Latest Data", entityID)
             MonitorService.UpdateAlarmSetting(New Monitor With {.EntityID = entityID, .ServiceType = "Polling", .ServiceFunction = "Latest Data", .WarningMaxThreshold = "10", .ErrorMaxThreshold = "60", .AlarmActive = "1", .InUse = True})
         Next
-        MonitorService.LogData(12019, "Polling", "Latest Data", "30")
+        Assert.True(MonitorService.LogData(12019, "Polling", "Latest Data", "30"))
         Assert.True(MonitorService.LogData("till-12020", "Polling", "Latest Data", "5"))
         MonitorService.ProcessRawData()
         Dim alarms = MonitorService.GetStoresWithWarningOrError().Where(Function(m) m.EntityID = 12019 OrElse m.EntityID = 12020).ToList()
