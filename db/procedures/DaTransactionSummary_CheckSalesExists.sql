@@ -1,2 +1,2 @@
-CREATE PROCEDURE DaTransactionSummary_CheckSalesExists(IN entityId BIGINT, IN start DATETIME, IN value3 DATETIME)
-SELECT EXISTS (SELECT 1 FROM TransactionSummary s WHERE s.EntityID = entityId AND DATE(s.TransactionDate) BETWEEN DATE(start) AND DATE(value3));
+CREATE PROCEDURE DaTransactionSummary_CheckSalesExists(IN entityId BIGINT, IN start DATETIME, IN endDate DATETIME)
+SELECT EXISTS (SELECT 1 FROM TransactionSummary s WHERE s.EntityID = entityId AND DATE(s.TransactionDate) BETWEEN DATE(start) AND DATE(endDate));

@@ -1,2 +1,2 @@
-CREATE PROCEDURE qryRENVATECTransactionServiceTime_Update(IN transactionServiceTimeID BIGINT, IN value2 DECIMAL(19,4))
-UPDATE TransactionServiceTime t SET t.Value = value2 WHERE t.TransactionServiceTimeID = transactionServiceTimeID;
+CREATE PROCEDURE qryRENVATECTransactionServiceTime_Update(IN transactionServiceTimeID BIGINT, IN value DECIMAL(19,4))
+UPDATE TransactionServiceTime t SET t.Value = value WHERE t.TransactionServiceTimeID = transactionServiceTimeID;

@@ -15,7 +15,7 @@ Namespace Global.Brinofen.Data
             ByVal fieldName As Object,
             ByVal filterOperator As Integer,
             ByVal filterType As Integer,
-            ByVal value5 As Object,
+            ByVal value As Object,
             ByVal order As Object,
             ByRef filterConditionId As Integer,
             Optional ByVal transaction As SqlTransaction = Nothing) As Integer
@@ -25,7 +25,7 @@ Namespace Global.Brinofen.Data
                 New SqlParameter("@fieldName", fieldName),
                 New SqlParameter("@filterOperator", filterOperator),
                 New SqlParameter("@filterType", filterType),
-                New SqlParameter("@value5", value5),
+                New SqlParameter("@value", value),
                 New SqlParameter("@order", order),
                 filterConditionIdParameter}, Nothing, transaction)
             filterConditionId = CInt(filterConditionIdParameter.Value)

@@ -28,7 +28,7 @@ Namespace Global.Brinofen.Data
 
         Public Shared Function qryMMSEntityDateFormInstance_InsertUpdate(
             ByVal entityID As Object,
-            ByVal value2 As DateTime,
+            ByVal formDate As DateTime,
             ByVal formID As Object,
             ByVal version As Object,
             ByVal contents As Object,
@@ -37,7 +37,7 @@ Namespace Global.Brinofen.Data
             Optional ByVal flag As Boolean = False) As Integer
             Return DataUtility.ExecuteNonQuery("qryMMSEntityDateFormInstance_InsertUpdate", {
                 New SqlParameter("@entityID", entityID),
-                New SqlParameter("@value2", value2),
+                New SqlParameter("@formDate", formDate),
                 New SqlParameter("@formID", formID),
                 New SqlParameter("@version", version),
                 New SqlParameter("@contents", contents)}, Nothing, transaction, timeout)

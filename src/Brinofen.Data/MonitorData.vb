@@ -5,12 +5,12 @@ Namespace Global.Brinofen.Data
     Public Class MonitorData
 
         Public Shared Function GetEntityIdFromMachineId(
-            ByVal value1 As String,
+            ByVal selectSQL As String,
             ByVal machineId As String,
             ByVal serviceType As String,
             Optional ByVal transaction As SqlTransaction = Nothing) As Integer
             Return CInt(DataUtility.ExecuteScalar("GetEntityIdFromMachineId", {
-                New SqlParameter("@value1", value1),
+                New SqlParameter("@selectSQL", selectSQL),
                 New SqlParameter("@machineId", machineId),
                 New SqlParameter("@serviceType", serviceType)}, Nothing, transaction))
         End Function

@@ -85,11 +85,11 @@ Namespace Global.Brinofen.Data
 
         Public Shared Function qryRENVATECTransactionServiceTime_Update(
             ByVal transactionServiceTimeID As Long,
-            ByVal value2 As Decimal,
+            ByVal value As Decimal,
             Optional ByVal transaction As SqlTransaction = Nothing) As Integer
             Return DataUtility.ExecuteNonQuery("qryRENVATECTransactionServiceTime_Update", {
                 New SqlParameter("@transactionServiceTimeID", transactionServiceTimeID),
-                New SqlParameter("@value2", value2)}, Nothing, transaction)
+                New SqlParameter("@value", value)}, Nothing, transaction)
         End Function
     End Class
 

@@ -253,9 +253,9 @@ Namespace Global.Brinofen.Data
 
         Public Shared Function qryMMSTransactionSupplyOrderDetail_ListByTX_Num_Reader(
             ByVal tX_num As Long,
-            ByVal value2 As Boolean,
+            ByVal sortByDescriptionAlpha As Boolean,
             Optional ByVal transaction As SqlTransaction = Nothing) As IDataReader
-            Return DataUtility.ExecuteReader("qryMMSTransactionSupplyOrderDetail_ListByTX_Num", {New SqlParameter("@tX_num", tX_num), New SqlParameter("@sortByDescriptionAlpha", value2)}, Nothing, transaction)
+            Return DataUtility.ExecuteReader("qryMMSTransactionSupplyOrderDetail_ListByTX_Num", {New SqlParameter("@tX_num", tX_num), New SqlParameter("@sortByDescriptionAlpha", sortByDescriptionAlpha)}, Nothing, transaction)
         End Function
 
         Public Shared Function qryMMSTransactionSupplyOrderDetail_ListForReceive(

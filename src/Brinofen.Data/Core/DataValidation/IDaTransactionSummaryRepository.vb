@@ -4,7 +4,7 @@ Imports Brinofen.BusinessObjects
 Namespace Global.Brinofen.Data.Core.DataValidation
 
     Public Interface IDaTransactionSummaryRepository
-        Function CheckSalesExists(ByVal entityId As Long, ByVal start As Object, ByVal value3 As Date) As Boolean
+        Function CheckSalesExists(ByVal entityId As Long, ByVal start As Object, ByVal endDate As Date) As Boolean
     End Interface
 
 End Namespace
