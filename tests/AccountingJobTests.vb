@@ -4,7 +4,7 @@ Imports Brinofen.Data
 Imports Brinofen.Services.Interfaces
 
 ' Jobs of the accounting, billing and fee services; seeded rows use entities 21000-21999 and keys 210000-219999,
-' and (J78, J80, J84, J85) ids 31000-31999.
+' and ids 31000-31999.
 Public Class AccountingJobTests
 
     <Fact>

@@ -1,6 +1,6 @@
 Imports Brinofen.Services.Interfaces.Reporting.Exports
 
-''' <summary>ARTS POS transaction data for the exports (J230) and the exports' high watermark (J229).
+''' <summary>ARTS POS transaction data for the exports and the exports' high watermark.
 ''' Seeded ids: entity 30040, export entity 30041, accounting system 30040, payment types 30040-30041, transactions and items 300040-300049.</summary>
 Public Class ArtsExportJobTests
 

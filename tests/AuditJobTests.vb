@@ -3,7 +3,7 @@ Imports Brinofen.Common
 Imports Brinofen.Services.Interfaces
 
 ' Jobs of the audit trail: audits with typed detail rows, audit report data, audit log rows, data-import audit items and
-' web-service call audits (J38-J42); seeded ids: entities 11000-11999, others 110000-119999.
+' web-service call audits; seeded ids: entities 11000-11999, others 110000-119999.
 Public Class AuditJobTests
 
     <Fact>

@@ -3,7 +3,7 @@ Imports Brinofen.Common
 Imports Brinofen.Services.Interfaces
 Imports RENVATEC.Utilities
 
-' Jobs of the business (trading) days, day rules, POS days and shifts, day and shift markers and period close (J49-J56);
+' Jobs of the business (trading) days, day rules, POS days and shifts, day and shift markers and period close;
 ' seeded ids: entities 11000-11999, others 110000-119999.
 Public Class BusinessDayJobTests
 

@@ -3,7 +3,7 @@ Imports Brinofen.Common
 Imports Brinofen.Services.Interfaces
 Imports RENVATEC.Utilities
 
-' Jobs of the fiscal calendars, periods and the business calendar (J45-J48); seeded ids: entities 11000-11999, others 110000-119999.
+' Jobs of the fiscal calendars, periods and the business calendar; seeded ids: entities 11000-11999, others 110000-119999.
 ' The global fiscal calendar (PeriodDetail) is seeded with fiscal years 2090 and 2091 (four weeks each) so that no other part's dates meet it.
 Public Class CalendarJobTests
 

@@ -2,7 +2,7 @@ Imports Brinofen.BusinessObjects
 Imports Brinofen.Common
 Imports Brinofen.Data
 
-' Jobs of the cash and banking services (J57-J77); seeded rows use entities 13000-13999 and keys 130000-139999.
+' Jobs of the cash and banking services; seeded rows use entities 13000-13999 and keys 130000-139999.
 Public Class CashBankingJobTests
 
     <Fact>

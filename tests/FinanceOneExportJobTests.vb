@@ -1,4 +1,4 @@
-''' <summary>Finance One accounting exports (J223-J227): the CSV text each export returns, read back line by line.
+''' <summary>Finance One accounting exports: the CSV text each export returns, read back line by line.
 ''' Seeded ids: export entity 30001, stores 30002-30004, other keys 300000-300999.</summary>
 Public Class FinanceOneExportJobTests
 

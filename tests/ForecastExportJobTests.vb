@@ -5,7 +5,7 @@ Imports Brinofen.MessageQueuing.Interfaces
 Imports Brinofen.MessageQueuing.Queues
 Imports Brinofen.Services.BaseSystem.Queues
 
-''' <summary>Forecast export messages (J241): yesterday's manager adjustments queue an export per forecast on the task's queue.
+''' <summary>Forecast export messages: yesterday's manager adjustments queue an export per forecast on the task's queue.
 ''' Seeded ids: entity 30010, tasks 30010-30011, forecasts 300010-300019; queue ExportQueue-30.</summary>
 Public Class ForecastExportJobTests
 

@@ -2,7 +2,7 @@ Imports Brinofen.BusinessObjects
 Imports Brinofen.Common
 Imports Brinofen.Services.Interfaces
 
-' Forecasting, budgets and projections (J171-J176), each through the program's own entry; rows seeded here
+' Forecasting, budgets and projections, each through the program's own entry; rows seeded here
 ' (entity ids 20000-20999, other ids 200000-209999). Fiscal periods of 2091 are this class's own.
 Public Class ForecastingJobTests
 

@@ -1,6 +1,6 @@
 Imports Brinofen.BusinessObjects
 
-' Loyalty, rewards and customers (J165-J168), each through the program's own entry; rows seeded here
+' Loyalty, rewards and customers, each through the program's own entry; rows seeded here
 ' (entity ids 20000-20999, other ids 200000-209999).
 Public Class LoyaltyJobTests
 

@@ -4,7 +4,7 @@ Imports Brinofen.Common
 Imports Brinofen.Services.BaseSystem.AutoNotification
 Imports Brinofen.Services.Interfaces
 
-' Jobs of notifications: automatic notifications by notice type and user alerts (J43-J44);
+' Jobs of notifications: automatic notifications by notice type and user alerts;
 ' seeded ids: entities 11000-11999, others 110000-119999.
 Public Class NotificationJobTests
 

@@ -3,7 +3,7 @@ Imports Brinofen.BusinessObjects.Labour
 Imports Brinofen.Common
 Imports Brinofen.Services.Interfaces
 
-' Jobs of attendance, employees, payroll, training, approvals and labour pay (J88-J100); seeded ids: entities 19000-19999, others 190000-199999.
+' Jobs of attendance, employees, payroll, training, approvals and labour pay; seeded ids: entities 19000-19999, others 190000-199999.
 Public Class PayrollJobTests
 
     Private Const Shifts As String = "REPLACE INTO Entity (EntityID, StoreNumber, Entity) VALUES (19001, 'S19001', 'Labour Site');DELETE FROM AttendShiftBreak WHERE EmployeeID BETWEEN 190000 AND 190099; DELETE FROM AttendShift WHERE EmployeeID BETWEEN 190000 AND 190099;"

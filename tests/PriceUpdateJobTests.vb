@@ -2,7 +2,7 @@ Imports System.Text.RegularExpressions
 Imports System.Xml.Linq
 Imports Brinofen.Services.ProductManager.PriceUpdate.POS
 
-' POS price updates (J150): the updaters run the price update exports that db/ holds for a store
+' POS price updates: the updaters run the price update exports that db/ holds for a store
 ' and send the files (and Breeze's update command) to the store's session commands.
 ' Seeded ids: entities 17000-17002, others 170000-170009 (the db/ export rows are 170000-170002).
 Public Class PriceUpdateJobTests

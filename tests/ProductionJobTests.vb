@@ -1,7 +1,7 @@
 Imports Brinofen.BusinessObjects
 Imports Brinofen.Services.Inventory.InventoryItems
 
-' Jobs of production planning: cookers, MPC and DMPC settings, item toppings (J120-J121); seeded ids: entities 19000-19999, others 190000-199999.
+' Jobs of production planning: cookers, MPC and DMPC settings, item toppings; seeded ids: entities 19000-19999, others 190000-199999.
 Public Class ProductionJobTests
 
     <Fact>

@@ -1,4 +1,4 @@
-''' <summary>Purchase journal for the accounting export (J237): rebuilt from received supply orders, posted with GST and payables accounts, listed for MYOB.
+''' <summary>Purchase journal for the accounting export: rebuilt from received supply orders, posted with GST and payables accounts, listed for MYOB.
 ''' Seeded ids: entities 30020-30021, accounting system 30020, orders, lines and tax code 300020-300029.</summary>
 Public Class PurchaseJournalExportJobTests
 

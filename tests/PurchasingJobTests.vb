@@ -2,7 +2,7 @@ Imports Brinofen.BusinessObjects
 Imports Brinofen.Common
 Imports Brinofen.Data
 
-' Ordering and vendor jobs J122-J139 not yet covered by OrderingJobTests, each through the entry its callers use.
+' Ordering and vendor jobs not yet covered by OrderingJobTests, each through the entry its callers use.
 ' Seeded rows use entity ids 15000-15999, other ids 150000-159999.
 Public Class PurchasingJobTests
 

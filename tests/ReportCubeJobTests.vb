@@ -1,6 +1,6 @@
 Imports Brinofen.BusinessObjects
 
-' Cube-backed reports (J248-J253, J255, J261, J266), each through the program's own entry; the cube's
+' Cube-backed reports, each through the program's own entry; the cube's
 ' measures are computed from the rows seeded here (entity ids 28000-28999, other ids 280000-289999).
 Public Class ReportCubeJobTests
 

@@ -6,7 +6,7 @@ Imports Brinofen.MessageQueuing.Queues
 Imports Brinofen.Services.BaseSystem.Queues
 Imports Brinofen.Services.Interfaces
 
-' Reports from the database (J243-J265 but the cube's), each through the program's own entry; rows seeded here
+' Reports from the database other than the cube's, each through the program's own entry; rows seeded here
 ' (entity ids 27000-27999, other ids 270000-279999).
 Public Class ReportDataJobTests
 
@@ -278,7 +278,7 @@ Public Class ReportDataJobTests
         Assert.Equal({"Acme Charity 30", "Zed School 50"}, exempt.Select(Function(t) $"{t.CustomerName} {t.NetSales:0}"))
     End Sub
 
-    ' J302 (ids 42000-42999): a report-measure message as its caller sends it (its own Send, queue Data-1), taken off the queue as the task server does.
+    ' Ids 42000-42999: a report-measure message as its caller sends it (its own Send, queue Data-1), taken off the queue as the task server does.
     Private Shared Sub ProcessOwn(Of T As Brinofen.MessageQueuing.Interfaces.IMxMessage)(ByVal own As Func(Of T, Boolean))
         Using queue = MessageUtility.OpenQueue($"{MessageUtility.QueuePath(MxQueueType.Data)}-1")
             queue.Formatter = New BinaryMessageFormatter()

@@ -2,7 +2,7 @@ Imports Brinofen.BusinessObjects
 Imports Brinofen.BusinessObjects.BusinessIntelligence.Filter
 Imports Brinofen.Services.BusinessIntelligence.Filter
 
-' Reports (J242-J269), each through the program's own entry; rows seeded here
+' Reports, each through the program's own entry; rows seeded here
 ' (entity ids 23000-23999, other ids 230000-239999).
 Public Class ReportJobTests
 

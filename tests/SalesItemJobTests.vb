@@ -2,7 +2,7 @@ Imports Brinofen.BusinessObjects.Sales
 Imports Brinofen.Services.Sales
 Imports UpdateStatus = Brinofen.BusinessObjects.EntitySalesItemUpdate.EntitySalesItemUpdateStatus
 
-' Sales items, recipes and pricing (J140-J149), each through the program's own entry; rows seeded here
+' Sales items, recipes and pricing, each through the program's own entry; rows seeded here
 ' (entity ids 20000-20999, other ids 200000-209999).
 Public Class SalesItemJobTests
 

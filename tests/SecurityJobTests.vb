@@ -3,7 +3,7 @@ Imports Brinofen.Common
 Imports Brinofen.Services.Interfaces
 
 ' Jobs of users and security: look-ups, group membership, group maps, entity access, auto-logon, payroll passwords and
-' persisted session values (J31-J37); seeded ids: entities 11000-11999, others 110000-119999.
+' persisted session values; seeded ids: entities 11000-11999, others 110000-119999.
 Public Class SecurityJobTests
 
     Private Const User As String = "REPLACE INTO Users (UserID, UserName, FirstName, LastName, EntityID, EmployeeID, Email) VALUES (110001, 'users.ann', 'Ann', 'Leeuser', 11020, 110001, 'ann@example.com');"

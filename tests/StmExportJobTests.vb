@@ -1,4 +1,4 @@
-''' <summary>STM flat files (J231): employees and products written through their named XSLT exports to the export and data folders.
+''' <summary>STM flat files: employees and products written through their named XSLT exports to the export and data folders.
 ''' Seeded ids: entity 30030, export definitions 30030-30033, users and sales items 300030-300039.</summary>
 Public Class StmExportJobTests
 

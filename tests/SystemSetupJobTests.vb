@@ -2,7 +2,7 @@ Imports Brinofen.BusinessObjects
 Imports Brinofen.Common
 Imports Brinofen.Services.Interfaces
 
-' Jobs of system setup and configuration (J1-J30) on the db/ procedures; ids 12000-12999 (entities) and 120000-129999.
+' Jobs of system setup and configuration on the db/ procedures; ids 12000-12999 (entities) and 120000-129999.
 Public Class SystemSetupJobTests
     Implements MMS.Utilities.ITaskController
 

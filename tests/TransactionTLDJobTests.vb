@@ -1,7 +1,7 @@
 Imports System.Xml.Linq
 Imports Brinofen.Services.Sales
 
-''' <summary>ServicePoint transaction (TLD) files (J233): dropped .tldin files converted, combined and exported with the store's service times.
+''' <summary>ServicePoint transaction (TLD) files: dropped .tldin files converted, combined and exported with the store's service times.
 ''' Seeded ids: entity 30060, sales item 300060, transactions 300061-300062.</summary>
 Public Class TransactionTLDJobTests
 

@@ -1,6 +1,6 @@
 Imports Brinofen.BusinessObjects
 
-''' <summary>Running XSLT exports that check their status (J229): one file per business day not yet exported, each day's status recorded.
+''' <summary>Running XSLT exports that check their status: one file per business day not yet exported, each day's status recorded.
 ''' Seeded ids: entity 30050, export definition 30050, business days and transactions 300050-300059.</summary>
 Public Class XsltExportJobTests
 
