@@ -144,15 +144,10 @@ Public Class CashupSettingsService
 	Public Shared Function DeleteEntityCashupSetting(ByVal cashUpSettingsID As Integer, ByVal entityID As Long, _
 	 ByVal Optional transaction As SqlTransaction = Nothing) As Integer
 		Dim RetVal As Integer = -1
-		Dim cacheDictionary As Dictionary(Of Long, CashUpSettings) = ServiceCache.GetCashupSettings("")
 
-		If cacheDictionary IsNot Nothing Then
-			' The cache is cleared before the data call. It is refreshed on the next lookup
-			' even if the delete then fails.
-			SyncLock cacheDictionary
-				cacheDictionary.Clear()
-			End SyncLock
-		End If
+		' The cache is cleared before the data call. It is refreshed on the next lookup
+		' even if the delete then fails.
+		ClearCache()
 
 		Try
 			RetVal = CashUpSettingsData.qryMMSEntityCashupSettings_DeleteEntityCashupSetting(cashUpSettingsID, entityID, transaction, 0, False)
@@ -171,15 +166,10 @@ Public Class CashupSettingsService
 	Public Shared Function InsertEntityCashupSetting(ByVal cashUpSettingsID As Integer, ByVal entityID As Long, _
 	 ByVal Optional transaction As SqlTransaction = Nothing) As Integer
 		Dim RetVal As Integer = -1
-		Dim cacheDictionary As Dictionary(Of Long, CashUpSettings) = ServiceCache.GetCashupSettings("")
 
 		' Inserting a mapping changes which settings a store resolves to, so every cached
 		' entry is dropped, not just this entity's.
-		If cacheDictionary IsNot Nothing Then
-			SyncLock cacheDictionary
-				cacheDictionary.Clear()
-			End SyncLock
-		End If
+		ClearCache()
 
 		Try
 			RetVal = CashUpSettingsData.qryMMSEntityCashupSettings_InsertEntityCashupSetting(cashUpSettingsID, entityID, transaction, 0, False)
