@@ -297,19 +297,6 @@ Public Class XSLTService
         Return rowsAffected
     End Function
 
-    Private Shared Function DeleteManager(ByVal xsltManagerId As Long, transaction As SqlTransaction) As Integer
-        Dim rowsAffected As Integer = -1
-        Try
-            rowsAffected = qryMMSXSLTManager_Delete(xsltManagerId, transaction, 0, False)
-        Catch ex As Exception
-            If ExceptionPolicy.HandleException(ex, "Service Policy") Then
-                Throw
-            End If
-        End Try
-
-        Return rowsAffected
-    End Function
-
     Public Enum ExportStatus
         ExportFailed = 0
         ExportSuccessful = 1
@@ -423,19 +410,6 @@ Public Class XSLTService
             transformScript = New ExportXsltScript
             transformScript.Id = CInt(xsltManagerScriptId)
             ServiceCache.RemoveXsltTransformer(transformScript.GetKey)
-        Catch ex As Exception
-            If ExceptionPolicy.HandleException(ex, "Service Policy") Then
-                Throw
-            End If
-        End Try
-
-        Return rowsAffected
-    End Function
-
-    Private Shared Function DeleteScriptByXSLTManagerID(ByVal xsltManagerId As Long, transaction As SqlTransaction) As Integer
-        Dim rowsAffected As Integer = -1
-        Try
-            rowsAffected = qryMMSXSLTManagerScripts_DeleteByXSLTManagerID(xsltManagerId, transaction, 0, False)
         Catch ex As Exception
             If ExceptionPolicy.HandleException(ex, "Service Policy") Then
                 Throw
