@@ -147,7 +147,7 @@ Public Class BankingService
         Optional ByVal transaction As SqlTransaction = Nothing) As Boolean
         ' The banking is fetched or created first so the deposit has a banking ID to attach
         ' to. This also runs in the caller's transaction when one is given.
-        Dim bankingID As Long = CreateBasicAndGetBankingID(entityID, businessDay, BankingType.Night, transaction)
+        Dim bankingID As Long = CreateBasicAndGetBankingID(entityID, businessDay, bankingTypeID, transaction)
 
 
         ' An ID of zero or less means no banking was found or created. The method throws here

@@ -43,6 +43,8 @@ Public Class CashBankingJobTests
         Dim exists As Short
         BankingDepositService.CheckBankingDepositExists("S13003", #12/14/2026#, "B1", exists)
         Assert.Equal(1S, exists)
+        Assert.True(BankingService.InsertBankingAndDeposit(13003, #12/14/2026#, #12/14/2026 11:30:00 PM#, "Wes", BankingService.BankingType.Morning, 3, 60D, 0D, 60D, 0D))
+        Assert.Equal(130031L, CLng(Sql("SELECT BankingID FROM BankingDeposit WHERE BagNo = '3' AND AmountDeposit = 60 ORDER BY BankingDepositID DESC LIMIT 1")))
     End Sub
 
     <Fact>
