@@ -846,11 +846,11 @@ Public Class BankingService
 
         BankingDepositSettings_ListByEntityID(entityID)
         Try
-            ' The close authorisation and the EFTPOS total in the sales summary are written
-            ' through the same transaction, so both commit or both roll back.
+            ' The close authorisation, the EFTPOS total in the sales summary and the EFTPOS
+            ' reconciliation are written through the same transaction, so all commit or all roll back.
             Brinofen.Data.BankingData.qryMMSBankingClose_Authorise(eftpos, withhold, rebank, cashVariance, bankingCloseID, username, trans, 0, False)
             Brinofen.Data.BankingData.qryMMSBanking_UpdateEftposOnSalesSummary(entityID, [date], eftpos, trans, 0, False)
-            Brinofen.Data.BankingEftposReconData.qryMMSBankingEftposRecon_InsertOrUpdateAmountDeposit(entityID, [date], bankingCloseID, CDec(eftpos), 0D, Nothing, 0, False)
+            Brinofen.Data.BankingEftposReconData.qryMMSBankingEftposRecon_InsertOrUpdateAmountDeposit(entityID, [date], bankingCloseID, CDec(eftpos), 0D, trans, 0, False)
             Brinofen.Data.DataUtility.CommitTransaction(trans)
         Catch ex As Exception
             Brinofen.Data.DataUtility.RollbackTransaction(trans)
