@@ -129,6 +129,10 @@ Public Class CashBankingJobTests
         Dim deposit = CashManagement.TransactionCashDepositFinancialService.CreateCashierShiftDepositWithCashCountRadiant(130091, 13009, 1, 13000, #12/14/2026 2:05:00 PM#, #12/14/2026#, #12/14/2026#, #12/20/2026#, 12, "2026", "Ann", 130072, 1, 320D, False)
         Assert.Equal(#12/14/2026 2:00:00 PM#, deposit.EndDate)
         Assert.Equal("320.0000 0.0000 1 1", ShiftDeposit(13009))
+        Dim transaction = DataUtility.BeginTransaction()
+        Assert.True(CashManagement.TransactionCashDepositFinancialService.UpdateCashierShiftDepositFinancialRadiant(13009, #12/14/2026#, "Ann", 1, "Cash sales 13009", 1, 300D, transaction))
+        DataUtility.RollbackTransaction(transaction)
+        Assert.Equal(320D, CDec(Sql("SELECT f.Amount FROM TransactionCashDepositFinancial f JOIN TransactionCashDeposit d USING (TransactionCashDepositID) JOIN FinancialGroups g USING (FinancialGroupID) WHERE d.EntityID = 13009 AND g.Description = 'Cash sales 13009'")))
     End Sub
 
     <Fact>

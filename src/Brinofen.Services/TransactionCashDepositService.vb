@@ -27,8 +27,8 @@ Public Class TransactionCashDepositService
         Return If(id Is Nothing OrElse IsDBNull(id), 0, CLng(id))
     End Function
 
-    Public Shared Function GetByEntityDateCashierShift(ByVal entityId As Long, ByVal businessDay As Date, ByVal clerkIdName As String, ByVal shiftNumber As Long) As TransactionCashDeposit
-        Using reader As IDataReader = TransactionCashDepositData.qryMMSTransactionCashDeposit_SelectByEntityDateCashierShift_Reader(entityId, businessDay, clerkIdName, shiftNumber)
+    Public Shared Function GetByEntityDateCashierShift(ByVal entityId As Long, ByVal businessDay As Date, ByVal clerkIdName As String, ByVal shiftNumber As Long, Optional ByVal transaction As SqlTransaction = Nothing) As TransactionCashDeposit
+        Using reader As IDataReader = TransactionCashDepositData.qryMMSTransactionCashDeposit_SelectByEntityDateCashierShift_Reader(entityId, businessDay, clerkIdName, shiftNumber, transaction)
             Return If(reader.Read(), New TransactionCashDeposit(reader), Nothing)
         End Using
     End Function

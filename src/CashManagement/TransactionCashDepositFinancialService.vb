@@ -286,7 +286,7 @@ Namespace CashManagement
         ''' <remarks></remarks>
         Public Shared Function UpdateCashierShiftDepositFinancialRadiant(ByVal entityId As Long, ByVal businessDay As Date, ByVal clerkIdName As String, ByVal shiftNumber As Long, ByVal financialGroupName As String, ByVal count As Double, ByVal amount As Decimal, Optional ByVal transaction As SqlTransaction = Nothing) As Boolean
             'Get the deposit for which we'll be updating the cash count for
-            Dim deposit = TransactionCashDepositService.GetByEntityDateCashierShift(entityId, businessDay, clerkIdName, shiftNumber)
+            Dim deposit = TransactionCashDepositService.GetByEntityDateCashierShift(entityId, businessDay, clerkIdName, shiftNumber, transaction)
 
             ' Ensure a financial group exists with the name that we're going to update
             Dim financialGroup = FinancialGroupService.GetByFinancialGroupName(CType(FinancialType.Type.CashDeposit, Integer), financialGroupName)
@@ -300,7 +300,7 @@ Namespace CashManagement
 
             ' The repository takes amount before quantity, which is the reverse of this method's
             ' parameter order.
-            CashDepositFinancialGroupRepository.UpdateAmountQuantity(deposit.TransactionCashDepositID, financialGroup.FinancialGroupID, amount, count)
+            CashDepositFinancialGroupRepository.UpdateAmountQuantity(deposit.TransactionCashDepositID, financialGroup.FinancialGroupID, amount, count, transaction)
 
             'Calculate Variance
             CalculateVarianceRadiant(deposit.TransactionCashDepositID, deposit.RegisterCountRefID, FinancialType.Type.CashDeposit, transaction)

@@ -12,10 +12,11 @@ Namespace Global.Brinofen.Data.Cash
             ByVal transactionCashDepositID As Object,
             ByVal financialGroupID As Object,
             ByVal amount As Decimal,
-            ByVal count As Double) Implements ICashDepositFinancialGroupRepository.UpdateAmountQuantity
+            ByVal count As Double,
+            Optional ByVal transaction As SqlTransaction = Nothing) Implements ICashDepositFinancialGroupRepository.UpdateAmountQuantity
             DataUtility.ExecuteNonQuery("CashDepositFinancialGroup_UpdateAmountQuantity", RepositoryMapper.Parameters(
                 "transactionCashDepositID,financialGroupID,amount,count",
-                transactionCashDepositID, financialGroupID, amount, count))
+                transactionCashDepositID, financialGroupID, amount, count), Nothing, transaction)
         End Sub
 
         Public Function UpdateForCashier(
