@@ -33,13 +33,14 @@ Public Class TransactionCashCountDetailService
          ByVal denominationCode As String, _
          ByVal loose As Integer, _
          ByVal rolls As Integer, _
-         ByVal total As Double) As Integer
+         ByVal total As Double, _
+         Optional ByVal transaction As SqlTransaction = Nothing) As Integer
 
         Dim rowCount As Integer = -1
         Try
-            ' Unlike Insert, no transaction is passed here.
+            ' Uses the caller's SqlTransaction when one is given, as Insert does.
             rowCount = Brinofen.Data.TransactionCashCountData.qryRENVATECTransactionCashCountDetail_Update( _
-                transactionCashCountID, denominationCode, loose, rolls, total, Nothing, 0, False)
+                transactionCashCountID, denominationCode, loose, rolls, total, transaction, 0, False)
         Catch ex As Exception
             If ExceptionPolicy.HandleException(ex, "Service Policy") Then
                 Throw

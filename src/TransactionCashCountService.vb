@@ -334,13 +334,13 @@ Public Class TransactionCashCountService
     ''' Writes only the amounts, custom fields and timestamp. Clerk, user, manager, used flag,
     ''' variance reason and business day keep their inserted values.
     ''' </summary>
-    Private Shared Function Update(ByVal entityID As Long, ByVal total As Double, ByVal amountToCompare As Double, ByVal variance As Double, ByVal registers As Double, ByVal custom1 As Double, ByVal custom2 As Double, ByVal custom3 As Decimal, ByVal custom4 As Decimal, ByVal custom5 As Decimal, ByVal custom6 As Decimal, ByVal custom7 As Decimal, ByVal custom8 As Decimal, ByVal excludeTotalCustom1 As Decimal, ByVal compareAmountDetail1 As Decimal, ByVal compareAmountDetail2 As Decimal, ByVal compareAmountDetail3 As Decimal, ByVal timeStamp As DateTime, ByVal transactionCashCountID As Long) As Integer
+    Private Shared Function Update(ByVal entityID As Long, ByVal total As Double, ByVal amountToCompare As Double, ByVal variance As Double, ByVal registers As Double, ByVal custom1 As Double, ByVal custom2 As Double, ByVal custom3 As Decimal, ByVal custom4 As Decimal, ByVal custom5 As Decimal, ByVal custom6 As Decimal, ByVal custom7 As Decimal, ByVal custom8 As Decimal, ByVal excludeTotalCustom1 As Decimal, ByVal compareAmountDetail1 As Decimal, ByVal compareAmountDetail2 As Decimal, ByVal compareAmountDetail3 As Decimal, ByVal timeStamp As DateTime, ByVal transactionCashCountID As Long, ByVal transaction As SqlTransaction) As Integer
 
         Dim result As Integer = -1
 
         Try
 
-            result = Brinofen.Data.TransactionCashCountData.qryRENVATECTransactionCashCount_Update(entityID, total, amountToCompare, variance, registers, custom1, custom2, custom3, custom4, custom5, custom6, custom7, custom8, excludeTotalCustom1, compareAmountDetail1, compareAmountDetail2, compareAmountDetail3, timeStamp, transactionCashCountID, Nothing, 0, False)
+            result = Brinofen.Data.TransactionCashCountData.qryRENVATECTransactionCashCount_Update(entityID, total, amountToCompare, variance, registers, custom1, custom2, custom3, custom4, custom5, custom6, custom7, custom8, excludeTotalCustom1, compareAmountDetail1, compareAmountDetail2, compareAmountDetail3, timeStamp, transactionCashCountID, transaction, 0, False)
 
         Catch ex As Exception
             If ExceptionPolicy.HandleException(ex, "Service Policy") Then
@@ -473,14 +473,14 @@ Public Class TransactionCashCountService
         Try
 
             With countHeader
-                Update(.EntityID, .Total, .AmountToCompare, .Variance, .Registers, .Custom1, .Custom2, .Custom3, .Custom4, .Custom5, .Custom6, .Custom7, .Custom8, .ExcludeTotalCustom1, .CompareAmountDetail1, .CompareAmountDetail2, .CompareAmountDetail3, .TimeStamp, .TransactionCashCountID)
+                Update(.EntityID, .Total, .AmountToCompare, .Variance, .Registers, .Custom1, .Custom2, .Custom3, .Custom4, .Custom5, .Custom6, .Custom7, .Custom8, .ExcludeTotalCustom1, .CompareAmountDetail1, .CompareAmountDetail2, .CompareAmountDetail3, .TimeStamp, .TransactionCashCountID, trans)
                 ' Taken from the header, so every detail update uses the same count ID.
                 tmpID = .TransactionCashCountID
             End With
 
             For Each oCashCountDetail As CashCountDetail In countDetails
 
-                TransactionCashCountDetailService.Update(tmpID, oCashCountDetail.DenominationCode, oCashCountDetail.Loose, oCashCountDetail.Rolls, oCashCountDetail.Total)
+                TransactionCashCountDetailService.Update(tmpID, oCashCountDetail.DenominationCode, oCashCountDetail.Loose, oCashCountDetail.Rolls, oCashCountDetail.Total, trans)
 
             Next
 

@@ -72,6 +72,10 @@ Public Class CashJobTests
         Assert.True(id > 0)
         Assert.Equal({"50", "5"}, TransactionCashCountDetailService.GetTransactionCashCountDetailList(id).Select(Function(d) d.DenominationCode))
         Assert.Equal("Ann", TransactionCashCountService.GetCashCountWithDenominations(id).ClerkName)
+        count.Total = 80
+        count.Details.Add(New CashCountDetail With {.DenominationCode = "Twenty-cent coin rolls", .Rolls = 1, .Total = 15D})
+        Assert.Throws(Of SqlClient.SqlException)(Function() TransactionCashCountService.UpdateCount(count, count.Details))
+        Assert.Equal(65D, CDec(Sql("SELECT Total FROM TransactionCashCount WHERE TransactionCashCountID = " & id)))
     End Sub
 
     <Fact>
