@@ -222,7 +222,8 @@ Public Class PettyCashService
                 Dim existingPettyCash As TransactionPettyCash = GetTransactionPettyCashByID(.TransactionpettyCashId, sqlTransaction)
                 ' The adjustment runs only when exactly one row was updated. Zero or several
                 ' rows skip it, but the transaction is still committed.
-                If UpdateWithClerkIDName(pettyCash, sqlTransaction) = 1 Then
+                result = UpdateWithClerkIDName(pettyCash, sqlTransaction)
+                If result = 1 Then
                     CashOverUnderService.AdjustCashOverUnder(existingPettyCash.EntityId, existingPettyCash.Transactiondate, .Transactiondate, existingPettyCash.TotalAmount, .TotalAmount, userName, "Auto adjusted due to Petty Cash update", sqlTransaction)
                     If .PettyCashTypeID = PettyCashType.Deposit Then
                         If makeDepositCashAvailableToSafe Then
@@ -242,8 +243,9 @@ Public Class PettyCashService
             Data.DataUtility.CommitTransaction(sqlTransaction)
         Catch ex As Exception
             ' Rollback comes before the policy, so nothing from this transaction is committed
-            ' whether or not the exception is rethrown.
+            ' whether or not the exception is rethrown, and no updated row is reported.
             Data.DataUtility.RollbackTransaction(sqlTransaction)
+            result = 0
             If Microsoft.Practices.EnterpriseLibrary.ExceptionHandling.ExceptionPolicy.HandleException(ex, "Service Policy") Then
                 Throw
             End If

@@ -175,6 +175,9 @@ Public Class CashBankingJobTests
         Assert.Equal(0L, Sql("SELECT COUNT(*) FROM TransactionPettyCash WHERE EntityId = 13013"))
         Assert.Equal("25.0000 max", Sql("SELECT CONCAT(Amount, ' ', UserName) FROM CashOverUnder WHERE EntityID = 13013 AND TransactionDate = '2026-12-14 11:00'"))
         Assert.Equal(3L, Sql("SELECT COUNT(*) FROM Audit WHERE EventEntityID = 13013"))
+        Assert.Equal(1, PettyCashService.Insert(line))
+        line.TotalAmount = 30D
+        Assert.Equal(1, PettyCashService.UpdateWithClerkIDNameAndAdjustCashOverUnder(line, "max"))
     End Sub
 
     <Fact>
