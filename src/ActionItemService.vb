@@ -572,7 +572,7 @@ Public Class ActionItemService
         If actionItem.ActionItemID = 0 Then
             InsertActionItem(actionItem, transaction)
         Else
-            UpdateActionItem(actionItem)
+            UpdateActionItem(actionItem, transaction)
         End If
     End Sub
 
@@ -715,7 +715,7 @@ Public Class ActionItemService
     ''' WorkFlow has a recursive dependancy on ActionItem because it gets the actionitem to set itself to 
     ''' completed when ended in WorkFlow
     ''' </remarks>
-    Public Shared Function UpdateActionItem(actionItem As ActionItem) As Integer
+    Public Shared Function UpdateActionItem(actionItem As ActionItem, Optional transaction As SqlClient.SqlTransaction = Nothing) As Integer
         Dim rows As Integer = -1
         Dim priceUpdateEffectiveTo As Date = MxConstants.DATETIME_NULL
         Try
@@ -731,7 +731,7 @@ Public Class ActionItemService
                 If .EntityID <> Int64.MinValue Then
                     ' The stored item must exist: GetActionItemById returns Nothing when not
                     ' found, and the EntityID read below then fails.
-                    Dim aiParent As ActionItem = GetActionItemById(.ActionItemID)
+                    Dim aiParent As ActionItem = GetActionItemById(.ActionItemID, transaction)
                     If aiParent.EntityID = Int64.MinValue Then
                         doAppend = True
                     End If
@@ -739,7 +739,7 @@ Public Class ActionItemService
                 If doAppend Then
                     '1. Create NEW Entity Based Item
                     .ActionItemIDParent = .ActionItemID
-                    rows = InsertActionItem(actionItem)
+                    rows = InsertActionItem(actionItem, transaction)
                 Else
 
                     rows = qryMMSActionItem_Update(.ActionItemID, CType(.ActionTypeID, Integer), .EntityID, .ZoneID,
@@ -763,7 +763,7 @@ Public Class ActionItemService
                                                    .PriceUpdateConversionFactor,
                                                    priceUpdateEffectiveTo, .PriceUpdateImportReference,
                                                    .WorkRestrictionApplies, .PayAdjustmentApplies,
-                                                   CType(.HolidayType, Integer)
+                                                   CType(.HolidayType, Integer), transaction
                         )
                 End If
             End With

@@ -154,6 +154,11 @@ Public Class WorkflowJobTests
         ActionItemService.MarkActionItemInstanceComplete(29020)
         Assert.Equal(ActionItemInstance.StatusType.Complete, ActionItemService.GetInstanceById(29020).Status)
         Assert.Equal(4, CInt(Sql("SELECT StatusID FROM WorkFlowTasksStatus WHERE WorkFlowStatusID = 29020")))
+        item.Title = "Fridge round"
+        Dim transaction = Brinofen.Data.DataUtility.BeginTransaction()
+        ActionItemService.SaveActionItem(item, transaction)
+        Brinofen.Data.DataUtility.RollbackTransaction(transaction)
+        Assert.Equal("Temperature round", Sql($"SELECT Title FROM ActionItem WHERE ActionItemID = {item.ActionItemID}"))
     End Sub
 
     ''' <summary>The service task's controller, which names the zones of the stores to send day messages for.</summary>
