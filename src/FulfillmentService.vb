@@ -1633,7 +1633,7 @@ Public Class FulfillmentService
         Dim qtyInOrderQtyUnit As Double = UnitService.ConvertQuantity(orderQtyUnit, item.InventoryUnit, orderQty)
         Dim qtyInSellUnit As Double = UnitService.ConvertQuantity(item.InventoryUnit, supplyOrderDetail.sSellUnit_cd, qtyInOrderQtyUnit)
 
-        TransactionSupplyOrderDetailService.AddToOrderQty(supplyOrderDetailID, qtyInSellUnit)
+        TransactionSupplyOrderDetailService.AddToOrderQty(supplyOrderDetailID, qtyInSellUnit, transaction)
     End Sub
 
     ''' <summary>

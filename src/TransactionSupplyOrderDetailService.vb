@@ -292,11 +292,11 @@ Public Class TransactionSupplyOrderDetailService
     ''' <summary>
     ''' Add quantity to OrderedQty and related fields
     ''' </summary>
-    Public Shared Function AddToOrderQty(ByVal transactionSupplyOrderDetailID As Long, ByVal orderQtyToAdd As Double) As Integer
+    Public Shared Function AddToOrderQty(ByVal transactionSupplyOrderDetailID As Long, ByVal orderQtyToAdd As Double, Optional ByVal transaction As SqlTransaction = Nothing) As Integer
         Dim returnValue As Integer = -1
         Try
-            ' This always runs outside any transaction and writes no audit entry.
-            returnValue = TransactionSupplyOrderData.qryMMSTransactionSupplyOrderDetail_AddToOrderQty(transactionSupplyOrderDetailID, orderQtyToAdd, Nothing, 0, False)
+            ' This runs in the caller's transaction, if one is given, and writes no audit entry.
+            returnValue = TransactionSupplyOrderData.qryMMSTransactionSupplyOrderDetail_AddToOrderQty(transactionSupplyOrderDetailID, orderQtyToAdd, transaction, 0, False)
         Catch ex As Exception
             If ExceptionPolicy.HandleException(ex, "Service Policy") Then Throw
         End Try

@@ -67,6 +67,13 @@ Public Class OrderingJobTests
         Dim line = TransactionSupplyOrderDetailService.ListByID_Reader(lineId)
         Assert.Equal({5D, 5D, 30D, 15D}, {line.fOrdered_qty, line.AuthorisedOrderQty, line.fInIVUnit_qty, line.mSellUnitExtended_amt})
         Assert.Equal({6001L, 6002L}, TransactionSupplyOrderDetailService.ListByOrderID(6051).Select(Function(d) d.ItemID))
+        Sql("REPLACE INTO Item (ItemID, ItemCode, InventoryUnit) VALUES (6009, 'V-9', 'EA'); DELETE FROM EntityItem WHERE EntityID = 600 AND ItemID = 6009; INSERT INTO EntityItem (EntityID, ItemID, DistributorID) VALUES (600, 6009, 6000); " &
+            "DELETE FROM VendorEntityItem WHERE EntityID = 600 AND ItemID = 6009; INSERT INTO VendorEntityItem (VendorID, EntityID, ItemID, VendorCode) VALUES (6000, 600, 6009, 'V-9'); " &
+            "INSERT INTO TransactionSupplyOrderDetail (iTransaction_num, ItemID, sItem_cd, sSellUnit_cd, fOrdered_qty, AuthorisedOrderQty, fConversionRate, mSellUnitPrice_amt) VALUES (6051, 6009, 'V-9', 'EA', 2, 2, 1, 1)")
+        Dim transaction = DataUtility.BeginTransaction()
+        Assert.Equal(ExecutionStatusCode.SupplyOrderAmmended, FulfillmentService.GeneratePurchaseOrder(New FulfillmentOrderDetail With {.ItemID = 6009, .OrderItemCode = "V-9", .OrderPurchaseUnitCode = "EA"}, 3, New FulfillmentCentre With {.EntityID = 600}, New BusinessUser(), transaction))
+        DataUtility.RollbackTransaction(transaction)
+        Assert.Equal(2D, CDec(Sql("SELECT fOrdered_qty FROM TransactionSupplyOrderDetail WHERE iTransaction_num = 6051 AND ItemID = 6009")))
     End Sub
 
     <Fact>
