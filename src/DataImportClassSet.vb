@@ -393,7 +393,8 @@ Public Class DataImportClassSet
 
 	''' <summary>
 	''' Overflow import types are set up here. ImportType keeps its default value, and only
-	''' EmployeeSecurityGroup assigns the providers.
+	''' EmployeeSecurityGroup assigns the providers; any other value stops construction before
+	''' anything is audited.
 	''' </summary>
 	Public Sub New(importTypeOverflow As ImportService.ImportTypeOverflow, ByVal taskController As ITaskController, Optional logLevel As ImportService.ImportLoggingLevel = ImportService.ImportLoggingLevel.Basic, Optional mappingDetails As DataImportMappedDetails = Nothing)
 		Me._importTypeOverflow = importTypeOverflow
@@ -406,6 +407,8 @@ Public Class DataImportClassSet
 				' GroupService.GroupListAll is called once, when this constructor runs, and
 				' the validator gets that result.
 				Me._validator = New EmployeeSecurityGroupImportValidator(GroupService.GroupListAll)
+			Case Else
+				Throw New NotImplementedException(String.Format("ImportTypeOverflow {0} not implemented", importTypeOverflow))
 		End Select
 
 		Dim itemText As String = String.Format("{0} Data Import on {1}", EnumUtils(Of ImportService.ImportTypeOverflow).GetDescription(importTypeOverflow), Date.UtcNow.ToString)

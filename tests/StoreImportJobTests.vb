@@ -68,6 +68,7 @@ Public Class StoreImportJobTests
         Sql("REPLACE INTO Users (UserID, UserName, EntityID, EmployeeID, EmployeeNumber) VALUES (330701, 'sg330701', 33070, 330701, 'E330701'); DELETE FROM GroupUser WHERE UserID = 330701")
         Assert.False(ImportSecurityGroupRecord("E330701", "Nonesuch 330701", "Add").ImportSuccessfull)
         Assert.Equal(0L, Sql("SELECT COUNT(*) FROM GroupUser WHERE UserID = 330701"))
+        Assert.Throws(Of NotImplementedException)(Function() New DataImportClassSet(CType(65, ImportService.ImportTypeOverflow), New TaskController())) ' an overflow type with no providers
     End Sub
 
     <Fact>
