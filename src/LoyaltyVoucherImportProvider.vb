@@ -125,8 +125,8 @@ Public Class LoyaltyVoucherImportProvider
 					ImportService.ImportLoggingLevel.Basic,
 					"")
 			Else
-				' A result of zero or less from InsertVoucher ends up here, and the record is
-				' logged as not inserted.
+				' A result of zero or less from InsertVoucher ends up here. The record is logged
+				' as not inserted and then fails, so the import counts it as an error.
 				ImportService.LogEvent(
 				String.Format("Import Record #{0}: Loyalty Voucher NOT Inserted.  " +
 								  "(CustomerID : {1}, Scheme : {2}, Voucher Value : {3}, " +
@@ -143,6 +143,7 @@ Public Class LoyaltyVoucherImportProvider
 									  .RecordNumber, .CustomerInformationID, .LoyaltyScheme,
 									  .VoucherValue, .DateIssued, .DateExpires)), _auditLog,
 				ImportService.ImportLoggingLevel.Basic, "")
+				Throw New ApplicationException(String.Format("Import Record #{0}: loyalty voucher could not be inserted.", .RecordNumber))
 
 			End If
 		End With
