@@ -140,7 +140,8 @@ Public Class SalesAdjustmentImportProvider
                                         "")
             Else
                 ' A rejected row is also written to the process log and audit trail, so no record
-                ' passes through without an entry.
+                ' passes through without an entry, and then fails, so the import counts it as an
+                ' error.
                 ImportService.LogEvent(String.Format("Import Record #{0}: Sales Adjustment Data Item NOT Inserted.  (Store Number : {1}, Business Day : {2}, Day Segment : {3}, Service Type : {4}.)", _
                                                                         .RecordNumber, _
                                                                         .StoreNumber, _
@@ -162,6 +163,7 @@ Public Class SalesAdjustmentImportProvider
                                         _auditLog, _
                                         ImportService.ImportLoggingLevel.Basic, _
                                         "")
+                Throw New ApplicationException(String.Format("Import Record #{0}: sales adjustment could not be inserted.", .RecordNumber))
 
             End If
         End With
