@@ -23,6 +23,13 @@ End Sub
                 valid = False
             End If
 
+            ' Both adjustment types read the percentage and both dates, and a promotion with a
+            ' mirror item also its mirror dates; a cell that did not parse is empty and fails here.
+            If (.AdjustmentType = "1" OrElse .AdjustmentType = "2") AndAlso (Not .ActualAdjustmentPercentage.HasValue OrElse Not .ActualAdjustmentStartDate.HasValue OrElse Not .ActualAdjustmentEndDate.HasValue OrElse (.AdjustmentType = "1" AndAlso .PromotionMirrorItemID.HasValue AndAlso Not (.ActualMirrorStartDate.HasValue AndAlso .ActualMirrorEndDate.HasValue))) Then
+                .ValidationErrors.Add(New BusinessObjects.MxEvent(BusinessObjects.MxEvent.EventType.Warning, String.Format("Import Record #{0}: The percentage '{1}' or a date of the adjustment '{2}' is missing or not valid", .RecordNumber, .AdjustmentPercentage, .AdjustmentName)))
+                valid = False
+            End If
+
             'make sure the adjustment type is one of the values in the csv
             Select Case .AdjustmentType
             ' Each name is checked only against its own kind: a scale name may match an

@@ -45,6 +45,10 @@ Public Class ForecastImportJobTests
         Dim unzoned As New ForecastAdjustmentImport(New Hashtable From {{"AdjustmentName", "Lift 9000 elsewhere"}, {"AdjustmentType", "2"}, {"Zone", "No such zone"}, {"BaseStoreNumber", "900"}, {"BaseEntityID", 900L}})
         Assert.False(ImportRecord(provider, unzoned, New ForecastAdjustmentImportValidator))
         Assert.Contains("The base store '900' is not in the zone 'No such zone'", String.Join("; ", unzoned.ValidationErrors.Select(Function(e) e.Text)))
+        Dim unread As New ForecastAdjustmentImport(New Hashtable From {{"AdjustmentName", "Lift 9000 unread"}, {"AdjustmentType", "2"}, {"AdjustmentPercentage", "ten"}, {"BaseEntityID", 900L},
+                                                                       {"ActualAdjustmentStartDate", #12/14/2026#}, {"ActualAdjustmentEndDate", #12/20/2026#}}) With {.ZoneID = 9000} ' the percentage did not parse
+        Assert.False(ImportRecord(provider, unread, New ForecastAdjustmentImportValidator))
+        Assert.Contains("The percentage 'ten' or a date of the adjustment 'Lift 9000 unread' is missing or not valid", String.Join("; ", unread.ValidationErrors.Select(Function(e) e.Text)))
     End Sub
 
     <Fact>
