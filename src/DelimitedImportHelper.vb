@@ -309,7 +309,8 @@ Friend Class DelimitedImportHelper
                 ' name, such as one starting with a digit, makes XElement throw.
                 resultFragment.Add(New XElement(key, MxDataUtility.TryGetValueFromDictionary(currentObject, key, String.Empty)))
             Next
-            result.Add(resultFragment)
+            ' A blank or rejected line reads as Nothing and adds no row.
+            If currentObject IsNot Nothing Then result.Add(resultFragment)
             pos = pos + 1
         End While
         Return xDocument.ToString
@@ -361,7 +362,8 @@ Friend Class DelimitedImportHelper
                         resultFragment.Add(element)
                         tempPos = tempPos + 1
                     Next
-                    result.Add(resultFragment)
+                    ' A blank or rejected line reads as Nothing and adds no row.
+                    If currentObject IsNot Nothing Then result.Add(resultFragment)
                     pos = pos + 1
                 End While
             End If

@@ -24,6 +24,22 @@ Public Class SourceImportJobTests
     End Sub
 
     <Fact>
+    Public Sub DelimitedFileRunThroughAnXsltLeavesOutItsBlankLine()
+        SeedCharacteristic(43100, "Region 43100")
+        Sql("REPLACE INTO Entity (EntityID, StoreNumber) VALUES (43100, 'S43100'); DELETE FROM EntityCharacteristic WHERE EntityID = 43100")
+        ' The script writes the rows back out as the same columns.
+        Dim xslt = "<xsl:stylesheet version=""1.0"" xmlns:xsl=""http://www.w3.org/1999/XSL/Transform""><xsl:output method=""text""/><xsl:template match=""/root"">StoreNumber,HierarchicalLevel1Name,HierarchicalLevel1Value<xsl:text>&#10;</xsl:text>" &
+                   "<xsl:for-each select=""row""><xsl:value-of select=""StoreNumber""/>,<xsl:value-of select=""HierarchicalLevel1Name""/>,<xsl:value-of select=""HierarchicalLevel1Value""/><xsl:text>&#10;</xsl:text></xsl:for-each></xsl:template></xsl:stylesheet>"
+        Dim log = RunTask(ImportService.ImportType.EntityCharacteristic, "StoreNumber,HierarchicalLevel1Name,HierarchicalLevel1Value" & vbLf & "S43100,Region 43100,north" & vbLf & vbLf,
+                          setUp:=Sub(t)
+                                     t.PreprocessWithXSLT = True : t.AuditLogLevel = ImportService.ImportLoggingLevel.Verbose ' logs each record
+                                     t.DataImportXSLTList.Add(New DataImportXSLT With {.TaskDataImportXSLTID = 43100, .XSLTScript = xslt})
+                                 End Sub)
+        Assert.Equal({43100}, BaseSystem.Characteristics.CharacteristicService.GetEntityCharacteristicsByCharacteristicId(43100).Where(Function(c) c.EntityID = 43100).Select(Function(c) c.CharacteristicValueID))
+        Assert.DoesNotContain("Import Record #2", log) ' the blank line is no record
+    End Sub
+
+    <Fact>
     Public Sub InventoryItemCharacteristicFileGivesTheItemItsValue()
         SeedCharacteristic(43010, "Shelf 43010")
         Sql("REPLACE INTO Item (ItemID, ItemCode, InventoryUnit) VALUES (43010, 'II43010', 'EA'); DELETE FROM ItemCharacteristic WHERE ItemID = 43010")
