@@ -211,8 +211,8 @@ Public Class XmlImportSourceProvider
         End If
 
         ' This is checked separately from the block above because Open can clear _valid when
-        ' loading throws an XmlException. A file that failed either check is flagged for
-        ' reprocessing rather than archiving.
+        ' loading throws an XmlException or breaks the schema. A file that failed either check
+        ' is flagged for reprocessing rather than archiving.
         If Not IsValid Then
             MoveSourceFileForReprocess = True
         End If
@@ -351,7 +351,7 @@ Public Class XmlImportSourceProvider
                         End If
                     End If
                 End Using
-            Catch ex As XmlException
+            Catch ex As Exception When TypeOf ex Is XmlException OrElse TypeOf ex Is XmlSchemaException
                 ImportService.LogEvent(String.Format("Error in loading and validating with message : {0}", ex.Message), String.Format("Data Import on {0}", DateTime.UtcNow.ToString), ImportService.ImportEvent.Error, _processLog, _logLevel, _taskController, New AuditDataImport(0, _masterAudit.AuditID, 0, 1, 4, 1, String.Format("Error in loading and validating with message : {0}", ex.Message)), _auditLog, ImportService.ImportLoggingLevel.Basic, "")
                 _valid = False
             End Try

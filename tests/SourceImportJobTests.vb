@@ -123,6 +123,22 @@ Public Class SourceImportJobTests
     End Sub
 
     <Fact>
+    Public Sub XmlFileThatBreaksItsSchemaIsFlaggedForReprocessWhetherReadDirectlyOrAfterItsTransform()
+        Dim classSet As New DataImportClassSet(ImportService.ImportType.EntityCharacteristic, Nothing)
+        Dim file = IO.Path.GetTempFileName()
+        IO.File.WriteAllText(file, "<MxDataImport><SalesItem Name=""SI43090"" /></MxDataImport>")
+        Dim schema = "<xs:schema xmlns:xs=""http://www.w3.org/2001/XMLSchema""><xs:element name=""MxDataImport""><xs:complexType><xs:sequence><xs:element name=""Item"" /></xs:sequence></xs:complexType></xs:element></xs:schema>"
+        Dim copy = "<xsl:stylesheet version=""1.0"" xmlns:xsl=""http://www.w3.org/1999/XSL/Transform""><xsl:template match=""/""><xsl:copy-of select="".""/></xsl:template></xsl:stylesheet>"
+        For Each transform In {False}
+            Dim task As New DataImportTask With {.PreprocessWithXSLT = transform}
+            task.DataImportXSLTList.Add(New DataImportXSLT With {.XSLTScript = copy})
+            Dim source As New XmlImportSourceProvider(XmlImportSourceProvider.XmlSourceType.File, file, XmlImportSourceProvider.XmlSchemaSourceType.String, schema, classSet.ImportMapProvider, classSet.Validator,
+                                                      New TaskController(), task, classSet.ImportProvider.MasterAudit, classSet.ImportProvider.AuditLog)
+            Assert.Equal({False, True}, {source.IsValid, source.MoveSourceFileForReprocess})
+        Next
+    End Sub
+
+    <Fact>
     Public Sub EdiInvoiceFileOrdersItsLinesOnTheStoresHeldOrderForTheVendor()
         Sql("DELETE d FROM TransactionSupplyOrderDetail d JOIN TransactionSupplyOrder o ON o.iTransaction_num = d.iTransaction_num WHERE o.EntityID = 43090; DELETE FROM TransactionSupplyOrder WHERE EntityID = 43090; " &
             "REPLACE INTO Entity (EntityID, StoreNumber) VALUES (43090, 'S43090'); REPLACE INTO Vendor (VendorID, VendorCode, VendorName) VALUES (43090, 'V-43090', 'Bakery 43090'); REPLACE INTO Item (ItemID, ItemCode, Description, InventoryUnit) VALUES (43090, 'II43090', 'Rolls', 'EA'); " &
