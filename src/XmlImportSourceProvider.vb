@@ -555,7 +555,7 @@ Public Class XmlImportSourceProvider
                             If _xmlSourceDocument.Schemas.Count > 0 Then
                                 _xmlSourceDocument.Validate(Nothing)
                             End If
-                        Catch ex As XmlException
+                        Catch ex As Exception When TypeOf ex Is XmlException OrElse TypeOf ex Is XmlSchemaException
                             ImportService.LogEvent(String.Format("Error in validiating XmlDocument with message : {0}", ex.Message), String.Format("Data Import on {0}", DateTime.UtcNow.ToString), ImportService.ImportEvent.Error, _processLog, _logLevel, _taskController, New AuditDataImport(0, _masterAudit.AuditID, 0, 2, 4, 1, String.Format("Error in validiating XmlDocument with message : {0}", ex.Message)), _auditLog, ImportService.ImportLoggingLevel.Basic, "")
                             sourceCheck = False
                         End Try

@@ -129,7 +129,7 @@ Public Class SourceImportJobTests
         IO.File.WriteAllText(file, "<MxDataImport><SalesItem Name=""SI43090"" /></MxDataImport>")
         Dim schema = "<xs:schema xmlns:xs=""http://www.w3.org/2001/XMLSchema""><xs:element name=""MxDataImport""><xs:complexType><xs:sequence><xs:element name=""Item"" /></xs:sequence></xs:complexType></xs:element></xs:schema>"
         Dim copy = "<xsl:stylesheet version=""1.0"" xmlns:xsl=""http://www.w3.org/1999/XSL/Transform""><xsl:template match=""/""><xsl:copy-of select="".""/></xsl:template></xsl:stylesheet>"
-        For Each transform In {False}
+        For Each transform In {False, True}
             Dim task As New DataImportTask With {.PreprocessWithXSLT = transform}
             task.DataImportXSLTList.Add(New DataImportXSLT With {.XSLTScript = copy})
             Dim source As New XmlImportSourceProvider(XmlImportSourceProvider.XmlSourceType.File, file, XmlImportSourceProvider.XmlSchemaSourceType.String, schema, classSet.ImportMapProvider, classSet.Validator,
