@@ -90,12 +90,6 @@ Public Class DropDownListService
     End Enum
 
     ''' <summary>
-    ''' Holds the hour-long list cache, reloaded from ServiceCache on every ListByListID call,
-    ''' so it is only a local handle to the shared entry.
-    ''' </summary>
-    Private Shared _cache As ThreadSafeDictionary(Of ListType, DataSet)
-
-    ''' <summary>
     ''' Checks the dropdownlist for listItem if not found inserts.
     ''' </summary>
     Public Overloads Shared Sub CheckAdjustmentReasonExists(ByVal listID As Long, ByVal reason As String)
@@ -118,25 +112,25 @@ Public Class DropDownListService
     Public Overloads Shared Function ListByListID(ByVal listID As ListType) As DataSet
         ' The dictionary is fetched again each time because the cache entry can expire between
         ' calls.
-        _cache = ServiceCache.GetListData
+        Dim listCache As ThreadSafeDictionary(Of ListType, DataSet) = ServiceCache.GetListData
 
-        If _cache Is Nothing Then
-            _cache = New ThreadSafeDictionary(Of ListType, DataSet)()
+        If listCache Is Nothing Then
+            listCache = New ThreadSafeDictionary(Of ListType, DataSet)()
             ' Absolute expiry one hour from creation, with no sliding window, so even a busy
             ' list is reloaded hourly.
-            ServiceCache.InsertListData(_cache, Nothing, DateTime.Now.AddHours(1), Cache.NoSlidingExpiration)
+            ServiceCache.InsertListData(listCache, Nothing, DateTime.Now.AddHours(1), Cache.NoSlidingExpiration)
         End If
 
 
         ' A cached list is returned without checking the database, so rows added within the
         ' hour can be missing from it.
-        If _cache.ContainsKey(listID) Then
-            Return _cache.Item(listID)
+        If listCache.ContainsKey(listID) Then
+            Return listCache.Item(listID)
         Else
             Dim ds As DataSet = Nothing
             Try
                 ds = DropDownListData.qryMMSDropDownList_ListByListID(listID)
-                _cache.MergeSafe(listID, ds)
+                listCache.MergeSafe(listID, ds)
             Catch ex As Exception
                 ' The handler's return value decides whether to rethrow; when the policy
                 ' swallows the error, ds stays Nothing and the method returns Nothing.
