@@ -16,10 +16,10 @@ Public Class VendorEntityStandardOrderService
     ''' </summary>
     ''' <param name="vendorEntityStandardOrderId">id van de standaardorder</param>
     ''' <param name="toEntityId">id van de locatie</param>
-    Public Shared Function CloneStandardOrder(ByVal vendorEntityStandardOrderId As Long, ByVal toEntityId As Long) As Short
+    Public Shared Function CloneStandardOrder(ByVal vendorEntityStandardOrderId As Long, ByVal toEntityId As Long) As Long
         ' This value is returned unless the clone call writes a new id into it. After a handled
         ' exception it becomes -1.
-        Dim newStandardOrderId As Short = BusinessObjects.SimpleOrder.NOT_SAVED
+        Dim newStandardOrderId As Long = BusinessObjects.SimpleOrder.NOT_SAVED
         Try
 
             Brinofen.Data.VendorEntityData.qryMMSVendorEntityStandardOrder_Clone(vendorEntityStandardOrderId, toEntityId, newStandardOrderId)

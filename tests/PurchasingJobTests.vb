@@ -69,6 +69,7 @@ Public Class PurchasingJobTests
     <Fact>
     Public Sub StandardOrderIsClonedToAnotherStoreWithTheLinesOfItemsThatStoreBuys()
         Sql("DELETE d FROM VendorEntityStandardOrderDetail d JOIN VendorEntityStandardOrder s ON s.VendorEntityStandardOrderID = d.VendorEntityStandardOrderID WHERE s.VendorID = 150000; DELETE FROM VendorEntityStandardOrder WHERE VendorID = 150000; " &
+            "INSERT INTO VendorEntityStandardOrder (VendorEntityStandardOrderID, EntityID, VendorID, StandardOrder) VALUES (150000, 15002, 150000, 2); " &
             "DELETE FROM VendorEntityItem WHERE VendorID = 150000; INSERT INTO VendorEntityItem (VendorID, EntityID, ItemID, VendorCode) VALUES (150000, 15000, 150001, 'MILK'), (150000, 15000, 150002, 'CREAM'), (150000, 15001, 150001, 'MILK')")
         Dim id = CLng(VendorEntityStandardOrderService.Insert(New StandardOrder With {.EntityID = 15000, .VendorID = 150000, .StandardOrder = 1, .OrderClassID = 150000}))
         Assert.True(VendorEntityStandardOrderDetailService.InsertStandardVendorEntityItem(id, 150000, 15000, 150001, 6, 1))

@@ -1,5 +1,5 @@
 DELIMITER //
-CREATE PROCEDURE qryMMSVendorEntityStandardOrder_Clone(IN vendorEntityStandardOrderId BIGINT, IN toEntityId BIGINT, OUT newStandardOrderId SMALLINT)
+CREATE PROCEDURE qryMMSVendorEntityStandardOrder_Clone(IN vendorEntityStandardOrderId BIGINT, IN toEntityId BIGINT, OUT newStandardOrderId BIGINT)
 BEGIN
   -- The standard order is copied to the store with those of its lines whose item the store buys from the vendor.
   INSERT INTO VendorEntityStandardOrder (EntityID, VendorID, StandardOrder, OrderClassID)

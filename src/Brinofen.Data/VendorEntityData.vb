@@ -7,14 +7,14 @@ Namespace Global.Brinofen.Data
         Public Shared Function qryMMSVendorEntityStandardOrder_Clone(
             ByVal vendorEntityStandardOrderId As Long,
             ByVal toEntityId As Long,
-            ByRef newStandardOrderId As Short,
+            ByRef newStandardOrderId As Long,
             Optional ByVal transaction As SqlTransaction = Nothing) As Integer
-            Dim newStandardOrderIdParameter As New SqlParameter("@newStandardOrderId", SqlDbType.SmallInt) With {.Direction = ParameterDirection.Output}
+            Dim newStandardOrderIdParameter As New SqlParameter("@newStandardOrderId", SqlDbType.BigInt) With {.Direction = ParameterDirection.Output}
             Dim result As Integer = DataUtility.ExecuteNonQuery("qryMMSVendorEntityStandardOrder_Clone", {
                 New SqlParameter("@vendorEntityStandardOrderId", vendorEntityStandardOrderId),
                 New SqlParameter("@toEntityId", toEntityId),
                 newStandardOrderIdParameter}, Nothing, transaction)
-            If Not IsDBNull(newStandardOrderIdParameter.Value) Then newStandardOrderId = CShort(newStandardOrderIdParameter.Value)
+            If Not IsDBNull(newStandardOrderIdParameter.Value) Then newStandardOrderId = CLng(newStandardOrderIdParameter.Value)
             Return result
         End Function
 
