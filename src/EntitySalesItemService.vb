@@ -97,7 +97,7 @@ Public Class EntitySalesItemService
     Public Shared Function ListByEntityIDGroupID(ByVal entityID As Long, ByVal GroupID As Long, ByVal inUseOnly As Integer, ByVal brandID As Integer, Optional ByVal transaction As SqlTransaction = Nothing) As DataSet
         Dim ds As DataSet = Nothing
         Try
-            ds = EntitySalesItemData.qryRENVATECEntitySalesItem_ListByEntityIDGroupID(entityID, GroupID, inUseOnly, brandID, "table0", Nothing, Nothing, 0, False)
+            ds = EntitySalesItemData.qryRENVATECEntitySalesItem_ListByEntityIDGroupID(entityID, GroupID, inUseOnly, brandID, "table0", Nothing, transaction, 0, False)
         Catch ex As Exception
             ' we want to rethrow the exception so that the presentation layer knows about it.
             If ExceptionPolicy.HandleException(ex, "Service Policy") Then Throw
@@ -107,7 +107,7 @@ Public Class EntitySalesItemService
     Public Shared Function ListByEntityIDGroupID(ByVal entityID As Long, ByVal GroupID As Long, ByVal inUseOnly As Integer, ByVal brandID As Integer, ByVal performStockCountOnly As Integer, Optional ByVal transaction As SqlTransaction = Nothing) As DataSet
         Dim ds As DataSet = Nothing
         Try
-            ds = EntitySalesItemData.qryRENVATECEntitySalesItem_ListByEntityIDGroupID(entityID, GroupID, inUseOnly, brandID, "table0", Nothing, Nothing, 0, False)
+            ds = EntitySalesItemData.qryRENVATECEntitySalesItem_ListByEntityIDGroupID(entityID, GroupID, inUseOnly, brandID, "table0", Nothing, transaction, 0, False)
         Catch ex As Exception
             ' we want to rethrow the exception so that the presentation layer knows about it.
             If ExceptionPolicy.HandleException(ex, "Service Policy") Then Throw
@@ -119,7 +119,7 @@ Public Class EntitySalesItemService
     Public Shared Function ListByEntityIDBySearch(ByVal entityID As Long, ByVal inUseOnly As Integer, ByVal brandID As Integer, ByVal searchStr As String, Optional ByVal transaction As SqlTransaction = Nothing) As DataSet
         Dim ds As DataSet = Nothing
         Try
-            ds = EntitySalesItemData.qryRENVATECEntitySalesItem_ListByEntityIDBySearch(entityID, inUseOnly, brandID, searchStr, "table0", Nothing, Nothing, 0, False)
+            ds = EntitySalesItemData.qryRENVATECEntitySalesItem_ListByEntityIDBySearch(entityID, inUseOnly, brandID, searchStr, "table0", Nothing, transaction, 0, False)
         Catch ex As Exception
             ' we want to rethrow the exception so that the presentation layer knows about it.
             If ExceptionPolicy.HandleException(ex, "Service Policy") Then Throw
@@ -255,7 +255,7 @@ Public Class EntitySalesItemService
 
             ' setupIDs is passed as one string, unchanged, to both the repository and the
             ' audit record.
-            returnCode = Brinofen.Data.Core.Administration.EntitySalesItemRepository.qryRENVATECEntitySalesItem_SetDefault(defaultID, setupIDs)
+            returnCode = Brinofen.Data.Core.Administration.EntitySalesItemRepository.qryRENVATECEntitySalesItem_SetDefault(defaultID, setupIDs, transaction)
             ' The cache is cleared and the copy audited only when the repository reports a
             ' count above zero. A copy that changes nothing leaves no audit entry.
             If returnCode > 0 Then
@@ -276,7 +276,7 @@ Public Class EntitySalesItemService
         Dim returnCode As Integer = -1
         Try
 
-            ' Unlike the sales item copy above, this repository call is given the caller's
+            ' As in the sales item copy above, this repository call is given the caller's
             ' transaction.
             returnCode = Brinofen.Data.Core.Administration.EntitySalesItemRepository.qryRENVATECEntitySalesItemTaxCode_SetDefault(defaultID, setupIDs, transaction)
             If returnCode > 0 Then

@@ -94,7 +94,7 @@ Public Class SalesItemJobTests
 
     <Fact>
     Public Sub StoresSalesItemsAreSearchedPricedForThePosAndCopiedToAnotherStore()
-        Sql("REPLACE INTO Entity (EntityID) VALUES (34060), (34061); DELETE FROM EntitySalesItem WHERE EntityID IN (34060, 34061); DELETE FROM EntitySalesItemTaxCode WHERE EntityID = 34060;
+        Sql("REPLACE INTO Entity (EntityID) VALUES (34060), (34061), (34062); DELETE FROM EntitySalesItem WHERE EntityID IN (34060, 34061, 34062); DELETE FROM EntitySalesItemTaxCode WHERE EntityID = 34060;
              DELETE FROM SalesItem WHERE SalesItemID BETWEEN 340060 AND 340062; DELETE FROM TaxCode WHERE TaxCodeID = 340063;
              INSERT INTO SalesItem (SalesItemID, ItemCode, Description, `Type`, GroupID) VALUES (340060, 'Q340060', 'Flat white', 'Standard', 340064), (340061, 'Q340061', 'Flat bread', 'Combo', 340064), (340062, 'Q340062', 'Flan', 'Standard', 340065);
              INSERT INTO EntitySalesItem (EntityID, SalesItemID, SalesUnitPrice, InUse) VALUES (34060, 340060, 4, TRUE), (34060, 340061, 6, FALSE), (34060, 340062, 5, TRUE);
@@ -108,6 +108,15 @@ Public Class SalesItemJobTests
         EntitySalesItemService.SetEntitySalesItemDefault(34060, "34061")
         EntitySalesItemService.SetEntitySalesItemTaxCodeDefault(34060, "34061")
         Assert.Equal("3 1", Sql("SELECT CONCAT(COUNT(*), ' ', (SELECT COUNT(*) FROM EntitySalesItemTaxCode WHERE EntityID = 34061)) FROM EntitySalesItem WHERE EntityID = 34061"))
+        ' Given a transaction, the copy and the lists run in it: they see its change and are undone with it.
+        Dim transaction = Global.Brinofen.Data.DataUtility.BeginTransaction()
+        Assert.Equal(3, EntitySalesItemService.SetEntitySalesItemDefault(34060, "34062", transaction))
+        Assert.True(EntitySalesItemService.Update(34060, 340061, 6D, 1, 0, 0, transaction))
+        Assert.Equal({340061L, 340060L}, EntitySalesItemService.ListByEntityIDGroupID(34060, 340064, 1, 0, transaction).Tables(0).Rows.Cast(Of DataRow).Select(Function(r) CLng(r("SalesItemID"))))
+        Assert.Equal({340061L, 340060L}, EntitySalesItemService.ListByEntityIDGroupID(34060, 340064, 1, 0, 0, transaction).Tables(0).Rows.Cast(Of DataRow).Select(Function(r) CLng(r("SalesItemID"))))
+        Assert.Equal({340061L, 340060L}, EntitySalesItemService.ListByEntityIDBySearch(34060, 1, 0, "Flat", transaction).Tables(0).Rows.Cast(Of DataRow).Select(Function(r) CLng(r("SalesItemID"))))
+        Global.Brinofen.Data.DataUtility.RollbackTransaction(transaction)
+        Assert.Equal(0L, Sql("SELECT COUNT(*) FROM EntitySalesItem WHERE EntityID = 34062"))
     End Sub
 
     <Fact>
