@@ -24,7 +24,7 @@ Public Class PurchaseOrderImportProvider
             If detailID = 0 Then
                 InventoryProcessing.AddSupplyOrderDetail(record.VendorID, vendorEntityItem.VendorEntityItemID, orderID, vendorEntityItem.ItemID, record.Quantity, vendorEntityItem.PurchaseUnit, vendorEntityItem.PurchasePrice, item.TaxableFlag, False, False, transaction)
             Else
-                TransactionSupplyOrderDetailService.AddToOrderQty(detailID, record.Quantity)
+                TransactionSupplyOrderDetailService.AddToOrderQty(detailID, record.Quantity, transaction)
             End If
             Data.DataUtility.CommitTransaction(transaction)
         Catch
