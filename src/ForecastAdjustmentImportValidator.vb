@@ -25,7 +25,9 @@ End Sub
 
             ' Both adjustment types read the percentage and both dates, and a promotion with a
             ' mirror item also its mirror dates; a cell that did not parse is empty and fails here.
-            If (.AdjustmentType = "1" OrElse .AdjustmentType = "2") AndAlso (Not .ActualAdjustmentPercentage.HasValue OrElse Not .ActualAdjustmentStartDate.HasValue OrElse Not .ActualAdjustmentEndDate.HasValue OrElse (.AdjustmentType = "1" AndAlso .PromotionMirrorItemID.HasValue AndAlso Not (.ActualMirrorStartDate.HasValue AndAlso .ActualMirrorEndDate.HasValue))) Then
+            If (.AdjustmentType = "1" OrElse .AdjustmentType = "2") AndAlso
+                (Not .ActualAdjustmentPercentage.HasValue OrElse Not .ActualAdjustmentStartDate.HasValue OrElse Not .ActualAdjustmentEndDate.HasValue OrElse
+                 (.AdjustmentType = "1" AndAlso .PromotionMirrorItemID.HasValue AndAlso Not (.ActualMirrorStartDate.HasValue AndAlso .ActualMirrorEndDate.HasValue))) Then
                 .ValidationErrors.Add(New BusinessObjects.MxEvent(BusinessObjects.MxEvent.EventType.Warning, String.Format("Import Record #{0}: The percentage '{1}' or a date of the adjustment '{2}' is missing or not valid", .RecordNumber, .AdjustmentPercentage, .AdjustmentName)))
                 valid = False
             End If
