@@ -4,10 +4,14 @@ Public Class SalesItemCategoryImportValidator
     Inherits ValidatorBase
 
     ''' <summary>
-    ''' Always returns True; sales item category records are not checked before import.
+    ''' A record needs a department code that names a stored department, because a new
+    ''' category is filed under that department's id.
     ''' </summary>
     Public Overrides Function Validate(ByVal target As Brinofen.BusinessObjects.IValidatable) As Boolean
-        Return True
+        Dim record As SalesItemCategoryImport = DirectCast(target, SalesItemCategoryImport)
+        If record.SalesItemDeptID.HasValue Then Return True
+        record.ValidationErrors.Add(New MxEvent(MxEvent.EventType.Error, String.Format("Import Record #{0}: Sales Item Department '{1}' not found", record.RecordNumber, record.SalesItemDeptCode)))
+        Return False
     End Function
 
 End Class

@@ -33,6 +33,9 @@ Public Class ImportJobTests
         RunTask(ImportService.ImportType.InventoryItemSubGroup, "ItemSubGroupCode,Description,ItemGroupCode" & vbLf & "SG240010,Gelato,IG240011" & vbLf)
         Assert.Equal("Gelato 240011", Sql("SELECT GROUP_CONCAT(Description, ' ', GroupID) FROM ItemSubGroup WHERE ItemSubGroup = 'SG240010'"))
         Assert.Equal("Gelato", ItemSubGroupService.GetByItemSubGroupGroupID("SG240010", 240011)("Description"))
+        Dim log = RunTask(ImportService.ImportType.InventoryItemSubGroup, "ItemSubGroupCode,Description,ItemGroupCode" & vbLf & "SG240010,Sorbet,IG240019" & vbLf)
+        Assert.Contains("Item Group 'IG240019' not found", log)
+        Assert.Equal("Gelato 240011", Sql("SELECT GROUP_CONCAT(Description, ' ', GroupID) FROM ItemSubGroup WHERE ItemSubGroup = 'SG240010'"))
     End Sub
 
     <Fact>
@@ -47,6 +50,7 @@ Public Class ImportJobTests
         Sql("DELETE FROM ItemSalesCategory WHERE ItemSalesCategory = 'SIC240030'; DELETE FROM SalesItemDept WHERE SalesItemDeptID = 240030; INSERT INTO SalesItemDept (SalesItemDeptID, SalesItemDept, SortCode) VALUES (240030, 'D240030', 1)")
         RunTask(ImportService.ImportType.SalesItemCategory, "SalesItemCategoryCode,Description,SalesItemDeptCode,PosDepartmentCode,SortCode,Status" & vbLf & "SIC240030,Hot drinks,D240030,P30,4,A" & vbLf)
         Assert.Equal("Hot drinks 240030 P30 4 1", Sql("SELECT GROUP_CONCAT(Description, ' ', SalesItemDeptID, ' ', PosDepartmentCode, ' ', SortCode, ' ', Status) FROM ItemSalesCategory WHERE ItemSalesCategory = 'SIC240030'"))
+        Assert.Contains("Sales Item Department 'D240039' not found", RunTask(ImportService.ImportType.SalesItemCategory, "SalesItemCategoryCode,Description,SalesItemDeptCode,PosDepartmentCode,SortCode,Status" & vbLf & "SIC240031,Cold drinks,D240039,P30,4,A" & vbLf))
     End Sub
 
     <Fact>
