@@ -174,14 +174,14 @@ Public Class PettyCashService
             ' If no record exists, ptc is Nothing and the GLAccountNumber access throws a
             ' NullReferenceException. That exception goes through the policy, and -1 is
             ' returned if it is swallowed.
-            Dim ptc As TransactionPettyCash = GetTransactionPettyCashByID(transactionPettyCashID)
+            Dim ptc As TransactionPettyCash = GetTransactionPettyCashByID(transactionPettyCashID, sqlTransaction)
 
             If ptc.GLAccountNumber = ConfigurationService.GetConfigurationString(ConfigurationEnum.ReimbursablePettyCashGLAccountNumber, ptc.EntityId) Then
                 Dim tPCRService As Brinofen.Services.Cash.Interfaces.ITransactionPettyCashReimbursableService
                 tPCRService = Brinofen.Common.IoC.Resolve(Of Brinofen.Services.Cash.Interfaces.ITransactionPettyCashReimbursableService)()
 
-                Dim tPCR As BusinessObjects.Cash.TransactionPettyCashReimbursable = tPCRService.GetTransactionPettyCashReimbursableById(transactionPettyCashID)
-                tPCRService.DeleteTransactionPettyCashReimbursable(tPCR)
+                Dim tPCR As BusinessObjects.Cash.TransactionPettyCashReimbursable = tPCRService.GetTransactionPettyCashReimbursableById(transactionPettyCashID, sqlTransaction)
+                tPCRService.DeleteTransactionPettyCashReimbursable(tPCR, sqlTransaction)
                 result = 1
             Else
                 result = TransactionPettyCashData.qryMMSPettyCash_Delete(transactionPettyCashID, sqlTransaction)

@@ -17,14 +17,14 @@ Namespace Cash
     Public Class TransactionPettyCashReimbursableService
         Implements Cash.Interfaces.ITransactionPettyCashReimbursableService
 
-        Public Function GetTransactionPettyCashReimbursableById(ByVal transactionPettyCashId As Long) As TransactionPettyCashReimbursable Implements Cash.Interfaces.ITransactionPettyCashReimbursableService.GetTransactionPettyCashReimbursableById
-            Using reader As IDataReader = TransactionPettyCashData.qryMMSTransactionPettyCashReimbursable_GetByID_Reader(transactionPettyCashId)
+        Public Function GetTransactionPettyCashReimbursableById(ByVal transactionPettyCashId As Long, Optional ByVal transaction As SqlClient.SqlTransaction = Nothing) As TransactionPettyCashReimbursable Implements Cash.Interfaces.ITransactionPettyCashReimbursableService.GetTransactionPettyCashReimbursableById
+            Using reader As IDataReader = TransactionPettyCashData.qryMMSTransactionPettyCashReimbursable_GetByID_Reader(transactionPettyCashId, transaction)
                 Return Data.RepositoryMapper.ReadObject(Of TransactionPettyCashReimbursable)(reader)
             End Using
         End Function
 
-        Public Sub DeleteTransactionPettyCashReimbursable(ByVal reimbursable As TransactionPettyCashReimbursable) Implements Cash.Interfaces.ITransactionPettyCashReimbursableService.DeleteTransactionPettyCashReimbursable
-            TransactionPettyCashData.qryMMSTransactionPettyCashReimbursable_Delete(reimbursable.TransactionPettyCashID)
+        Public Sub DeleteTransactionPettyCashReimbursable(ByVal reimbursable As TransactionPettyCashReimbursable, Optional ByVal transaction As SqlClient.SqlTransaction = Nothing) Implements Cash.Interfaces.ITransactionPettyCashReimbursableService.DeleteTransactionPettyCashReimbursable
+            TransactionPettyCashData.qryMMSTransactionPettyCashReimbursable_Delete(reimbursable.TransactionPettyCashID, transaction)
         End Sub
     End Class
 
