@@ -628,6 +628,9 @@ Public Class BankingService
         Catch ex As Exception
             Dim rethrow As Boolean
             rethrow = Microsoft.Practices.EnterpriseLibrary.ExceptionHandling.ExceptionPolicy.HandleException(ex, "Service Policy")
+            If rethrow Then
+                Throw
+            End If
         End Try
 
         If ServicesUtility.DataSetValid(dSet) Then
