@@ -253,14 +253,14 @@ Public Class VendorItemService
     Public Shared Function InsertVendorItemWithTrigger(ByVal vendorItem As VendorItem) As Integer
 
         'Insert the default VendorItem record.
-        VendorItemService.InsertVendorItem(vendorItem)
+        Dim result As Integer = VendorItemService.InsertVendorItem(vendorItem)
 
         'Must trigger a vendorentityitem insert for all entities.
-        If VendorService.GetVendorSecurity(vendorItem.CurrentUser) = UserSecurityType.ForVendorLocal AndAlso VendorService.GetVendorByVendorID(vendorItem.VendorID).LocalVendor Then
+        If result > 0 AndAlso VendorService.GetVendorSecurity(vendorItem.CurrentUser) = UserSecurityType.ForVendorLocal AndAlso VendorService.GetVendorByVendorID(vendorItem.VendorID).LocalVendor Then
             ' Store-level rows are created only for a user with local-vendor security acting
-            ' on a local vendor; for everyone else, only the VendorItem row is inserted. The
-            ' VendorItem insert runs first so no VendorEntityItem is made without its
-            ' VendorItem.
+            ' on a local vendor; for everyone else, only the VendorItem row is inserted. They
+            ' follow only a VendorItem insert that succeeded, so no VendorEntityItem is made
+            ' without its VendorItem.
             Dim idsLvc As New List(Of Long)
             ' The indent-zone list is used when the customisation is 1 or when the caller
             ' supplied no entity list. Otherwise the caller's EntityIds are used as given.
@@ -287,6 +287,7 @@ Public Class VendorItemService
                 .UpdateEntityItemPerformStockCount = vendorItem.UpdateVendorEntityItem_PerformStockCount
                 })
         End If
+        Return result
     End Function
 
 
@@ -305,6 +306,7 @@ Public Class VendorItemService
         ' every call in the loop.
         Dim errType As VendorItemUniqueConstraintErrorType
         Dim duplicateItemId As Long
+        Dim inserted As Integer
         'Iterate through each item, adding it to the VendorItem database
         For Each item As Item In itemList
             ' With localOrderItemsOnly False, every item in the group is taken; with True,
@@ -321,9 +323,10 @@ Public Class VendorItemService
                     Continue For
                 End If
                 'insert vendor item
-                InsertVendorItemWithTrigger(New VendorItem With {.VendorID = vendorId, .ItemID = item.ItemID, .VendorCode = item.ItemCode, .VendorDescription = item.Description, .VendorPrice = item.InventoryUnitCost, .PurchaseUnitID = piu.UnitOfMeasureID, .CurrentUser = currentUser, .IntroductionDate = DateTime.Now.Date, .UpdateVendorEntityItem_PurchaseUnit = updateEntityItemPurchaseUnit, .UpdateVendorEntityItem_StockTakeInner = updateEntityItemStockTakeInner, .UpdateVendorEntityItem_PerformStockCount = updateEntityItemPerformStockCount})
+                If InsertVendorItemWithTrigger(New VendorItem With {.VendorID = vendorId, .ItemID = item.ItemID, .VendorCode = item.ItemCode, .VendorDescription = item.Description, .VendorPrice = item.InventoryUnitCost, .PurchaseUnitID = piu.UnitOfMeasureID, .CurrentUser = currentUser, .IntroductionDate = DateTime.Now.Date, .UpdateVendorEntityItem_PurchaseUnit = updateEntityItemPurchaseUnit, .UpdateVendorEntityItem_StockTakeInner = updateEntityItemStockTakeInner, .UpdateVendorEntityItem_PerformStockCount = updateEntityItemPerformStockCount}) > 0 Then inserted += 1
             End If
         Next
+        Return inserted
 
     End Function
 

@@ -237,6 +237,9 @@ Public Class PurchasingJobTests
         Assert.Equal({"MILK-15", "2.40", "Dairy 150003"}, {item.VendorCode, item.VendorPrice.ToString("0.00"), item.VendorName})
         Assert.Equal(1, Inventory.InventoryItems.VendorGenericItemService.InsertVendorGenericItem(New Global.Brinofen.BusinessObjects.Inventory.InventoryItems.VendorGenericItem With {.VendorItemId = item.VendorItemID, .GenericVendorItemId = 150009}))
         Assert.Equal({150009L}, Inventory.InventoryItems.VendorGenericItemService.GetVendorGenericItemByConcreteItem(item.VendorItemID).Select(Function(g) g.GenericVendorItemId))
+        Sql("DELETE FROM Item WHERE ItemGroupID = 150020; REPLACE INTO Item (ItemID, ItemCode, Description, ItemGroupID, PurchaseUnit) VALUES (150020, 'CREAM-15', 'Cream 1L', 150020, 'CS150'), (150021, 'MILK-15', 'Milk 1L', 150020, 'CS150'); " &
+            "DELETE FROM UnitOfMeasure WHERE UomName = 'CS150'; INSERT INTO UnitOfMeasure (UomName) VALUES ('CS150')")
+        Assert.Equal(1, VendorItemService.InsertVendorItemWithTriggerByItemGroup(150003, 150020, False, Nothing, False, False, False)) ' MILK-15 is the vendor's code already
     End Sub
 
     <Fact>
