@@ -162,8 +162,9 @@ Public Class XmlImportSourceProvider
                 ' Transform xml (pre-process) with XSLT prior to the actual import
                 Try
                     ' The source type is switched before the load is attempted. If the
-                    ' transform throws, _xmlSourceDocument stays Nothing, ValidateSource then
-                    ' reports it as not loaded, and the file ends up flagged for reprocessing.
+                    ' transform or the load throws, _xmlSourceDocument is left Nothing,
+                    ' ValidateSource then reports it as not loaded, and the file ends up flagged
+                    ' for reprocessing.
                     xmlSource = XmlSourceType.XmlDocument 'XmlDocument below becomes the import source
 
                     Dim xsltInputDoc = New XmlDocument
@@ -177,6 +178,7 @@ Public Class XmlImportSourceProvider
                 Catch ex As Exception
                     ImportService.LogEvent(String.Format("Error in loading xml file {0}. Error: {1}", xmlSourcePath, ex.StackTrace), String.Format("Data Import on {0}", DateTime.UtcNow.ToString), ImportService.ImportEvent.Error, _processLog, logLevel, taskController, New AuditDataImport(0, masterAudit.AuditID, 0, 1, 4, 1, String.Format("Error in loading xml file {0}. Error: {1}", xmlSourcePath, ex.StackTrace)), auditLog, ImportService.ImportLoggingLevel.Basic, "")
                     'If failed in the pre processing, move to error folder
+                    _xmlSourceDocument = Nothing
                     MoveSourceFileForReprocess = True
                 End Try
             End If
@@ -499,14 +501,15 @@ Public Class XmlImportSourceProvider
     End Sub
 
     Private Sub Validate()
+        _valid = True
         Dim sourceCheck As Boolean = ValidateSource()
         ' Both checks always run, so each failure is logged. For an XmlDocument source,
         ' ValidateSource calls ValidateSchema again, so a missing schema file is logged twice.
         Dim schemaCheck As Boolean = ValidateSchema()
 
-        ' This assigns rather than combines. Any earlier clearing of _valid is overwritten
-        ' here, so later checks that can clear it must run after this line.
-        _valid = sourceCheck AndAlso schemaCheck
+        ' This combines rather than assigns, so a schema that GetSchema could not read while
+        ' the source was checked keeps _valid False.
+        _valid = _valid AndAlso sourceCheck AndAlso schemaCheck
         If _valid AndAlso _masterAudit IsNot Nothing Then
             ImportService.LogEvent(String.Format("Source File {0} successfully validated", Path), String.Format("Data Import on {0}", DateTime.UtcNow.ToString), ImportService.ImportEvent.Information, _processLog, _logLevel, _taskController, New AuditDataImport(0, _masterAudit.AuditID, 0, 2, 1, 1, String.Format("Source File(s) successfully validated")), _auditLog, ImportService.ImportLoggingLevel.Basic, "")
         End If
@@ -597,7 +600,7 @@ Public Class XmlImportSourceProvider
             readerSettings.ValidationType = ValidationType.Schema
         Else
             Dim inputschema As XmlSchema = GetSchema()
-            readerSettings.Schemas.Add(inputschema)
+            If inputschema IsNot Nothing Then readerSettings.Schemas.Add(inputschema)
             readerSettings.ValidationType = ValidationType.Schema
         End If
         Return readerSettings
@@ -673,6 +676,7 @@ Public Class XmlImportSourceProvider
         For Each sourceNode As XmlNode In xmlMapNode.ChildNodes
             'get destination element
             Dim mappingElement As XmlMappingNode = GetXmlMappingElement(sourceNode)
+            If mappingElement Is Nothing Then Continue For
             Select Case mappingElement.NodeType
                 Case XmlMappingNode.XmlMappingNodeType.Element
                     AddChildElementNodeToRecord(xmlNode, sourceNode, mappingElement, record)
@@ -833,6 +837,7 @@ Public Class XmlImportSourceProvider
         For Each sourceNode As XmlNode In xmlMapNode.ChildNodes
 
             destElement = GetXmlMappingElement(sourceNode)
+            If destElement Is Nothing Then Continue For
             If destElement.NodeType = XmlMappingNode.XmlMappingNodeType.Attribute Then
                 AddChildAttributeNodeToRecord(selectedXmlNode, destElement, record)
             Else

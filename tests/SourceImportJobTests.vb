@@ -123,19 +123,25 @@ Public Class SourceImportJobTests
     End Sub
 
     <Fact>
-    Public Sub XmlFileThatBreaksItsSchemaIsFlaggedForReprocessWhetherReadDirectlyOrAfterItsTransform()
+    Public Sub XmlFileThatBreaksItsSchemaOrWhoseSchemaOrTransformCannotBeReadIsFlaggedForReprocess()
         Dim classSet As New DataImportClassSet(ImportService.ImportType.EntityCharacteristic, Nothing)
         Dim file = IO.Path.GetTempFileName()
         IO.File.WriteAllText(file, "<MxDataImport><SalesItem Name=""SI43090"" /></MxDataImport>")
         Dim schema = "<xs:schema xmlns:xs=""http://www.w3.org/2001/XMLSchema""><xs:element name=""MxDataImport""><xs:complexType><xs:sequence><xs:element name=""Item"" /></xs:sequence></xs:complexType></xs:element></xs:schema>"
-        Dim copy = "<xsl:stylesheet version=""1.0"" xmlns:xsl=""http://www.w3.org/1999/XSL/Transform""><xsl:template match=""/""><xsl:copy-of select="".""/></xsl:template></xsl:stylesheet>"
+        Dim unreadable = "<xs:schema xmlns:xs=""http://www.w3.org/2001/XMLSchema""><xs:item /></xs:schema>"
+        Dim copy As New DataImportXSLT With {.XSLTScript = "<xsl:stylesheet version=""1.0"" xmlns:xsl=""http://www.w3.org/1999/XSL/Transform""><xsl:template match=""/""><xsl:copy-of select="".""/></xsl:template></xsl:stylesheet>"}
+        Dim check = Sub(transform As Boolean, schemaSource As XmlImportSourceProvider.XmlSchemaSourceType, xsd As String, xslt As DataImportXSLT)
+                        Dim task As New DataImportTask With {.PreprocessWithXSLT = transform}
+                        task.DataImportXSLTList.Add(xslt)
+                        Dim source As New XmlImportSourceProvider(XmlImportSourceProvider.XmlSourceType.File, file, schemaSource, xsd, classSet.ImportMapProvider, classSet.Validator,
+                                                                  New TaskController(), task, classSet.ImportProvider.MasterAudit, classSet.ImportProvider.AuditLog)
+                        Assert.Equal({False, True}, {source.IsValid, source.MoveSourceFileForReprocess})
+                    End Sub
         For Each transform In {False, True}
-            Dim task As New DataImportTask With {.PreprocessWithXSLT = transform}
-            task.DataImportXSLTList.Add(New DataImportXSLT With {.XSLTScript = copy})
-            Dim source As New XmlImportSourceProvider(XmlImportSourceProvider.XmlSourceType.File, file, XmlImportSourceProvider.XmlSchemaSourceType.String, schema, classSet.ImportMapProvider, classSet.Validator,
-                                                      New TaskController(), task, classSet.ImportProvider.MasterAudit, classSet.ImportProvider.AuditLog)
-            Assert.Equal({False, True}, {source.IsValid, source.MoveSourceFileForReprocess})
+            check(transform, XmlImportSourceProvider.XmlSchemaSourceType.String, schema, copy)
+            check(transform, XmlImportSourceProvider.XmlSchemaSourceType.String, unreadable, copy)
         Next
+        check(True, XmlImportSourceProvider.XmlSchemaSourceType.None, "", New DataImportXSLT With {.TaskDataImportXSLTID = 43091, .XSLTScript = copy.XSLTScript.Replace("<xsl:copy-of select="".""/>", "")}) ' writes nothing
     End Sub
 
     <Fact>
