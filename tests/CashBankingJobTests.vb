@@ -407,6 +407,7 @@ Public Class CashBankingJobTests
         Dim banking = BankingService.CreateWithFinalCountInclSkims(35020, #12/14/2026#, 50, "2026", 3).Tables(0).Rows(0)
         Assert.Equal("420.0000 50 2026", $"{banking("CashDropsTotal")} {banking("PeriodNo")} {banking("FiscalYear")}")
         Assert.Equal(banking("BankingID"), BankingService.CreateWithFinalCountInclSkims(35020, #12/14/2026#, 50, "2026", 3).Tables(0).Rows(0)("BankingID"))
+        Assert.Throws(Of SqlClient.SqlException)(Function() BankingService.CreateWithFinalCountInclSkims(35020, #12/15/2026#, 50, "FY 2026-2027", 3)) ' the policy rethrows
     End Sub
 
     <Fact>
@@ -438,6 +439,11 @@ Public Class CashBankingJobTests
         Assert.Equal(1, PettyCashService.Delete(350402))
         Assert.Equal(0L, Sql("SELECT COUNT(*) FROM TransactionPettyCash WHERE EntityId = 35040"))
         Assert.Equal(1L, Sql("SELECT COUNT(*) FROM Audit WHERE EventEntityID = 35040"))
+        Sql("INSERT INTO TransactionPettyCash (TransactionpettyCashId, EntityId, Transactiondate, GLAccountNumber, TotalAmount) VALUES (350402, 35040, '2026-12-14 11:00', '9935', 18)")
+        Dim transaction = DataUtility.BeginTransaction()
+        Assert.Equal(1, PettyCashService.Delete(350402, transaction))
+        DataUtility.RollbackTransaction(transaction)
+        Assert.Equal(1L, Sql("SELECT COUNT(*) FROM TransactionPettyCash WHERE EntityId = 35040")) ' undone with the transaction
     End Sub
 
     <Fact>
